@@ -1,0 +1,40 @@
+Option Strict Off
+Option Explicit On
+
+
+Namespace DesignerUI
+Friend Class AddPanelIntroductionStep
+    Inherits GalvaVik.DesignerUI.AddPanelBaseStep
+
+#Region " Windows Form Designer generated code "
+
+    Friend Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+
+    End Sub
+
+#End Region
+
+    Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.OnLoad(e)
+
+        ' The introduction step shows no step description panel, so it is removed once the step
+        ' has loaded.
+        Me.Controls.Remove(Me.pnlStepDescription)
+    End Sub
+
+    Public Overrides Sub OnShowStep(ByVal e As TSWizards.ShowStepEventArgs)
+        MyBase.OnShowStep(e)
+
+        If Not Me.IsInitialized Then
+
+        End If
+
+    End Sub
+End Class
+End Namespace

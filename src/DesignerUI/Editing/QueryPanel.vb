@@ -1,0 +1,965 @@
+Imports GalvaVik.Designer
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ButtonActionCatalog
+Namespace DesignerUI.Editing
+Partial Friend Class QueryPanel
+    Inherits FieldRecord
+    ''' <summary>
+    ''' Settings and item lists of one data panel. Setters that call MarkAsNew do so only when the
+    ''' value actually changes. Setters guarded by CheckCallAllowed keep the old value, without any
+    ''' error, when the call is refused. Unknown comes first, so it is the zero default and means
+    ''' the format has not been set yet; FilterFormat relies on that.
+    ''' </summary>
+    Friend Enum FilterOrientationType
+        Unknown
+        SideBySide
+        AboveAndBelowVertical
+        AboveAndBelowHorizontal
+        SingleCell
+    End Enum
+
+    ''' <summary>
+    ''' Unknown is the zero default; the FieldValueFormat setter treats it as never set and records
+    ''' the first value it receives as the original.
+    ''' </summary>
+    Friend Enum FieldValueOrientationType
+        Unknown
+        SideBySide
+        AboveAndBelowVertical
+        AboveAndBelowHorizontal
+        SingleCell
+    End Enum
+
+    ''' <summary>
+    ''' None is the zero default, so an unset pagination value reads as None.
+    ''' </summary>
+    Friend Enum PaginationValues
+        None
+        [Long]
+        [Short]
+    End Enum
+
+    ''' <summary>
+    ''' The constructor creates each list and nothing here replaces it. The Get...Items functions
+    ''' therefore return the live list, and adding or removing entries through them changes the
+    ''' panel directly.
+    ''' </summary>
+    Friend FlagItems As ArrayList
+    Friend HyperlinkItems As ArrayList
+    Friend FilterItems As ArrayList
+    Friend ConditionItems As ArrayList
+    Friend ButtonItems As ArrayList
+    Friend SortItems As ArrayList
+    Friend RelationItems As ArrayList
+    Friend ForeignKeyItems As ArrayList
+    ''' <summary>
+    ''' Zeroed by the constructor. ResetAllChangeStatuses clears every counter except
+    ''' ForeignKeyCount.
+    ''' </summary>
+    Friend FlagCount As Long
+    Friend HyperlinkCount As Long
+    Friend FilterCount As Long
+    Friend ConditionCount As Long
+    Friend ButtonCount As Long
+    Friend SortCount As Long
+    Friend RelationCount As Long
+    Friend ForeignKeyCount As Long
+    Friend IsStartingPointValue As Boolean
+    Friend IsLoaded As Boolean
+    Friend HeaderTextValue As String
+    Friend FooterTextValue As String
+    ''' <summary>
+    ''' These start as "" while most other strings start as Nothing. VB's = and &lt;&gt; treat
+    ''' Nothing and "" as equal, so the change checks in the setters do not tell them apart.
+    ''' </summary>
+    Friend SortTextValue As String = ""
+    Friend SearchTextValue As String = ""
+    Friend ShowHeaderValue As Boolean
+    Friend SeparatorValue As String
+    Friend IsExpandedValue As Boolean
+    ''' <summary>
+    ''' Unsigned, so a row limit can never be negative; it stays 0 until set.
+    ''' </summary>
+    Friend MaxRowsValue As UInteger
+    Friend IsCollapsibleValue As Boolean
+    Friend IsHiddenValue As Boolean
+    Friend IsEnabledValue As Boolean
+    Friend CaptionValue As String
+    Friend SubtitleValue As String
+    Friend FooterValue As String
+    Friend StartingIdValue As String
+    Friend EndingIdValue As String
+    Friend AboveTableFilterButtonValue As String
+    Friend ParentPageValue As RecordSet
+    Friend DesignerData As ButtonActionCatalog = Nothing
+    Friend QueryValue As QueryDefinition
+    Friend FilterExpressionValue As String
+    Friend SortExpressionValue As String
+    Friend TemplateNameValue As String
+    Friend ViewNameValue As String
+    Friend IsVisibleValue As Boolean
+    Friend DefaultSortOrderValue As String
+    Friend IsReadOnlyValue As Boolean = False
+    Friend SecondarySortOrderValue As String
+    Friend PanelTypeValue As String = ""
+    Friend IsTemplateValue As Boolean = False
+    Friend ItemValue As HtmlEditor.EditorItem = Nothing
+    Friend DefaultTitleValue As String = ""
+    Friend OriginalPanelTypeValue As String
+    Friend PanelPathValue As String = ""
+    Friend ResultLabelValue As String = ""
+    Friend IsPlaceHolderValue As Boolean = False
+    Friend PositionValue As Integer
+    Friend SupportsFieldReorderingValue As Boolean = True
+    Friend FieldValueOrientationValue As FieldValueOrientationType = FieldValueOrientationType.Unknown
+    Friend OriginalFieldValueOrientationValue As FieldValueOrientationType = FieldValueOrientationType.Unknown
+    Friend FilterOrientationValue As FilterOrientationType = FilterOrientationType.Unknown
+    Friend OriginalFilterOrientationValue As FilterOrientationType = FilterOrientationType.Unknown
+    Friend IsNewPanelValue As Boolean = False
+    Friend IsFirstPanelOnPageValue As Boolean = False
+    Friend OptionsValue As GalvaVik.Designer.Schema.TableDefinition2 = Nothing
+    Friend IsAutoGeneratedValue As Boolean
+
+    ''' <summary>
+    ''' Every field gets its starting value before ApplyUniformedProcessing runs, so that step sees
+    ''' a fully defaulted panel and may override any of it. When cbf is Nothing, the panel keeps
+    ''' these defaults.
+    ''' </summary>
+    Friend Sub New(ByRef ownerPage As RecordSet, ByVal recordName As String, ByVal panelTypeName As String, ByVal panelPathName As String, _
+    ByVal QueryDef As QueryDefinition, ByVal startingRecordId As String, ByRef panelItem As HtmlEditor.EditorItem, ByVal index As Long, _
+    ByVal newPanel As Boolean, ByVal firstPanelOnPage As Boolean, _
+    ByVal cbf As ComponentDefinition, _
+    Optional ByVal defaultSort As String = "", _
+    Optional ByVal secondarySort As String = "")
+        MyBase.New(recordName, panelItem, index)
+
+        ParentPageValue = ownerPage
+        PanelTypeValue = panelTypeName
+        PanelPathValue = panelPathName
+        IsNewPanelValue = newPanel
+        IsFirstPanelOnPageValue = firstPanelOnPage
+        OriginalPanelTypeValue = CType(firstPanelOnPage, String)
+        QueryValue = QueryDef
+        FilterExpressionValue = ""
+        SortExpressionValue = ""
+        FlagItems = New ArrayList
+        HyperlinkItems = New ArrayList
+        FilterItems = New ArrayList
+        ConditionItems = New ArrayList
+        ButtonItems = New ArrayList
+        SortItems = New ArrayList
+        RelationItems = New ArrayList
+        ForeignKeyItems = New ArrayList
+        IsStartingPointValue = False
+        ShowHeaderValue = False
+        IsLoaded = False
+        IsCollapsibleValue = False
+        IsEnabledValue = True
+
+        FlagCount = 0
+        HyperlinkCount = 0
+        FilterCount = 0
+        ConditionCount = 0
+        ButtonCount = 0
+        SortCount = 0
+        RelationCount = 0
+        ForeignKeyCount = 0
+        ' Both ends start equal, so the range covers a single record ID until one end is moved.
+        StartingIdValue = startingRecordId
+        EndingIdValue = startingRecordId
+        DefaultSortOrderValue = defaultSort
+        SecondarySortOrderValue = secondarySort
+
+        OwnerValue = Nothing
+        ResultLabelValue = ""
+        IsAutoGeneratedValue = False
+        IsReadOnlyValue = False
+        TemplateNameValue = ""
+        AboveTableFilterButtonValue = ""
+
+        'Uniformed processing by passing CBF
+
+        If Not IsNothing(cbf) Then
+
+            ApplyUniformedProcessing(recordName, cbf)
+        End If
+
+
+    End Sub
+
+
+    Friend Property Caption() As String
+        Get
+            Return CaptionValue
+        End Get
+        Set(ByVal value As String)
+            CaptionValue = value
+        End Set
+    End Property
+
+    Friend Property Subtitle() As String
+        Get
+            Return SubtitleValue
+        End Get
+        Set(ByVal value As String)
+            SubtitleValue = value
+        End Set
+    End Property
+
+    Friend Property Footer() As String
+        Get
+            Return FooterValue
+        End Get
+        Set(ByVal value As String)
+            FooterValue = value
+        End Set
+    End Property
+
+    Friend Property StartingID() As String
+        Get
+            Return StartingIdValue
+        End Get
+        Set(ByVal value As String)
+            ' If the call is refused, neither end of the range changes.
+            If Not CheckCallAllowed("Set StartingID") Then Exit Property
+            StartingIdValue = value
+
+            ' Raising StartingID above EndingID pulls EndingID up with it. The comparison is
+            ' between strings: Start "C" with End "B" makes End "C".
+            If EndingIdValue < StartingIdValue Then
+                EndingIdValue = StartingIdValue
+            End If
+        End Set
+    End Property
+
+    Friend Property EndingID() As String
+        Get
+            Return EndingIdValue
+        End Get
+
+        Set(ByVal value As String)
+            If Not CheckCallAllowed("Set EndingID") Then Exit Property
+            EndingIdValue = value
+
+            ' Lowering EndingID below StartingID pulls StartingID down: End "A" with Start "B"
+            ' makes Start "A".
+            If EndingIdValue < StartingIdValue Then
+                StartingIdValue = EndingIdValue
+            End If
+        End Set
+    End Property
+
+    Friend Property AboveTableFilterButtonName() As String
+        Get
+            Return AboveTableFilterButtonValue
+        End Get
+        Set(ByVal value As String)
+
+            If Not CheckCallAllowed("Set AboveTableFilterButtonName") Then Exit Property
+            AboveTableFilterButtonValue = value
+        End Set
+    End Property
+
+    Friend ReadOnly Property ParentPage() As RecordSet
+        Get
+            Return ParentPageValue
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Unconditional: this panel counts as changed wherever HasChanges is consulted.
+    ''' </summary>
+    Friend Overrides Function HasChanges() As Boolean
+        Return True
+    End Function
+
+    Friend Property Query() As QueryDefinition
+        Get
+            Return QueryValue
+        End Get
+        Set(ByVal Value As QueryDefinition)
+            ' Compared by reference. A different QueryDefinition object marks the panel even if it
+            ' describes the same query, while reassigning the same object does not.
+            If QueryValue IsNot Value Then
+                MarkAsNew()
+            End If
+            QueryValue = Value
+        End Set
+    End Property
+
+    Friend Property FilterExpression() As String
+        Get
+            Return FilterExpressionValue
+        End Get
+        Set(ByVal Value As String)
+            ' Nothing and "" compare equal here, so switching between them does not mark the
+            ' panel.
+            If FilterExpressionValue <> Value Then
+                MarkAsNew()
+            End If
+
+            FilterExpressionValue = Value
+        End Set
+    End Property
+
+    Friend Property SortExpression() As String
+
+        Get
+
+            Return SortExpressionValue
+        End Get
+
+        Set(ByVal Value As String)
+
+            If SortExpressionValue <> Value Then
+
+                MarkAsNew()
+            End If
+
+            SortExpressionValue = Value
+        End Set
+    End Property
+
+
+    Friend Property TemplateName() As String
+        Get
+            Return TemplateNameValue
+
+        End Get
+        Set(ByVal value As String)
+            If Not CheckCallAllowed("Set TemplateName") Then Exit Property
+            TemplateNameValue = value
+
+        End Set
+    End Property
+
+    Friend Property ViewName() As String
+        Get
+            Return ViewNameValue
+        End Get
+        Set(ByVal value As String)
+            ViewNameValue = value
+        End Set
+    End Property
+
+    Friend Property IsVisible() As Boolean
+
+        Get
+            Return IsVisibleValue
+        End Get
+
+        Set(ByVal Value As Boolean)
+            IsVisibleValue = Value
+        End Set
+    End Property
+
+    Friend Property DefaultSortOrder() As String
+        Get
+            Return DefaultSortOrderValue
+        End Get
+        Set(ByVal value As String)
+            If DefaultSortOrderValue <> value Then
+                MarkAsNew()
+            End If
+            DefaultSortOrderValue = value
+
+        End Set
+    End Property
+
+    Friend ReadOnly Property IsReadOnly() As Boolean
+        Get
+            Return IsReadOnlyValue
+        End Get
+
+    End Property
+
+    Friend Property ShowHeader() As Boolean
+        Get
+            Return ShowHeaderValue
+        End Get
+        Set(ByVal value As Boolean)
+            ShowHeaderValue = value
+        End Set
+    End Property
+
+    Friend Property Separator() As String
+        Get
+            Return SeparatorValue
+        End Get
+        Set(ByVal Value As String)
+            SeparatorValue = Value
+        End Set
+    End Property
+
+    Friend Property IsStartingPoint() As Boolean
+        Get
+            Return IsStartingPointValue
+        End Get
+        Set(ByVal value As Boolean)
+            IsStartingPointValue = value
+        End Set
+    End Property
+
+    Friend Property HeaderText() As String
+        Get
+            Return HeaderTextValue
+        End Get
+        Set(ByVal value As String)
+            HeaderTextValue = value
+        End Set
+    End Property
+
+    Friend Property FooterText() As String
+        Get
+            Return FooterTextValue
+        End Get
+        Set(ByVal value As String)
+            FooterTextValue = value
+        End Set
+    End Property
+
+    Friend Property SortText() As String
+        Get
+            Return SortTextValue
+        End Get
+        Set(ByVal value As String)
+            SortTextValue = value
+        End Set
+    End Property
+
+    Friend Property SearchText() As String
+        Get
+            Return SearchTextValue
+        End Get
+        Set(ByVal value As String)
+            SearchTextValue = value
+        End Set
+    End Property
+
+    Friend Property IsExpanded() As Boolean
+        Get
+            Return IsExpandedValue
+        End Get
+        Set(ByVal value As Boolean)
+            IsExpandedValue = value
+        End Set
+    End Property
+
+    Friend Property MaxRows() As UInteger
+        Get
+            Return MaxRowsValue
+        End Get
+        Set(ByVal value As UInteger)
+            MaxRowsValue = value
+        End Set
+    End Property
+
+    Friend Property IsCollapsible() As Boolean
+        Get
+            Return IsCollapsibleValue
+        End Get
+        Set(ByVal value As Boolean)
+            IsCollapsibleValue = value
+        End Set
+    End Property
+
+    Friend Property IsHidden() As Boolean
+        Get
+            Return IsHiddenValue
+        End Get
+        Set(ByVal value As Boolean)
+            IsHiddenValue = value
+        End Set
+    End Property
+
+    Friend Property IsEnabled() As Boolean
+        Get
+            Return IsEnabledValue
+        End Get
+        Set(ByVal value As Boolean)
+            IsEnabledValue = value
+        End Set
+    End Property
+
+    Friend Property SecondarySortOrder() As String
+        Get
+            Return SecondarySortOrderValue
+        End Get
+        Set(ByVal value As String)
+            If SecondarySortOrderValue <> value Then
+                MarkAsNew()
+            End If
+            SecondarySortOrderValue = value
+        End Set
+    End Property
+
+    Friend ReadOnly Property PanelType() As String
+        Get
+            Return PanelTypeValue
+        End Get
+    End Property
+
+    Friend ReadOnly Property IsTemplate() As Boolean
+        Get
+            Return IsTemplateValue
+        End Get
+    End Property
+
+    Friend Property Item() As HtmlEditor.EditorItem
+        Get
+            Return ItemValue
+        End Get
+        Set(ByVal value As HtmlEditor.EditorItem)
+            ' Write-once. Assigning Nothing while empty leaves the slot open for a later
+            ' assignment; once an item is held, further assignments are ignored.
+            If IsNothing(ItemValue) Then
+                ItemValue = value
+            End If
+        End Set
+    End Property
+
+    Friend Property DefaultTitle() As String
+        Get
+            Return DefaultTitleValue
+        End Get
+        Set(ByVal value As String)
+            ' Set only while empty, and Nothing also counts as empty. The first non-empty title
+            ' stays, and later ones are ignored.
+            If DefaultTitleValue = "" Then
+                DefaultTitleValue = value
+            End If
+        End Set
+    End Property
+
+    Friend Property OriginalPanelType() As String
+        Get
+            Return OriginalPanelTypeValue
+        End Get
+        Set(ByVal Value As String)
+
+            If Not CheckCallAllowed("Set OriginalPanelType") Then Exit Property
+
+            If OriginalPanelTypeValue <> Value Then
+                MarkAsNew()
+            End If
+            OriginalPanelTypeValue = Value
+        End Set
+    End Property
+
+    Friend Property PanelPath() As String
+        Get
+            Return PanelPathValue
+        End Get
+        Set(ByVal value As String)
+            If PanelPathValue <> value Then
+                MarkAsNew()
+            End If
+            PanelPathValue = value
+        End Set
+    End Property
+
+    Friend Property ResultLabel() As String
+        Get
+            Return ResultLabelValue
+        End Get
+        Set(ByVal value As String)
+
+            If ResultLabelValue <> value Then
+                MarkAsNew()
+            End If
+            ResultLabelValue = value
+        End Set
+    End Property
+
+    Friend Property IsPlaceHolder() As Boolean
+        Get
+            Return IsPlaceHolderValue
+        End Get
+        Set(ByVal value As Boolean)
+            If Not CheckCallAllowed("Set IsPlaceHolder") Then Exit Property
+
+            IsPlaceHolderValue = value
+        End Set
+    End Property
+
+    Friend ReadOnly Property IsMultipleRecordsPanel() As Boolean
+        Get
+            ' Only these five names and the empty string are recognised. Any other panel type
+            ' makes this property throw ArgumentException, so a new panel type needs a case here.
+            ' An empty type counts as single-record.
+            Select Case PanelTypeValue
+                Case "Add One Record", "Edit One Record", "Show One Record"
+                    Return False
+                Case "Show Multiple Records", "Edit Multiple Records"
+                    Return True
+                Case ""
+                    Return False
+                Case Else
+                    Throw New ArgumentException("Invalid Panel Type:" + PanelTypeValue)
+            End Select
+        End Get
+
+    End Property
+
+    Friend Property Position() As Integer
+        Get
+            Return PositionValue
+        End Get
+        Set(ByVal Value As Integer)
+            PositionValue = Value
+        End Set
+    End Property
+
+    Friend Property FieldReorderingSupported() As Boolean
+        Get
+            Return SupportsFieldReorderingValue
+        End Get
+        Set(ByVal Value As Boolean)
+            If Not CheckCallAllowed("Set FieldReorderingSupported") Then Exit Property
+            SupportsFieldReorderingValue = Value
+        End Set
+    End Property
+
+    Friend Overloads Property FieldValueFormat() As FieldValueOrientationType
+        Get
+            Return FieldValueOrientationValue
+
+        End Get
+        Set(ByVal value As FieldValueOrientationType)
+            ' The first assignment while Unknown only records the original and does not mark the
+            ' panel. After that, the panel is marked whenever the current value equals the
+            ' original, even if the same value is assigned again. Example: original SideBySide,
+            ' then set SingleCell, which marks. A further change to AboveAndBelowVertical does not
+            ' mark, and neither does returning to SideBySide.
+            If FieldValueOrientationValue = FieldValueOrientationType.Unknown Then
+                OriginalFieldValueOrientationValue = value
+            ElseIf FieldValueOrientationValue = OriginalFieldValueOrientationValue Then
+                MarkAsNew()
+            End If
+            FieldValueOrientationValue = value
+        End Set
+    End Property
+
+
+    Friend Property OriginalFieldValueFormat() As FieldValueOrientationType
+        Get
+            Return OriginalFieldValueOrientationValue
+        End Get
+
+        Set(ByVal Value As FieldValueOrientationType)
+            If Not CheckCallAllowed("Set OriginalFieldValueFormat") Then Exit Property
+            OriginalFieldValueOrientationValue = Value
+        End Set
+    End Property
+
+
+    Friend Overloads Property FilterFormat() As FilterOrientationType
+        Get
+            Return FilterOrientationValue
+
+        End Get
+        Set(ByVal value As FilterOrientationType)
+            ' Same original-tracking rule as FieldValueFormat, applied only once CheckCallAllowed
+            ' allows the call.
+            If Not CheckCallAllowed("Set FilterFormat") Then Exit Property
+            If FilterOrientationValue = FilterOrientationType.Unknown Then
+                OriginalFilterOrientationValue = value
+            ElseIf FilterOrientationValue = OriginalFilterOrientationValue Then
+                MarkAsNew()
+            End If
+            FilterOrientationValue = value
+        End Set
+    End Property
+
+    Friend Property OriginalFilterFormat() As FilterOrientationType
+        Get
+            Return OriginalFilterOrientationValue
+        End Get
+        Set(ByVal Value As FilterOrientationType)
+            If Not CheckCallAllowed("Set OriginalFilterFormat") Then Exit Property
+            OriginalFilterOrientationValue = Value
+        End Set
+    End Property
+
+    Friend ReadOnly Property IsNewPanel() As Boolean
+        Get
+            Return IsNewPanelValue
+        End Get
+
+    End Property
+
+    Friend ReadOnly Property IsFirstPanelOnPage() As Boolean
+        Get
+            Return IsFirstPanelOnPageValue
+        End Get
+
+    End Property
+    Friend Property Options() As GalvaVik.Designer.Schema.TableDefinition2
+        Get
+            Return OptionsValue
+
+        End Get
+        Set(ByVal Value As GalvaVik.Designer.Schema.TableDefinition2)
+            OptionsValue = Value
+
+        End Set
+    End Property
+
+    Friend ReadOnly Property AreActionTypesValid() As Boolean
+        Get
+            ' False when any flag whose action is None, Delete or Move still carries both a Value
+            ' and a FieldName. Flags with other actions, or with either of those empty, are not
+            ' checked. An empty FlagItems list counts as valid.
+            For Each flag As FieldRecord In FlagItems
+                Select Case flag.GetActionType()
+                    Case RecordItem.ActionType.None, RecordItem.ActionType.Delete, RecordItem.ActionType.Move
+                        If flag.Value <> "" AndAlso flag.FieldName <> "" Then
+                            Return False
+                        End If
+                End Select
+            Next
+            Return True
+        End Get
+    End Property
+
+    Friend ReadOnly Property IsAutoGenerated() As Boolean
+        Get
+            Return IsAutoGeneratedValue
+        End Get
+    End Property
+
+
+    ''' <summary>
+    ''' Resets the counters for flags, hyperlinks, filters, conditions, buttons, sorts and
+    ''' relations; ForeignKeyCount keeps its value.
+    ''' </summary>
+    Friend Sub ResetAllChangeStatuses()
+        FlagCount = 0
+        HyperlinkCount = 0
+        FilterCount = 0
+        ConditionCount = 0
+        ButtonCount = 0
+        SortCount = 0
+        RelationCount = 0
+    End Sub
+
+
+    Friend Function GetFlagItem(ByVal name As String, ByVal value As String) As FlagItem
+        Return CType(FieldRecord.FindField(FlagItems, name, value), FlagItem)
+    End Function
+
+    Friend Function FindFlagItemByName(ByVal name As String) As FlagItem
+        Return CType(RecordItem.RecordAt(FlagItems, name), FlagItem)
+    End Function
+
+    Friend Function FlagItemAt(ByVal index As Long) As FlagItem
+        Return CType(RecordItem.RecordAt(FlagItems, index), FlagItem)
+    End Function
+
+    Friend Function GetHyperlinkItem(ByVal name As String, ByVal value As String) As HyperlinkItem
+        Return CType(FieldRecord.FindField(HyperlinkItems, name, value), HyperlinkItem)
+    End Function
+
+    Friend Function FindHyperlinkItemByName(ByVal name As String) As HyperlinkItem
+        Return CType(RecordItem.RecordAt(HyperlinkItems, name), HyperlinkItem)
+    End Function
+
+    Friend Function HyperlinkItemAt(ByVal index As Long) As HyperlinkItem
+        Return CType(RecordItem.RecordAt(HyperlinkItems, index), HyperlinkItem)
+    End Function
+
+    Friend Function FilterItemAt(ByVal index As Long) As FilterItem
+        Return CType(RecordItem.RecordAt(FilterItems, index), FilterItem)
+    End Function
+
+    Friend Function FilterItemCount() As Integer
+        ' Also tolerates a Nothing list and returns 0 for it.
+        If IsNothing(FilterItems) OrElse FilterItems.Count() < 1 Then
+            Return 0
+        Else
+            Return FilterItems.Count()
+        End If
+    End Function
+
+    Friend Sub ClearConditionItems()
+        If ConditionItems.Count = 0 Then Return
+        ConditionItems.Clear()
+    End Sub
+
+    Friend Function GetConditionItems() As ArrayList
+        Return ConditionItems
+    End Function
+    Friend Function FirstConditionItem() As ConditionItem
+        ' Nothing when there are no conditions; otherwise the entry at index 0.
+        If ConditionItems.Count = 0 Then Return Nothing
+        Return CType(ConditionItems(0), ConditionItem)
+    End Function
+
+    Friend Function FindConditionItemByName(ByVal name As String) As ConditionItem
+        If ConditionItems.Count = 0 Then Return Nothing
+        Return CType(ConditionItems(0), ConditionItem)
+    End Function
+
+    Friend Function ConditionItemAt(ByVal index As Long) As ConditionItem
+        Return CType(RecordItem.RecordAt(ConditionItems, index), ConditionItem)
+    End Function
+
+    Friend Function FindButtonItemByAction(ByVal actionType As ButtonActionTypes) As ButtonItem
+        ' Returns the first match in list order, or Nothing when there is none. An entry that is
+        ' not a ButtonItem throws InvalidCastException at the cast.
+        For Each cb As RecordItem In ButtonItems
+            Dim button As ButtonItem = CType(cb, ButtonItem)
+            If button.ButtonActionType = actionType Then Return CType(cb, ButtonItem)
+        Next
+        Return Nothing
+    End Function
+
+
+    Friend Function FindButtonItemByName(ByVal name As String) As ButtonItem
+        Return CType(RecordItem.RecordAt(ButtonItems, name), ButtonItem)
+    End Function
+
+    Friend Function ButtonItemAt(ByVal index As Long) As ButtonItem
+        Return CType(RecordItem.RecordAt(ButtonItems, index), ButtonItem)
+    End Function
+
+    Friend Function GetSortItem(ByVal name As String, ByVal value As String) As SortItem
+        Return CType(FieldRecord.FindField(SortItems, name, value), SortItem)
+    End Function
+
+    Friend Function FindSortItemByName(ByVal name As String) As SortItem
+        Return CType(RecordItem.RecordAt(SortItems, name), SortItem)
+    End Function
+
+    Friend Function SortItemAt(ByVal index As Long) As SortItem
+        Return CType(RecordItem.RecordAt(SortItems, index), SortItem)
+    End Function
+
+
+    Friend Function GetRelationItem(ByVal name As String, ByVal value As String) As RelationItem
+        Return CType(FieldRecord.FindField(RelationItems, name, value), RelationItem)
+    End Function
+
+    Friend Function FindRelationItemByName(ByVal name As String) As RelationItem
+        Return CType(RecordItem.RecordAt(RelationItems, name), RelationItem)
+    End Function
+
+    Friend Function RelationItemAt(ByVal index As Long) As RelationItem
+        Return CType(RecordItem.RecordAt(RelationItems, index), RelationItem)
+    End Function
+
+    Friend Function FindForeignKeyItemByName(ByVal name As String) As ForeignKeyItem
+        ' Matches on ForeignKeyName, not the record name given to the constructor. The first match
+        ' wins, and an entry of another type throws InvalidCastException in the loop.
+        For Each foreignKey As ForeignKeyItem In ForeignKeyItems
+            If foreignKey.ForeignKeyName = name Then Return foreignKey
+        Next
+        Return Nothing
+
+    End Function
+
+    Friend Function ForeignKeyItemCount() As Integer
+        Return ForeignKeyItems.Count
+    End Function
+
+    Friend Function ForeignKeyItemAt(ByVal index As Long) As ForeignKeyItem
+        Return CType(RecordItem.RecordAt(ForeignKeyItems, index), ForeignKeyItem)
+    End Function
+
+
+    ''' <summary>
+    ''' Each HasCreate... property stops at the first item whose action is Create and returns False
+    ''' for an empty list.
+    ''' </summary>
+    Friend ReadOnly Property HasCreateFlagItems() As Boolean
+        Get
+            For Each flag As FieldRecord In FlagItems
+                If flag.GetActionType() = RecordItem.ActionType.Create Then Return True
+            Next
+            Return False
+        End Get
+    End Property
+
+    Friend ReadOnly Property HasFlaggedFlagItems() As Boolean
+        Get
+            ' Tests FieldRecord.IsSelected, not FlagItem.IsFlagged, which FlagItem stores in its
+            ' own field.
+            For Each flag As FieldRecord In FlagItems
+                If flag.IsSelected Then Return True
+            Next
+            Return False
+        End Get
+    End Property
+
+    Friend ReadOnly Property HasCreateButtonItems() As Boolean
+        Get
+            For Each button As RecordItem In ButtonItems
+                If button.GetActionType() = RecordItem.ActionType.Create Then Return True
+            Next
+            Return False
+        End Get
+
+    End Property
+
+
+    Friend ReadOnly Property HasCreateConditionItems() As Boolean
+        Get
+            For Each condition As FieldRecord In ConditionItems
+                If condition.GetActionType() = RecordItem.ActionType.Create Then Return True
+            Next
+            Return False
+        End Get
+    End Property
+
+
+    Friend ReadOnly Property HasCreateSortItems() As Boolean
+        Get
+            For Each sortEntry As RecordItem In SortItems
+                If sortEntry.GetActionType() = RecordItem.ActionType.Create Then Return True
+            Next
+            Return False
+        End Get
+
+    End Property
+
+    Friend ReadOnly Property HasCreateRelationItems() As Boolean
+        Get
+            For Each relation As RecordItem In RelationItems
+                If relation.GetActionType() = RecordItem.ActionType.Create Then Return True
+            Next
+            Return False
+        End Get
+    End Property
+
+    Friend Function GetHyperlinkItems() As ArrayList
+        Return HyperlinkItems
+    End Function
+
+    Friend Function GetFlagItems() As ArrayList
+        Return FlagItems
+    End Function
+
+    Friend Function GetSortItems() As ArrayList
+        Return SortItems
+    End Function
+
+    Friend Function GetRelationItems() As ArrayList
+        Return RelationItems
+    End Function
+
+
+    Friend Function GetForeignKeyItems() As ArrayList
+        Return ForeignKeyItems
+    End Function
+
+    Friend Function GetButtonItems() As ArrayList
+        Return ButtonItems
+    End Function
+
+    Friend Function GetFilterItems() As ArrayList
+        Return FilterItems
+    End Function
+
+End Class
+End Namespace

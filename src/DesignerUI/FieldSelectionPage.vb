@@ -1,0 +1,87 @@
+#Region "Imports directives"
+
+Option Strict On
+Option Explicit On 
+
+#End Region
+
+Namespace DesignerUI
+Partial Friend Class FieldSelectionPage
+    Inherits ComponentEditorPanel
+
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents FieldsListBoxField As System.Windows.Forms.ListBox
+    Friend WithEvents SelectedFieldsListBoxField As System.Windows.Forms.ListBox
+    Friend WithEvents SelectedFieldsLabelField As System.Windows.Forms.Label
+    Friend WithEvents AddFieldsButtonField As Genghis.Windows.Forms.ThemedButton
+    Friend WithEvents RemoveFieldsButtonField As Genghis.Windows.Forms.ThemedButton
+    Friend WithEvents MoveUpButtonField As System.Windows.Forms.Button
+    Friend WithEvents MoveDownButtonField As System.Windows.Forms.Button
+    Friend WithEvents TableViewQueryLabelField As System.Windows.Forms.Label
+    Friend WithEvents TableViewQueryComboBoxField As System.Windows.Forms.ComboBox
+    Friend WithEvents AvailableFieldsLabel As System.Windows.Forms.Label
+    Friend WithEvents FieldsInfoTipField As InfoIconControl
+
+    Friend Sub New()
+        MyBase.New()
+        Me.InitializeComponent()
+    End Sub
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not Me.components Is Nothing Then
+                Me.components.Dispose()
+            End If
+        End If
+
+        MyBase.Dispose(disposing)
+
+    End Sub
+
+#Region " General inserted content "
+
+    ''' <summary>
+    ''' Returns True only when _owner is a ConsumerSearchDialog. Otherwise the function ends and
+    ''' returns the default False, including when _owner is Nothing.
+    ''' </summary>
+    Private Function UseMasterTable() As Boolean
+        If TypeOf _owner Is ConsumerSearchDialog Then
+            Return True
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Returns the index of the first item whose Value sorts after item.Value, or Count if none
+    ''' does. Equal values go after existing ones. For example, with values "a" and "c", "b" gives 1
+    ''' and "d" gives 2, and an empty list gives 0. Every entry must be a WebControls ListItem, or
+    ''' the cast throws.
+    ''' </summary>
+    Private Function ItemIndexOf(ByVal list As ListBox, ByVal item As System.Web.UI.WebControls.ListItem) As Integer
+
+        Dim i As Integer
+        For i = 0 To list.Items.Count - 1
+            Dim li As System.Web.UI.WebControls.ListItem = CType(list.Items(i), System.Web.UI.WebControls.ListItem)
+            If item.Value < li.Value Then
+                Return i
+            End If
+        Next
+
+        Return i
+
+    End Function  'ItemIndexOf
+
+    ''' <summary>
+    ''' A double-click reuses the add handler, passing the same sender and arguments.
+    ''' </summary>
+    Private Sub OnAddSpecificFields(ByVal sender As Object, ByVal e As System.EventArgs) Handles FieldsListBoxField.DoubleClick
+        OnAddFields(sender, e)
+    End Sub
+
+    Private Sub OnRemoveSpecificFields(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectedFieldsListBoxField.DoubleClick
+        OnRemoveFields(sender, e)
+    End Sub
+#End Region
+
+End Class
+End Namespace

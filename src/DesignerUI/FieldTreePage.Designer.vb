@@ -1,0 +1,10 @@
+Namespace DesignerUI
+
+    Partial Class FieldTreePage
+        Inherits System.Windows.Forms.TabPage
+
+        Friend WithEvents FieldTreeControl As System.Windows.Forms.TreeView
+
+    End Class
+
+End Namespace

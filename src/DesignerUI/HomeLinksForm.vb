@@ -1,0 +1,6 @@
+Namespace DesignerUI
+Partial Friend Class HomeLinksForm
+    Inherits PanelWizardStep
+
+End Class
+End Namespace

@@ -1,0 +1,18 @@
+#Region "Imports"
+
+Imports Microsoft.VisualBasic
+Imports System
+Imports System.Data.OleDb
+Imports System.Drawing
+Imports System.Windows.Forms
+
+#End Region
+
+Namespace DesignerUI.Main
+		Partial Public Class MainForm
+		Inherits System.Windows.Forms.Form 
+#Region "Menu Variable Declarations"
+
+#End Region
+  End Class
+End Namespace

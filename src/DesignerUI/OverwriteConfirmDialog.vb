@@ -1,0 +1,5 @@
+Namespace DesignerUI
+Partial Friend Class OverwriteConfirmDialog
+
+End Class
+End Namespace

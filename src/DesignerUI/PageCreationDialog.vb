@@ -1,0 +1,77 @@
+Imports TSWizards
+
+Namespace DesignerUI
+  Partial Friend Class PageCreationDialog
+
+    Friend PageBuilder As PageCreationWizard
+    Friend Shared Instance As PageCreationDialog
+
+    Friend LeftPanelDefinition As TypedTreeNode
+    Friend RightPanelDefinition As TypedTreeNode
+
+    Friend Sub New()
+
+      MyBase.New()
+
+      'This call is required by the Windows Form Designer.
+      InitializeComponent()
+
+      'Add any initialization after the InitializeComponent() call
+      InitializeWizard()
+      ' KeyPreview lets the form see key events before the focused control does.
+      KeyPreview = True
+
+      AddHandler FormClosed, AddressOf PageCreationDialog_FormClosed
+      AddHandler Load, AddressOf PageCreationDialog_Load
+
+    End Sub
+
+#Region "Properties"
+
+    Friend ReadOnly Property WizardController() As PageCreationWizard
+      Get
+        Return PageBuilder
+      End Get
+    End Property
+
+    Friend Shared ReadOnly Property CurrentInstance() As PageCreationDialog
+      Get
+        Return Instance
+
+      End Get
+
+    End Property
+
+    Friend ReadOnly Property PageBuilderWizardController() As TypedTreeNode
+      Get
+        Return LeftPanelDefinition
+      End Get
+    End Property
+
+    Friend Property EditTableIndexWizardController() As TypedTreeNode
+      Get
+        Return RightPanelDefinition
+      End Get
+      Set(ByVal Value As TypedTreeNode)
+        RightPanelDefinition = Value
+      End Set
+    End Property
+
+#End Region
+
+#Region "Methods"
+
+    Friend Shared Shadows Sub ShowDialog()
+      ' A new dialog is built on every call.
+      Dim wizardDialog As New PageCreationDialog()
+
+      ' The cast calls Form.ShowDialog; without it the call would bind to this Shared ShowDialog
+      ' and recurse.
+      DirectCast(wizardDialog, Form).ShowDialog()
+    End Sub
+
+#End Region
+
+  End Class
+
+End Namespace

@@ -1,0 +1,3 @@
+Partial Friend Class InstallPromptForm
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,5 @@
+Partial Class OtherTabPage
+	Inherits System.Windows.Forms.TabPage
+
+	Friend WithEvents trFields As System.Windows.Forms.TreeView
+End Class
