@@ -1,0 +1,16 @@
+Imports GalvaVik.Designer.CodeGenerator
+
+Public Class TextUtilsTests
+
+    <Fact>
+    Public Sub IndentWithNewLinesPutsFourSpacesALevelThenTheLineBreaks()
+        Assert.Equal("        x" & vbCrLf, TextUtils.IndentWithNewLines(2, "x", 1))
+    End Sub
+
+    <Fact>
+    Public Sub ReplaceCharWithAlsoReplacesQuestionMarksAlreadyThere()
+        Assert.Equal("a--b--c", TextUtils.ReplaceCharWith("a.b?c", "."c, "--"))
+        Assert.Null(TextUtils.ReplaceCharWith("", "."c, "--"))
+    End Sub
+
+End Class
