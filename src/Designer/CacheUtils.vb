@@ -374,7 +374,7 @@ Public NotInheritable Class CacheUtils
     Public Shared Function GetDataAccessBuilderData(ByVal tableName As String) As DataAccessBuilder.CacheEntry
         ' The key comes from the resolved table file path, not the table name, so names that map
         ' to the same file share one entry.
-        Dim filePath As String = CommonUtils.GetDataAccessPath("", NamingPolicy.GetTbfFileName(tableName))
+        Dim filePath As String = DesignerUtilities.GetDataAccessPath("", NamingPolicy.GetTbfFileName(tableName))
         Dim cacheEntry As DataAccessBuilder.CacheEntry
         ' Get the key
         Dim CacheKey As String = CreateKeyForDataAccessBuilderData(filePath)

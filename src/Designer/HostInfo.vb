@@ -18,7 +18,7 @@ Public Class HostInfo
         Try
             Return System.Net.Dns.GetHostName()
         Catch ex As Exception
-            CommonUtils.LogUnhandledException(ex)
+            DesignerUtilities.LogUnhandledException(ex)
             Return ""
         End Try
     End Function
@@ -45,7 +45,7 @@ Public Class HostInfo
             End If
             Return ""
         Catch ex As Exception
-            CommonUtils.LogUnhandledException(ex)
+            DesignerUtilities.LogUnhandledException(ex)
             Return ""
         End Try
     End Function
@@ -151,7 +151,7 @@ Public Class HostInfo
 
             Return tempOsName
         Catch ex As Exception
-            CommonUtils.LogUnhandledException(ex)
+            DesignerUtilities.LogUnhandledException(ex)
             Return "Failed"
         End Try
     End Function
@@ -170,7 +170,7 @@ Public Class HostInfo
                 Return "Missing"
             End If
         Catch ex As Exception
-            CommonUtils.LogUnhandledException(ex)
+            DesignerUtilities.LogUnhandledException(ex)
             Return "Missing"
         End Try
     End Function

@@ -260,7 +260,7 @@ Namespace Designer
                         ' Without a table list, the generic name "Table" is used, e.g. "Add Table
                         ' record page."
                         If Me.PreDefinedPageProps.PanelProps.TablePropsList IsNot Nothing Then
-                            tableName = CommonUtils.ConvertDBNameToUIName(Me.PreDefinedPageProps.PanelProps.TablePropsList.TableDef.TableName)
+                            tableName = DesignerUtilities.FormatDisplayName(Me.PreDefinedPageProps.PanelProps.TablePropsList.TableDef.TableName)
                         End If
 
                         If Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Add One Record" Then
@@ -347,14 +347,14 @@ Namespace Designer
         ''' with ".aspx", e.g. "Orders" and "SignIn.aspx".
         ''' </summary>
         Private Sub SetApplicationSignInPage()
-            Dim pageUrl As String = CommonUtils.GetApplicationPathURL(Path.GetFileName(Me.PreDefinedPageProps.DestinationLayoutPageDirectory), Me.PreDefinedPageProps.DestinationLayoutPageName & ".aspx")
+            Dim pageUrl As String = DesignerUtilities.CombinePath(Path.GetFileName(Me.PreDefinedPageProps.DestinationLayoutPageDirectory), Me.PreDefinedPageProps.DestinationLayoutPageName & ".aspx")
             Dim template As String = Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.FilePath
             ApplicationFunctions.SetSignInPage(pageUrl)
             ApplicationFunctions.SetSignInTemplate(template)
         End Sub
 
         Private Sub SetApplicationSignOutPage()
-            Dim pageUrl As String = CommonUtils.GetApplicationPathURL(Path.GetFileName(Me.PreDefinedPageProps.DestinationLayoutPageDirectory), Me.PreDefinedPageProps.DestinationLayoutPageName & ".aspx")
+            Dim pageUrl As String = DesignerUtilities.CombinePath(Path.GetFileName(Me.PreDefinedPageProps.DestinationLayoutPageDirectory), Me.PreDefinedPageProps.DestinationLayoutPageName & ".aspx")
             Dim template As String = Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.FilePath
             ApplicationFunctions.SetSignedOutPage(pageUrl)
             ApplicationFunctions.SetSignOutTemplate(template)

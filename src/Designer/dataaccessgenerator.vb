@@ -42,11 +42,11 @@ Public Class DataAccessGenerator
 
 	Public Shared Function GetDataAccessDir() As String
 		' The trailing backslash lets callers append a file name directly, as GenerateAll does.
-		Return CommonUtils.GetDataAccessPath("", "") & "\"
+		Return DesignerUtilities.GetDataAccessPath("", "") & "\"
 	End Function
 
 	Public Shared Function GetBusinessLayerDir() As String
-		Return CommonUtils.GetBusinessLayerPath("", "") & "\"
+		Return DesignerUtilities.GetBusinessLayerPath("", "") & "\"
 	End Function
 
 	''' -----------------------------------------------------------------------------
@@ -103,7 +103,7 @@ Public Class DataAccessGenerator
 			Dim tbfFileName As String
 			' The tbf path is resolved once per table; the incremental checks below compare the
 			' definition and base files against it.
-			tbfFileName = CommonUtils.GetDataAccessPath("", NamingPolicy.GetTbfFileName(name))
+			tbfFileName = DesignerUtilities.GetDataAccessPath("", NamingPolicy.GetTbfFileName(name))
 
 			'---------------------------
 			' Full generation mode

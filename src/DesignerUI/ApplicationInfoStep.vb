@@ -668,7 +668,7 @@ Public Class ApplicationInfoStep
             ' the checks.
             If Not IsVisibleOnce Then Me.OnShowStep(Nothing)
 
-            If FrameworkVersion = DesignerSettings.WhichFrameworkVersion.v2_0 AndAlso Not CommonUtils.IsFramework20Installed() Then
+            If FrameworkVersion = DesignerSettings.WhichFrameworkVersion.v2_0 AndAlso Not DesignerUtilities.IsNet20Installed() Then
                 If Not WizardUtils.ShowConfirm(Main.MainForm.Instance, _
                                                       ".NET Framework 2.0 Not Installed", _
                                                       "You will not be able to compile and run the application because the .NET Framework 2.0 is not installed.  Would you like to continue?") Then
@@ -679,7 +679,7 @@ Public Class ApplicationInfoStep
                     Return
                 End If
             ElseIf FrameworkVersion = DesignerSettings.WhichFrameworkVersion.v1_1 Then
-                If Not CommonUtils.IsFramework11Installed Then
+                If Not DesignerUtilities.IsNet11Installed() Then
                     If Not WizardUtils.ShowConfirm(Main.MainForm.Instance, _
                                                        ".NET Framework 1.1 Not Installed", _
                                                        "You will not be able to compile and run the application because the .NET Framework 1.1 is not installed.  Would you like to continue?") Then

@@ -263,7 +263,7 @@ Namespace DesignerUI
                 ' the code that raised the change.
                 Dim message As String = "type:" & CStr(CInt(e.Type)) & _
                     " Action: " & CStr(CInt(e.Action)) & " Name:" & e.Name
-                Designer.CommonUtils.LogEvent("Error while handling refresh event", _
+                Designer.DesignerUtilities.WriteEventLog("Error while handling refresh event", _
                     message, "EntityChangeEventHandler.RaiseEntityChangeEvent", ex, _
                     EventLogEntryType.Error)
             End Try

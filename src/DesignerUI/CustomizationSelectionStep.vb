@@ -486,7 +486,7 @@ Public Class CustomizationSelectionStep
         Else
             ' Every generated description goes to the same tempDescription.html, which is
             ' overwritten on each selection.
-            DescriptionFilePath = CommonUtils.GetCodeCustomizationsPath("", "") & "\tempDescription.html"
+            DescriptionFilePath = DesignerUtilities.GetCodeCustomizationsPath("", "") & "\tempDescription.html"
             Dim baseString As String
             Dim styleSheet As String = "<link rel=""stylesheet"" rev=""stylesheet"" type=""text/css"" href=""customization.css"">"
             Dim originalFileInfo As System.IO.FileInfo = New System.IO.FileInfo(cc.FilePath)

@@ -31,7 +31,7 @@ Public Class CustomizationWizardBaseStep
     ''' </summary>
     Protected Sub SetSyntaxFile(ByRef rootInfo As System.IO.DirectoryInfo, _
                                 ByVal sDoc As SyntaxDocument)
-        Dim codeCustomPath As String = CommonUtils.GetCodeCustomizationsPath("", "")
+        Dim codeCustomPath As String = DesignerUtilities.GetCodeCustomizationsPath("", "")
         Dim language As String
         Dim subfolder As String = ""
         Select Case (DesignerSettings.Current.CodeLanguage)
@@ -42,7 +42,7 @@ Public Class CustomizationWizardBaseStep
                 subfolder = "\vb"
                 language = "VB.NET"
             Case Else
-                CommonUtils.LogEvent("Invalid code language setting: " + CStr(DesignerSettings.Current.CodeLanguage), _
+                DesignerUtilities.WriteEventLog("Invalid code language setting: " + CStr(DesignerSettings.Current.CodeLanguage), _
                                      "Code language is not VB or CSharp", _
                                      "CustomizationSelectionStep.PopulateCustomizationTree()", _
                                      Nothing, _

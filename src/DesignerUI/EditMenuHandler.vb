@@ -288,7 +288,7 @@ Public Class EditMenuHandler
             ' Supporting paths are worked out only when a generated file path exists. Otherwise
             ' the list shows only the layout file and the bindings file.
             If Not IsNothing(designerPath) Then
-                codeLanguageExtension = CommonUtils.GetCodeFileExtension(ApplicationFunctions.GetApplicationCodeLanguage)
+                codeLanguageExtension = DesignerUtilities.GetCodeLanguageExtension(ApplicationFunctions.GetApplicationCodeLanguage)
                 pagePath = Path.GetDirectoryName(designerPath)
                 ' App_Code\ goes in before the last folder name. For example, C:\Site\Pages
                 ' becomes C:\Site\App_Code\Pages.

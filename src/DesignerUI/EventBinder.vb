@@ -471,7 +471,7 @@ Public Class EventBinder
             'Bindings for the properties of the selected component might be deleted during processing by other pane(s).
             'Ensure that it is caught here. When reloading bindings for the newly selected component, this error will
             'not get thrown.
-            CommonUtils.LogException(ex, "Error updating the Events DataGrid.", "EventBinder.UpdateProducers", EventLogEntryType.Warning)
+            DesignerUtilities.LogCaughtException(ex, "Error updating the Events DataGrid.", "EventBinder.UpdateProducers", EventLogEntryType.Warning)
         End Try
         ' Rebound even if refilling failed, so the combo stays attached to a possibly empty list.
         columnStyle.ComboBox.DataSource = dt
@@ -508,7 +508,7 @@ Public Class EventBinder
             'Bindings for the properties of the selected component might be deleted during processing by other pane(s).
             'Ensure that it is caught here. When reloading bindings for the newly selected component, this error will
             'not get thrown.
-            CommonUtils.LogException(ex, "Error updating the Events DataGrid.", "EventBinder.UpdateConsumers", EventLogEntryType.Warning)
+            DesignerUtilities.LogCaughtException(ex, "Error updating the Events DataGrid.", "EventBinder.UpdateConsumers", EventLogEntryType.Warning)
         End Try
         columnStyle.ComboBox.DataSource = dt
         columnStyle.ComboBox.DisplayMember = displayMember
@@ -544,7 +544,7 @@ Public Class EventBinder
             'Bindings for the properties of the selected component might be deleted during processing by other pane(s).
             'Ensure that it is caught here. When reloading bindings for the newly selected component, this error will
             'not get thrown.
-            CommonUtils.LogException(ex, "Error updating the Events DataGrid.", "EventBinder.UpdateConnectors", EventLogEntryType.Warning)
+            DesignerUtilities.LogCaughtException(ex, "Error updating the Events DataGrid.", "EventBinder.UpdateConnectors", EventLogEntryType.Warning)
         End Try
         columnStyle.ComboBox.DataSource = dt
         columnStyle.ComboBox.DisplayMember = displayMember

@@ -38,7 +38,7 @@ Public Class MWCodeCustomizationStep
     ''' </summary>
     Protected Sub SetSyntaxFile(ByRef rootInfo As DirectoryInfo, ByVal sDoc As SyntaxDocument)
         Dim syntaxFileNamePart As String
-        Dim codeLanguageFolder As String = GalvaVik.Designer.CommonUtils.GetCodeCustomizationsPath("", "")
+        Dim codeLanguageFolder As String = GalvaVik.Designer.DesignerUtilities.GetCodeCustomizationsPath("", "")
         Dim codeLanguageSubFolder As String = ""
 
         Select Case GalvaVik.Designer.DesignerSettings.Current.CodeLanguage
@@ -49,7 +49,7 @@ Public Class MWCodeCustomizationStep
                 codeLanguageSubFolder = "\vb"
                 syntaxFileNamePart = "VB.NET"
             Case Else
-                GalvaVik.Designer.CommonUtils.LogEvent("Invalid code language setting: " & GalvaVik.Designer.DesignerSettings.Current.CodeLanguage, "Code language is not VB or CSharp", "CustomizationSelectionStep.PopulateCustomizationTree()", Nothing, EventLogEntryType.Error)
+                GalvaVik.Designer.DesignerUtilities.WriteEventLog("Invalid code language setting: " & GalvaVik.Designer.DesignerSettings.Current.CodeLanguage, "Code language is not VB or CSharp", "CustomizationSelectionStep.PopulateCustomizationTree()", Nothing, EventLogEntryType.Error)
                 Return
         End Select
 

@@ -210,7 +210,7 @@ Public Class TableSelectionStep
       End If
     Catch ex As Exception
       Call WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", "Failed to remove selected tables.")
-      CommonUtils.LogEvent("Failed to remove selected tables.", ex.Message, CStr(logDetails), ex, EventLogEntryType.Error)
+      DesignerUtilities.WriteEventLog("Failed to remove selected tables.", ex.Message, CStr(logDetails), ex, EventLogEntryType.Error)
 
       Me.Wizard.Cursor = Cursors.Default
       appWizardForm.EnableWizardFinish(False)
@@ -313,7 +313,7 @@ Public Class TableSelectionStep
         ' Use the directory across the file system to find pages, and the application
         ' directory for the controls file
         Dim genFileDirAcrossFS As String = System.IO.Path.GetDirectoryName(genFilePathAcrossFS)
-        Dim extension As String = CommonUtils.GetCodeFileExtension(ApplicationFunctions.GetApplicationCodeLanguage())
+        Dim extension As String = DesignerUtilities.GetCodeLanguageExtension(ApplicationFunctions.GetApplicationCodeLanguage())
 
         Dim genFileDirForApp As String = genFileDirAcrossFS
         ' For framework versions other than v1_1, the controls file lives under App_Code in a

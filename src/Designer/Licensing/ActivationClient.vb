@@ -64,7 +64,7 @@ Namespace Designer.Licensing
                 Return TrialReturnCode
 
             Catch e As Exception
-                CommonUtils.LogUnhandledException(e)
+                DesignerUtilities.LogUnhandledException(e)
                 Throw e
             End Try
 
@@ -137,14 +137,14 @@ Namespace Designer.Licensing
                                 "Thank you for activating GalvaVik Designer."
                         Else
                             LicenseManager.Rollback()
-                            CommonUtils.LogUnhandledException(ex)
+                            DesignerUtilities.LogUnhandledException(ex)
 
                             ActivationReturnCode.Message = ex.Message
                             Throw ex
                         End If
                     Catch ex As Exception
                         LicenseManager.Rollback()
-                        CommonUtils.LogUnhandledException(ex)
+                        DesignerUtilities.LogUnhandledException(ex)
                         Throw ex
                     End Try
 
@@ -219,7 +219,7 @@ Namespace Designer.Licensing
                 Return DeactivationReturnCode
 
             Catch e As Exception
-                CommonUtils.LogUnhandledException(e)
+                DesignerUtilities.LogUnhandledException(e)
                 Throw e
             End Try
 
@@ -346,7 +346,7 @@ Namespace Designer.Licensing
                     ActivateVerifyReturnCode.Success = False
                     Return ActivateVerifyReturnCode
                 End If
-                CommonUtils.LogUnhandledException(e)
+                DesignerUtilities.LogUnhandledException(e)
                 Throw e
             End Try
 

@@ -479,7 +479,7 @@ Namespace DesignerUI.CustomConfig
                 Return _resourceList
             Catch ex As Exception
                 ex = New Exception("Error initializing resource list for application " + ApplicationFunctions.GetApplicationName(), ex)
-                CommonUtils.LogException(ex, "", "CustomConfigParameterSubstitutionStep.GetResourceList()", EventLogEntryType.Error)
+                DesignerUtilities.LogCaughtException(ex, "", "CustomConfigParameterSubstitutionStep.GetResourceList()", EventLogEntryType.Error)
             End Try
         End Function
         ''' <summary>
@@ -1896,7 +1896,7 @@ Namespace DesignerUI.CustomConfig
 
             Catch ex As System.Exception
                 ex = New Exception(ApplicationFunctions.GetApplicationName() + " Application not Loaded", ex)
-                CommonUtils.LogException(ex, "", "ResourcePickerDropDownList.InitializeResourceList()", EventLogEntryType.Error)
+                DesignerUtilities.LogCaughtException(ex, "", "ResourcePickerDropDownList.InitializeResourceList()", EventLogEntryType.Error)
             End Try
         End Sub
 

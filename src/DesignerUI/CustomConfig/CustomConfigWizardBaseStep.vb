@@ -37,7 +37,7 @@ Public Class CustomConfigWizardBaseStep
     ''' </remarks>
     Protected Sub SetSyntaxFile(ByRef rootInfo As DirectoryInfo, _
                                 ByVal sDoc As SyntaxDocument)
-        Dim baseDir As String = CommonUtils.GetCodeCustomizationsPath("", "")
+        Dim baseDir As String = DesignerUtilities.GetCodeCustomizationsPath("", "")
         Dim syntaxFile As String
         ' subDir starts with a backslash and is appended directly to baseDir.
         Dim subDir As String = ""
@@ -53,7 +53,7 @@ Public Class CustomConfigWizardBaseStep
                 syntaxFile = "VB.NET"
 
             Case Else
-                CommonUtils.LogEvent( _
+                DesignerUtilities.WriteEventLog( _
                     "Invalid code language setting: " & CStr(DesignerSettings.Current.CodeLanguage), _
                     "Code language is not VB or CSharp", _
                     "CustomConfigSelectionStep.PopulateCustomConfigTree()", _

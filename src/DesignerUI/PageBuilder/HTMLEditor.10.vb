@@ -184,7 +184,7 @@ Namespace DesignerUI.PageBuilder
                                 ' Both sides are upper-cased with the invariant culture. If the UI
                                 ' name comes back as "Unit Price", then "Unit Price", "unit
                                 ' price:", "Unit Price ID" and "Unit Price ID:" all match.
-                                dbColName = CommonUtils.ConvertDBNameToUIName(fieldAttr).ToUpper(CultureInfo.InvariantCulture)
+                                dbColName = DesignerUtilities.FormatDisplayName(fieldAttr).ToUpper(CultureInfo.InvariantCulture)
                                 uiColName = text.Text.ToUpper(CultureInfo.InvariantCulture)
                                 If uiColName = dbColName OrElse _
                                   uiColName = dbColName & ":" OrElse _
@@ -264,7 +264,7 @@ Namespace DesignerUI.PageBuilder
                                     Exit Select
                                 End If
 
-                                dbColName = CommonUtils.ConvertDBNameToUIName(fieldAttr).ToUpper(CultureInfo.InvariantCulture)
+                                dbColName = DesignerUtilities.FormatDisplayName(fieldAttr).ToUpper(CultureInfo.InvariantCulture)
                                 Dim correspondingFieldValueAttr As ComponentAttributeGroup
                                 correspondingFieldValueAttr = PagePropertiesPageUtils.GetCompositor(Me.ComponentBinding, correspondingFieldName)
                                 If IsNothing(correspondingFieldValueAttr) Then

@@ -99,7 +99,7 @@ Namespace DesignerUI.PageBuilder
                 Catch e As Exception
                     ' Ignore the case when body.click() fails.  There are too many cases where this leads to 
                     ' "Operation aborted" errors.
-                    CommonUtils.LogException(e, "body click", "HTMLEditor.Render", EventLogEntryType.Warning)
+                    DesignerUtilities.LogCaughtException(e, "body click", "HTMLEditor.Render", EventLogEntryType.Warning)
                 End Try
             End If
         End Sub
@@ -159,7 +159,7 @@ Namespace DesignerUI.PageBuilder
                 End If
             Catch e As Exception
                 ' Ignore the error and move on
-                CommonUtils.LogException(e, "setting VE item selection", "HTMLEditor.Render", EventLogEntryType.Warning)
+                DesignerUtilities.LogCaughtException(e, "setting VE item selection", "HTMLEditor.Render", EventLogEntryType.Warning)
             End Try
         End Sub
 
@@ -198,7 +198,7 @@ Namespace DesignerUI.PageBuilder
                 ' Any failure part way through falls back to a full-page render on the next
                 ' Render; items already patched are left as they are.
                 ForceSlowRender()
-                CommonUtils.LogEvent("Unexpected event during FasterRender", e.Message, "HTMLEditor.DoFastRender", Nothing, EventLogEntryType.Information)
+                DesignerUtilities.WriteEventLog("Unexpected event during FasterRender", e.Message, "HTMLEditor.DoFastRender", Nothing, EventLogEntryType.Information)
             End Try
         End Sub
 
@@ -232,7 +232,7 @@ Namespace DesignerUI.PageBuilder
                 ' swallowed.
                 MarkEntirePageClean()
             Catch e As Exception
-                CommonUtils.LogException(e, "slow render", "HTMLEditor.Render", EventLogEntryType.Warning)
+                DesignerUtilities.LogCaughtException(e, "slow render", "HTMLEditor.Render", EventLogEntryType.Warning)
             End Try
         End Sub
 

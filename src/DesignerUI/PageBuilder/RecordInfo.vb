@@ -570,7 +570,7 @@ Namespace DesignerUI.PageBuilder
                             _panelType = Value
                         End If
 
-                        CommonUtils.LogEvent( _
+                        DesignerUtilities.WriteEventLog( _
                             "Unexpected panel type " & Value, _
                             "Path:" & PanelPath, _
                             "PageInfo.RecordInfo.PanelType", _
@@ -585,7 +585,7 @@ Namespace DesignerUI.PageBuilder
                             _panelType = Value
                         End If
 
-                        CommonUtils.LogEvent( _
+                        DesignerUtilities.WriteEventLog( _
                             "Unexpected panel type " & Value, _
                             "Path:" & PanelPath, _
                             "PageInfo.RecordInfo.PanelType", _
