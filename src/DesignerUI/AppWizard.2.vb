@@ -218,7 +218,7 @@ Namespace DesignerUI
                 ' First check whether or not we are a new application.
                 If Mode = EditMode.NewApplication Then ' Yes. new app
                     ' Do the standard thing-error message and return.
-                    WizardUtils.ShowError(Me.Parent, "Application Wizard", "You have requested to go to a step of the Application Wizard that is unavailable until you have created your application.  Please finish creating your application first.")
+                    DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", "You have requested to go to a step of the Application Wizard that is unavailable until you have created your application.  Please finish creating your application first.")
                     Return
                 Else 'Editting the app
 
@@ -906,7 +906,7 @@ Namespace DesignerUI
                             ' A Nothing, blank or missing directory cancels the jump. The Return
                             ' still passes through the Finally block.
                             If appDir Is Nothing OrElse appDir.Trim() = "" OrElse Not Directory.Exists(appDir) Then
-                                WizardUtils.ShowError(Me.Parent, "Application Wizard", "The application directory " & appDir & " does not exist.")
+                                DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", "The application directory " & appDir & " does not exist.")
                                 Return
                             End If
                         End If
@@ -928,7 +928,7 @@ Namespace DesignerUI
             Catch e As Exception
                 ' On any exception the panel is re-enabled, because it may have been disabled
                 ' above.
-                WizardUtils.ShowError(Me.Parent, "Application Wizard", e.Message)
+                DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", e.Message)
                 Me.Enabled = True
             Finally
                 Monitor.Exit(Me)

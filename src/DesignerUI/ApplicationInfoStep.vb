@@ -135,7 +135,7 @@ Public Class ApplicationInfoStep
             CType(Me.Wizard, AppWizard).lblNextDescription.Text = "Click Next to initialize the application and select a web page style."
             TracingUtils.LogTracingMessage("Application Wizard:" + Me.Name + ": Finished Initialization Successfully.", False)
         Catch ex As Exception
-            WizardUtils.ShowError(Wizard.Parent, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
         Finally
             Wizard.Cursor = Cursors.Default
         End Try
@@ -669,7 +669,7 @@ Public Class ApplicationInfoStep
             If Not IsVisibleOnce Then Me.OnShowStep(Nothing)
 
             If FrameworkVersion = DesignerSettings.WhichFrameworkVersion.v2_0 AndAlso Not DesignerUtilities.IsNet20Installed() Then
-                If Not WizardUtils.ShowConfirm(Main.MainForm.Instance, _
+                If Not DesignerUtilities2.ConfirmAction(Main.MainForm.Instance, _
                                                       ".NET Framework 2.0 Not Installed", _
                                                       "You will not be able to compile and run the application because the .NET Framework 2.0 is not installed.  Would you like to continue?") Then
                     ' Didn't like not being able to run it so they canceled
@@ -680,7 +680,7 @@ Public Class ApplicationInfoStep
                 End If
             ElseIf FrameworkVersion = DesignerSettings.WhichFrameworkVersion.v1_1 Then
                 If Not DesignerUtilities.IsNet11Installed() Then
-                    If Not WizardUtils.ShowConfirm(Main.MainForm.Instance, _
+                    If Not DesignerUtilities2.ConfirmAction(Main.MainForm.Instance, _
                                                        ".NET Framework 1.1 Not Installed", _
                                                        "You will not be able to compile and run the application because the .NET Framework 1.1 is not installed.  Would you like to continue?") Then
                         e.Cancel = True
@@ -724,7 +724,7 @@ Public Class ApplicationInfoStep
                     If AppWizardUtils.IsDesignerApp(txtAppDirectory.Text, AppName) Then
                         errorList.Add("The application folder " & txtAppDirectory.Text & " contains an GalvaVik Designer application.  Open the application to edit it or choose a different folder to create a new application.")
                     Else
-                        If Not WizardUtils.ShowConfirm(Wizard.Parent, "Application Wizard", error1) Then
+                        If Not DesignerUtilities2.ConfirmAction(Wizard.Parent, "Application Wizard", error1) Then
                             errorList.Add(error1)
                             IsValidated = False
                             e.Cancel = True
@@ -748,7 +748,7 @@ Public Class ApplicationInfoStep
                 ' A change to both the code language and the framework in one pass is refused.
                 ' Each of the two blocks below assumes the other setting is unchanged.
                 If AppCodeLang <> DesignerApplicationSettings.Current.CodeLanguage AndAlso FrameworkVersion <> DesignerApplicationSettings.Current.FrameworkVersion Then
-                    WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", "The application code language and the application framework version cannot be changed at the same time.  Please change only one.")
+                    DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", "The application code language and the application framework version cannot be changed at the same time.  Please change only one.")
                     IsValidated = False
                     e.Cancel = True
                     wizardApp.Cursor = Cursors.Default
@@ -779,7 +779,7 @@ Public Class ApplicationInfoStep
 
                     ' ask for confirmation
                     cancelSwitch = False
-                    If Not WizardUtils.ShowConfirm(Me.Wizard.Parent, _
+                    If Not DesignerUtilities2.ConfirmAction(Me.Wizard.Parent, _
                                 "Confirm Language Switch", dlgMsg) Then
                         cancelSwitch = True
                     End If
@@ -804,7 +804,7 @@ Public Class ApplicationInfoStep
                              & "Migration from .NET1.1 to 2.0 will remove all code-behind files and force a rebuild to generate new ASPX and code-behind files. This is because there is a change in the underlying structure of the application between the two frameworks. " & vbCrLf & vbCrLf _
                              & "If your application uses any third-party controls, please ensure that any DLL files in the BIN folder are compatible with .NET Framework 2.0.  Manual adjustments to your HTML layout page files may also be required. " & vbCrLf & vbCrLf & "Are you sure you want to proceed?"
 
-                    If Not WizardUtils.ShowConfirm(Me.Wizard.Parent, _
+                    If Not DesignerUtilities2.ConfirmAction(Me.Wizard.Parent, _
                                 "Confirm .NET Framework Version Switch", dlgMsg) Then
                         e.Cancel = True
                         IsValidated = False
@@ -850,7 +850,7 @@ Public Class ApplicationInfoStep
             If error1 <> "" Then errorList.Add(error1)
 
             If errorList.Count > 0 Then
-                WizardUtils.ShowErrors(Wizard.Parent, "Application Wizard", errorList)
+                DesignerUtilities2.ShowErrorList(Wizard.Parent, "Application Wizard", errorList)
                 CType(Me.Wizard, AppWizard).Cursor = Cursors.Default
                 IsValidated = False
                 e.Cancel = True
@@ -871,7 +871,7 @@ Public Class ApplicationInfoStep
                 e.Cancel = True
             End If
         Catch ex As Exception
-            WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", "There was an error creating the application. The error was " & ex.Message)
+            DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", "There was an error creating the application. The error was " & ex.Message)
             IsValidated = False
             e.Cancel = True
             CType(Me.Wizard, AppWizard).Enabled = True

@@ -58,7 +58,7 @@ Public Class ApplicationIntroStep
             currentWizard.lblNextDescription.Text = "Click Next to begin."
 
         Catch ex As Exception
-            WizardUtils.ShowError(Wizard.Parent, "Application Wizard", ex.Message())
+            DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message())
         Finally
             ' Runs even when the cast or a call above fails, so the wait cursor is never left on.
             Wizard.Cursor = Cursors.Default

@@ -54,7 +54,7 @@ Namespace DesignerUI
                 ' nor disables itself.
                 If strDir Is Nothing OrElse strDir.Trim() = "" OrElse _
                     Not Directory.Exists(strDir) Then
-                    Designer.WizardUtils.ShowError(Wizard.Parent, "Application Wizard", _
+                    Designer.DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", _
                         "The application directory " & strDir & " does not exist.")
                     Return
                 End If
@@ -164,7 +164,7 @@ Namespace DesignerUI
             ' errors holds at least one entry.
             currentWizard.JumpToStep(Me)
             If Not errors Is Nothing AndAlso errors.Count > 0 Then
-                Designer.WizardUtils.ShowErrors(Wizard.Parent, "Application Wizard", errors)
+                Designer.DesignerUtilities2.ShowErrorList(Wizard.Parent, "Application Wizard", errors)
             End If
             RaiseEvent ProcessingFailed(Me)
 

@@ -47,7 +47,7 @@ Namespace DesignerUI
                 CType(Me.Wizard, AppWizard).lblNextDescription.Text = "Click Next to use the above database server(s) in your application."
                 Me.ResumeLayout(True)
             Catch ex As Exception
-                WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", ex.Message)
+                DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", ex.Message)
             End Try
         End Sub
         Private Sub Initialize()

@@ -230,7 +230,7 @@ Public Class EditMenuHandler
                     result = True
 
                 Catch ex As Exception
-                    WizardUtils.ShowError(frmMain, WizardName, " Failed to delete. " + ex.Message)
+                    DesignerUtilities2.ShowMessage(frmMain, WizardName, " Failed to delete. " + ex.Message)
 
                     Return result
 
@@ -250,7 +250,7 @@ Public Class EditMenuHandler
             End If
 
         Catch ex As Exception
-            WizardUtils.ShowError(frmMain, WizardName, " Failed to delete. " + ex.Message)
+            DesignerUtilities2.ShowMessage(frmMain, WizardName, " Failed to delete. " + ex.Message)
 
             Return result
         End Try
@@ -365,7 +365,7 @@ Public Class EditMenuHandler
                     result = True
 
                 Catch ex As Exception
-                    WizardUtils.ShowError(frmMain, messageLabel, " Failed to delete. " + ex.Message)
+                    DesignerUtilities2.ShowMessage(frmMain, messageLabel, " Failed to delete. " + ex.Message)
 
                     Return result
 

@@ -58,7 +58,7 @@ Public Class FieldsStep
             End If
             IsVisibleOnce = True
         Catch Ex As Exception
-            WizardUtils.ShowError(Me, "Application Wizard", Ex.Message)
+            DesignerUtilities2.ShowMessage(Me, "Application Wizard", Ex.Message)
         Finally
             CurrentWizard.Cursor = savedCursor
         End Try

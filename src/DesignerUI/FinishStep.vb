@@ -24,7 +24,7 @@ Partial Public Class FinishStep
             CType(Wizard, AppWizard).FinishButton.Focus()
             CType(Wizard, AppWizard).lblNextDescription.Text = ""
         Catch exp As Exception
-            GalvaVik.Designer.WizardUtils.ShowError(Me.Parent, "Application Wizard", exp.Message)
+            GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", exp.Message)
         Finally
             ' The cursor is reset even when an error was shown.
             Wizard.Cursor = Cursors.Default

@@ -341,7 +341,7 @@ Namespace DesignerUI
 
             Catch ex As Exception
                 ' Show exception
-                WizardUtils.ShowError(Wizard, "Backup Failed", "Failed to backup directory (" & _backupDirectory & vbCrLf & vbCrLf & "Exception: " & ex.Message & vbCrLf & vbCrLf & "Please fix the errors and retry backup.")
+                DesignerUtilities2.ShowMessage(Wizard, "Backup Failed", "Failed to backup directory (" & _backupDirectory & vbCrLf & vbCrLf & "Exception: " & ex.Message & vbCrLf & vbCrLf & "Please fix the errors and retry backup.")
             Finally
                 ' The cursor is reset in Finally so the wait cursor does not stay after a failed
                 ' copy.

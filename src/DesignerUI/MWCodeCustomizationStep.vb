@@ -125,7 +125,7 @@ Public Class MWCodeCustomizationStep
             Wizard.Cursor = Cursors.WaitCursor
             MigrateCodeCustomizations(True)
         Catch ex As Exception
-            GalvaVik.Designer.WizardUtils.ShowError(Wizard, "Code Customization Migration Failed", _
+            GalvaVik.Designer.DesignerUtilities2.ShowMessage(Wizard, "Code Customization Migration Failed", _
             "Failed to migrate code customizations for the application." & vbCrLf & vbCrLf & "Exception: " & ex.Message & _
             vbCrLf & vbCrLf & "Please fix the errors and retry migrating code customizations.")
         Finally

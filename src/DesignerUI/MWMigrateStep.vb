@@ -49,7 +49,7 @@ Partial Public Class MWMigrateStep
             _appPath = CType(SessionState.Item("AppDirectory"), String)
             _appName = CType(SessionState.Item("AppShortName"), String)
 
-            Dim version As Version = ApplicationFunctions.GetApplicationVersion(_appPath)
+            Dim version As Version = DesignerContext.ReadApplicationVersion(_appPath)
 
             'compute expectedMigrationSteps
             Dim expectedMigrationSteps As Integer = 2
@@ -81,7 +81,7 @@ Partial Public Class MWMigrateStep
 
         Catch ex As Exception
 
-            WizardUtils.ShowError(Wizard, "Migration Failed", _
+            DesignerUtilities2.ShowMessage(Wizard, "Migration Failed", _
                    "Failed to migrate application." + vbCrLf + vbCrLf + _
                    "Exception: " + ex.Message + vbCrLf + vbCrLf + _
                    "Please fix the errors and retry migration.")

@@ -217,7 +217,7 @@ Public Class MenuConfigurationStep
             ' Menu configuration is optional, so the wizard can finish from here.
             Wizard.FinishEnabled = True
         Catch ex As Exception
-            GalvaVik.Designer.WizardUtils.ShowError(Me.Parent, "Application Wizard", ex.Message)
+            GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", ex.Message)
         End Try
     End Sub
 
@@ -292,7 +292,7 @@ Public Class MenuConfigurationStep
             End With
         Catch ex As Exception
             retVal = False
-            GalvaVik.Designer.WizardUtils.ShowError(Me.Parent, "Application Wizard", ex.Message)
+            GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", ex.Message)
         Finally
             Wizard.Cursor = Cursors.Default
 
@@ -495,7 +495,7 @@ Public Class MenuConfigurationStep
             End If
 
             ' If the confirmation fails s/he is giving up on the delete.
-            If Not WizardUtils.ShowConfirm(Me.Parent, "Confirm Menu Item Deletion", queryMessage) Then
+            If Not DesignerUtilities2.ConfirmAction(Me.Parent, "Confirm Menu Item Deletion", queryMessage) Then
                 Return
             End If
 
@@ -734,7 +734,7 @@ Public Class MenuConfigurationStep
                 Wizard.Cursor = Cursors.Default
             End With
         Catch ex As Exception
-            WizardUtils.ShowError(Me.Parent, "Application Wizard", "Failed to sort menus. " & ex.Message)
+            DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", "Failed to sort menus. " & ex.Message)
         Finally
             Wizard.Cursor = Cursors.Default
         End Try
@@ -843,7 +843,7 @@ Public Class MenuConfigurationStep
         If (appWiz.PredefinedMgr.MenuBuilder.IsReadonly) Then
             ' Ask permission to overwrite.
             Const cntFSC As String = "The menu layout file has been modified externally since the last time it was created by the Menu step of the Application Wizard."
-            If (WizardUtils.ShowConfirm(Me.Parent, "Overwrite Menus", cntFSC & ControlChars.NewLine & ControlChars.NewLine & "Are you sure you want to overwrite the menu layout file and lose any changes you might have made?")) Then
+            If (DesignerUtilities2.ConfirmAction(Me.Parent, "Overwrite Menus", cntFSC & ControlChars.NewLine & ControlChars.NewLine & "Are you sure you want to overwrite the menu layout file and lose any changes you might have made?")) Then
                 appWiz.PredefinedMgr.MenuBuilder.OverwriteReadonly = True
             Else
                 Return False

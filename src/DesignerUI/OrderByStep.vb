@@ -76,7 +76,7 @@ Public Class OrderByStep
             Me.ResumeLayout(True)
 
         Catch ex As Exception
-            WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
         Finally
             CurrentWizard.Cursor = Cursors.Default
         End Try

@@ -388,7 +388,7 @@ Namespace DesignerUI
 
                 Me.ResumeLayout(True)
             Catch ex As Exception
-                GalvaVik.Designer.WizardUtils.ShowError(Me, "Panel Wizard", ex.Message)
+                GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me, "Panel Wizard", ex.Message)
             End Try
         End Sub
 

@@ -86,7 +86,7 @@ Namespace DesignerUI
                 ' Finish is allowed from this step.
                 Wizard.FinishEnabled = True
             Catch ex As Exception
-                WizardUtils.ShowError(Wizard.Parent, "Application Wizard", ex.Message)
+                DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
             Finally
                 'Restore the default cursor
                 Wizard.Cursor = Cursors.Default
@@ -805,7 +805,7 @@ Namespace DesignerUI
                 predefinedPage.PagePanelProps.Changed = False
             Catch ex As Exception
                 ' The failure is shown to the user and not rethrown, so the caller carries on.
-                WizardUtils.ShowError(Wizard.Parent, "Application Wizard", "Failed to rebuild page " & predefinedPage.DestinationLayoutPageName & ".aspx. " & ex.Message)
+                DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", "Failed to rebuild page " & predefinedPage.DestinationLayoutPageName & ".aspx. " & ex.Message)
             Finally
                 'After the rebuild raise the entity change
                 RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.PageBindings, EntityChangeEventArgs.EntityAction.Changed, "", False)

@@ -26,7 +26,7 @@ Public Class PageStyleStep
             Initialize()
         Catch ex As Exception
             ' Errors while showing the step are reported to the user and are not rethrown.
-            Designer.WizardUtils.ShowError(Wizard.Parent, "Application Wizard", ex.Message)
+            Designer.DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
         End Try
     End Sub
 
@@ -205,7 +205,7 @@ Public Class PageStyleStep
             End If
 
         Catch ex As Exception
-            WizardUtils.ShowError(Wizard.Parent, "Application Wizard", "Failed to display themes. " & ex.Message)
+            DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", "Failed to display themes. " & ex.Message)
             result = False
         Finally
             Me.Wizard.Cursor = Cursors.Default
@@ -334,7 +334,7 @@ Public Class PageStyleStep
 
         Catch ex As Exception
             e.Cancel = True
-            WizardUtils.ShowError(Wizard.Parent, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
         Finally
             Me.Wizard.Cursor = Cursors.Default
         End Try
@@ -487,7 +487,7 @@ Public Class PageStyleStep
             End If
 
         Catch ex As Exception
-            WizardUtils.ShowError(Wizard.Parent, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
             Throw ex
         End Try
 

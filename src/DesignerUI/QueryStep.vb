@@ -46,7 +46,7 @@ Partial Public Class QueryStep
             ResumeLayout(True)
 
         Catch ex As Exception
-            WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
         Finally
             CurrentWizard.Cursor = System.Windows.Forms.Cursors.Default
         End Try
@@ -59,7 +59,7 @@ Partial Public Class QueryStep
 
 
         Catch ex As Exception
-            WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
 
         Finally
             ' The cursor is reset here too, so the wait cursor ends before OnShowStep resumes

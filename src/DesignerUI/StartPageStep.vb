@@ -338,7 +338,7 @@ Namespace DesignerUI
 				cmbStartPage.Select()
 
 			Catch ex As Exception
-				WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", ex.Message)
+				DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", ex.Message)
 			End Try
 		End Sub
 
@@ -454,7 +454,7 @@ Namespace DesignerUI
 				_previousStartPage = newStartPage
 
 			Catch ex As Exception
-				WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", " Failed while saving start page: " & ex.Message)
+				DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", " Failed while saving start page: " & ex.Message)
 			End Try
 		End Sub
 

@@ -60,7 +60,7 @@ Public Class TableSelectionStep
 
       Me.ResumeLayout(True)
     Catch ex As Exception
-      Call WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", ex.Message)
+      Call DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", ex.Message)
     Finally
       ' The cursor is restored even when initialisation fails.
       Me.Wizard.Cursor = Cursors.Default
@@ -209,7 +209,7 @@ Public Class TableSelectionStep
         Me.HandleUnlinkTablesProcessingDoneDelegate(True, New ArrayList(), tablesToRemoveList)
       End If
     Catch ex As Exception
-      Call WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", "Failed to remove selected tables.")
+      Call DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", "Failed to remove selected tables.")
       DesignerUtilities.WriteEventLog("Failed to remove selected tables.", ex.Message, CStr(logDetails), ex, EventLogEntryType.Error)
 
       Me.Wizard.Cursor = Cursors.Default
@@ -242,7 +242,7 @@ Public Class TableSelectionStep
     Try
       If (Not success) Then
         ' Display the errors
-        WizardUtils.ShowErrors(Wizard.Parent, "Application Wizard", errors)
+        DesignerUtilities2.ShowErrorList(Wizard.Parent, "Application Wizard", errors)
         Exit Sub
       End If
 
@@ -267,7 +267,7 @@ Public Class TableSelectionStep
       RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.Menu, EntityChangeEventArgs.EntityAction.Changed, "", False)
       RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.StartPage, EntityChangeEventArgs.EntityAction.Changed, "", False)
     Catch ex As Exception
-      WizardUtils.ShowError(Wizard.Parent, "Application Wizard", "Failed to remove tables " & _
+      DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", "Failed to remove tables " & _
                             "Error: " & ex.Message)
     Finally
       Dim selectTables() As DatabaseTable = userDatabaseTableSelection.GetSelectedTables()

@@ -161,7 +161,7 @@ Namespace DesignerUI
 
 
             Catch ex As Exception
-                WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+                DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
                 Exit Sub
             Finally
                 CurrentWizard.Cursor = Cursors.Default
@@ -615,7 +615,7 @@ Namespace DesignerUI
                 True, isCustomQuery)
             Catch ex As Exception
                 ' On failure the wizard goes back to DatabaseServerStep.
-                WizardUtils.ShowError(Me.Wizard, "Error Initializing Table List", ex.Message)
+                DesignerUtilities2.ShowMessage(Me.Wizard, "Error Initializing Table List", ex.Message)
                 DirectCast(CurrentWizard, PageBuilderBaseWizard).JumpToStepByName("DatabaseServerStep")
             End Try
         End Sub

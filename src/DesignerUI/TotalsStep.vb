@@ -91,7 +91,7 @@ Partial Public Class TotalsStep
             Me.ResumeLayout(True)
 
         Catch ex As System.Exception
-            GalvaVik.Designer.WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+            GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
         Finally
             Me.CurrentWizard.Cursor = Cursors.Default
         End Try

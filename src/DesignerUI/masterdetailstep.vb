@@ -79,7 +79,7 @@ Public Class MasterDetailStep
 
 			Me.ResumeLayout(True)
 		Catch ex As Exception
-			WizardUtils.ShowError(Me, "Record Panel Wizard", ex.Message)
+			DesignerUtilities2.ShowMessage(Me, "Record Panel Wizard", ex.Message)
 		Finally
 			CurrentWizard.Cursor = Cursors.Default
 		End Try

@@ -25,7 +25,7 @@ Partial Public Class MainForm
     Delegate Sub RunApplicationDelegate()
     Delegate Sub BuildApplicationDelegate(Optional ByRef done As Threading.AutoResetEvent = Nothing, _
                         Optional ByRef owner As Form = Nothing, _
-                        Optional ByRef buildDlg As Designer.Ar = Nothing)
+                        Optional ByRef buildDlg As Designer.BuildProgressForm = Nothing)
     ''' <summary>
     ''' Each delegate is created once with the form, and the properties below always return that
     ''' same instance.
@@ -99,7 +99,7 @@ Partial Public Class MainForm
     ''' </summary>
     Friend Sub HandleBuildApplication(Optional ByRef done As Threading.AutoResetEvent = Nothing, _
                                       Optional ByRef owner As Form = Nothing, _
-                                      Optional ByRef buildDlg As Designer.Ar = Nothing)
+                                      Optional ByRef buildDlg As Designer.BuildProgressForm = Nothing)
 
         ' With a build dialog, done is passed on to AAq.A. Without one, done is set here after
         ' AAq.A returns, so a waiter is released in both cases.
@@ -161,11 +161,11 @@ Partial Public Class MainForm
             _notPresentAppinfoMigration60 = value
         End Set
     End Property
-    Friend Property CurrentMigrationUtils() As Designer.w
+    Friend Property CurrentMigrationUtils() As Designer.MigrationUtils
         Get
             Return _currentMigrationUtils
         End Get
-        Set(ByVal value As Designer.w)
+        Set(ByVal value As Designer.MigrationUtils)
             _currentMigrationUtils = value
         End Set
     End Property
@@ -225,7 +225,7 @@ Partial Public Class MainForm
     ''' </summary>
     Public Property CanOverwriteReadOnlyFiles() As Boolean
         Get
-            If Not Designer.Au.C(Designer.Au.Features.SourceControl) Then Return True
+            If Not Designer.EditionManager.IsFeatureAvailable(Designer.EditionManager.Features.SourceControl) Then Return True
 
             ' -1 means not yet decided. The OverrideReadOnly setting is read only on the first
             ' get. After that, 1 or 0 is kept, and the setter can override the setting for the
@@ -475,7 +475,7 @@ Partial Public Class MainForm
     Private Sub MainForm_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseWheel
         'called to call ExitCurrentEntryField
         If Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.C() Is Nothing Then
-            Dim propSourcePage As AAAAU = CType(Designer.j.A(objMainTabControl.C(), "PagePropertiesSourcePage"), AAAAU)
+            Dim propSourcePage As AAAAU = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.C(), "PagePropertiesSourcePage"), AAAAU)
             If Not IsNothing(propSourcePage) Then propSourcePage.N()
         End If
 
@@ -486,7 +486,7 @@ Partial Public Class MainForm
         If (Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.C() Is Nothing) Then
             ' The properties page is not touched while the tree view has focus.
             If (Not objTreeView.Focused) Then
-                Dim propSourcePage As AAAAU = CType(Designer.j.A(objMainTabControl.C(), "PagePropertiesSourcePage"), AAAAU)
+                Dim propSourcePage As AAAAU = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.C(), "PagePropertiesSourcePage"), AAAAU)
                 If Not IsNothing(propSourcePage) Then propSourcePage.N()
             End If
         End If
@@ -619,9 +619,9 @@ Partial Public Class MainForm
         ' Only an explicit .NET 3.5 setting selects the 3.5 resolver. Every other value falls back
         ' to .NET 2.0.
         If Designer.AppInfoSettings.Current.GetFrameworkFromString() = Designer.DesignerSettings.WhichFrameworkVersion.NET35 Then
-            Me.DotNetProjectResolver = New ActiproSoftware.SyntaxEditor.AdvanceDotNetProjectResolver(Me, objMainStatusBar, Designer.j.A(Designer.DesignerSettings.WhichFrameworkVersion.NET35, False), showProgress)
+            Me.DotNetProjectResolver = New ActiproSoftware.SyntaxEditor.AdvanceDotNetProjectResolver(Me, objMainStatusBar, Designer.DesignerUtilities.GetFrameworkInstallPath(Designer.DesignerSettings.WhichFrameworkVersion.NET35, False), showProgress)
         Else
-            Me.DotNetProjectResolver = New ActiproSoftware.SyntaxEditor.AdvanceDotNetProjectResolver(Me, objMainStatusBar, Designer.j.A(Designer.DesignerSettings.WhichFrameworkVersion.NET20, False), showProgress)
+            Me.DotNetProjectResolver = New ActiproSoftware.SyntaxEditor.AdvanceDotNetProjectResolver(Me, objMainStatusBar, Designer.DesignerUtilities.GetFrameworkInstallPath(Designer.DesignerSettings.WhichFrameworkVersion.NET20, False), showProgress)
         End If
 
         Dim codePath As String = Designer.SharedUtils.GetCodePath()
@@ -699,7 +699,7 @@ Partial Public Class MainForm
                     ' that takes that type rather than another overload of A.
                     If Not GalvaVik.Tools.M.A(DirectCast(Nothing, Xheo.Licensing.ExtendedLicense)) Then
                         Designer.Logging.A.B("Deactivate:Command Line Uninstall", False)
-                        GalvaVik.Tools.A.C()
+                        GalvaVik.Tools.Activation.Deactivate()
                     End If
                 Catch ex As Exception
                 End Try
@@ -815,8 +815,8 @@ Partial Public Class MainForm
         ' Temporarily disable internet connections are available to prevent accidental invocations by background threads
         _isInternetAvailable = False
         Dim connectionThread As New ThreadStart(AddressOf CheckForInternetAvailability)
-        Dim r As New Designer.AF
-        r.A(connectionThread, 20, ThreadPriority.Lowest)
+        Dim r As New Designer.TimeoutRunner
+        r.Start(connectionThread, 20, ThreadPriority.Lowest)
     End Sub
 #End Region
 
@@ -824,15 +824,15 @@ Partial Public Class MainForm
 
     Private Sub LoadPageXSLCompilerThread()
         Dim xslCompileThread As New ThreadStart(AddressOf PageXSLCompileTransfrom)
-        Dim r As New Designer.AF
-        r.A(xslCompileThread, 200, ThreadPriority.Normal)
+        Dim r As New Designer.TimeoutRunner
+        r.Start(xslCompileThread, 200, ThreadPriority.Normal)
     End Sub
 
 
     Private Sub LoadMenuXSLCompilerThread()
         Dim xslCompileThread As New ThreadStart(AddressOf MenuXSLCompileTransform)
-        Dim r As New Designer.AF
-        r.A(xslCompileThread, 200, ThreadPriority.Normal)
+        Dim r As New Designer.TimeoutRunner
+        r.Start(xslCompileThread, 200, ThreadPriority.Normal)
     End Sub
 
 #End Region

@@ -492,7 +492,7 @@ Namespace DesignerUI.PageBuilder
 				Try
 					html = pb.GetPlaceHolderHTML(errMsg)
 				Catch ex As System.Exception
-					WizardUtils.ShowError(MainForm.Instance, "Panel Creation Failed", "Failed to create a new place holder panel. " + ex.Message + ". Verify that the template " + pTemplate.FilePath + " is valid.")
+					DesignerUtilities2.ShowMessage(MainForm.Instance, "Panel Creation Failed", "Failed to create a new place holder panel. " + ex.Message + ". Verify that the template " + pTemplate.FilePath + " is valid.")
 					' The outer Finally only restores the cursor, so this failure path must end
 					' the edit itself.
 					Me.EndEdit(True)
