@@ -126,7 +126,7 @@ Partial Friend Class StartPageControl
         Else
 
             Dim url As String = _startPageUrl
-            Dim ip As String = MachineIdProvider.GetIpAddress()
+            Dim ip As String = HostInfo.GetIPAddress()
             Dim domain As String = Environment.UserDomainName
             Dim username As String = Environment.UserName
             licenseNumber = Tools.Activation.GetSerialNumber() & "," & lic & "," & ip & "," & domain & "\" & username

@@ -239,7 +239,7 @@ Partial Class Activation
   End Function
 
   Friend Shared Function GetProductCode() As String
-    Dim sNexusKey As String = FeatureChecker.GetCurrentLicenseKey(GalvaVik.Designer.MachineIdProvider.GetLicense())
+    Dim sNexusKey As String = FeatureChecker.GetCurrentLicenseKey(GalvaVik.Designer.EditionManager.License)
     Return sNexusKey
   End Function
 

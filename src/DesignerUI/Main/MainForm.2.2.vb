@@ -698,7 +698,7 @@ Partial Public Class MainForm
                     ' Casting Nothing to the license type makes Visual Basic pick the overload
                     ' that takes that type rather than another overload of A.
                     If Not GalvaVik.Tools.M.A(DirectCast(Nothing, Xheo.Licensing.ExtendedLicense)) Then
-                        Designer.Logging.A.B("Deactivate:Command Line Uninstall", False)
+                        Designer.Logging.TracingUtils.LogTracingMessage("Deactivate:Command Line Uninstall", False)
                         GalvaVik.Tools.Activation.Deactivate()
                     End If
                 Catch ex As Exception
