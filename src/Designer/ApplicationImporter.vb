@@ -146,7 +146,7 @@ Namespace Designer
             If IsNothing(virtualDirectory) OrElse virtualDirectory.Length = 0 Then
                 virtualDirectory = appName
             End If
-            MessageHub.AddMessage(MessageHub.MessageLevel.Information, "Importing " & folder, MessageHub.MessagePriority.Trace, False)
+            MessageHub.PostMessage(MessageHub.MessageLevel.Information, "Importing " & folder, MessageHub.MessagePriority.Trace, False)
             Dim version As String = Nothing
             If CDbl(version) > 0 Then
                 ImportTables(version, appName)
@@ -162,7 +162,7 @@ Namespace Designer
                 End If
                 Return appName
             End If
-            MessageHub.AddMessage(MessageHub.MessageLevel.InternalError, "Application import aborted.", MessageHub.MessagePriority.Trace, False)
+            MessageHub.PostMessage(MessageHub.MessageLevel.InternalError, "Application import aborted.", MessageHub.MessagePriority.Trace, False)
             Return Nothing
         End Function
 
@@ -204,17 +204,17 @@ Namespace Designer
                                     hasRolesTable = True
                                 End If
                             Catch parseError As Exception
-                                MessageHub.AddMessage(MessageHub.MessageLevel.InternalError, "Error parsing table definition file [" & tableFile.FullName & "]. The table definition will not be loaded in the GalvaVik Designer database." & parseError.Message, MessageHub.MessagePriority.High, False)
+                                MessageHub.PostMessage(MessageHub.MessageLevel.InternalError, "Error parsing table definition file [" & tableFile.FullName & "]. The table definition will not be loaded in the GalvaVik Designer database." & parseError.Message, MessageHub.MessagePriority.High, False)
                             End Try
                         Next
                     End If
                     ' The commit runs only after all files are processed. Any exception outside
                     ' the per-file handler rolls the transaction back instead.
                     transaction.Commit()
-                    MessageHub.AddMessage(MessageHub.MessageLevel.Success, "Updated tables in GalvaVik Designer database.", MessageHub.MessagePriority.Trace, False)
+                    MessageHub.PostMessage(MessageHub.MessageLevel.Success, "Updated tables in GalvaVik Designer database.", MessageHub.MessagePriority.Trace, False)
                     Return True
                 Catch ex As Exception
-                    MessageHub.AddMessage(MessageHub.MessageLevel.InternalError, "Error updating tables in GalvaVik Designer database.  " & ex.Message, MessageHub.MessagePriority.High, False)
+                    MessageHub.PostMessage(MessageHub.MessageLevel.InternalError, "Error updating tables in GalvaVik Designer database.  " & ex.Message, MessageHub.MessagePriority.High, False)
                     DesignerUtilities.LogCaughtException(ex, "Error updating tables in GalvaVik Designer database.", "ProcessImportApplication.ImportTables()", EventLogEntryType.Warning)
                     If transaction IsNot Nothing Then
                         transaction.RollBack()
@@ -238,7 +238,7 @@ Namespace Designer
                 Dim connections As ArrayList = connectionManager.GetConnections()
                 Dim enumerator As IEnumerator = connections.GetEnumerator()
                 If connections.Count > 0 Then
-                    MessageHub.AddMessage(MessageHub.MessageLevel.Information, "Verifying database connections.", MessageHub.MessagePriority.Trace, False)
+                    MessageHub.PostMessage(MessageHub.MessageLevel.Information, "Verifying database connections.", MessageHub.MessagePriority.Trace, False)
                 End If
                 While enumerator.MoveNext()
                     Dim connection As DatabaseConnection = CType(enumerator.Current, DatabaseConnection)
@@ -246,17 +246,17 @@ Namespace Designer
                     ' CanConnect is tried only for connections that pass VerifyConnection, so each
                     ' connection yields at most one error message.
                     If Not SchemaLookup.VerifyConnection(connection, errorMessage, True) Then
-                        MessageHub.AddMessage(MessageHub.MessageLevel.InternalError, errorMessage, MessageHub.MessagePriority.High, False)
+                        MessageHub.PostMessage(MessageHub.MessageLevel.InternalError, errorMessage, MessageHub.MessagePriority.High, False)
                     ElseIf Not SchemaLookup.CanConnect(connection, errorMessage) Then
-                        MessageHub.AddMessage(MessageHub.MessageLevel.InternalError, errorMessage, MessageHub.MessagePriority.High, False)
+                        MessageHub.PostMessage(MessageHub.MessageLevel.InternalError, errorMessage, MessageHub.MessagePriority.High, False)
                     End If
                 End While
                 If connections.Count > 0 Then
-                    MessageHub.AddMessage(MessageHub.MessageLevel.Information, "Verifying database connections.", MessageHub.MessagePriority.Trace, False)
+                    MessageHub.PostMessage(MessageHub.MessageLevel.Information, "Verifying database connections.", MessageHub.MessagePriority.Trace, False)
                 End If
                 result = True
             Catch ex As Exception
-                MessageHub.AddMessage(MessageHub.MessageLevel.InternalError, "Error during linked table configuration.  " & ex.Message, MessageHub.MessagePriority.High, False)
+                MessageHub.PostMessage(MessageHub.MessageLevel.InternalError, "Error during linked table configuration.  " & ex.Message, MessageHub.MessagePriority.High, False)
                 DesignerUtilities.LogCaughtException(ex, "Could not set up table linking configuration", "ProcessImportApplication.EnsureTablesAreLinked()", EventLogEntryType.Warning)
                 result = False
             End Try

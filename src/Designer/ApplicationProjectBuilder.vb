@@ -482,7 +482,7 @@ Friend Class ApplicationProjectBuilder
                 errorMessage &= MigrationHelpers.BuildReadOnlyFilesPrompt( _
                     writeProtectedFiles, _
                     "Open the Application Wizard and change your application's code language again", "delete", -1)
-                MessageHub.ShowMessage(MessageHub.MessageLevel.Information, errorMessage, MessageHub.MessagePriority.Normal, True)
+                MessageHub.PostMessage(MessageHub.MessageLevel.Information, errorMessage, MessageHub.MessagePriority.Normal, True)
                 writeProtectedFiles.Clear()
                 ' This message is the same text the Catch block tests for, so this exception
                 ' passes through without being wrapped again.
@@ -523,7 +523,7 @@ Friend Class ApplicationProjectBuilder
             If MigrationHelpers.FileIsWritable(webConfigFile, False, True, "saved") Then
                 SharedUtils.WriteTextFile(webConfigFile, newWebConfigText, False, True)
             Else
-                MessageHub.ShowMessage(MessageHub.MessageLevel.Information, "GalvaVik Designer is unable to modify Web.Config", MessageHub.MessagePriority.Normal, True)
+                MessageHub.PostMessage(MessageHub.MessageLevel.Information, "GalvaVik Designer is unable to modify Web.Config", MessageHub.MessagePriority.Normal, True)
             End If
             Dim message2 As StatusMessageEventArgs
             message2 = New StatusMessageEventArgs(String.Format("Updated {0}", webConfigFile), MessageHub.MessageLevel.Success, MessageHub.MessagePriority.Normal)

@@ -21,7 +21,7 @@ Namespace Designer
           Settings = New WebConfigEditor()
 
         Catch ex0 As Exception
-          MessageHub.SendMessage(MessageHub.MessageLevel.Warning _
+          MessageHub.PostMessage(MessageHub.MessageLevel.Warning _
                      , ex0.Message _
                      , MessageHub.MessagePriority.High _
                      , False _

@@ -176,7 +176,7 @@ Namespace Designer
             ' The name match ignores case. A theme named "K2" is accepted even when it is not in
             ' the installed list.
             If Not Array.Exists(existingThemeNames, AddressOf MatchesCurrentTheme) AndAlso themeName <> "K2" Then
-                MessageHub.ShowMessage(MessageHub.MessageLevel.Error, "The application located in " & applicationDirectory & " could not be opened." & _
+                MessageHub.PostMessage(MessageHub.MessageLevel.InternalError, "The application located in " & applicationDirectory & " could not be opened." & _
                  "  It uses a page style called """ & themeName & """ which does not exist in " & _
                  SharedUtils.GetDesignThemesPath("", "") & ".  If this is " & _
                  "a custom page style you will need to migrate the page style files to this version of GalvaVik Designer.", MessageHub.MessagePriority.High, False)

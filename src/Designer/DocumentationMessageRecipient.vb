@@ -17,14 +17,14 @@ Namespace Designer
 
         Public Sub DisplayStatusMessage(ByVal message As String) Implements IMessageRecipient.DisplayStatusMessage
 
-            StatusMessage.Show(StatusMessage.MessageLevel.Information, message, StatusMessage.MessagePriority.Normal, False)
+            MessageHub.PostMessage(MessageHub.MessageLevel.Information, message, MessageHub.MessagePriority.Normal, False)
 
         End Sub
 
         Public Sub DisplayErrorMessage(ByVal message As String) Implements IMessageRecipient.DisplayErrorMessage
 
             ' Errors are shown at Warning level.
-            StatusMessage.Show(StatusMessage.MessageLevel.Warning, message, StatusMessage.MessagePriority.Normal, False)
+            MessageHub.PostMessage(MessageHub.MessageLevel.Warning, message, MessageHub.MessagePriority.Normal, False)
 
         End Sub
 

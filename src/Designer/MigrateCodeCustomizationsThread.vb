@@ -1,6 +1,6 @@
 Namespace Designer
 Public Class MigrateCodeCustomizationsThread
-    Inherits BaseProcessingThread
+    Inherits ProcessingThreadBase
 
     Private _appPath As String, _doMigrate As Boolean, _fileList As ArrayList
 
@@ -16,11 +16,11 @@ Public Class MigrateCodeCustomizationsThread
     ''' </summary>
     Protected Overrides Sub Process()
         Try
-            Dim reloader As New MigrationUtils(_appPath, MessageDelegate)
+            Dim reloader As New MigrationUtils(_appPath, Context)
             reloader.MigrateCodeCustomizations(_fileList, _doMigrate)
-            MyBase.RaiseDoneEvent(New BaseProcessingThreadEventArgs(True, Nothing))
+            MyBase.RaiseItemProcessed(New AppCreator(True, Nothing))
         Catch ex As Exception
-            MyBase.RaiseDoneEvent(New BaseProcessingThreadEventArgs(False, ex))
+            MyBase.RaiseItemProcessed(New AppCreator(False, ex))
         End Try
     End Sub
 End Class

@@ -1,6 +1,6 @@
 Namespace Designer
 Public Class MigrateThread
-    Inherits BaseProcessingThread
+    Inherits ProcessingThreadBase
 
     Private _appPath As String
 
@@ -14,11 +14,11 @@ Public Class MigrateThread
     ''' </summary>
     Protected Overrides Sub Process()
         Try
-            Dim reloader As New MigrationUtils(_appPath, MessageDelegate)
+            Dim reloader As New MigrationUtils(_appPath, Context)
             reloader.MigrateApplication()
-            MyBase.RaiseDoneEvent(New BaseProcessingThreadEventArgs(True, Nothing))
+            MyBase.RaiseItemProcessed(New AppCreator(True, Nothing))
         Catch ex As Exception
-            MyBase.RaiseDoneEvent(New BaseProcessingThreadEventArgs(False, ex))
+            MyBase.RaiseItemProcessed(New AppCreator(False, ex))
         End Try
     End Sub
 End Class

@@ -1,6 +1,6 @@
 Namespace Designer
 Public Class OpenApplicationThread
-    Inherits BaseProcessingThread
+    Inherits ProcessingThreadBase
 
     Private _ApplicationDirectory As String, _BackupDirectory As String, _
         _EnableMenus As Boolean, _OpenApplicationTab As Boolean, _

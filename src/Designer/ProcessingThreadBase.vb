@@ -3,7 +3,7 @@ Namespace Designer
 	''' Subclasses override Process. The thread is created in the constructor and can be started
 	''' only once, because Thread.Start throws on a second call.
 	''' </summary>
-	Class ProcessingThreadBase
+	Public Class ProcessingThreadBase
 		Friend ContextBacking As SectionHandler
 		Friend WorkerThread As System.Threading.Thread
 

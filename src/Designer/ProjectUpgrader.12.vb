@@ -737,7 +737,7 @@ Namespace Designer
 			If ContextValue IsNot Nothing Then
 				ContextValue.Invoke(Nothing, New StatusMessageEventArgs(s, MessageHub.MessageLevel.Information, MessageHub.MessagePriority.Normal))
 			Else
-				MessageHub.Post(MessageHub.MessageLevel.Information, s, MessageHub.MessagePriority.Normal, False)
+				MessageHub.PostMessage(MessageHub.MessageLevel.Information, s, MessageHub.MessagePriority.Normal, False)
 			End If
 		End Sub
 

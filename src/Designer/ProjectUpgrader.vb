@@ -372,13 +372,13 @@ Partial Class ProjectUpgrader
                         If firstRename Then
                             warningText = "The following ""safe"" data access files have been renamed in the " & dataAccessPath & _
                                           "   directory. If you have made any code customizations in these files, you will need to migrate those customizations by hand to the new versions of the files after building your application.  If you don't have any custom code to migrate, you may delete these files."
-                            MessageHub.AddMessage(MessageHub.MessageLevel.Warning, warningText, MessageHub.MessagePriority.High, True)
-                            MessageHub.AddMessage(MessageHub.MessageLevel.Success, " ", MessageHub.MessagePriority.Normal, False)
+                            MessageHub.PostMessage(MessageHub.MessageLevel.Warning, warningText, MessageHub.MessagePriority.High, True)
+                            MessageHub.PostMessage(MessageHub.MessageLevel.Success, " ", MessageHub.MessagePriority.Normal, False)
                             firstRename = False
                         End If
-                        MessageHub.AddMessage(MessageHub.MessageLevel.Success, Path.GetFileName(fileName) & "   renamed to   " & Path.GetFileName(backupPath), MessageHub.MessagePriority.Normal, False)
+                        MessageHub.PostMessage(MessageHub.MessageLevel.Success, Path.GetFileName(fileName) & "   renamed to   " & Path.GetFileName(backupPath), MessageHub.MessagePriority.Normal, False)
                     Else
-                        MessageHub.AddMessage(MessageHub.MessageLevel.Error, "Unable to rename   " & Path.GetFileName(fileName) & "   to   " & Path.GetFileName(fileName) & ".old", MessageHub.MessagePriority.Normal, False)
+                        MessageHub.PostMessage(MessageHub.MessageLevel.InternalError, "Unable to rename   " & Path.GetFileName(fileName) & "   to   " & Path.GetFileName(fileName) & ".old", MessageHub.MessagePriority.Normal, False)
                     End If
                     renameFile = False
                 End If
@@ -386,7 +386,7 @@ Partial Class ProjectUpgrader
             ' Removals are batched and saved once, after the loop.
             projectFile.Save(True, False)
             If Not firstRename Then
-                MessageHub.AddMessage(MessageHub.MessageLevel.Success, " ", MessageHub.MessagePriority.Normal, False)
+                MessageHub.PostMessage(MessageHub.MessageLevel.Success, " ", MessageHub.MessagePriority.Normal, False)
             End If
         End If
         If ProjectVersion < version201 Then

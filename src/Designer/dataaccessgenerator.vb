@@ -87,7 +87,7 @@ Public Class DataAccessGenerator
 	''' </summary>
     ''' <preliminary/>
 	''' -----------------------------------------------------------------------------
-	Public Shared Function GenerateAll(ByVal tableNames() As String, ByVal regenerateFilesOlderThan As DateTime, ByVal shouldGenerate As Boolean, ByVal messageDelegate As GalvaVik.Designer.StatusMessageEventHandler) As Integer
+	Public Shared Function GenerateAll(ByVal tableNames() As String, ByVal regenerateFilesOlderThan As DateTime, ByVal shouldGenerate As Boolean, ByVal messageDelegate As GalvaVik.Designer.SectionHandler) As Integer
 		Dim name As String = ""
 		Dim codeLang As System.Management.CodeLanguage
 		Dim processedFileCount As Integer = 0

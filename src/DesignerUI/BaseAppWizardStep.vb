@@ -132,7 +132,7 @@ Namespace DesignerUI
             currentWizard.Cursor = Cursors.Default
 
             ' Status messages are mirrored to the main status bar only while processing runs.
-            RemoveHandler Designer.StatusMessage.Instance.StatusMessageEvent, AddressOf StatusMessageHandler
+            RemoveHandler Designer.MessageHub.Instance.StatusMessage, AddressOf StatusMessageHandler
 
             If success Then
                 SuccessfulProcessingCleanup()

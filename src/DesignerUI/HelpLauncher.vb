@@ -325,7 +325,7 @@ Namespace DesignerUI
 
                 ' Reached only if no step threw. Any exception skips this message and is not
                 ' passed on to the caller.
-                MessageHub.T(MessageHub.MessageLevel.Success, "Finished.", MessageHub.MessagePriority.High, False)
+                MessageHub.PostMessage(MessageHub.MessageLevel.Success, "Finished.", MessageHub.MessagePriority.High, False)
 
             Catch ex As Exception
                 ' Do nothing

@@ -338,7 +338,7 @@ Partial Friend Class PageConfiguratorControl
 
         If (objFw = DesignerSettings.WhichFrameworkVersion.Framework35) Then
             If Not DesignerUtilities.IsNet35Installed() Then
-                MessageHub.T(MessageHub.MessageLevel.Information, ".NET Framework Not Installed. You need to install .NET Framework 3.5 before you can run the application.", MessageHub.MessagePriority.Normal, False)
+                MessageHub.PostMessage(MessageHub.MessageLevel.Information, ".NET Framework Not Installed. You need to install .NET Framework 3.5 before you can run the application.", MessageHub.MessagePriority.Normal, False)
                 Return False
             End If
         End If

@@ -138,7 +138,7 @@ Partial Friend Class RegenerationManager
             Designer.DesignerMode.RegisterASPNET(regIISOption, Nothing, True, aspnetRegIISReturnCode, False)
             If aspnetRegIISReturnCode <> 0 Then
                 message = "Unable to register ASP.NET with IIS.  Please check the .NET Framework documentation for ""aspnet_regiis.exe -i"" and try running this by hand in a command window."
-                Designer.MessageHub.ShowMessage(Designer.MessageHub.MessageLevel.Warning, message, Designer.MessageHub.MessagePriority.High, False)
+                Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.Warning, message, Designer.MessageHub.MessagePriority.High, False)
                 If haveCalledOpenAlready = True Then
                     MenuStateManager.WaitClose()
                 End If
@@ -174,11 +174,11 @@ Partial Friend Class RegenerationManager
                 End If
                 If aspnetRegIISReturnCode <> 0 Then
                     message = "This may be caused by a number of reasons including:"
-                    Designer.MessageHub.ShowMessage(Designer.MessageHub.MessageLevel.Warning, message, Designer.MessageHub.MessagePriority.High, False)
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.Warning, message, Designer.MessageHub.MessagePriority.High, False)
                     message = "1. Microsoft IIS is not running properly.  Please restart or start Microsoft IIS."
-                    Designer.MessageHub.ShowMessage(Designer.MessageHub.MessageLevel.Information, message, Designer.MessageHub.MessagePriority.High, False)
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.Information, message, Designer.MessageHub.MessagePriority.High, False)
                     message = "2. Microsoft .NET Framework is not registered properly with Microsoft IIS.  Reregister ASP.NET with IIS by selecting Build, Register ASP.NET with IIS."
-                    Designer.MessageHub.ShowMessage(Designer.MessageHub.MessageLevel.Information, message, Designer.MessageHub.MessagePriority.High, False)
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.Information, message, Designer.MessageHub.MessagePriority.High, False)
 
                     If haveCalledOpenAlready = True Then
                         MenuStateManager.WaitClose()
@@ -190,7 +190,7 @@ Partial Friend Class RegenerationManager
             End If
         Else
             message = "The virtual directory name and application name are invalid. Unable to verify that IIS scriptmaps are valid."
-            Designer.MessageHub.ShowMessage(Designer.MessageHub.MessageLevel.Warning, message, Designer.MessageHub.MessagePriority.High, False)
+            Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.Warning, message, Designer.MessageHub.MessagePriority.High, False)
             If haveCalledOpenAlready = True Then
                 MenuStateManager.WaitClose()
             End If
@@ -209,7 +209,7 @@ Partial Friend Class RegenerationManager
             Designer.DesignerMode.RegisterASPNET(Designer.DesignerMode.AspNetRegIISOption.InstallClientScripts, Nothing, True, aspnetRegIISReturnCode, False)
             If aspnetRegIISReturnCode <> 0 Then
                 message = "Unable to install the ASP.NET client script files.  Please check the .NET Framework documentation for ""aspnet_regiis.exe -c"" and try running this by hand in a command window. Your application may not run correctly without the necessary client script files."
-                Designer.MessageHub.ShowMessage(Designer.MessageHub.MessageLevel.Warning, message, Designer.MessageHub.MessagePriority.High, False)
+                Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.Warning, message, Designer.MessageHub.MessagePriority.High, False)
                 If haveCalledOpenAlready = True Then
                     MenuStateManager.WaitClose()
                 End If

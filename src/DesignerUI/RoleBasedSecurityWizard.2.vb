@@ -489,9 +489,9 @@ Public Class RoleBasedSecurityWizard
                 OldTableDef.SetUserPasswordField("")
 
                 If (Not Designer.ApplicationFunctions.SaveSourceXML(OldTableDef)) Then
-                    Designer.StatusMessage.Show(Designer.StatusMessage.MessageLevel.InternalError, _
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.InternalError, _
                         "Unable to update security table settings for " & tableName, _
-                        Designer.StatusMessage.MessagePriority.Normal, False)
+                        Designer.MessageHub.MessagePriority.Normal, False)
                 End If
             End If
         End If
@@ -511,9 +511,9 @@ Public Class RoleBasedSecurityWizard
                 tDef.SetUserUserNameField(_step1.UserNameField)
                 tDef.SetUserPasswordField(_step1.UserPasswordField)
                 If (Not Designer.ApplicationFunctions.SaveSourceXML(tDef)) Then
-                    Designer.StatusMessage.Show(Designer.StatusMessage.MessageLevel.InternalError, _
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.InternalError, _
                         "Unable to update security table settings for " & tableName, _
-                        Designer.StatusMessage.MessagePriority.Normal, False)
+                        Designer.MessageHub.MessagePriority.Normal, False)
                 End If
             End If
         End If
@@ -538,9 +538,9 @@ Public Class RoleBasedSecurityWizard
                 OldTableDef.SetRoleUserIDField("")
                 OldTableDef.SetRoleRoleIDField("")
                 If (Not Designer.ApplicationFunctions.SaveSourceXML(OldTableDef)) Then
-                    Designer.StatusMessage.Show(Designer.StatusMessage.MessageLevel.InternalError, _
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.InternalError, _
                         "Unable to update security table settings for " & tableName, _
-                        Designer.StatusMessage.MessagePriority.Normal, False)
+                        Designer.MessageHub.MessagePriority.Normal, False)
                 End If
 
             End If
@@ -573,9 +573,9 @@ Public Class RoleBasedSecurityWizard
                     NewTableDef.SetRoleUserIDField(_step2.UserIDField)
                 End If
                 If (Not Designer.ApplicationFunctions.SaveSourceXML(NewTableDef)) Then
-                    Designer.StatusMessage.Show(Designer.StatusMessage.MessageLevel.InternalError, _
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.InternalError, _
                         "Unable to update security table settings for " & tableName, _
-                        Designer.StatusMessage.MessagePriority.Normal, False)
+                        Designer.MessageHub.MessagePriority.Normal, False)
                 End If
             End If
         End If

@@ -11,7 +11,7 @@ Public Class ImlUnboundPanelComponent
         MyBase.New()
     End Sub
 
-    Protected Overrides Sub CreateCodeInFront(ByVal messages As System.Collections.IList, ByVal messageDelegate As StatusMessageEventHandler)
+    Protected Overrides Sub CreateCodeInFront(ByVal messages As System.Collections.IList, ByVal messageDelegate As SectionHandler)
     End Sub
 
 
