@@ -443,7 +443,7 @@ Public Class NewPageTransformCodeGen
         Dim TableDirectoryName As String = Nothing
 
         Try
-            Dim Table As TableDefinition2 = SchemaMgr.GetTable(TableName)
+            Dim Table As GalvaVik.Designer.Schema.TableDefinition2 = SchemaMgr.GetTable(TableName)
             If Table IsNot Nothing Then
                 TableDirectoryName = Checksums.GetTableDirectoryName(Table)
             Else
@@ -508,7 +508,7 @@ Public Class NewPageTransformCodeGen
         End If
 
         Try
-            Dim Table As TableDefinition2 = SchemaMgr.GetTable(tableName)
+            Dim Table As GalvaVik.Designer.Schema.TableDefinition2 = SchemaMgr.GetTable(tableName)
             If Table Is Nothing Then
                 Return False
             Else

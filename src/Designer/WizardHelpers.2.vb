@@ -13,11 +13,6 @@ Partial Friend Class WizardHelpers
     ''' </summary>
     Public Delegate Sub WizardRunCallback(ByVal isEditMode As Boolean, ByVal appShortName As String, ByVal appNameSpace As String, ByVal appDir As String, ByVal appVirtualDir As String, ByVal appCodeLang As CodeLanguage, ByVal appTheme As String, ByVal formatting As String, ByVal messages As String, ByVal isRightToLeftLanguage As Boolean, ByVal frameworkVersion As DesignerSettings.WhichFrameworkVersion, ByVal compiler As DesignerSettings.WhichCompilerValue, ByVal generateStoredProcedures As Boolean, ByVal multiLingual As Boolean, ByVal selectedLanguages As ArrayList, ByRef done As AutoResetEvent, ByVal aiSettings As AppInfoSettings)
 
-    Partial Public Class ItemComparer
-        Implements IComparer
-
-    End Class
-
     ''' <summary>
     ''' Each list starts with room for two items and grows as needed. The properties hand out the
     ''' same list instances, so a caller that adds to them changes this collection.

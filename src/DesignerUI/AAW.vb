@@ -54,7 +54,7 @@ Partial Friend Class PageDesignerPanel
     Friend HasChangesField As Boolean
     Friend ConnectionField As BaseClasses.Configuration.DatabaseConnection
     Friend PageNameField As String
-    Friend ComponentSettingsField As TableDefinition2
+    Friend ComponentSettingsField As GalvaVik.Designer.Schema.TableDefinition2
     Friend TabNameField As String
     Friend PanelListField As System.Collections.ArrayList
     Friend QueryField As QueryDefinition
@@ -151,11 +151,11 @@ Partial Friend Class PageDesignerPanel
         End Set
     End Property
 
-    Friend Property ComponentSettings() As TableDefinition2
+    Friend Property ComponentSettings() As GalvaVik.Designer.Schema.TableDefinition2
         Get
             Return ComponentSettingsField
         End Get
-        Set(ByVal value As TableDefinition2)
+        Set(ByVal value As GalvaVik.Designer.Schema.TableDefinition2)
             ComponentSettingsField = value
         End Set
     End Property

@@ -36,6 +36,7 @@ Namespace DesignerUI
         End Sub
 
         Public WithEvents lblNextDescription As System.Windows.Forms.Label
+        Friend Components As System.ComponentModel.IContainer
 
         ' Component designer generated code
         <System.Diagnostics.DebuggerStepThrough()> _

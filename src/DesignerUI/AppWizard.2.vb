@@ -74,6 +74,11 @@ Namespace DesignerUI
         Public Event FinishProcessingStarted()
 
         Public Delegate Sub ProcessingDoneDelegate(ByVal success As Boolean, ByVal errors As ArrayList, ByVal wizStep As BaseAppWizardStep)
+        Friend Delegate Sub ErrorsHandler(ByVal errors As ArrayList, ByVal owner As System.Windows.Forms.Form)
+        Friend Delegate Sub BuildRequestHandler(ByVal predefinedMgr As GalvaVik.Designer.Checksums, ByVal stepNum As Integer _
+            , ByVal success As Boolean, ByVal run As Boolean, ByVal refreshObj As Boolean _
+            , ByVal selectStartPage As Boolean, ByVal buildDlg As GalvaVik.Designer.BuildProgressForm, ByVal done As AutoResetEvent)
+        Friend Delegate Sub FrameworkChangedHandler(ByVal useNewCodeLang As Boolean, ByVal useNewFramework As Boolean)
 
         ''' <summary>
         ''' Processing results are forwarded to the step that produced them, so wizStep must not be

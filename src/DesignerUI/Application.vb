@@ -219,7 +219,7 @@ Namespace DesignerUI
         Public Overrides Sub OnValidateStep(ByVal e As System.ComponentModel.CancelEventArgs)
             IsFinished = True
             Dim parentWizard As AppWizard = DirectCast(Me.Wizard, AppWizard)
-            parentWizard.IsInitialized(True)
+            parentWizard.ShowBreadCrumbs(True)
 
             If e.Cancel Then
                 parentWizard.V()

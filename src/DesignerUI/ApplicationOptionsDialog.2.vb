@@ -13,7 +13,7 @@ Namespace DesignerUI
 ''' them to designer-wide defaults on Apply Settings as Defaults. Options behind the Ajax or
 ''' IncrementDecrementButton license are read and written only when that feature is enabled.
 ''' </summary>
-Public Class ApplicationOptionsDialog
+Partial Public Class ApplicationOptionsDialog
 
     Public Sub New()
         MyBase.New()

@@ -2,14 +2,6 @@ Namespace DesignerUI
     Partial Class ApplicationOptionsDialog
         Inherits System.Windows.Forms.Form
 
-        'Form overrides dispose to clean up the component list.
-        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-            If disposing AndAlso Components IsNot Nothing Then
-                Components.Dispose()
-            End If
-            MyBase.Dispose(disposing)
-        End Sub
-
         'Required by the Windows Form Designer
         Friend Components As System.ComponentModel.IContainer
 

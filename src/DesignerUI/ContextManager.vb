@@ -854,7 +854,7 @@ Namespace DesignerUI
     ''' The TypeOf check comes before DirectCast, so a selected node that is not a DesignerTreeNode
     ''' disables Run Current Page instead of throwing. mf is never reassigned.
     ''' </summary>
-    Public Shared Sub UpdateRunCurrentPageEnableStatus(ByRef mf As MainForm)
+    Friend Shared Sub UpdateRunCurrentPageEnableStatus(ByRef mf As MainForm)
       If IsNothing(mf) Then
         Return
       End If

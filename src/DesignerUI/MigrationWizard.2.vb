@@ -5,7 +5,7 @@ Namespace DesignerUI
 	''' Five-step wizard hosted in a MigrationWizardDialog. Cancelling and failed finishes act on
 	''' that dialog through ParentDlg.
 	''' </summary>
-	Public Class MigrationWizard
+	Partial Friend Class MigrationWizard
 
         Public ReadOnly Property WizardNextButton() As System.Windows.Forms.Control
             Get

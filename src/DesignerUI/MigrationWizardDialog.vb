@@ -55,7 +55,7 @@ Partial Friend Class MigrationWizardDialog
         ' Acts only on F1 with no modifier. Wizard must be set before any key press.
         If e.KeyData = Keys.F1 AndAlso
                 Not e.Shift AndAlso Not e.Control AndAlso Not e.Alt Then
-            Wizard.IsFinished(Nothing)
+            Wizard.RequestHelp(Nothing)
         End If
     End Sub
 
@@ -70,7 +70,7 @@ Partial Friend Class MigrationWizardDialog
             If inst = ScMove Then
                 ' The close command goes to the wizard's cancel handling instead of the base
                 ' WndProc, so the form does not close by itself.
-                Wizard.CancelWizard()
+                Wizard.CancelClicked()
                 Exit Sub
             End If
         End If

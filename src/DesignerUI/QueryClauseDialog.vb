@@ -23,7 +23,7 @@ Namespace DesignerUI
         Friend Const DatabaseConnectionKey As String = "DatabaseConnection"
         Friend OwnerDialog As TagBinderBase
         Friend Query As ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition
-        Friend Context As TableDefinition2
+        Friend Context As GalvaVik.Designer.Schema.TableDefinition2
 
         ''' <summary>
         ''' Text is what the user sees; Value is the operator that is stored. Contains and
@@ -47,7 +47,7 @@ Namespace DesignerUI
 
         Friend Server As ListItem2
         Friend Database As ListItem2
-        Friend CurrentContext As TableDefinition2
+        Friend CurrentContext As GalvaVik.Designer.Schema.TableDefinition2
         Friend InitialValue As String
         Friend ExcludedTableAlias As String
         Friend Options As DesignerOptions

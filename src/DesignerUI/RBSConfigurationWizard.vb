@@ -21,7 +21,7 @@ Namespace DesignerUI
         Friend RoleUserStepField As RoleUserStep
         Friend ConfirmStepField As RoleManagerStep
         Friend DataSourceStepField As PagesSecurityStep
-        Friend SummaryStepField As FinishStep
+        Friend SummaryStepField As SecuritySummaryStep
         Friend ParentDialog As System.Windows.Forms.Form
 
         Friend Sub New(ByVal wizardMode As EditMode, ByVal parentDlg As System.Windows.Forms.Form)
@@ -49,7 +49,7 @@ Namespace DesignerUI
             ConfirmStepField = New RoleManagerStep()
             DataSourceStepField = New PagesSecurityStep()
             AdvancedStepField = New DomainSourceStep()
-            SummaryStepField = New FinishStep()
+            SummaryStepField = New SecuritySummaryStep()
 
             AddHandler LoadSteps, AddressOf Me.Wizard_LoadSteps
 

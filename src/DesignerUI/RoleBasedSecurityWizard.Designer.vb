@@ -1,14 +1,6 @@
 Namespace DesignerUI
-Partial Friend Class PagesSecurityStep
+Partial Public Class PagesSecurityStep
 	Inherits TSWizards.BaseStep
-
-	'UserControl overrides dispose to clean up the component list.
-	Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-		If disposing AndAlso ComponentContainer IsNot Nothing Then
-			ComponentContainer.Dispose()
-		End If
-		MyBase.Dispose(disposing)
-	End Sub
 
 	Friend WithEvents tbxQty As System.Windows.Forms.TextBox
 	Friend WithEvents lblToThesePages As System.Windows.Forms.Label
@@ -44,7 +36,7 @@ Partial Friend Class PagesSecurityStep
 
 End Class
 
-Partial Friend Class FinishStep
+Partial Friend Class SecuritySummaryStep
 	Inherits TSWizards.BaseStep
 
 	Friend WithEvents lblInstructions As System.Windows.Forms.Label
@@ -87,7 +79,7 @@ Partial Friend Class FinishStep
 		Me.lblInstructions.Text = "You can customize security settings for individual controls via the Security tab " & _
 			"in the Properties dialog."
 		'
-		'FinishStep
+		'SecuritySummaryStep
 		'
 		Me.Controls.Add(Me.lblInstructions)
 		Me.Name = "RBSFinishStep"

@@ -3,7 +3,7 @@ Imports GalvaVik.Designer
 
 Namespace DesignerUI
 
-Partial Friend Class PagesSecurityStep
+Partial Public Class PagesSecurityStep
 	Inherits TSWizards.BaseStep
 
 	''' <summary>
@@ -39,26 +39,6 @@ Partial Friend Class PagesSecurityStep
 		End Set
 	End Property
 
-
-	Friend Sub New()
-		MyBase.New()
-
-		'This call is required by the Win Form Designer.
-		InitializeComponent()
-
-		'Add any initialization after the InitializeComponent() call
-		InitializeStep()
-
-		' These handlers are attached after InitializeComponent, so setting initial designer
-		' values does not raise them.
-		AddHandler chkSelectAll.CheckedChanged, AddressOf HandleSelectAllChanged
-		AddHandler dgPages.Resize, AddressOf HandleGridResize
-		AddHandler dgPages.Click, AddressOf HandleGridClick
-		AddHandler cbxShowFolders.CheckedChanged, AddressOf HandleShowFoldersChanged
-		AddHandler btnReset.Click, AddressOf HandleResetClick
-		AddHandler btnSet.Click, AddressOf HandleSetClick
-		AddHandler btnOK.Click, AddressOf HandleOkClick
-	End Sub
 
 	Friend Property DesignerContext() As GalvaVik.Designer.Schema.TableDefinition2
 		Get
@@ -212,7 +192,7 @@ Partial Friend Class PagesSecurityStep
 
 End Class
 
-Partial Friend Class FinishStep
+Partial Friend Class SecuritySummaryStep
 	Inherits TSWizards.BaseStep
 
 	Friend Sub New()

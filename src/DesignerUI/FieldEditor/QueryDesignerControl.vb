@@ -65,7 +65,7 @@ Namespace DesignerUI.FieldEditor
 		Friend WithEvents btnReturnToTree2 As System.Windows.Forms.Button
 		Friend QueryDefinitionValue As ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition
 		Friend QueryStateValue As ApplicationDataCache
-		Friend SourceDocumentValue As TableDefinition2
+		Friend SourceDocumentValue As GalvaVik.Designer.Schema.TableDefinition2
 
 		Friend Sub New(ByRef tableProperties As TableSettingsPage)
 			MyBase.New()

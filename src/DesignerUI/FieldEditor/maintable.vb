@@ -207,34 +207,34 @@ Namespace DesignerUI.FieldEditor
         End Function
 
         'This method will return a view string depending on the table type
-        Friend Shared Function GetTableTypeName(ByVal tableType As TableDefinition2.TABLETYPES) As String
+        Friend Shared Function GetTableTypeName(ByVal tableType As GalvaVik.Designer.TableDefinition2.TABLETYPES) As String
             Dim viewString As String
 
             ' USER and GENERIC both map to "Table". A type not listed here leaves viewString
             ' unset, so Nothing is returned.
             Select Case tableType
-                Case TableDefinition2.TABLETYPES.USER, TableDefinition2.TABLETYPES.GENERIC
+                Case GalvaVik.Designer.TableDefinition2.TABLETYPES.USER, GalvaVik.Designer.TableDefinition2.TABLETYPES.GENERIC
                     viewString = "Table"
-                Case TableDefinition2.TABLETYPES.VIEW, TableDefinition2.TABLETYPES.USERVIEW
+                Case GalvaVik.Designer.TableDefinition2.TABLETYPES.VIEW, GalvaVik.Designer.TableDefinition2.TABLETYPES.USERVIEW
                     viewString = "View"
-                Case TableDefinition2.TABLETYPES.VIRTUAL
+                Case GalvaVik.Designer.TableDefinition2.TABLETYPES.VIRTUAL
                     viewString = "Custom Query"
             End Select
 
             Return viewString
         End Function
 
-        Friend Shared Function SetTableTypeIcon(ByVal tableTypeString As TableDefinition2.TABLETYPES, _
+        Friend Shared Function SetTableTypeIcon(ByVal tableTypeString As GalvaVik.Designer.TableDefinition2.TABLETYPES, _
                     ByRef pbxTableType As PictureBox) As String
 
             ' A type not listed keeps the picture box's current image. The function always returns
             ' Nothing.
             Select Case tableTypeString
-                Case TableDefinition2.TABLETYPES.GENERIC, TableDefinition2.TABLETYPES.USER
+                Case GalvaVik.Designer.TableDefinition2.TABLETYPES.GENERIC, GalvaVik.Designer.TableDefinition2.TABLETYPES.USER
                     pbxTableType.Image = MainForm.GetImage("table_normal.gif")
-                Case TableDefinition2.TABLETYPES.VIEW, TableDefinition2.TABLETYPES.USERVIEW
+                Case GalvaVik.Designer.TableDefinition2.TABLETYPES.VIEW, GalvaVik.Designer.TableDefinition2.TABLETYPES.USERVIEW
                     pbxTableType.Image = MainForm.GetImage("view_normal.gif")
-                Case TableDefinition2.TABLETYPES.VIRTUAL
+                Case GalvaVik.Designer.TableDefinition2.TABLETYPES.VIRTUAL
                     pbxTableType.Image = MainForm.GetImage("query.gif")
             End Select
 

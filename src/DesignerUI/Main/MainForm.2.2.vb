@@ -13,7 +13,7 @@ Imports System.Xml.XPath
 
 Namespace DesignerUI.Main
 
-Partial Public Class MainForm
+Partial Friend Class MainForm
     Inherits System.Windows.Forms.Form
 
 #Region "Members"
@@ -886,9 +886,6 @@ Partial Public Class MainForm
         End If
         MyBase.Dispose(disposing)
     End Sub
-
-    ' These shouldn't move from here without updating GalvaVik.CodeGen.FormGen
-    Dim tbbNew As New ToolStripButton
 
 End Class
 

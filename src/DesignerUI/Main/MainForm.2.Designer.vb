@@ -41,7 +41,7 @@ Imports GalvaVik.Controls
 Imports Genghis.Windows.Forms
 
 Namespace DesignerUI.Main
-Partial Public Class MainForm
+Partial Friend Class MainForm
 	Inherits System.Windows.Forms.Form
 
 	Friend WithEvents btnGo As Genghis.Windows.Forms.ThemedButton

@@ -11,7 +11,7 @@ Imports GalvaVik.BuildEngine
 Namespace DesignerUI.Main
 #Region " MainForm "
 
-    Partial Public Class MainForm
+    Partial Friend Class MainForm
         Inherits System.Windows.Forms.Form
 
 #Region " Code Behind Wire Ups "

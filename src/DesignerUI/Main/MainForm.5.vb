@@ -43,7 +43,7 @@ Imports Genghis.Windows.Forms
 Imports GalvaVik.DesignerUI.Remoting
 
 Namespace DesignerUI.Main
-    Partial Public Class MainForm
+    Partial Friend Class MainForm
         Inherits System.Windows.Forms.Form
 
 #Region " Load menubar"

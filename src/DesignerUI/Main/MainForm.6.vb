@@ -5,7 +5,7 @@ Imports GalvaVik.Designer
 #End Region
 
 Namespace DesignerUI.Main
-Partial Public Class MainForm
+Partial Friend Class MainForm
     Inherits System.Windows.Forms.Form
 
 #Region "Initialize Main Menu"

@@ -14,7 +14,7 @@ Imports BaseClasses.Utils
 
 
 Namespace DesignerUI.Main
-Partial Public Class MainForm
+Partial Friend Class MainForm
     Inherits System.Windows.Forms.Form
 
 

@@ -25,7 +25,7 @@ Imports GalvaVik.CSharpUtilities.MenuManagers
 
 Namespace DesignerUI.Main
 
-    Partial Public Class MainForm
+    Partial Friend Class MainForm
         Inherits System.Windows.Forms.Form
 
         ''' <summary>

@@ -57,8 +57,6 @@ Partial Class MainForm
 		End Set
 	End Property
 
-	Friend ProjectResolver As ActiproSoftware.SyntaxEditor.AdvanceDotNetProjectResolver
-
 
 	Friend _bindingMode As DesignerStartup.BindingMode
 
@@ -73,8 +71,6 @@ Partial Class MainForm
 	Friend ItemList1 As System.Collections.ArrayList
 	Friend ItemList2 As System.Collections.ArrayList
 	Friend ItemList3 As System.Collections.ArrayList
-
-	Friend Upgrader As GalvaVik.Designer.ProjectUpgrader
 
 	Friend RestoreSize1 As System.Drawing.Size
 	Friend RestoreLocation1 As System.Drawing.Point
@@ -97,7 +93,6 @@ Partial Class MainForm
 	Friend _stateText As String
 	Friend _stateValue2 As Integer
 
-	Friend Shared Instance As MainForm
 
 
 	Friend _buildFinished As BuildFinished

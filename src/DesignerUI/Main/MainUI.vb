@@ -341,7 +341,7 @@ Partial Friend Class MainForm
         Return html.Replace(printScript, "")
     End Function
 
-    Friend ReadOnly Property ActiveTabIndex() As EventHandlerB
+    Friend ReadOnly Property OpenResultCallback() As EventHandlerB
         Get
             Return ActiveCallback
         End Get

@@ -31,26 +31,6 @@ Namespace DesignerUI.PageBuilder
       Inherits HTMLEditor.BaseItem
 
 
-#Region "Constant Strings"
-      '
-      ' Editable Tags should be enclosed in ; (ui uses ; in matching them)
-      '
-      Public Const IDableTags As String = ";TD;TH;TR;TABLE;"
-
-#End Region '  Constant Strings
-
-#Region "State Variables"
-
-      ' Tag's own text.
-      Private _tagHTML As String
-
-      ' For design mode, tag's preview HTML text.
-      Private _tagPreviewHTML As String
-
-      ' For generated table preview mode, tag's preview HTML text.
-      Private _tagGENPreviewHTML As String
-
-#End Region
 
 #Region "Operations"
 

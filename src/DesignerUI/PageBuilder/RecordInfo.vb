@@ -1067,7 +1067,7 @@ Namespace DesignerUI.PageBuilder
         Public Function CreateFilter( _
                 ByVal tableAlias As String, _
                 ByVal fieldName As String, _
-                ByVal format As FilterFormatType _
+                ByVal format As FilterInfo.FilterFormatType _
             ) As FilterInfo
 
             If tableAlias = "" OrElse fieldName = "" Then
@@ -1546,7 +1546,7 @@ Namespace DesignerUI.PageBuilder
                     ByVal name As String, _
                     ByVal tableAlias As String, _
                     ByVal fieldName As String, _
-                    ByVal format As FilterFormatType, _
+                    ByVal format As FilterInfo.FilterFormatType, _
                     ByRef item As BaseItem _
                 ) As FilterInfo
 
@@ -2012,7 +2012,7 @@ Namespace DesignerUI.PageBuilder
             Return CType(BaseInfo.GetItem(_fieldLabels, index), FieldLabelInfo)
         End Function
 
-        Public Function GetFilter(ByVal name As String, ByVal format As FilterFormatType) As FilterInfo
+        Public Function GetFilter(ByVal name As String, ByVal format As FilterInfo.FilterFormatType) As FilterInfo
             Dim filter As FilterInfo
             For Each filter In _filters
                 If filter.Format = format Then
@@ -2024,7 +2024,7 @@ Namespace DesignerUI.PageBuilder
             Return Nothing
         End Function
 
-        Public Function GetFilter(ByVal tableAlias As String, ByVal fieldName As String, ByVal format As FilterFormatType) As FilterInfo
+        Public Function GetFilter(ByVal tableAlias As String, ByVal fieldName As String, ByVal format As FilterInfo.FilterFormatType) As FilterInfo
             Dim filter As FilterInfo
             For Each filter In _filters
                 If filter.Format = format Then
@@ -2209,7 +2209,7 @@ Namespace DesignerUI.PageBuilder
             End Get
         End Property
 
-        Public ReadOnly Property NeedToAddFilters(ByVal format As FilterFormatType) As Boolean
+        Public ReadOnly Property NeedToAddFilters(ByVal format As FilterInfo.FilterFormatType) As Boolean
             Get
                 Dim filter As FilterInfo
                 For Each filter In _filters
