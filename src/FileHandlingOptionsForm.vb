@@ -1,4 +1,4 @@
-Friend Class FileHandlingOptionsForm
+Partial Friend Class FileHandlingOptionsForm
     Inherits System.Windows.Forms.Form
     ''' <summary>
     ''' Shared, so the value applies to every instance of this dialog for the life of the process.

@@ -7,7 +7,7 @@ Imports GalvaVik.DesignerUtility
 Imports BaseClasses.Configuration.IDatabaseEngine
 
 Namespace Designer
-    Friend Class CompositeKeyForm
+    Partial Friend Class CompositeKeyForm
 
         Inherits System.Windows.Forms.Form
         Friend DbServersMap As Hashtable

@@ -446,7 +446,7 @@ Namespace Designer
 
         End Function
 
-        Friend Shared Function CreateSchemaLookup(ByVal mTableName As String, ByVal schemaName As String, ByVal mDatabaseName As String, Optional ByVal SkipSyncCheck As Boolean = False) As TableDefinition2
+        Friend Shared Function CreateSchemaLookup(ByVal mTableName As String, ByVal schemaName As String, ByVal mDatabaseName As String, Optional ByVal SkipSyncCheck As Boolean = False) As Schema.TableDefinition2
             Dim connection As BaseClasses.Configuration.DatabaseConnection
             Dim connectionsList As DatabaseConnectionManager
             connectionsList = New DatabaseConnectionManager
@@ -455,7 +455,7 @@ Namespace Designer
             Return (CreateSchemaLookup(mTableName, schemaName, connection, SkipSyncCheck))
         End Function
 
-        Friend Shared Function CreateSchemaLookup(ByVal mTableName As String, ByVal schemaName As String, ByVal dbConnection As BaseClasses.Configuration.DatabaseConnection, Optional ByVal SkipSyncCheck As Boolean = False) As TableDefinition2
+        Friend Shared Function CreateSchemaLookup(ByVal mTableName As String, ByVal schemaName As String, ByVal dbConnection As BaseClasses.Configuration.DatabaseConnection, Optional ByVal SkipSyncCheck As Boolean = False) As Schema.TableDefinition2
             ' Readiness is checked first, which verifies the connection and so can update the
             ' connection cache.
             Return LoadTableDefinition(mTableName, schemaName, dbConnection, IsDatabaseReady(dbConnection), SkipSyncCheck)

@@ -5,7 +5,7 @@ Namespace DesignerUI
 ''' <summary>
 ''' Shared base for the wizard's steps; it adds the bulb picture beside the step description.
 ''' </summary>
-Friend Class AddPanelBaseStep
+Partial Friend Class AddPanelBaseStep
     Inherits TSWizards.BaseStep
 
 #Region " Windows Form Designer generated code "

@@ -5,7 +5,7 @@ Imports GalvaVik.DesignerUI.Main
 Imports System.Drawing
 
 Namespace DesignerUI
-Friend Class AddPanelFinishStep
+Partial Friend Class AddPanelFinishStep
     Inherits GalvaVik.DesignerUI.AddPanelBaseStep
 
 #Region " Windows Form Designer generated code "

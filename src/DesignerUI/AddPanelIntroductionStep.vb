@@ -3,7 +3,7 @@ Option Explicit On
 
 
 Namespace DesignerUI
-Friend Class AddPanelIntroductionStep
+Partial Friend Class AddPanelIntroductionStep
     Inherits GalvaVik.DesignerUI.AddPanelBaseStep
 
 #Region " Windows Form Designer generated code "

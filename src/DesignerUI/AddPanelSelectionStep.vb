@@ -9,7 +9,7 @@ Imports BaseClasses.Utils
 Imports System.IO
 
 Namespace DesignerUI
-Friend Class AddPanelSelectionStep
+Partial Friend Class AddPanelSelectionStep
     Inherits GalvaVik.DesignerUI.AddPanelBaseStep
 
     '      ---------------------------  STEP MEMBERS  ------------------------

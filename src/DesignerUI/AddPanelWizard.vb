@@ -8,7 +8,7 @@ Imports System.IO
 
 Namespace DesignerUI
 
-Friend Class AddPanelWizard
+Partial Friend Class AddPanelWizard
     Inherits TSWizards.BaseWizard
 
 #Region " Windows Form Designer generated code "

@@ -5,7 +5,7 @@ Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.DesignerUI.Main
 Namespace DesignerUI
 
-Friend Class AddPanelWizardDialog
+Partial Friend Class AddPanelWizardDialog
     Inherits System.Windows.Forms.Form
 
 #Region " Windows Form Designer generated code "

@@ -14,7 +14,7 @@ Namespace DesignerUI
 ''' This wizard step collects application settings, validates them in OnValidateStep and starts
 ''' AppInfoThread. In edit mode the name, folder and namespace are shown read-only.
 ''' </summary>
-Public Class ApplicationInfoStep
+Partial Public Class ApplicationInfoStep
 
     'Errors indicates the list of errors that were encountered.  ValidateStep sets these
     'errors inside of this variable.

@@ -13,7 +13,7 @@ Imports GalvaVik.Designer.FileUtils
 
 Namespace DesignerUI
 
-Public Class ApplicationIntroStep
+Partial Public Class ApplicationIntroStep
 
     Public Sub New(ByVal isEditMode As Boolean)
         MyBase.New()

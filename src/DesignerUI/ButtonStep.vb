@@ -5,7 +5,7 @@ Imports Designer = GalvaVik.Designer
 
 Namespace DesignerUI
 
-Public Class ButtonStep
+Partial Public Class ButtonStep
     Inherits PageBuilderBaseWizardStep
 
     ''' <summary>

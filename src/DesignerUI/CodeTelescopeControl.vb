@@ -26,7 +26,7 @@ Partial Friend Class CodeTelescopeControl
     Friend _isDirty As Boolean
 
     Friend _projectContext As DesignerStartup
-    Friend _projectSession As DesignerContext
+    Friend _projectSession As CodeTelescopeContext
     Friend Const ControlNamePlaceholder As String = "${ControlName}"
     Friend Const OverridesFileName As String = "OverridesEventsProperties.xml"
     Friend Const CommentTemplateFile As String = "commentTemplate.html"
@@ -87,7 +87,7 @@ Partial Friend Class CodeTelescopeControl
         End Set
     End Property
 
-    Friend ReadOnly Property ProjectSession() As DesignerContext
+    Friend ReadOnly Property ProjectSession() As CodeTelescopeContext
         Get
             Return Me._projectSession
         End Get

@@ -17,7 +17,7 @@ Imports Microsoft.ApplicationBlocks.ExceptionManagement
 
 Namespace DesignerUI
 
-    Public Class CustomQueryWizard
+    Partial Public Class CustomQueryWizard
         Inherits PageBuilderBaseWizard
 
 #Region "Constructor"

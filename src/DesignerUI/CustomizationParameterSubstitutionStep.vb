@@ -10,7 +10,7 @@ Imports GalvaVik.Designer.SchemaManagement
 Imports ListItem = System.Web.UI.WebControls.ListItem
 
 Namespace DesignerUI
-    Public Class CustomizationParameterSubstitutionStep
+    Partial Public Class CustomizationParameterSubstitutionStep
 
 #Region "Database related variables/methods"
         ''' <summary>

@@ -2,7 +2,7 @@ Imports System.Management
 Imports GalvaVik.Designer
 
 Namespace DesignerUI
-Public Class CustomizationSelectionStep
+Partial Public Class CustomizationSelectionStep
     Inherits CustomizationWizardBaseStep
 
 

@@ -7,7 +7,7 @@ Imports GalvaVik.Designer
 Imports GalvaVik.DesignerUI.Main
 Imports BaseClasses.Utils
 Namespace DesignerUI
-Public Class CustomizationWizard
+Partial Public Class CustomizationWizard
     Inherits BaseWizard
 
     Public Const IntroductionStepName As String = "CustomizationIntroductionStep"

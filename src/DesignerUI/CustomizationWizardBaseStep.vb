@@ -6,7 +6,7 @@ Imports GalvaVik.Designer
 
 Namespace DesignerUI
 
-Public Class CustomizationWizardBaseStep
+Partial Public Class CustomizationWizardBaseStep
     Inherits BaseStep
 
     Public Sub New()

@@ -5,7 +5,7 @@ Imports GalvaVik.Designer.Logging
 
 Namespace DesignerUI
 
-    Public Class DatabaseServerStep
+    Partial Public Class DatabaseServerStep
         Inherits BaseAppWizardStep
 
         Public Sub New(ByVal isEditMode As Boolean)

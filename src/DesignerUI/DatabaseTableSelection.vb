@@ -4,7 +4,7 @@ Imports GalvaVik.CSharpUtilities.CustomControls
 Imports BaseClasses.Utils
 
 Namespace DesignerUI
-Public Class DatabaseTableSelection
+Partial Public Class DatabaseTableSelection
 
     Public Event TablesSelectionChanging(ByVal sender As Object, ByVal e As TablesSelectionChangingEventArgs)
 

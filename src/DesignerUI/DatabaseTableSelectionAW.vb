@@ -13,7 +13,7 @@ Imports BaseClasses.Configuration
 
 Namespace DesignerUI
 
-Public Class DatabaseTableSelectionAW
+Partial Public Class DatabaseTableSelectionAW
     Inherits System.Windows.Forms.UserControl
 
     Public Event TablesSelectionChanging()

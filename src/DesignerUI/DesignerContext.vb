@@ -1,7 +1,7 @@
 Imports GalvaVik.Designer
 
 Namespace DesignerUI
-Friend Class DesignerContext
+Friend Class CodeTelescopeContext
 
     ''' <summary>
     ''' Each folder constant starts and ends with a backslash. DesignerPath must therefore have no

@@ -8,7 +8,7 @@ Namespace DesignerUI
 ''' Grid pane that lists event bindings as producer, consumer and connector rows. It loads them from
 ''' Bindings when shown and writes them back on hide, on leave, or on binder exit while focused.
 ''' </summary>
-Public Class EventBinder
+Partial Public Class EventBinder
     Inherits BaseBinderPane
 
     ''' <summary>

@@ -13,7 +13,7 @@ Namespace DesignerUI
 ''' </summary>
 ''' <remarks>In this step the selected fields can be re-ordered.</remarks>
 ''' -----------------------------------------------------------------------------
-Public Class FieldsStep
+Partial Public Class FieldsStep
     Inherits PageBuilderBaseWizardStep
 
 #Region " Windows Form Designer generated code "

@@ -1,6 +1,6 @@
 Namespace DesignerUI
 #Region "Classes"
-    Friend Class IisRegistrationDialog
+    Partial Friend Class IisRegistrationDialog
 
         Friend Sub New()
             MyBase.New()

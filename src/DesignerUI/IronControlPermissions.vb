@@ -7,7 +7,7 @@ Namespace DesignerUI
     ''' Panel for granting control access to roles from the database role table. Selections are kept
     ''' by node Name, not display Text.
     ''' </summary>
-    Public Class IronControlPermissions
+    Partial Public Class IronControlPermissions
 
         Private ignoreTreeViewCheckChanges As Boolean
         Private RolesTableUnreachableReason As String

@@ -5,7 +5,7 @@ Namespace DesignerUI
     ''' &lt;WUG&gt; tag. The tree holds groups at the top level and their members as children, and a
     ''' checked child is recorded under the key "Parent/Child".
     ''' </summary>
-    Public Class IronDataAccessPermissions
+    Partial Public Class IronDataAccessPermissions
 
         ''' <summary>
         ''' Shared, so every instance of this panel and every caller reads and fills the same list.

@@ -4,7 +4,7 @@ Namespace DesignerUI
     ''' Groups are top-level nodes and their members are children, and a checked child is kept under
     ''' the key "Parent/Child".
     ''' </summary>
-    Public Class IronRoutePermissions
+    Partial Public Class IronRoutePermissions
 
         Private ignoreTreeViewCheckChanges As Boolean
         Private m_hasChanged As Boolean

@@ -9,7 +9,7 @@ Namespace DesignerUI
 	 ''' application, under a chosen backup folder. The copy runs at most once, on the first
 	 ''' validation that passes.
 	 ''' </summary>
-	 Public Class MWBackupStep
+	 Partial Public Class MWBackupStep
 
 #Region "Constructors, Initialization, and Dispose"
 		''' <summary>

@@ -5,7 +5,7 @@ Imports Compona.SourceCode
 Imports Compona.Windows.Forms
 
 Namespace DesignerUI
-Public Class MWCodeCustomizationStep
+Partial Public Class MWCodeCustomizationStep
 
     Private _appPath As String
     Private _appName As String

@@ -5,7 +5,7 @@ Imports Compona.SourceCode
 Imports Compona.Windows.Forms
 
 Namespace DesignerUI
-Public Class MWFinishStep
+Partial Public Class MWFinishStep
 
     Private _appPath As String
     Private _appName As String

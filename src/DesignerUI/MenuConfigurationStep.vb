@@ -4,7 +4,7 @@ Imports GalvaVik.DesignerUI.PageBuilder
 Imports GalvaVik.DesignerUI.Main
 
 Namespace DesignerUI
-Public Class MenuConfigurationStep
+Partial Public Class MenuConfigurationStep
     Inherits BaseAppWizardStep
 
     'Constants that we use. 

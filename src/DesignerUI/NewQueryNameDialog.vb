@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Windows.Forms.Form
 
 Namespace DesignerUI
-Friend Class NewQueryNameDialog
+Partial Friend Class NewQueryNameDialog
     Inherits System.Windows.Forms.Form
 
     Friend Sub New()

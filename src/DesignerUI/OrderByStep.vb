@@ -3,7 +3,7 @@ Option Explicit On
 Imports GalvaVik.Designer
 
 Namespace DesignerUI
-Public Class OrderByStep
+Partial Public Class OrderByStep
     Inherits PageBuilderBaseWizardStep
 
     Public Sub New()

@@ -34,7 +34,7 @@ Namespace DesignerUI
 
 #Region "PageBuilderBaseWizard class"
 
-Public Class PageBuilderBaseWizard
+Partial Public Class PageBuilderBaseWizard
 	Inherits BaseWizard
 
 	Protected Const OPTIONAL_STRING As String = "(Optional)"

@@ -5,7 +5,7 @@ Namespace DesignerUI
     ''' Base for the page builder steps. It reaches the wizard through the shared dialog and holds
     ''' the shared helpers that build and parse database, table and field identifiers.
     ''' </summary>
-    Public Class PageBuilderBaseWizardStep
+    Partial Public Class PageBuilderBaseWizardStep
         Inherits TSWizards.BaseStep
 
 #Region "Protected members"
@@ -257,7 +257,7 @@ Namespace DesignerUI
     ''' Step that picks the database server and copies the chosen connection and credentials into
     ''' the shared dialog on validation.
     ''' </summary>
-    Public Class PageBuilderDatabaseServerStep
+    Partial Public Class PageBuilderDatabaseServerStep
         Inherits PageBuilderBaseWizardStep
 
         Public Property ConnectionInformationChanged() As Boolean
@@ -465,7 +465,7 @@ Namespace DesignerUI
     ''' <summary>
     ''' Last step: Finish is on and Next is off from construction.
     ''' </summary>
-    Public Class PageBuilderWizardFinishStep
+    Partial Public Class PageBuilderWizardFinishStep
         Inherits PageBuilderBaseWizardStep
 
         Public Sub New()

@@ -5,7 +5,7 @@ Imports System.ComponentModel
 Imports GalvaVik.Designer.AppWizardUtils
 
 Namespace DesignerUI
-    Public Class PageSelectionStep
+    Partial Public Class PageSelectionStep
         Inherits BaseAppWizardStep
 
         Public Sub New(ByVal isEditMode As Boolean)

@@ -4,7 +4,7 @@ Imports System.Data.OleDb
 Imports GalvaVik.Designer
 
 Namespace DesignerUI
-Public Class PageStyleStep
+Partial Public Class PageStyleStep
 
     Public Sub New(ByVal isEditMode As Boolean)
         ' This call is required by the Win Form Designer.

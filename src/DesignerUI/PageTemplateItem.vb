@@ -8,7 +8,7 @@ Namespace DesignerUI
 ''' Shows one page template and turns clicks and navigation keys on its label, thumbnail and panel
 ''' into events carrying this item. Selection and paging are left to whoever handles the events.
 ''' </summary>
-Friend Class PageTemplateItem
+Partial Friend Class PageTemplateItem
 
     Friend Event Clicked As ClickedHandler
     Friend Event DoubleClicked As DoubleClickedHandler

@@ -5,7 +5,7 @@ Imports TSWizards
 Imports GalvaVik.Designer
 
 Namespace DesignerUI
-Friend Class PanelWizardStep2
+Partial Friend Class PanelWizardStep2
     Inherits PageCreationBaseStep
 
     Friend Sub New()

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On 
 Imports GalvaVik.DesignerUI.Main
 Namespace DesignerUI
-Friend Class PostSaveStep
+Partial Friend Class PostSaveStep
     Inherits GalvaVik.DesignerUI.BaseForm
 
     ''' <summary>

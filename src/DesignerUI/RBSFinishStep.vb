@@ -2,7 +2,7 @@ Namespace DesignerUI
 ''' <summary>
 ''' Controls, step text and the back link to Step4 come from InitializeComponent.
 ''' </summary>
-Public Class RBSFinishStep
+Partial Public Class RBSFinishStep
 
 End Class
 End Namespace

@@ -8,7 +8,7 @@ Namespace DesignerUI
 ''' Wizard for record pages. Steps are created on LoadSteps and chained in the order they are added,
 ''' and the template decides which optional steps appear.
 ''' </summary>
-Public Class RecordWizard
+Partial Public Class RecordWizard
 
 	''' <summary>
 	''' Step key shared by AddStep, JumpToSelectedStep and the breadcrumbs, so all three must use

@@ -1,5 +1,5 @@
 Namespace DesignerUI
-Friend Class RedirectUrlDialog
+Partial Friend Class RedirectUrlDialog
 
 #Region "VARIABLES"
     ''' <summary>

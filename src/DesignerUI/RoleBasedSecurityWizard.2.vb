@@ -12,7 +12,7 @@ Imports BaseClasses.Utils.StringUtils
 
 Namespace DesignerUI
 
-Public Class RoleBasedSecurityWizard
+Partial Public Class RoleBasedSecurityWizard
 
 	Public Enum EditMode
 		NewApplication

@@ -11,7 +11,7 @@ Imports GalvaVik.DesignerUI.PageBuilder
 #End Region ' Imports statements
 
 Namespace DesignerUI
-Public Class SearchStep
+Partial Public Class SearchStep
 
 #Region "Private Decl"
     Private _searchFields As New ArrayList()

@@ -15,7 +15,7 @@ Namespace DesignerUI
 	''' <summary>
 	''' Summary of SignOutStep.
 	''' </summary>
-	Public Class SignOutStep
+	Partial Public Class SignOutStep
 
 		''' <summary>
 		''' These hold the existing page's values as read at load time. They stay Nothing when there

@@ -9,7 +9,7 @@ Imports GalvaVik.Designer.Schema
 #End Region
 
 Namespace DesignerUI
-	Friend Class TableSelectionPanel
+	Partial Friend Class TableSelectionPanel
 
 		Friend Event TableAdded As ActionHandler
 

@@ -7,7 +7,7 @@ Imports GalvaVik.Designer.Licensing
 Imports BaseClasses.Utils
 
 Namespace DesignerUI
-Public Class TableSelectionStep
+Partial Public Class TableSelectionStep
   Inherits BaseAppWizardStep
 
   Private errors As ArrayList

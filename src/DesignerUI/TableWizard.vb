@@ -8,7 +8,7 @@ Namespace DesignerUI
 ''' Wizard for list pages. It uses the same chaining as the record wizard, with search, filter, sort
 ''' order and totals steps after Buttons.
 ''' </summary>
-Public Class TableWizard
+Partial Public Class TableWizard
 
 	''' <summary>
 	''' Step keys shared by AddStep, JumpToSelectedStep and the breadcrumbs, so each must be unique

@@ -13,7 +13,7 @@ Namespace DesignerUI
     ''' will comprise the panel. If more than one table is selected, then a query is
     ''' created to reflect the table relationships. If the user selects only one table then no query is created. The user must select at least one table. If a view or queary is selected then only one such "table" may be selected.
     ''' </summary>
-    Public Class TablesStep
+    Partial Public Class TablesStep
         Inherits PageBuilderBaseWizardStep
 
         Public ReadOnly Property SelectedTableTree() As TreeView

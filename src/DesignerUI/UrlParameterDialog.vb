@@ -1,5 +1,5 @@
 Namespace DesignerUI
-Friend Class UrlParameterDialog
+Partial Friend Class UrlParameterDialog
 
     ''' <summary>
     ''' Handlers are attached after InitializeComponent, which creates the controls; attaching them

@@ -16,7 +16,7 @@ Imports GalvaVik.Designer.SchemaManagement
 
 Namespace DesignerUI
 
-Public Class MasterDetailStep
+Partial Public Class MasterDetailStep
     Inherits PageBuilderBaseWizardStep
 
     Private _downButtonX As Integer = 10

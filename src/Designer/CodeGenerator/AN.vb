@@ -37,7 +37,7 @@ Namespace Designer.CodeGenerator
         ''' Index alignment between Scripts and PreparedScripts depends only on the order of calls
         ''' here. A prepared script is marked enabled before it is queued.
         ''' </summary>
-        Private Sub AddScript(ByRef statement As ConnectionInfo, ByVal prepared As Boolean)
+        Private Sub AddScript(ByRef statement As GalvaVik.ConnectionInfo, ByVal prepared As Boolean)
 
             If Not prepared Then
                 Scripts.Add(statement)
@@ -71,7 +71,7 @@ Namespace Designer.CodeGenerator
         End Function
 
         Friend Sub InstallProcedures(Optional ByVal applyAll As Boolean = False)
-            Dim preparedStatement As ConnectionInfo = Nothing
+            Dim preparedStatement As GalvaVik.ConnectionInfo = Nothing
             Dim errMessage As String = ""
 
             ' "/" produces a Double that is rounded to even when assigned. Counts of 4 and 6 give
@@ -85,11 +85,11 @@ Namespace Designer.CodeGenerator
                 ReportMessage("Installing stored procedures in database", MessageHub.MessageLevel.Information, MessageHub.MessagePriority.Normal)
             End If
 
-            Dim statement As ConnectionInfo
+            Dim statement As GalvaVik.ConnectionInfo
             Dim stmtIndex As Integer
             Try
                 For stmtIndex = 0 To numStatements
-                    statement = CType(Scripts.Item(stmtIndex), ConnectionInfo)
+                    statement = CType(Scripts.Item(stmtIndex), GalvaVik.ConnectionInfo)
                     Try
                         Dim skipStatement As Boolean = False
                         If Not applyAll Then
@@ -105,7 +105,7 @@ Namespace Designer.CodeGenerator
 
                         If Not skipStatement Then
                             If Not IsNothing(PreparedScripts) AndAlso PreparedScripts.Count > stmtIndex Then
-                                preparedStatement = CType(PreparedScripts.Item(stmtIndex), ConnectionInfo)
+                                preparedStatement = CType(PreparedScripts.Item(stmtIndex), GalvaVik.ConnectionInfo)
                             End If
 
                             If Not IsNothing(preparedStatement) AndAlso preparedStatement.GetCode().Length > 0 Then
@@ -162,10 +162,10 @@ Namespace Designer.CodeGenerator
             Catch exp As System.Exception
                 ' Recorded scripts replay in the order they were added. If one fails, the rest are
                 ' not run, and its error replaces the original install error.
-                Dim inputStmt As ConnectionInfo
+                Dim inputStmt As GalvaVik.ConnectionInfo
                 Dim failStmtIndex As Integer
                 For failStmtIndex = 0 To AppliedScripts.Count - 1
-                    inputStmt = CType(AppliedScripts.Item(failStmtIndex), ConnectionInfo)
+                    inputStmt = CType(AppliedScripts.Item(failStmtIndex), GalvaVik.ConnectionInfo)
                     Try
                         ApplyScript(inputStmt)
                     Catch ex As System.Exception
@@ -183,7 +183,7 @@ Namespace Designer.CodeGenerator
         ''' <summary>
         ''' A Nothing object or empty code is a no-op, so empty fragments can be queued freely.
         ''' </summary>
-        Friend Shared Sub ApplyScript(ByRef sqlObject As ConnectionInfo)
+        Friend Shared Sub ApplyScript(ByRef sqlObject As GalvaVik.ConnectionInfo)
 
             If IsNothing(sqlObject) Then
                 Return

@@ -9,7 +9,7 @@ Namespace DesignerUI.CustomConfig
 ''' <summary>
 ''' Shared helpers for the custom config wizard steps.
 ''' </summary>
-Public Class CustomConfigWizardBaseStep
+Partial Public Class CustomConfigWizardBaseStep
 
     Private _syntaxBoxControl As SyntaxBoxControl
 

@@ -1,5 +1,5 @@
 Namespace DesignerUI.Dialogs
-Friend Class ProductionUrlDialog
+Partial Friend Class ProductionUrlDialog
     Inherits Form
 
     Friend Sub New()

@@ -8,7 +8,7 @@ Imports GalvaVik.Designer.AccessMDB
 Imports GalvaVik.DesignerUI.Dialogs
 
 Namespace DesignerUI.Dialogs
-Friend Class TableAliasDialog
+Partial Friend Class TableAliasDialog
     Inherits Form
 
     Friend AliasInfo As QueryAliasInfo

@@ -8,7 +8,7 @@ Imports GalvaVik.Designer.AccessMDB
 Imports GalvaVik.DesignerUI.Dialogs
 
 Namespace DesignerUI.Dialogs
-Friend Class QueryWhereClauseEditor
+Partial Friend Class QueryWhereClauseEditor
     Inherits Form
 
     Friend ModeField As String

@@ -7,7 +7,7 @@ Namespace DesignerUI.Main
 ''' Activation dialog. Designer-created controls are declared in the partial designer file, and most
 ''' event wiring is done in the constructor.
 ''' </summary>
-Friend Class ProductActivationForm
+Partial Friend Class ProductActivationForm
 
     '-------------------------------------------------------------------------------------------------------------
     'Shared Properties
