@@ -1,0 +1,31 @@
+' Stand-in for the AxSHDocVw ActiveX wrapper of the Internet Explorer browser (AxWebBrowser and its
+' DocumentComplete event), over the WinForms WebBrowser (Mono hosts no ActiveX): Navigate, ExecWB
+' and the control members are the WebBrowser's; DocumentComplete is raised when a document has loaded.
+Namespace AxSHDocVw
+
+    Public Class DWebBrowserEvents2_DocumentCompleteEvent
+        Public pDisp As Object
+        Public uRL As Object
+
+        Public Sub New(ByVal pDisp As Object, ByVal uRL As Object)
+            Me.pDisp = pDisp
+            Me.uRL = uRL
+        End Sub
+    End Class
+
+    Public Delegate Sub DWebBrowserEvents2_DocumentCompleteEventHandler(ByVal sender As Object, ByVal e As DWebBrowserEvents2_DocumentCompleteEvent)
+
+    Public Class AxWebBrowser
+        Inherits SHDocVw.WebBrowser
+
+        Public Event DocumentComplete As DWebBrowserEvents2_DocumentCompleteEventHandler
+
+        Protected Overrides Sub OnDocumentCompleted(ByVal e As WebBrowserDocumentCompletedEventArgs)
+            MyBase.OnDocumentCompleted(e)
+            Dim url As String = If(e.Url Is Nothing, "", If(e.Url.IsFile, e.Url.LocalPath, e.Url.ToString()))
+            RaiseEvent DocumentComplete(Me, New DWebBrowserEvents2_DocumentCompleteEvent(Me, url))
+        End Sub
+
+    End Class
+
+End Namespace
