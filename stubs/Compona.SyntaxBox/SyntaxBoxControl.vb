@@ -157,6 +157,7 @@ Namespace Compona.Windows.Forms
             If start < Editor.TextLength Then found = Editor.Find(text, start, options)
             If found < 0 Then found = Editor.Find(text, 0, options)
             If found < 0 Then Return False
+            Editor.Select(found, text.Length)
             Editor.ScrollToCaret()
             Return True
         End Function
