@@ -301,15 +301,15 @@ Namespace DesignerUI
                 Dim isRegIisLocation As Boolean = DesignerMode.Y()
 
                 If (UninstallIisRegistration = True) Then
-                    DesignerMode.T(DesignerMode.AspNetRegIISOption.Uninstall, Nothing, True, errOccurred, False)
+                    DesignerMode.RegisterASPNET(DesignerMode.AspNetRegIISOption.Uninstall, Nothing, True, errOccurred, False)
                 End If
 
                 If (RegisterIisOnly = True) Then
-                    DesignerMode.T(DesignerMode.AspNetRegIISOption.InstallRegisterOnly, Nothing, True, errOccurred, False)
+                    DesignerMode.RegisterASPNET(DesignerMode.AspNetRegIISOption.InstallRegisterOnly, Nothing, True, errOccurred, False)
                 End If
 
                 If (InstallClientScripts = True) Then
-                    DesignerMode.T(DesignerMode.AspNetRegIISOption.InstallClientScripts, Nothing, True, errOccurred, False)
+                    DesignerMode.RegisterASPNET(DesignerMode.AspNetRegIISOption.InstallClientScripts, Nothing, True, errOccurred, False)
                 End If
 
                 ' Script maps are installed only when Y returned True and a register or
@@ -319,7 +319,7 @@ Namespace DesignerUI
                         ' -s W3SVC/1/ROOT: Checks that the metabase path exists, installs the script map there, 
                         ' then recursively checks all children of the metabase path and installs the script maps
                         ' wherever there is an existing script map, but doesn't add anything anew beneath the IIS root. For each script map installed beneath the root path, the script map is checked for validity, and if the script map points to an earlier version of ASP.NET or contains a reference to aspx.dll, it is updated to reference aspnet_isapi.dll of the current version of ASP.NET.
-                        DesignerMode.T(DesignerMode.AspNetRegIISOption.InstallScriptmaps, "W3SVC/1/ROOT", True, errOccurred, False)
+                        DesignerMode.RegisterASPNET(DesignerMode.AspNetRegIISOption.InstallScriptmaps, "W3SVC/1/ROOT", True, errOccurred, False)
                     End If
                 End If
 
