@@ -15,7 +15,7 @@ Public Class DocumentationGenerator
     ''' object.
     ''' </summary>
     Public Sub UpdateApplicationState(ByVal key As String, ByVal value As Object)
-        ApplicationState.Item(key) = value
+        SessionState.Item(key) = value
     End Sub
 
     ''' <summary>

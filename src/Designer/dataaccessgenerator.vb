@@ -31,7 +31,7 @@ Public Class DataAccessGenerator
         End If
 
 		' take into consideration Visual Studio version
-		templateDir += "Designer\CodeGenerator\Templates\" + ProjectUtils.GetVisualStudioVersion().ToString + "\DataAccess\"
+		templateDir += "Designer\CodeGenerator\Templates\" + ApplicationProjectBuilder.GetProjectFileFormat().ToString + "\DataAccess\"
 
         ' E.g. a code path of C:\App gives
         ' C:\App\Designer\CodeGenerator\Templates\{version}\DataAccess\.

@@ -133,7 +133,7 @@ Partial Friend Class MainForm
         ' A throwaway node pointing at a shared HTML file in the application path. It gives the
         ' wizard a real source to load without touching the open application.
         Dim PanelSource As New Runtime.ApplicationTreeNode("", 0, 0, Runtime.ApplicationTreeNode.TreeNodeType.Aspx, Runtime.ApplicationTreeNode.TreeNodeStatusType.Active)
-        PanelSource.Source = Designer.PathHelper.AppPath(System.Management.CodeLanguage.VB, Designer.PanelWizardDialog.ProjectFileFormatValue.VS2003) & "\Shared\DateSelector.html"
+        PanelSource.Source = Designer.DesignerUtilities.GetProjectTemplatePath(System.Management.CodeLanguage.VB, Designer.ApplicationProjectBuilder.ProjectFileFormatValue.VS2003) & "\Shared\DateSelector.html"
 
         Dim PanelWizard As New Designer.PanelWizardDialog()
         ' Starting on the Styles tab means PreLoad goes through that tab's setup now rather than

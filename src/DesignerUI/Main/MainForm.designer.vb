@@ -78,7 +78,7 @@ Partial Class MainForm
 	Friend RestoreLocation2 As System.Drawing.Point
 	Friend CurrentProjectStore As ProjectStore
 	Friend CurrentAppSettings As AppSettingsHolder
-	Friend CurrentApplicationState As ApplicationState
+	Friend CurrentApplicationState As Designer.SessionState
 
 	Friend _stateFlag1 As Boolean
 

@@ -41,7 +41,7 @@ Namespace DesignerUI.Main
 
 		Friend Property SettingsHolder As AppSettingsHolder
 
-		Friend Property AppState As ApplicationState
+		Friend Property AppState As Designer.SessionState
 
 		Friend Property IsInitialized As Boolean
 
