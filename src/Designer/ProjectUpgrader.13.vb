@@ -75,7 +75,7 @@ Namespace Designer
 					End If
 				End If
 			Next
-			Global.CompositorHelper.KeepOnlyCompositors(names, definition)
+			Global.GalvaVik.CompositorHelper.KeepOnlyCompositors(names, definition)
 		End Sub
 
 		''' <summary>

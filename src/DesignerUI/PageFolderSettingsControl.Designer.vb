@@ -11,6 +11,6 @@ Partial Class PageFolderSettingsControl
     Friend WithEvents PageTypeLabelField As System.Windows.Forms.Label
     Friend WithEvents AspxRadioField As System.Windows.Forms.RadioButton
     Friend WithEvents AscxRadioButton As System.Windows.Forms.RadioButton
-    Friend WithEvents FieldGroupField As Global.FieldSelectorControl
+    Friend WithEvents FieldGroupField As Global.GalvaVik.FieldSelectorControl
 End Class
 End Namespace

@@ -6,7 +6,7 @@ Partial Class PropertyPageEditor
 
     Friend WithEvents ImportFileDialogField As System.Windows.Forms.OpenFileDialog
     Friend WithEvents PropertySheetField As GalvaVik.Designer.PropertyGridControl
-    Friend WithEvents FieldGroupField As Global.FieldSelectorControl
+    Friend WithEvents FieldGroupField As Global.GalvaVik.FieldSelectorControl
 
 End Class
 End Namespace

@@ -132,8 +132,8 @@ Partial Friend Class MainForm
     Private Sub PreLoadBinder()
         ' A throwaway node pointing at a shared HTML file in the application path. It gives the
         ' wizard a real source to load without touching the open application.
-        Dim PanelSource As New Runtime.ApplicationTreeNode("", 0, 0, Runtime.ApplicationTreeNode.TreeNodeType.Aspx, Runtime.ApplicationTreeNode.TreeNodeStatusType.Active)
-        PanelSource.Source = Designer.DesignerUtilities.GetProjectTemplatePath(System.Management.CodeLanguage.VB, Designer.ApplicationProjectBuilder.ProjectFileFormatValue.VS2003) & "\Shared\DateSelector.html"
+        Dim PanelSource As New DesignerUI.TypedTreeNode("", 0, 0, DesignerUI.TypedTreeNode.TreeNodeType.Aspx, DesignerUI.TypedTreeNode.TreeNodeStatusType.Active)
+        PanelSource.NodeDesc = Designer.DesignerUtilities.GetProjectTemplatePath(System.Management.CodeLanguage.VB, Designer.ApplicationProjectBuilder.ProjectFileFormatValue.VS2003) & "\Shared\DateSelector.html"
 
         Dim PanelWizard As New Designer.PanelWizardDialog()
         ' Starting on the Styles tab means PreLoad goes through that tab's setup now rather than
