@@ -1,0 +1,390 @@
+' Stands in for GalvaVik.Base.Data (and .SqlProvider), the BaseClasses runtime library under the
+' product's name: the base classes of generated table access, record and data adapter classes,
+' which read and write their table through ADO.NET with parameters.
+Imports System.Configuration
+Imports System.Data.Common
+Imports System.Reflection
+Imports System.Text
+Imports BaseClasses.Configuration
+Imports BaseClasses.Data.SqlProvider
+
+Namespace GalvaVik.Base
+
+    ''' <summary>Marks a class of which the program keeps a single instance.</summary>
+    Public Interface ISingleton
+    End Interface
+
+End Namespace
+
+Namespace GalvaVik.Base.Data
+
+    <Serializable()>
+    Public Class BaseColumn
+        Inherits Global.BaseClasses.Data.BaseColumn
+    End Class
+
+    <Serializable()>
+    Public Class StringColumn
+        Inherits BaseColumn
+    End Class
+
+    <Serializable()>
+    Public Class ClobColumn
+        Inherits BaseColumn
+    End Class
+
+    <Serializable()>
+    Public Class NumberColumn
+        Inherits BaseColumn
+    End Class
+
+    <Serializable()>
+    Public Class DateColumn
+        Inherits BaseColumn
+    End Class
+
+    <Serializable()>
+    Public Class ColumnValue
+        Inherits Global.BaseClasses.Data.ColumnValue
+
+        Public Sub New(ByVal value As Object)
+            MyBase.New(value)
+        End Sub
+
+        Public Sub New(ByVal value As String)
+            MyBase.New(value)
+        End Sub
+
+        Public Sub New(ByVal value As Date)
+            MyBase.New(value)
+        End Sub
+    End Class
+
+    ''' <summary>A table definition with the class that accesses the table and its adapter's metadata.</summary>
+    <Serializable()>
+    Public Class TableDefinition
+        Inherits Global.BaseClasses.Data.TableDefinition
+
+        ''' <summary>"Namespace.Class,Assembly" of the table access class.</summary>
+        Public Property TableClassName As String
+        Public Property AdapterMetaData As AdapterMetaData
+    End Class
+
+    ''' <summary>An XML table definition whose columns are this library's column classes.</summary>
+    Public Class XmlTableDefinition
+        Inherits Global.BaseClasses.Data.XmlTableDefinition
+
+        Public Sub New(ByVal definition As String)
+            MyBase.New(definition)
+        End Sub
+
+        Protected Overrides Function CreateColumn(ByVal columnType As Global.BaseClasses.Data.BaseColumn.ColumnTypes) As Global.BaseClasses.Data.BaseColumn
+            Select Case columnType
+                Case Global.BaseClasses.Data.BaseColumn.ColumnTypes.Number, Global.BaseClasses.Data.BaseColumn.ColumnTypes.AutoInc, Global.BaseClasses.Data.BaseColumn.ColumnTypes.Currency
+                    Return New NumberColumn()
+                Case Global.BaseClasses.Data.BaseColumn.ColumnTypes.Date
+                    Return New DateColumn()
+                Case Global.BaseClasses.Data.BaseColumn.ColumnTypes.LongVarChar
+                    Return New ClobColumn()
+                Case Else
+                    Return New StringColumn()
+            End Select
+        End Function
+    End Class
+
+    ''' <summary>The primary key value of a record.</summary>
+    <Serializable()>
+    Public Class KeyValue
+        Private ReadOnly _value As Object
+
+        Public Sub New(ByVal value As Object)
+            _value = value
+        End Sub
+
+        Public Overrides Function ToString() As String
+            Return Convert.ToString(_value, Globalization.CultureInfo.InvariantCulture)
+        End Function
+    End Class
+
+    Public Interface IRecordWithPrimaryKey
+        Sub SetValue(ByVal val As ColumnValue, ByVal col As BaseColumn)
+        Sub SetString(ByVal val As String, ByVal col As BaseColumn)
+        Sub Create()
+        Function GetID() As KeyValue
+    End Interface
+
+    <Serializable()>
+    Public Class BaseRecord
+        Inherits Global.BaseClasses.Data.BaseRecord
+    End Class
+
+    ''' <summary>
+    ''' The base of a generated table access class: the table's definition, the connection it is in,
+    ''' the record class and the adapter that runs its SQL.
+    ''' </summary>
+    <Serializable()>
+    Public Class PhysicalTableAccess
+        Public Property TableDefinition As TableDefinition
+        Public Property ConnectionName As String
+        ''' <summary>"Namespace.Class,Assembly" of the record class.</summary>
+        Public Property RecordClassName As String
+        Public Property ApplicationName As String
+        Public Property DataAdapter As SqlProvider.DynamicAccessAdapter
+
+        Protected Sub New()
+        End Sub
+
+        ''' <summary>A new, not yet created record of the record class.</summary>
+        Public Function CreateRecord() As IRecordWithPrimaryKey
+            Return CType(NewRecord(), IRecordWithPrimaryKey)
+        End Function
+
+        ''' <summary>The record whose primary key is id; Nothing when there is none. Only a mutable record takes changes.</summary>
+        Public Function GetRecord(ByVal id As String, ByVal bMutable As Boolean) As BaseRecord
+            Dim key As Global.BaseClasses.Data.BaseColumn = PrimaryKeyColumn()
+            Dim values As Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object) = DataAdapter.SelectRow(TableDefinition, key, key.ParseValue(id).Value)
+            If values Is Nothing Then Return Nothing
+            Dim record As PhysicalRecord = NewRecord()
+            record.Load(values, bMutable)
+            Return record
+        End Function
+
+        Friend Function PrimaryKeyColumn() As Global.BaseClasses.Data.BaseColumn
+            For Each c As Global.BaseClasses.Data.BaseColumn In TableDefinition.Columns
+                If c.IsPrimaryKey Then Return c
+            Next
+            Throw New InvalidOperationException("Table " & TableDefinition.Name & " has no primary key.")
+        End Function
+
+        Private Function NewRecord() As PhysicalRecord
+            Dim t As Type = FindType(RecordClassName)
+            Return CType(Activator.CreateInstance(t, True), PhysicalRecord)
+        End Function
+
+        ''' <summary>The type "Namespace.Class,Assembly" names, looked up in the loaded assemblies when that assembly is not found.</summary>
+        Private Shared Function FindType(ByVal name As String) As Type
+            Dim t As Type = Type.GetType(name, False, True)
+            If t IsNot Nothing Then Return t
+            Dim typeName As String = name.Split(","c)(0).Trim()
+            For Each a As Assembly In AppDomain.CurrentDomain.GetAssemblies()
+                t = a.GetType(typeName, False, True)
+                If t IsNot Nothing Then Return t
+            Next
+            Throw New TypeLoadException("Record class " & name & " was not found.")
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' The base of a generated record class: the values of one row. Create inserts the row; a change
+    ''' to a created, mutable record is written to its row at once.
+    ''' </summary>
+    <Serializable()>
+    Public Class PhysicalRecord
+        Inherits BaseRecord
+        Implements IRecordWithPrimaryKey
+
+        Private ReadOnly _access As PhysicalTableAccess
+        Private ReadOnly _values As New Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
+        Private _created As Boolean
+        Private _mutable As Boolean = True
+
+        Protected Sub New(ByVal tableAccess As PhysicalTableAccess)
+            _access = tableAccess
+        End Sub
+
+        ''' <summary>A record of tableAccess with the values and state of record.</summary>
+        Protected Sub New(ByVal record As PhysicalRecord, ByVal tableAccess As PhysicalTableAccess)
+            _access = tableAccess
+            If record IsNot Nothing Then
+                For Each pair As KeyValuePair(Of Global.BaseClasses.Data.BaseColumn, Object) In record._values
+                    _values(pair.Key) = pair.Value
+                Next
+                _created = record._created
+                _mutable = record._mutable
+            End If
+        End Sub
+
+        Friend Sub Load(ByVal values As Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object), ByVal isMutable As Boolean)
+            _values.Clear()
+            For Each pair As KeyValuePair(Of Global.BaseClasses.Data.BaseColumn, Object) In values
+                _values(pair.Key) = pair.Value
+            Next
+            _created = True
+            _mutable = isMutable
+        End Sub
+
+        ''' <summary>True once the record is in the database (created or read from it).</summary>
+        Public ReadOnly Property IsCreated As Boolean
+            Get
+                Return _created
+            End Get
+        End Property
+
+        Public Function GetValue(ByVal col As BaseColumn) As ColumnValue
+            Dim v As Object = Nothing
+            _values.TryGetValue(col, v)
+            Return New ColumnValue(v)
+        End Function
+
+        Public Overridable Sub SetValue(ByVal val As ColumnValue, ByVal col As BaseColumn) Implements IRecordWithPrimaryKey.SetValue
+            If Not _mutable Then Throw New InvalidOperationException("The record was read as not mutable.")
+            Dim v As Object = If(val Is Nothing, Nothing, val.Value)
+            If _created Then
+                Dim key As Global.BaseClasses.Data.BaseColumn = _access.PrimaryKeyColumn()
+                _access.DataAdapter.UpdateColumn(_access.TableDefinition, key, _values(key), col, v)
+            End If
+            _values(col) = v
+        End Sub
+
+        ''' <summary>Sets the column to text read as a value of the column's type.</summary>
+        Public Sub SetString(ByVal val As String, ByVal col As BaseColumn) Implements IRecordWithPrimaryKey.SetString
+            SetValue(New ColumnValue(col.ParseValue(val).Value), col)
+        End Sub
+
+        ''' <summary>Inserts the record's row; an identity key takes the value the database gave it.</summary>
+        Public Sub Create() Implements IRecordWithPrimaryKey.Create
+            If _created Then Throw New InvalidOperationException("The record is already created.")
+            Dim identity As Object = _access.DataAdapter.InsertRow(_access.TableDefinition, _values)
+            Dim key As Global.BaseClasses.Data.BaseColumn = _access.PrimaryKeyColumn()
+            If key.IsIdentity Then _values(key) = identity
+            _created = True
+        End Sub
+
+        Public Function GetID() As KeyValue Implements IRecordWithPrimaryKey.GetID
+            Dim v As Object = Nothing
+            _values.TryGetValue(_access.PrimaryKeyColumn(), v)
+            Return New KeyValue(v)
+        End Function
+    End Class
+
+End Namespace
+
+Namespace GalvaVik.Base.Data.SqlProvider
+
+    ''' <summary>
+    ''' Runs a table's SQL on the connection named in the application's configuration (appSettings:
+    ''' the name, then the connection as DatabaseConnection.Parse reads it), with parameters, in the
+    ''' thread's SqlTransaction when one is open.
+    ''' </summary>
+    Public Class DynamicAccessAdapter
+        Private ReadOnly _factory As DbProviderFactory
+        Private ReadOnly _connectionString As String
+        Private _metaData As AdapterMetaData
+
+        Public Sub New(ByVal connectionName As String)
+            Dim value As String = ConfigurationManager.AppSettings(connectionName)
+            If value Is Nothing Then Throw New ConfigurationErrorsException("No connection named " & connectionName & " is configured.")
+            Dim connection As DatabaseConnection = DatabaseConnection.Parse(connectionName, value, AppDomain.CurrentDomain.BaseDirectory)
+            _factory = connection.GetProviderFactory()
+            _connectionString = connection.ToProviderConnectionString()
+        End Sub
+
+        Public ReadOnly Property AdapterMetaData As AdapterMetaData
+            Get
+                If _metaData Is Nothing Then
+                    Using c As DbConnection = _factory.CreateConnection()
+                        _metaData = AdapterMetaData.ForConnection(c)
+                    End Using
+                End If
+                Return _metaData
+            End Get
+        End Property
+
+        Private Function Quote(ByVal name As String) As String
+            Return RDbAdapterUtils.EncodeIdentifier(name, AdapterMetaData.AdapterType)
+        End Function
+
+        Private Function NewCommand(ByVal connection As DbConnection, ByVal tx As DbTransaction, ByVal sql As String, ByVal values As IList(Of Object)) As DbCommand
+            Dim cmd As DbCommand = connection.CreateCommand()
+            cmd.Transaction = tx
+            cmd.CommandText = sql
+            For i As Integer = 0 To values.Count - 1
+                Dim p As DbParameter = cmd.CreateParameter()
+                p.ParameterName = "p" & i
+                p.Value = If(values(i), DBNull.Value)
+                cmd.Parameters.Add(p)
+            Next
+            Return cmd
+        End Function
+
+        ''' <summary>Runs work on the connection of the open SqlTransaction, else on a connection of its own.</summary>
+        Private Function Run(Of T)(ByVal work As Func(Of DbConnection, DbTransaction, T)) As T
+            Dim current As SqlTransaction = SqlTransaction.Current
+            If current IsNot Nothing Then
+                Dim tx As DbTransaction = current.GetDbTransaction(_factory, _connectionString)
+                Return work(tx.Connection, tx)
+            End If
+            Using connection As DbConnection = _factory.CreateConnection()
+                connection.ConnectionString = _connectionString
+                connection.Open()
+                Return work(connection, Nothing)
+            End Using
+        End Function
+
+        ''' <summary>The values of the row whose key column holds key; Nothing when there is none.</summary>
+        Public Function SelectRow(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn, ByVal key As Object) As Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
+            Dim names As New List(Of String)
+            For Each c As Global.BaseClasses.Data.BaseColumn In table.Columns
+                names.Add(Quote(c.Name))
+            Next
+            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & Quote(table.Name) & " WHERE " & Quote(keyColumn.Name) & " = " & AdapterMetaData.ParameterMarker(0)
+            Return Run(Function(connection, tx)
+                           Using cmd As DbCommand = NewCommand(connection, tx, sql, New Object() {key})
+                               Using reader As DbDataReader = cmd.ExecuteReader()
+                                   If Not reader.Read() Then Return Nothing
+                                   Dim result As New Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
+                                   For i As Integer = 0 To table.Columns.Count - 1
+                                       result(table.Columns(i)) = If(reader.IsDBNull(i), Nothing, reader.GetValue(i))
+                                   Next
+                                   Return result
+                               End Using
+                           End Using
+                       End Function)
+        End Function
+
+        ''' <summary>Inserts a row of the given values (identity columns left to the database); returns the identity value the database gave, or Nothing.</summary>
+        Public Function InsertRow(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal values As IDictionary(Of Global.BaseClasses.Data.BaseColumn, Object)) As Object
+            Dim names As New List(Of String)
+            Dim markers As New List(Of String)
+            Dim parameters As New List(Of Object)
+            Dim hasIdentity As Boolean = False
+            For Each c As Global.BaseClasses.Data.BaseColumn In table.Columns
+                If c.IsIdentity Then
+                    hasIdentity = True
+                ElseIf values.ContainsKey(c) Then
+                    names.Add(Quote(c.Name))
+                    markers.Add(AdapterMetaData.ParameterMarker(parameters.Count))
+                    parameters.Add(values(c))
+                End If
+            Next
+            Dim sql As New StringBuilder("INSERT INTO " & Quote(table.Name))
+            If names.Count = 0 Then
+                sql.Append(" DEFAULT VALUES")
+            Else
+                sql.Append(" (").Append(String.Join(", ", names)).Append(") VALUES (").Append(String.Join(", ", markers)).Append(")")
+            End If
+            Return Run(Function(connection, tx)
+                           Using cmd As DbCommand = NewCommand(connection, tx, sql.ToString(), parameters)
+                               cmd.ExecuteNonQuery()
+                           End Using
+                           If Not hasIdentity Then Return Nothing
+                           If AdapterMetaData.IdentityQuery Is Nothing Then Throw New NotSupportedException("The identity value of a new row cannot be read on this database.")
+                           Using cmd As DbCommand = NewCommand(connection, tx, AdapterMetaData.IdentityQuery, New Object() {})
+                               Return cmd.ExecuteScalar()
+                           End Using
+                       End Function)
+        End Function
+
+        ''' <summary>Sets one column of the row whose key column holds key.</summary>
+        Public Sub UpdateColumn(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn, ByVal key As Object, ByVal column As Global.BaseClasses.Data.BaseColumn, ByVal value As Object)
+            Dim sql As String = "UPDATE " & Quote(table.Name) & " SET " & Quote(column.Name) & " = " & AdapterMetaData.ParameterMarker(0) &
+                " WHERE " & Quote(keyColumn.Name) & " = " & AdapterMetaData.ParameterMarker(1)
+            Run(Function(connection, tx)
+                    Using cmd As DbCommand = NewCommand(connection, tx, sql, New Object() {value, key})
+                        Return cmd.ExecuteNonQuery()
+                    End Using
+                End Function)
+        End Sub
+    End Class
+
+End Namespace
