@@ -332,13 +332,18 @@ Namespace BaseClasses.Data
             Return Array.IndexOf(KnownExpressionPrefixes, prefix.Trim().ToUpperInvariant()) >= 0
         End Function
 
-        ''' <summary>True when text holds "{PREFIX}" or "{PREFIX:" for a known prefix.</summary>
+        ''' <summary>True when a {...} expression of text has a known prefix as one of its ":" parts, e.g. "{Grid:FV:Name}".</summary>
         Public Shared Function ContainsKnownExpressionPrefix(ByVal text As String) As Boolean
             If text Is Nothing Then Return False
-            Dim upper As String = text.ToUpperInvariant()
-            For Each p As String In KnownExpressionPrefixes
-                If upper.Contains("{" & p & ":") OrElse upper.Contains("{" & p & "}") Then Return True
-            Next
+            Dim start As Integer = text.IndexOf("{"c)
+            While start >= 0
+                Dim [end] As Integer = text.IndexOf("}"c, start + 1)
+                If [end] < 0 Then Exit While
+                For Each part As String In text.Substring(start + 1, [end] - start - 1).Split(":"c)
+                    If IsKnownExpressionPrefix(part) Then Return True
+                Next
+                start = text.IndexOf("{"c, [end] + 1)
+            End While
             Return False
         End Function
     End Class
