@@ -1,9 +1,8 @@
 ' Stands in for BaseClasses.Configuration of the outside BaseClasses runtime library: a database
 ' connection as the designer and the generated applications keep it in their configuration, and
-' the appSettings section of a configuration file, written from the designer's calls.
+' the appSettings keys of the generated applications, written from the designer's calls.
 Imports System.IO
 Imports System.Text
-Imports System.Xml
 
 Namespace BaseClasses.Configuration
 
@@ -244,12 +243,12 @@ Namespace BaseClasses.Configuration
         ''' names when it is an installed ADO.NET provider, else the client of the server type
         ''' (OLE DB for Access and PostgreSQL).
         ''' </summary>
-        Public Function GetProviderFactory() As System.Data.Common.DbProviderFactory
+        Friend Function GetProviderFactory() As System.Data.Common.DbProviderFactory
             Return System.Data.Common.DbProviderFactories.GetFactory(ProviderInvariantName())
         End Function
 
         ''' <summary>The connection string for GetProviderFactory's provider.</summary>
-        Public Function ToProviderConnectionString() As String
+        Friend Function ToProviderConnectionString() As String
             If IsAdoNetProvider(Provider) Then
                 If _typeOfServer = ServerType.MicrosoftAccess Then
                     Dim sb As New StringBuilder()
@@ -293,9 +292,6 @@ Namespace BaseClasses.Configuration
             System.Data.Common.DbConnectionStringBuilder.AppendKeyValuePair(sb, key, value)
         End Sub
 
-        Public Overrides Function ToString() As String
-            Return ConnectionName
-        End Function
     End Class
 
     Public Class ApplicationSettings
@@ -318,78 +314,6 @@ Namespace BaseClasses.Configuration
             BaseApplicationPage
             UserIdentityTableClassName
         End Enum
-
-        ''' <summary>One &lt;add key value/&gt; of an appSettings section.</summary>
-        Public Class AppSettingsItem
-            Public Sub New(ByVal key As String, ByVal value As String)
-                Me.Key = key
-                Me.Value = value
-            End Sub
-
-            Public ReadOnly Property Key As String
-            Public Property Value As String
-        End Class
-
-        ''' <summary>
-        ''' The items of the /configuration/appSettings section of a configuration document; Update
-        ''' writes them back into a document.
-        ''' </summary>
-        Public Class AppSettingsEditor
-            Private ReadOnly _items As New List(Of AppSettingsItem)
-
-            Public Sub New(ByVal document As XmlDocument, ByVal namespaceManager As XmlNamespaceManager)
-                Dim section As XmlElement = FindSection(document, False)
-                If section Is Nothing Then Return
-                For Each node As XmlNode In section.ChildNodes
-                    Dim el As XmlElement = TryCast(node, XmlElement)
-                    If el IsNot Nothing AndAlso el.LocalName = "add" Then
-                        _items.Add(New AppSettingsItem(el.GetAttribute("key"), el.GetAttribute("value")))
-                    End If
-                Next
-            End Sub
-
-            ''' <summary>The item of the key, matched without regard to case; Nothing when there is none.</summary>
-            Default Public ReadOnly Property Item(ByVal key As String) As AppSettingsItem
-                Get
-                    For Each i As AppSettingsItem In _items
-                        If String.Compare(i.Key, key, StringComparison.OrdinalIgnoreCase) = 0 Then Return i
-                    Next
-                    Return Nothing
-                End Get
-            End Property
-
-            Public Sub Add(ByVal item As AppSettingsItem)
-                _items.Add(item)
-            End Sub
-
-            Public Sub Remove(ByVal item As AppSettingsItem)
-                _items.Remove(item)
-            End Sub
-
-            ''' <summary>Replaces the add elements of the document's appSettings section with the items.</summary>
-            Public Sub Update(ByVal document As XmlDocument)
-                Dim section As XmlElement = FindSection(document, True)
-                For Each el As XmlElement In New ArrayList(section.GetElementsByTagName("add", section.NamespaceURI))
-                    If el.ParentNode Is section Then section.RemoveChild(el)
-                Next
-                For Each i As AppSettingsItem In _items
-                    Dim el As XmlElement = document.CreateElement("add", section.NamespaceURI)
-                    el.SetAttribute("key", i.Key)
-                    el.SetAttribute("value", If(i.Value, ""))
-                    section.AppendChild(el)
-                Next
-            End Sub
-
-            Private Shared Function FindSection(ByVal document As XmlDocument, ByVal create As Boolean) As XmlElement
-                Dim root As XmlElement = document.DocumentElement
-                If root Is Nothing Then Return Nothing
-                For Each node As XmlNode In root.ChildNodes
-                    If TypeOf node Is XmlElement AndAlso node.LocalName = "appSettings" Then Return CType(node, XmlElement)
-                Next
-                If Not create Then Return Nothing
-                Return CType(root.AppendChild(document.CreateElement("appSettings", root.NamespaceURI)), XmlElement)
-            End Function
-        End Class
     End Class
 
 End Namespace

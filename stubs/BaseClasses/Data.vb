@@ -53,10 +53,10 @@ Namespace BaseClasses.Data
         Public Property DbDataType As String
         Public Property PhysicalTableAlias As String
         Public Property TableDefinition As TableDefinition
-        Public Property IsPrimaryKey As Boolean
-        Public Property IsIdentity As Boolean
+        Friend Property IsPrimaryKey As Boolean
+        Friend Property IsIdentity As Boolean
         ''' <summary>The display format the definition gives; Nothing takes the type's default.</summary>
-        Public Property DisplayFormat As String
+        Friend Property DisplayFormat As String
         ''' <summary>The foreign key's parent table, column and display column names, when the column is one.</summary>
         Friend ForeignTableName, ForeignColumnName, ForeignDisplayColumnName As String
 
@@ -88,7 +88,7 @@ Namespace BaseClasses.Data
             Return False
         End Function
 
-        Public Function IsNumeric() As Boolean
+        Friend Function IsNumeric() As Boolean
             Select Case ColumnType
                 Case ColumnTypes.Number, ColumnTypes.Integer, ColumnTypes.Long, ColumnTypes.Decimal, ColumnTypes.Double,
                      ColumnTypes.Float, ColumnTypes.Currency, ColumnTypes.Money, ColumnTypes.AutoInc
@@ -122,7 +122,7 @@ Namespace BaseClasses.Data
         End Function
 
         ''' <summary>The value of text for this column's type, read in the current culture; empty text is null.</summary>
-        Public Function ParseValue(ByVal text As String) As ColumnValue
+        Friend Function ParseValue(ByVal text As String) As ColumnValue
             If text Is Nothing OrElse (text.Length = 0 AndAlso ColumnType <> ColumnTypes.VarChar AndAlso ColumnType <> ColumnTypes.Char AndAlso ColumnType <> ColumnTypes.LongVarChar AndAlso ColumnType <> ColumnTypes.Text) Then
                 Return New ColumnValue(CObj(Nothing))
             End If
@@ -193,7 +193,7 @@ Namespace BaseClasses.Data
     ''' <summary>A foreign key: the columns of the child table and the parent table they refer to.</summary>
     <Serializable()>
     Public Class ForeignKey
-        Public ReadOnly Columns As New List(Of BaseColumn)
+        Friend ReadOnly Columns As New List(Of BaseColumn)
         Public Property PrimaryKeyTableDefinition As TableDefinition
 
         ''' <summary>The parent table's column that column refers to.</summary>
@@ -277,7 +277,7 @@ Namespace BaseClasses.Data
     ''' <summary>A column value; Nothing or DBNull is null.</summary>
     <Serializable()>
     Public Class ColumnValue
-        Public ReadOnly Property Value As Object
+        Friend ReadOnly Property Value As Object
 
         Public Sub New(ByVal value As Object)
             Me.Value = If(TypeOf value Is DBNull, Nothing, value)

@@ -322,7 +322,7 @@ Namespace GalvaVik.Base.Data.SqlProvider
         End Function
 
         ''' <summary>The values of the row whose key column holds key; Nothing when there is none.</summary>
-        Public Function SelectRow(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn, ByVal key As Object) As Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
+        Friend Function SelectRow(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn, ByVal key As Object) As Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
             Dim names As New List(Of String)
             For Each c As Global.BaseClasses.Data.BaseColumn In table.Columns
                 names.Add(Quote(c.Name))
@@ -343,7 +343,7 @@ Namespace GalvaVik.Base.Data.SqlProvider
         End Function
 
         ''' <summary>Inserts a row of the given values (identity columns left to the database); returns the identity value the database gave, or Nothing.</summary>
-        Public Function InsertRow(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal values As IDictionary(Of Global.BaseClasses.Data.BaseColumn, Object)) As Object
+        Friend Function InsertRow(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal values As IDictionary(Of Global.BaseClasses.Data.BaseColumn, Object)) As Object
             Dim names As New List(Of String)
             Dim markers As New List(Of String)
             Dim parameters As New List(Of Object)
@@ -376,7 +376,7 @@ Namespace GalvaVik.Base.Data.SqlProvider
         End Function
 
         ''' <summary>Sets one column of the row whose key column holds key.</summary>
-        Public Sub UpdateColumn(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn, ByVal key As Object, ByVal column As Global.BaseClasses.Data.BaseColumn, ByVal value As Object)
+        Friend Sub UpdateColumn(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn, ByVal key As Object, ByVal column As Global.BaseClasses.Data.BaseColumn, ByVal value As Object)
             Dim sql As String = "UPDATE " & Quote(table.Name) & " SET " & Quote(column.Name) & " = " & AdapterMetaData.ParameterMarker(0) &
                 " WHERE " & Quote(keyColumn.Name) & " = " & AdapterMetaData.ParameterMarker(1)
             Run(Function(connection, tx)

@@ -17,17 +17,17 @@ Namespace BaseClasses.Data.SqlProvider
             Generic
         End Enum
 
-        Public Sub New(ByVal adapterType As SQLAdapterType, ByVal identityQuery As String)
+        Friend Sub New(ByVal adapterType As SQLAdapterType, ByVal identityQuery As String)
             Me.AdapterType = adapterType
             Me.IdentityQuery = identityQuery
         End Sub
 
-        Public ReadOnly Property AdapterType As SQLAdapterType
+        Friend ReadOnly Property AdapterType As SQLAdapterType
         ''' <summary>The query that reads the identity value the last insert of the connection made; Nothing when the database has none.</summary>
-        Public ReadOnly Property IdentityQuery As String
+        Friend ReadOnly Property IdentityQuery As String
 
         ''' <summary>The marker of parameter index in SQL text: "?" for OLE DB, ":pN" for Oracle, "@pN" for the rest.</summary>
-        Public Function ParameterMarker(ByVal index As Integer) As String
+        Friend Function ParameterMarker(ByVal index As Integer) As String
             Select Case AdapterType
                 Case SQLAdapterType.Access : Return "?"
                 Case SQLAdapterType.Oracle : Return ":p" & index
@@ -36,7 +36,7 @@ Namespace BaseClasses.Data.SqlProvider
         End Function
 
         ''' <summary>The metadata of the database a connection of the given ADO.NET class reaches.</summary>
-        Public Shared Function ForConnection(ByVal connection As DbConnection) As AdapterMetaData
+        Friend Shared Function ForConnection(ByVal connection As DbConnection) As AdapterMetaData
             Dim name As String = connection.GetType().FullName
             If name.StartsWith("System.Data.SqlClient") Then Return New AdapterMetaData(SQLAdapterType.SqlServer, "SELECT SCOPE_IDENTITY()")
             If name.StartsWith("System.Data.OracleClient") OrElse name.StartsWith("Oracle.") Then Return New AdapterMetaData(SQLAdapterType.Oracle, Nothing)
@@ -72,27 +72,25 @@ Namespace BaseClasses.Data.SqlProvider
 
         Private ReadOnly _transactions As New Dictionary(Of String, DbTransaction)
 
-        Private Sub New(ByVal name As String)
-            Me.Name = name
+        Private Sub New()
         End Sub
 
-        Public ReadOnly Property Name As String
 
         ''' <summary>The transaction of the current thread; Nothing when none is open.</summary>
-        Public Shared ReadOnly Property Current As SqlTransaction
+        Friend Shared ReadOnly Property Current As SqlTransaction
             Get
                 Return _current
             End Get
         End Property
 
-        ''' <summary>The current transaction of the thread, or a new one named name that becomes current.</summary>
+        ''' <summary>The current transaction of the thread, or a new one that becomes current; name tells what work opens it.</summary>
         Public Shared Function GetOrCreateTransaction(ByVal name As String) As SqlTransaction
-            If _current Is Nothing Then _current = New SqlTransaction(name)
+            If _current Is Nothing Then _current = New SqlTransaction()
             Return _current
         End Function
 
         ''' <summary>The open database transaction for connectionString, begun on a new connection the first time.</summary>
-        Public Function GetDbTransaction(ByVal factory As DbProviderFactory, ByVal connectionString As String) As DbTransaction
+        Friend Function GetDbTransaction(ByVal factory As DbProviderFactory, ByVal connectionString As String) As DbTransaction
             Dim tx As DbTransaction = Nothing
             If Not _transactions.TryGetValue(connectionString, tx) Then
                 Dim connection As DbConnection = factory.CreateConnection()

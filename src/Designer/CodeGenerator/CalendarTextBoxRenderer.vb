@@ -25,7 +25,7 @@ Namespace Designer.CodeGenerator
                 ' The option is matched case-insensitively. "none" writes nothing, and "calendar
                 ' with button" adds a trigger image. Any other or missing value writes the
                 ' extender alone.
-                Select Case GalvaVik.BaseClasses.Utils.StringUtils.InvariantLCase(calControl)
+                Select Case Global.BaseClasses.Utils.StringUtils.InvariantLCase(calControl)
                     Case "none"
                         Exit Sub
                     Case "calendar with button"
@@ -136,7 +136,7 @@ Namespace Designer.CodeGenerator
             Dim bCol As BaseClasses.Data.BaseColumn = Me.GetDatecontrolColumn
             If Not (IsNothing(bCol)) Then
                 If bCol.IsColumnValueTypeDateTime = True Then
-                    If GalvaVik.BaseClasses.Data.DataTypes.IsDbTypeTime(bCol.DbDataType) Then
+                    If Global.BaseClasses.Data.DataTypes.IsDbTypeTime(bCol.DbDataType) Then
                         Return False
                     Else
                         Return True
