@@ -279,7 +279,7 @@ Namespace BaseClasses.Data
     Public Class ColumnValue
         Friend ReadOnly Property Value As Object
 
-        Public Sub New(ByVal value As Object)
+        Friend Sub New(ByVal value As Object)
             Me.Value = If(TypeOf value Is DBNull, Nothing, value)
         End Sub
 

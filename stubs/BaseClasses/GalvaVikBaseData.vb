@@ -47,7 +47,7 @@ Namespace GalvaVik.Base.Data
     Public Class ColumnValue
         Inherits Global.BaseClasses.Data.ColumnValue
 
-        Public Sub New(ByVal value As Object)
+        Friend Sub New(ByVal value As Object)
             MyBase.New(value)
         End Sub
 
@@ -97,7 +97,7 @@ Namespace GalvaVik.Base.Data
     Public Class KeyValue
         Private ReadOnly _value As Object
 
-        Public Sub New(ByVal value As Object)
+        Friend Sub New(ByVal value As Object)
             _value = value
         End Sub
 
