@@ -39,13 +39,16 @@ Namespace TSWizards
             breadCrumbPanel = New Panel()
             panelStep = New Panel()
             bottomPanel = New Panel()
+            breadCrumbPanel.Name = "breadCrumbPanel"
+            panelStep.Name = "panelStep"
+            bottomPanel.Name = "bottomPanel"
             logoBox = New PictureBox()
-            back = NewButton("< &Back")
-            [next] = NewButton("&Next >")
-            finish = NewButton("Finish")
-            cancel = NewButton("Cancel")
-            help = NewButton("&Help")
-            video = NewButton("&Video")
+            back = NewButton("back", "< &Back")
+            [next] = NewButton("next", "&Next >")
+            finish = NewButton("finish", "Finish")
+            cancel = NewButton("cancel", "Cancel")
+            help = NewButton("help", "&Help")
+            video = NewButton("video", "&Video")
             SuspendLayout()
             bottomPanel.SuspendLayout()
             breadCrumbPanel.SuspendLayout()
@@ -83,8 +86,9 @@ Namespace TSWizards
             ResumeLayout(False)
         End Sub
 
-        Private Shared Function NewButton(ByVal text As String) As Button
+        Private Shared Function NewButton(ByVal name As String, ByVal text As String) As Button
             Dim b As New Button()
+            b.Name = name
             b.Text = text
             b.Size = New Size(75, 23)
             Return b
