@@ -230,7 +230,7 @@ Namespace Crownwood.DotNetMagic.Controls
         Private Sub ApplyIcon()
             Dim owner As System.Windows.Forms.TabControl = TryCast(Parent, System.Windows.Forms.TabControl)
             If _icon Is Nothing OrElse owner Is Nothing Then
-                If _icon Is Nothing AndAlso ImageKey.StartsWith("TabPageIcon") Then ImageKey = ""
+                If _icon Is Nothing AndAlso ("" & ImageKey).StartsWith("TabPageIcon") Then ImageKey = ""
                 Return
             End If
             If owner.ImageList Is Nothing Then owner.ImageList = New ImageList()

@@ -51,21 +51,30 @@ Namespace Genghis.Windows.Forms
             Using b As New SolidBrush(back)
                 e.Graphics.FillRectangle(b, e.Bounds)
             End Using
-            Dim imageTop As Integer = e.Bounds.Top + (e.Bounds.Height - ImageSize) \ 2
-            Dim imageBounds As New Rectangle(e.Bounds.Left + Gap, imageTop, ImageSize, ImageSize)
-            If Enabled Then
-                e.Graphics.DrawImage(_image, imageBounds)
-            Else
-                ControlPaint.DrawImageDisabled(e.Graphics, _image, imageBounds.Left, imageBounds.Top, back)
+            Dim textBounds As RectangleF = e.Bounds
+            ' On the menu bar the item keeps the width of its text, so only the text is drawn there.
+            If Not TypeOf Parent Is MainMenu Then
+                Dim imageTop As Integer = e.Bounds.Top + (e.Bounds.Height - ImageSize) \ 2
+                Dim imageBounds As New Rectangle(e.Bounds.Left + Gap, imageTop, ImageSize, ImageSize)
+                If Enabled Then
+                    e.Graphics.DrawImage(_image, imageBounds)
+                Else
+                    ControlPaint.DrawImageDisabled(e.Graphics, _image, imageBounds.Left, imageBounds.Top, back)
+                End If
+                If Checked Then ControlPaint.DrawBorder(e.Graphics, Rectangle.Inflate(imageBounds, 1, 1), fore, ButtonBorderStyle.Solid)
+                textBounds = New RectangleF(imageBounds.Right + Gap * 2, e.Bounds.Top, e.Bounds.Right - imageBounds.Right - Gap * 3, e.Bounds.Height)
             End If
-            If Checked Then ControlPaint.DrawBorder(e.Graphics, Rectangle.Inflate(imageBounds, 1, 1), fore, ButtonBorderStyle.Solid)
-            Dim textBounds As New RectangleF(imageBounds.Right + Gap * 2, e.Bounds.Top, e.Bounds.Right - imageBounds.Right - Gap * 3, e.Bounds.Height)
             Using sf As New StringFormat(), brush As New SolidBrush(fore)
                 sf.LineAlignment = StringAlignment.Center
                 sf.HotkeyPrefix = System.Drawing.Text.HotkeyPrefix.Show
+                If TypeOf Parent Is MainMenu Then sf.Alignment = StringAlignment.Center
                 e.Graphics.DrawString(Text, SystemInformation.MenuFont, brush, textBounds, sf)
-                sf.Alignment = StringAlignment.Far
-                e.Graphics.DrawString(ShortcutText(), SystemInformation.MenuFont, brush, textBounds, sf)
+                ' (An empty string is not drawn: Mono's libgdiplus then loses the text of the whole window.)
+                Dim keys As String = ShortcutText()
+                If keys <> "" Then
+                    sf.Alignment = StringAlignment.Far
+                    e.Graphics.DrawString(keys, SystemInformation.MenuFont, brush, textBounds, sf)
+                End If
             End Using
         End Sub
 
