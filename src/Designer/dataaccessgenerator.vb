@@ -42,11 +42,11 @@ Public Class DataAccessGenerator
 
 	Public Shared Function GetDataAccessDir() As String
 		' The trailing backslash lets callers append a file name directly, as GenerateAll does.
-		Return CommonUtils.GetDataAccessPath("", "") & "\"
+		Return DesignerUtilities.GetDataAccessPath("", "") & "\"
 	End Function
 
 	Public Shared Function GetBusinessLayerDir() As String
-		Return CommonUtils.GetBusinessLayerPath("", "") & "\"
+		Return DesignerUtilities.GetBusinessLayerPath("", "") & "\"
 	End Function
 
 	''' -----------------------------------------------------------------------------
@@ -87,7 +87,7 @@ Public Class DataAccessGenerator
 	''' </summary>
     ''' <preliminary/>
 	''' -----------------------------------------------------------------------------
-	Public Shared Function GenerateAll(ByVal tableNames() As String, ByVal regenerateFilesOlderThan As DateTime, ByVal shouldGenerate As Boolean, ByVal messageDelegate As GalvaVik.Designer.StatusMessageEventHandler) As Integer
+	Public Shared Function GenerateAll(ByVal tableNames() As String, ByVal regenerateFilesOlderThan As DateTime, ByVal shouldGenerate As Boolean, ByVal messageDelegate As GalvaVik.Designer.SectionHandler) As Integer
 		Dim name As String = ""
 		Dim codeLang As System.Management.CodeLanguage
 		Dim processedFileCount As Integer = 0
@@ -103,7 +103,7 @@ Public Class DataAccessGenerator
 			Dim tbfFileName As String
 			' The tbf path is resolved once per table; the incremental checks below compare the
 			' definition and base files against it.
-			tbfFileName = CommonUtils.GetDataAccessPath("", NamingPolicy.GetTbfFileName(name))
+			tbfFileName = DesignerUtilities.GetDataAccessPath("", NamingPolicy.GetTbfFileName(name))
 
 			'---------------------------
 			' Full generation mode
