@@ -1,6 +1,6 @@
 Imports GalvaVik.DesignerUI
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.Definition
 Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.Designer.SchemaManagement.Common

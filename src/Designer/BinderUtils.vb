@@ -1,5 +1,5 @@
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 
 
 Namespace Designer
@@ -34,7 +34,7 @@ Namespace Designer
             UpdateData
         End Enum
 
-        Public Shared Function CreateDefaultCompositor(ByVal name As String, ByVal type As String) As Cdf.ComponentAttributeGroup
+        Public Shared Function CreateDefaultCompositor(ByVal name As String, ByVal type As String) As ComponentDefinitions.ComponentAttributeGroup
             Return New ComponentAttributeGroup(name, type)
         End Function
 

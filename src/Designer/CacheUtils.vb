@@ -212,8 +212,8 @@ Public NotInheritable Class CacheUtils
         Return "ComponentDefinition:" & StringUtils.InvariantLCase(filePath)
     End Function
 
-    Private Shared Function GetCachedComponentDefinition(ByVal key As String) As Cdf.ComponentDefinition
-        Return CType(GetData(key, True), Cdf.ComponentDefinition)
+    Private Shared Function GetCachedComponentDefinition(ByVal key As String) As ComponentDefinitions.ComponentDefinition
+        Return CType(GetData(key, True), ComponentDefinitions.ComponentDefinition)
     End Function
 
     ''' <summary>
@@ -221,7 +221,7 @@ Public NotInheritable Class CacheUtils
     ''' </summary>
     ''' <param name="item">
     ''' Item that you want to cache</param>
-    Private Shared Sub CacheItem(ByVal key As String, ByVal item As Cdf.ComponentDefinition)
+    Private Shared Sub CacheItem(ByVal key As String, ByVal item As ComponentDefinitions.ComponentDefinition)
         ' Expiration policies
         Dim expirationsArray As ICacheItemExpiration()
         Dim expiration As ICacheItemExpiration
@@ -238,12 +238,12 @@ Public NotInheritable Class CacheUtils
         CM.Add(key, item, expirationsArray, CacheItemPriority.Normal, callback)
     End Sub
 
-    Private Shared Function CreateComponentDefinition(ByVal filePath As String) As Cdf.ComponentDefinition
-        Return New Cdf.ComponentDefinition(filePath)
+    Private Shared Function CreateComponentDefinition(ByVal filePath As String) As ComponentDefinitions.ComponentDefinition
+        Return New ComponentDefinitions.ComponentDefinition(filePath)
     End Function
 
-    Public Shared Function GetComponentDefinition(ByVal filePath As String) As Cdf.ComponentDefinition
-        Dim cachedItem As Cdf.ComponentDefinition
+    Public Shared Function GetComponentDefinition(ByVal filePath As String) As ComponentDefinitions.ComponentDefinition
+        Dim cachedItem As ComponentDefinitions.ComponentDefinition
 
         ' Get the key
         Dim CacheKey As String = CreateKeyForComponentDefinition(filePath)

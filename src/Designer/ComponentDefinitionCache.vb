@@ -4,7 +4,7 @@ Public Class ComponentDefinitionCache
 
     Public Shared Function GetComponentDefinition( _
             ByVal cbfPath As String, _
-            ByVal writeMode As Boolean) As Cdf.ComponentDefinition
+            ByVal writeMode As Boolean) As ComponentDefinitions.ComponentDefinition
 
         ' The result comes from CacheUtils, looked up by cbfPath.
         Return CacheUtils.GetComponentDefinition( cbfPath )

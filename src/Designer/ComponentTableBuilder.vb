@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.IO
 Imports System.Text.RegularExpressions
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 
 Namespace Designer
   ''' <summary>

@@ -8,7 +8,7 @@ Namespace Designer
     ''' </summary>
     Public Class EventBindingFactory
 
-        Public Shared Function EventReferencesThisPanel(ByVal panelName As String, ByVal evt As Cdf.ComponentDefinitionTypes.ProducerConsumerPair) As Boolean
+        Public Shared Function EventReferencesThisPanel(ByVal panelName As String, ByVal evt As ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair) As Boolean
             ' This is a prefix match on either end, so "Pager1" also matches "Pager10.PageSize".
             ' Or does not short-circuit, so both StartsWith calls always run.
             If (evt.Producer.StartsWith(panelName) Or evt.Consumer.StartsWith(panelName)) Then
@@ -23,10 +23,10 @@ Namespace Designer
         ''' </summary>
         Public Shared Sub GenerateSymmetricEventBindings(ByVal eventList As ArrayList, ByVal panelControlName As String, ByVal tableName As String)
             ' Create bindings for data from table to panel
-            eventList.Add(New Cdf.ComponentDefinitionTypes.ProducerConsumerPair(tableName, panelControlName))
+            eventList.Add(New ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair(tableName, panelControlName))
 
             ' Create bindings for data from panel to table
-            eventList.Add(New Cdf.ComponentDefinitionTypes.ProducerConsumerPair(panelControlName, tableName))
+            eventList.Add(New ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair(panelControlName, tableName))
         End Sub
 
         ''' <summary>
@@ -34,7 +34,7 @@ Namespace Designer
         ''' each bound in both directions to tableName. Running it again therefore does not add
         ''' duplicates.
         ''' </summary>
-        Public Shared Sub SavePaginationEvents(ByRef cdfComponent As Cdf.ComponentDefinition, ByVal panelName As String, ByVal tableName As String)
+        Public Shared Sub SavePaginationEvents(ByRef cdfComponent As ComponentDefinitions.ComponentDefinition, ByVal panelName As String, ByVal tableName As String)
             Dim oldBindList As IList = cdfComponent.GetEventBindingsForSelf() ' Gets a copy of events bindings
             ' from CDF and store in a List.
             Dim newBindList As ArrayList = New ArrayList() ' This will hold the events bindings after
@@ -42,7 +42,7 @@ Namespace Designer
 
             ' First loop over events collection and ditch older bindings
             ' associated with this panel instance so that we don't have duplicates.
-            For Each evt As Cdf.ComponentDefinitionTypes.ProducerConsumerPair In oldBindList
+            For Each evt As ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair In oldBindList
                 If Not EventReferencesThisPanel(panelName, evt) Then
                     newBindList.Add(evt)
                 End If
@@ -66,7 +66,7 @@ Namespace Designer
         ''' Same replacement as SavePaginationEvents, but for the start and end values, which gives
         ''' four pairs.
         ''' </summary>
-        Public Shared Sub SaveRangeFilterEvents(ByRef cdfComponent As Cdf.ComponentDefinition, ByVal panelName As String, ByVal tableName As String)
+        Public Shared Sub SaveRangeFilterEvents(ByRef cdfComponent As ComponentDefinitions.ComponentDefinition, ByVal panelName As String, ByVal tableName As String)
             Dim oldBindList As IList = cdfComponent.GetEventBindingsForSelf() ' Gets a copy of events bindings
             ' from CDF and store in a List.
             Dim newBindList As ArrayList = New ArrayList() ' This will hold the events bindings after
@@ -75,7 +75,7 @@ Namespace Designer
             ' First loop over events collection and ditch older bindings
             ' associated with this panel instance so that we don't have duplicates.
 
-            For Each evt As Cdf.ComponentDefinitionTypes.ProducerConsumerPair In oldBindList
+            For Each evt As ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair In oldBindList
                 If Not EventReferencesThisPanel(panelName, evt) Then
                     newBindList.Add(evt)
                 End If
@@ -91,7 +91,7 @@ Namespace Designer
         ''' <summary>
         ''' Same replacement with the single SearchArea member, which gives two pairs.
         ''' </summary>
-        Public Shared Sub SaveSearchEvents(ByRef cdfComponent As Cdf.ComponentDefinition, ByVal panelName As String, ByVal tableName As String)
+        Public Shared Sub SaveSearchEvents(ByRef cdfComponent As ComponentDefinitions.ComponentDefinition, ByVal panelName As String, ByVal tableName As String)
             Dim oldBindList As IList = cdfComponent.GetEventBindingsForSelf() ' Gets a copy of events bindings
             ' from CDF and store in a List.
             Dim newBindList As ArrayList = New ArrayList() ' This will hold the events bindings after
@@ -99,7 +99,7 @@ Namespace Designer
 
             ' First loop over events collection and ditch older bindings
             ' associated with this panel instance so that we don't have duplicates.
-            For Each evt As Cdf.ComponentDefinitionTypes.ProducerConsumerPair In oldBindList
+            For Each evt As ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair In oldBindList
                 If Not EventReferencesThisPanel(panelName, evt) Then
                     newBindList.Add(evt)
                 End If

@@ -145,7 +145,7 @@ Namespace Designer
         ''' controlName is Nothing, the table-change pass is skipped. When it is "", every control
         ''' is considered. Otherwise only that control and the controls inside it are considered.
         ''' </summary>
-        Friend Shared Function UpdateCdf(ByVal cdfPath As String, ByVal origCdf As Cdf.ComponentDefinition _
+        Friend Shared Function UpdateCdf(ByVal cdfPath As String, ByVal origCdf As ComponentDefinitions.ComponentDefinition _
                         , ByVal content As String, ByVal controlName As String) As String
             If System.IO.File.Exists(cdfPath) = False Then
                 Return content
@@ -158,18 +158,18 @@ Namespace Designer
             ' The passed definition is reused only when it was loaded from the same path;
             ' otherwise it is reloaded from disk.
             If IsNothing(origCdf) OrElse (cdfPath <> origCdfPath) Then
-                origCdf = New Cdf.ComponentDefinition(cdfPath)
+                origCdf = New ComponentDefinitions.ComponentDefinition(cdfPath)
             End If
-            Dim newCdf As New Cdf.ComponentDefinition
+            Dim newCdf As New ComponentDefinitions.ComponentDefinition
             newCdf = newCdf.GetCompDefFromXMLStr(content)
             If Not controlName Is Nothing Then
-                Dim origCag As Cdf.ComponentAttributeGroup = Nothing
+                Dim origCag As ComponentDefinitions.ComponentAttributeGroup = Nothing
                 Dim origTable As String = ""
                 If origCdf.IsCompositorExisting(controlName) Then
                     origCag = origCdf.GetCompositor(controlName)
                     origTable = origCag.GetAttribute("Table")
                 End If
-                Dim newCag As Cdf.ComponentAttributeGroup = newCdf.GetCompositor(controlName)
+                Dim newCag As ComponentDefinitions.ComponentAttributeGroup = newCdf.GetCompositor(controlName)
                 Dim newTable As String = newCag.GetAttribute("Table")
                 Dim lstControlNames As New ArrayList
                 ' Children are rewritten only when the control's table has changed. An original
@@ -178,7 +178,7 @@ Namespace Designer
                     AndAlso origTable <> newTable Then
 
                     For Each ag As DictionaryEntry In origCdf.subComponentAttributeGroups
-                        Dim curCag As Cdf.ComponentAttributeGroup = CType(ag.Value, Cdf.ComponentAttributeGroup)
+                        Dim curCag As ComponentDefinitions.ComponentAttributeGroup = CType(ag.Value, ComponentDefinitions.ComponentAttributeGroup)
                         Dim insideCtrl As String = ""
                         If curCag.IsAttributePresent("InsideControl") Then
                             insideCtrl = curCag.GetAttribute("InsideControl")
@@ -193,7 +193,7 @@ Namespace Designer
                                     Continue For
                                 End If
                             End If
-                            Dim newCURCag As Cdf.ComponentAttributeGroup = _
+                            Dim newCURCag As ComponentDefinitions.ComponentAttributeGroup = _
                                             newCdf.GetCompositor(gName)
                             Dim attributeModified As Boolean = False 'flag to indicate, attribute
                             'value is changed, and cdf needs to be updated.
@@ -221,7 +221,7 @@ Namespace Designer
                             End If
                             'Passthrough property..
                             For Each pt As DictionaryEntry In curCag.PassthroughList
-                                Dim pVal As Cdf.PassthroughValue = CType(pt.Value, Cdf.PassthroughValue)
+                                Dim pVal As ComponentDefinitions.PassthroughValue = CType(pt.Value, ComponentDefinitions.PassthroughValue)
                                 Dim pValue As String
                                 If pVal.Value = origTable Then
                                     pVal.Value = newTable
@@ -266,7 +266,7 @@ Namespace Designer
             ' next.
             Dim lstRecords As New ArrayList()
             For Each entry As DictionaryEntry In origCdf.subComponentAttributeGroups
-                Dim curCag As Cdf.ComponentAttributeGroup = CType(entry.Value, Cdf.ComponentAttributeGroup)
+                Dim curCag As ComponentDefinitions.ComponentAttributeGroup = CType(entry.Value, ComponentDefinitions.ComponentAttributeGroup)
                 Dim ctrlType As String = curCag.GetAttribute("Type")
                 Select Case ctrlType
                     Case "Record", "Table"
@@ -283,7 +283,7 @@ Namespace Designer
             Dim lstKeysToRemove As New ArrayList
             For Each entry As DictionaryEntry In origCdf.subComponentAttributeGroups
                 Dim recordCtrlPresent As Boolean = True
-                Dim curCag As Cdf.ComponentAttributeGroup = CType(entry.Value, Cdf.ComponentAttributeGroup)
+                Dim curCag As ComponentDefinitions.ComponentAttributeGroup = CType(entry.Value, ComponentDefinitions.ComponentAttributeGroup)
                 Dim compType As String = curCag.GetAttribute("Type")
                 Dim insideCtrl As String = ""
                 If curCag.IsAttributePresent("InsideControl") Then
@@ -331,7 +331,7 @@ Namespace Designer
             ' keeps its original attributes, which is how user edits are preserved.
             For Each entry As DictionaryEntry In origCdf.subComponentAttributeGroups
                 If newCdf.IsCompositorExisting(CStr(entry.Key)) Then
-                    Dim cnewCag As Cdf.ComponentAttributeGroup = newCdf.GetCompositor(CStr(entry.Key))
+                    Dim cnewCag As ComponentDefinitions.ComponentAttributeGroup = newCdf.GetCompositor(CStr(entry.Key))
                     Dim newType As String = cnewCag.GetAttribute("Type")
                     Select Case newType
                         Case "list all types to be updated here", "SearchFilter", "Table", "Record", "FieldSort", "Literal", "FieldValue", TabPanel, TabContainer, "Selection"
@@ -345,7 +345,7 @@ Namespace Designer
             For Each entry As DictionaryEntry In newCdf.subComponentAttributeGroups
                 Dim cdfKey As String = CStr(entry.Key)
                 If Not origCdf.IsCompositorExisting(cdfKey) Then
-                    origCdf.AddCompositor(cdfKey, CType(entry.Value, Cdf.ComponentAttributeGroup))
+                    origCdf.AddCompositor(cdfKey, CType(entry.Value, ComponentDefinitions.ComponentAttributeGroup))
                 End If
             Next
             origCdf = MigrationHelpers.RemoveUnregisteredCompositors(origCdf)
@@ -362,10 +362,10 @@ Namespace Designer
         ''' <param name="cName"></param>
         ''' <param name="newCag"></param>
         ''' <remarks></remarks>
-        Private Shared Sub UpdateCDFComponent(ByVal origCdf As Cdf.ComponentDefinition, _
+        Private Shared Sub UpdateCDFComponent(ByVal origCdf As ComponentDefinitions.ComponentDefinition, _
                                            ByVal cName As String, _
-                                           ByVal newCag As Cdf.ComponentAttributeGroup)
-            Dim origCag As Cdf.ComponentAttributeGroup = origCdf.GetCompositor(cName)
+                                           ByVal newCag As ComponentDefinitions.ComponentAttributeGroup)
+            Dim origCag As ComponentDefinitions.ComponentAttributeGroup = origCdf.GetCompositor(cName)
             If IsNothing(origCag) Then
                 Exit Sub
             End If
@@ -390,7 +390,7 @@ Namespace Designer
         ''' <param name="newCag"></param>
         ''' <remarks></remarks>
         Private Shared Sub UpdateAttributes(ByVal attrType As String, _
-                                            ByRef origCag As Cdf.ComponentAttributeGroup, ByRef newCag As Cdf.ComponentAttributeGroup)
+                                            ByRef origCag As ComponentDefinitions.ComponentAttributeGroup, ByRef newCag As ComponentDefinitions.ComponentAttributeGroup)
             ' The update is skipped when the original type differs, except for FieldSort and
             ' Literal. Their branch copies Type itself, so the original can change type.
             If Not attrType.Equals("FieldSort") AndAlso _
@@ -399,7 +399,7 @@ Namespace Designer
 
                 Exit Sub
             End If
-            Dim pVal As Cdf.PassthroughValue
+            Dim pVal As ComponentDefinitions.PassthroughValue
             Select Case attrType
                 Case "Table"
                     If newCag.IsAttributePresent("Table") Then

@@ -3,7 +3,7 @@
 Imports System
 Imports GalvaVik.Designer.SchemaManagement
 Imports System.IO
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.SchemaManagement.StatusMessage
 Imports GalvaVik.DesignerUI.PageBuilder
 Imports System.Web.UI

@@ -11,8 +11,8 @@ Imports System.Management
 
 
 Imports CustomDataGridView
-Imports GalvaVik.Designer.Cdf
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports GalvaVik.DesignerUI.Editing
 Imports GalvaVik.Xsl
 Imports GalvaVik.Designer.AppType

@@ -3,7 +3,7 @@
 Imports System.IO
 Imports System.Management
 Imports BaseClasses.Utils
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 
 #End Region
 
@@ -251,12 +251,12 @@ Partial Friend Class ProjectUpgrader
     Dim menuCriteria As ArrayList
     menuCriteria = New ArrayList(1)
     ' Only compositors of type Menu are checked for missing layouts.
-    menuCriteria.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "Menu"))
+    menuCriteria.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "Menu"))
 
     Dim menuReplaceByCollection As ArrayList
     menuReplaceByCollection = New ArrayList(2)
-    menuReplaceByCollection.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "FieldValue"))
-    menuReplaceByCollection.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("FieldDisplayStyle", "DropDownList"))
+    menuReplaceByCollection.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "FieldValue"))
+    menuReplaceByCollection.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("FieldDisplayStyle", "DropDownList"))
 
     For Each layoutFile In layoutFiles
       If File.Exists(layoutFile) Then
@@ -381,16 +381,16 @@ Partial Friend Class ProjectUpgrader
 
     Dim allCriteria As ArrayList = New ArrayList
     button = New ArrayList
-    button.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "Button"))
+    button.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "Button"))
 
     lbutton = New ArrayList
-    lbutton.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "LinkButton"))
+    lbutton.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "LinkButton"))
 
     pushbutton = New ArrayList
-    pushbutton.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "PushButton"))
+    pushbutton.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "PushButton"))
 
     imgbutton = New ArrayList
-    imgbutton.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "ImageButton"))
+    imgbutton.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "ImageButton"))
 
     allCriteria.Add(button)
     allCriteria.Add(lbutton)
@@ -472,16 +472,16 @@ Partial Friend Class ProjectUpgrader
 
     Dim allCriteria As ArrayList = New ArrayList
     button = New ArrayList
-    button.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "Button"))
+    button.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "Button"))
 
     lbutton = New ArrayList
-    lbutton.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "LinkButton"))
+    lbutton.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "LinkButton"))
 
     pushbutton = New ArrayList
-    pushbutton.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "PushButton"))
+    pushbutton.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "PushButton"))
 
     imgbutton = New ArrayList
-    imgbutton.Add(New Designer.Cdf.ComponentDefinitionTypes.NameValuePair("Type", "ImageButton"))
+    imgbutton.Add(New Designer.ComponentDefinitions.ComponentDefinitionTypes.NameValuePair("Type", "ImageButton"))
 
     allCriteria.Add(button)
     allCriteria.Add(lbutton)

@@ -3,7 +3,7 @@ Imports System.Xml
 Imports BaseClasses
 Imports BaseClasses.Data
 Imports BaseClasses.Utils
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports GalvaVik.Designer.V
 
 Namespace Designer

@@ -446,9 +446,9 @@ Namespace DesignerUI
 			Try
 				Dim layoutFile As String = LayoutFileUtils.GetLayoutFile(componentName)
 				If Not IsNothing(layoutFile) AndAlso File.Exists(layoutFile) Then
-					Dim menuDF As Cdf.ComponentDefinition = New Cdf.ComponentDefinition(layoutFile)
+					Dim menuDF As ComponentDefinitions.ComponentDefinition = New ComponentDefinitions.ComponentDefinition(layoutFile)
 					If Not IsNothing(menuDF) Then
-						Dim cag As Cdf.ComponentAttributeGroup
+						Dim cag As ComponentDefinitions.ComponentAttributeGroup
 						' "Menu" takes precedence when both compositors exist.
 						If menuDF.IsCompositorExisting("Menu") Then
 							cag = menuDF.GetCompositor("Menu")
@@ -468,9 +468,9 @@ Namespace DesignerUI
 								If File.Exists(styleSheetFile) Then
 									Dim menuItemDF As String = LayoutFileUtils.GetLayoutFile(styleSheetFile)
 									If File.Exists(menuItemDF) Then
-										Dim menuItemCDF As Cdf.ComponentDefinition = New Cdf.ComponentDefinition(menuItemDF)
+										Dim menuItemCDF As ComponentDefinitions.ComponentDefinition = New ComponentDefinitions.ComponentDefinition(menuItemDF)
 
-										Dim cagItem As Cdf.ComponentAttributeGroup = menuItemCDF.GetCompositor(hiliteSettingsNameProperty)
+										Dim cagItem As ComponentDefinitions.ComponentAttributeGroup = menuItemCDF.GetCompositor(hiliteSettingsNameProperty)
 										If Not IsNothing(cagItem) Then
 											Dim displayText As String = cagItem.GetPropertyString("Button-Text", False)
 											Return displayText

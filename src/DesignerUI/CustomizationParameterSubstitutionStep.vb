@@ -4,7 +4,7 @@ Imports BaseClasses.Configuration
 Imports BaseClasses.Data
 Imports BaseClasses.Utils
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.ImlParser
 Imports GalvaVik.Designer.SchemaManagement
 Imports ListItem = System.Web.UI.WebControls.ListItem

@@ -281,7 +281,7 @@ Public Class CustomizationSelectionStep
             Return _controlList
         End If
         If exist Then
-            Dim compositor As GalvaVik.Designer.Cdf.ComponentAttributeGroup = CustomizationWizardDialog.Instance.ComponentDefinition.GetCompositor(CustomizationWizardDialog.Instance.ControlName)
+            Dim compositor As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup = CustomizationWizardDialog.Instance.ComponentDefinition.GetCompositor(CustomizationWizardDialog.Instance.ControlName)
             Dim controlType As String = compositor.GetAttribute("Type")
             ' FieldValue and FieldFilter controls add two entries, the type and its
             ' FieldDisplayStyle. Any other type adds just the Type attribute.

@@ -455,13 +455,13 @@ Public Class CustomizationWizard
 
         If varName <> "" Then
 
-            Dim componentDefinition As Cdf.ComponentDefinition = CustomizationWizardDialog.Instance.ComponentDefinition
+            Dim componentDefinition As ComponentDefinitions.ComponentDefinition = CustomizationWizardDialog.Instance.ComponentDefinition
             Dim compositorName As String = ""
             Dim isGrid As Boolean = False
             ' This compositor lookup mirrors the Case Else branch of SelectInsertCodeMethod. The
             ' two must stay in step, or the chosen file and the chosen class will disagree.
             If componentDefinition.IsCompositorExisting(varName) Then
-                Dim currentCompositor As Cdf.ComponentAttributeGroup = componentDefinition.GetCompositor(varName)
+                Dim currentCompositor As ComponentDefinitions.ComponentAttributeGroup = componentDefinition.GetCompositor(varName)
                 If currentCompositor.IsAttributePresent("InsideControl") Then
                     compositorName = currentCompositor.GetAttribute("InsideControl")
                 End If
@@ -482,7 +482,7 @@ Public Class CustomizationWizard
                     Return GetCodeBehindFilePath(CustomizationWizardDialog.Instance.SafeClassPath, False)
                 End If
 
-                Dim compositor As Cdf.ComponentAttributeGroup = componentDefinition.GetCompositor(compositorName)
+                Dim compositor As ComponentDefinitions.ComponentAttributeGroup = componentDefinition.GetCompositor(compositorName)
                 If compositor.IsAttributePresent("Type") Then
                     Dim type As String = compositor.GetAttribute("Type")
                     If BaseClasses.Utils.StringUtils.InvariantUCase(type).Equals(BaseClasses.Utils.StringUtils.InvariantUCase("Table")) Then
@@ -547,11 +547,11 @@ Public Class CustomizationWizard
                 ' nothing is inserted.
                 If varName <> "" Then
 
-                    Dim componentDefinition As Cdf.ComponentDefinition = CustomizationWizardDialog.Instance.ComponentDefinition
+                    Dim componentDefinition As ComponentDefinitions.ComponentDefinition = CustomizationWizardDialog.Instance.ComponentDefinition
                     Dim compositorName As String = ""
                     Dim isGrid As Boolean = False
                     If componentDefinition.IsCompositorExisting(varName) Then
-                        Dim currentCompositor As Cdf.ComponentAttributeGroup = componentDefinition.GetCompositor(varName)
+                        Dim currentCompositor As ComponentDefinitions.ComponentAttributeGroup = componentDefinition.GetCompositor(varName)
                         If currentCompositor.IsAttributePresent("InsideControl") Then
                             compositorName = currentCompositor.GetAttribute("InsideControl")
                         End If
@@ -573,7 +573,7 @@ Public Class CustomizationWizard
                             cf.ClassParam = "RecordControl"
                             res = InsertCRCCustomization(parsedFile, code, compositorName)
                         Else
-                            Dim compositor As Cdf.ComponentAttributeGroup = componentDefinition.GetCompositor(compositorName)
+                            Dim compositor As ComponentDefinitions.ComponentAttributeGroup = componentDefinition.GetCompositor(compositorName)
                             ' If the compositor has no Type, or a Type other than Table or Record,
                             ' res stays False.
                             If compositor.IsAttributePresent("Type") Then

@@ -1,7 +1,7 @@
 Imports GalvaVik.DesignerUI.DataGrid
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 
 Namespace DesignerUI
 ''' <summary>

@@ -7,7 +7,7 @@ Imports BaseClasses.Configuration
 Imports BaseClasses.Utils
 Imports GalvaVik.Design
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.Skin
 Imports GalvaVik.Designer.CodeGenerator
 Imports GalvaVik.Designer.DataSource
@@ -26,7 +26,7 @@ Imports GalvaVik.DesignerUI.PageBuilder
 Imports GalvaVik.DesignerUI.PageBuilder.Utils
 Imports GalvaVik.DesignerUI.TableProperties
 Imports GalvaVik.DesignerUI.PageProperties
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 
 #End Region ' Imports directives
 

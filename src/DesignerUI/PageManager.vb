@@ -1,7 +1,7 @@
 Imports System.IO
 Imports BaseClasses.Utils
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.DesignerUI.Editing
 
 Namespace DesignerUI

@@ -215,7 +215,7 @@ Namespace DesignerUI
         ''' True only when the path GenerateDirectory/Name.aspx exactly equals one of the two
         ''' configured pages. A missing setting or any exception gives False.
         ''' </summary>
-        Private Shared Function IsConfiguredPage(ByVal definition As GalvaVik.Designer.Cdf.ComponentDefinition) As Boolean
+        Private Shared Function IsConfiguredPage(ByVal definition As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition) As Boolean
             Try
                 Dim pagePath As String = DesignerUtilities.CombinePath(definition.GetSelfAttribute("GenerateDirectory"), definition.GetSelfAttribute("Name") & ".aspx")
                 Dim firstPage As String = DesignerContext.GetConfigValueKey6()

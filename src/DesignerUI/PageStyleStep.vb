@@ -399,7 +399,7 @@ Public Class PageStyleStep
             Dim componentName = "Menu"
             Dim fileName As String = ApplicationFunctions.GetSetLanguagePageCdfPath()
             If System.IO.File.Exists(fileName) Then
-                Dim cdf As Designer.Cdf.ComponentDefinition = New Designer.Cdf.ComponentDefinition(fileName)
+                Dim cdf As Designer.ComponentDefinitions.ComponentDefinition = New Designer.ComponentDefinitions.ComponentDefinition(fileName)
                 If cdf.IsCompositorExisting(componentName) Then
                     cdf.RenameCompositor(componentName, "MenuV")
                     cdf.PrintToFile(fileName)

@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 
 Namespace DesignerUI
 ''' <summary>

@@ -1,4 +1,4 @@
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer
 Imports System.ComponentModel
 Imports TSWizards
@@ -73,7 +73,7 @@ Partial Public Class QueryStep
 
         Dim [alias] As String
         Dim tableName As String
-        Dim qDef As Cdf.ComponentDefinitionTypes.QueryDefinition
+        Dim qDef As ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition
         Dim tableNames As ArrayList
 
 

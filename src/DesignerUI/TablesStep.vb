@@ -1,7 +1,7 @@
 Imports GalvaVik.Designer
 Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.Designer.Definition
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports GalvaVik.Designer.Tbf
 
 Namespace DesignerUI

@@ -10,31 +10,31 @@ Namespace DesignerUI
         Friend Const DefaultIndex As Integer = 0
         Friend Const EmptyDefault As String = ""
         Friend Const PrefixedNameKey As String = "PrefixedName"
-        Friend Definition As GalvaVik.Designer.Cdf.ComponentDefinition
-        Friend AttributeGroup As GalvaVik.Designer.Cdf.ComponentAttributeGroup
+        Friend Definition As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition
+        Friend AttributeGroup As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup
         Friend _tagName As String
         Friend Binder As MarkupTreeNode
-        Friend ReadOnlyAttributeGroup As GalvaVik.Designer.Cdf.ComponentAttributeGroup
+        Friend ReadOnlyAttributeGroup As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup
         Friend BindingSource As GalvaVik.Designer.Schema.TableDefinition2
         Friend ParentBinder As GalvaVik.Designer.Schema.ColumnDefinition
-        Friend Query As GalvaVik.Designer.Cdf.ComponentDefinitionTypes.QueryDefinition
+        Friend Query As GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition
 
         Friend Sub New()
             MyBase.New()
             InitializeComponent()
         End Sub 'New
 
-        Friend ReadOnly Property ComponentDefinition() As GalvaVik.Designer.Cdf.ComponentDefinition
+        Friend ReadOnly Property ComponentDefinition() As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition
             Get
                 Return Definition
             End Get
         End Property
 
-        Friend Property SelfAttrs() As GalvaVik.Designer.Cdf.ComponentAttributeGroup
+        Friend Property SelfAttrs() As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup
             Get
                 Return AttributeGroup
             End Get
-            Set(ByVal Value As GalvaVik.Designer.Cdf.ComponentAttributeGroup)
+            Set(ByVal Value As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup)
                 AttributeGroup = Value
             End Set
         End Property
@@ -51,7 +51,7 @@ Namespace DesignerUI
             End Get
         End Property
 
-        Friend ReadOnly Property UiMessageSelfAttrGrp() As GalvaVik.Designer.Cdf.ComponentAttributeGroup
+        Friend ReadOnly Property UiMessageSelfAttrGrp() As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup
             Get
                 Return ReadOnlyAttributeGroup
             End Get
@@ -75,8 +75,8 @@ Namespace DesignerUI
             End Set
         End Property
 
-        Friend WriteOnly Property QDefn() As GalvaVik.Designer.Cdf.ComponentDefinitionTypes.QueryDefinition
-            Set(ByVal value As GalvaVik.Designer.Cdf.ComponentDefinitionTypes.QueryDefinition)
+        Friend WriteOnly Property QDefn() As GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition
+            Set(ByVal value As GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition)
                 Query = value
             End Set
         End Property

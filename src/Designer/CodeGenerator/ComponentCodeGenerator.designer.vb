@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 Imports System.Xml
 Imports BaseClasses.Utils
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 
 Namespace Designer.CodeGenerator
 
@@ -14,7 +14,7 @@ Namespace Designer.CodeGenerator
         Friend IsCached As Boolean = False
         Friend IsEnabled As Boolean = True
         Friend LastModified As DateTime = DateTime.MinValue
-        Friend CurrentDefinition As GalvaVik.Designer.Cdf.ComponentDefinition
+        Friend CurrentDefinition As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition
         Friend CurrentDefinitionElement As System.Xml.XmlElement
         Friend PrimaryContext As TableProvider = Nothing
         Friend Const FirstSectionName As String = "Section 1"
@@ -271,11 +271,11 @@ Namespace Designer.CodeGenerator
             Return True
         End Function
 
-        Protected Overridable Property ComponentCdf() As GalvaVik.Designer.Cdf.ComponentDefinition
+        Protected Overridable Property ComponentCdf() As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition
             Get
                 Return CurrentDefinition
             End Get
-            Set(ByVal value As GalvaVik.Designer.Cdf.ComponentDefinition)
+            Set(ByVal value As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition)
                 CurrentDefinition = value
             End Set
         End Property

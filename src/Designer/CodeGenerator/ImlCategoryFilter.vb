@@ -1,4 +1,4 @@
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.Globalization
 Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.Designer.SchemaManagement.Common

@@ -5,7 +5,7 @@ Imports System.CodeDom
 Imports System.CodeDom.Compiler
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports System.Management
 Imports BaseClasses.Utils
 

@@ -1,4 +1,4 @@
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports System.Xml
 
 Namespace Designer.CodeGenerator

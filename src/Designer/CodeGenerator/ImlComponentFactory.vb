@@ -32,7 +32,7 @@ Namespace Designer.CodeGenerator
         End Function
 
         Public Shared Function GetImlComponent(ByVal layoutElement As System.Xml.XmlElement, _
-                                                ByVal compDefinition As GalvaVik.Designer.Cdf.ComponentDefinition) _
+                                                ByVal compDefinition As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition) _
                  As ImlComponent
 
             ' A missing element gives Nothing rather than an exception, so callers must check the
@@ -70,7 +70,7 @@ Namespace Designer.CodeGenerator
         ''' the tag name. Without one, the tag alone decides the class.
         ''' </summary>
         Private Shared Function GetImlNonPanelComponent(ByVal layoutElement As System.Xml.XmlElement, _
-                                                        ByVal compDefinition As GalvaVik.Designer.Cdf.ComponentDefinition) _
+                                                        ByVal compDefinition As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition) _
                  As ImlComponent
 
             Dim component As ImlComponent
@@ -113,8 +113,8 @@ Namespace Designer.CodeGenerator
                     If typeVal.Length > 0 Then
                         ' Types are compared as exact, case-sensitive enum names.
                         Select Case typeVal
-                            Case Cdf.Generated.ComponentType.SubCategoryFilter.ToString()
-                            Case Cdf.Generated.ComponentType.CategoryFilter.ToString()
+                            Case ComponentDefinitions.Generated.ComponentType.SubCategoryFilter.ToString()
+                            Case ComponentDefinitions.Generated.ComponentType.CategoryFilter.ToString()
                                 component = New ImlCategoryFilter
                             Case Else
                                 Throw New ArgumentException("Type " & typeVal & " is not supported for FieldFilter")
@@ -126,9 +126,9 @@ Namespace Designer.CodeGenerator
                 Case "FIELDFILTER"
                     If typeVal.Length > 0 Then
                         Select Case typeVal
-                            Case Cdf.Generated.ComponentType.FieldFilter.ToString()
+                            Case ComponentDefinitions.Generated.ComponentType.FieldFilter.ToString()
                                 component = New ImlFieldValueFilter
-                            Case Cdf.Generated.ComponentType.DateFilter.ToString()
+                            Case ComponentDefinitions.Generated.ComponentType.DateFilter.ToString()
                                 component = New ImlDateFieldValueFilter
                             Case Else
                                 Throw New ArgumentException("Type " & typeVal & " is not supported for FieldFilter")
@@ -144,11 +144,11 @@ Namespace Designer.CodeGenerator
                     ' compositor Type. For example, Type "FieldSort" gives an ImlFieldSort.
                     If typeVal.Length > 0 Then
                         Select Case typeVal
-                            Case Cdf.Generated.ComponentType.Label.ToString()
+                            Case ComponentDefinitions.Generated.ComponentType.Label.ToString()
                                 component = New ImlLabelComponent
-                            Case Cdf.Generated.ComponentType.Literal.ToString()
+                            Case ComponentDefinitions.Generated.ComponentType.Literal.ToString()
                                 component = New ImlLiteral
-                            Case Cdf.Generated.ComponentType.FieldSort.ToString()
+                            Case ComponentDefinitions.Generated.ComponentType.FieldSort.ToString()
                                 component = New ImlFieldSort
                             Case Else
                                 Throw New ArgumentException("Type " & typeVal & " is not supported for FieldLabel")
@@ -197,7 +197,7 @@ Namespace Designer.CodeGenerator
 
         ' Returns the component based on its type since it can be a Template, Page, or User control
         Private Shared Function GetImlPanelComponent(ByVal layoutElement As System.Xml.XmlElement, _
-                                                ByVal compDefinition As GalvaVik.Designer.Cdf.ComponentDefinition) _
+                                                ByVal compDefinition As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition) _
                  As ImlBasePanelComponent
 
             Dim panelImlComponent As ImlBasePanelComponent = Nothing
@@ -241,38 +241,38 @@ Namespace Designer.CodeGenerator
         ''' Maps a ComponentType name to a panel class. Only Page and Menu get their own classes;
         ''' the other listed types share ImlBasePanelComponent.
         ''' </summary>
-        Private Shared Function GetImlPanelHelper(ByVal panelType As String, ByVal compDef As GalvaVik.Designer.Cdf.ComponentDefinition) _
+        Private Shared Function GetImlPanelHelper(ByVal panelType As String, ByVal compDef As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition) _
                     As ImlBasePanelComponent
 
             Select Case panelType
-                Case Cdf.Generated.ComponentType.Page.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.Page.ToString()
                     Return New ImlPageComponent
 
-                Case Cdf.Generated.ComponentType.UserControl.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.UserControl.ToString()
                     Return New ImlBasePanelComponent
 
-                Case Cdf.Generated.ComponentType.Menu.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.Menu.ToString()
                     Return New ImlMenuComponent()
 
-                Case Cdf.Generated.ComponentType.Button.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.Button.ToString()
                     Return New ImlBasePanelComponent
 
-                Case Cdf.Generated.ComponentType.Footer.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.Footer.ToString()
                     Return New ImlBasePanelComponent
 
-                Case Cdf.Generated.ComponentType.Pagination.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.Pagination.ToString()
                     Return New ImlBasePanelComponent
 
-                Case Cdf.Generated.ComponentType.Header.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.Header.ToString()
                     Return New ImlBasePanelComponent
 
-                Case Cdf.Generated.ComponentType.RangeFilter.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.RangeFilter.ToString()
                     Return New ImlBasePanelComponent
 
-                Case Cdf.Generated.ComponentType.Search.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.Search.ToString()
                     Return New ImlBasePanelComponent
 
-                Case Cdf.Generated.ComponentType.Table.ToString()
+                Case ComponentDefinitions.Generated.ComponentType.Table.ToString()
                     Return New ImlBasePanelComponent
 
                 Case Else

@@ -1,6 +1,6 @@
 Imports BaseClasses.Utils
-Imports GalvaVik.Designer.Cdf
-Imports GalvaVik.Designer.Cdf.Generated
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ComponentDefinitions.Generated
 
 Namespace Designer.CodeGenerator
     Friend Class ComponentLoader

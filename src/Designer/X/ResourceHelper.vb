@@ -1,5 +1,5 @@
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf.Extensions
+Imports GalvaVik.Designer.ComponentDefinitions.Extensions
 Imports GalvaVik.DesignerUI.Editing
 
 Namespace Designer.X
@@ -108,14 +108,14 @@ Partial Friend Class ResourceHelper
                     ' builder must be a ComponentDefinition with at least one Table compositor.
                     ' Otherwise the cast or compResults(0) throws, and nothing in this method
                     ' catches it.
-                    Dim componentDefinition As GalvaVik.Designer.Cdf.ComponentDefinition = DirectCast(builder, GalvaVik.Designer.Cdf.ComponentDefinition)
+                    Dim componentDefinition As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition = DirectCast(builder, GalvaVik.Designer.ComponentDefinitions.ComponentDefinition)
 
                     'Find the Table Compositor
                     Dim tblName As String = ""
                     Dim listCompositors As New ArrayList()
                     listCompositors.Add("Table")
                     Dim compResults As IList = componentDefinition.SelectCompositors(listCompositors)
-                    Dim compositor As GalvaVik.Designer.Cdf.ComponentAttributeGroup = DirectCast(compResults(0), GalvaVik.Designer.Cdf.ComponentAttributeGroup)
+                    Dim compositor As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup = DirectCast(compResults(0), GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup)
                     tblName = compositor.GetAttribute("Table")
                     Return value.Replace("{TableName}", tblName)
                 End If

@@ -1,4 +1,4 @@
-Imports GalvaVik.Designer.Cdf.Resources
+Imports GalvaVik.Designer.ComponentDefinitions.Resources
 
 Namespace Designer.Y
 Partial Friend Class MarkupLoader

@@ -1,7 +1,7 @@
 Option Explicit On
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports BaseClasses.Utils
 Imports BaseClasses.Utils.StringUtils
 Imports GalvaVik.DesignerUI.Main
@@ -585,7 +585,7 @@ Namespace DesignerUI.CustomConfig
             lbxSubstitutionValues.Items.Clear()
 
 
-            Dim agroup As Cdf.ComponentAttributeGroup
+            Dim agroup As ComponentDefinitions.ComponentAttributeGroup
             For Each agroup In CustomConfigWizardDialog.Instance.ComponentDefinition.GetAttributeGroups().Values
                 If agroup.GetAttribute("Type") = "FieldValue" Then
                     Dim fieldText As String = ""
@@ -707,7 +707,7 @@ Namespace DesignerUI.CustomConfig
             lbxSubstitutionValues.Items.Clear()
 
 
-            Dim agroup As Cdf.ComponentAttributeGroup
+            Dim agroup As ComponentDefinitions.ComponentAttributeGroup
             For Each agroup In CustomConfigWizardDialog.Instance.ComponentDefinition.GetAttributeGroups().Values
                 If agroup.GetAttribute("Type") = "Table" Then
                     Dim fieldText As String = " (" + agroup.GetAttribute("Table") + ")"
@@ -725,7 +725,7 @@ Namespace DesignerUI.CustomConfig
             Dim fieldText As String
             Dim litem As ListItem
 
-            Dim agroup As Cdf.ComponentAttributeGroup
+            Dim agroup As ComponentDefinitions.ComponentAttributeGroup
             For Each agroup In CustomConfigWizardDialog.Instance.ComponentDefinition.GetAttributeGroups().Values
                 If agroup.GetAttribute("Type") = "FieldSort" OrElse agroup.GetAttribute("Type") = "Literal" Then
                     ' Table and field come from passthrough attributes resolved to their values.
@@ -751,7 +751,7 @@ Namespace DesignerUI.CustomConfig
             Dim litem As ListItem
 
             Dim controlName As String
-            Dim agroup As Cdf.ComponentAttributeGroup
+            Dim agroup As ComponentDefinitions.ComponentAttributeGroup
             For Each agroup In CustomConfigWizardDialog.Instance.ComponentDefinition.GetAttributeGroups().Values
                 controlName = agroup.GetAttribute("Type")
                 buttonName = agroup.GetAttribute("Name")
@@ -774,7 +774,7 @@ Namespace DesignerUI.CustomConfig
             lbxSubstitutionValues.Items.Clear()
 
 
-            Dim cleangen As Cdf.ComponentAttributeGroup
+            Dim cleangen As ComponentDefinitions.ComponentAttributeGroup
             Dim controlEle As XmlElement
             If htmlExists Then
 
@@ -947,7 +947,7 @@ Namespace DesignerUI.CustomConfig
             lbxSubstitutionValues.Items.Clear()
 
 
-            Dim cleangen As Cdf.ComponentAttributeGroup
+            Dim cleangen As ComponentDefinitions.ComponentAttributeGroup
             Dim filterEle As XmlElement
             If htmlExists Then
 
@@ -1004,7 +1004,7 @@ Namespace DesignerUI.CustomConfig
             lbxSubstitutionValues.Items.Clear()
 
 
-            Dim agroup As Cdf.ComponentAttributeGroup
+            Dim agroup As ComponentDefinitions.ComponentAttributeGroup
             For Each agroup In CustomConfigWizardDialog.Instance.ComponentDefinition.GetAttributeGroups().Values
                 If agroup.GetAttribute("Type") = "FieldValue" Then
                     If agroup.GetAttribute("FieldDisplayStyle") = "DropDownList" Then
@@ -1435,7 +1435,7 @@ Namespace DesignerUI.CustomConfig
                                         Dim litem As New ListItem(controlName, controlName)
                                         Me.cmbChildControl.Items.Add(litem)
                                     Case CustomControlType.Buttons
-                                        Dim rget As Cdf.ComponentAttributeGroup = CustomConfigWizardDialog.Instance.ComponentDefinition.GetCompositor(controlName)
+                                        Dim rget As ComponentDefinitions.ComponentAttributeGroup = CustomConfigWizardDialog.Instance.ComponentDefinition.GetCompositor(controlName)
                                         If rget.GetAttribute("Type") = "Button" Then
                                             Dim litem As New ListItem(controlName, controlName)
                                             Me.cmbChildControl.Items.Add(litem)

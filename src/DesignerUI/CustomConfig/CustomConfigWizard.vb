@@ -15,7 +15,7 @@ Imports System.Text
 Imports BaseClasses.Utils
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.DesignerUI.Main
 Imports GalvaVik.DesignerUI.PageBuilder
 

@@ -3,7 +3,7 @@ Imports System.DirectoryServices
 Imports System.Runtime.InteropServices
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports GalvaVik.Designer.AccessMDB
 Imports GalvaVik.DesignerUI.Dialogs
 

@@ -2,8 +2,8 @@ Imports System.Runtime.InteropServices
 Imports System.Web.UI.WebControls
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports GalvaVik.Designer.AccessMDB
 Imports GalvaVik.DesignerUI.Dialogs
 

@@ -1,6 +1,6 @@
 Option Explicit On 
 
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 
 
 Namespace DesignerUI.FieldEditor

@@ -20,7 +20,7 @@ Namespace DesignerUI.PageBuilder
 		''' Only the definition is checked here. The Add methods and button logic read RecInfo, so
 		''' recInfo must not be Nothing when they are called.
 		''' </summary>
-		Public Sub New(ByVal definition As Cdf.ComponentDefinition, ByVal recInfo As RecordInfo)
+		Public Sub New(ByVal definition As ComponentDefinitions.ComponentDefinition, ByVal recInfo As RecordInfo)
 			If definition Is Nothing Then
 				Throw New ArgumentNullException("The component definition cannot be nothing.")
 			End If
@@ -118,7 +118,7 @@ Namespace DesignerUI.PageBuilder
 				If aFilter.GetActionType() <> ActionType.Delete AndAlso _
 					Me.PanelBinderObj.CompositorExists(aFilter.Name) Then
 
-					Dim compAttrGrp As Cdf.ComponentAttributeGroup = PanelBinderObj.CdfComponent.GetCompositor(aFilter.Name)
+					Dim compAttrGrp As ComponentDefinitions.ComponentAttributeGroup = PanelBinderObj.CdfComponent.GetCompositor(aFilter.Name)
 					If compAttrGrp.IsAttributePresent("FieldDisplayStyle") Then
 						Dim fieldDisplayStyle As String = compAttrGrp.GetAttribute("FieldDisplayStyle")
 						' Only filters shown as a TextBox are wired to a button.

@@ -13,7 +13,7 @@ Imports mshtml
 Imports genghis
 Imports Compona.Syntax
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Syntax
 Imports System.Drawing.Printing
 

@@ -23,7 +23,7 @@ Imports Microsoft.ApplicationBlocks.Data
 Imports BaseClasses.Utils
 
 Imports GalvaVik.Designer.SchemaManagement
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.DesignerUI.PageBuilder
 Imports GalvaVik.DesignerUI.Main
 Imports GalvaVik.DesignerUI.ExceptionManagement
@@ -662,7 +662,7 @@ Namespace DesignerUI.PageBuilder
                     ' ID.
                     Me._fileBuffer = pageBuffer
                     Me._fileBufferArray = CType(Me._fileBuffer, Char())
-                    Me._componentBinding = New GalvaVik.Designer.Cdf.ComponentDefinition()
+                    Me._componentBinding = New GalvaVik.Designer.ComponentDefinitions.ComponentDefinition()
                     Me._componentBinding.FromStrXml(componentBindingString)
 
                     ParseLayoutHTML()

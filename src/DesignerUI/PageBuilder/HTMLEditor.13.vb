@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.IO
 Imports System.Text
 Imports System.Web
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports BaseClasses.Utils
 Imports GalvaVik.DesignerUI.Main
 Imports GalvaVik.Designer

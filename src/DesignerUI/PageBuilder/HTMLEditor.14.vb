@@ -8,7 +8,7 @@ Imports System.Data.OleDb
 Imports System.Management
 Imports MSHTML
 Imports GalvaVik.DesignerUI.PageBuilder.DesignBehavior
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports CommentExtractor
 Imports GalvaVik.IMLParser
 Imports BaseClasses.Utils

@@ -7,7 +7,7 @@ Imports MsHtmlInterop
 
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports CSharpUtilities
 
 Namespace DesignerUI.PageBuilder

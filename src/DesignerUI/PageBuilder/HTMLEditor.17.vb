@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Collections
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.Globalization
 
 Namespace DesignerUI.PageBuilder

@@ -511,7 +511,7 @@ Partial Public Class HTMLEditor
 
     Private _record As RecordInfo
     Private _html As String = ""
-    Private _cbf As cdf.ComponentDefinition
+    Private _cbf As ComponentDefinitions.ComponentDefinition
     Private _schemaMgr As SchemaManagement.SchemaManager
 
     ' returns the HTML from processing the RecordInfoDlg.
@@ -521,7 +521,7 @@ Partial Public Class HTMLEditor
       End Get
     End Property
 
-    Public Sub New(ByVal record As RecordInfo, ByVal cbf As cdf.ComponentDefinition, ByVal schemaMgr As SchemaManagement.SchemaManager)
+    Public Sub New(ByVal record As RecordInfo, ByVal cbf As ComponentDefinitions.ComponentDefinition, ByVal schemaMgr As SchemaManagement.SchemaManager)
       Me._record = record
       Me._cbf = cbf
       Me._schemaMgr = schemaMgr

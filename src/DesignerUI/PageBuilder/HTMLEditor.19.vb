@@ -10,7 +10,7 @@ Imports System.Text
 Imports System.Windows.Forms
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 
 Namespace DesignerUI.PageBuilder
 

@@ -8,7 +8,7 @@ Imports System.Runtime.InteropServices
 Imports GalvaVik.DataMapper
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.DesignerUI
 Imports GalvaVik.DesignerUI.PageBuilder
 Imports GalvaVik.DesignerUI.MenuBuilder

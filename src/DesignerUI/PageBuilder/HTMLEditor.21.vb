@@ -8,7 +8,7 @@ Imports System.Web
 
 Imports System.Web.UI
 Imports BaseClasses.Utils
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer
 Imports GalvaVik.Licensing
 Imports GalvaVik.DesignerUI.PageBuilder

@@ -7,7 +7,7 @@ Imports System.Drawing
 Imports System.Globalization
 Imports System.Resources
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.Util
 Imports GalvaVik.Parsers
 Imports Compona.GUI.UI
@@ -448,7 +448,7 @@ Namespace DesignerUI.PageBuilder
 
                 ' Nothing is written when no compositor has this name.
                 If Me.Editor.ComponentBinding.IsCompositorExisting(compositorName) Then
-                    Dim comp As Cdf.ComponentAttributeGroup = Me.Editor.ComponentBinding.GetCompositor(compositorName)
+                    Dim comp As ComponentDefinitions.ComponentAttributeGroup = Me.Editor.ComponentBinding.GetCompositor(compositorName)
 
                     ' Nested Data Region
                     If parentControlName <> "" Then

@@ -1,5 +1,5 @@
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.DesignerUI
 
 Imports BaseClasses.Utils
@@ -339,7 +339,7 @@ Namespace DesignerUI.PageBuilder
 
             'Perform undo of the current change if we can undo. Return the
             'html associated with the undo change.
-            Public Function Undo(ByRef layout As String, ByRef selectionList As String, ByRef componentBinding As Cdf.ComponentDefinition, _
+            Public Function Undo(ByRef layout As String, ByRef selectionList As String, ByRef componentBinding As ComponentDefinitions.ComponentDefinition, _
                ByRef scrollLeft As String, ByRef scrollTop As String, ByRef collapsedGroups As String, ByRef sourceCode As String, _
             ByRef controlsCode As String) As Boolean
                 Try
@@ -378,7 +378,7 @@ Namespace DesignerUI.PageBuilder
 
             'Perform Redo of the current change if we can redo. Return the
             'html associated with the Redo change.
-            Public Function Redo(ByRef layout As String, ByRef selectionList As String, ByRef componentBinding As Cdf.ComponentDefinition, _
+            Public Function Redo(ByRef layout As String, ByRef selectionList As String, ByRef componentBinding As ComponentDefinitions.ComponentDefinition, _
                   ByRef scrollLeft As String, ByRef scrollTop As String, ByRef collapsedGroups As String, ByRef sourceCode As String, _
                   ByRef controlsCode As String) As Boolean
                 Try

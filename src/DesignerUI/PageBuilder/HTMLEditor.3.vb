@@ -5,7 +5,7 @@ Imports Microsoft.ApplicationBlocks.ExceptionManagement
 Imports Microsoft.Win32
 
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.DesignerUI.Main
 
 Namespace DesignerUI.PageBuilder

@@ -155,7 +155,7 @@ Partial Public Class HTMLEditor
             Dim currentMainForm As MainForm = MainForm.Instance
             Dim targetFileBuffer As String = ""
             Dim targetSelectedItems As String = ""
-            Dim targetComponentBinding As Designer.Cdf.ComponentDefinition = Nothing
+            Dim targetComponentBinding As Designer.ComponentDefinitions.ComponentDefinition = Nothing
             Dim targetCollapsedGroups As String = ""
             Dim targetSource As String = ""
             Dim targetControlsCode As String = ""
@@ -254,7 +254,7 @@ Partial Public Class HTMLEditor
             Dim currentMainForm As MainForm = MainForm.Instance
             Dim targetFileBuffer As String = ""
             Dim targetSelectedItems As String = ""
-            Dim targetComponentBinding As Designer.Cdf.ComponentDefinition = Nothing
+            Dim targetComponentBinding As Designer.ComponentDefinitions.ComponentDefinition = Nothing
             Dim targetCollapsedGroups As String = ""
             Dim targetSource As String = ""
             Dim targetControlsCode As String = ""
@@ -806,7 +806,7 @@ Partial Public Class HTMLEditor
                 dynamicTextTag = CType(currentItem, HTMLItem)
                 Dim name As String = dynamicTextTag.Attributes.Item("NAME")
                 If name <> "" Then
-                    Dim compositor As Designer.Cdf.ComponentAttributeGroup = PagePropertiesUIUtils.GetCompositor(ComponentBinding, name)
+                    Dim compositor As Designer.ComponentDefinitions.ComponentAttributeGroup = PagePropertiesUIUtils.GetCompositor(ComponentBinding, name)
                     If (Not IsNothing(compositor)) AndAlso compositor.IsPassthroughAttributePresent("Text", True) Then
                         labelText = compositor.Attributes.GetAttribute("Text")
                     End If

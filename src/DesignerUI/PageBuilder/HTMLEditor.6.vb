@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On 
 Imports System.Web.UI
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports BaseClasses.Utils.StringUtils
 Imports System.Text.RegularExpressions
 

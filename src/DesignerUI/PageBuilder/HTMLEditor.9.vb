@@ -166,7 +166,7 @@ Namespace DesignerUI.PageBuilder
 
                                         ' Add fieldName to componentBinding if it already exists, do nothing; if it does not exist, create default attributes for it.
                                         If Not _componentBinding.IsCompositorExisting(fieldNamePrefix) Then
-                                            Dim attrGroupText As New Cdf.ComponentAttributeGroup(Nothing)
+                                            Dim attrGroupText As New ComponentDefinitions.ComponentAttributeGroup(Nothing)
                                             attrGroupText.CreateOrUpdateAttribute("Name", fieldNamePrefix)
                                             attrGroupText.CreateOrUpdateAttribute("Type", "Label")
                                             ' The caption text is stored as the resource key
@@ -308,7 +308,7 @@ Namespace DesignerUI.PageBuilder
 
                                         ' Add fieldName to componentBinding if it already exists, do nothing; if it does not exist, create default attributes for it.
                                         If Not _componentBinding.IsCompositorExisting(fieldNamePrefix) Then
-                                            Dim attrGroupText As New Cdf.ComponentAttributeGroup(Nothing)
+                                            Dim attrGroupText As New ComponentDefinitions.ComponentAttributeGroup(Nothing)
                                             attrGroupText.CreateOrUpdateAttribute("Name", fieldNamePrefix)
                                             attrGroupText.CreateOrUpdateAttribute("Type", "Label")
                                             ' Keep this key in step with the one passed to
@@ -586,7 +586,7 @@ Namespace DesignerUI.PageBuilder
             Dim dictEntry As Object
             Dim cbfID As String
             Dim item As BaseItem
-            Dim attrGroup As Cdf.ComponentAttributeGroup
+            Dim attrGroup As ComponentDefinitions.ComponentAttributeGroup
             Dim fieldValueItem As HTMLItem
 
             For Each dictEntry In _lookupTable
@@ -650,7 +650,7 @@ Namespace DesignerUI.PageBuilder
             Dim cbfID As String = fieldValue("NAME")
             If cbfID = "" Then Return Nothing
 
-            Dim attrGroup As Cdf.ComponentAttributeGroup
+            Dim attrGroup As ComponentDefinitions.ComponentAttributeGroup
             attrGroup = PagePropertiesPageUtils.GetCompositor(Me.ComponentBinding, cbfID)
             If IsNothing(attrGroup) Then Return Nothing
 
@@ -692,7 +692,7 @@ Namespace DesignerUI.PageBuilder
             Dim dictEntry As Object
             Dim cbfID As String
             Dim item As BaseItem
-            Dim attrGroup As Cdf.ComponentAttributeGroup
+            Dim attrGroup As ComponentDefinitions.ComponentAttributeGroup
             Dim fieldLabelItem As HTMLItem
 
             For Each dictEntry In _lookupTable

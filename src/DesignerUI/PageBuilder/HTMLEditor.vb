@@ -4,7 +4,7 @@ Option Explicit On
 Imports GalvaVik.PageBuilder.BaseClasses
 Imports GalvaVik.Designer
 Imports GalvaVik.Designer.CommonUtils
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports MsHtmlInterop
 
 Namespace DesignerUI.PageBuilder

@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.PanelBuilder
 Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.Designer.TableProperties

@@ -1,7 +1,7 @@
 Imports BaseClasses.Utils
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports GalvaVik.Designer.PanelTemplate
 Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.DesignerUI.PageBuilder.FilterInfo
