@@ -1,0 +1,49 @@
+Imports System.IO
+Imports System.Xml
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ImlParser
+
+Public Class ModelTests
+
+    Private Const Page As String = "<html><body>" & vbLf & "<GEN:RECORD NAME=""Orders"">" & vbLf & "  <GEN:FIELDVALUE NAME=""OrderDate""/>" & vbLf & "</GEN:RECORD></body></html>"
+
+    <Fact>
+    Public Sub ImlPageIsReadChangedAndWrittenBack()
+        Dim file As String = Path.GetTempFileName()
+        IO.File.WriteAllText(file, Page)
+        Dim root As IsdRootElement = New Parser().ParseFile(file)
+        Dim serializer As New IsdXmlSerializer
+        Dim doc As XmlElement = serializer.Visit(root)
+        Dim ns As New XmlNamespaceManager(doc.OwnerDocument.NameTable)
+        ns.AddNamespace("GEN", IsdXmlSerializer.NameSpaceUri)
+        Dim field As XmlElement = CType(doc.SelectSingleNode(".//GEN:FIELDVALUE[@GEN:NAME='OrderDate']", ns), XmlElement)
+        field.SetAttribute("NAME", IsdXmlSerializer.NameSpaceUri, "ShipDate")
+        Assert.Equal(Page.Replace("OrderDate", "ShipDate"), serializer.GetImlDocument(doc))
+    End Sub
+
+    <Fact>
+    Public Sub UnclosedImlTagIsRejected()
+        Dim ex As ImlParseException = Assert.Throws(Of ImlParseException)(Function() New TemplateParser().Parse("<GEN:RECORD NAME=""A""><GEN:TABLE NAME=""B""></GEN:RECORD>"))
+        Assert.Contains("does not match", ex.Message)
+    End Sub
+
+    <Fact>
+    Public Sub DefinitionSavesAndLoadsItsCompositors()
+        Dim def As New ComponentDefinition
+        def.CreateOrUpdateSelfAttribute("Type", "Page")
+        def.AddCompositor("Orders", New ComponentAttributeGroup("Orders", "Record"))
+        def.CreateOrUpdateCompositorPassthroughAttribute("Orders", "Text", "Txt:Orders", Generated.PassThroughValueType.ref)
+        def.RenameCompositor("Orders", "OrdersRecord")
+        Dim file As String = Path.GetTempFileName()
+        def.PrintToFile(file)
+
+        Dim loaded As New ComponentDefinition(file)
+        Assert.Equal("Page", loaded.GetSelfAttribute("Type"))
+        Assert.False(loaded.IsCompositorExisting("Orders"))
+        Dim group As ComponentAttributeGroup = loaded.GetCompositor("OrdersRecord")
+        Assert.Equal("OrdersRecord", group.GetAttribute("Name"))
+        Assert.Equal("ref", group.GetProperty("text", True).Type)
+        Assert.Equal("Txt:Orders", group.GetPassthroughAttribute("Text"))
+    End Sub
+
+End Class
