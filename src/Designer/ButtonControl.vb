@@ -23,7 +23,7 @@ Public Class ButtonControl
 
     Private isShownField As Boolean = True
 
-    Private buttonActionTypeField As ButtonActionName
+    Private buttonActionTypeField As ButtonActionCatalog.ButtonActionTypes
 
     Private causesValidationField As Boolean = False
 
@@ -104,11 +104,11 @@ Public Class ButtonControl
     End Property
 
     '''<remarks/>
-    Public Property ButtonActionType() As ButtonActionName
+    Public Property ButtonActionType() As ButtonActionCatalog.ButtonActionTypes
         Get
             Return Me.buttonActionTypeField
         End Get
-        Set(ByVal value As ButtonActionName)
+        Set(ByVal value As ButtonActionCatalog.ButtonActionTypes)
             Me.buttonActionTypeField = value
         End Set
     End Property
@@ -212,7 +212,7 @@ Public Class ButtonControl
             Return
         End If
         Dim value As String
-        Dim actionType As ButtonActionName = source.ButtonActionType
+        Dim actionType As ButtonActionCatalog.ButtonActionTypes = source.ButtonActionType
         If Not IsNothing(actionType) Then
             Me.ButtonActionType = actionType
         End If

@@ -8,41 +8,6 @@ Namespace Designer
     ''' </summary>
     <Global.System.Serializable(), _
      System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "2.0.50727.42")> _
-    Public Enum ButtonActionName
-        ''' <summary>
-        ''' No member has an explicit value, so declaration order sets the numbers. Inserting a
-        ''' member mid-list shifts every later value.
-        ''' </summary>
-        AddButton
-        CancelButton
-        CopyButton
-        DeleteButton
-        DialogEditButton
-        EditButton
-        ExportButton
-        ExportExcelButton
-        NewButton
-        OKButton
-        RefreshButton
-        PDFButton
-        WordButton
-        ResetButton
-        SaveButton
-        SaveAndNewButton
-        ViewButton
-        RowDeleteButton
-        RowEditButton
-        RowNewButton
-        RowViewButton
-        RowCopyButton
-        AddRecordLink
-        ImportButton
-        RowExpandCollapseRowButton
-        RowUpdatePanelsButton
-    End Enum
-
-    <Global.System.Serializable(), _
-     System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "2.0.50727.42")> _
     Public Enum EditedRegionsType
         SearchandFilter
         Button
