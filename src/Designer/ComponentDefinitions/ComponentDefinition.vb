@@ -208,13 +208,20 @@ Namespace Designer.ComponentDefinitions
             m_Groups(newName) = group
         End Sub
 
-        ''' <summary>Compositors whose attributes match every NameValuePair of criteria.</summary>
+        ''' <summary>Compositors that match every criterion: a NameValuePair (attribute and value) or a plain Type name.</summary>
         Public Function SelectCompositors(ByVal criteria As ArrayList) As IList
             Dim result As New ArrayList
             For Each group As ComponentAttributeGroup In m_Groups.Values
                 Dim matches As Boolean = True
-                For Each pair As NameValuePair In criteria
-                    If Not String.Equals(group.GetAttribute(pair.Name), pair.Value, StringComparison.OrdinalIgnoreCase) Then
+                For Each criterion As Object In criteria
+                    Dim name As String = "Type", value As String
+                    If TypeOf criterion Is NameValuePair Then
+                        name = CType(criterion, NameValuePair).Name
+                        value = CType(criterion, NameValuePair).Value
+                    Else
+                        value = CStr(criterion)
+                    End If
+                    If Not String.Equals(group.GetAttribute(name), value, StringComparison.OrdinalIgnoreCase) Then
                         matches = False
                         Exit For
                     End If

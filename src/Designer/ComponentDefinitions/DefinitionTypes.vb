@@ -154,8 +154,9 @@ Namespace Designer.ComponentDefinitions.ComponentDefinitionTypes
     End Class
 
     ''' <summary>
-    ''' The query of a data panel: tableAliases maps each table name to its alias, whereClauses maps
-    ''' the clause number (from 1) to the clause's fields (e.g. Table, Field, Operator, Value).
+    ''' The query of a data panel: tableAliases maps each alias to its table name, whereClauses maps
+    ''' the clause position (from 1) to the clause's fields (TableAlias, Field, Operator,
+    ''' Operand.Type, Operand.Value). Saved in the form of Designer.QueryDefinitionType.
     ''' </summary>
     Public Class QueryDefinition
 
@@ -166,12 +167,14 @@ Namespace Designer.ComponentDefinitions.ComponentDefinitionTypes
             Return m_TableAliases
         End Function
 
-        ''' <summary>All aliases (table name to alias), or those of one table when tableName is given.</summary>
+        ''' <summary>All aliases (alias to table name), or only the aliases of tableName when it is given.</summary>
         Public Property tableAliases(Optional ByVal tableName As String = Nothing) As SortedList
             Get
                 If String.IsNullOrEmpty(tableName) Then Return m_TableAliases
                 Dim result As New SortedList(StringComparer.OrdinalIgnoreCase)
-                If m_TableAliases.Contains(tableName) Then result.Add(tableName, m_TableAliases(tableName))
+                For Each entry As DictionaryEntry In m_TableAliases
+                    If String.Equals(CStr(entry.Value), tableName, StringComparison.OrdinalIgnoreCase) Then result.Add(entry.Key, entry.Value)
+                Next
                 Return result
             End Get
             Set(ByVal value As SortedList)
@@ -179,49 +182,82 @@ Namespace Designer.ComponentDefinitions.ComponentDefinitionTypes
             End Set
         End Property
 
-        Public Function GetWhereClause(ByVal index As Integer) As IDictionary
-            Return CType(whereClauses(index), IDictionary)
+        Public Function GetWhereClause(ByVal position As Integer) As IDictionary
+            Return CType(whereClauses(position), IDictionary)
         End Function
 
-        Public Sub RemoveWhereClause(ByVal index As Integer)
-            whereClauses.Remove(index)
+        Public Sub RemoveWhereClause(ByVal position As Integer)
+            whereClauses.Remove(position)
         End Sub
 
-        Friend Function ToElement(ByVal doc As XmlDocument, ByVal name As String) As XmlElement
-            Dim e As XmlElement = doc.CreateElement(name)
-            For Each entry As DictionaryEntry In m_TableAliases
-                Dim a As XmlElement = doc.CreateElement("TableAlias")
-                a.SetAttribute("Table", CStr(entry.Key))
-                a.SetAttribute("Alias", CStr(entry.Value))
-                e.AppendChild(a)
-            Next
+        Friend Function ToQueryDefinitionType() As Designer.QueryDefinitionType
+            Dim q As New Designer.QueryDefinitionType
+            Dim clauses As New ArrayList
             For Each entry As DictionaryEntry In whereClauses
-                Dim w As XmlElement = doc.CreateElement("WhereClause")
-                w.SetAttribute("Index", CStr(entry.Key))
-                For Each field As DictionaryEntry In CType(entry.Value, IDictionary)
-                    w.SetAttribute(CStr(field.Key), CStr(field.Value))
-                Next
-                e.AppendChild(w)
+                Dim fields As IDictionary = CType(entry.Value, IDictionary)
+                Dim w As New Designer.WhereClauseType
+                w.Position = CInt(entry.Key)
+                w.TableAlias = CStr(fields("TableAlias"))
+                w.Field = CStr(fields("Field"))
+                w.Operator = CStr(fields("Operator"))
+                If fields.Contains("Operand.Type") OrElse fields.Contains("Operand.Value") Then
+                    w.Operand = New Designer.OperandType
+                    w.Operand.Type = CStr(fields("Operand.Type"))
+                    w.Operand.Value = CStr(fields("Operand.Value"))
+                End If
+                clauses.Add(w)
             Next
-            Return e
+            If clauses.Count > 0 Then q.WhereClause = CType(clauses.ToArray(GetType(Designer.WhereClauseType)), Designer.WhereClauseType())
+            Dim aliases As New ArrayList
+            For Each entry As DictionaryEntry In m_TableAliases
+                Dim a As New Designer.AliasType
+                a.AliasName = CStr(entry.Key)
+                a.TableName = CStr(entry.Value)
+                aliases.Add(a)
+            Next
+            If aliases.Count > 0 Then q.TableAliases = CType(aliases.ToArray(GetType(Designer.AliasType)), Designer.AliasType())
+            Return q
+        End Function
+
+        Friend Shared Function FromQueryDefinitionType(ByVal q As Designer.QueryDefinitionType) As QueryDefinition
+            Dim result As New QueryDefinition
+            If q.WhereClause IsNot Nothing Then
+                For Each w As Designer.WhereClauseType In q.WhereClause
+                    Dim fields As New SortedList
+                    fields("TableAlias") = w.TableAlias
+                    fields("Field") = w.Field
+                    fields("Operator") = w.Operator
+                    If w.Operand IsNot Nothing Then
+                        fields("Operand.Type") = w.Operand.Type
+                        fields("Operand.Value") = w.Operand.Value
+                    End If
+                    result.whereClauses(w.Position) = fields
+                Next
+            End If
+            If q.TableAliases IsNot Nothing Then
+                For Each a As Designer.AliasType In q.TableAliases
+                    result.m_TableAliases(a.AliasName) = a.TableName
+                Next
+            End If
+            Return result
+        End Function
+
+        Friend Function ToElement(ByVal doc As XmlDocument, ByVal name As String) As XmlElement
+            Dim holder As XmlDocument = New XmlDocument
+            Dim serializer As New Serialization.XmlSerializer(GetType(Designer.QueryDefinitionType), New Serialization.XmlRootAttribute(name))
+            Dim names As New Serialization.XmlSerializerNamespaces
+            names.Add("", "")
+            Using w As XmlWriter = holder.CreateNavigator().AppendChild()
+                serializer.Serialize(w, ToQueryDefinitionType(), names)
+            End Using
+            Return CType(doc.ImportNode(holder.DocumentElement, True), XmlElement)
         End Function
 
         Friend Shared Function FromElement(ByVal e As XmlElement) As QueryDefinition
-            Dim q As New QueryDefinition
-            For Each child As XmlNode In e.ChildNodes
-                Dim c As XmlElement = TryCast(child, XmlElement)
-                If c Is Nothing Then Continue For
-                If c.Name = "TableAlias" Then
-                    q.m_TableAliases(c.GetAttribute("Table")) = c.GetAttribute("Alias")
-                ElseIf c.Name = "WhereClause" Then
-                    Dim fields As New SortedList
-                    For Each attr As XmlAttribute In c.Attributes
-                        If attr.Name <> "Index" Then fields(attr.Name) = attr.Value
-                    Next
-                    q.whereClauses(CInt(c.GetAttribute("Index"))) = fields
-                End If
-            Next
-            Return q
+            Dim serializer As New Serialization.XmlSerializer(GetType(Designer.QueryDefinitionType), New Serialization.XmlRootAttribute(e.LocalName) With {.Namespace = e.NamespaceURI})
+            Using reader As New XmlNodeReader(e)
+                Return FromQueryDefinitionType(CType(serializer.Deserialize(reader), Designer.QueryDefinitionType))
+            End Using
         End Function
 
     End Class
