@@ -262,16 +262,14 @@ Namespace Designer.ComponentDefinitions
             Return m_QueryDefinition IsNot Nothing
         End Function
 
-        ''' <summary>Points every table alias of the query that names oldName at newName.</summary>
+        ''' <summary>Where clauses whose operand is the control oldName (the query's driver) now name newName.</summary>
         Public Sub RenameDriverInQuery(ByVal oldName As String, ByVal newName As String)
-            If m_QueryDefinition Is Nothing Then Return
-            Dim aliases As SortedList = m_QueryDefinition.GetAllTableAliases()
-            For Each key As Object In New ArrayList(aliases.Keys)
-                If String.Equals(CStr(key), oldName, StringComparison.OrdinalIgnoreCase) Then
-                    Dim aliasName As Object = aliases(key)
-                    aliases.Remove(key)
-                    aliases(newName) = aliasName
-                End If
+            Dim queries As New ArrayList(m_Querys)
+            If m_QueryDefinition IsNot Nothing Then queries.Add(m_QueryDefinition)
+            For Each query As QueryDefinition In queries
+                For Each clause As IDictionary In query.whereClauses.Values
+                    If String.Equals(CStr(clause("Operand.Value")), oldName, StringComparison.OrdinalIgnoreCase) Then clause("Operand.Value") = newName
+                Next
             Next
         End Sub
 
