@@ -12,5 +12,15 @@ Namespace Designer.Schema
 
         Function IsEmpty() As Boolean
 
+        Sub Initialize()
+
+        Function IsInitialized() As Boolean
+
+        Sub Uninitialize()
+
+        Function ConnectionOK(ByRef message As String) As Boolean
+
+        Function GetServerProductName() As String
+
     End Interface
 End Namespace
