@@ -21,7 +21,7 @@ Partial Friend NotInheritable Class DesignerCache
 	Friend Shared _componentCacheEnabled As Boolean
 	Friend Shared _applicationList As ArrayList
 	Friend Shared _appSettings As AppInfoSettings
-	Friend Shared _stateStore As DesignerWidgets.ApplicationDataCache
+	Friend Shared _stateStore As Schema.ApplicationDataCache
 	Friend Shared _componentDefinition As ComponentDefinitions.ComponentDefinition
 	Friend Shared ReadOnly _syncLock As Object = New Object()
 	Friend Shared _cacheTable As New Hashtable
@@ -194,11 +194,11 @@ Partial Friend NotInheritable Class DesignerCache
 	End Function
 
 	Friend Shared Function ReadCachedFile(ByVal filepath As String) As String
-		Return CacheUtilsCommon.GetFile(filepath)
+		Return CacheUtils.GetFile(filepath)
 	End Function
 
 	Friend Shared Sub RemoveCachedFile(ByVal filepath As String)
-		CacheUtilsCommon.RemoveFile(filepath)
+		CacheUtils.RemoveFile(filepath)
 	End Sub
 
 	'
@@ -383,10 +383,10 @@ Partial Friend NotInheritable Class DesignerCache
 		End Get
 	End Property
 
-	Friend Shared ReadOnly Property DataCache() As DesignerWidgets.ApplicationDataCache
+	Friend Shared ReadOnly Property DataCache() As Schema.ApplicationDataCache
 		Get
 			If IsNothing(_stateStore) Then
-				_stateStore = New DesignerWidgets.ApplicationDataCache()
+				_stateStore = New Schema.ApplicationDataCache()
 			End If
 			Return _stateStore
 		End Get

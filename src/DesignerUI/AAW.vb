@@ -320,7 +320,7 @@ Partial Friend Class PageDesignerPanel
 
 
     Friend Class PanelInfo
-        Friend Sub New(ByVal isRelated As Boolean, ByVal info As ColumnInfo, ByVal typeName As String)
+        Friend Sub New(ByVal isRelated As Boolean, ByVal info As Designer.ColumnInfo, ByVal typeName As String)
             Me.RelatedFlag = False
             Me.DefinitionValue = Nothing
             Me.RelatedFlag = isRelated
@@ -329,7 +329,7 @@ Partial Friend Class PageDesignerPanel
         End Sub
 
         Friend RelatedFlag As Boolean
-        Friend DefinitionValue As ColumnInfo
+        Friend DefinitionValue As Designer.ColumnInfo
 
         Friend ReadOnly Property PanelQuery() As Boolean
             Get
@@ -337,7 +337,7 @@ Partial Friend Class PageDesignerPanel
             End Get
         End Property
 
-        Friend ReadOnly Property Definition() As ColumnInfo
+        Friend ReadOnly Property Definition() As Designer.ColumnInfo
             Get
                 Return Me.DefinitionValue
             End Get

@@ -298,7 +298,7 @@ Namespace DesignerUI
                 ' now look for any existing connection for databaseName regardless
                 ' whether it is synchronized or not
                 Dim exConnection As BaseClasses.Configuration.DatabaseConnection
-                Dim allExistingConnections As DatabaseConnectionList = New DatabaseConnectionList
+                Dim allExistingConnections As DatabaseConnectionManager = New DatabaseConnectionManager
                 If allExistingConnections.GetArrayList.Count > 0 Then
                     For Each exConnection In allExistingConnections.GetArrayList
                         If StringUtils.InvariantUCase(exConnection.DatabaseServer).Equals(StringUtils.InvariantUCase(serverName)) AndAlso StringUtils.InvariantUCase(exConnection.DatabaseName).Equals(StringUtils.InvariantUCase(databaseName)) Then

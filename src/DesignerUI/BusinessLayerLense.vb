@@ -125,8 +125,8 @@ Namespace DesignerUI
         SchemaMgr = Designer.SchemaManagement.Common.SchemaMgr
 
         '' Get the database connection (BaseClass and GalvaVik.Designer.DatabaseConnection)
-        Dim dbList As New GalvaVik.Designer.DatabaseConnectionList(ApplicationFunctions.GetApplicationDirectory(), _
-                                         GalvaVik.Designer.DatabaseConnectionList.RetrievalType.ByDirectory)
+        Dim dbList As New GalvaVik.Designer.DatabaseConnectionManager(ApplicationFunctions.GetApplicationDirectory(), _
+                                         GalvaVik.Designer.DatabaseConnectionManager.RetrievalType.ByDirectory)
         Dim connectionArrayList As ArrayList = dbList.GetArrayList()
         Dim connectionEnumerator As IEnumerator = connectionArrayList.GetEnumerator()
 

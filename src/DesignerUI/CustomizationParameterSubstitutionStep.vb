@@ -781,7 +781,7 @@ Namespace DesignerUI
         Private Sub ShowAvailableLinkedTables()
             SetVisibilityForSubstitutionValues(SubstitutionValuePanelTypes.SubstitutionValuesListBox)
             Me.lbxSubstitutionValues.Items.Clear()
-            For Each tableDef As XmlTableDefinition In GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinitions()
+            For Each tableDef As Designer.SchemaManagement.XmlTableDefinition In GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinitions()
                 Dim tableName As String = ""
                 ' Upper-cases only the first character, for example "orders" becomes "Orders". An
                 ' empty table name yields "".
@@ -1154,8 +1154,8 @@ Namespace DesignerUI
             If Not pnlTableFieldSelector.Visible Then
                 If cmbDatabase.Items.Count < 1 Then
                     Dim currentSchemaManager As SchemaManager = GalvaVik.Designer.SchemaManagement.Common.SchemaMgr
-                    Dim connL As New DatabaseConnectionList( _
-                        ApplicationFunctions.GetApplicationDirectory(), DatabaseConnectionList.RetrievalType.ByDirectory)
+                    Dim connL As New DatabaseConnectionManager( _
+                        ApplicationFunctions.GetApplicationDirectory(), DatabaseConnectionManager.RetrievalType.ByDirectory)
                     Dim connList As ArrayList = connL.GetArrayList()
                     _connectionsList = connList
 
@@ -1290,8 +1290,8 @@ Namespace DesignerUI
                 ' if the table is not there yet, that gives problem
                 ' because we need to check if the table is linked or not, for that we need the dbname
                 Dim dbname As String = CStr(Me.cmbDatabase.SelectedItem.Value)
-                Dim unlinkedTableSchema As XmlTableDefinition = SchemaManager.GetTableSchema(selectedTable, dbname, GetDatabaseConnectionObject(dbname))
-                Dim linkedTableSchema As XmlTableDefinition = GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinition(unlinkedTableSchema.TableName)
+                Dim unlinkedTableSchema As Designer.SchemaManagement.XmlTableDefinition = SchemaManager.GetTableSchema(selectedTable, dbname, GetDatabaseConnectionObject(dbname))
+                Dim linkedTableSchema As Designer.SchemaManagement.XmlTableDefinition = GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinition(unlinkedTableSchema.TableName)
                 Dim bColumn As BaseColumn
                 Dim tableDef As TableDefinition
                 ' Linked tables list columns by name, with the column identifier as the value.

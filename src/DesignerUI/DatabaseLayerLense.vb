@@ -73,7 +73,7 @@ Public Class DatabaseLayerLense
             Dim connectionName As String = ""
             Dim tableType As String = ""
             Dim queryTableName As String = ""
-            Dim dbconnList As New DatabaseConnectionList(ApplicationFunctions.GetApplicationDirectory, DatabaseConnectionList.RetrievalType.ByDirectory)
+            Dim dbconnList As New DatabaseConnectionManager(ApplicationFunctions.GetApplicationDirectory, DatabaseConnectionManager.RetrievalType.ByDirectory)
             Dim dbList As ArrayList = dbconnList.GetArrayList
             For Each dbconn As DatabaseConnection In dbList
                 Dim connectionNode As TelescopeTreeNode = Nothing

@@ -62,7 +62,7 @@ Partial Friend Class DatabaseSelectionPage
         db = CType(Me.Wizard, AppWizard)
 
         Dim dbTableStruct As BaseClasses.Configuration.DatabaseConnection
-        For Each selectedDatabase As ColumnInfo In GetDatabaseEntries()
+        For Each selectedDatabase As Designer.ColumnInfo In GetDatabaseEntries()
             dbTableStruct = Nothing
             ' The wizard's indexer must return a connection. If it returns Nothing, the next line
             ' throws NullReferenceException.
@@ -77,7 +77,7 @@ Partial Friend Class DatabaseSelectionPage
 
     End Function  'BuildTableEntries
 
-    Friend Function GetDatabaseEntries() As ColumnInfo()
+    Friend Function GetDatabaseEntries() As Designer.ColumnInfo()
         Return GetSelectedDatasources(True)
     End Function
 

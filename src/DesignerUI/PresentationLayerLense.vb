@@ -27,7 +27,7 @@ Namespace DesignerUI
         Private Function GetDatabasesInApp() As ArrayList
 
             '' get the database connection infos
-            Dim connectionMngr As New Designer.DatabaseConnectionList(ApplicationFunctions.GetApplicationDirectory(), Designer.DatabaseConnectionList.RetrievalType.ByDirectory)
+            Dim connectionMngr As New Designer.DatabaseConnectionManager(ApplicationFunctions.GetApplicationDirectory(), Designer.DatabaseConnectionManager.RetrievalType.ByDirectory)
 
             Return connectionMngr.GetArrayList()
 
@@ -89,7 +89,7 @@ Namespace DesignerUI
         Private Function DatabaseCountInApp() As Integer
 
             '' get the database connection infos
-            Dim connectionMngr As New Designer.DatabaseConnectionList(ApplicationFunctions.GetApplicationDirectory(), Designer.DatabaseConnectionList.RetrievalType.ByDirectory)
+            Dim connectionMngr As New Designer.DatabaseConnectionManager(ApplicationFunctions.GetApplicationDirectory(), Designer.DatabaseConnectionManager.RetrievalType.ByDirectory)
 
             Dim list As ArrayList = connectionMngr.GetArrayList()
 

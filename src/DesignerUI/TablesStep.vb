@@ -42,7 +42,7 @@ Namespace DesignerUI
         Default Public ReadOnly Property GetConnection(ByVal serverName As String, ByVal databaseName As String) As BaseClasses.Configuration.DatabaseConnection
             Get
                 Dim conn As BaseClasses.Configuration.DatabaseConnection
-                Dim savedConnections As New GalvaVik.Designer.DatabaseConnectionList
+                Dim savedConnections As New GalvaVik.Designer.DatabaseConnectionManager
                 Dim dialogConnections As ArrayList
 
                 ' Saved connections are matched on both server and database, ignoring case, and

@@ -210,7 +210,7 @@ Public Class MasterDetailStep
         Next i
     End Sub
 
-    Private Sub AddRowToList(ByVal fkDef As ForeignKey, ByVal pos As Integer)
+    Private Sub AddRowToList(ByVal fkDef As Designer.SchemaManagement.ForeignKey, ByVal pos As Integer)
         Dim btnDownButton As New Button()
         Dim btnUpButton As New Button()
         Dim includeCheckbox As New CheckBox()
@@ -434,7 +434,7 @@ Public Class MasterDetailStep
         Private _tableName As String
         Private _masterDetailStep As MasterDetailStep
         Private _childTableRowIndex As Integer
-        Private _foreignKey As ForeignKey
+        Private _foreignKey As Designer.SchemaManagement.ForeignKey
         Private WithEvents _includeCheckbox As CheckBox
         Public Property IncludeChecked() As Boolean
             Get
@@ -444,7 +444,7 @@ Public Class MasterDetailStep
                 _includeCheckbox.Checked = value
             End Set
         End Property
-        Public ReadOnly Property ForeignKey() As ForeignKey
+        Public ReadOnly Property ForeignKey() As Designer.SchemaManagement.ForeignKey
             Get
                 Return _foreignKey
             End Get
@@ -485,7 +485,7 @@ Public Class MasterDetailStep
 		Private Const LABEL_X = 129
 		Private Const LABEL_Y = 10
 
-		Public Sub New(ByVal childTableName As String, ByVal fk As ForeignKey, ByVal i As Integer, ByRef mdStep As MasterDetailStep)
+		Public Sub New(ByVal childTableName As String, ByVal fk As Designer.SchemaManagement.ForeignKey, ByVal i As Integer, ByRef mdStep As MasterDetailStep)
 			Me.TableName = childTableName
 			Me.ChildTableRowIndex = i
             _foreignKey = fk
@@ -538,7 +538,7 @@ Public Class MasterDetailStep
 		''' <summary>
 		''' Joins column names with ", ", e.g. A and B give "A, B".
 		''' </summary>
-		Private Function FormatColumnNames(ByVal fk As ForeignKey) As String
+		Private Function FormatColumnNames(ByVal fk As Designer.SchemaManagement.ForeignKey) As String
 			Dim cfkc As ForeignKeyColumn
 			Dim s As String = ""
 			For Each cfkc In fk.Columns

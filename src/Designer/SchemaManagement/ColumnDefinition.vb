@@ -5,7 +5,7 @@ Namespace Designer.Schema
     ''' <summary>
     ''' One column of a table definition: a view on its Column element in the definition's XML.
     ''' </summary>
-    Friend Class ColumnDefinition
+    Public Class ColumnDefinition
 
         Private ReadOnly _element As XmlElement
         Private ReadOnly _table As SchemaManagement.XmlTableDefinition
@@ -139,9 +139,9 @@ Namespace Designer.Schema
     End Class
 
     ''' <summary>A column of a table as the database reports it.</summary>
-    Friend Class ColumnInfo
+    Public Class ColumnInfo
 
-        Friend Enum ForeignKeyType
+        Public Enum ForeignKeyType
             Explicit
             Implicit
         End Enum
@@ -165,7 +165,7 @@ End Namespace
 Namespace Designer.SchemaManagement
 
     ''' <summary>A column of an XmlTableDefinition.</summary>
-    Friend Class ColumnDefinition
+    Public Class ColumnDefinition
         Inherits Schema.ColumnDefinition
 
         Friend Sub New(ByVal element As XmlElement, ByVal table As XmlTableDefinition)
@@ -178,9 +178,9 @@ Namespace Designer.SchemaManagement
     ''' A foreign key of a table definition: the child table's columns that point at the parent
     ''' table. Explicit keys come from the database; implicit ones are made in the designer.
     ''' </summary>
-    Friend Class ForeignKey
+    Public Class ForeignKey
 
-        Friend Enum ForeignKeyType
+        Public Enum ForeignKeyType
             Explicit
             Implicit
         End Enum
@@ -261,7 +261,7 @@ Namespace Designer.SchemaManagement
     End Class
 
     ''' <summary>One column of a foreign key and the parent column it points at.</summary>
-    Friend Class ForeignKeyColumn
+    Public Class ForeignKeyColumn
 
         Private ReadOnly _name As String
         Private ReadOnly _parentColumn As String

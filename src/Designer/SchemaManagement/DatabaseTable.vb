@@ -3,7 +3,7 @@ Imports GalvaVik.Designer.SchemaManagement
 Namespace Designer
 
     ''' <summary>A table of a database picked in a wizard, under the alias it has there.</summary>
-    Friend Class DatabaseTable
+    Public Class DatabaseTable
 
         Private ReadOnly _databaseServer As String
         Private ReadOnly _databaseName As String
@@ -55,7 +55,7 @@ Namespace Designer
     ''' A column picked for a query, with the alias of the table it is taken from (AliasName;
     ''' empty when the table is used under its own name).
     ''' </summary>
-    Friend Class AliasColumnDefinition
+    Public Class AliasColumnDefinition
 
         Private ReadOnly _column As Schema.ColumnDefinition
         Private _aliasName As String = ""
@@ -138,12 +138,28 @@ Namespace Designer
     End Class
 
     ''' <summary>
-    ''' A table shown in the table selection tree: the name it is shown under (an alias or its
-    ''' own name) and its real name.
+    ''' A table in the table selection tree: rawTableName is the name it is shown under (its
+    ''' alias), rawCanonicalTableName its real name; the two differ only for an alias.
     ''' </summary>
-    Friend Class TableInfo
-        Friend rawTableName As String
-        Friend rawCanonicalTableName As String
+    Public Class TableInfo
+        Inherits DatabaseTable
+
+        Friend Sub New(ByVal databaseServer As String, ByVal databaseName As String, ByVal tableAlias As String, ByVal tableName As String, ByVal type As Definition.TABLETYPES)
+            MyBase.New(databaseServer, databaseName, tableAlias, tableName, type)
+        End Sub
+
+        Friend ReadOnly Property rawTableName() As String
+            Get
+                Return TableAlias
+            End Get
+        End Property
+
+        Friend ReadOnly Property rawCanonicalTableName() As String
+            Get
+                Return TableName
+            End Get
+        End Property
+
     End Class
 
 End Namespace

@@ -9,9 +9,9 @@ Namespace Designer
     ''' children), and the table's own settings as further children of the root.
     ''' Same vocabulary as TableDefinition2.
     ''' </summary>
-    Friend Class Definition
+    Public Class Definition
 
-        Friend Enum TABLETYPES
+        Public Enum TABLETYPES
             GENERIC
             VIEW
             USER
@@ -22,7 +22,7 @@ Namespace Designer
             USERVIEW
         End Enum
 
-        Friend Enum columnTags
+        Public Enum columnTags
             INTERNAL_NAME
             DISPLAY_NAME
             DEFAULT_UI_NAME

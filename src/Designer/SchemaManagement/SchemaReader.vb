@@ -8,9 +8,9 @@ Namespace Designer.SchemaManagement
     ''' connection, and turns one table into the application's table definition XML.
     ''' Values go into the queries as parameters.
     ''' </summary>
-    Friend Class SchemaReader
+    Public Class SchemaReader
 
-        Friend Enum DatabaseKind
+        Public Enum DatabaseKind
             SqlServer
             MySql
             Oracle

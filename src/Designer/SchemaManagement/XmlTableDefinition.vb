@@ -7,7 +7,7 @@ Namespace Designer.SchemaManagement
     ''' A table definition as the application keeps it: its XML (see Designer.Definition), read
     ''' from an XML string or a file, with the columns, keys and settings the wizards use.
     ''' </summary>
-    Partial Friend Class XmlTableDefinition
+    Partial Public Class XmlTableDefinition
 
         Private Const EmptyDefinition As String = "<XMLDefinition Generator=""GalvaVik Designer"" Version=""1.3.9"" DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition /></XMLDefinition>"
         Private Const QueryDefinitionTag As String = "QueryDefinition"
