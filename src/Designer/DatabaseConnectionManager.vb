@@ -96,6 +96,25 @@ Namespace Designer
       Return result
     End Function
 
+    ''' <summary>
+    ''' Every connection of the application: the appSettings entries of its configuration whose
+    ''' key starts with DatabaseKeyPrefix, in the order they stand there.
+    ''' </summary>
+    Friend Function GetConnections() As ArrayList
+      Dim result As New ArrayList
+      For Each entry As System.Xml.XmlElement In Settings.ConfigDocument.SelectNodes("/*[local-name()='configuration']/*[local-name()='appSettings']/*[local-name()='add']")
+        Dim key As String = entry.GetAttribute("key")
+        If key.StartsWith(DatabaseKeyPrefix, StringComparison.OrdinalIgnoreCase) Then
+          result.Add(DatabaseConnection.Parse(key, entry.GetAttribute("value"), SharedUtils.GetApplicationDirectory()))
+        End If
+      Next
+      Return result
+    End Function
+
+    Friend Function GetArrayList() As ArrayList
+      Return GetConnections()
+    End Function
+
     Friend Function UpdateConnection(ByVal connection As DatabaseConnection) As Boolean
       If connection Is Nothing Then
         Return False

@@ -417,18 +417,18 @@ Public Class DatabaseTableSelection
 
     ''' <summary>
     ''' This is the Default property, so Me(server, database) resolves here. In EditAppliction mode,
-    ''' a DataMgr connection matching both names (ignoring case) is preferred and keeps its own
-    ''' connection name. Otherwise a connection is built from the first entry in Connections with
+    ''' an application connection (DatabaseConnectionManager) matching both names (ignoring case)
+    ''' is preferred and keeps its own connection name. Otherwise a connection is built from the first entry in Connections with
     ''' that server name, named "&lt;New Connection&gt;". Returns Nothing if no server matches.
     ''' </summary>
     Default Public ReadOnly Property DefaultConnection(ByVal serverDisplayName As String, ByVal databaseName As String) As BaseClasses.Configuration.DatabaseConnection
         Get
             If Me.IsEditMode = WizardPages.EditMode.EditAppliction Then
-                Dim dataMgr As New Designer.DataMgr
-                ' SelectDatabases is called again for the loop below.
-                If dataMgr.SelectDatabases().Count > 0 Then
+                Dim dataMgr As New Designer.DatabaseConnectionManager
+                ' GetConnections is called again for the loop below.
+                If dataMgr.GetConnections().Count > 0 Then
                     'App wizzard in Edit mode
-                    For Each Connection As BaseClasses.Configuration.DatabaseConnection In dataMgr.SelectDatabases()
+                    For Each Connection As BaseClasses.Configuration.DatabaseConnection In dataMgr.GetConnections()
                         If StringUtils.InvariantUCase(Connection.DatabaseServerDisplayName).Equals(StringUtils.InvariantUCase(serverDisplayName)) AndAlso StringUtils.InvariantUCase(Connection.DatabaseName).Equals(StringUtils.InvariantUCase(databaseName)) Then
                             Dim conn As New BaseClasses.Configuration.DatabaseConnection(Connection)
                             conn.DatabaseName = databaseName
