@@ -37,4 +37,203 @@ Partial Class EmailServerSetupForm
     Friend WithEvents CancelButtonField As System.Windows.Forms.Button
     Friend WithEvents HelpButtonField As System.Windows.Forms.Button
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.OkButtonField = New System.Windows.Forms.Button()
+        Me.HostLabelField = New System.Windows.Forms.Label()
+        Me.HostTextBoxField = New System.Windows.Forms.TextBox()
+        Me.PortNumberLabelField = New System.Windows.Forms.Label()
+        Me.PortNumberTextBoxField = New System.Windows.Forms.TextBox()
+        Me.SslCheckBoxField = New System.Windows.Forms.CheckBox()
+        Me.UserNameLabelField = New System.Windows.Forms.Label()
+        Me.UserNameTextBoxField = New System.Windows.Forms.TextBox()
+        Me.PasswordLabelField = New System.Windows.Forms.Label()
+        Me.PasswordTextBoxField = New System.Windows.Forms.TextBox()
+        Me.TestButtonField = New System.Windows.Forms.Button()
+        Me.EmailAddressLabelField = New System.Windows.Forms.Label()
+        Me.EmailAddressTextBoxField = New System.Windows.Forms.TextBox()
+        Me.FolderBrowserField = New System.Windows.Forms.FolderBrowserDialog()
+        Me.DefaultCredentialsRadioField = New System.Windows.Forms.RadioButton()
+        Me.BasicAuthenticationRadioField = New System.Windows.Forms.RadioButton()
+        Me.ServerGroupField = New System.Windows.Forms.GroupBox()
+        Me.LoginGroupField = New System.Windows.Forms.GroupBox()
+        Me.CancelButtonField = New System.Windows.Forms.Button()
+        Me.HelpButtonField = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'OkButtonField
+        '
+        Me.OkButtonField.Name = "OkButtonField"
+        Me.OkButtonField.Location = New System.Drawing.Point(8, 8)
+        Me.OkButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.OkButtonField.TabIndex = 0
+        Me.OkButtonField.Text = "Ok"
+        Me.Controls.Add(Me.OkButtonField)
+        '
+        'HostLabelField
+        '
+        Me.HostLabelField.Name = "HostLabelField"
+        Me.HostLabelField.Location = New System.Drawing.Point(8, 38)
+        Me.HostLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.HostLabelField.TabIndex = 1
+        Me.HostLabelField.Text = "Host"
+        Me.Controls.Add(Me.HostLabelField)
+        '
+        'HostTextBoxField
+        '
+        Me.HostTextBoxField.Name = "HostTextBoxField"
+        Me.HostTextBoxField.Location = New System.Drawing.Point(8, 64)
+        Me.HostTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.HostTextBoxField.TabIndex = 2
+        Me.Controls.Add(Me.HostTextBoxField)
+        '
+        'PortNumberLabelField
+        '
+        Me.PortNumberLabelField.Name = "PortNumberLabelField"
+        Me.PortNumberLabelField.Location = New System.Drawing.Point(8, 90)
+        Me.PortNumberLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.PortNumberLabelField.TabIndex = 3
+        Me.PortNumberLabelField.Text = "Port Number"
+        Me.Controls.Add(Me.PortNumberLabelField)
+        '
+        'PortNumberTextBoxField
+        '
+        Me.PortNumberTextBoxField.Name = "PortNumberTextBoxField"
+        Me.PortNumberTextBoxField.Location = New System.Drawing.Point(8, 116)
+        Me.PortNumberTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.PortNumberTextBoxField.TabIndex = 4
+        Me.Controls.Add(Me.PortNumberTextBoxField)
+        '
+        'SslCheckBoxField
+        '
+        Me.SslCheckBoxField.Name = "SslCheckBoxField"
+        Me.SslCheckBoxField.Location = New System.Drawing.Point(8, 142)
+        Me.SslCheckBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.SslCheckBoxField.TabIndex = 5
+        Me.SslCheckBoxField.Text = "Ssl"
+        Me.Controls.Add(Me.SslCheckBoxField)
+        '
+        'UserNameLabelField
+        '
+        Me.UserNameLabelField.Name = "UserNameLabelField"
+        Me.UserNameLabelField.Location = New System.Drawing.Point(8, 168)
+        Me.UserNameLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.UserNameLabelField.TabIndex = 6
+        Me.UserNameLabelField.Text = "User Name"
+        Me.Controls.Add(Me.UserNameLabelField)
+        '
+        'UserNameTextBoxField
+        '
+        Me.UserNameTextBoxField.Name = "UserNameTextBoxField"
+        Me.UserNameTextBoxField.Location = New System.Drawing.Point(8, 194)
+        Me.UserNameTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.UserNameTextBoxField.TabIndex = 7
+        Me.Controls.Add(Me.UserNameTextBoxField)
+        '
+        'PasswordLabelField
+        '
+        Me.PasswordLabelField.Name = "PasswordLabelField"
+        Me.PasswordLabelField.Location = New System.Drawing.Point(8, 220)
+        Me.PasswordLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.PasswordLabelField.TabIndex = 8
+        Me.PasswordLabelField.Text = "Password"
+        Me.Controls.Add(Me.PasswordLabelField)
+        '
+        'PasswordTextBoxField
+        '
+        Me.PasswordTextBoxField.Name = "PasswordTextBoxField"
+        Me.PasswordTextBoxField.Location = New System.Drawing.Point(8, 246)
+        Me.PasswordTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.PasswordTextBoxField.TabIndex = 9
+        Me.Controls.Add(Me.PasswordTextBoxField)
+        '
+        'TestButtonField
+        '
+        Me.TestButtonField.Name = "TestButtonField"
+        Me.TestButtonField.Location = New System.Drawing.Point(8, 272)
+        Me.TestButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.TestButtonField.TabIndex = 10
+        Me.TestButtonField.Text = "Test"
+        Me.Controls.Add(Me.TestButtonField)
+        '
+        'EmailAddressLabelField
+        '
+        Me.EmailAddressLabelField.Name = "EmailAddressLabelField"
+        Me.EmailAddressLabelField.Location = New System.Drawing.Point(8, 302)
+        Me.EmailAddressLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.EmailAddressLabelField.TabIndex = 11
+        Me.EmailAddressLabelField.Text = "Email Address"
+        Me.Controls.Add(Me.EmailAddressLabelField)
+        '
+        'EmailAddressTextBoxField
+        '
+        Me.EmailAddressTextBoxField.Name = "EmailAddressTextBoxField"
+        Me.EmailAddressTextBoxField.Location = New System.Drawing.Point(8, 328)
+        Me.EmailAddressTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.EmailAddressTextBoxField.TabIndex = 12
+        Me.Controls.Add(Me.EmailAddressTextBoxField)
+        '
+        'DefaultCredentialsRadioField
+        '
+        Me.DefaultCredentialsRadioField.Name = "DefaultCredentialsRadioField"
+        Me.DefaultCredentialsRadioField.Location = New System.Drawing.Point(8, 354)
+        Me.DefaultCredentialsRadioField.Size = New System.Drawing.Size(320, 20)
+        Me.DefaultCredentialsRadioField.TabIndex = 13
+        Me.DefaultCredentialsRadioField.Text = "Default Credentials"
+        Me.Controls.Add(Me.DefaultCredentialsRadioField)
+        '
+        'BasicAuthenticationRadioField
+        '
+        Me.BasicAuthenticationRadioField.Name = "BasicAuthenticationRadioField"
+        Me.BasicAuthenticationRadioField.Location = New System.Drawing.Point(8, 380)
+        Me.BasicAuthenticationRadioField.Size = New System.Drawing.Size(320, 20)
+        Me.BasicAuthenticationRadioField.TabIndex = 14
+        Me.BasicAuthenticationRadioField.Text = "Basic Authentication"
+        Me.Controls.Add(Me.BasicAuthenticationRadioField)
+        '
+        'ServerGroupField
+        '
+        Me.ServerGroupField.Name = "ServerGroupField"
+        Me.ServerGroupField.Location = New System.Drawing.Point(8, 406)
+        Me.ServerGroupField.Size = New System.Drawing.Size(320, 96)
+        Me.ServerGroupField.TabIndex = 15
+        Me.ServerGroupField.Text = "Server Group"
+        Me.Controls.Add(Me.ServerGroupField)
+        '
+        'LoginGroupField
+        '
+        Me.LoginGroupField.Name = "LoginGroupField"
+        Me.LoginGroupField.Location = New System.Drawing.Point(8, 508)
+        Me.LoginGroupField.Size = New System.Drawing.Size(320, 96)
+        Me.LoginGroupField.TabIndex = 16
+        Me.LoginGroupField.Text = "Login Group"
+        Me.Controls.Add(Me.LoginGroupField)
+        '
+        'CancelButtonField
+        '
+        Me.CancelButtonField.Name = "CancelButtonField"
+        Me.CancelButtonField.Location = New System.Drawing.Point(8, 610)
+        Me.CancelButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.CancelButtonField.TabIndex = 17
+        Me.CancelButtonField.Text = "Cancel"
+        Me.Controls.Add(Me.CancelButtonField)
+        '
+        'HelpButtonField
+        '
+        Me.HelpButtonField.Name = "HelpButtonField"
+        Me.HelpButtonField.Location = New System.Drawing.Point(8, 640)
+        Me.HelpButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.HelpButtonField.TabIndex = 18
+        Me.HelpButtonField.Text = "Help"
+        Me.Controls.Add(Me.HelpButtonField)
+        '
+        'EmailServerSetupForm
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 640)
+        Me.Name = "EmailServerSetupForm"
+        Me.ResumeLayout(False)
+    End Sub
 End Class

@@ -19,4 +19,36 @@ Partial Class FieldSelectorControl
     Friend WithEvents FieldInfoTipField As GalvaVik.DesignerUI.InfoIconControl
     Friend WithEvents DatabaseGroupTableField As ConnectionSettingsControl
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.FieldLabelField = New System.Windows.Forms.Label()
+        Me.FieldInfoTipField = New GalvaVik.DesignerUI.InfoIconControl()
+        Me.SuspendLayout()
+        '
+        'FieldLabelField
+        '
+        Me.FieldLabelField.Name = "FieldLabelField"
+        Me.FieldLabelField.Location = New System.Drawing.Point(8, 8)
+        Me.FieldLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.FieldLabelField.TabIndex = 0
+        Me.FieldLabelField.Text = "Field"
+        Me.Controls.Add(Me.FieldLabelField)
+        '
+        'FieldInfoTipField
+        '
+        Me.FieldInfoTipField.Name = "FieldInfoTipField"
+        Me.FieldInfoTipField.Location = New System.Drawing.Point(8, 34)
+        Me.FieldInfoTipField.Size = New System.Drawing.Size(16, 16)
+        Me.FieldInfoTipField.TabIndex = 1
+        Me.Controls.Add(Me.FieldInfoTipField)
+        '
+        'FieldSelectorControl
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 120)
+        Me.Name = "FieldSelectorControl"
+        Me.ResumeLayout(False)
+    End Sub
 End Class

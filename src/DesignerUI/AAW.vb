@@ -573,6 +573,43 @@ Partial Friend Class ButtonsTabPage
         Me.AutoScroll = True
     End Sub
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.DisplayStyleMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.InitialValueMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DataBindingMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.QueryMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ComponentSecurityMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ApplicationSecurityMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SecurityMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AttributesMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FieldTreeView = New System.Windows.Forms.TreeView()
+        Me.SuspendLayout()
+        Me.DisplayStyleMenuItemField.Text = "Display Style Menu Item"
+        Me.InitialValueMenuItemField.Text = "Initial Value Menu Item"
+        Me.DataBindingMenuItemField.Text = "Data Binding Menu Item"
+        Me.QueryMenuItemField.Text = "Query Menu Item"
+        Me.ComponentSecurityMenuItemField.Text = "Component Security Menu Item"
+        Me.ApplicationSecurityMenuItemField.Text = "Application Security Menu Item"
+        Me.SecurityMenuItemField.Text = "Security Menu Item"
+        Me.AttributesMenuItem.Text = "Attributes Menu Item"
+        '
+        'FieldTreeView
+        '
+        Me.FieldTreeView.Name = "FieldTreeView"
+        Me.FieldTreeView.Location = New System.Drawing.Point(8, 8)
+        Me.FieldTreeView.Size = New System.Drawing.Size(320, 96)
+        Me.FieldTreeView.TabIndex = 0
+        Me.Controls.Add(Me.FieldTreeView)
+        '
+        'ButtonsTabPage
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 120)
+        Me.Name = "ButtonsTabPage"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 
 End Namespace

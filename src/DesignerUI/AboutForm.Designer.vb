@@ -29,5 +29,166 @@ Namespace DesignerUI
         Friend WithEvents LicenseKeyTextBox As System.Windows.Forms.TextBox
         Friend WithEvents MsStatementLabel As System.Windows.Forms.Label
 
+
+        'Required by the Windows Form Designer: creates the controls the class uses.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.Components = New System.ComponentModel.Container()
+            Me.LogoPictureBox = New System.Windows.Forms.PictureBox()
+            Me.OkButton = New System.Windows.Forms.Button()
+            Me.EditionLabel = New System.Windows.Forms.Label()
+            Me.VersionLabel = New System.Windows.Forms.Label()
+            Me.CopyrightLabel = New System.Windows.Forms.Label()
+            Me.GalvaVikLabel = New System.Windows.Forms.Label()
+            Me.SupportLink = New System.Windows.Forms.LinkLabel()
+            Me.SalesLabel = New System.Windows.Forms.Label()
+            Me.SupportLabel = New System.Windows.Forms.Label()
+            Me.AllRightsReservedLabel = New System.Windows.Forms.Label()
+            Me.SalesEmailLabel = New System.Windows.Forms.Label()
+            Me.LicenseKeyLabel = New System.Windows.Forms.Label()
+            Me.GalvaVikUrlLink = New System.Windows.Forms.LinkLabel()
+            Me.LicenseKeyTextBox = New System.Windows.Forms.TextBox()
+            Me.MsStatementLabel = New System.Windows.Forms.Label()
+            Me.SuspendLayout()
+            '
+            'LogoPictureBox
+            '
+            Me.LogoPictureBox.Name = "LogoPictureBox"
+            Me.LogoPictureBox.Location = New System.Drawing.Point(8, 8)
+            Me.LogoPictureBox.Size = New System.Drawing.Size(16, 16)
+            Me.LogoPictureBox.TabIndex = 0
+            Me.Controls.Add(Me.LogoPictureBox)
+            '
+            'OkButton
+            '
+            Me.OkButton.Name = "OkButton"
+            Me.OkButton.Location = New System.Drawing.Point(8, 30)
+            Me.OkButton.Size = New System.Drawing.Size(90, 24)
+            Me.OkButton.TabIndex = 1
+            Me.OkButton.Text = "Ok"
+            Me.Controls.Add(Me.OkButton)
+            '
+            'EditionLabel
+            '
+            Me.EditionLabel.Name = "EditionLabel"
+            Me.EditionLabel.Location = New System.Drawing.Point(8, 60)
+            Me.EditionLabel.Size = New System.Drawing.Size(320, 20)
+            Me.EditionLabel.TabIndex = 2
+            Me.EditionLabel.Text = "Edition"
+            Me.Controls.Add(Me.EditionLabel)
+            '
+            'VersionLabel
+            '
+            Me.VersionLabel.Name = "VersionLabel"
+            Me.VersionLabel.Location = New System.Drawing.Point(8, 86)
+            Me.VersionLabel.Size = New System.Drawing.Size(320, 20)
+            Me.VersionLabel.TabIndex = 3
+            Me.VersionLabel.Text = "Version"
+            Me.Controls.Add(Me.VersionLabel)
+            '
+            'CopyrightLabel
+            '
+            Me.CopyrightLabel.Name = "CopyrightLabel"
+            Me.CopyrightLabel.Location = New System.Drawing.Point(8, 112)
+            Me.CopyrightLabel.Size = New System.Drawing.Size(320, 20)
+            Me.CopyrightLabel.TabIndex = 4
+            Me.CopyrightLabel.Text = "Copyright"
+            Me.Controls.Add(Me.CopyrightLabel)
+            '
+            'GalvaVikLabel
+            '
+            Me.GalvaVikLabel.Name = "GalvaVikLabel"
+            Me.GalvaVikLabel.Location = New System.Drawing.Point(8, 138)
+            Me.GalvaVikLabel.Size = New System.Drawing.Size(320, 20)
+            Me.GalvaVikLabel.TabIndex = 5
+            Me.GalvaVikLabel.Text = "Galva Vik"
+            Me.Controls.Add(Me.GalvaVikLabel)
+            '
+            'SupportLink
+            '
+            Me.SupportLink.Name = "SupportLink"
+            Me.SupportLink.Location = New System.Drawing.Point(8, 164)
+            Me.SupportLink.Size = New System.Drawing.Size(320, 20)
+            Me.SupportLink.TabIndex = 6
+            Me.SupportLink.Text = "Support"
+            Me.Controls.Add(Me.SupportLink)
+            '
+            'SalesLabel
+            '
+            Me.SalesLabel.Name = "SalesLabel"
+            Me.SalesLabel.Location = New System.Drawing.Point(8, 190)
+            Me.SalesLabel.Size = New System.Drawing.Size(320, 20)
+            Me.SalesLabel.TabIndex = 7
+            Me.SalesLabel.Text = "Sales"
+            Me.Controls.Add(Me.SalesLabel)
+            '
+            'SupportLabel
+            '
+            Me.SupportLabel.Name = "SupportLabel"
+            Me.SupportLabel.Location = New System.Drawing.Point(8, 216)
+            Me.SupportLabel.Size = New System.Drawing.Size(320, 20)
+            Me.SupportLabel.TabIndex = 8
+            Me.SupportLabel.Text = "Support"
+            Me.Controls.Add(Me.SupportLabel)
+            '
+            'AllRightsReservedLabel
+            '
+            Me.AllRightsReservedLabel.Name = "AllRightsReservedLabel"
+            Me.AllRightsReservedLabel.Location = New System.Drawing.Point(8, 242)
+            Me.AllRightsReservedLabel.Size = New System.Drawing.Size(320, 20)
+            Me.AllRightsReservedLabel.TabIndex = 9
+            Me.AllRightsReservedLabel.Text = "All Rights Reserved"
+            Me.Controls.Add(Me.AllRightsReservedLabel)
+            '
+            'SalesEmailLabel
+            '
+            Me.SalesEmailLabel.Name = "SalesEmailLabel"
+            Me.SalesEmailLabel.Location = New System.Drawing.Point(8, 268)
+            Me.SalesEmailLabel.Size = New System.Drawing.Size(320, 20)
+            Me.SalesEmailLabel.TabIndex = 10
+            Me.SalesEmailLabel.Text = "Sales Email"
+            Me.Controls.Add(Me.SalesEmailLabel)
+            '
+            'LicenseKeyLabel
+            '
+            Me.LicenseKeyLabel.Name = "LicenseKeyLabel"
+            Me.LicenseKeyLabel.Location = New System.Drawing.Point(8, 294)
+            Me.LicenseKeyLabel.Size = New System.Drawing.Size(320, 20)
+            Me.LicenseKeyLabel.TabIndex = 11
+            Me.LicenseKeyLabel.Text = "License Key"
+            Me.Controls.Add(Me.LicenseKeyLabel)
+            '
+            'GalvaVikUrlLink
+            '
+            Me.GalvaVikUrlLink.Name = "GalvaVikUrlLink"
+            Me.GalvaVikUrlLink.Location = New System.Drawing.Point(8, 320)
+            Me.GalvaVikUrlLink.Size = New System.Drawing.Size(320, 20)
+            Me.GalvaVikUrlLink.TabIndex = 12
+            Me.GalvaVikUrlLink.Text = "Galva Vik Url"
+            Me.Controls.Add(Me.GalvaVikUrlLink)
+            '
+            'LicenseKeyTextBox
+            '
+            Me.LicenseKeyTextBox.Name = "LicenseKeyTextBox"
+            Me.LicenseKeyTextBox.Location = New System.Drawing.Point(8, 346)
+            Me.LicenseKeyTextBox.Size = New System.Drawing.Size(320, 20)
+            Me.LicenseKeyTextBox.TabIndex = 13
+            Me.Controls.Add(Me.LicenseKeyTextBox)
+            '
+            'MsStatementLabel
+            '
+            Me.MsStatementLabel.Name = "MsStatementLabel"
+            Me.MsStatementLabel.Location = New System.Drawing.Point(8, 372)
+            Me.MsStatementLabel.Size = New System.Drawing.Size(320, 20)
+            Me.MsStatementLabel.TabIndex = 14
+            Me.MsStatementLabel.Text = "Ms Statement"
+            Me.Controls.Add(Me.MsStatementLabel)
+            '
+            'AboutForm
+            '
+            Me.AutoScroll = True
+            Me.ClientSize = New System.Drawing.Size(480, 406)
+            Me.Name = "AboutForm"
+            Me.ResumeLayout(False)
+        End Sub
     End Class
 End Namespace

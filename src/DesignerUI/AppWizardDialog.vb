@@ -72,7 +72,7 @@ Partial Friend Class AppWizardDialog
 	''' done is set only after OnEntityChanged returns, so a thread waiting on it resumes once the
 	''' change has been handled. done must not be Nothing.
 	''' </summary>
-	Friend Sub NotifyStepComplete(ByVal sender As Object, ByVal e As EntityChangedEventArgs, ByRef done As AutoResetEvent)
+	Friend Sub NotifyStepComplete(ByVal sender As Object, ByVal e As EntityChangeEventArgs, ByRef done As AutoResetEvent)
 		Me.OnEntityChanged(sender, e)
 		done.Set()
 	End Sub

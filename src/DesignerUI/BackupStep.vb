@@ -230,6 +230,78 @@ Partial Friend Class BackupStep
 
     End Sub
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.ValidationErrors = New System.Windows.Forms.ErrorProvider(Me.Components)
+        Me.CreateBackupCheck = New System.Windows.Forms.CheckBox()
+        Me.BackupDirectoryBox = New System.Windows.Forms.TextBox()
+        Me.BrowseButton = New System.Windows.Forms.Button()
+        Me.pCompletedCheck = New System.Windows.Forms.PictureBox()
+        Me.CompletedLabel = New System.Windows.Forms.Label()
+        Me.NextMessageLabel = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'CreateBackupCheck
+        '
+        Me.CreateBackupCheck.Name = "CreateBackupCheck"
+        Me.CreateBackupCheck.Location = New System.Drawing.Point(8, 8)
+        Me.CreateBackupCheck.Size = New System.Drawing.Size(320, 20)
+        Me.CreateBackupCheck.TabIndex = 0
+        Me.CreateBackupCheck.Text = "Create Backup Check"
+        Me.Controls.Add(Me.CreateBackupCheck)
+        '
+        'BackupDirectoryBox
+        '
+        Me.BackupDirectoryBox.Name = "BackupDirectoryBox"
+        Me.BackupDirectoryBox.Location = New System.Drawing.Point(8, 34)
+        Me.BackupDirectoryBox.Size = New System.Drawing.Size(320, 20)
+        Me.BackupDirectoryBox.TabIndex = 1
+        Me.Controls.Add(Me.BackupDirectoryBox)
+        '
+        'BrowseButton
+        '
+        Me.BrowseButton.Name = "BrowseButton"
+        Me.BrowseButton.Location = New System.Drawing.Point(8, 60)
+        Me.BrowseButton.Size = New System.Drawing.Size(90, 24)
+        Me.BrowseButton.TabIndex = 2
+        Me.BrowseButton.Text = "Browse"
+        Me.Controls.Add(Me.BrowseButton)
+        '
+        'pCompletedCheck
+        '
+        Me.pCompletedCheck.Name = "pCompletedCheck"
+        Me.pCompletedCheck.Location = New System.Drawing.Point(8, 90)
+        Me.pCompletedCheck.Size = New System.Drawing.Size(16, 16)
+        Me.pCompletedCheck.TabIndex = 3
+        Me.Controls.Add(Me.pCompletedCheck)
+        '
+        'CompletedLabel
+        '
+        Me.CompletedLabel.Name = "CompletedLabel"
+        Me.CompletedLabel.Location = New System.Drawing.Point(8, 112)
+        Me.CompletedLabel.Size = New System.Drawing.Size(320, 20)
+        Me.CompletedLabel.TabIndex = 4
+        Me.CompletedLabel.Text = "Completed"
+        Me.Controls.Add(Me.CompletedLabel)
+        '
+        'NextMessageLabel
+        '
+        Me.NextMessageLabel.Name = "NextMessageLabel"
+        Me.NextMessageLabel.Location = New System.Drawing.Point(8, 138)
+        Me.NextMessageLabel.Size = New System.Drawing.Size(320, 20)
+        Me.NextMessageLabel.TabIndex = 5
+        Me.NextMessageLabel.Text = "Next Message"
+        Me.Controls.Add(Me.NextMessageLabel)
+        '
+        'BackupStep
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 172)
+        Me.Name = "BackupStep"
+        Me.ResumeLayout(False)
+    End Sub
 End Class ' Class BackupStep
 
 End Namespace

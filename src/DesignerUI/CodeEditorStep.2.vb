@@ -43,5 +43,27 @@ Partial Friend Class CodeEditorStep
     ' ************************************************************************
 
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.ComponentContainer = New System.ComponentModel.Container()
+        Me.pbxBulb = New System.Windows.Forms.PictureBox()
+        Me.SuspendLayout()
+        '
+        'pbxBulb
+        '
+        Me.pbxBulb.Name = "pbxBulb"
+        Me.pbxBulb.Location = New System.Drawing.Point(8, 8)
+        Me.pbxBulb.Size = New System.Drawing.Size(16, 16)
+        Me.pbxBulb.TabIndex = 0
+        Me.Controls.Add(Me.pbxBulb)
+        '
+        'CodeEditorStep
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 120)
+        Me.Name = "CodeEditorStep"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

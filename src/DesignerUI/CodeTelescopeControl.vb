@@ -73,7 +73,7 @@ Partial Friend Class CodeTelescopeControl
     ''' doneEvent is set only after OnCodeItemSelected returns normally. If the handler throws, a
     ''' thread waiting on the event stays blocked.
     ''' </summary>
-    Friend Sub NotifyCodeItemSelected(ByVal sender As Object, ByVal e As EntityChangedEventArgs, ByRef doneEvent As AutoResetEvent)
+    Friend Sub NotifyCodeItemSelected(ByVal sender As Object, ByVal e As EntityChangeEventArgs, ByRef doneEvent As AutoResetEvent)
         Me.OnCodeItemSelected(sender, e)
         doneEvent.Set()
     End Sub

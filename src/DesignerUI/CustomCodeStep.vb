@@ -55,6 +55,39 @@ Partial Friend Class CustomCodeStep
 
 #End Region
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.ErrorProviderControl = New System.Windows.Forms.ErrorProvider(Me.Components)
+        Me.CompletedLabelControl = New System.Windows.Forms.Label()
+        Me.CompletedCheckControl = New System.Windows.Forms.PictureBox()
+        Me.SuspendLayout()
+        '
+        'CompletedLabelControl
+        '
+        Me.CompletedLabelControl.Name = "CompletedLabelControl"
+        Me.CompletedLabelControl.Location = New System.Drawing.Point(8, 8)
+        Me.CompletedLabelControl.Size = New System.Drawing.Size(320, 20)
+        Me.CompletedLabelControl.TabIndex = 0
+        Me.CompletedLabelControl.Text = "Completed Label"
+        Me.Controls.Add(Me.CompletedLabelControl)
+        '
+        'CompletedCheckControl
+        '
+        Me.CompletedCheckControl.Name = "CompletedCheckControl"
+        Me.CompletedCheckControl.Location = New System.Drawing.Point(8, 34)
+        Me.CompletedCheckControl.Size = New System.Drawing.Size(16, 16)
+        Me.CompletedCheckControl.TabIndex = 1
+        Me.Controls.Add(Me.CompletedCheckControl)
+        '
+        'CustomCodeStep
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 120)
+        Me.Name = "CustomCodeStep"
+        Me.ResumeLayout(False)
+    End Sub
 End Class ' Class CustomCodeStep
 
 End Namespace

@@ -21,8 +21,8 @@ Namespace DesignerUI
         Friend WithEvents AddOrSelectPanelControl As System.Windows.Forms.Panel
         Friend WithEvents SelectRecordsPanelControl As System.Windows.Forms.Panel
         Friend WithEvents SelectRecordsText1LabelControl As System.Windows.Forms.Label
-        Friend WithEvents DbTableGroupControl As Global.ConnectionSettingsControl
-        Friend WithEvents DbAddTableGroupControl As Global.ConnectionSettingsControl
+        Friend WithEvents DbTableGroupControl As GalvaVik.ConnectionSettingsControl
+        Friend WithEvents DbAddTableGroupControl As GalvaVik.ConnectionSettingsControl
         Friend WithEvents WhereClausesPanelControl As System.Windows.Forms.Panel
         Friend WithEvents AddRecordRadioControl As System.Windows.Forms.RadioButton
         Friend WithEvents SelectRecordsRadioControl As System.Windows.Forms.RadioButton

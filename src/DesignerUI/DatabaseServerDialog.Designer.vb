@@ -19,5 +19,27 @@ Partial Friend Class DatabaseServerDialog
 
     Friend WithEvents _userDescriptionTip As InfoIconControl
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me._userDescriptionTip = New InfoIconControl()
+        Me.SuspendLayout()
+        '
+        '_userDescriptionTip
+        '
+        Me._userDescriptionTip.Name = "_userDescriptionTip"
+        Me._userDescriptionTip.Location = New System.Drawing.Point(8, 8)
+        Me._userDescriptionTip.Size = New System.Drawing.Size(16, 16)
+        Me._userDescriptionTip.TabIndex = 0
+        Me.Controls.Add(Me._userDescriptionTip)
+        '
+        'DatabaseServerDialog
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 120)
+        Me.Name = "DatabaseServerDialog"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -4,13 +4,41 @@ Namespace DesignerUI
 	''' Carries which entity changed, how it changed, its name and the default flag to event
 	''' handlers.
 	''' </summary>
-	Friend Class EntityChangedEventArgs
+	Friend Class EntityChangeEventArgs
 		Inherits EventArgs
 
 		Friend EntityTypeValue As EntityType
 		Friend EntityActionValue As EntityAction
 		Friend EntityNameValue As String
 		Friend IsDefaultValue As Boolean
+
+		Friend Sub New(ByVal type As EntityType, ByVal action As EntityAction, ByVal name As String, ByVal defer As Boolean)
+			EntityTypeValue = type
+			EntityActionValue = action
+			EntityNameValue = name
+			IsDefaultValue = defer
+		End Sub
+
+		Friend ReadOnly Property Type() As EntityType
+			Get
+				Return EntityTypeValue
+			End Get
+		End Property
+
+		Friend ReadOnly Property Name() As String
+			Get
+				Return EntityNameValue
+			End Get
+		End Property
+
+		''' <summary>
+		''' The flag given as the fourth argument: the handler may put the work off.
+		''' </summary>
+		Friend ReadOnly Property Defer() As Boolean
+			Get
+				Return IsDefaultValue
+			End Get
+		End Property
 
 		Friend Property Entity() As EntityType
 			Get

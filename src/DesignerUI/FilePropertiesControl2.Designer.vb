@@ -22,5 +22,65 @@ Namespace DesignerUI
             MyBase.Dispose(disposing)
         End Sub
 
+
+        'Required by the Windows Form Designer: creates the controls the class uses.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.Components = New System.ComponentModel.Container()
+            Me.ComponentBindingFilePanel = New System.Windows.Forms.Panel()
+            Me.FilenameLabel = New System.Windows.Forms.Label()
+            Me.ModifiedDateLabel = New System.Windows.Forms.Label()
+            Me.ModifiedDateTextBox = New System.Windows.Forms.TextBox()
+            Me.FileTextBox = New System.Windows.Forms.TextBox()
+            Me.SuspendLayout()
+            '
+            'ComponentBindingFilePanel
+            '
+            Me.ComponentBindingFilePanel.Name = "ComponentBindingFilePanel"
+            Me.ComponentBindingFilePanel.Location = New System.Drawing.Point(8, 8)
+            Me.ComponentBindingFilePanel.Size = New System.Drawing.Size(320, 96)
+            Me.ComponentBindingFilePanel.TabIndex = 0
+            Me.Controls.Add(Me.ComponentBindingFilePanel)
+            '
+            'FilenameLabel
+            '
+            Me.FilenameLabel.Name = "FilenameLabel"
+            Me.FilenameLabel.Location = New System.Drawing.Point(8, 110)
+            Me.FilenameLabel.Size = New System.Drawing.Size(320, 20)
+            Me.FilenameLabel.TabIndex = 1
+            Me.FilenameLabel.Text = "Filename"
+            Me.Controls.Add(Me.FilenameLabel)
+            '
+            'ModifiedDateLabel
+            '
+            Me.ModifiedDateLabel.Name = "ModifiedDateLabel"
+            Me.ModifiedDateLabel.Location = New System.Drawing.Point(8, 136)
+            Me.ModifiedDateLabel.Size = New System.Drawing.Size(320, 20)
+            Me.ModifiedDateLabel.TabIndex = 2
+            Me.ModifiedDateLabel.Text = "Modified Date"
+            Me.Controls.Add(Me.ModifiedDateLabel)
+            '
+            'ModifiedDateTextBox
+            '
+            Me.ModifiedDateTextBox.Name = "ModifiedDateTextBox"
+            Me.ModifiedDateTextBox.Location = New System.Drawing.Point(8, 162)
+            Me.ModifiedDateTextBox.Size = New System.Drawing.Size(320, 20)
+            Me.ModifiedDateTextBox.TabIndex = 3
+            Me.Controls.Add(Me.ModifiedDateTextBox)
+            '
+            'FileTextBox
+            '
+            Me.FileTextBox.Name = "FileTextBox"
+            Me.FileTextBox.Location = New System.Drawing.Point(8, 188)
+            Me.FileTextBox.Size = New System.Drawing.Size(320, 20)
+            Me.FileTextBox.TabIndex = 4
+            Me.Controls.Add(Me.FileTextBox)
+            '
+            'FilePropertiesControl2
+            '
+            Me.AutoScroll = True
+            Me.Size = New System.Drawing.Size(480, 222)
+            Me.Name = "FilePropertiesControl2"
+            Me.ResumeLayout(False)
+        End Sub
     End Class
 End Namespace

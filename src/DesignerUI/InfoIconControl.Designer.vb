@@ -28,5 +28,28 @@ Partial Class InfoIconControl
 
 #End Region
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.InfoIconBoxField = New System.Windows.Forms.PictureBox()
+        Me.ToolTipComponentField = New System.Windows.Forms.ToolTip(Me.Components)
+        Me.SuspendLayout()
+        '
+        'InfoIconBoxField
+        '
+        Me.InfoIconBoxField.Name = "InfoIconBoxField"
+        Me.InfoIconBoxField.Location = New System.Drawing.Point(8, 8)
+        Me.InfoIconBoxField.Size = New System.Drawing.Size(16, 16)
+        Me.InfoIconBoxField.TabIndex = 0
+        Me.Controls.Add(Me.InfoIconBoxField)
+        '
+        'InfoIconControl
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 120)
+        Me.Name = "InfoIconControl"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

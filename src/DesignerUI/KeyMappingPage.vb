@@ -398,5 +398,102 @@ Namespace DesignerUI
         Friend WithEvents secondTextBox As System.Windows.Forms.TextBox
 
 
+
+        'Required by the Windows Form Designer: creates the controls the class uses.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.mainSplitter = New SplitContainer()
+            Me.primaryKeyLabel = New Label()
+            Me.foreignKeyLabel = New Label()
+            Me.addPrimaryKeyButton = New Button()
+            Me.addForeignKeyButton = New Button()
+            Me.primaryKeyTree = New System.Windows.Forms.TreeView()
+            Me.foreignKeyTree = New System.Windows.Forms.TreeView()
+            Me.firstTextBox = New System.Windows.Forms.TextBox()
+            Me.secondTextBox = New System.Windows.Forms.TextBox()
+            Me.SuspendLayout()
+            '
+            'mainSplitter
+            '
+            Me.mainSplitter.Name = "mainSplitter"
+            Me.mainSplitter.Location = New System.Drawing.Point(8, 8)
+            Me.mainSplitter.Size = New System.Drawing.Size(320, 96)
+            Me.mainSplitter.TabIndex = 0
+            Me.Controls.Add(Me.mainSplitter)
+            '
+            'primaryKeyLabel
+            '
+            Me.primaryKeyLabel.Name = "primaryKeyLabel"
+            Me.primaryKeyLabel.Location = New System.Drawing.Point(8, 110)
+            Me.primaryKeyLabel.Size = New System.Drawing.Size(320, 20)
+            Me.primaryKeyLabel.TabIndex = 1
+            Me.primaryKeyLabel.Text = "Primary Key"
+            Me.Controls.Add(Me.primaryKeyLabel)
+            '
+            'foreignKeyLabel
+            '
+            Me.foreignKeyLabel.Name = "foreignKeyLabel"
+            Me.foreignKeyLabel.Location = New System.Drawing.Point(8, 136)
+            Me.foreignKeyLabel.Size = New System.Drawing.Size(320, 20)
+            Me.foreignKeyLabel.TabIndex = 2
+            Me.foreignKeyLabel.Text = "Foreign Key"
+            Me.Controls.Add(Me.foreignKeyLabel)
+            '
+            'addPrimaryKeyButton
+            '
+            Me.addPrimaryKeyButton.Name = "addPrimaryKeyButton"
+            Me.addPrimaryKeyButton.Location = New System.Drawing.Point(8, 162)
+            Me.addPrimaryKeyButton.Size = New System.Drawing.Size(90, 24)
+            Me.addPrimaryKeyButton.TabIndex = 3
+            Me.addPrimaryKeyButton.Text = "Add Primary Key"
+            Me.Controls.Add(Me.addPrimaryKeyButton)
+            '
+            'addForeignKeyButton
+            '
+            Me.addForeignKeyButton.Name = "addForeignKeyButton"
+            Me.addForeignKeyButton.Location = New System.Drawing.Point(8, 192)
+            Me.addForeignKeyButton.Size = New System.Drawing.Size(90, 24)
+            Me.addForeignKeyButton.TabIndex = 4
+            Me.addForeignKeyButton.Text = "Add Foreign Key"
+            Me.Controls.Add(Me.addForeignKeyButton)
+            '
+            'primaryKeyTree
+            '
+            Me.primaryKeyTree.Name = "primaryKeyTree"
+            Me.primaryKeyTree.Location = New System.Drawing.Point(8, 222)
+            Me.primaryKeyTree.Size = New System.Drawing.Size(320, 96)
+            Me.primaryKeyTree.TabIndex = 5
+            Me.Controls.Add(Me.primaryKeyTree)
+            '
+            'foreignKeyTree
+            '
+            Me.foreignKeyTree.Name = "foreignKeyTree"
+            Me.foreignKeyTree.Location = New System.Drawing.Point(8, 324)
+            Me.foreignKeyTree.Size = New System.Drawing.Size(320, 96)
+            Me.foreignKeyTree.TabIndex = 6
+            Me.Controls.Add(Me.foreignKeyTree)
+            '
+            'firstTextBox
+            '
+            Me.firstTextBox.Name = "firstTextBox"
+            Me.firstTextBox.Location = New System.Drawing.Point(8, 426)
+            Me.firstTextBox.Size = New System.Drawing.Size(320, 20)
+            Me.firstTextBox.TabIndex = 7
+            Me.Controls.Add(Me.firstTextBox)
+            '
+            'secondTextBox
+            '
+            Me.secondTextBox.Name = "secondTextBox"
+            Me.secondTextBox.Location = New System.Drawing.Point(8, 452)
+            Me.secondTextBox.Size = New System.Drawing.Size(320, 20)
+            Me.secondTextBox.TabIndex = 8
+            Me.Controls.Add(Me.secondTextBox)
+            '
+            'KeyMappingPage
+            '
+            Me.AutoScroll = True
+            Me.Size = New System.Drawing.Size(480, 486)
+            Me.Name = "KeyMappingPage"
+            Me.ResumeLayout(False)
+        End Sub
     End Class
 End Namespace

@@ -30,6 +30,55 @@ Partial Class LayoutFileSettingsPanel
     End Sub
 #End Region
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.ComponentContainer = New System.ComponentModel.Container()
+        Me.LayoutFileHeaderView = New LineEditorControl()
+        Me.ComponentBindingHeaderView = New LineEditorControl()
+        Me.GeneratedFilesHeaderView = New LineEditorControl()
+        Me.LayoutFilePageArea = New System.Windows.Forms.Panel()
+        Me.SuspendLayout()
+        '
+        'LayoutFileHeaderView
+        '
+        Me.LayoutFileHeaderView.Name = "LayoutFileHeaderView"
+        Me.LayoutFileHeaderView.Location = New System.Drawing.Point(8, 8)
+        Me.LayoutFileHeaderView.Size = New System.Drawing.Size(320, 14)
+        Me.LayoutFileHeaderView.TabIndex = 0
+        Me.Controls.Add(Me.LayoutFileHeaderView)
+        '
+        'ComponentBindingHeaderView
+        '
+        Me.ComponentBindingHeaderView.Name = "ComponentBindingHeaderView"
+        Me.ComponentBindingHeaderView.Location = New System.Drawing.Point(8, 28)
+        Me.ComponentBindingHeaderView.Size = New System.Drawing.Size(320, 14)
+        Me.ComponentBindingHeaderView.TabIndex = 1
+        Me.Controls.Add(Me.ComponentBindingHeaderView)
+        '
+        'GeneratedFilesHeaderView
+        '
+        Me.GeneratedFilesHeaderView.Name = "GeneratedFilesHeaderView"
+        Me.GeneratedFilesHeaderView.Location = New System.Drawing.Point(8, 48)
+        Me.GeneratedFilesHeaderView.Size = New System.Drawing.Size(320, 14)
+        Me.GeneratedFilesHeaderView.TabIndex = 2
+        Me.Controls.Add(Me.GeneratedFilesHeaderView)
+        '
+        'LayoutFilePageArea
+        '
+        Me.LayoutFilePageArea.Name = "LayoutFilePageArea"
+        Me.LayoutFilePageArea.Location = New System.Drawing.Point(8, 68)
+        Me.LayoutFilePageArea.Size = New System.Drawing.Size(320, 96)
+        Me.LayoutFilePageArea.TabIndex = 3
+        Me.Controls.Add(Me.LayoutFilePageArea)
+        '
+        'LayoutFileSettingsPanel
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 178)
+        Me.Name = "LayoutFileSettingsPanel"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 
 End Namespace

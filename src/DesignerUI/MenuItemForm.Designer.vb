@@ -23,5 +23,86 @@ Partial Friend Class MenuItemForm
     Friend WithEvents UserFilesTree As Genghis.Windows.Forms.CustomStateTreeView
     Friend WithEvents FilesLabel As System.Windows.Forms.Label
     Friend WithEvents FileDescriptionLabel As System.Windows.Forms.Label
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.MenuNameTextBox = New System.Windows.Forms.TextBox()
+        Me.RedirectUrlTextBox = New System.Windows.Forms.TextBox()
+        Me.OkButton = New System.Windows.Forms.Button()
+        Me.MenuNameLabel = New System.Windows.Forms.Label()
+        Me.UrlLabel = New System.Windows.Forms.Label()
+        Me.FilesLabel = New System.Windows.Forms.Label()
+        Me.FileDescriptionLabel = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'MenuNameTextBox
+        '
+        Me.MenuNameTextBox.Name = "MenuNameTextBox"
+        Me.MenuNameTextBox.Location = New System.Drawing.Point(8, 8)
+        Me.MenuNameTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.MenuNameTextBox.TabIndex = 0
+        Me.Controls.Add(Me.MenuNameTextBox)
+        '
+        'RedirectUrlTextBox
+        '
+        Me.RedirectUrlTextBox.Name = "RedirectUrlTextBox"
+        Me.RedirectUrlTextBox.Location = New System.Drawing.Point(8, 34)
+        Me.RedirectUrlTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.RedirectUrlTextBox.TabIndex = 1
+        Me.Controls.Add(Me.RedirectUrlTextBox)
+        '
+        'OkButton
+        '
+        Me.OkButton.Name = "OkButton"
+        Me.OkButton.Location = New System.Drawing.Point(8, 60)
+        Me.OkButton.Size = New System.Drawing.Size(90, 24)
+        Me.OkButton.TabIndex = 2
+        Me.OkButton.Text = "Ok"
+        Me.Controls.Add(Me.OkButton)
+        '
+        'MenuNameLabel
+        '
+        Me.MenuNameLabel.Name = "MenuNameLabel"
+        Me.MenuNameLabel.Location = New System.Drawing.Point(8, 90)
+        Me.MenuNameLabel.Size = New System.Drawing.Size(320, 20)
+        Me.MenuNameLabel.TabIndex = 3
+        Me.MenuNameLabel.Text = "Menu Name"
+        Me.Controls.Add(Me.MenuNameLabel)
+        '
+        'UrlLabel
+        '
+        Me.UrlLabel.Name = "UrlLabel"
+        Me.UrlLabel.Location = New System.Drawing.Point(8, 116)
+        Me.UrlLabel.Size = New System.Drawing.Size(320, 20)
+        Me.UrlLabel.TabIndex = 4
+        Me.UrlLabel.Text = "Url"
+        Me.Controls.Add(Me.UrlLabel)
+        '
+        'FilesLabel
+        '
+        Me.FilesLabel.Name = "FilesLabel"
+        Me.FilesLabel.Location = New System.Drawing.Point(8, 142)
+        Me.FilesLabel.Size = New System.Drawing.Size(320, 20)
+        Me.FilesLabel.TabIndex = 5
+        Me.FilesLabel.Text = "Files"
+        Me.Controls.Add(Me.FilesLabel)
+        '
+        'FileDescriptionLabel
+        '
+        Me.FileDescriptionLabel.Name = "FileDescriptionLabel"
+        Me.FileDescriptionLabel.Location = New System.Drawing.Point(8, 168)
+        Me.FileDescriptionLabel.Size = New System.Drawing.Size(320, 20)
+        Me.FileDescriptionLabel.TabIndex = 6
+        Me.FileDescriptionLabel.Text = "File Description"
+        Me.Controls.Add(Me.FileDescriptionLabel)
+        '
+        'MenuItemForm
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 202)
+        Me.Name = "MenuItemForm"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -56,6 +56,58 @@ Partial Friend Class MigrationFinishStep
         HelpLauncher.ShowHelpTopic(Me, "ConfirmMigration")
     End Sub
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.HelpLinkControl = New System.Windows.Forms.LinkLabel()
+        Me.DescriptionLabelControl = New System.Windows.Forms.Label()
+        Me.WarningLabel = New System.Windows.Forms.Label()
+        Me.WarningIconControl = New System.Windows.Forms.PictureBox()
+        Me.SuspendLayout()
+        '
+        'HelpLinkControl
+        '
+        Me.HelpLinkControl.Name = "HelpLinkControl"
+        Me.HelpLinkControl.Location = New System.Drawing.Point(8, 8)
+        Me.HelpLinkControl.Size = New System.Drawing.Size(320, 20)
+        Me.HelpLinkControl.TabIndex = 0
+        Me.HelpLinkControl.Text = "Help Link"
+        Me.Controls.Add(Me.HelpLinkControl)
+        '
+        'DescriptionLabelControl
+        '
+        Me.DescriptionLabelControl.Name = "DescriptionLabelControl"
+        Me.DescriptionLabelControl.Location = New System.Drawing.Point(8, 34)
+        Me.DescriptionLabelControl.Size = New System.Drawing.Size(320, 20)
+        Me.DescriptionLabelControl.TabIndex = 1
+        Me.DescriptionLabelControl.Text = "Description Label"
+        Me.Controls.Add(Me.DescriptionLabelControl)
+        '
+        'WarningLabel
+        '
+        Me.WarningLabel.Name = "WarningLabel"
+        Me.WarningLabel.Location = New System.Drawing.Point(8, 60)
+        Me.WarningLabel.Size = New System.Drawing.Size(320, 20)
+        Me.WarningLabel.TabIndex = 2
+        Me.WarningLabel.Text = "Warning"
+        Me.Controls.Add(Me.WarningLabel)
+        '
+        'WarningIconControl
+        '
+        Me.WarningIconControl.Name = "WarningIconControl"
+        Me.WarningIconControl.Location = New System.Drawing.Point(8, 86)
+        Me.WarningIconControl.Size = New System.Drawing.Size(16, 16)
+        Me.WarningIconControl.TabIndex = 3
+        Me.Controls.Add(Me.WarningIconControl)
+        '
+        'MigrationFinishStep
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 120)
+        Me.Name = "MigrationFinishStep"
+        Me.ResumeLayout(False)
+    End Sub
 End Class ' Class MigrationFinishStep
 
 End Namespace

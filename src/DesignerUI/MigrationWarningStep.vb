@@ -66,6 +66,97 @@ Partial Friend Class MigrationWarningStep
         HelpLauncher.ShowHelpTopic(Me, "ConfirmMigration")
     End Sub
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.ErrorProviderControl = New System.Windows.Forms.ErrorProvider(Me.Components)
+        Me.DescriptionLabelTwoControl = New System.Windows.Forms.Label()
+        Me.DescriptionLabelThree = New System.Windows.Forms.Label()
+        Me.TitleLabelControl = New System.Windows.Forms.Label()
+        Me.WarningIconOneControl = New System.Windows.Forms.PictureBox()
+        Me.WarningIconTwoControl = New System.Windows.Forms.PictureBox()
+        Me.DetailLabel = New System.Windows.Forms.Label()
+        Me.InfoPicture = New System.Windows.Forms.PictureBox()
+        Me.HelpLinkControl = New System.Windows.Forms.LinkLabel()
+        Me.SuspendLayout()
+        '
+        'DescriptionLabelTwoControl
+        '
+        Me.DescriptionLabelTwoControl.Name = "DescriptionLabelTwoControl"
+        Me.DescriptionLabelTwoControl.Location = New System.Drawing.Point(8, 8)
+        Me.DescriptionLabelTwoControl.Size = New System.Drawing.Size(320, 20)
+        Me.DescriptionLabelTwoControl.TabIndex = 0
+        Me.DescriptionLabelTwoControl.Text = "Description Label Two"
+        Me.Controls.Add(Me.DescriptionLabelTwoControl)
+        '
+        'DescriptionLabelThree
+        '
+        Me.DescriptionLabelThree.Name = "DescriptionLabelThree"
+        Me.DescriptionLabelThree.Location = New System.Drawing.Point(8, 34)
+        Me.DescriptionLabelThree.Size = New System.Drawing.Size(320, 20)
+        Me.DescriptionLabelThree.TabIndex = 1
+        Me.DescriptionLabelThree.Text = "Description Label Three"
+        Me.Controls.Add(Me.DescriptionLabelThree)
+        '
+        'TitleLabelControl
+        '
+        Me.TitleLabelControl.Name = "TitleLabelControl"
+        Me.TitleLabelControl.Location = New System.Drawing.Point(8, 60)
+        Me.TitleLabelControl.Size = New System.Drawing.Size(320, 20)
+        Me.TitleLabelControl.TabIndex = 2
+        Me.TitleLabelControl.Text = "Title Label"
+        Me.Controls.Add(Me.TitleLabelControl)
+        '
+        'WarningIconOneControl
+        '
+        Me.WarningIconOneControl.Name = "WarningIconOneControl"
+        Me.WarningIconOneControl.Location = New System.Drawing.Point(8, 86)
+        Me.WarningIconOneControl.Size = New System.Drawing.Size(16, 16)
+        Me.WarningIconOneControl.TabIndex = 3
+        Me.Controls.Add(Me.WarningIconOneControl)
+        '
+        'WarningIconTwoControl
+        '
+        Me.WarningIconTwoControl.Name = "WarningIconTwoControl"
+        Me.WarningIconTwoControl.Location = New System.Drawing.Point(8, 108)
+        Me.WarningIconTwoControl.Size = New System.Drawing.Size(16, 16)
+        Me.WarningIconTwoControl.TabIndex = 4
+        Me.Controls.Add(Me.WarningIconTwoControl)
+        '
+        'DetailLabel
+        '
+        Me.DetailLabel.Name = "DetailLabel"
+        Me.DetailLabel.Location = New System.Drawing.Point(8, 130)
+        Me.DetailLabel.Size = New System.Drawing.Size(320, 20)
+        Me.DetailLabel.TabIndex = 5
+        Me.DetailLabel.Text = "Detail"
+        Me.Controls.Add(Me.DetailLabel)
+        '
+        'InfoPicture
+        '
+        Me.InfoPicture.Name = "InfoPicture"
+        Me.InfoPicture.Location = New System.Drawing.Point(8, 156)
+        Me.InfoPicture.Size = New System.Drawing.Size(16, 16)
+        Me.InfoPicture.TabIndex = 6
+        Me.Controls.Add(Me.InfoPicture)
+        '
+        'HelpLinkControl
+        '
+        Me.HelpLinkControl.Name = "HelpLinkControl"
+        Me.HelpLinkControl.Location = New System.Drawing.Point(8, 178)
+        Me.HelpLinkControl.Size = New System.Drawing.Size(320, 20)
+        Me.HelpLinkControl.TabIndex = 7
+        Me.HelpLinkControl.Text = "Help Link"
+        Me.Controls.Add(Me.HelpLinkControl)
+        '
+        'MigrationWarningStep
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 212)
+        Me.Name = "MigrationWarningStep"
+        Me.ResumeLayout(False)
+    End Sub
 End Class ' Class MigrationWarningStep
 
 End Namespace

@@ -17,5 +17,57 @@ Partial Class NewQueryNameDialog
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents txtNewQueryName As System.Windows.Forms.TextBox
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.lblPrompt = New System.Windows.Forms.Label()
+        Me.btnOK = New System.Windows.Forms.Button()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.txtNewQueryName = New System.Windows.Forms.TextBox()
+        Me.SuspendLayout()
+        '
+        'lblPrompt
+        '
+        Me.lblPrompt.Name = "lblPrompt"
+        Me.lblPrompt.Location = New System.Drawing.Point(8, 8)
+        Me.lblPrompt.Size = New System.Drawing.Size(320, 20)
+        Me.lblPrompt.TabIndex = 0
+        Me.lblPrompt.Text = "Prompt"
+        Me.Controls.Add(Me.lblPrompt)
+        '
+        'btnOK
+        '
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Location = New System.Drawing.Point(8, 34)
+        Me.btnOK.Size = New System.Drawing.Size(90, 24)
+        Me.btnOK.TabIndex = 1
+        Me.btnOK.Text = "OK"
+        Me.Controls.Add(Me.btnOK)
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Location = New System.Drawing.Point(8, 64)
+        Me.btnCancel.Size = New System.Drawing.Size(90, 24)
+        Me.btnCancel.TabIndex = 2
+        Me.btnCancel.Text = "Cancel"
+        Me.Controls.Add(Me.btnCancel)
+        '
+        'txtNewQueryName
+        '
+        Me.txtNewQueryName.Name = "txtNewQueryName"
+        Me.txtNewQueryName.Location = New System.Drawing.Point(8, 94)
+        Me.txtNewQueryName.Size = New System.Drawing.Size(320, 20)
+        Me.txtNewQueryName.TabIndex = 3
+        Me.Controls.Add(Me.txtNewQueryName)
+        '
+        'NewQueryNameDialog
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 128)
+        Me.Name = "NewQueryNameDialog"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -27,5 +27,101 @@ Namespace DesignerUI
     End Sub
 
 
+
+      'Required by the Windows Form Designer: creates the controls the class uses.
+      <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+          Me.components = New System.ComponentModel.Container()
+          Me.ProEditionImage = New InfoIconControl()
+          Me.TemplatesSelection = New System.Windows.Forms.Panel()
+          Me.EnterpriseEditionImage = New InfoIconControl()
+          Me.MainPanel = New System.Windows.Forms.Panel()
+          Me.TreeSplitter = New System.Windows.Forms.Splitter()
+          Me.ToggleTreeButton = New System.Windows.Forms.Button()
+          Me.TreePanel = New System.Windows.Forms.Panel()
+          Me.PageCreationTree = New System.Windows.Forms.TreeView()
+          Me.TreeImages = New System.Windows.Forms.ImageList(Me.components)
+          Me.FreeEditionImage = New InfoIconControl()
+          Me.SuspendLayout()
+          '
+          'ProEditionImage
+          '
+          Me.ProEditionImage.Name = "ProEditionImage"
+          Me.ProEditionImage.Location = New System.Drawing.Point(8, 8)
+          Me.ProEditionImage.Size = New System.Drawing.Size(16, 16)
+          Me.ProEditionImage.TabIndex = 0
+          Me.Controls.Add(Me.ProEditionImage)
+          '
+          'TemplatesSelection
+          '
+          Me.TemplatesSelection.Name = "TemplatesSelection"
+          Me.TemplatesSelection.Location = New System.Drawing.Point(8, 30)
+          Me.TemplatesSelection.Size = New System.Drawing.Size(320, 96)
+          Me.TemplatesSelection.TabIndex = 1
+          Me.Controls.Add(Me.TemplatesSelection)
+          '
+          'EnterpriseEditionImage
+          '
+          Me.EnterpriseEditionImage.Name = "EnterpriseEditionImage"
+          Me.EnterpriseEditionImage.Location = New System.Drawing.Point(8, 132)
+          Me.EnterpriseEditionImage.Size = New System.Drawing.Size(16, 16)
+          Me.EnterpriseEditionImage.TabIndex = 2
+          Me.Controls.Add(Me.EnterpriseEditionImage)
+          '
+          'MainPanel
+          '
+          Me.MainPanel.Name = "MainPanel"
+          Me.MainPanel.Location = New System.Drawing.Point(8, 154)
+          Me.MainPanel.Size = New System.Drawing.Size(320, 96)
+          Me.MainPanel.TabIndex = 3
+          Me.Controls.Add(Me.MainPanel)
+          '
+          'TreeSplitter
+          '
+          Me.TreeSplitter.Name = "TreeSplitter"
+          Me.TreeSplitter.Location = New System.Drawing.Point(8, 256)
+          Me.TreeSplitter.Size = New System.Drawing.Size(320, 3)
+          Me.TreeSplitter.TabIndex = 4
+          Me.Controls.Add(Me.TreeSplitter)
+          '
+          'ToggleTreeButton
+          '
+          Me.ToggleTreeButton.Name = "ToggleTreeButton"
+          Me.ToggleTreeButton.Location = New System.Drawing.Point(8, 265)
+          Me.ToggleTreeButton.Size = New System.Drawing.Size(90, 24)
+          Me.ToggleTreeButton.TabIndex = 5
+          Me.ToggleTreeButton.Text = "Toggle Tree"
+          Me.Controls.Add(Me.ToggleTreeButton)
+          '
+          'TreePanel
+          '
+          Me.TreePanel.Name = "TreePanel"
+          Me.TreePanel.Location = New System.Drawing.Point(8, 295)
+          Me.TreePanel.Size = New System.Drawing.Size(320, 96)
+          Me.TreePanel.TabIndex = 6
+          Me.Controls.Add(Me.TreePanel)
+          '
+          'PageCreationTree
+          '
+          Me.PageCreationTree.Name = "PageCreationTree"
+          Me.PageCreationTree.Location = New System.Drawing.Point(8, 397)
+          Me.PageCreationTree.Size = New System.Drawing.Size(320, 96)
+          Me.PageCreationTree.TabIndex = 7
+          Me.Controls.Add(Me.PageCreationTree)
+          '
+          'FreeEditionImage
+          '
+          Me.FreeEditionImage.Name = "FreeEditionImage"
+          Me.FreeEditionImage.Location = New System.Drawing.Point(8, 499)
+          Me.FreeEditionImage.Size = New System.Drawing.Size(16, 16)
+          Me.FreeEditionImage.TabIndex = 8
+          Me.Controls.Add(Me.FreeEditionImage)
+          '
+          'PageCreationForm
+          '
+          Me.AutoScroll = True
+          Me.Size = New System.Drawing.Size(480, 529)
+          Me.Name = "PageCreationForm"
+          Me.ResumeLayout(False)
+      End Sub
   End Class
 End Namespace

@@ -11,6 +11,97 @@ Partial Class PageFolderSettingsControl
     Friend WithEvents PageTypeLabelField As System.Windows.Forms.Label
     Friend WithEvents AspxRadioField As System.Windows.Forms.RadioButton
     Friend WithEvents AscxRadioButton As System.Windows.Forms.RadioButton
-    Friend WithEvents FieldGroupField As Global.FieldSelectorControl
+    Friend WithEvents FieldGroupField As GalvaVik.FieldSelectorControl
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.PageFolderDialogField = New System.Windows.Forms.OpenFileDialog()
+        Me.PageFolderBoxField = New System.Windows.Forms.TextBox()
+        Me.BrowseFolderButtonField = New System.Windows.Forms.Button()
+        Me.PageFolderLabelField = New System.Windows.Forms.Label()
+        Me.PageNameBoxField = New System.Windows.Forms.TextBox()
+        Me.PageNameLabelField = New System.Windows.Forms.Label()
+        Me.PageTypeLabelField = New System.Windows.Forms.Label()
+        Me.AspxRadioField = New System.Windows.Forms.RadioButton()
+        Me.AscxRadioButton = New System.Windows.Forms.RadioButton()
+        Me.SuspendLayout()
+        '
+        'PageFolderBoxField
+        '
+        Me.PageFolderBoxField.Name = "PageFolderBoxField"
+        Me.PageFolderBoxField.Location = New System.Drawing.Point(8, 8)
+        Me.PageFolderBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.PageFolderBoxField.TabIndex = 0
+        Me.Controls.Add(Me.PageFolderBoxField)
+        '
+        'BrowseFolderButtonField
+        '
+        Me.BrowseFolderButtonField.Name = "BrowseFolderButtonField"
+        Me.BrowseFolderButtonField.Location = New System.Drawing.Point(8, 34)
+        Me.BrowseFolderButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.BrowseFolderButtonField.TabIndex = 1
+        Me.BrowseFolderButtonField.Text = "Browse Folder"
+        Me.Controls.Add(Me.BrowseFolderButtonField)
+        '
+        'PageFolderLabelField
+        '
+        Me.PageFolderLabelField.Name = "PageFolderLabelField"
+        Me.PageFolderLabelField.Location = New System.Drawing.Point(8, 64)
+        Me.PageFolderLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.PageFolderLabelField.TabIndex = 2
+        Me.PageFolderLabelField.Text = "Page Folder"
+        Me.Controls.Add(Me.PageFolderLabelField)
+        '
+        'PageNameBoxField
+        '
+        Me.PageNameBoxField.Name = "PageNameBoxField"
+        Me.PageNameBoxField.Location = New System.Drawing.Point(8, 90)
+        Me.PageNameBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.PageNameBoxField.TabIndex = 3
+        Me.Controls.Add(Me.PageNameBoxField)
+        '
+        'PageNameLabelField
+        '
+        Me.PageNameLabelField.Name = "PageNameLabelField"
+        Me.PageNameLabelField.Location = New System.Drawing.Point(8, 116)
+        Me.PageNameLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.PageNameLabelField.TabIndex = 4
+        Me.PageNameLabelField.Text = "Page Name"
+        Me.Controls.Add(Me.PageNameLabelField)
+        '
+        'PageTypeLabelField
+        '
+        Me.PageTypeLabelField.Name = "PageTypeLabelField"
+        Me.PageTypeLabelField.Location = New System.Drawing.Point(8, 142)
+        Me.PageTypeLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.PageTypeLabelField.TabIndex = 5
+        Me.PageTypeLabelField.Text = "Page Type"
+        Me.Controls.Add(Me.PageTypeLabelField)
+        '
+        'AspxRadioField
+        '
+        Me.AspxRadioField.Name = "AspxRadioField"
+        Me.AspxRadioField.Location = New System.Drawing.Point(8, 168)
+        Me.AspxRadioField.Size = New System.Drawing.Size(320, 20)
+        Me.AspxRadioField.TabIndex = 6
+        Me.AspxRadioField.Text = "Aspx"
+        Me.Controls.Add(Me.AspxRadioField)
+        '
+        'AscxRadioButton
+        '
+        Me.AscxRadioButton.Name = "AscxRadioButton"
+        Me.AscxRadioButton.Location = New System.Drawing.Point(8, 194)
+        Me.AscxRadioButton.Size = New System.Drawing.Size(320, 20)
+        Me.AscxRadioButton.TabIndex = 7
+        Me.AscxRadioButton.Text = "Ascx Radio"
+        Me.Controls.Add(Me.AscxRadioButton)
+        '
+        'PageFolderSettingsControl
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 228)
+        Me.Name = "PageFolderSettingsControl"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

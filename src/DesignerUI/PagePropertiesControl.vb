@@ -40,7 +40,7 @@ Partial Friend Class PagePropertiesControl
     ''' Set is called only after HandleEntityChanged returns, so a waiting thread resumes once
     ''' handling is done. If the handler throws, the event is never set.
     ''' </summary>
-    Friend Sub NotifyAndSignal(ByVal obj As Object, ByVal e As EntityChangedEventArgs, ByRef AutoResetEventPointer As AutoResetEvent)
+    Friend Sub NotifyAndSignal(ByVal obj As Object, ByVal e As EntityChangeEventArgs, ByRef AutoResetEventPointer As AutoResetEvent)
         HandleEntityChanged(obj, e)
         AutoResetEventPointer.Set()
 

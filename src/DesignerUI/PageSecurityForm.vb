@@ -266,5 +266,189 @@ Namespace DesignerUI
             End If
         End Sub 'QtyTextBox_KeyPress
 
+
+        'Required by the Windows Form Designer: creates the controls the class uses.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me._components = New System.ComponentModel.Container()
+            Me.RoleGroupBox2 = New GroupBox()
+            Me.SearchTextLabel = New Label()
+            Me.PagesSecurityInfoTip = New InfoIconControl()
+            Me.PatternTextBox = New TextBox()
+            Me.QtyTextBox = New TextBox()
+            Me.QtyLabel = New Label()
+            Me.OkButton = New Button()
+            Me.ContentPanel = New Panel()
+            Me.HeaderInfoTip = New InfoIconControl()
+            Me.InactiveInfoTip = New InfoIconControl()
+            Me.FooterPanel = New Panel()
+            Me.FooterInfoTip = New InfoIconControl()
+            Me.SelectedOnlyCheckBox = New CheckBox()
+            Me.FooterInfoLabel = New Label()
+            Me.InactivePanel = New Panel()
+            Me.UnsecurableTagLabel = New Label()
+            Me.SecurityNotConfiguredLabel = New Label()
+            Me.PermissionsLabel = New Label()
+            Me.SuspendLayout()
+            '
+            'RoleGroupBox2
+            '
+            Me.RoleGroupBox2.Name = "RoleGroupBox2"
+            Me.RoleGroupBox2.Location = New System.Drawing.Point(8, 8)
+            Me.RoleGroupBox2.Size = New System.Drawing.Size(320, 96)
+            Me.RoleGroupBox2.TabIndex = 0
+            Me.RoleGroupBox2.Text = "Role Group Box2"
+            Me.Controls.Add(Me.RoleGroupBox2)
+            '
+            'SearchTextLabel
+            '
+            Me.SearchTextLabel.Name = "SearchTextLabel"
+            Me.SearchTextLabel.Location = New System.Drawing.Point(8, 110)
+            Me.SearchTextLabel.Size = New System.Drawing.Size(320, 20)
+            Me.SearchTextLabel.TabIndex = 1
+            Me.SearchTextLabel.Text = "Search Text"
+            Me.Controls.Add(Me.SearchTextLabel)
+            '
+            'PagesSecurityInfoTip
+            '
+            Me.PagesSecurityInfoTip.Name = "PagesSecurityInfoTip"
+            Me.PagesSecurityInfoTip.Location = New System.Drawing.Point(8, 136)
+            Me.PagesSecurityInfoTip.Size = New System.Drawing.Size(16, 16)
+            Me.PagesSecurityInfoTip.TabIndex = 2
+            Me.Controls.Add(Me.PagesSecurityInfoTip)
+            '
+            'PatternTextBox
+            '
+            Me.PatternTextBox.Name = "PatternTextBox"
+            Me.PatternTextBox.Location = New System.Drawing.Point(8, 158)
+            Me.PatternTextBox.Size = New System.Drawing.Size(320, 20)
+            Me.PatternTextBox.TabIndex = 3
+            Me.Controls.Add(Me.PatternTextBox)
+            '
+            'QtyTextBox
+            '
+            Me.QtyTextBox.Name = "QtyTextBox"
+            Me.QtyTextBox.Location = New System.Drawing.Point(8, 184)
+            Me.QtyTextBox.Size = New System.Drawing.Size(320, 20)
+            Me.QtyTextBox.TabIndex = 4
+            Me.Controls.Add(Me.QtyTextBox)
+            '
+            'QtyLabel
+            '
+            Me.QtyLabel.Name = "QtyLabel"
+            Me.QtyLabel.Location = New System.Drawing.Point(8, 210)
+            Me.QtyLabel.Size = New System.Drawing.Size(320, 20)
+            Me.QtyLabel.TabIndex = 5
+            Me.QtyLabel.Text = "Qty"
+            Me.Controls.Add(Me.QtyLabel)
+            '
+            'OkButton
+            '
+            Me.OkButton.Name = "OkButton"
+            Me.OkButton.Location = New System.Drawing.Point(8, 236)
+            Me.OkButton.Size = New System.Drawing.Size(90, 24)
+            Me.OkButton.TabIndex = 6
+            Me.OkButton.Text = "Ok"
+            Me.Controls.Add(Me.OkButton)
+            '
+            'ContentPanel
+            '
+            Me.ContentPanel.Name = "ContentPanel"
+            Me.ContentPanel.Location = New System.Drawing.Point(8, 266)
+            Me.ContentPanel.Size = New System.Drawing.Size(320, 96)
+            Me.ContentPanel.TabIndex = 7
+            Me.Controls.Add(Me.ContentPanel)
+            '
+            'HeaderInfoTip
+            '
+            Me.HeaderInfoTip.Name = "HeaderInfoTip"
+            Me.HeaderInfoTip.Location = New System.Drawing.Point(8, 368)
+            Me.HeaderInfoTip.Size = New System.Drawing.Size(16, 16)
+            Me.HeaderInfoTip.TabIndex = 8
+            Me.Controls.Add(Me.HeaderInfoTip)
+            '
+            'InactiveInfoTip
+            '
+            Me.InactiveInfoTip.Name = "InactiveInfoTip"
+            Me.InactiveInfoTip.Location = New System.Drawing.Point(8, 390)
+            Me.InactiveInfoTip.Size = New System.Drawing.Size(16, 16)
+            Me.InactiveInfoTip.TabIndex = 9
+            Me.Controls.Add(Me.InactiveInfoTip)
+            '
+            'FooterPanel
+            '
+            Me.FooterPanel.Name = "FooterPanel"
+            Me.FooterPanel.Location = New System.Drawing.Point(8, 412)
+            Me.FooterPanel.Size = New System.Drawing.Size(320, 96)
+            Me.FooterPanel.TabIndex = 10
+            Me.Controls.Add(Me.FooterPanel)
+            '
+            'FooterInfoTip
+            '
+            Me.FooterInfoTip.Name = "FooterInfoTip"
+            Me.FooterInfoTip.Location = New System.Drawing.Point(8, 514)
+            Me.FooterInfoTip.Size = New System.Drawing.Size(16, 16)
+            Me.FooterInfoTip.TabIndex = 11
+            Me.Controls.Add(Me.FooterInfoTip)
+            '
+            'SelectedOnlyCheckBox
+            '
+            Me.SelectedOnlyCheckBox.Name = "SelectedOnlyCheckBox"
+            Me.SelectedOnlyCheckBox.Location = New System.Drawing.Point(8, 536)
+            Me.SelectedOnlyCheckBox.Size = New System.Drawing.Size(320, 20)
+            Me.SelectedOnlyCheckBox.TabIndex = 12
+            Me.SelectedOnlyCheckBox.Text = "Selected Only"
+            Me.Controls.Add(Me.SelectedOnlyCheckBox)
+            '
+            'FooterInfoLabel
+            '
+            Me.FooterInfoLabel.Name = "FooterInfoLabel"
+            Me.FooterInfoLabel.Location = New System.Drawing.Point(8, 562)
+            Me.FooterInfoLabel.Size = New System.Drawing.Size(320, 20)
+            Me.FooterInfoLabel.TabIndex = 13
+            Me.FooterInfoLabel.Text = "Footer Info"
+            Me.Controls.Add(Me.FooterInfoLabel)
+            '
+            'InactivePanel
+            '
+            Me.InactivePanel.Name = "InactivePanel"
+            Me.InactivePanel.Location = New System.Drawing.Point(8, 588)
+            Me.InactivePanel.Size = New System.Drawing.Size(320, 96)
+            Me.InactivePanel.TabIndex = 14
+            Me.Controls.Add(Me.InactivePanel)
+            '
+            'UnsecurableTagLabel
+            '
+            Me.UnsecurableTagLabel.Name = "UnsecurableTagLabel"
+            Me.UnsecurableTagLabel.Location = New System.Drawing.Point(8, 690)
+            Me.UnsecurableTagLabel.Size = New System.Drawing.Size(320, 20)
+            Me.UnsecurableTagLabel.TabIndex = 15
+            Me.UnsecurableTagLabel.Text = "Unsecurable Tag"
+            Me.Controls.Add(Me.UnsecurableTagLabel)
+            '
+            'SecurityNotConfiguredLabel
+            '
+            Me.SecurityNotConfiguredLabel.Name = "SecurityNotConfiguredLabel"
+            Me.SecurityNotConfiguredLabel.Location = New System.Drawing.Point(8, 716)
+            Me.SecurityNotConfiguredLabel.Size = New System.Drawing.Size(320, 20)
+            Me.SecurityNotConfiguredLabel.TabIndex = 16
+            Me.SecurityNotConfiguredLabel.Text = "Security Not Configured"
+            Me.Controls.Add(Me.SecurityNotConfiguredLabel)
+            '
+            'PermissionsLabel
+            '
+            Me.PermissionsLabel.Name = "PermissionsLabel"
+            Me.PermissionsLabel.Location = New System.Drawing.Point(8, 742)
+            Me.PermissionsLabel.Size = New System.Drawing.Size(320, 20)
+            Me.PermissionsLabel.TabIndex = 17
+            Me.PermissionsLabel.Text = "Permissions"
+            Me.Controls.Add(Me.PermissionsLabel)
+            '
+            'PageSecurityForm
+            '
+            Me.AutoScroll = True
+            Me.Size = New System.Drawing.Size(480, 640)
+            Me.Name = "PageSecurityForm"
+            Me.ResumeLayout(False)
+        End Sub
     End Class 'PageSecurityForm
 End Namespace

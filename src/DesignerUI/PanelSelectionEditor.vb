@@ -473,6 +473,154 @@ Partial Friend Class PanelSelectionEditor
 
 #End Region
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.InfoTip1Control = New InfoIconControl()
+        Me.RemoveButton = New System.Windows.Forms.Button()
+        Me.LeftTreeView = New GalvaVik.CSharpUtilities.CustomControls.MultiSelectTreeView()
+        Me.EnableStepCheckBox = New System.Windows.Forms.CheckBox()
+        Me.EnableStepsPanel = New System.Windows.Forms.Panel()
+        Me.MoveUpButton = New System.Windows.Forms.Button()
+        Me.MoveDownButton = New System.Windows.Forms.Button()
+        Me.MoveTopButton = New System.Windows.Forms.Button()
+        Me.MoveBottomButton = New System.Windows.Forms.Button()
+        Me.SelectedTablesLabel = New System.Windows.Forms.Label()
+        Me.AddButton = New System.Windows.Forms.Button()
+        Me.RightListBox = New System.Windows.Forms.ListBox()
+        Me.MoveButtonsToolTip = New InfoIconControl()
+        Me.HeaderLabel = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'InfoTip1Control
+        '
+        Me.InfoTip1Control.Name = "InfoTip1Control"
+        Me.InfoTip1Control.Location = New System.Drawing.Point(8, 8)
+        Me.InfoTip1Control.Size = New System.Drawing.Size(16, 16)
+        Me.InfoTip1Control.TabIndex = 0
+        Me.Controls.Add(Me.InfoTip1Control)
+        '
+        'RemoveButton
+        '
+        Me.RemoveButton.Name = "RemoveButton"
+        Me.RemoveButton.Location = New System.Drawing.Point(8, 30)
+        Me.RemoveButton.Size = New System.Drawing.Size(90, 24)
+        Me.RemoveButton.TabIndex = 1
+        Me.RemoveButton.Text = "Remove"
+        Me.Controls.Add(Me.RemoveButton)
+        '
+        'LeftTreeView
+        '
+        Me.LeftTreeView.Name = "LeftTreeView"
+        Me.LeftTreeView.Location = New System.Drawing.Point(8, 60)
+        Me.LeftTreeView.Size = New System.Drawing.Size(320, 96)
+        Me.LeftTreeView.TabIndex = 2
+        Me.Controls.Add(Me.LeftTreeView)
+        '
+        'EnableStepCheckBox
+        '
+        Me.EnableStepCheckBox.Name = "EnableStepCheckBox"
+        Me.EnableStepCheckBox.Location = New System.Drawing.Point(8, 162)
+        Me.EnableStepCheckBox.Size = New System.Drawing.Size(320, 20)
+        Me.EnableStepCheckBox.TabIndex = 3
+        Me.EnableStepCheckBox.Text = "Enable Step"
+        Me.Controls.Add(Me.EnableStepCheckBox)
+        '
+        'EnableStepsPanel
+        '
+        Me.EnableStepsPanel.Name = "EnableStepsPanel"
+        Me.EnableStepsPanel.Location = New System.Drawing.Point(8, 188)
+        Me.EnableStepsPanel.Size = New System.Drawing.Size(320, 96)
+        Me.EnableStepsPanel.TabIndex = 4
+        Me.Controls.Add(Me.EnableStepsPanel)
+        '
+        'MoveUpButton
+        '
+        Me.MoveUpButton.Name = "MoveUpButton"
+        Me.MoveUpButton.Location = New System.Drawing.Point(8, 290)
+        Me.MoveUpButton.Size = New System.Drawing.Size(90, 24)
+        Me.MoveUpButton.TabIndex = 5
+        Me.MoveUpButton.Text = "Move Up"
+        Me.Controls.Add(Me.MoveUpButton)
+        '
+        'MoveDownButton
+        '
+        Me.MoveDownButton.Name = "MoveDownButton"
+        Me.MoveDownButton.Location = New System.Drawing.Point(8, 320)
+        Me.MoveDownButton.Size = New System.Drawing.Size(90, 24)
+        Me.MoveDownButton.TabIndex = 6
+        Me.MoveDownButton.Text = "Move Down"
+        Me.Controls.Add(Me.MoveDownButton)
+        '
+        'MoveTopButton
+        '
+        Me.MoveTopButton.Name = "MoveTopButton"
+        Me.MoveTopButton.Location = New System.Drawing.Point(8, 350)
+        Me.MoveTopButton.Size = New System.Drawing.Size(90, 24)
+        Me.MoveTopButton.TabIndex = 7
+        Me.MoveTopButton.Text = "Move Top"
+        Me.Controls.Add(Me.MoveTopButton)
+        '
+        'MoveBottomButton
+        '
+        Me.MoveBottomButton.Name = "MoveBottomButton"
+        Me.MoveBottomButton.Location = New System.Drawing.Point(8, 380)
+        Me.MoveBottomButton.Size = New System.Drawing.Size(90, 24)
+        Me.MoveBottomButton.TabIndex = 8
+        Me.MoveBottomButton.Text = "Move Bottom"
+        Me.Controls.Add(Me.MoveBottomButton)
+        '
+        'SelectedTablesLabel
+        '
+        Me.SelectedTablesLabel.Name = "SelectedTablesLabel"
+        Me.SelectedTablesLabel.Location = New System.Drawing.Point(8, 410)
+        Me.SelectedTablesLabel.Size = New System.Drawing.Size(320, 20)
+        Me.SelectedTablesLabel.TabIndex = 9
+        Me.SelectedTablesLabel.Text = "Selected Tables"
+        Me.Controls.Add(Me.SelectedTablesLabel)
+        '
+        'AddButton
+        '
+        Me.AddButton.Name = "AddButton"
+        Me.AddButton.Location = New System.Drawing.Point(8, 436)
+        Me.AddButton.Size = New System.Drawing.Size(90, 24)
+        Me.AddButton.TabIndex = 10
+        Me.AddButton.Text = "Add"
+        Me.Controls.Add(Me.AddButton)
+        '
+        'RightListBox
+        '
+        Me.RightListBox.Name = "RightListBox"
+        Me.RightListBox.Location = New System.Drawing.Point(8, 466)
+        Me.RightListBox.Size = New System.Drawing.Size(320, 96)
+        Me.RightListBox.TabIndex = 11
+        Me.Controls.Add(Me.RightListBox)
+        '
+        'MoveButtonsToolTip
+        '
+        Me.MoveButtonsToolTip.Name = "MoveButtonsToolTip"
+        Me.MoveButtonsToolTip.Location = New System.Drawing.Point(8, 568)
+        Me.MoveButtonsToolTip.Size = New System.Drawing.Size(16, 16)
+        Me.MoveButtonsToolTip.TabIndex = 12
+        Me.Controls.Add(Me.MoveButtonsToolTip)
+        '
+        'HeaderLabel
+        '
+        Me.HeaderLabel.Name = "HeaderLabel"
+        Me.HeaderLabel.Location = New System.Drawing.Point(8, 590)
+        Me.HeaderLabel.Size = New System.Drawing.Size(320, 20)
+        Me.HeaderLabel.TabIndex = 13
+        Me.HeaderLabel.Text = "Header"
+        Me.Controls.Add(Me.HeaderLabel)
+        '
+        'PanelSelectionEditor
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 624)
+        Me.Name = "PanelSelectionEditor"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 
 End Namespace

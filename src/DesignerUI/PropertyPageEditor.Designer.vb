@@ -6,7 +6,20 @@ Partial Class PropertyPageEditor
 
     Friend WithEvents ImportFileDialogField As System.Windows.Forms.OpenFileDialog
     Friend WithEvents PropertySheetField As GalvaVik.Designer.PropertyGridControl
-    Friend WithEvents FieldGroupField As Global.FieldSelectorControl
+    Friend WithEvents FieldGroupField As GalvaVik.FieldSelectorControl
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.ImportFileDialogField = New System.Windows.Forms.OpenFileDialog()
+        Me.SuspendLayout()
+        '
+        'PropertyPageEditor
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 120)
+        Me.Name = "PropertyPageEditor"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -727,6 +727,191 @@ Namespace DesignerUI
             ErrorCountField += 1
         End Function
 
+
+        'Required by the Windows Form Designer: creates the controls the class uses.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.ComponentsField = New System.ComponentModel.Container()
+            Me.InstructionsLabelField = New System.Windows.Forms.Label()
+            Me.usrInfoTipRoleID = New InfoIconControl()
+            Me.RoleIdComboField = New System.Windows.Forms.ComboBox()
+            Me.RoleIdLabelField = New System.Windows.Forms.Label()
+            Me.UserInfoTipField = New InfoIconControl()
+            Me.UserIdComboField = New System.Windows.Forms.ComboBox()
+            Me.UserIdLabelField = New System.Windows.Forms.Label()
+            Me.ErrorProviderField = New System.Windows.Forms.ErrorProvider(Me.ComponentsField)
+            Me.UserNameLabelField = New System.Windows.Forms.Label()
+            Me.PasswordLabelField = New System.Windows.Forms.Label()
+            Me.UserNameComboField = New System.Windows.Forms.ComboBox()
+            Me.PasswordComboField = New System.Windows.Forms.ComboBox()
+            Me.UserIdComboField = New System.Windows.Forms.ComboBox()
+            Me.UserIdLabelField = New System.Windows.Forms.Label()
+            Me.InstructionsLabelField = New System.Windows.Forms.Label()
+            Me.UserNameInfoTipField = New InfoIconControl()
+            Me.PasswordInfoTipField = New InfoIconControl()
+            Me.UserIdInfoTipField = New InfoIconControl()
+            Me.ErrorProviderField = New System.Windows.Forms.ErrorProvider(Me.ComponentsField)
+            Me.WarningLabelField = New System.Windows.Forms.Label()
+            Me.SuspendLayout()
+            '
+            'InstructionsLabelField
+            '
+            Me.InstructionsLabelField.Name = "InstructionsLabelField"
+            Me.InstructionsLabelField.Location = New System.Drawing.Point(8, 8)
+            Me.InstructionsLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.InstructionsLabelField.TabIndex = 0
+            Me.InstructionsLabelField.Text = "Instructions"
+            Me.Controls.Add(Me.InstructionsLabelField)
+            '
+            'usrInfoTipRoleID
+            '
+            Me.usrInfoTipRoleID.Name = "usrInfoTipRoleID"
+            Me.usrInfoTipRoleID.Location = New System.Drawing.Point(8, 34)
+            Me.usrInfoTipRoleID.Size = New System.Drawing.Size(16, 16)
+            Me.usrInfoTipRoleID.TabIndex = 1
+            Me.Controls.Add(Me.usrInfoTipRoleID)
+            '
+            'RoleIdComboField
+            '
+            Me.RoleIdComboField.Name = "RoleIdComboField"
+            Me.RoleIdComboField.Location = New System.Drawing.Point(8, 56)
+            Me.RoleIdComboField.Size = New System.Drawing.Size(320, 21)
+            Me.RoleIdComboField.TabIndex = 2
+            Me.Controls.Add(Me.RoleIdComboField)
+            '
+            'RoleIdLabelField
+            '
+            Me.RoleIdLabelField.Name = "RoleIdLabelField"
+            Me.RoleIdLabelField.Location = New System.Drawing.Point(8, 83)
+            Me.RoleIdLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.RoleIdLabelField.TabIndex = 3
+            Me.RoleIdLabelField.Text = "Role Id"
+            Me.Controls.Add(Me.RoleIdLabelField)
+            '
+            'UserInfoTipField
+            '
+            Me.UserInfoTipField.Name = "UserInfoTipField"
+            Me.UserInfoTipField.Location = New System.Drawing.Point(8, 109)
+            Me.UserInfoTipField.Size = New System.Drawing.Size(16, 16)
+            Me.UserInfoTipField.TabIndex = 4
+            Me.Controls.Add(Me.UserInfoTipField)
+            '
+            'UserIdComboField
+            '
+            Me.UserIdComboField.Name = "UserIdComboField"
+            Me.UserIdComboField.Location = New System.Drawing.Point(8, 131)
+            Me.UserIdComboField.Size = New System.Drawing.Size(320, 21)
+            Me.UserIdComboField.TabIndex = 5
+            Me.Controls.Add(Me.UserIdComboField)
+            '
+            'UserIdLabelField
+            '
+            Me.UserIdLabelField.Name = "UserIdLabelField"
+            Me.UserIdLabelField.Location = New System.Drawing.Point(8, 158)
+            Me.UserIdLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.UserIdLabelField.TabIndex = 6
+            Me.UserIdLabelField.Text = "User Id"
+            Me.Controls.Add(Me.UserIdLabelField)
+            '
+            'UserNameLabelField
+            '
+            Me.UserNameLabelField.Name = "UserNameLabelField"
+            Me.UserNameLabelField.Location = New System.Drawing.Point(8, 184)
+            Me.UserNameLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.UserNameLabelField.TabIndex = 7
+            Me.UserNameLabelField.Text = "User Name"
+            Me.Controls.Add(Me.UserNameLabelField)
+            '
+            'PasswordLabelField
+            '
+            Me.PasswordLabelField.Name = "PasswordLabelField"
+            Me.PasswordLabelField.Location = New System.Drawing.Point(8, 210)
+            Me.PasswordLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.PasswordLabelField.TabIndex = 8
+            Me.PasswordLabelField.Text = "Password"
+            Me.Controls.Add(Me.PasswordLabelField)
+            '
+            'UserNameComboField
+            '
+            Me.UserNameComboField.Name = "UserNameComboField"
+            Me.UserNameComboField.Location = New System.Drawing.Point(8, 236)
+            Me.UserNameComboField.Size = New System.Drawing.Size(320, 21)
+            Me.UserNameComboField.TabIndex = 9
+            Me.Controls.Add(Me.UserNameComboField)
+            '
+            'PasswordComboField
+            '
+            Me.PasswordComboField.Name = "PasswordComboField"
+            Me.PasswordComboField.Location = New System.Drawing.Point(8, 263)
+            Me.PasswordComboField.Size = New System.Drawing.Size(320, 21)
+            Me.PasswordComboField.TabIndex = 10
+            Me.Controls.Add(Me.PasswordComboField)
+            '
+            'UserIdComboField
+            '
+            Me.UserIdComboField.Name = "UserIdComboField"
+            Me.UserIdComboField.Location = New System.Drawing.Point(8, 290)
+            Me.UserIdComboField.Size = New System.Drawing.Size(320, 21)
+            Me.UserIdComboField.TabIndex = 11
+            Me.Controls.Add(Me.UserIdComboField)
+            '
+            'UserIdLabelField
+            '
+            Me.UserIdLabelField.Name = "UserIdLabelField"
+            Me.UserIdLabelField.Location = New System.Drawing.Point(8, 317)
+            Me.UserIdLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.UserIdLabelField.TabIndex = 12
+            Me.UserIdLabelField.Text = "User Id"
+            Me.Controls.Add(Me.UserIdLabelField)
+            '
+            'InstructionsLabelField
+            '
+            Me.InstructionsLabelField.Name = "InstructionsLabelField"
+            Me.InstructionsLabelField.Location = New System.Drawing.Point(8, 343)
+            Me.InstructionsLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.InstructionsLabelField.TabIndex = 13
+            Me.InstructionsLabelField.Text = "Instructions"
+            Me.Controls.Add(Me.InstructionsLabelField)
+            '
+            'UserNameInfoTipField
+            '
+            Me.UserNameInfoTipField.Name = "UserNameInfoTipField"
+            Me.UserNameInfoTipField.Location = New System.Drawing.Point(8, 369)
+            Me.UserNameInfoTipField.Size = New System.Drawing.Size(16, 16)
+            Me.UserNameInfoTipField.TabIndex = 14
+            Me.Controls.Add(Me.UserNameInfoTipField)
+            '
+            'PasswordInfoTipField
+            '
+            Me.PasswordInfoTipField.Name = "PasswordInfoTipField"
+            Me.PasswordInfoTipField.Location = New System.Drawing.Point(8, 391)
+            Me.PasswordInfoTipField.Size = New System.Drawing.Size(16, 16)
+            Me.PasswordInfoTipField.TabIndex = 15
+            Me.Controls.Add(Me.PasswordInfoTipField)
+            '
+            'UserIdInfoTipField
+            '
+            Me.UserIdInfoTipField.Name = "UserIdInfoTipField"
+            Me.UserIdInfoTipField.Location = New System.Drawing.Point(8, 413)
+            Me.UserIdInfoTipField.Size = New System.Drawing.Size(16, 16)
+            Me.UserIdInfoTipField.TabIndex = 16
+            Me.Controls.Add(Me.UserIdInfoTipField)
+            '
+            'WarningLabelField
+            '
+            Me.WarningLabelField.Name = "WarningLabelField"
+            Me.WarningLabelField.Location = New System.Drawing.Point(8, 435)
+            Me.WarningLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.WarningLabelField.TabIndex = 17
+            Me.WarningLabelField.Text = "Warning"
+            Me.Controls.Add(Me.WarningLabelField)
+            '
+            'RoleUserStep
+            '
+            Me.AutoScroll = True
+            Me.ClientSize = New System.Drawing.Size(480, 469)
+            Me.Name = "RoleUserStep"
+            Me.ResumeLayout(False)
+        End Sub
     End Class
 
 #Region "Role Based Security Wizard form"
@@ -878,6 +1063,191 @@ Namespace DesignerUI
 
 #End Region
 
+
+        'Required by the Windows Form Designer: creates the controls the class uses.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.ComponentsField = New System.ComponentModel.Container()
+            Me.InstructionsLabelField = New System.Windows.Forms.Label()
+            Me.usrInfoTipRoleID = New InfoIconControl()
+            Me.RoleIdComboField = New System.Windows.Forms.ComboBox()
+            Me.RoleIdLabelField = New System.Windows.Forms.Label()
+            Me.UserInfoTipField = New InfoIconControl()
+            Me.UserIdComboField = New System.Windows.Forms.ComboBox()
+            Me.UserIdLabelField = New System.Windows.Forms.Label()
+            Me.ErrorProviderField = New System.Windows.Forms.ErrorProvider(Me.ComponentsField)
+            Me.UserNameLabelField = New System.Windows.Forms.Label()
+            Me.PasswordLabelField = New System.Windows.Forms.Label()
+            Me.UserNameComboField = New System.Windows.Forms.ComboBox()
+            Me.PasswordComboField = New System.Windows.Forms.ComboBox()
+            Me.UserIdComboField = New System.Windows.Forms.ComboBox()
+            Me.UserIdLabelField = New System.Windows.Forms.Label()
+            Me.InstructionsLabelField = New System.Windows.Forms.Label()
+            Me.UserNameInfoTipField = New InfoIconControl()
+            Me.PasswordInfoTipField = New InfoIconControl()
+            Me.UserIdInfoTipField = New InfoIconControl()
+            Me.ErrorProviderField = New System.Windows.Forms.ErrorProvider(Me.ComponentsField)
+            Me.WarningLabelField = New System.Windows.Forms.Label()
+            Me.SuspendLayout()
+            '
+            'InstructionsLabelField
+            '
+            Me.InstructionsLabelField.Name = "InstructionsLabelField"
+            Me.InstructionsLabelField.Location = New System.Drawing.Point(8, 8)
+            Me.InstructionsLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.InstructionsLabelField.TabIndex = 0
+            Me.InstructionsLabelField.Text = "Instructions"
+            Me.Controls.Add(Me.InstructionsLabelField)
+            '
+            'usrInfoTipRoleID
+            '
+            Me.usrInfoTipRoleID.Name = "usrInfoTipRoleID"
+            Me.usrInfoTipRoleID.Location = New System.Drawing.Point(8, 34)
+            Me.usrInfoTipRoleID.Size = New System.Drawing.Size(16, 16)
+            Me.usrInfoTipRoleID.TabIndex = 1
+            Me.Controls.Add(Me.usrInfoTipRoleID)
+            '
+            'RoleIdComboField
+            '
+            Me.RoleIdComboField.Name = "RoleIdComboField"
+            Me.RoleIdComboField.Location = New System.Drawing.Point(8, 56)
+            Me.RoleIdComboField.Size = New System.Drawing.Size(320, 21)
+            Me.RoleIdComboField.TabIndex = 2
+            Me.Controls.Add(Me.RoleIdComboField)
+            '
+            'RoleIdLabelField
+            '
+            Me.RoleIdLabelField.Name = "RoleIdLabelField"
+            Me.RoleIdLabelField.Location = New System.Drawing.Point(8, 83)
+            Me.RoleIdLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.RoleIdLabelField.TabIndex = 3
+            Me.RoleIdLabelField.Text = "Role Id"
+            Me.Controls.Add(Me.RoleIdLabelField)
+            '
+            'UserInfoTipField
+            '
+            Me.UserInfoTipField.Name = "UserInfoTipField"
+            Me.UserInfoTipField.Location = New System.Drawing.Point(8, 109)
+            Me.UserInfoTipField.Size = New System.Drawing.Size(16, 16)
+            Me.UserInfoTipField.TabIndex = 4
+            Me.Controls.Add(Me.UserInfoTipField)
+            '
+            'UserIdComboField
+            '
+            Me.UserIdComboField.Name = "UserIdComboField"
+            Me.UserIdComboField.Location = New System.Drawing.Point(8, 131)
+            Me.UserIdComboField.Size = New System.Drawing.Size(320, 21)
+            Me.UserIdComboField.TabIndex = 5
+            Me.Controls.Add(Me.UserIdComboField)
+            '
+            'UserIdLabelField
+            '
+            Me.UserIdLabelField.Name = "UserIdLabelField"
+            Me.UserIdLabelField.Location = New System.Drawing.Point(8, 158)
+            Me.UserIdLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.UserIdLabelField.TabIndex = 6
+            Me.UserIdLabelField.Text = "User Id"
+            Me.Controls.Add(Me.UserIdLabelField)
+            '
+            'UserNameLabelField
+            '
+            Me.UserNameLabelField.Name = "UserNameLabelField"
+            Me.UserNameLabelField.Location = New System.Drawing.Point(8, 184)
+            Me.UserNameLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.UserNameLabelField.TabIndex = 7
+            Me.UserNameLabelField.Text = "User Name"
+            Me.Controls.Add(Me.UserNameLabelField)
+            '
+            'PasswordLabelField
+            '
+            Me.PasswordLabelField.Name = "PasswordLabelField"
+            Me.PasswordLabelField.Location = New System.Drawing.Point(8, 210)
+            Me.PasswordLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.PasswordLabelField.TabIndex = 8
+            Me.PasswordLabelField.Text = "Password"
+            Me.Controls.Add(Me.PasswordLabelField)
+            '
+            'UserNameComboField
+            '
+            Me.UserNameComboField.Name = "UserNameComboField"
+            Me.UserNameComboField.Location = New System.Drawing.Point(8, 236)
+            Me.UserNameComboField.Size = New System.Drawing.Size(320, 21)
+            Me.UserNameComboField.TabIndex = 9
+            Me.Controls.Add(Me.UserNameComboField)
+            '
+            'PasswordComboField
+            '
+            Me.PasswordComboField.Name = "PasswordComboField"
+            Me.PasswordComboField.Location = New System.Drawing.Point(8, 263)
+            Me.PasswordComboField.Size = New System.Drawing.Size(320, 21)
+            Me.PasswordComboField.TabIndex = 10
+            Me.Controls.Add(Me.PasswordComboField)
+            '
+            'UserIdComboField
+            '
+            Me.UserIdComboField.Name = "UserIdComboField"
+            Me.UserIdComboField.Location = New System.Drawing.Point(8, 290)
+            Me.UserIdComboField.Size = New System.Drawing.Size(320, 21)
+            Me.UserIdComboField.TabIndex = 11
+            Me.Controls.Add(Me.UserIdComboField)
+            '
+            'UserIdLabelField
+            '
+            Me.UserIdLabelField.Name = "UserIdLabelField"
+            Me.UserIdLabelField.Location = New System.Drawing.Point(8, 317)
+            Me.UserIdLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.UserIdLabelField.TabIndex = 12
+            Me.UserIdLabelField.Text = "User Id"
+            Me.Controls.Add(Me.UserIdLabelField)
+            '
+            'InstructionsLabelField
+            '
+            Me.InstructionsLabelField.Name = "InstructionsLabelField"
+            Me.InstructionsLabelField.Location = New System.Drawing.Point(8, 343)
+            Me.InstructionsLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.InstructionsLabelField.TabIndex = 13
+            Me.InstructionsLabelField.Text = "Instructions"
+            Me.Controls.Add(Me.InstructionsLabelField)
+            '
+            'UserNameInfoTipField
+            '
+            Me.UserNameInfoTipField.Name = "UserNameInfoTipField"
+            Me.UserNameInfoTipField.Location = New System.Drawing.Point(8, 369)
+            Me.UserNameInfoTipField.Size = New System.Drawing.Size(16, 16)
+            Me.UserNameInfoTipField.TabIndex = 14
+            Me.Controls.Add(Me.UserNameInfoTipField)
+            '
+            'PasswordInfoTipField
+            '
+            Me.PasswordInfoTipField.Name = "PasswordInfoTipField"
+            Me.PasswordInfoTipField.Location = New System.Drawing.Point(8, 391)
+            Me.PasswordInfoTipField.Size = New System.Drawing.Size(16, 16)
+            Me.PasswordInfoTipField.TabIndex = 15
+            Me.Controls.Add(Me.PasswordInfoTipField)
+            '
+            'UserIdInfoTipField
+            '
+            Me.UserIdInfoTipField.Name = "UserIdInfoTipField"
+            Me.UserIdInfoTipField.Location = New System.Drawing.Point(8, 413)
+            Me.UserIdInfoTipField.Size = New System.Drawing.Size(16, 16)
+            Me.UserIdInfoTipField.TabIndex = 16
+            Me.Controls.Add(Me.UserIdInfoTipField)
+            '
+            'WarningLabelField
+            '
+            Me.WarningLabelField.Name = "WarningLabelField"
+            Me.WarningLabelField.Location = New System.Drawing.Point(8, 435)
+            Me.WarningLabelField.Size = New System.Drawing.Size(320, 20)
+            Me.WarningLabelField.TabIndex = 17
+            Me.WarningLabelField.Text = "Warning"
+            Me.Controls.Add(Me.WarningLabelField)
+            '
+            'CredentialsStep
+            '
+            Me.AutoScroll = True
+            Me.ClientSize = New System.Drawing.Size(480, 469)
+            Me.Name = "CredentialsStep"
+            Me.ResumeLayout(False)
+        End Sub
     End Class
 #End Region
 

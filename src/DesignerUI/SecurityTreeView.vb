@@ -98,8 +98,8 @@ Namespace DesignerUI
 
 		Friend Event ControlEvent As EntityChangeHandler
 
-		Public Delegate Sub RegistrationHandler(ByVal sender As Object, ByVal e As EntityChangedEventArgs, ByRef done As Threading.AutoResetEvent)
-		Friend Delegate Sub EntityChangeHandler(ByVal sender As Object, ByVal e As EntityChangedEventArgs)
+		Public Delegate Sub RegistrationHandler(ByVal sender As Object, ByVal e As EntityChangeEventArgs, ByRef done As Threading.AutoResetEvent)
+		Friend Delegate Sub EntityChangeHandler(ByVal sender As Object, ByVal e As EntityChangeEventArgs)
 	End Class
 
 	Friend Partial Class FieldsTabPage

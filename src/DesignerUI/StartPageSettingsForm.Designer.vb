@@ -31,5 +31,154 @@ Partial Friend Class StartPageSettingsForm
     Friend WithEvents _helpButton As System.Windows.Forms.Button
     Friend WithEvents _errorProvider As System.Windows.Forms.ErrorProvider
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me._components = New System.ComponentModel.Container()
+        Me._startPageLabel = New System.Windows.Forms.Label()
+        Me._errorPageLabel = New System.Windows.Forms.Label()
+        Me._forbiddenPageLabel = New System.Windows.Forms.Label()
+        Me._signInPageLabel = New System.Windows.Forms.Label()
+        Me._signOutPageLabel = New System.Windows.Forms.Label()
+        Me._instructionsLabel = New System.Windows.Forms.Label()
+        Me._startPageComboBox = New System.Windows.Forms.ComboBox()
+        Me._errorPageComboBox = New System.Windows.Forms.ComboBox()
+        Me._forbiddenPageComboBox = New System.Windows.Forms.ComboBox()
+        Me._signInPageComboBox = New System.Windows.Forms.ComboBox()
+        Me._signOutPageComboBox = New System.Windows.Forms.ComboBox()
+        Me._okButton = New System.Windows.Forms.Button()
+        Me._cancelButton = New System.Windows.Forms.Button()
+        Me._helpButton = New System.Windows.Forms.Button()
+        Me._errorProvider = New System.Windows.Forms.ErrorProvider(Me._components)
+        Me.SuspendLayout()
+        '
+        '_startPageLabel
+        '
+        Me._startPageLabel.Name = "_startPageLabel"
+        Me._startPageLabel.Location = New System.Drawing.Point(8, 8)
+        Me._startPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._startPageLabel.TabIndex = 0
+        Me._startPageLabel.Text = "Start Page"
+        Me.Controls.Add(Me._startPageLabel)
+        '
+        '_errorPageLabel
+        '
+        Me._errorPageLabel.Name = "_errorPageLabel"
+        Me._errorPageLabel.Location = New System.Drawing.Point(8, 34)
+        Me._errorPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._errorPageLabel.TabIndex = 1
+        Me._errorPageLabel.Text = "Error Page"
+        Me.Controls.Add(Me._errorPageLabel)
+        '
+        '_forbiddenPageLabel
+        '
+        Me._forbiddenPageLabel.Name = "_forbiddenPageLabel"
+        Me._forbiddenPageLabel.Location = New System.Drawing.Point(8, 60)
+        Me._forbiddenPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._forbiddenPageLabel.TabIndex = 2
+        Me._forbiddenPageLabel.Text = "Forbidden Page"
+        Me.Controls.Add(Me._forbiddenPageLabel)
+        '
+        '_signInPageLabel
+        '
+        Me._signInPageLabel.Name = "_signInPageLabel"
+        Me._signInPageLabel.Location = New System.Drawing.Point(8, 86)
+        Me._signInPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._signInPageLabel.TabIndex = 3
+        Me._signInPageLabel.Text = "Sign In Page"
+        Me.Controls.Add(Me._signInPageLabel)
+        '
+        '_signOutPageLabel
+        '
+        Me._signOutPageLabel.Name = "_signOutPageLabel"
+        Me._signOutPageLabel.Location = New System.Drawing.Point(8, 112)
+        Me._signOutPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._signOutPageLabel.TabIndex = 4
+        Me._signOutPageLabel.Text = "Sign Out Page"
+        Me.Controls.Add(Me._signOutPageLabel)
+        '
+        '_instructionsLabel
+        '
+        Me._instructionsLabel.Name = "_instructionsLabel"
+        Me._instructionsLabel.Location = New System.Drawing.Point(8, 138)
+        Me._instructionsLabel.Size = New System.Drawing.Size(320, 20)
+        Me._instructionsLabel.TabIndex = 5
+        Me._instructionsLabel.Text = "Instructions"
+        Me.Controls.Add(Me._instructionsLabel)
+        '
+        '_startPageComboBox
+        '
+        Me._startPageComboBox.Name = "_startPageComboBox"
+        Me._startPageComboBox.Location = New System.Drawing.Point(8, 164)
+        Me._startPageComboBox.Size = New System.Drawing.Size(320, 21)
+        Me._startPageComboBox.TabIndex = 6
+        Me.Controls.Add(Me._startPageComboBox)
+        '
+        '_errorPageComboBox
+        '
+        Me._errorPageComboBox.Name = "_errorPageComboBox"
+        Me._errorPageComboBox.Location = New System.Drawing.Point(8, 191)
+        Me._errorPageComboBox.Size = New System.Drawing.Size(320, 21)
+        Me._errorPageComboBox.TabIndex = 7
+        Me.Controls.Add(Me._errorPageComboBox)
+        '
+        '_forbiddenPageComboBox
+        '
+        Me._forbiddenPageComboBox.Name = "_forbiddenPageComboBox"
+        Me._forbiddenPageComboBox.Location = New System.Drawing.Point(8, 218)
+        Me._forbiddenPageComboBox.Size = New System.Drawing.Size(320, 21)
+        Me._forbiddenPageComboBox.TabIndex = 8
+        Me.Controls.Add(Me._forbiddenPageComboBox)
+        '
+        '_signInPageComboBox
+        '
+        Me._signInPageComboBox.Name = "_signInPageComboBox"
+        Me._signInPageComboBox.Location = New System.Drawing.Point(8, 245)
+        Me._signInPageComboBox.Size = New System.Drawing.Size(320, 21)
+        Me._signInPageComboBox.TabIndex = 9
+        Me.Controls.Add(Me._signInPageComboBox)
+        '
+        '_signOutPageComboBox
+        '
+        Me._signOutPageComboBox.Name = "_signOutPageComboBox"
+        Me._signOutPageComboBox.Location = New System.Drawing.Point(8, 272)
+        Me._signOutPageComboBox.Size = New System.Drawing.Size(320, 21)
+        Me._signOutPageComboBox.TabIndex = 10
+        Me.Controls.Add(Me._signOutPageComboBox)
+        '
+        '_okButton
+        '
+        Me._okButton.Name = "_okButton"
+        Me._okButton.Location = New System.Drawing.Point(8, 299)
+        Me._okButton.Size = New System.Drawing.Size(90, 24)
+        Me._okButton.TabIndex = 11
+        Me._okButton.Text = "Ok"
+        Me.Controls.Add(Me._okButton)
+        '
+        '_cancelButton
+        '
+        Me._cancelButton.Name = "_cancelButton"
+        Me._cancelButton.Location = New System.Drawing.Point(8, 329)
+        Me._cancelButton.Size = New System.Drawing.Size(90, 24)
+        Me._cancelButton.TabIndex = 12
+        Me._cancelButton.Text = "Cancel"
+        Me.Controls.Add(Me._cancelButton)
+        '
+        '_helpButton
+        '
+        Me._helpButton.Name = "_helpButton"
+        Me._helpButton.Location = New System.Drawing.Point(8, 359)
+        Me._helpButton.Size = New System.Drawing.Size(90, 24)
+        Me._helpButton.TabIndex = 13
+        Me._helpButton.Text = "Help"
+        Me.Controls.Add(Me._helpButton)
+        '
+        'StartPageSettingsForm
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 397)
+        Me.Name = "StartPageSettingsForm"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -192,5 +192,37 @@ Partial Friend Class ThemeWizardStep
 
     Public Delegate Sub BuildDialogHandler(ByVal buildDlg As BuildProgressForm)
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.ThemesPanelField = New Panel()
+        Me.StepDescriptionLabelField = New Label()
+        Me.SuspendLayout()
+        '
+        'ThemesPanelField
+        '
+        Me.ThemesPanelField.Name = "ThemesPanelField"
+        Me.ThemesPanelField.Location = New System.Drawing.Point(8, 8)
+        Me.ThemesPanelField.Size = New System.Drawing.Size(320, 96)
+        Me.ThemesPanelField.TabIndex = 0
+        Me.Controls.Add(Me.ThemesPanelField)
+        '
+        'StepDescriptionLabelField
+        '
+        Me.StepDescriptionLabelField.Name = "StepDescriptionLabelField"
+        Me.StepDescriptionLabelField.Location = New System.Drawing.Point(8, 110)
+        Me.StepDescriptionLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.StepDescriptionLabelField.TabIndex = 1
+        Me.StepDescriptionLabelField.Text = "Step Description"
+        Me.Controls.Add(Me.StepDescriptionLabelField)
+        '
+        'ThemeWizardStep
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 144)
+        Me.Name = "ThemeWizardStep"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

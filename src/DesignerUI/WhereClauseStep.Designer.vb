@@ -15,6 +15,19 @@ Namespace DesignerUI
 
         Friend WithEvents PageBuilderQueryPanel1 As GalvaVik.DesignerUI.WhereClauseEditor
 
+
+        'Required by the Windows Form Designer: creates the controls the class uses.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.components = New System.ComponentModel.Container()
+            Me.SuspendLayout()
+            '
+            'WhereClauseStep
+            '
+            Me.AutoScroll = True
+            Me.Size = New System.Drawing.Size(480, 120)
+            Me.Name = "WhereClauseStep"
+            Me.ResumeLayout(False)
+        End Sub
     End Class
 
 End Namespace

@@ -99,7 +99,7 @@ Namespace DesignerUI
         ''' The event is set only after SetStageProcessed returns; if it throws, ev stays
         ''' unsignalled and a thread waiting on it keeps blocking.
         ''' </summary>
-        Friend Sub ProcessAndSignal(ByVal sender As Object, ByVal e As EntityChangedEventArgs, ByRef ev As AutoResetEvent)
+        Friend Sub ProcessAndSignal(ByVal sender As Object, ByVal e As EntityChangeEventArgs, ByRef ev As AutoResetEvent)
             Me.SetStageProcessed(sender, e)
             ev.Set()
         End Sub
@@ -107,7 +107,7 @@ Namespace DesignerUI
         ''' <summary>
         ''' The base returns False, so a step that does not override this never allows proceeding.
         ''' </summary>
-        Protected Overridable Function CanProceed(ByVal sender As Object, ByVal e As EntityChangedEventArgs) As Boolean
+        Protected Overridable Function CanProceed(ByVal sender As Object, ByVal e As EntityChangeEventArgs) As Boolean
             Return False
         End Function
 

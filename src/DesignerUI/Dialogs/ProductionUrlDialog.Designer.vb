@@ -21,5 +21,86 @@ Partial Class ProductionUrlDialog
     Friend WithEvents UrlRhsLabel As System.Windows.Forms.Label
     Friend WithEvents ProductionServerName As System.Windows.Forms.TextBox
 
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.ComponentsField = New System.ComponentModel.Container()
+        Me.ButtonPanel = New System.Windows.Forms.Panel()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.OkButton = New System.Windows.Forms.Button()
+        Me.lblInstructions = New System.Windows.Forms.Label()
+        Me.UrlLHS = New System.Windows.Forms.Label()
+        Me.UrlRhsLabel = New System.Windows.Forms.Label()
+        Me.ProductionServerName = New System.Windows.Forms.TextBox()
+        Me.SuspendLayout()
+        '
+        'ButtonPanel
+        '
+        Me.ButtonPanel.Name = "ButtonPanel"
+        Me.ButtonPanel.Location = New System.Drawing.Point(8, 8)
+        Me.ButtonPanel.Size = New System.Drawing.Size(320, 96)
+        Me.ButtonPanel.TabIndex = 0
+        Me.Controls.Add(Me.ButtonPanel)
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Location = New System.Drawing.Point(8, 110)
+        Me.btnCancel.Size = New System.Drawing.Size(90, 24)
+        Me.btnCancel.TabIndex = 1
+        Me.btnCancel.Text = "Cancel"
+        Me.Controls.Add(Me.btnCancel)
+        '
+        'OkButton
+        '
+        Me.OkButton.Name = "OkButton"
+        Me.OkButton.Location = New System.Drawing.Point(8, 140)
+        Me.OkButton.Size = New System.Drawing.Size(90, 24)
+        Me.OkButton.TabIndex = 2
+        Me.OkButton.Text = "Ok"
+        Me.Controls.Add(Me.OkButton)
+        '
+        'lblInstructions
+        '
+        Me.lblInstructions.Name = "lblInstructions"
+        Me.lblInstructions.Location = New System.Drawing.Point(8, 170)
+        Me.lblInstructions.Size = New System.Drawing.Size(320, 20)
+        Me.lblInstructions.TabIndex = 3
+        Me.lblInstructions.Text = "Instructions"
+        Me.Controls.Add(Me.lblInstructions)
+        '
+        'UrlLHS
+        '
+        Me.UrlLHS.Name = "UrlLHS"
+        Me.UrlLHS.Location = New System.Drawing.Point(8, 196)
+        Me.UrlLHS.Size = New System.Drawing.Size(320, 20)
+        Me.UrlLHS.TabIndex = 4
+        Me.UrlLHS.Text = "Url LHS"
+        Me.Controls.Add(Me.UrlLHS)
+        '
+        'UrlRhsLabel
+        '
+        Me.UrlRhsLabel.Name = "UrlRhsLabel"
+        Me.UrlRhsLabel.Location = New System.Drawing.Point(8, 222)
+        Me.UrlRhsLabel.Size = New System.Drawing.Size(320, 20)
+        Me.UrlRhsLabel.TabIndex = 5
+        Me.UrlRhsLabel.Text = "Url Rhs"
+        Me.Controls.Add(Me.UrlRhsLabel)
+        '
+        'ProductionServerName
+        '
+        Me.ProductionServerName.Name = "ProductionServerName"
+        Me.ProductionServerName.Location = New System.Drawing.Point(8, 248)
+        Me.ProductionServerName.Size = New System.Drawing.Size(320, 20)
+        Me.ProductionServerName.TabIndex = 6
+        Me.Controls.Add(Me.ProductionServerName)
+        '
+        'ProductionUrlDialog
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 282)
+        Me.Name = "ProductionUrlDialog"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -221,6 +221,245 @@ Namespace DesignerUI.FieldEditor
 		End Sub
 
 #End Region
+
+	    'Required by the Windows Form Designer: creates the controls the class uses.
+	    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+	        Me.ComponentContainer = New System.ComponentModel.Container()
+	        Me.tbxViewSource = New System.Windows.Forms.RichTextBox()
+	        Me.CurrentClauseControl = New System.Windows.Forms.UserControl()
+	        Me.ViewPropertiesSourceArea = New System.Windows.Forms.Panel()
+	        Me.pnlMiddle = New System.Windows.Forms.Panel()
+	        Me.pnlTop = New System.Windows.Forms.Panel()
+	        Me.pictTableType = New System.Windows.Forms.PictureBox()
+	        Me.lblTableName = New System.Windows.Forms.Label()
+	        Me.pnlSelectRecords = New System.Windows.Forms.Panel()
+	        Me.Label2 = New System.Windows.Forms.Label()
+	        Me.pnlSelectTop = New System.Windows.Forms.Panel()
+	        Me.btnSelectFields = New System.Windows.Forms.Button()
+	        Me.lbSelect = New System.Windows.Forms.ListBox()
+	        Me.lblSelectRecordsText1 = New System.Windows.Forms.Label()
+	        Me.SelectBottomPanel = New System.Windows.Forms.Panel()
+	        Me.AddClauseButton = New System.Windows.Forms.Button()
+	        Me.pnlWhere = New System.Windows.Forms.Panel()
+	        Me.lblWhere = New System.Windows.Forms.Label()
+	        Me.pnlSelectMiddle = New System.Windows.Forms.Panel()
+	        Me.btnSelectTables = New System.Windows.Forms.Button()
+	        Me.lbFrom = New System.Windows.Forms.ListBox()
+	        Me.lblSelectRecordsFromText = New System.Windows.Forms.Label()
+	        Me.btnReturnToTree = New System.Windows.Forms.Button()
+	        Me.btnReturnToTree2 = New System.Windows.Forms.Button()
+	        Me.whereClauseControl = New System.Windows.Forms.UserControl()
+	        Me.SuspendLayout()
+	        '
+	        'tbxViewSource
+	        '
+	        Me.tbxViewSource.Name = "tbxViewSource"
+	        Me.tbxViewSource.Location = New System.Drawing.Point(8, 8)
+	        Me.tbxViewSource.Size = New System.Drawing.Size(320, 96)
+	        Me.tbxViewSource.TabIndex = 0
+	        Me.Controls.Add(Me.tbxViewSource)
+	        '
+	        'CurrentClauseControl
+	        '
+	        Me.CurrentClauseControl.Name = "CurrentClauseControl"
+	        Me.CurrentClauseControl.Location = New System.Drawing.Point(8, 110)
+	        Me.CurrentClauseControl.Size = New System.Drawing.Size(320, 96)
+	        Me.CurrentClauseControl.TabIndex = 1
+	        Me.Controls.Add(Me.CurrentClauseControl)
+	        '
+	        'ViewPropertiesSourceArea
+	        '
+	        Me.ViewPropertiesSourceArea.Name = "ViewPropertiesSourceArea"
+	        Me.ViewPropertiesSourceArea.Location = New System.Drawing.Point(8, 212)
+	        Me.ViewPropertiesSourceArea.Size = New System.Drawing.Size(320, 96)
+	        Me.ViewPropertiesSourceArea.TabIndex = 2
+	        Me.Controls.Add(Me.ViewPropertiesSourceArea)
+	        '
+	        'pnlMiddle
+	        '
+	        Me.pnlMiddle.Name = "pnlMiddle"
+	        Me.pnlMiddle.Location = New System.Drawing.Point(8, 314)
+	        Me.pnlMiddle.Size = New System.Drawing.Size(320, 96)
+	        Me.pnlMiddle.TabIndex = 3
+	        Me.Controls.Add(Me.pnlMiddle)
+	        '
+	        'pnlTop
+	        '
+	        Me.pnlTop.Name = "pnlTop"
+	        Me.pnlTop.Location = New System.Drawing.Point(8, 416)
+	        Me.pnlTop.Size = New System.Drawing.Size(320, 96)
+	        Me.pnlTop.TabIndex = 4
+	        Me.Controls.Add(Me.pnlTop)
+	        '
+	        'pictTableType
+	        '
+	        Me.pictTableType.Name = "pictTableType"
+	        Me.pictTableType.Location = New System.Drawing.Point(8, 518)
+	        Me.pictTableType.Size = New System.Drawing.Size(16, 16)
+	        Me.pictTableType.TabIndex = 5
+	        Me.Controls.Add(Me.pictTableType)
+	        '
+	        'lblTableName
+	        '
+	        Me.lblTableName.Name = "lblTableName"
+	        Me.lblTableName.Location = New System.Drawing.Point(8, 540)
+	        Me.lblTableName.Size = New System.Drawing.Size(320, 20)
+	        Me.lblTableName.TabIndex = 6
+	        Me.lblTableName.Text = "Table Name"
+	        Me.Controls.Add(Me.lblTableName)
+	        '
+	        'pnlSelectRecords
+	        '
+	        Me.pnlSelectRecords.Name = "pnlSelectRecords"
+	        Me.pnlSelectRecords.Location = New System.Drawing.Point(8, 566)
+	        Me.pnlSelectRecords.Size = New System.Drawing.Size(320, 96)
+	        Me.pnlSelectRecords.TabIndex = 7
+	        Me.Controls.Add(Me.pnlSelectRecords)
+	        '
+	        'Label2
+	        '
+	        Me.Label2.Name = "Label2"
+	        Me.Label2.Location = New System.Drawing.Point(8, 668)
+	        Me.Label2.Size = New System.Drawing.Size(320, 20)
+	        Me.Label2.TabIndex = 8
+	        Me.Label2.Text = "Label2"
+	        Me.Controls.Add(Me.Label2)
+	        '
+	        'pnlSelectTop
+	        '
+	        Me.pnlSelectTop.Name = "pnlSelectTop"
+	        Me.pnlSelectTop.Location = New System.Drawing.Point(8, 694)
+	        Me.pnlSelectTop.Size = New System.Drawing.Size(320, 96)
+	        Me.pnlSelectTop.TabIndex = 9
+	        Me.Controls.Add(Me.pnlSelectTop)
+	        '
+	        'btnSelectFields
+	        '
+	        Me.btnSelectFields.Name = "btnSelectFields"
+	        Me.btnSelectFields.Location = New System.Drawing.Point(8, 796)
+	        Me.btnSelectFields.Size = New System.Drawing.Size(90, 24)
+	        Me.btnSelectFields.TabIndex = 10
+	        Me.btnSelectFields.Text = "Select Fields"
+	        Me.Controls.Add(Me.btnSelectFields)
+	        '
+	        'lbSelect
+	        '
+	        Me.lbSelect.Name = "lbSelect"
+	        Me.lbSelect.Location = New System.Drawing.Point(8, 826)
+	        Me.lbSelect.Size = New System.Drawing.Size(320, 96)
+	        Me.lbSelect.TabIndex = 11
+	        Me.Controls.Add(Me.lbSelect)
+	        '
+	        'lblSelectRecordsText1
+	        '
+	        Me.lblSelectRecordsText1.Name = "lblSelectRecordsText1"
+	        Me.lblSelectRecordsText1.Location = New System.Drawing.Point(8, 928)
+	        Me.lblSelectRecordsText1.Size = New System.Drawing.Size(320, 20)
+	        Me.lblSelectRecordsText1.TabIndex = 12
+	        Me.lblSelectRecordsText1.Text = "Select Records Text1"
+	        Me.Controls.Add(Me.lblSelectRecordsText1)
+	        '
+	        'SelectBottomPanel
+	        '
+	        Me.SelectBottomPanel.Name = "SelectBottomPanel"
+	        Me.SelectBottomPanel.Location = New System.Drawing.Point(8, 954)
+	        Me.SelectBottomPanel.Size = New System.Drawing.Size(320, 96)
+	        Me.SelectBottomPanel.TabIndex = 13
+	        Me.Controls.Add(Me.SelectBottomPanel)
+	        '
+	        'AddClauseButton
+	        '
+	        Me.AddClauseButton.Name = "AddClauseButton"
+	        Me.AddClauseButton.Location = New System.Drawing.Point(8, 1056)
+	        Me.AddClauseButton.Size = New System.Drawing.Size(90, 24)
+	        Me.AddClauseButton.TabIndex = 14
+	        Me.AddClauseButton.Text = "Add Clause"
+	        Me.Controls.Add(Me.AddClauseButton)
+	        '
+	        'pnlWhere
+	        '
+	        Me.pnlWhere.Name = "pnlWhere"
+	        Me.pnlWhere.Location = New System.Drawing.Point(8, 1086)
+	        Me.pnlWhere.Size = New System.Drawing.Size(320, 96)
+	        Me.pnlWhere.TabIndex = 15
+	        Me.Controls.Add(Me.pnlWhere)
+	        '
+	        'lblWhere
+	        '
+	        Me.lblWhere.Name = "lblWhere"
+	        Me.lblWhere.Location = New System.Drawing.Point(8, 1188)
+	        Me.lblWhere.Size = New System.Drawing.Size(320, 20)
+	        Me.lblWhere.TabIndex = 16
+	        Me.lblWhere.Text = "Where"
+	        Me.Controls.Add(Me.lblWhere)
+	        '
+	        'pnlSelectMiddle
+	        '
+	        Me.pnlSelectMiddle.Name = "pnlSelectMiddle"
+	        Me.pnlSelectMiddle.Location = New System.Drawing.Point(8, 1214)
+	        Me.pnlSelectMiddle.Size = New System.Drawing.Size(320, 96)
+	        Me.pnlSelectMiddle.TabIndex = 17
+	        Me.Controls.Add(Me.pnlSelectMiddle)
+	        '
+	        'btnSelectTables
+	        '
+	        Me.btnSelectTables.Name = "btnSelectTables"
+	        Me.btnSelectTables.Location = New System.Drawing.Point(8, 1316)
+	        Me.btnSelectTables.Size = New System.Drawing.Size(90, 24)
+	        Me.btnSelectTables.TabIndex = 18
+	        Me.btnSelectTables.Text = "Select Tables"
+	        Me.Controls.Add(Me.btnSelectTables)
+	        '
+	        'lbFrom
+	        '
+	        Me.lbFrom.Name = "lbFrom"
+	        Me.lbFrom.Location = New System.Drawing.Point(8, 1346)
+	        Me.lbFrom.Size = New System.Drawing.Size(320, 96)
+	        Me.lbFrom.TabIndex = 19
+	        Me.Controls.Add(Me.lbFrom)
+	        '
+	        'lblSelectRecordsFromText
+	        '
+	        Me.lblSelectRecordsFromText.Name = "lblSelectRecordsFromText"
+	        Me.lblSelectRecordsFromText.Location = New System.Drawing.Point(8, 1448)
+	        Me.lblSelectRecordsFromText.Size = New System.Drawing.Size(320, 20)
+	        Me.lblSelectRecordsFromText.TabIndex = 20
+	        Me.lblSelectRecordsFromText.Text = "Select Records From Text"
+	        Me.Controls.Add(Me.lblSelectRecordsFromText)
+	        '
+	        'btnReturnToTree
+	        '
+	        Me.btnReturnToTree.Name = "btnReturnToTree"
+	        Me.btnReturnToTree.Location = New System.Drawing.Point(8, 1474)
+	        Me.btnReturnToTree.Size = New System.Drawing.Size(90, 24)
+	        Me.btnReturnToTree.TabIndex = 21
+	        Me.btnReturnToTree.Text = "Return To Tree"
+	        Me.Controls.Add(Me.btnReturnToTree)
+	        '
+	        'btnReturnToTree2
+	        '
+	        Me.btnReturnToTree2.Name = "btnReturnToTree2"
+	        Me.btnReturnToTree2.Location = New System.Drawing.Point(8, 1504)
+	        Me.btnReturnToTree2.Size = New System.Drawing.Size(90, 24)
+	        Me.btnReturnToTree2.TabIndex = 22
+	        Me.btnReturnToTree2.Text = "Return To Tree2"
+	        Me.Controls.Add(Me.btnReturnToTree2)
+	        '
+	        'whereClauseControl
+	        '
+	        Me.whereClauseControl.Name = "whereClauseControl"
+	        Me.whereClauseControl.Location = New System.Drawing.Point(8, 1534)
+	        Me.whereClauseControl.Size = New System.Drawing.Size(320, 96)
+	        Me.whereClauseControl.TabIndex = 23
+	        Me.Controls.Add(Me.whereClauseControl)
+	        '
+	        'QueryDesignerControl
+	        '
+	        Me.AutoScroll = True
+	        Me.Size = New System.Drawing.Size(480, 640)
+	        Me.Name = "QueryDesignerControl"
+	        Me.ResumeLayout(False)
+	    End Sub
 	End Class
 
 End Namespace

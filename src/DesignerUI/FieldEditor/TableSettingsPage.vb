@@ -21,7 +21,7 @@ Namespace DesignerUI.FieldEditor
         Friend Shared PageCount As Integer = 0
         Friend Shared Note As String = ""
 
-        Friend Sub CompleteWithResult(ByVal sender As Object, ByVal eventArgs As EntityChangedEventArgs, ByRef evWaitCallBackCompleted As AutoResetEvent)
+        Friend Sub CompleteWithResult(ByVal sender As Object, ByVal eventArgs As EntityChangeEventArgs, ByRef evWaitCallBackCompleted As AutoResetEvent)
             CheckInTable(sender, eventArgs)
 
             ' The event is set only after CheckInTable returns, so a thread waiting on it resumes

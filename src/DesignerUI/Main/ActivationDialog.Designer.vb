@@ -25,5 +25,118 @@ Partial Class ActivationDialog
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents Option2InstructionsLabel As System.Windows.Forms.Label
     Friend WithEvents HelpButton As System.Windows.Forms.Button
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.lblErrorMessage = New System.Windows.Forms.Label()
+        Me.InstructionsLabel = New System.Windows.Forms.Label()
+        Me.lblOption1 = New System.Windows.Forms.Label()
+        Me.lblOption1Instructions = New System.Windows.Forms.Label()
+        Me.btnOnline = New System.Windows.Forms.Button()
+        Me.btnOffline = New System.Windows.Forms.Button()
+        Me.Option2Label = New System.Windows.Forms.Label()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.Option2InstructionsLabel = New System.Windows.Forms.Label()
+        Me.HelpButton = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'lblErrorMessage
+        '
+        Me.lblErrorMessage.Name = "lblErrorMessage"
+        Me.lblErrorMessage.Location = New System.Drawing.Point(8, 8)
+        Me.lblErrorMessage.Size = New System.Drawing.Size(320, 20)
+        Me.lblErrorMessage.TabIndex = 0
+        Me.lblErrorMessage.Text = "Error Message"
+        Me.Controls.Add(Me.lblErrorMessage)
+        '
+        'InstructionsLabel
+        '
+        Me.InstructionsLabel.Name = "InstructionsLabel"
+        Me.InstructionsLabel.Location = New System.Drawing.Point(8, 34)
+        Me.InstructionsLabel.Size = New System.Drawing.Size(320, 20)
+        Me.InstructionsLabel.TabIndex = 1
+        Me.InstructionsLabel.Text = "Instructions"
+        Me.Controls.Add(Me.InstructionsLabel)
+        '
+        'lblOption1
+        '
+        Me.lblOption1.Name = "lblOption1"
+        Me.lblOption1.Location = New System.Drawing.Point(8, 60)
+        Me.lblOption1.Size = New System.Drawing.Size(320, 20)
+        Me.lblOption1.TabIndex = 2
+        Me.lblOption1.Text = "Option1"
+        Me.Controls.Add(Me.lblOption1)
+        '
+        'lblOption1Instructions
+        '
+        Me.lblOption1Instructions.Name = "lblOption1Instructions"
+        Me.lblOption1Instructions.Location = New System.Drawing.Point(8, 86)
+        Me.lblOption1Instructions.Size = New System.Drawing.Size(320, 20)
+        Me.lblOption1Instructions.TabIndex = 3
+        Me.lblOption1Instructions.Text = "Option1 Instructions"
+        Me.Controls.Add(Me.lblOption1Instructions)
+        '
+        'btnOnline
+        '
+        Me.btnOnline.Name = "btnOnline"
+        Me.btnOnline.Location = New System.Drawing.Point(8, 112)
+        Me.btnOnline.Size = New System.Drawing.Size(90, 24)
+        Me.btnOnline.TabIndex = 4
+        Me.btnOnline.Text = "Online"
+        Me.Controls.Add(Me.btnOnline)
+        '
+        'btnOffline
+        '
+        Me.btnOffline.Name = "btnOffline"
+        Me.btnOffline.Location = New System.Drawing.Point(8, 142)
+        Me.btnOffline.Size = New System.Drawing.Size(90, 24)
+        Me.btnOffline.TabIndex = 5
+        Me.btnOffline.Text = "Offline"
+        Me.Controls.Add(Me.btnOffline)
+        '
+        'Option2Label
+        '
+        Me.Option2Label.Name = "Option2Label"
+        Me.Option2Label.Location = New System.Drawing.Point(8, 172)
+        Me.Option2Label.Size = New System.Drawing.Size(320, 20)
+        Me.Option2Label.TabIndex = 6
+        Me.Option2Label.Text = "Option2"
+        Me.Controls.Add(Me.Option2Label)
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Location = New System.Drawing.Point(8, 198)
+        Me.btnCancel.Size = New System.Drawing.Size(90, 24)
+        Me.btnCancel.TabIndex = 7
+        Me.btnCancel.Text = "Cancel"
+        Me.Controls.Add(Me.btnCancel)
+        '
+        'Option2InstructionsLabel
+        '
+        Me.Option2InstructionsLabel.Name = "Option2InstructionsLabel"
+        Me.Option2InstructionsLabel.Location = New System.Drawing.Point(8, 228)
+        Me.Option2InstructionsLabel.Size = New System.Drawing.Size(320, 20)
+        Me.Option2InstructionsLabel.TabIndex = 8
+        Me.Option2InstructionsLabel.Text = "Option2 Instructions"
+        Me.Controls.Add(Me.Option2InstructionsLabel)
+        '
+        'HelpButton
+        '
+        Me.HelpButton.Name = "HelpButton"
+        Me.HelpButton.Location = New System.Drawing.Point(8, 254)
+        Me.HelpButton.Size = New System.Drawing.Size(90, 24)
+        Me.HelpButton.TabIndex = 9
+        Me.HelpButton.Text = "Help"
+        Me.Controls.Add(Me.HelpButton)
+        '
+        'ActivationDialog
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 292)
+        Me.Name = "ActivationDialog"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -70,5 +70,539 @@ Partial Friend Class ProductActivationForm
     Friend WithEvents LabelOne As System.Windows.Forms.Label
     Friend WithEvents BulletOne As System.Windows.Forms.Label
     Friend WithEvents CountryCodeComboBox As System.Windows.Forms.ComboBox
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.StepOneLabel = New System.Windows.Forms.Label()
+        Me.ValidationErrorProvider = New System.Windows.Forms.ErrorProvider(Me.Components)
+        Me.VersionLabel = New System.Windows.Forms.Label()
+        Me.TopPanel = New System.Windows.Forms.Panel()
+        Me.CheckMailFolderLabel = New System.Windows.Forms.Label()
+        Me.TechnicalSupportLink = New System.Windows.Forms.LinkLabel()
+        Me.MyAccountLink = New System.Windows.Forms.LinkLabel()
+        Me.FreeEvalAndVersionPanel = New System.Windows.Forms.Panel()
+        Me.RequiredLabelSix = New System.Windows.Forms.Label()
+        Me.RequiredLabelTwo = New System.Windows.Forms.Label()
+        Me.RequiredLabelFive = New System.Windows.Forms.Label()
+        Me.LabelSeven = New System.Windows.Forms.Label()
+        Me.PrivacyPolicyLink = New System.Windows.Forms.LinkLabel()
+        Me.RequiredLabelOne = New System.Windows.Forms.Label()
+        Me.RequestFreeEvalButton = New System.Windows.Forms.Button()
+        Me.EmailAddressTextBox = New System.Windows.Forms.TextBox()
+        Me.LabelSix = New System.Windows.Forms.Label()
+        Me.RequiredLabelThree = New System.Windows.Forms.Label()
+        Me.CompanyTextBox = New System.Windows.Forms.TextBox()
+        Me.LabelFive = New System.Windows.Forms.Label()
+        Me.LastNameTextBox = New System.Windows.Forms.TextBox()
+        Me.FirstNameTextBox = New System.Windows.Forms.TextBox()
+        Me.LabelFour = New System.Windows.Forms.Label()
+        Me.LabelThree = New System.Windows.Forms.Label()
+        Me.StepTwoPanel = New System.Windows.Forms.Panel()
+        Me.LabelNine = New System.Windows.Forms.Label()
+        Me.StepTwoLabel = New System.Windows.Forms.Label()
+        Me.ProductKeyCodeTextBox = New System.Windows.Forms.TextBox()
+        Me.InfoPanel = New System.Windows.Forms.Panel()
+        Me.ActivationCodePanel = New System.Windows.Forms.Panel()
+        Me.ButtonsPanel = New System.Windows.Forms.Panel()
+        Me.CancelButton = New System.Windows.Forms.Button()
+        Me.HelpButton = New System.Windows.Forms.Button()
+        Me.ApplyProductKeyButton = New System.Windows.Forms.Button()
+        Me.BottomSpacerPanel = New System.Windows.Forms.Panel()
+        Me.ActivationCodeTextBox = New System.Windows.Forms.TextBox()
+        Me.ActivationCodeLabel = New System.Windows.Forms.Label()
+        Me.MyAccountFooterLink = New System.Windows.Forms.LinkLabel()
+        Me.LabelTwo = New System.Windows.Forms.Label()
+        Me.SupportLink = New System.Windows.Forms.LinkLabel()
+        Me.RequestEvalLink = New System.Windows.Forms.LinkLabel()
+        Me.OutputPanel = New System.Windows.Forms.Panel()
+        Me.OutputRightSpacerPanel = New System.Windows.Forms.Panel()
+        Me.OutputMiddlePanel = New System.Windows.Forms.Panel()
+        Me.OutputLeftSpacerPanel = New System.Windows.Forms.Panel()
+        Me.AreaCodeTextBox = New System.Windows.Forms.TextBox()
+        Me.PhoneTextBox = New System.Windows.Forms.TextBox()
+        Me.LabelEleven = New System.Windows.Forms.Label()
+        Me.LabelTwelve = New System.Windows.Forms.Label()
+        Me.UnlimitedLabel = New System.Windows.Forms.Label()
+        Me.LabelTen = New System.Windows.Forms.Label()
+        Me.LabelEight = New System.Windows.Forms.Label()
+        Me.LabelOne = New System.Windows.Forms.Label()
+        Me.BulletOne = New System.Windows.Forms.Label()
+        Me.CountryCodeComboBox = New System.Windows.Forms.ComboBox()
+        Me.SuspendLayout()
+        '
+        'StepOneLabel
+        '
+        Me.StepOneLabel.Name = "StepOneLabel"
+        Me.StepOneLabel.Location = New System.Drawing.Point(8, 8)
+        Me.StepOneLabel.Size = New System.Drawing.Size(320, 20)
+        Me.StepOneLabel.TabIndex = 0
+        Me.StepOneLabel.Text = "Step One"
+        Me.Controls.Add(Me.StepOneLabel)
+        '
+        'VersionLabel
+        '
+        Me.VersionLabel.Name = "VersionLabel"
+        Me.VersionLabel.Location = New System.Drawing.Point(8, 34)
+        Me.VersionLabel.Size = New System.Drawing.Size(320, 20)
+        Me.VersionLabel.TabIndex = 1
+        Me.VersionLabel.Text = "Version"
+        Me.Controls.Add(Me.VersionLabel)
+        '
+        'TopPanel
+        '
+        Me.TopPanel.Name = "TopPanel"
+        Me.TopPanel.Location = New System.Drawing.Point(8, 60)
+        Me.TopPanel.Size = New System.Drawing.Size(320, 96)
+        Me.TopPanel.TabIndex = 2
+        Me.Controls.Add(Me.TopPanel)
+        '
+        'CheckMailFolderLabel
+        '
+        Me.CheckMailFolderLabel.Name = "CheckMailFolderLabel"
+        Me.CheckMailFolderLabel.Location = New System.Drawing.Point(8, 162)
+        Me.CheckMailFolderLabel.Size = New System.Drawing.Size(320, 20)
+        Me.CheckMailFolderLabel.TabIndex = 3
+        Me.CheckMailFolderLabel.Text = "Check Mail Folder"
+        Me.Controls.Add(Me.CheckMailFolderLabel)
+        '
+        'TechnicalSupportLink
+        '
+        Me.TechnicalSupportLink.Name = "TechnicalSupportLink"
+        Me.TechnicalSupportLink.Location = New System.Drawing.Point(8, 188)
+        Me.TechnicalSupportLink.Size = New System.Drawing.Size(320, 20)
+        Me.TechnicalSupportLink.TabIndex = 4
+        Me.TechnicalSupportLink.Text = "Technical Support"
+        Me.Controls.Add(Me.TechnicalSupportLink)
+        '
+        'MyAccountLink
+        '
+        Me.MyAccountLink.Name = "MyAccountLink"
+        Me.MyAccountLink.Location = New System.Drawing.Point(8, 214)
+        Me.MyAccountLink.Size = New System.Drawing.Size(320, 20)
+        Me.MyAccountLink.TabIndex = 5
+        Me.MyAccountLink.Text = "My Account"
+        Me.Controls.Add(Me.MyAccountLink)
+        '
+        'FreeEvalAndVersionPanel
+        '
+        Me.FreeEvalAndVersionPanel.Name = "FreeEvalAndVersionPanel"
+        Me.FreeEvalAndVersionPanel.Location = New System.Drawing.Point(8, 240)
+        Me.FreeEvalAndVersionPanel.Size = New System.Drawing.Size(320, 96)
+        Me.FreeEvalAndVersionPanel.TabIndex = 6
+        Me.Controls.Add(Me.FreeEvalAndVersionPanel)
+        '
+        'RequiredLabelSix
+        '
+        Me.RequiredLabelSix.Name = "RequiredLabelSix"
+        Me.RequiredLabelSix.Location = New System.Drawing.Point(8, 342)
+        Me.RequiredLabelSix.Size = New System.Drawing.Size(320, 20)
+        Me.RequiredLabelSix.TabIndex = 7
+        Me.RequiredLabelSix.Text = "Required Label Six"
+        Me.Controls.Add(Me.RequiredLabelSix)
+        '
+        'RequiredLabelTwo
+        '
+        Me.RequiredLabelTwo.Name = "RequiredLabelTwo"
+        Me.RequiredLabelTwo.Location = New System.Drawing.Point(8, 368)
+        Me.RequiredLabelTwo.Size = New System.Drawing.Size(320, 20)
+        Me.RequiredLabelTwo.TabIndex = 8
+        Me.RequiredLabelTwo.Text = "Required Label Two"
+        Me.Controls.Add(Me.RequiredLabelTwo)
+        '
+        'RequiredLabelFive
+        '
+        Me.RequiredLabelFive.Name = "RequiredLabelFive"
+        Me.RequiredLabelFive.Location = New System.Drawing.Point(8, 394)
+        Me.RequiredLabelFive.Size = New System.Drawing.Size(320, 20)
+        Me.RequiredLabelFive.TabIndex = 9
+        Me.RequiredLabelFive.Text = "Required Label Five"
+        Me.Controls.Add(Me.RequiredLabelFive)
+        '
+        'LabelSeven
+        '
+        Me.LabelSeven.Name = "LabelSeven"
+        Me.LabelSeven.Location = New System.Drawing.Point(8, 420)
+        Me.LabelSeven.Size = New System.Drawing.Size(320, 20)
+        Me.LabelSeven.TabIndex = 10
+        Me.LabelSeven.Text = "Label Seven"
+        Me.Controls.Add(Me.LabelSeven)
+        '
+        'PrivacyPolicyLink
+        '
+        Me.PrivacyPolicyLink.Name = "PrivacyPolicyLink"
+        Me.PrivacyPolicyLink.Location = New System.Drawing.Point(8, 446)
+        Me.PrivacyPolicyLink.Size = New System.Drawing.Size(320, 20)
+        Me.PrivacyPolicyLink.TabIndex = 11
+        Me.PrivacyPolicyLink.Text = "Privacy Policy"
+        Me.Controls.Add(Me.PrivacyPolicyLink)
+        '
+        'RequiredLabelOne
+        '
+        Me.RequiredLabelOne.Name = "RequiredLabelOne"
+        Me.RequiredLabelOne.Location = New System.Drawing.Point(8, 472)
+        Me.RequiredLabelOne.Size = New System.Drawing.Size(320, 20)
+        Me.RequiredLabelOne.TabIndex = 12
+        Me.RequiredLabelOne.Text = "Required Label One"
+        Me.Controls.Add(Me.RequiredLabelOne)
+        '
+        'RequestFreeEvalButton
+        '
+        Me.RequestFreeEvalButton.Name = "RequestFreeEvalButton"
+        Me.RequestFreeEvalButton.Location = New System.Drawing.Point(8, 498)
+        Me.RequestFreeEvalButton.Size = New System.Drawing.Size(90, 24)
+        Me.RequestFreeEvalButton.TabIndex = 13
+        Me.RequestFreeEvalButton.Text = "Request Free Eval"
+        Me.Controls.Add(Me.RequestFreeEvalButton)
+        '
+        'EmailAddressTextBox
+        '
+        Me.EmailAddressTextBox.Name = "EmailAddressTextBox"
+        Me.EmailAddressTextBox.Location = New System.Drawing.Point(8, 528)
+        Me.EmailAddressTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.EmailAddressTextBox.TabIndex = 14
+        Me.Controls.Add(Me.EmailAddressTextBox)
+        '
+        'LabelSix
+        '
+        Me.LabelSix.Name = "LabelSix"
+        Me.LabelSix.Location = New System.Drawing.Point(8, 554)
+        Me.LabelSix.Size = New System.Drawing.Size(320, 20)
+        Me.LabelSix.TabIndex = 15
+        Me.LabelSix.Text = "Label Six"
+        Me.Controls.Add(Me.LabelSix)
+        '
+        'RequiredLabelThree
+        '
+        Me.RequiredLabelThree.Name = "RequiredLabelThree"
+        Me.RequiredLabelThree.Location = New System.Drawing.Point(8, 580)
+        Me.RequiredLabelThree.Size = New System.Drawing.Size(320, 20)
+        Me.RequiredLabelThree.TabIndex = 16
+        Me.RequiredLabelThree.Text = "Required Label Three"
+        Me.Controls.Add(Me.RequiredLabelThree)
+        '
+        'CompanyTextBox
+        '
+        Me.CompanyTextBox.Name = "CompanyTextBox"
+        Me.CompanyTextBox.Location = New System.Drawing.Point(8, 606)
+        Me.CompanyTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.CompanyTextBox.TabIndex = 17
+        Me.Controls.Add(Me.CompanyTextBox)
+        '
+        'LabelFive
+        '
+        Me.LabelFive.Name = "LabelFive"
+        Me.LabelFive.Location = New System.Drawing.Point(8, 632)
+        Me.LabelFive.Size = New System.Drawing.Size(320, 20)
+        Me.LabelFive.TabIndex = 18
+        Me.LabelFive.Text = "Label Five"
+        Me.Controls.Add(Me.LabelFive)
+        '
+        'LastNameTextBox
+        '
+        Me.LastNameTextBox.Name = "LastNameTextBox"
+        Me.LastNameTextBox.Location = New System.Drawing.Point(8, 658)
+        Me.LastNameTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.LastNameTextBox.TabIndex = 19
+        Me.Controls.Add(Me.LastNameTextBox)
+        '
+        'FirstNameTextBox
+        '
+        Me.FirstNameTextBox.Name = "FirstNameTextBox"
+        Me.FirstNameTextBox.Location = New System.Drawing.Point(8, 684)
+        Me.FirstNameTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.FirstNameTextBox.TabIndex = 20
+        Me.Controls.Add(Me.FirstNameTextBox)
+        '
+        'LabelFour
+        '
+        Me.LabelFour.Name = "LabelFour"
+        Me.LabelFour.Location = New System.Drawing.Point(8, 710)
+        Me.LabelFour.Size = New System.Drawing.Size(320, 20)
+        Me.LabelFour.TabIndex = 21
+        Me.LabelFour.Text = "Label Four"
+        Me.Controls.Add(Me.LabelFour)
+        '
+        'LabelThree
+        '
+        Me.LabelThree.Name = "LabelThree"
+        Me.LabelThree.Location = New System.Drawing.Point(8, 736)
+        Me.LabelThree.Size = New System.Drawing.Size(320, 20)
+        Me.LabelThree.TabIndex = 22
+        Me.LabelThree.Text = "Label Three"
+        Me.Controls.Add(Me.LabelThree)
+        '
+        'StepTwoPanel
+        '
+        Me.StepTwoPanel.Name = "StepTwoPanel"
+        Me.StepTwoPanel.Location = New System.Drawing.Point(8, 762)
+        Me.StepTwoPanel.Size = New System.Drawing.Size(320, 96)
+        Me.StepTwoPanel.TabIndex = 23
+        Me.Controls.Add(Me.StepTwoPanel)
+        '
+        'LabelNine
+        '
+        Me.LabelNine.Name = "LabelNine"
+        Me.LabelNine.Location = New System.Drawing.Point(8, 864)
+        Me.LabelNine.Size = New System.Drawing.Size(320, 20)
+        Me.LabelNine.TabIndex = 24
+        Me.LabelNine.Text = "Label Nine"
+        Me.Controls.Add(Me.LabelNine)
+        '
+        'StepTwoLabel
+        '
+        Me.StepTwoLabel.Name = "StepTwoLabel"
+        Me.StepTwoLabel.Location = New System.Drawing.Point(8, 890)
+        Me.StepTwoLabel.Size = New System.Drawing.Size(320, 20)
+        Me.StepTwoLabel.TabIndex = 25
+        Me.StepTwoLabel.Text = "Step Two"
+        Me.Controls.Add(Me.StepTwoLabel)
+        '
+        'ProductKeyCodeTextBox
+        '
+        Me.ProductKeyCodeTextBox.Name = "ProductKeyCodeTextBox"
+        Me.ProductKeyCodeTextBox.Location = New System.Drawing.Point(8, 916)
+        Me.ProductKeyCodeTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.ProductKeyCodeTextBox.TabIndex = 26
+        Me.Controls.Add(Me.ProductKeyCodeTextBox)
+        '
+        'InfoPanel
+        '
+        Me.InfoPanel.Name = "InfoPanel"
+        Me.InfoPanel.Location = New System.Drawing.Point(8, 942)
+        Me.InfoPanel.Size = New System.Drawing.Size(320, 96)
+        Me.InfoPanel.TabIndex = 27
+        Me.Controls.Add(Me.InfoPanel)
+        '
+        'ActivationCodePanel
+        '
+        Me.ActivationCodePanel.Name = "ActivationCodePanel"
+        Me.ActivationCodePanel.Location = New System.Drawing.Point(8, 1044)
+        Me.ActivationCodePanel.Size = New System.Drawing.Size(320, 96)
+        Me.ActivationCodePanel.TabIndex = 28
+        Me.Controls.Add(Me.ActivationCodePanel)
+        '
+        'ButtonsPanel
+        '
+        Me.ButtonsPanel.Name = "ButtonsPanel"
+        Me.ButtonsPanel.Location = New System.Drawing.Point(8, 1146)
+        Me.ButtonsPanel.Size = New System.Drawing.Size(320, 96)
+        Me.ButtonsPanel.TabIndex = 29
+        Me.Controls.Add(Me.ButtonsPanel)
+        '
+        'CancelButton
+        '
+        Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Location = New System.Drawing.Point(8, 1248)
+        Me.CancelButton.Size = New System.Drawing.Size(90, 24)
+        Me.CancelButton.TabIndex = 30
+        Me.CancelButton.Text = "Cancel"
+        Me.Controls.Add(Me.CancelButton)
+        '
+        'HelpButton
+        '
+        Me.HelpButton.Name = "HelpButton"
+        Me.HelpButton.Location = New System.Drawing.Point(8, 1278)
+        Me.HelpButton.Size = New System.Drawing.Size(90, 24)
+        Me.HelpButton.TabIndex = 31
+        Me.HelpButton.Text = "Help"
+        Me.Controls.Add(Me.HelpButton)
+        '
+        'ApplyProductKeyButton
+        '
+        Me.ApplyProductKeyButton.Name = "ApplyProductKeyButton"
+        Me.ApplyProductKeyButton.Location = New System.Drawing.Point(8, 1308)
+        Me.ApplyProductKeyButton.Size = New System.Drawing.Size(90, 24)
+        Me.ApplyProductKeyButton.TabIndex = 32
+        Me.ApplyProductKeyButton.Text = "Apply Product Key"
+        Me.Controls.Add(Me.ApplyProductKeyButton)
+        '
+        'BottomSpacerPanel
+        '
+        Me.BottomSpacerPanel.Name = "BottomSpacerPanel"
+        Me.BottomSpacerPanel.Location = New System.Drawing.Point(8, 1338)
+        Me.BottomSpacerPanel.Size = New System.Drawing.Size(320, 96)
+        Me.BottomSpacerPanel.TabIndex = 33
+        Me.Controls.Add(Me.BottomSpacerPanel)
+        '
+        'ActivationCodeTextBox
+        '
+        Me.ActivationCodeTextBox.Name = "ActivationCodeTextBox"
+        Me.ActivationCodeTextBox.Location = New System.Drawing.Point(8, 1440)
+        Me.ActivationCodeTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.ActivationCodeTextBox.TabIndex = 34
+        Me.Controls.Add(Me.ActivationCodeTextBox)
+        '
+        'ActivationCodeLabel
+        '
+        Me.ActivationCodeLabel.Name = "ActivationCodeLabel"
+        Me.ActivationCodeLabel.Location = New System.Drawing.Point(8, 1466)
+        Me.ActivationCodeLabel.Size = New System.Drawing.Size(320, 20)
+        Me.ActivationCodeLabel.TabIndex = 35
+        Me.ActivationCodeLabel.Text = "Activation Code"
+        Me.Controls.Add(Me.ActivationCodeLabel)
+        '
+        'MyAccountFooterLink
+        '
+        Me.MyAccountFooterLink.Name = "MyAccountFooterLink"
+        Me.MyAccountFooterLink.Location = New System.Drawing.Point(8, 1492)
+        Me.MyAccountFooterLink.Size = New System.Drawing.Size(320, 20)
+        Me.MyAccountFooterLink.TabIndex = 36
+        Me.MyAccountFooterLink.Text = "My Account Footer"
+        Me.Controls.Add(Me.MyAccountFooterLink)
+        '
+        'LabelTwo
+        '
+        Me.LabelTwo.Name = "LabelTwo"
+        Me.LabelTwo.Location = New System.Drawing.Point(8, 1518)
+        Me.LabelTwo.Size = New System.Drawing.Size(320, 20)
+        Me.LabelTwo.TabIndex = 37
+        Me.LabelTwo.Text = "Label Two"
+        Me.Controls.Add(Me.LabelTwo)
+        '
+        'SupportLink
+        '
+        Me.SupportLink.Name = "SupportLink"
+        Me.SupportLink.Location = New System.Drawing.Point(8, 1544)
+        Me.SupportLink.Size = New System.Drawing.Size(320, 20)
+        Me.SupportLink.TabIndex = 38
+        Me.SupportLink.Text = "Support"
+        Me.Controls.Add(Me.SupportLink)
+        '
+        'RequestEvalLink
+        '
+        Me.RequestEvalLink.Name = "RequestEvalLink"
+        Me.RequestEvalLink.Location = New System.Drawing.Point(8, 1570)
+        Me.RequestEvalLink.Size = New System.Drawing.Size(320, 20)
+        Me.RequestEvalLink.TabIndex = 39
+        Me.RequestEvalLink.Text = "Request Eval"
+        Me.Controls.Add(Me.RequestEvalLink)
+        '
+        'OutputPanel
+        '
+        Me.OutputPanel.Name = "OutputPanel"
+        Me.OutputPanel.Location = New System.Drawing.Point(8, 1596)
+        Me.OutputPanel.Size = New System.Drawing.Size(320, 96)
+        Me.OutputPanel.TabIndex = 40
+        Me.Controls.Add(Me.OutputPanel)
+        '
+        'OutputRightSpacerPanel
+        '
+        Me.OutputRightSpacerPanel.Name = "OutputRightSpacerPanel"
+        Me.OutputRightSpacerPanel.Location = New System.Drawing.Point(8, 1698)
+        Me.OutputRightSpacerPanel.Size = New System.Drawing.Size(320, 96)
+        Me.OutputRightSpacerPanel.TabIndex = 41
+        Me.Controls.Add(Me.OutputRightSpacerPanel)
+        '
+        'OutputMiddlePanel
+        '
+        Me.OutputMiddlePanel.Name = "OutputMiddlePanel"
+        Me.OutputMiddlePanel.Location = New System.Drawing.Point(8, 1800)
+        Me.OutputMiddlePanel.Size = New System.Drawing.Size(320, 96)
+        Me.OutputMiddlePanel.TabIndex = 42
+        Me.Controls.Add(Me.OutputMiddlePanel)
+        '
+        'OutputLeftSpacerPanel
+        '
+        Me.OutputLeftSpacerPanel.Name = "OutputLeftSpacerPanel"
+        Me.OutputLeftSpacerPanel.Location = New System.Drawing.Point(8, 1902)
+        Me.OutputLeftSpacerPanel.Size = New System.Drawing.Size(320, 96)
+        Me.OutputLeftSpacerPanel.TabIndex = 43
+        Me.Controls.Add(Me.OutputLeftSpacerPanel)
+        '
+        'AreaCodeTextBox
+        '
+        Me.AreaCodeTextBox.Name = "AreaCodeTextBox"
+        Me.AreaCodeTextBox.Location = New System.Drawing.Point(8, 2004)
+        Me.AreaCodeTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.AreaCodeTextBox.TabIndex = 44
+        Me.Controls.Add(Me.AreaCodeTextBox)
+        '
+        'PhoneTextBox
+        '
+        Me.PhoneTextBox.Name = "PhoneTextBox"
+        Me.PhoneTextBox.Location = New System.Drawing.Point(8, 2030)
+        Me.PhoneTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.PhoneTextBox.TabIndex = 45
+        Me.Controls.Add(Me.PhoneTextBox)
+        '
+        'LabelEleven
+        '
+        Me.LabelEleven.Name = "LabelEleven"
+        Me.LabelEleven.Location = New System.Drawing.Point(8, 2056)
+        Me.LabelEleven.Size = New System.Drawing.Size(320, 20)
+        Me.LabelEleven.TabIndex = 46
+        Me.LabelEleven.Text = "Label Eleven"
+        Me.Controls.Add(Me.LabelEleven)
+        '
+        'LabelTwelve
+        '
+        Me.LabelTwelve.Name = "LabelTwelve"
+        Me.LabelTwelve.Location = New System.Drawing.Point(8, 2082)
+        Me.LabelTwelve.Size = New System.Drawing.Size(320, 20)
+        Me.LabelTwelve.TabIndex = 47
+        Me.LabelTwelve.Text = "Label Twelve"
+        Me.Controls.Add(Me.LabelTwelve)
+        '
+        'UnlimitedLabel
+        '
+        Me.UnlimitedLabel.Name = "UnlimitedLabel"
+        Me.UnlimitedLabel.Location = New System.Drawing.Point(8, 2108)
+        Me.UnlimitedLabel.Size = New System.Drawing.Size(320, 20)
+        Me.UnlimitedLabel.TabIndex = 48
+        Me.UnlimitedLabel.Text = "Unlimited"
+        Me.Controls.Add(Me.UnlimitedLabel)
+        '
+        'LabelTen
+        '
+        Me.LabelTen.Name = "LabelTen"
+        Me.LabelTen.Location = New System.Drawing.Point(8, 2134)
+        Me.LabelTen.Size = New System.Drawing.Size(320, 20)
+        Me.LabelTen.TabIndex = 49
+        Me.LabelTen.Text = "Label Ten"
+        Me.Controls.Add(Me.LabelTen)
+        '
+        'LabelEight
+        '
+        Me.LabelEight.Name = "LabelEight"
+        Me.LabelEight.Location = New System.Drawing.Point(8, 2160)
+        Me.LabelEight.Size = New System.Drawing.Size(320, 20)
+        Me.LabelEight.TabIndex = 50
+        Me.LabelEight.Text = "Label Eight"
+        Me.Controls.Add(Me.LabelEight)
+        '
+        'LabelOne
+        '
+        Me.LabelOne.Name = "LabelOne"
+        Me.LabelOne.Location = New System.Drawing.Point(8, 2186)
+        Me.LabelOne.Size = New System.Drawing.Size(320, 20)
+        Me.LabelOne.TabIndex = 51
+        Me.LabelOne.Text = "Label One"
+        Me.Controls.Add(Me.LabelOne)
+        '
+        'BulletOne
+        '
+        Me.BulletOne.Name = "BulletOne"
+        Me.BulletOne.Location = New System.Drawing.Point(8, 2212)
+        Me.BulletOne.Size = New System.Drawing.Size(320, 20)
+        Me.BulletOne.TabIndex = 52
+        Me.BulletOne.Text = "Bullet One"
+        Me.Controls.Add(Me.BulletOne)
+        '
+        'CountryCodeComboBox
+        '
+        Me.CountryCodeComboBox.Name = "CountryCodeComboBox"
+        Me.CountryCodeComboBox.Location = New System.Drawing.Point(8, 2238)
+        Me.CountryCodeComboBox.Size = New System.Drawing.Size(320, 21)
+        Me.CountryCodeComboBox.TabIndex = 53
+        Me.Controls.Add(Me.CountryCodeComboBox)
+        '
+        'ProductActivationForm
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 640)
+        Me.Name = "ProductActivationForm"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace
