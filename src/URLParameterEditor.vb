@@ -1638,7 +1638,7 @@ Public Class URLParameterEditor
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        HelpMenuHandler.ShowHelp(Me, "URLParameterProperties")
+        HelpLauncher.ShowHelpTopic(Me, "URLParameterProperties")
     End Sub
 
 

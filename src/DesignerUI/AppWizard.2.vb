@@ -847,17 +847,17 @@ Namespace DesignerUI
             ' The introduction and information steps share one help topic. Any other step shows no
             ' help.
             If CurrentStep Is _step0 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep1")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep1")
             ElseIf CurrentStep Is _step1 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep1")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep1")
             ElseIf CurrentStep Is _step2 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep2")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep2")
             ElseIf CurrentStep Is _step3 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep3")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep3")
             ElseIf CurrentStep Is _step4 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep4")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep4")
             ElseIf CurrentStep Is _step5 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep5")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep5")
             End If
         End Sub
 

@@ -1275,7 +1275,7 @@ Public Class ApplicationInfoStep
     End Sub
 
     Private Sub btnVideo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnVideo.Click
-        HelpMenuHandler.ShowVideo("Video:Internationalization")
+        HelpLauncher.OpenVideos("Video:Internationalization")
     End Sub
 End Class
 End Namespace

@@ -507,7 +507,7 @@ Public Class ApplicationOptionsDialog
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
       Handles btnHelp.Click
-        HelpMenuHandler.ShowHelp(Me, "ApplicationWizardOptions")
+        HelpLauncher.ShowHelpTopic(Me, "ApplicationWizardOptions")
     End Sub
 
     Private Sub Dialog_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _

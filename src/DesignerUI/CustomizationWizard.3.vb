@@ -1529,11 +1529,11 @@ Public Class CustomizationWizard
     ''' Help is keyed by the current step's name in upper case.
     ''' </summary>
     Private Sub help_Click(ByVal sender As Object, ByVal e As EventArgs) Handles helpButton.Click
-        HelpMenuHandler.ShowHelp(CurrentStep, StringUtils.InvariantUCase(CurrentStep.Name))
+        HelpLauncher.ShowHelpTopic(CurrentStep, StringUtils.InvariantUCase(CurrentStep.Name))
     End Sub
 
     Protected Overrides Sub OnVideoClicked(ByVal e As System.EventArgs)
-        HelpMenuHandler.ShowVideo("Video:CodeCustomization")
+        HelpLauncher.OpenVideos("Video:CodeCustomization")
     End Sub
 End Class
 End Namespace

@@ -74,7 +74,7 @@ Public Class MWFinishStep
     End Sub
 
     Private Sub lblHelpLink_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblHelpLink.LinkClicked
-        HelpMenuHandler.ShowHelp(Me, "ConfirmMigration")
+        HelpLauncher.ShowHelpTopic(Me, "ConfirmMigration")
     End Sub
 End Class
 

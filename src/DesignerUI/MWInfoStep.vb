@@ -29,7 +29,7 @@ Partial Public Class MWInfoStep
     End Sub
 
     Private Sub lblHelpLink_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblHelpLink.LinkClicked
-        HelpMenuHandler.ShowHelp(Me, "ConfirmMigration")
+        HelpLauncher.ShowHelpTopic(Me, "ConfirmMigration")
     End Sub
 
 End Class '  MWInfoStep

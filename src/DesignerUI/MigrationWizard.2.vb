@@ -132,7 +132,7 @@ Namespace DesignerUI
         End Sub
 
         Protected Overrides Sub OnHelpClicked(ByVal e As EventArgs)
-            HelpMenuHandler.ShowHelp(CType(Me, IWin32Window), "ConfirmMigration")
+            HelpLauncher.ShowHelpTopic(CType(Me, IWin32Window), "ConfirmMigration")
         End Sub
 
         Public Sub RequestHelp(ByVal e As EventArgs)

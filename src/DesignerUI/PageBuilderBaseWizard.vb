@@ -729,7 +729,7 @@ Public Class PageBuilderBaseWizard
 		 Handles helpButton.Click
 
 		' The help topic is looked up by the current step name in upper case.
-		HelpMenuHandler.ShowHelp(Me.CurrentStep, StringUtils.InvariantUCase(Me.CurrentStep.Name))
+		HelpLauncher.ShowHelpTopic(Me.CurrentStep, StringUtils.InvariantUCase(Me.CurrentStep.Name))
 	End Sub ' help_Click
 
 #End Region

@@ -235,7 +235,7 @@ Public Class RecordWizard
 	End Sub ' ValidateWizardSteps
 
 	Protected Overrides Sub OnVideoClicked(ByVal e As EventArgs)
-		HelpMenuHandler.ShowVideo("Video:MultiTableJoin")
+		HelpLauncher.OpenVideos("Video:MultiTableJoin")
 	End Sub
 
 

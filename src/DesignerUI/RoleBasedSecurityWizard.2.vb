@@ -184,17 +184,17 @@ Public Class RoleBasedSecurityWizard
 		Dim step1 As TSWizards.BaseStep = GetCurrentStep()
 
 		If (step1 Is _step1) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep1")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep1")
 		ElseIf (step1 Is _step2) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep2")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep2")
 		ElseIf (step1 Is _step3) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep3")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep3")
 		ElseIf (step1 Is _step4) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep4")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep4")
 		ElseIf (step1 Is _step5) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep5")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep5")
 		ElseIf (step1 Is _step6) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep6")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep6")
 		End If
 	End Sub
 
@@ -756,7 +756,7 @@ Public Class RoleBasedSecurityWizard
 #End Region
 
 	Protected Overrides Sub OnVideoClicked(ByVal e As EventArgs)
-        HelpMenuHandler.ShowVideo("Video:RoleBasedSecurity")
+        HelpLauncher.OpenVideos("Video:RoleBasedSecurity")
     End Sub
 
 End Class

@@ -308,7 +308,7 @@ Public Class TableWizard
 	End Sub ' ValidateWizardSteps
 
 	Protected Overrides Sub OnVideoClicked(ByVal e As EventArgs)
-		HelpMenuHandler.ShowVideo("Video:MultiTableJoin")
+		HelpLauncher.OpenVideos("Video:MultiTableJoin")
 	End Sub
 
 

@@ -644,9 +644,9 @@ Namespace DesignerUI
             ' name.
             Dim aliasList As IDictionary = GetAliasList()
 
-            Dim aliasInfo As New Dialogs.QueryAliasDialogInfo("TemporaryQueryName", _
+            Dim aliasInfo As New Dialogs.QueryAliasInfo("TemporaryQueryName", _
                 GetSimpleTableNameFromCompoundTableName(_addAliasTable.TableName), aliasList)
-            Dim aliasDialog As New Dialogs.QueryTableAliasDialog(aliasInfo)
+            Dim aliasDialog As New Dialogs.TableAliasDialog(aliasInfo)
             aliasDialog.ShowDialog()
 
             Dim selTableVar As TreeNode

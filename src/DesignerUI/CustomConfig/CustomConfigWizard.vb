@@ -882,11 +882,11 @@ Namespace DesignerUI.CustomConfig
 
         Private Sub help_Click(ByVal sender As Object, ByVal e As EventArgs) Handles helpButton.Click
             ' The help topic key is the current step's name in upper case.
-            HelpMenuHandler.ShowHelp(CurrentStep, StringUtils.InvariantUCase(CurrentStep.Name))
+            HelpLauncher.ShowHelpTopic(CurrentStep, StringUtils.InvariantUCase(CurrentStep.Name))
         End Sub
 
         Protected Overrides Sub OnVideoClicked(ByVal e As EventArgs)
-            HelpMenuHandler.ShowVideo("Video:ConfigurationWizard")
+            HelpLauncher.OpenVideos("Video:ConfigurationWizard")
         End Sub
 
     End Class

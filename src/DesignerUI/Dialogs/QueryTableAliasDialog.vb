@@ -13,6 +13,32 @@ Friend Class TableAliasDialog
 
     Friend AliasInfo As QueryAliasInfo
 
+    ''' <summary>
+    ''' Offers the first free alias of the table; OK accepts a name only when it is not taken.
+    ''' </summary>
+    Friend Sub New(ByVal info As QueryAliasInfo)
+        MyBase.New()
+        Me.InitializeComponent()
+        Me.AliasInfo = info
+        Me.tbxName.Text = GetNextAvailableTableAlias(info.TableName)
+        Me.AcceptButton = Me.OkButton
+        MyBase.CancelButton = Me.CancelButton
+        Me.CancelButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
+    End Sub
+
+    Private Sub OkButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OkButton.Click
+        Dim newName As String = Me.tbxName.Text.Trim()
+        If newName.Length = 0 Then
+            System.Windows.Forms.MessageBox.Show("Please enter an alias name.", "Table Alias", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return
+        End If
+        If CBool(IsComponentNameTaken(newName, True)) Then
+            Return
+        End If
+        Me.AliasInfo.AliasName = newName
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+    End Sub
+
     '--------------------------------------------------------------------------
     ' Return the first alias for the newName which isn't already taken from
     ' the specified dictionary.
@@ -74,6 +100,10 @@ Friend Class QueryAliasInfo
     ''' Alias dictionary checked first when testing a name for duplicates.
     ''' </summary>
     Friend Aliases As System.Collections.IDictionary
+    ''' <summary>
+    ''' The alias chosen in the dialog; Nothing until it is accepted.
+    ''' </summary>
+    Friend AliasName As String
 
     Friend Sub New(ByVal queryNameValue As String, ByVal tableNameValue As String, ByVal aliasDictionary As System.Collections.IDictionary)
         Me.QueryName = queryNameValue

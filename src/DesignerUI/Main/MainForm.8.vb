@@ -397,7 +397,7 @@ Namespace DesignerUI.Main
         Private _MainEntityChangeHandler As EntityChangeEventHandler
 
         ' Build In Progress - All Tabs & Menus Disabled
-        Private _MainBuildProgressEventHandler As BuildProgressEventHandler
+        Private _MainBuildProgressEventHandler As BuildProgressNotifier
 
 #End Region
 
