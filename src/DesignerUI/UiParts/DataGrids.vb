@@ -1,0 +1,39 @@
+Namespace DesignerUI.DataGrid
+
+    ''' <summary>
+    ''' The data grid of the page security step, whose columns are formattable text columns.
+    ''' </summary>
+    Friend Class FormattableDataGrid
+        Inherits System.Windows.Forms.DataGrid
+    End Class
+
+    ''' <summary>
+    ''' A text column that knows its position in its table style.
+    ''' </summary>
+    Friend Class DataGridFormattableTextBoxColumn
+        Inherits System.Windows.Forms.DataGridTextBoxColumn
+
+        Friend ReadOnly ColumnIndex As Integer
+
+        Friend Sub New(ByVal columnIndex As Integer)
+            Me.ColumnIndex = columnIndex
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace DesignerUI
+
+    Friend Class U
+
+        ''' <summary>
+        ''' The pages grid of the role-based security wizard.
+        ''' </summary>
+        Friend Class PagesGridControl
+            Inherits System.Windows.Forms.DataGrid
+        End Class
+
+    End Class
+
+End Namespace
