@@ -55,10 +55,10 @@ Namespace DesignerUI
         End Function
 
         ''' <summary>
-        ''' The address as a mailto: link.
+        ''' The address as it is written into a link (the caller URL-encodes the joined list).
         ''' </summary>
         Friend Function GetAddressURL() As String
-            Return "mailto:" & _address.Trim()
+            Return _address.Trim()
         End Function
 
         Public Overrides Function ToString() As String
