@@ -15,4 +15,90 @@ Partial Friend Class ConnectionSettingsControl
     Friend WithEvents cmbServers As GalvaVik.Designer.DropDownTooltipComboBox
     Friend WithEvents lblServers As System.Windows.Forms.Label
 
+
+    Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.InfoTipDatabase = New GalvaVik.DesignerUI.InfoIconControl()
+        Me.lblDatabase = New System.Windows.Forms.Label()
+        Me.InfoTipTable = New GalvaVik.DesignerUI.InfoIconControl()
+        Me.lblTable = New System.Windows.Forms.Label()
+        Me.btnMore = New System.Windows.Forms.Button()
+        Me.InfoTipServer = New GalvaVik.DesignerUI.InfoIconControl()
+        Me.lblServers = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'InfoTipDatabase
+        '
+        Me.InfoTipDatabase.Name = "InfoTipDatabase"
+        Me.InfoTipDatabase.Location = New System.Drawing.Point(8, 8)
+        Me.InfoTipDatabase.Size = New System.Drawing.Size(16, 16)
+        Me.InfoTipDatabase.TabIndex = 0
+        Me.Controls.Add(Me.InfoTipDatabase)
+        '
+        'lblDatabase
+        '
+        Me.lblDatabase.Name = "lblDatabase"
+        Me.lblDatabase.Location = New System.Drawing.Point(8, 30)
+        Me.lblDatabase.Size = New System.Drawing.Size(320, 20)
+        Me.lblDatabase.TabIndex = 1
+        Me.lblDatabase.Text = "Database"
+        Me.Controls.Add(Me.lblDatabase)
+        '
+        'InfoTipTable
+        '
+        Me.InfoTipTable.Name = "InfoTipTable"
+        Me.InfoTipTable.Location = New System.Drawing.Point(8, 56)
+        Me.InfoTipTable.Size = New System.Drawing.Size(16, 16)
+        Me.InfoTipTable.TabIndex = 2
+        Me.Controls.Add(Me.InfoTipTable)
+        '
+        'lblTable
+        '
+        Me.lblTable.Name = "lblTable"
+        Me.lblTable.Location = New System.Drawing.Point(8, 78)
+        Me.lblTable.Size = New System.Drawing.Size(320, 20)
+        Me.lblTable.TabIndex = 3
+        Me.lblTable.Text = "Table"
+        Me.Controls.Add(Me.lblTable)
+        '
+        'btnMore
+        '
+        Me.btnMore.Name = "btnMore"
+        Me.btnMore.Location = New System.Drawing.Point(8, 104)
+        Me.btnMore.Size = New System.Drawing.Size(90, 24)
+        Me.btnMore.TabIndex = 4
+        Me.btnMore.Text = "More"
+        Me.Controls.Add(Me.btnMore)
+        '
+        'InfoTipServer
+        '
+        Me.InfoTipServer.Name = "InfoTipServer"
+        Me.InfoTipServer.Location = New System.Drawing.Point(8, 134)
+        Me.InfoTipServer.Size = New System.Drawing.Size(16, 16)
+        Me.InfoTipServer.TabIndex = 5
+        Me.Controls.Add(Me.InfoTipServer)
+        '
+        'lblServers
+        '
+        Me.lblServers.Name = "lblServers"
+        Me.lblServers.Location = New System.Drawing.Point(8, 156)
+        Me.lblServers.Size = New System.Drawing.Size(320, 20)
+        Me.lblServers.TabIndex = 6
+        Me.lblServers.Text = "Servers"
+        Me.Controls.Add(Me.lblServers)
+        '
+        'ConnectionSettingsControl
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 190)
+        Me.Name = "ConnectionSettingsControl"
+        Me.ResumeLayout(False)
+    End Sub
 End Class

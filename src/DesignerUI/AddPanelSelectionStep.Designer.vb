@@ -29,6 +29,108 @@ Partial Class AddPanelSelectionStep
 
 #End Region
 
+
+    Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.ProEditionImageControl = New GalvaVik.DesignerUI.InfoIconControl()
+        Me.TemplatesSelectionControl = New System.Windows.Forms.Panel()
+        Me.EnterpriseEditionImageControl = New GalvaVik.DesignerUI.InfoIconControl()
+        Me.MainPanelControl = New System.Windows.Forms.Panel()
+        Me.SplitterControl = New System.Windows.Forms.Splitter()
+        Me.ToggleTreeControl = New System.Windows.Forms.Button()
+        Me.TreePanelControl = New System.Windows.Forms.Panel()
+        Me.PanelCreationTreeControl = New System.Windows.Forms.TreeView()
+        Me.FreeEditionImageControl = New GalvaVik.DesignerUI.InfoIconControl()
+        Me.TreeImages = New System.Windows.Forms.ImageList(Me.components)
+        Me.SuspendLayout()
+        '
+        'ProEditionImageControl
+        '
+        Me.ProEditionImageControl.Name = "ProEditionImageControl"
+        Me.ProEditionImageControl.Location = New System.Drawing.Point(8, 8)
+        Me.ProEditionImageControl.Size = New System.Drawing.Size(16, 16)
+        Me.ProEditionImageControl.TabIndex = 0
+        Me.Controls.Add(Me.ProEditionImageControl)
+        '
+        'TemplatesSelectionControl
+        '
+        Me.TemplatesSelectionControl.Name = "TemplatesSelectionControl"
+        Me.TemplatesSelectionControl.Location = New System.Drawing.Point(8, 30)
+        Me.TemplatesSelectionControl.Size = New System.Drawing.Size(320, 96)
+        Me.TemplatesSelectionControl.TabIndex = 1
+        Me.Controls.Add(Me.TemplatesSelectionControl)
+        '
+        'EnterpriseEditionImageControl
+        '
+        Me.EnterpriseEditionImageControl.Name = "EnterpriseEditionImageControl"
+        Me.EnterpriseEditionImageControl.Location = New System.Drawing.Point(8, 132)
+        Me.EnterpriseEditionImageControl.Size = New System.Drawing.Size(16, 16)
+        Me.EnterpriseEditionImageControl.TabIndex = 2
+        Me.Controls.Add(Me.EnterpriseEditionImageControl)
+        '
+        'MainPanelControl
+        '
+        Me.MainPanelControl.Name = "MainPanelControl"
+        Me.MainPanelControl.Location = New System.Drawing.Point(8, 154)
+        Me.MainPanelControl.Size = New System.Drawing.Size(320, 96)
+        Me.MainPanelControl.TabIndex = 3
+        Me.Controls.Add(Me.MainPanelControl)
+        '
+        'SplitterControl
+        '
+        Me.SplitterControl.Name = "SplitterControl"
+        Me.SplitterControl.Location = New System.Drawing.Point(8, 256)
+        Me.SplitterControl.Size = New System.Drawing.Size(320, 3)
+        Me.SplitterControl.TabIndex = 4
+        Me.Controls.Add(Me.SplitterControl)
+        '
+        'ToggleTreeControl
+        '
+        Me.ToggleTreeControl.Name = "ToggleTreeControl"
+        Me.ToggleTreeControl.Location = New System.Drawing.Point(8, 265)
+        Me.ToggleTreeControl.Size = New System.Drawing.Size(90, 24)
+        Me.ToggleTreeControl.TabIndex = 5
+        Me.ToggleTreeControl.Text = "Toggle Tree"
+        Me.Controls.Add(Me.ToggleTreeControl)
+        '
+        'TreePanelControl
+        '
+        Me.TreePanelControl.Name = "TreePanelControl"
+        Me.TreePanelControl.Location = New System.Drawing.Point(8, 295)
+        Me.TreePanelControl.Size = New System.Drawing.Size(320, 96)
+        Me.TreePanelControl.TabIndex = 6
+        Me.Controls.Add(Me.TreePanelControl)
+        '
+        'PanelCreationTreeControl
+        '
+        Me.PanelCreationTreeControl.Name = "PanelCreationTreeControl"
+        Me.PanelCreationTreeControl.Location = New System.Drawing.Point(8, 397)
+        Me.PanelCreationTreeControl.Size = New System.Drawing.Size(320, 96)
+        Me.PanelCreationTreeControl.TabIndex = 7
+        Me.Controls.Add(Me.PanelCreationTreeControl)
+        '
+        'FreeEditionImageControl
+        '
+        Me.FreeEditionImageControl.Name = "FreeEditionImageControl"
+        Me.FreeEditionImageControl.Location = New System.Drawing.Point(8, 499)
+        Me.FreeEditionImageControl.Size = New System.Drawing.Size(16, 16)
+        Me.FreeEditionImageControl.TabIndex = 8
+        Me.Controls.Add(Me.FreeEditionImageControl)
+        '
+        'AddPanelSelectionStep
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 529)
+        Me.Name = "AddPanelSelectionStep"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 
 End Namespace

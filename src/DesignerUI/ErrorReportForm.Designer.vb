@@ -28,5 +28,142 @@ Partial Class ErrorReportForm
     Friend WithEvents ReportItCheckBoxControl As System.Windows.Forms.CheckBox
     Friend WithEvents DoNotShowAnyErrorsCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents DoNotShowThisErrorsCheckBox As System.Windows.Forms.CheckBox
+
+    Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Container = New System.ComponentModel.Container()
+        Me.HeaderLabelControl = New System.Windows.Forms.Label()
+        Me.ErrorMessageLabelControl = New System.Windows.Forms.Label()
+        Me.StackTraceTextBoxControl = New System.Windows.Forms.TextBox()
+        Me.StackTraceButtonControl = New System.Windows.Forms.Button()
+        Me.ExplanationLabelControl = New System.Windows.Forms.Label()
+        Me.SendButtonControl = New System.Windows.Forms.Button()
+        Me.PleaseSendLabel = New System.Windows.Forms.Label()
+        Me.SymptomDescriptionTextBoxControl = New System.Windows.Forms.TextBox()
+        Me.SymptomLabel = New System.Windows.Forms.Label()
+        Me.ReportItCheckBoxControl = New System.Windows.Forms.CheckBox()
+        Me.DoNotShowAnyErrorsCheckBox = New System.Windows.Forms.CheckBox()
+        Me.DoNotShowThisErrorsCheckBox = New System.Windows.Forms.CheckBox()
+        Me.SuspendLayout()
+        '
+        'HeaderLabelControl
+        '
+        Me.HeaderLabelControl.Name = "HeaderLabelControl"
+        Me.HeaderLabelControl.Location = New System.Drawing.Point(8, 8)
+        Me.HeaderLabelControl.Size = New System.Drawing.Size(320, 20)
+        Me.HeaderLabelControl.TabIndex = 0
+        Me.HeaderLabelControl.Text = "Header Label"
+        Me.Controls.Add(Me.HeaderLabelControl)
+        '
+        'ErrorMessageLabelControl
+        '
+        Me.ErrorMessageLabelControl.Name = "ErrorMessageLabelControl"
+        Me.ErrorMessageLabelControl.Location = New System.Drawing.Point(8, 34)
+        Me.ErrorMessageLabelControl.Size = New System.Drawing.Size(320, 20)
+        Me.ErrorMessageLabelControl.TabIndex = 1
+        Me.ErrorMessageLabelControl.Text = "Error Message Label"
+        Me.Controls.Add(Me.ErrorMessageLabelControl)
+        '
+        'StackTraceTextBoxControl
+        '
+        Me.StackTraceTextBoxControl.Name = "StackTraceTextBoxControl"
+        Me.StackTraceTextBoxControl.Location = New System.Drawing.Point(8, 60)
+        Me.StackTraceTextBoxControl.Size = New System.Drawing.Size(320, 20)
+        Me.StackTraceTextBoxControl.TabIndex = 2
+        Me.Controls.Add(Me.StackTraceTextBoxControl)
+        '
+        'StackTraceButtonControl
+        '
+        Me.StackTraceButtonControl.Name = "StackTraceButtonControl"
+        Me.StackTraceButtonControl.Location = New System.Drawing.Point(8, 86)
+        Me.StackTraceButtonControl.Size = New System.Drawing.Size(90, 24)
+        Me.StackTraceButtonControl.TabIndex = 3
+        Me.StackTraceButtonControl.Text = "Stack Trace Button"
+        Me.Controls.Add(Me.StackTraceButtonControl)
+        '
+        'ExplanationLabelControl
+        '
+        Me.ExplanationLabelControl.Name = "ExplanationLabelControl"
+        Me.ExplanationLabelControl.Location = New System.Drawing.Point(8, 116)
+        Me.ExplanationLabelControl.Size = New System.Drawing.Size(320, 20)
+        Me.ExplanationLabelControl.TabIndex = 4
+        Me.ExplanationLabelControl.Text = "Explanation Label"
+        Me.Controls.Add(Me.ExplanationLabelControl)
+        '
+        'SendButtonControl
+        '
+        Me.SendButtonControl.Name = "SendButtonControl"
+        Me.SendButtonControl.Location = New System.Drawing.Point(8, 142)
+        Me.SendButtonControl.Size = New System.Drawing.Size(90, 24)
+        Me.SendButtonControl.TabIndex = 5
+        Me.SendButtonControl.Text = "Send Button"
+        Me.Controls.Add(Me.SendButtonControl)
+        '
+        'PleaseSendLabel
+        '
+        Me.PleaseSendLabel.Name = "PleaseSendLabel"
+        Me.PleaseSendLabel.Location = New System.Drawing.Point(8, 172)
+        Me.PleaseSendLabel.Size = New System.Drawing.Size(320, 20)
+        Me.PleaseSendLabel.TabIndex = 6
+        Me.PleaseSendLabel.Text = "Please Send"
+        Me.Controls.Add(Me.PleaseSendLabel)
+        '
+        'SymptomDescriptionTextBoxControl
+        '
+        Me.SymptomDescriptionTextBoxControl.Name = "SymptomDescriptionTextBoxControl"
+        Me.SymptomDescriptionTextBoxControl.Location = New System.Drawing.Point(8, 198)
+        Me.SymptomDescriptionTextBoxControl.Size = New System.Drawing.Size(320, 20)
+        Me.SymptomDescriptionTextBoxControl.TabIndex = 7
+        Me.Controls.Add(Me.SymptomDescriptionTextBoxControl)
+        '
+        'SymptomLabel
+        '
+        Me.SymptomLabel.Name = "SymptomLabel"
+        Me.SymptomLabel.Location = New System.Drawing.Point(8, 224)
+        Me.SymptomLabel.Size = New System.Drawing.Size(320, 20)
+        Me.SymptomLabel.TabIndex = 8
+        Me.SymptomLabel.Text = "Symptom"
+        Me.Controls.Add(Me.SymptomLabel)
+        '
+        'ReportItCheckBoxControl
+        '
+        Me.ReportItCheckBoxControl.Name = "ReportItCheckBoxControl"
+        Me.ReportItCheckBoxControl.Location = New System.Drawing.Point(8, 250)
+        Me.ReportItCheckBoxControl.Size = New System.Drawing.Size(320, 20)
+        Me.ReportItCheckBoxControl.TabIndex = 9
+        Me.ReportItCheckBoxControl.Text = "Report It Check Box"
+        Me.Controls.Add(Me.ReportItCheckBoxControl)
+        '
+        'DoNotShowAnyErrorsCheckBox
+        '
+        Me.DoNotShowAnyErrorsCheckBox.Name = "DoNotShowAnyErrorsCheckBox"
+        Me.DoNotShowAnyErrorsCheckBox.Location = New System.Drawing.Point(8, 276)
+        Me.DoNotShowAnyErrorsCheckBox.Size = New System.Drawing.Size(320, 20)
+        Me.DoNotShowAnyErrorsCheckBox.TabIndex = 10
+        Me.DoNotShowAnyErrorsCheckBox.Text = "Do Not Show Any Errors"
+        Me.Controls.Add(Me.DoNotShowAnyErrorsCheckBox)
+        '
+        'DoNotShowThisErrorsCheckBox
+        '
+        Me.DoNotShowThisErrorsCheckBox.Name = "DoNotShowThisErrorsCheckBox"
+        Me.DoNotShowThisErrorsCheckBox.Location = New System.Drawing.Point(8, 302)
+        Me.DoNotShowThisErrorsCheckBox.Size = New System.Drawing.Size(320, 20)
+        Me.DoNotShowThisErrorsCheckBox.TabIndex = 11
+        Me.DoNotShowThisErrorsCheckBox.Text = "Do Not Show This Errors"
+        Me.Controls.Add(Me.DoNotShowThisErrorsCheckBox)
+        '
+        'ErrorReportForm
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 336)
+        Me.Name = "ErrorReportForm"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -21,5 +21,101 @@ Partial Friend Class FieldPickerControl
     Friend WithEvents AvailableFieldsCaption As System.Windows.Forms.Label
     Friend WithEvents InfoTipHost As InfoIconControl
     Friend WithEvents WarningCaption As System.Windows.Forms.Label
+
+    Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.AvailableFieldsBox = New System.Windows.Forms.ListBox()
+        Me.SelectedFieldsBox = New System.Windows.Forms.ListBox()
+        Me.SelectedFieldsCaption = New System.Windows.Forms.Label()
+        Me.MoveUpControl = New System.Windows.Forms.Button()
+        Me.MoveDownControl = New System.Windows.Forms.Button()
+        Me.AvailableFieldsCaption = New System.Windows.Forms.Label()
+        Me.InfoTipHost = New InfoIconControl()
+        Me.WarningCaption = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'AvailableFieldsBox
+        '
+        Me.AvailableFieldsBox.Name = "AvailableFieldsBox"
+        Me.AvailableFieldsBox.Location = New System.Drawing.Point(8, 8)
+        Me.AvailableFieldsBox.Size = New System.Drawing.Size(320, 96)
+        Me.AvailableFieldsBox.TabIndex = 0
+        Me.Controls.Add(Me.AvailableFieldsBox)
+        '
+        'SelectedFieldsBox
+        '
+        Me.SelectedFieldsBox.Name = "SelectedFieldsBox"
+        Me.SelectedFieldsBox.Location = New System.Drawing.Point(8, 110)
+        Me.SelectedFieldsBox.Size = New System.Drawing.Size(320, 96)
+        Me.SelectedFieldsBox.TabIndex = 1
+        Me.Controls.Add(Me.SelectedFieldsBox)
+        '
+        'SelectedFieldsCaption
+        '
+        Me.SelectedFieldsCaption.Name = "SelectedFieldsCaption"
+        Me.SelectedFieldsCaption.Location = New System.Drawing.Point(8, 212)
+        Me.SelectedFieldsCaption.Size = New System.Drawing.Size(320, 20)
+        Me.SelectedFieldsCaption.TabIndex = 2
+        Me.SelectedFieldsCaption.Text = "Selected Fields Caption"
+        Me.Controls.Add(Me.SelectedFieldsCaption)
+        '
+        'MoveUpControl
+        '
+        Me.MoveUpControl.Name = "MoveUpControl"
+        Me.MoveUpControl.Location = New System.Drawing.Point(8, 238)
+        Me.MoveUpControl.Size = New System.Drawing.Size(90, 24)
+        Me.MoveUpControl.TabIndex = 3
+        Me.MoveUpControl.Text = "Move Up"
+        Me.Controls.Add(Me.MoveUpControl)
+        '
+        'MoveDownControl
+        '
+        Me.MoveDownControl.Name = "MoveDownControl"
+        Me.MoveDownControl.Location = New System.Drawing.Point(8, 268)
+        Me.MoveDownControl.Size = New System.Drawing.Size(90, 24)
+        Me.MoveDownControl.TabIndex = 4
+        Me.MoveDownControl.Text = "Move Down"
+        Me.Controls.Add(Me.MoveDownControl)
+        '
+        'AvailableFieldsCaption
+        '
+        Me.AvailableFieldsCaption.Name = "AvailableFieldsCaption"
+        Me.AvailableFieldsCaption.Location = New System.Drawing.Point(8, 298)
+        Me.AvailableFieldsCaption.Size = New System.Drawing.Size(320, 20)
+        Me.AvailableFieldsCaption.TabIndex = 5
+        Me.AvailableFieldsCaption.Text = "Available Fields Caption"
+        Me.Controls.Add(Me.AvailableFieldsCaption)
+        '
+        'InfoTipHost
+        '
+        Me.InfoTipHost.Name = "InfoTipHost"
+        Me.InfoTipHost.Location = New System.Drawing.Point(8, 324)
+        Me.InfoTipHost.Size = New System.Drawing.Size(16, 16)
+        Me.InfoTipHost.TabIndex = 6
+        Me.Controls.Add(Me.InfoTipHost)
+        '
+        'WarningCaption
+        '
+        Me.WarningCaption.Name = "WarningCaption"
+        Me.WarningCaption.Location = New System.Drawing.Point(8, 346)
+        Me.WarningCaption.Size = New System.Drawing.Size(320, 20)
+        Me.WarningCaption.TabIndex = 7
+        Me.WarningCaption.Text = "Warning Caption"
+        Me.Controls.Add(Me.WarningCaption)
+        '
+        'FieldPickerControl
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 380)
+        Me.Name = "FieldPickerControl"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

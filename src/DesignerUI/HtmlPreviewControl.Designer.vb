@@ -10,6 +10,53 @@ Partial Friend Class HtmlPreviewControl
     Friend WithEvents FocusTextBoxField As System.Windows.Forms.TextBox
     Friend WithEvents PreviewContextMenuField As System.Windows.Forms.ContextMenuStrip
 
+
+    Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.ContentsPanelField = New System.Windows.Forms.Panel()
+        Me.HeaderPanelField = New System.Windows.Forms.Panel()
+        Me.FocusTextBoxField = New System.Windows.Forms.TextBox()
+        Me.PreviewContextMenuField = New System.Windows.Forms.ContextMenuStrip()
+        Me.SuspendLayout()
+        '
+        'ContentsPanelField
+        '
+        Me.ContentsPanelField.Name = "ContentsPanelField"
+        Me.ContentsPanelField.Location = New System.Drawing.Point(8, 8)
+        Me.ContentsPanelField.Size = New System.Drawing.Size(320, 96)
+        Me.ContentsPanelField.TabIndex = 0
+        Me.Controls.Add(Me.ContentsPanelField)
+        '
+        'HeaderPanelField
+        '
+        Me.HeaderPanelField.Name = "HeaderPanelField"
+        Me.HeaderPanelField.Location = New System.Drawing.Point(8, 110)
+        Me.HeaderPanelField.Size = New System.Drawing.Size(320, 96)
+        Me.HeaderPanelField.TabIndex = 1
+        Me.Controls.Add(Me.HeaderPanelField)
+        '
+        'FocusTextBoxField
+        '
+        Me.FocusTextBoxField.Name = "FocusTextBoxField"
+        Me.FocusTextBoxField.Location = New System.Drawing.Point(8, 212)
+        Me.FocusTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.FocusTextBoxField.TabIndex = 2
+        Me.Controls.Add(Me.FocusTextBoxField)
+        '
+        'HtmlPreviewControl
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 246)
+        Me.Name = "HtmlPreviewControl"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 
 End Namespace

@@ -20,5 +20,34 @@ Partial Class OrderedFieldSelectorDialog
 
 #End Region
 
+
+    Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.OkButton = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'OkButton
+        '
+        Me.OkButton.Name = "OkButton"
+        Me.OkButton.Location = New System.Drawing.Point(8, 8)
+        Me.OkButton.Size = New System.Drawing.Size(90, 24)
+        Me.OkButton.TabIndex = 0
+        Me.OkButton.Text = "Ok"
+        Me.Controls.Add(Me.OkButton)
+        '
+        'OrderedFieldSelectorDialog
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 120)
+        Me.Name = "OrderedFieldSelectorDialog"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -18,5 +18,42 @@ Partial Class PageEditorControl
     Friend TypeMemberDropDown As ActiproSoftware.SyntaxEditor.Addons.DotNet.Dom.TypeMemberDropDownList
     Friend SourcePanel As System.Windows.Forms.Panel
     Friend WithEvents PagePropertiesSourceArea As System.Windows.Forms.Panel
+
+    Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.ComponentsContainer = New System.ComponentModel.Container()
+        Me.SourcePanel = New System.Windows.Forms.Panel()
+        Me.PagePropertiesSourceArea = New System.Windows.Forms.Panel()
+        Me.SuspendLayout()
+        '
+        'SourcePanel
+        '
+        Me.SourcePanel.Name = "SourcePanel"
+        Me.SourcePanel.Location = New System.Drawing.Point(8, 8)
+        Me.SourcePanel.Size = New System.Drawing.Size(320, 96)
+        Me.SourcePanel.TabIndex = 0
+        Me.Controls.Add(Me.SourcePanel)
+        '
+        'PagePropertiesSourceArea
+        '
+        Me.PagePropertiesSourceArea.Name = "PagePropertiesSourceArea"
+        Me.PagePropertiesSourceArea.Location = New System.Drawing.Point(8, 110)
+        Me.PagePropertiesSourceArea.Size = New System.Drawing.Size(320, 96)
+        Me.PagePropertiesSourceArea.TabIndex = 1
+        Me.Controls.Add(Me.PagePropertiesSourceArea)
+        '
+        'PageEditorControl
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 220)
+        Me.Name = "PageEditorControl"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -20,5 +20,54 @@ Partial Class PageToolbarControl
     Friend WithEvents CcwButtonControl As Genghis.Windows.Forms.ThemedButton
     Friend WithEvents TabImageListControl As System.Windows.Forms.ImageList
     Friend WithEvents LockImageControl As System.Windows.Forms.PictureBox
+
+    Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.ComponentsHost = New System.ComponentModel.Container()
+        Me.clickedButton = New System.Windows.Forms.Button()
+        Me.MainPanelControl = New System.Windows.Forms.Panel()
+        Me.ToolTipProviderControl = New System.Windows.Forms.ToolTip(Me.ComponentsHost)
+        Me.TabImageListControl = New System.Windows.Forms.ImageList(Me.ComponentsHost)
+        Me.LockImageControl = New System.Windows.Forms.PictureBox()
+        Me.SuspendLayout()
+        '
+        'clickedButton
+        '
+        Me.clickedButton.Name = "clickedButton"
+        Me.clickedButton.Location = New System.Drawing.Point(8, 8)
+        Me.clickedButton.Size = New System.Drawing.Size(90, 24)
+        Me.clickedButton.TabIndex = 0
+        Me.clickedButton.Text = "Clicked"
+        Me.Controls.Add(Me.clickedButton)
+        '
+        'MainPanelControl
+        '
+        Me.MainPanelControl.Name = "MainPanelControl"
+        Me.MainPanelControl.Location = New System.Drawing.Point(8, 38)
+        Me.MainPanelControl.Size = New System.Drawing.Size(320, 96)
+        Me.MainPanelControl.TabIndex = 1
+        Me.Controls.Add(Me.MainPanelControl)
+        '
+        'LockImageControl
+        '
+        Me.LockImageControl.Name = "LockImageControl"
+        Me.LockImageControl.Location = New System.Drawing.Point(8, 140)
+        Me.LockImageControl.Size = New System.Drawing.Size(16, 16)
+        Me.LockImageControl.TabIndex = 2
+        Me.Controls.Add(Me.LockImageControl)
+        '
+        'PageToolbarControl
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 170)
+        Me.Name = "PageToolbarControl"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

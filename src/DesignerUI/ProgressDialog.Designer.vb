@@ -18,5 +18,43 @@ Partial Class ProgressDialog
 
   Friend WithEvents MessageLabelField As Label
   Friend WithEvents ProgressBarField As ProgressBar
+
+    Public Sub New()
+        MyBase.New()
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me._components = New System.ComponentModel.Container()
+        Me.MessageLabelField = New Label()
+        Me.ProgressBarField = New ProgressBar()
+        Me.SuspendLayout()
+        '
+        'MessageLabelField
+        '
+        Me.MessageLabelField.Name = "MessageLabelField"
+        Me.MessageLabelField.Location = New System.Drawing.Point(8, 8)
+        Me.MessageLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.MessageLabelField.TabIndex = 0
+        Me.MessageLabelField.Text = "Message"
+        Me.Controls.Add(Me.MessageLabelField)
+        '
+        'ProgressBarField
+        '
+        Me.ProgressBarField.Name = "ProgressBarField"
+        Me.ProgressBarField.Location = New System.Drawing.Point(8, 34)
+        Me.ProgressBarField.Size = New System.Drawing.Size(320, 16)
+        Me.ProgressBarField.TabIndex = 1
+        Me.Controls.Add(Me.ProgressBarField)
+        '
+        'ProgressDialog
+        '
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(480, 120)
+        Me.Name = "ProgressDialog"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -26,6 +26,57 @@ Namespace DesignerUI.FieldEditor
         Friend WithEvents QueryTab As Crownwood.DotNetMagic.Controls.TabPage
         Friend WithEvents DisplayTab As Crownwood.DotNetMagic.Controls.TabPage
 
+
+        Public Sub New()
+            MyBase.New()
+            'This call is required by the Windows Form Designer.
+            InitializeComponent()
+        End Sub
+
+        'Required by the Windows Form Designer: creates the controls the class uses.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.Components = New System.ComponentModel.Container()
+            Me.PageHost = New Panel()
+            Me.PageTabs = New Crownwood.DotNetMagic.Controls.TabControl()
+            Me.QueryTab = New Crownwood.DotNetMagic.Controls.TabPage()
+            Me.DisplayTab = New Crownwood.DotNetMagic.Controls.TabPage()
+            Me.SuspendLayout()
+            '
+            'PageHost
+            '
+            Me.PageHost.Name = "PageHost"
+            Me.PageHost.Location = New System.Drawing.Point(8, 8)
+            Me.PageHost.Size = New System.Drawing.Size(320, 96)
+            Me.PageHost.TabIndex = 0
+            Me.Controls.Add(Me.PageHost)
+            '
+            'PageTabs
+            '
+            Me.PageTabs.Name = "PageTabs"
+            Me.PageTabs.Location = New System.Drawing.Point(8, 110)
+            Me.PageTabs.Size = New System.Drawing.Size(320, 96)
+            Me.PageTabs.TabIndex = 1
+            Me.Controls.Add(Me.PageTabs)
+            '
+            'QueryTab
+            '
+            Me.QueryTab.Name = "QueryTab"
+            Me.QueryTab.Text = "Query Tab"
+            Me.PageTabs.Controls.Add(Me.QueryTab)
+            '
+            'DisplayTab
+            '
+            Me.DisplayTab.Name = "DisplayTab"
+            Me.DisplayTab.Text = "Display Tab"
+            Me.PageTabs.Controls.Add(Me.DisplayTab)
+            '
+            'TableSettingsPage
+            '
+            Me.AutoScroll = True
+            Me.Size = New System.Drawing.Size(480, 220)
+            Me.Name = "TableSettingsPage"
+            Me.ResumeLayout(False)
+        End Sub
     End Class
 
 End Namespace
