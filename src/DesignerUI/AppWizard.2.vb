@@ -303,7 +303,7 @@ Namespace DesignerUI
                 ' now look for any existing connection for databaseName regardless
                 ' whether it is synchronized or not
                 Dim exConnection As BaseClasses.Configuration.DatabaseConnection
-                Dim allExistingConnections As DatabaseConnectionList = New DatabaseConnectionList
+                Dim allExistingConnections As DatabaseConnectionManager = New DatabaseConnectionManager
                 If allExistingConnections.GetArrayList.Count > 0 Then
                     For Each exConnection In allExistingConnections.GetArrayList
                         If StringUtils.InvariantUCase(exConnection.DatabaseServer).Equals(StringUtils.InvariantUCase(serverName)) AndAlso StringUtils.InvariantUCase(exConnection.DatabaseName).Equals(StringUtils.InvariantUCase(databaseName)) Then
@@ -852,17 +852,17 @@ Namespace DesignerUI
             ' The introduction and information steps share one help topic. Any other step shows no
             ' help.
             If CurrentStep Is _step0 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep1")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep1")
             ElseIf CurrentStep Is _step1 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep1")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep1")
             ElseIf CurrentStep Is _step2 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep2")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep2")
             ElseIf CurrentStep Is _step3 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep3")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep3")
             ElseIf CurrentStep Is _step4 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep4")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep4")
             ElseIf CurrentStep Is _step5 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep5")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep5")
             End If
         End Sub
 

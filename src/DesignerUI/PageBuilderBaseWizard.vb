@@ -7,7 +7,7 @@ Imports BaseClasses.Configuration
 Imports BaseClasses.Utils
 Imports GalvaVik.Design
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.Skin
 Imports GalvaVik.Designer.CodeGenerator
 Imports GalvaVik.Designer.DataSource
@@ -26,7 +26,7 @@ Imports GalvaVik.DesignerUI.PageBuilder
 Imports GalvaVik.DesignerUI.PageBuilder.Utils
 Imports GalvaVik.DesignerUI.TableProperties
 Imports GalvaVik.DesignerUI.PageProperties
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 
 #End Region ' Imports directives
 
@@ -729,7 +729,7 @@ Partial Public Class PageBuilderBaseWizard
 		 Handles helpButton.Click
 
 		' The help topic is looked up by the current step name in upper case.
-		HelpMenuHandler.ShowHelp(Me.CurrentStep, StringUtils.InvariantUCase(Me.CurrentStep.Name))
+		HelpLauncher.ShowHelpTopic(Me.CurrentStep, StringUtils.InvariantUCase(Me.CurrentStep.Name))
 	End Sub ' help_Click
 
 #End Region

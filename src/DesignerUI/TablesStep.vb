@@ -1,7 +1,7 @@
 Imports GalvaVik.Designer
 Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.Designer.Definition
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports GalvaVik.Designer.Tbf
 
 Namespace DesignerUI
@@ -42,7 +42,7 @@ Namespace DesignerUI
         Default Public ReadOnly Property GetConnection(ByVal serverName As String, ByVal databaseName As String) As BaseClasses.Configuration.DatabaseConnection
             Get
                 Dim conn As BaseClasses.Configuration.DatabaseConnection
-                Dim savedConnections As New GalvaVik.Designer.DatabaseConnectionList
+                Dim savedConnections As New GalvaVik.Designer.DatabaseConnectionManager
                 Dim dialogConnections As ArrayList
 
                 ' Saved connections are matched on both server and database, ignoring case, and
@@ -644,9 +644,9 @@ Namespace DesignerUI
             ' name.
             Dim aliasList As IDictionary = GetAliasList()
 
-            Dim aliasInfo As New Dialogs.QueryAliasDialogInfo("TemporaryQueryName", _
+            Dim aliasInfo As New Dialogs.QueryAliasInfo("TemporaryQueryName", _
                 GetSimpleTableNameFromCompoundTableName(_addAliasTable.TableName), aliasList)
-            Dim aliasDialog As New Dialogs.QueryTableAliasDialog(aliasInfo)
+            Dim aliasDialog As New Dialogs.TableAliasDialog(aliasInfo)
             aliasDialog.ShowDialog()
 
             Dim selTableVar As TreeNode
