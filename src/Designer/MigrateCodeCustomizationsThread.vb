@@ -16,7 +16,7 @@ Public Class MigrateCodeCustomizationsThread
     ''' </summary>
     Protected Overrides Sub Process()
         Try
-            Dim reloader As New MigrationUtils(_appPath, Context)
+            Dim reloader As New ProjectUpgrader(_appPath, Context)
             reloader.MigrateCodeCustomizations(_fileList, _doMigrate)
             MyBase.RaiseItemProcessed(New AppCreator(True, Nothing))
         Catch ex As Exception

@@ -14,7 +14,7 @@ Public Class MigrateThread
     ''' </summary>
     Protected Overrides Sub Process()
         Try
-            Dim reloader As New MigrationUtils(_appPath, Context)
+            Dim reloader As New ProjectUpgrader(_appPath, Context)
             reloader.MigrateApplication()
             MyBase.RaiseItemProcessed(New AppCreator(True, Nothing))
         Catch ex As Exception

@@ -144,8 +144,8 @@ Partial Public Class MWCodeCustomizationStep
         ' backup files.
         If IsNothing(_fileList) Then
             _fileList = New ArrayList(100)
-            GalvaVik.Designer.MigrationUtils.GetSafeClassBackupFileNames(_appPath, _fileList)
-            GalvaVik.Designer.MigrationUtils.GetSafeDataAccessBackupFileNames(_appPath, _fileList)
+            GalvaVik.Designer.ProjectUpgrader.CollectBackFiles(_appPath, _fileList)
+            GalvaVik.Designer.ProjectUpgrader.CollectDataAccessBackups(_appPath, _fileList)
         End If
 
         Dim baseThread As New GalvaVik.Designer.MigrateCodeCustomizationsThread(_appPath, _fileList, doMigrate)

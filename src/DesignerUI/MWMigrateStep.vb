@@ -61,7 +61,7 @@ Partial Public Class MWMigrateStep
             End If
 
             Dim migratableFiles As New ArrayList(100)
-            MigrationUtils.GetMigratableFileNames(_appPath, migratableFiles)
+            ProjectUpgrader.CollectFilesRecursive(_appPath, migratableFiles)
             'The following need to be migrated: Stylesheet, webconfig, codebehind file
             '+20 as a slight buffer  
             Dim maxValue As Integer = migratableFiles.Count * expectedMigrationSteps + 20

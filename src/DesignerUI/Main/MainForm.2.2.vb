@@ -161,11 +161,11 @@ Partial Friend Class MainForm
             _notPresentAppinfoMigration60 = value
         End Set
     End Property
-    Friend Property CurrentMigrationUtils() As Designer.MigrationUtils
+    Friend Property CurrentMigrationUtils() As Designer.ProjectUpgrader
         Get
             Return _currentMigrationUtils
         End Get
-        Set(ByVal value As Designer.MigrationUtils)
+        Set(ByVal value As Designer.ProjectUpgrader)
             _currentMigrationUtils = value
         End Set
     End Property

@@ -67,7 +67,7 @@ Namespace DesignerUI.Main
         'as we no longer write them to the appconfig file
 
         'Currently we need this variable as we switch between the old and new migration utilities.
-        Private _currentMigrationUtils As MigrationUtils
+        Private _currentMigrationUtils As Designer.ProjectUpgrader
 
         ' This is a hack - the zoom info for the pageBuilder windows is not store
         ' if the window is maximized before the pageBuilder is launched, so we remember them here
