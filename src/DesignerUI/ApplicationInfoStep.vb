@@ -486,7 +486,7 @@ Partial Public Class ApplicationInfoStep
         If translationSuggested Then
             ' Find the language that this country base culture was localized for.
             Dim transProvider As String = ""
-            Dim ListOfCultures() As CultureInfo = G10NRoutines.GetSupportedUICultures()
+            Dim ListOfCultures() As CultureInfo = GalvaVik.Designer.X.ResourceHelper.GetSupportedCultures()
             Dim supportedCulture As CultureInfo = Nothing
             For Each supportedCulture In ListOfCultures
                 If Not IsNothing(supportedCulture) AndAlso supportedCulture.Name = uiCulture Then

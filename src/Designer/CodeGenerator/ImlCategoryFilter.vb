@@ -48,7 +48,7 @@ Public Class ImlCategoryFilter
 
         ' E.g. controlId CF1 gives CF1_All_LB and CF1_All_L, both showing the localized "All"
         ' text.
-        currentDisplayValue = G10NRoutines.GetLocalizedString("Txt:All", New Hashtable())
+        currentDisplayValue = GalvaVik.Designer.X.ResourceHelper.BuildResourceExpression("Txt:All", New Hashtable())
         RenderLinkButton(controlId + "_All", currentDisplayValue)
         RenderLabel(controlId + "_All", currentDisplayValue)
 

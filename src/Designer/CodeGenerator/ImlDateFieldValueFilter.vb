@@ -68,7 +68,7 @@ Namespace Designer.CodeGenerator
              ' set Text if not specified by user
              If Not Me.cdfAttributes.IsPassthroughAttributePresent(dateSelectorId & ":Text", True) Then
                  ' Falls back to "select" when the localized "DS:Text" string is empty or missing.
-                 textVal = G10NRoutines.GetLocalizedString("DS:Text", New Hashtable)
+                 textVal = GalvaVik.Designer.X.ResourceHelper.BuildResourceExpression("DS:Text", New Hashtable)
                  If Len(textVal) < 1 Then
                      textVal = "select"
                  End If

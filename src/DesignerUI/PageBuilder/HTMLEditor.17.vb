@@ -353,8 +353,8 @@ Partial Public Class HTMLEditor
         If IsNothing(totalItem) Then Return
         totalItem.Selected = True
 
-        pageTotalString = G10NRoutines.GetLocalizedString("Txt:PageTotal", New Hashtable())
-        grandTotalString = G10NRoutines.GetLocalizedString("Txt:GrandTotal", New Hashtable())
+        pageTotalString = GalvaVik.Designer.X.ResourceHelper.BuildResourceExpression("Txt:PageTotal", New Hashtable())
+        grandTotalString = GalvaVik.Designer.X.ResourceHelper.BuildResourceExpression("Txt:GrandTotal", New Hashtable())
 
 
         Dim record As DesignerUI.PageBuilder.RecordInfo

@@ -43,9 +43,9 @@ Namespace DesignerUI.PageBuilder
                 errorInfo.Action = "searching for last page total"
                 ' Get Text for Page Total Field
                 Dim textPageTotal As String = _
-                    GalvaVik.Designer.Globalization.G10NRoutines.GetLocalizedString("Txt:PageTotal", New Hashtable())
+                    GalvaVik.Designer.X.ResourceHelper.BuildResourceExpression("Txt:PageTotal", New Hashtable())
                 Dim textGrandTotal As String = _
-                    GalvaVik.Designer.Globalization.G10NRoutines.GetLocalizedString("Txt:GrandTotal", New Hashtable())
+                    GalvaVik.Designer.X.ResourceHelper.BuildResourceExpression("Txt:GrandTotal", New Hashtable())
 
                 Dim lastPageTotalTag As BaseItem = FindLastPageTotalTagInPanel(record)
 
@@ -382,9 +382,9 @@ Namespace DesignerUI.PageBuilder
 
                 ' Get Text for Page Total Field
                 Dim textPageTotal As String = _
-                    GalvaVik.Designer.Globalization.G10NRoutines.GetLocalizedString("Txt:PageTotal", New Hashtable())
+                    GalvaVik.Designer.X.ResourceHelper.BuildResourceExpression("Txt:PageTotal", New Hashtable())
                 Dim textGrandTotal As String = _
-                    GalvaVik.Designer.Globalization.G10NRoutines.GetLocalizedString("Txt:GrandTotal", New Hashtable())
+                    GalvaVik.Designer.X.ResourceHelper.BuildResourceExpression("Txt:GrandTotal", New Hashtable())
 
                 ' After the loop this holds the row of the last deleted page total in loop order,
                 ' not the first one.
