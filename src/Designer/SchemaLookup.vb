@@ -478,7 +478,7 @@ Namespace Designer
                     System.Globalization.CultureTypes.SpecificCultures)
 
             Dim currentCultureString As String = _
-                    CType(SessionState("DesignerCulture"), String)
+                    CType(SessionState.Item("DesignerCulture"), String)
 
             Dim cultureInfo As System.Globalization.CultureInfo
             For Each cultureInfo In allCultureInfos

@@ -117,8 +117,8 @@ Namespace DesignerUI
             ' Reloads from session state only when the path or the name is missing. Once both are
             ' set, they are kept.
             If _appPath Is Nothing OrElse _appPath = "" OrElse _appName Is Nothing OrElse _appName = "" Then
-                _appPath = CType(Designer.SessionState("AppDirectory"), String)
-                _appName = CType(Designer.SessionState("AppShortName"), String)
+                _appPath = CType(Designer.SessionState.Item("AppDirectory"), String)
+                _appName = CType(Designer.SessionState.Item("AppShortName"), String)
             End If
         End Sub
 

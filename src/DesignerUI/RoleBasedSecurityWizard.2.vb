@@ -659,7 +659,7 @@ Partial Public Class RoleBasedSecurityWizard
 	''' </summary>
 	Private Sub ConfirmRebuildingMenus()
 
-		Dim SignOutAskOverwrite As String = CType(Designer.SessionState("SECURITY_WIZARD_ASK_OVERWRITE_MENUS"), String)
+		Dim SignOutAskOverwrite As String = CType(Designer.SessionState.Item("SECURITY_WIZARD_ASK_OVERWRITE_MENUS"), String)
 
 		If (SignOutAskOverwrite Is Nothing OrElse SignOutAskOverwrite.Trim() = "" OrElse InvariantUCase(SignOutAskOverwrite).Equals(InvariantUCase("YES"))) Then
 
@@ -685,9 +685,9 @@ Partial Public Class RoleBasedSecurityWizard
 				End If
 				' "NO" is stored when the checkbox is ticked, so later Finish clicks in this
 				' session neither prompt nor rebuild.
-				Designer.SessionState("SECURITY_WIZARD_ASK_OVERWRITE_MENUS") = "YES"
+				Designer.SessionState.Item("SECURITY_WIZARD_ASK_OVERWRITE_MENUS") = "YES"
 				If (confirmOverwriteDlg.cbxAlwaysOverwrite.Checked) Then
-					Designer.SessionState("SECURITY_WIZARD_ASK_OVERWRITE_MENUS") = "NO"
+					Designer.SessionState.Item("SECURITY_WIZARD_ASK_OVERWRITE_MENUS") = "NO"
 				End If
 			End If
 

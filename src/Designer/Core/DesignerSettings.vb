@@ -8,9 +8,9 @@ Namespace Designer
     ''' The designer's own settings, kept as appSettings entries in Designer.config in the designer
     ''' folder. Each setter writes the file at once, so the next start sees the change.
     ''' </summary>
-    Friend Class DesignerSettings
+    Public Class DesignerSettings
 
-        Friend Enum WhichFrameworkVersion
+        Public Enum WhichFrameworkVersion
             ''' <summary>Resolves to the framework set in Designer.config (key FrameworkVersion).</summary>
             CurrentDesignerWindowsVersion = -1
             Unknown = 0
@@ -42,7 +42,7 @@ Namespace Designer
             Fw40 = 7
         End Enum
 
-        Friend Enum WhichCompilerValue
+        Public Enum WhichCompilerValue
             ''' <summary>Resolves to the compiler set in Designer.config (key WhichCompiler).</summary>
             CurrentUserValue = -1
             Framework = 0
@@ -51,7 +51,7 @@ Namespace Designer
             DEVENV = 1
         End Enum
 
-        Friend Enum WhichDatabaseTypeValue
+        Public Enum WhichDatabaseTypeValue
             SqlServer
             Access
             Oracle
@@ -61,7 +61,7 @@ Namespace Designer
         ''' <summary>
         ''' Keys of the designer options kept in Designer.config (see DesignerOptions).
         ''' </summary>
-        Friend Enum ConfigurationKey
+        Public Enum ConfigurationKey
             AddSummaryRowToGrids
             AllowsEditingInGrid
             ApplicationName

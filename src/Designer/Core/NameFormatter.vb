@@ -274,6 +274,12 @@ Namespace Designer
             Return ToIdentifier(applicationName) & ".xml"
         End Function
 
+        ''' <summary>The format string a column's values are shown with.</summary>
+        Friend Shared Function GetColumnFormat(ByVal column As BaseClasses.Data.BaseColumn) As String
+            If column Is Nothing Then Return ""
+            Return column.ToDisplayStringFormat
+        End Function
+
         ''' <summary>The language of the open application's code: "VB" or "CSharp".</summary>
         Friend Shared Function GetProgrammingLanguage() As String
             Return DesignerSettings.GetCodeLanguageString(AppInfoSettings.Current.GetCodeLanguageFromString())

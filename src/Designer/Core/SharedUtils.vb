@@ -137,6 +137,11 @@ Namespace Designer
             Return ""
         End Function
 
+        ''' <summary>The picture shown for a template that has no thumbnail of its own.</summary>
+        Friend Shared Function GetNoImageThumbnailPath() As String
+            Return GetDesignThemesPath("Common\Thumbnails", "NoImage.gif")
+        End Function
+
         ''' <summary>
         ''' True when every page style of the edition (HashData) is installed.
         ''' </summary>
