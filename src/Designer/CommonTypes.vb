@@ -1,6 +1,6 @@
 Namespace Designer
 
-    Friend Delegate Sub SectionHandler(ByVal sender As Object, ByVal e As StatusMessageEventArgs)
+    Public Delegate Sub SectionHandler(ByVal sender As Object, ByVal e As StatusMessageEventArgs)
 
     ''' <summary>
     ''' XML serialization writes these enums by member name, so renaming a member changes the stored

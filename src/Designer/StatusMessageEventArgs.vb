@@ -4,7 +4,7 @@ Namespace Designer
 ''' Carries one status message with its level and priority. All three values are set once in the
 ''' constructor.
 ''' </summary>
-Friend Class StatusMessageEventArgs
+Public Class StatusMessageEventArgs
 	Inherits System.EventArgs
 
 	Friend _message As String

@@ -37,6 +37,7 @@ Namespace Designer
     ''' </summary>
     Friend Class AppSettingsEditor
         Private ReadOnly _items As New List(Of AppSettingsItem)
+        Private ReadOnly _removed As New List(Of String)
         Private ReadOnly _filePath As String
         Private ReadOnly _nsManager As XmlNamespaceManager
 
@@ -96,11 +97,13 @@ Namespace Designer
 
         Friend Sub Remove(ByVal entry As AppSettingsItem)
             _items.Remove(entry)
+            _removed.Add(entry.Key)
         End Sub
 
         ''' <summary>
-        ''' Replaces the appSettings section of doc with the entries held here, creating the
-        ''' section under the root element when it is missing.
+        ''' Applies the edits made here to the appSettings section of doc (creating the section
+        ''' under the root element when it is missing): removed keys are taken out, the entries
+        ''' held here are written, and entries this editor never touched stay as they are.
         ''' </summary>
         Friend Sub Update(ByVal doc As XmlDocument)
             Dim root As XmlElement = doc.DocumentElement
@@ -109,12 +112,24 @@ Namespace Designer
                 section = doc.CreateElement("appSettings", root.NamespaceURI)
                 root.AppendChild(section)
             End If
-            section.RemoveAll()
+            Dim existing As New Dictionary(Of String, XmlElement)(StringComparer.Ordinal)
+            For Each node As XmlNode In New ArrayList(section.ChildNodes)
+                If node.NodeType <> XmlNodeType.Element OrElse node.LocalName <> "add" OrElse node.Attributes("key") Is Nothing Then Continue For
+                Dim key As String = node.Attributes("key").Value
+                If (_removed.Contains(key) AndAlso Item(key) Is Nothing) OrElse existing.ContainsKey(key) Then
+                    section.RemoveChild(node)
+                Else
+                    existing(key) = CType(node, XmlElement)
+                End If
+            Next
             For Each entry As AppSettingsItem In _items
-                Dim add As XmlElement = doc.CreateElement("add", root.NamespaceURI)
-                add.SetAttribute("key", entry.Key)
+                Dim add As XmlElement = Nothing
+                If Not existing.TryGetValue(entry.Key, add) Then
+                    add = doc.CreateElement("add", root.NamespaceURI)
+                    add.SetAttribute("key", entry.Key)
+                    section.AppendChild(add)
+                End If
                 add.SetAttribute("value", If(entry.Value, ""))
-                section.AppendChild(add)
             Next
         End Sub
 
