@@ -92,4 +92,31 @@ Public Class CoreTests
         Assert.Equal("Order Date", NameFormatter.ToDisplayName("OrderDate"))
     End Sub
 
+    <Fact>
+    Public Sub TwoEditorsOfOneConfigKeepEachOthersEntries()
+        Dim configPath As String = Path.Combine(TempFolder(), "Designer.config")
+        File.WriteAllText(configPath, "<configuration><appSettings><add key=""Old"" value=""1"" /></appSettings></configuration>")
+        Dim first As New AppSettingsEditor(configPath)
+        Dim second As New AppSettingsEditor(configPath)
+        second.Add("Added", "2")
+        second.Save()
+        first.Remove(first.Item("Old"))
+        first.Add("Changed", "3")
+        first.Save()
+
+        Dim reread As New AppSettingsEditor(configPath)
+        Assert.Null(reread.Item("Old"))
+        Assert.Equal("2", reread.Item("Added").Value)
+        Assert.Equal("3", reread.Item("Changed").Value)
+    End Sub
+
+    <Fact>
+    Public Sub WizardChecksRejectBadNamesAndAcceptGoodOnes()
+        Assert.Equal("", AppWizardUtils.ValidateNameSpace("Shop.Web"))
+        Assert.NotEqual("", AppWizardUtils.ValidateNameSpace("Shop..Web"))
+        Assert.NotEqual("", AppWizardUtils.ValidateAppName("1Shop"))
+        Assert.Equal("", AppWizardUtils.ValidateCultureMessages("fr-FR"))
+        Assert.NotEqual("", AppWizardUtils.ValidateCultureMessages("xx-NOPE"))
+    End Sub
+
 End Class

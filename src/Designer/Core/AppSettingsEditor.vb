@@ -113,7 +113,11 @@ Namespace Designer
                 root.AppendChild(section)
             End If
             Dim existing As New Dictionary(Of String, XmlElement)(StringComparer.Ordinal)
-            For Each node As XmlNode In New ArrayList(section.ChildNodes)
+            Dim nodes As New List(Of XmlNode)
+            For Each node As XmlNode In section.ChildNodes
+                nodes.Add(node)
+            Next
+            For Each node As XmlNode In nodes
                 If node.NodeType <> XmlNodeType.Element OrElse node.LocalName <> "add" OrElse node.Attributes("key") Is Nothing Then Continue For
                 Dim key As String = node.Attributes("key").Value
                 If (_removed.Contains(key) AndAlso Item(key) Is Nothing) OrElse existing.ContainsKey(key) Then
