@@ -603,9 +603,56 @@ Partial Friend Class MainForm
         If mode = AppWizard.EditMode.EditAppliction Then
             AddHandler wizard.Shown, AddressOf OnAppWizardShown
         End If
-        wizard.ShowDialog(Me)
+        _currentAppWizard = wizard
+        Try
+            wizard.ShowDialog(Me)
+        Finally
+            _currentAppWizard = Nothing
+        End Try
     End Sub
 
+    ''' <summary>
+    ''' Closes the Application Wizard if one is open, so that it does not work on a stale
+    ''' application or schema.
+    ''' </summary>
+    Friend Sub ClearAppWizard()
+        If Not IsNothing(_currentAppWizard) Then
+            _currentAppWizard.Close()
+            _currentAppWizard = Nothing
+        End If
+    End Sub
+
+    Friend Delegate Sub EndOpenApplicationDelegate(ByVal success As Boolean, ByVal openApplicationEx As Exception, ByVal enableMenus As Boolean, ByVal openApplicationTab As Boolean, ByVal clearAppWizard As Boolean, ByVal usedFolderSelectionDialog As Boolean)
+
+    ''' <summary>
+    ''' Called on the UI thread by the thread that opened an application.
+    ''' </summary>
+    Friend Sub EndOpenApplication(ByVal success As Boolean, ByVal openApplicationEx As Exception, ByVal enableMenus As Boolean, ByVal openApplicationTab As Boolean, ByVal clearAppWizard As Boolean, ByVal usedFolderSelectionDialog As Boolean)
+        ForwardOpenResult(success, openApplicationEx, enableMenus, openApplicationTab, clearAppWizard, usedFolderSelectionDialog, False)
+    End Sub
+
+    ' The Undo, Redo, Delete and Properties commands are offered on the menu and the toolbar
+    ' together.
+    Friend Sub EnableOrDisableUndoButton(ByVal enable As Boolean)
+        miEdit_Undo.Enabled = enable
+        tbbUndo.Enabled = enable
+    End Sub
+
+    Friend Sub EnableOrDisableRedoButton(ByVal enable As Boolean)
+        miEdit_Redo.Enabled = enable
+        tbbRedo.Enabled = enable
+    End Sub
+
+    Friend Sub EnableOrDisableDeleteButton(ByVal enable As Boolean)
+        miEdit_Delete.Enabled = enable
+    End Sub
+
+    Friend Sub EnableOrDisableComponentPropertiesButton(ByVal enable As Boolean)
+        miTools_PageProperties.Enabled = enable
+        tbbPageProperties.Enabled = enable
+    End Sub
+
+    Private _currentAppWizard As AppWizard
     Private _wizardInitialStep As String
     Private _wizardCreateNewConnection As Boolean
 

@@ -17,10 +17,22 @@ Namespace DesignerUI.Main
     Public Delegate Sub StatusMessageShow()
 
     ''' <summary>
-    ''' Tells the BuildComplete handlers that a build has ended.
+    ''' Tells the BuildComplete handlers that a build has ended, and whether it succeeded.
     ''' </summary>
     Public Class BuildCompleteEventArg
         Inherits EventArgs
+
+        Private ReadOnly _success As Boolean
+
+        Public Sub New(ByVal success As Boolean)
+            _success = success
+        End Sub
+
+        Public ReadOnly Property Success() As Boolean
+            Get
+                Return _success
+            End Get
+        End Property
     End Class
 
     ''' <summary>

@@ -1,0 +1,87 @@
+Imports GalvaVik.Designer
+
+Namespace DesignerUI
+Partial Friend Class ApplicationFolderHelper
+
+    ''' <summary>
+    ''' File > Open Application: the user picks the application's folder, then it is opened.
+    ''' </summary>
+    Friend Shared Sub OpenApplication()
+        If Not CanOpenApplication() Then
+            Return
+        End If
+        _folderDialogActive = True
+        Dim applicationPath As String
+        Try
+            applicationPath = SelectApplicationFolder()
+        Finally
+            _folderDialogActive = False
+        End Try
+        If Not IsNothing(applicationPath) Then
+            OpenApplication(applicationPath, True)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Checks that the folder holds an application, saves the open one, then opens the folder on a
+    ''' worker thread with the designer locked. The worker reports to OpenApplicationCompleted
+    ''' through MainForm.EndOpenApplication.
+    ''' </summary>
+    Friend Shared Sub OpenApplication(ByVal applicationPath As String, ByVal usedFolderSelectionDialog As Boolean)
+        If IsNothing(applicationPath) OrElse applicationPath.Trim() = "" Then
+            Return
+        End If
+        Try
+            ApplicationImporter.ValidateFolder(applicationPath)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Open Application", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return
+        End Try
+        If Not FileMenuHandler.Save() Then
+            Return
+        End If
+        ContextManager.LockDesignerUI()
+        Dim opener As New OpenApplicationThread(applicationPath, Nothing, True, True, True, usedFolderSelectionDialog)
+        opener.StartWorker()
+    End Sub
+
+    ''' <summary>
+    ''' Runs on the UI thread once the worker has opened (or failed to open) the application.
+    ''' </summary>
+    Friend Shared Sub OpenApplicationCompleted(ByVal success As Boolean, ByVal openApplicationEx As Exception, ByVal enableMenus As Boolean, ByVal openApplicationTab As Boolean, ByVal clearAppWizard As Boolean, ByVal usedFolderSelectionDialog As Boolean)
+        Dim frmMain As Main.MainForm = Main.MainForm.Instance
+        ContextManager.UnLockDesignerUI()
+        If success Then
+            If clearAppWizard Then
+                frmMain.ClearAppWizard()
+            End If
+            ContextManager.SetOpenApplication(enableMenus)
+            ContextManager.SetTitle()
+            frmMain.HandleRefreshTree()
+            If openApplicationTab Then
+                ContextManager.SetApplicationTabSelected()
+            End If
+        Else
+            Dim message As String = "The application could not be opened."
+            If Not IsNothing(openApplicationEx) Then
+                message &= "  " & openApplicationEx.Message
+            End If
+            MessageBox.Show(message, "Open Application", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ContextManager.SetNoOpenApplication()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' An application can be opened unless the folder dialog is already up or the designer is
+    ''' locked by running work.
+    ''' </summary>
+    Friend Shared Function CanOpenApplication() As Boolean
+        Return Not _folderDialogActive AndAlso Not ContextManager.IsUILocked
+    End Function
+
+    Friend Shared Function IsApplicationLoaded() As Boolean
+        Return SharedUtils.GetApplicationDirectory() <> ""
+    End Function
+
+End Class
+End Namespace
