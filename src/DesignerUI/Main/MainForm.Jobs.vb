@@ -73,6 +73,8 @@ Partial Friend Class MainForm
     ''' </summary>
     Private Sub OnNewQueryClick(ByVal sender As Object, ByVal e As EventArgs) Handles miFile_New_Query.Click, miFile_New_Query2a.Click, miDatabase_NewQuery.Click
         Dim nameDialog As New NewQueryNameDialog()
+        nameDialog.Text = "New Custom Query"
+        nameDialog.lblPrompt.Text = "Name of the new custom query (leave empty for a generated name):"
         If nameDialog.ShowDialog(Me) <> DialogResult.OK Then
             Return
         End If
