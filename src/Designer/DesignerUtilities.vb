@@ -80,15 +80,15 @@ Partial Friend Class DesignerUtilities
         ' text passed on below is the bare message.
         Utils.MiscUtils.LogApplicationEvent(sb.ToString & vbNewLine & SharedUtils.GetAssemblyName & ", version " & SharedUtils.GetVersionFull, EntryType, False)
 
-        ' Errors always go on to ActivationLogger.V, and warnings only when an exception is
+        ' Errors always go on to the designer's trace (TracingUtils), and warnings only when an exception is
         ' attached. The default EntryType of Nothing is zero, matches neither case and reaches
         ' only the event log.
         Select Case EntryType
             Case System.Diagnostics.EventLogEntryType.Error
-                GalvaVik.Designer.U.ActivationLogger.V(sb.ToString, True)
+                GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage(sb.ToString, True)
             Case System.Diagnostics.EventLogEntryType.Warning
                 If Not IsNothing(e) Then
-                    GalvaVik.Designer.U.ActivationLogger.V(sb.ToString, False)
+                    GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage(sb.ToString, False)
                 End If
         End Select
 
