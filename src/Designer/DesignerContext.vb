@@ -1057,7 +1057,7 @@ Namespace Designer
             GenerateDirectory = SharedUtils.GetApplicationPath(definition.GetSelfAttribute("GenerateDirectory"), "")
             ComponentName = definition.GetSelfAttribute("Name")
             GenerateDirectoryName = definition.GetSelfAttribute("GenerateDirectory")
-            layoutElement = ComponentLoader.LoadLayoutXml(layoutPath, False)
+            layoutElement = CodeGenerator.ComponentLoader.LoadLayoutXml(layoutPath, False)
             generator = CType(CodeGenerator.ComponentLoader.CreateComponent(layoutElement, definition, False), CodeGenerator.ComponentCodeGenerator)
             PrimaryFileType = generator.GetComponentFileType()
             SecondaryFileType = generator.GetSafeClassFileType()

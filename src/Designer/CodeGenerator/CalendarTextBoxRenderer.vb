@@ -93,7 +93,7 @@ Namespace Designer.CodeGenerator
                     tableName = MyBase.mControlDefinition.GetPropertyString("InternalUse:Table", True)
                 End If
                 If Len(tableName) > 0 Then
-                    Dim provider As TableProvider = Me.GetTableProvider()
+                    Dim provider As TableDefinitionLoader = Me.GetTableProvider()
                     Dim ctd As BaseClasses.Data.TableDefinition = provider.GetTableDefinition(tableName)
                     Return ctd
                 End If

@@ -16,7 +16,7 @@ Namespace Designer.CodeGenerator
         Friend LastModified As DateTime = DateTime.MinValue
         Friend CurrentDefinition As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition
         Friend CurrentDefinitionElement As System.Xml.XmlElement
-        Friend PrimaryContext As TableProvider = Nothing
+        Friend PrimaryContext As TableDefinitionLoader = Nothing
         Friend Const FirstSectionName As String = "Section 1"
         Friend Const SecondSectionName As String = "Section 2"
 
@@ -361,7 +361,7 @@ Namespace Designer.CodeGenerator
             Return Me.GetAspxFileName(Me.OutputPath)
         End Function
 
-        Friend Overrides Function GetPrimaryContext() As TableProvider
+        Friend Overrides Function GetPrimaryContext() As TableDefinitionLoader
             If IsNothing(Me.PrimaryContext) Then
                 Me.PrimaryContext = DesignerCache.GetTableLoader("primary")
             End If

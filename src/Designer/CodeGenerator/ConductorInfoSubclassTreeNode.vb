@@ -206,9 +206,9 @@ Namespace Designer.CodeGenerator
         Dim columnName As String = parts(1)
 
         Dim theTableDefinition As TableDefinition
-        Dim mydefs As TableProvider
+        Dim mydefs As TableDefinitionLoader
         mydefs = theControl.l()
-        theTableDefinition = mydefs.V(tableName)
+        theTableDefinition = mydefs.GetTableDefinition(tableName)
 
         Dim theColumn As BaseColumn
         theColumn = theTableDefinition.ColumnList.GetByAnyName(columnName)
@@ -336,9 +336,9 @@ Namespace Designer.CodeGenerator
           ' instead of the column's Name.
           Try
             Dim theTableDefinition As TableDefinition
-            Dim mydefs As TableProvider
+            Dim mydefs As TableDefinitionLoader
             mydefs = theControl.l()
-            theTableDefinition = mydefs.V(tableName)
+            theTableDefinition = mydefs.GetTableDefinition(tableName)
             Dim theColumn As BaseColumn
             theColumn = theTableDefinition.ColumnList.GetByAnyName(columnName)
             If theColumn Is Nothing Then

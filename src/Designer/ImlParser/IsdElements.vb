@@ -273,11 +273,14 @@ Namespace Designer.ImlParser
             Return ParseText(File.ReadAllText(ImlParserUtil.LocalPath(filePath)))
         End Function
 
-        Friend Shared Function ParseText(ByVal iml As String) As IsdRootElement
+        Friend Shared Function ParseText(ByVal iml As String, Optional ByVal checkWellFormedness As Boolean = True) As IsdRootElement
             Dim tokens As TokenManager = TokenManager.Scan(iml)
             tokens.ApplyFilters()
-            Dim problems As IList = tokens.CheckWellFormedness()
-            If problems.Count > 0 Then Throw New ImlParseException(problems)
+            Dim problems As IList
+            If checkWellFormedness Then
+                problems = tokens.CheckWellFormedness()
+                If problems.Count > 0 Then Throw New ImlParseException(problems)
+            End If
             problems = tokens.CheckAttributes()
             If problems.Count > 0 Then
                 problems.Add("Attribute check FAILURE!")
