@@ -14,7 +14,7 @@ Imports BaseClasses.Utils
 ''' Binder and AllParameters. Mode equal to MODE_ADD means add mode; any other value means edit
 ''' mode. After OK, Parameter holds the name, key, KeyValue, ControlName and ValueString.
 ''' </summary>
-Public Class URLParameterEditor
+Partial Public Class URLParameterEditor
 
 #Region "Private Fields"
     Private _mode As String
@@ -1638,7 +1638,7 @@ Public Class URLParameterEditor
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        HelpMenuHandler.ShowHelp(Me, "URLParameterProperties")
+        HelpLauncher.ShowHelpTopic(Me, "URLParameterProperties")
     End Sub
 
 

@@ -21,7 +21,7 @@ Namespace Designer
           Settings = New WebConfigEditor()
 
         Catch ex0 As Exception
-          MessageHub.SendMessage(MessageHub.MessageLevel.Warning _
+          MessageHub.PostMessage(MessageHub.MessageLevel.Warning _
                      , ex0.Message _
                      , MessageHub.MessagePriority.High _
                      , False _
@@ -94,6 +94,25 @@ Namespace Designer
         result = DatabaseConnection.Parse(connectionName, item.Value, SharedUtils.GetApplicationDirectory())
       End If
       Return result
+    End Function
+
+    ''' <summary>
+    ''' Every connection of the application: the appSettings entries of its configuration whose
+    ''' key starts with DatabaseKeyPrefix, in the order they stand there.
+    ''' </summary>
+    Friend Function GetConnections() As ArrayList
+      Dim result As New ArrayList
+      For Each entry As System.Xml.XmlElement In Settings.ConfigDocument.SelectNodes("/*[local-name()='configuration']/*[local-name()='appSettings']/*[local-name()='add']")
+        Dim key As String = entry.GetAttribute("key")
+        If key.StartsWith(DatabaseKeyPrefix, StringComparison.OrdinalIgnoreCase) Then
+          result.Add(DatabaseConnection.Parse(key, entry.GetAttribute("value"), SharedUtils.GetApplicationDirectory()))
+        End If
+      Next
+      Return result
+    End Function
+
+    Friend Function GetArrayList() As ArrayList
+      Return GetConnections()
     End Function
 
     Friend Function UpdateConnection(ByVal connection As DatabaseConnection) As Boolean

@@ -74,6 +74,11 @@ Namespace DesignerUI
         Public Event FinishProcessingStarted()
 
         Public Delegate Sub ProcessingDoneDelegate(ByVal success As Boolean, ByVal errors As ArrayList, ByVal wizStep As BaseAppWizardStep)
+        Friend Delegate Sub ErrorsHandler(ByVal errors As ArrayList, ByVal owner As System.Windows.Forms.Form)
+        Friend Delegate Sub BuildRequestHandler(ByVal predefinedMgr As GalvaVik.Designer.Checksums, ByVal stepNum As Integer _
+            , ByVal success As Boolean, ByVal run As Boolean, ByVal refreshObj As Boolean _
+            , ByVal selectStartPage As Boolean, ByVal buildDlg As GalvaVik.Designer.BuildProgressForm, ByVal done As AutoResetEvent)
+        Friend Delegate Sub FrameworkChangedHandler(ByVal useNewCodeLang As Boolean, ByVal useNewFramework As Boolean)
 
         ''' <summary>
         ''' Processing results are forwarded to the step that produced them, so wizStep must not be
@@ -218,7 +223,7 @@ Namespace DesignerUI
                 ' First check whether or not we are a new application.
                 If Mode = EditMode.NewApplication Then ' Yes. new app
                     ' Do the standard thing-error message and return.
-                    WizardUtils.ShowError(Me.Parent, "Application Wizard", "You have requested to go to a step of the Application Wizard that is unavailable until you have created your application.  Please finish creating your application first.")
+                    DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", "You have requested to go to a step of the Application Wizard that is unavailable until you have created your application.  Please finish creating your application first.")
                     Return
                 Else 'Editting the app
 
@@ -298,7 +303,7 @@ Namespace DesignerUI
                 ' now look for any existing connection for databaseName regardless
                 ' whether it is synchronized or not
                 Dim exConnection As BaseClasses.Configuration.DatabaseConnection
-                Dim allExistingConnections As DatabaseConnectionList = New DatabaseConnectionList
+                Dim allExistingConnections As DatabaseConnectionManager = New DatabaseConnectionManager
                 If allExistingConnections.GetArrayList.Count > 0 Then
                     For Each exConnection In allExistingConnections.GetArrayList
                         If StringUtils.InvariantUCase(exConnection.DatabaseServer).Equals(StringUtils.InvariantUCase(serverName)) AndAlso StringUtils.InvariantUCase(exConnection.DatabaseName).Equals(StringUtils.InvariantUCase(databaseName)) Then
@@ -847,17 +852,17 @@ Namespace DesignerUI
             ' The introduction and information steps share one help topic. Any other step shows no
             ' help.
             If CurrentStep Is _step0 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep1")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep1")
             ElseIf CurrentStep Is _step1 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep1")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep1")
             ElseIf CurrentStep Is _step2 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep2")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep2")
             ElseIf CurrentStep Is _step3 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep3")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep3")
             ElseIf CurrentStep Is _step4 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep4")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep4")
             ElseIf CurrentStep Is _step5 Then
-                HelpMenuHandler.ShowHelp(Me, "AppWizardStep5")
+                HelpLauncher.ShowHelpTopic(Me, "AppWizardStep5")
             End If
         End Sub
 
@@ -906,7 +911,7 @@ Namespace DesignerUI
                             ' A Nothing, blank or missing directory cancels the jump. The Return
                             ' still passes through the Finally block.
                             If appDir Is Nothing OrElse appDir.Trim() = "" OrElse Not Directory.Exists(appDir) Then
-                                WizardUtils.ShowError(Me.Parent, "Application Wizard", "The application directory " & appDir & " does not exist.")
+                                DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", "The application directory " & appDir & " does not exist.")
                                 Return
                             End If
                         End If
@@ -928,7 +933,7 @@ Namespace DesignerUI
             Catch e As Exception
                 ' On any exception the panel is re-enabled, because it may have been disabled
                 ' above.
-                WizardUtils.ShowError(Me.Parent, "Application Wizard", e.Message)
+                DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", e.Message)
                 Me.Enabled = True
             Finally
                 Monitor.Exit(Me)

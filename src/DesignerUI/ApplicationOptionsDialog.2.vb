@@ -13,7 +13,7 @@ Namespace DesignerUI
 ''' them to designer-wide defaults on Apply Settings as Defaults. Options behind the Ajax or
 ''' IncrementDecrementButton license are read and written only when that feature is enabled.
 ''' </summary>
-Public Class ApplicationOptionsDialog
+Partial Public Class ApplicationOptionsDialog
 
     Public Sub New()
         MyBase.New()
@@ -507,7 +507,7 @@ Public Class ApplicationOptionsDialog
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
       Handles btnHelp.Click
-        HelpMenuHandler.ShowHelp(Me, "ApplicationWizardOptions")
+        HelpLauncher.ShowHelpTopic(Me, "ApplicationWizardOptions")
     End Sub
 
     Private Sub Dialog_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _

@@ -54,7 +54,7 @@ Namespace DesignerUI
                 ' nor disables itself.
                 If strDir Is Nothing OrElse strDir.Trim() = "" OrElse _
                     Not Directory.Exists(strDir) Then
-                    Designer.WizardUtils.ShowError(Wizard.Parent, "Application Wizard", _
+                    Designer.DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", _
                         "The application directory " & strDir & " does not exist.")
                     Return
                 End If
@@ -132,7 +132,7 @@ Namespace DesignerUI
             currentWizard.Cursor = Cursors.Default
 
             ' Status messages are mirrored to the main status bar only while processing runs.
-            RemoveHandler Designer.StatusMessage.Instance.StatusMessageEvent, AddressOf StatusMessageHandler
+            RemoveHandler Designer.MessageHub.Instance.StatusMessage, AddressOf StatusMessageHandler
 
             If success Then
                 SuccessfulProcessingCleanup()
@@ -164,7 +164,7 @@ Namespace DesignerUI
             ' errors holds at least one entry.
             currentWizard.JumpToStep(Me)
             If Not errors Is Nothing AndAlso errors.Count > 0 Then
-                Designer.WizardUtils.ShowErrors(Wizard.Parent, "Application Wizard", errors)
+                Designer.DesignerUtilities2.ShowErrorList(Wizard.Parent, "Application Wizard", errors)
             End If
             RaiseEvent ProcessingFailed(Me)
 
@@ -263,7 +263,7 @@ Namespace DesignerUI
                 ' the code that raised the change.
                 Dim message As String = "type:" & CStr(CInt(e.Type)) & _
                     " Action: " & CStr(CInt(e.Action)) & " Name:" & e.Name
-                Designer.CommonUtils.LogEvent("Error while handling refresh event", _
+                Designer.DesignerUtilities.WriteEventLog("Error while handling refresh event", _
                     message, "EntityChangeEventHandler.RaiseEntityChangeEvent", ex, _
                     EventLogEntryType.Error)
             End Try

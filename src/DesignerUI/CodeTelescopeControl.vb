@@ -26,7 +26,7 @@ Partial Friend Class CodeTelescopeControl
     Friend _isDirty As Boolean
 
     Friend _projectContext As DesignerStartup
-    Friend _projectSession As DesignerContext
+    Friend _projectSession As CodeTelescopeContext
     Friend Const ControlNamePlaceholder As String = "${ControlName}"
     Friend Const OverridesFileName As String = "OverridesEventsProperties.xml"
     Friend Const CommentTemplateFile As String = "commentTemplate.html"
@@ -73,7 +73,7 @@ Partial Friend Class CodeTelescopeControl
     ''' doneEvent is set only after OnCodeItemSelected returns normally. If the handler throws, a
     ''' thread waiting on the event stays blocked.
     ''' </summary>
-    Friend Sub NotifyCodeItemSelected(ByVal sender As Object, ByVal e As EntityChangedEventArgs, ByRef doneEvent As AutoResetEvent)
+    Friend Sub NotifyCodeItemSelected(ByVal sender As Object, ByVal e As EntityChangeEventArgs, ByRef doneEvent As AutoResetEvent)
         Me.OnCodeItemSelected(sender, e)
         doneEvent.Set()
     End Sub
@@ -87,7 +87,7 @@ Partial Friend Class CodeTelescopeControl
         End Set
     End Property
 
-    Friend ReadOnly Property ProjectSession() As DesignerContext
+    Friend ReadOnly Property ProjectSession() As CodeTelescopeContext
         Get
             Return Me._projectSession
         End Get

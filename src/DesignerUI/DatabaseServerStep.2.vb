@@ -5,7 +5,7 @@ Imports GalvaVik.Designer.Logging
 
 Namespace DesignerUI
 
-    Public Class DatabaseServerStep
+    Partial Public Class DatabaseServerStep
         Inherits BaseAppWizardStep
 
         Public Sub New(ByVal isEditMode As Boolean)
@@ -47,7 +47,7 @@ Namespace DesignerUI
                 CType(Me.Wizard, AppWizard).lblNextDescription.Text = "Click Next to use the above database server(s) in your application."
                 Me.ResumeLayout(True)
             Catch ex As Exception
-                WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", ex.Message)
+                DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", ex.Message)
             End Try
         End Sub
         Private Sub Initialize()

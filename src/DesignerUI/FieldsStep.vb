@@ -13,7 +13,7 @@ Namespace DesignerUI
 ''' </summary>
 ''' <remarks>In this step the selected fields can be re-ordered.</remarks>
 ''' -----------------------------------------------------------------------------
-Public Class FieldsStep
+Partial Public Class FieldsStep
     Inherits PageBuilderBaseWizardStep
 
 #Region " Windows Form Designer generated code "
@@ -58,7 +58,7 @@ Public Class FieldsStep
             End If
             IsVisibleOnce = True
         Catch Ex As Exception
-            WizardUtils.ShowError(Me, "Application Wizard", Ex.Message)
+            DesignerUtilities2.ShowMessage(Me, "Application Wizard", Ex.Message)
         Finally
             CurrentWizard.Cursor = savedCursor
         End Try

@@ -5,7 +5,7 @@ Namespace DesignerUI
 	''' Five-step wizard hosted in a MigrationWizardDialog. Cancelling and failed finishes act on
 	''' that dialog through ParentDlg.
 	''' </summary>
-	Public Class MigrationWizard
+	Partial Friend Class MigrationWizard
 
         Public ReadOnly Property WizardNextButton() As System.Windows.Forms.Control
             Get
@@ -132,7 +132,7 @@ Namespace DesignerUI
         End Sub
 
         Protected Overrides Sub OnHelpClicked(ByVal e As EventArgs)
-            HelpMenuHandler.ShowHelp(CType(Me, IWin32Window), "ConfirmMigration")
+            HelpLauncher.ShowHelpTopic(CType(Me, IWin32Window), "ConfirmMigration")
         End Sub
 
         Public Sub RequestHelp(ByVal e As EventArgs)

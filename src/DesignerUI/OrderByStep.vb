@@ -3,7 +3,7 @@ Option Explicit On
 Imports GalvaVik.Designer
 
 Namespace DesignerUI
-Public Class OrderByStep
+Partial Public Class OrderByStep
     Inherits PageBuilderBaseWizardStep
 
     Public Sub New()
@@ -76,7 +76,7 @@ Public Class OrderByStep
             Me.ResumeLayout(True)
 
         Catch ex As Exception
-            WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
         Finally
             CurrentWizard.Cursor = Cursors.Default
         End Try

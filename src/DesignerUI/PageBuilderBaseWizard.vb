@@ -34,7 +34,7 @@ Namespace DesignerUI
 
 #Region "PageBuilderBaseWizard class"
 
-Public Class PageBuilderBaseWizard
+Partial Public Class PageBuilderBaseWizard
 	Inherits BaseWizard
 
 	Protected Const OPTIONAL_STRING As String = "(Optional)"
@@ -729,7 +729,7 @@ Public Class PageBuilderBaseWizard
 		 Handles helpButton.Click
 
 		' The help topic is looked up by the current step name in upper case.
-		HelpMenuHandler.ShowHelp(Me.CurrentStep, StringUtils.InvariantUCase(Me.CurrentStep.Name))
+		HelpLauncher.ShowHelpTopic(Me.CurrentStep, StringUtils.InvariantUCase(Me.CurrentStep.Name))
 	End Sub ' help_Click
 
 #End Region

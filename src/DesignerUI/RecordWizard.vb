@@ -8,7 +8,7 @@ Namespace DesignerUI
 ''' Wizard for record pages. Steps are created on LoadSteps and chained in the order they are added,
 ''' and the template decides which optional steps appear.
 ''' </summary>
-Public Class RecordWizard
+Partial Public Class RecordWizard
 
 	''' <summary>
 	''' Step key shared by AddStep, JumpToSelectedStep and the breadcrumbs, so all three must use
@@ -235,7 +235,7 @@ Public Class RecordWizard
 	End Sub ' ValidateWizardSteps
 
 	Protected Overrides Sub OnVideoClicked(ByVal e As EventArgs)
-		HelpMenuHandler.ShowVideo("Video:MultiTableJoin")
+		HelpLauncher.OpenVideos("Video:MultiTableJoin")
 	End Sub
 
 

@@ -11,7 +11,7 @@ Imports GalvaVik.DesignerUI.PageBuilder
 #End Region ' Imports statements
 
 Namespace DesignerUI
-Public Class SearchStep
+Partial Public Class SearchStep
 
 #Region "Private Decl"
     Private _searchFields As New ArrayList()
@@ -54,7 +54,7 @@ Public Class SearchStep
             Me.ResumeLayout(True)
 
         Catch ex As Exception
-            WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
         Finally
             Me.CurrentWizard.Cursor = Cursors.Default
         End Try

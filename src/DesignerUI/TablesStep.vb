@@ -13,7 +13,7 @@ Namespace DesignerUI
     ''' will comprise the panel. If more than one table is selected, then a query is
     ''' created to reflect the table relationships. If the user selects only one table then no query is created. The user must select at least one table. If a view or queary is selected then only one such "table" may be selected.
     ''' </summary>
-    Public Class TablesStep
+    Partial Public Class TablesStep
         Inherits PageBuilderBaseWizardStep
 
         Public ReadOnly Property SelectedTableTree() As TreeView
@@ -42,7 +42,7 @@ Namespace DesignerUI
         Default Public ReadOnly Property GetConnection(ByVal serverName As String, ByVal databaseName As String) As BaseClasses.Configuration.DatabaseConnection
             Get
                 Dim conn As BaseClasses.Configuration.DatabaseConnection
-                Dim savedConnections As New GalvaVik.Designer.DatabaseConnectionList
+                Dim savedConnections As New GalvaVik.Designer.DatabaseConnectionManager
                 Dim dialogConnections As ArrayList
 
                 ' Saved connections are matched on both server and database, ignoring case, and
@@ -161,7 +161,7 @@ Namespace DesignerUI
 
 
             Catch ex As Exception
-                WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+                DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
                 Exit Sub
             Finally
                 CurrentWizard.Cursor = Cursors.Default
@@ -615,7 +615,7 @@ Namespace DesignerUI
                 True, isCustomQuery)
             Catch ex As Exception
                 ' On failure the wizard goes back to DatabaseServerStep.
-                WizardUtils.ShowError(Me.Wizard, "Error Initializing Table List", ex.Message)
+                DesignerUtilities2.ShowMessage(Me.Wizard, "Error Initializing Table List", ex.Message)
                 DirectCast(CurrentWizard, PageBuilderBaseWizard).JumpToStepByName("DatabaseServerStep")
             End Try
         End Sub
@@ -644,9 +644,9 @@ Namespace DesignerUI
             ' name.
             Dim aliasList As IDictionary = GetAliasList()
 
-            Dim aliasInfo As New Dialogs.QueryAliasDialogInfo("TemporaryQueryName", _
+            Dim aliasInfo As New Dialogs.QueryAliasInfo("TemporaryQueryName", _
                 GetSimpleTableNameFromCompoundTableName(_addAliasTable.TableName), aliasList)
-            Dim aliasDialog As New Dialogs.QueryTableAliasDialog(aliasInfo)
+            Dim aliasDialog As New Dialogs.TableAliasDialog(aliasInfo)
             aliasDialog.ShowDialog()
 
             Dim selTableVar As TreeNode

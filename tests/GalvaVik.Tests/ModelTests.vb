@@ -46,4 +46,20 @@ Public Class ModelTests
         Assert.Equal("Txt:Orders", group.GetPassthroughAttribute("Text"))
     End Sub
 
+    <Fact>
+    Public Sub PageCodeIsGeneratedFromItsDefinition()
+        Dim def As New ComponentDefinition
+        def.CreateOrUpdateSelfAttribute("Name", "ShowOrders")
+        def.AddCompositor("Orders Table", New ComponentAttributeGroup("Orders Table", "Table"))
+        def.AddCompositor("Save", New ComponentAttributeGroup("Save", "PushButton"))
+        GalvaVik.Designer.CodeGenerator.XslCodeGenerator.LoadPageTransform()
+        Dim generator As New GalvaVik.Designer.CodeGenerator.XslCodeGenerator
+        generator.LanguageValue = System.Management.CodeLanguage.CSharp
+        generator.PageClassNameValue = "ShowOrders"
+        Dim code As String = generator.CodeFunctions(def)
+        Assert.Contains("public partial class ShowOrders : System.Web.UI.Page", code)
+        Assert.Contains("protected System.Web.UI.WebControls.Repeater OrdersTable;", code)
+        Assert.Contains("protected System.Web.UI.WebControls.Button Save;", code)
+    End Sub
+
 End Class

@@ -25,7 +25,7 @@ Imports GalvaVik.CSharpUtilities.MenuManagers
 
 Namespace DesignerUI.Main
 
-    Partial Public Class MainForm
+    Partial Friend Class MainForm
         Inherits System.Windows.Forms.Form
 
         ''' <summary>
@@ -397,7 +397,7 @@ Namespace DesignerUI.Main
         Private _MainEntityChangeHandler As EntityChangeEventHandler
 
         ' Build In Progress - All Tabs & Menus Disabled
-        Private _MainBuildProgressEventHandler As BuildProgressEventHandler
+        Private _MainBuildProgressEventHandler As BuildProgressNotifier
 
 #End Region
 
