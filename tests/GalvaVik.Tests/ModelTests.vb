@@ -11,7 +11,7 @@ Public Class ModelTests
     Public Sub ImlPageIsReadChangedAndWrittenBack()
         Dim file As String = Path.GetTempFileName()
         IO.File.WriteAllText(file, Page)
-        Dim root As IsdRootElement = New Parser().ParseFile(file)
+        Dim root As IsdRootElement = New FastImlParser().ParseFile(file)
         Dim serializer As New IsdXmlSerializer
         Dim doc As XmlElement = serializer.Visit(root)
         Dim ns As New XmlNamespaceManager(doc.OwnerDocument.NameTable)
@@ -23,7 +23,7 @@ Public Class ModelTests
 
     <Fact>
     Public Sub UnclosedImlTagIsRejected()
-        Dim ex As ImlParseException = Assert.Throws(Of ImlParseException)(Function() New TemplateParser().Parse("<GEN:RECORD NAME=""A""><GEN:TABLE NAME=""B""></GEN:RECORD>"))
+        Dim ex As ImlParseException = Assert.Throws(Of ImlParseException)(Function() New FastImlParser().Parse("<GEN:RECORD NAME=""A""><GEN:TABLE NAME=""B""></GEN:RECORD>"))
         Assert.Contains("does not match", ex.Message)
     End Sub
 
