@@ -60,6 +60,12 @@ Namespace Designer.ComponentDefinitions
             Return m_Value
         End Function
 
+        ''' <summary>A passthrough used as text is its value.</summary>
+        Public Shared Narrowing Operator CType(ByVal passthrough As PassthroughValue) As String
+            If passthrough Is Nothing Then Return Nothing
+            Return passthrough.m_Value
+        End Operator
+
         Public Overrides Function ToString() As String
             Return m_Value
         End Function
