@@ -441,7 +441,7 @@ Namespace Designer
                     ' This is a substring match. Case is folded only for ASCII a–z on the node
                     ' side, while the search text is uppercased with the invariant culture, so
                     ' non-ASCII letters may fail to match.
-                    Return parent.SelectNodes(String.Format("./*[contains(translate({0},'abcdefghijklmnopqrstuvwxyz', 'ABCDEFGHIJKLMNOPQRSTUVWXYZ'),'{1}')]", attributeName, internalName.ToUpper(Globalization.CultureInfo.InvariantCulture)))
+                    Return parent.SelectNodes(String.Format("./*[contains(translate({0},'abcdefghijklmnopqrstuvwxyz', 'ABCDEFGHIJKLMNOPQRSTUVWXYZ'),'{1}')]", attributeName, internalName.ToUpper(System.Globalization.CultureInfo.InvariantCulture)))
                 Else
                     ' A Nothing name matches elements whose value is empty.
                     Return parent.SelectNodes(String.Format("./*[{0}='{1}']", attributeName, internalName))
@@ -456,7 +456,7 @@ Namespace Designer
                     internalName = internalName.Replace("'", "&Quot;")
                     ' Whole-value equality with the same ASCII-only case folding as
                     ' FindContainingAttribute.
-                    Return parent.SelectNodes(String.Format("./*[translate({0},'abcdefghijklmnopqrstuvwxyz', 'ABCDEFGHIJKLMNOPQRSTUVWXYZ') = '{1}']", attributeName, internalName.ToUpper(Globalization.CultureInfo.InvariantCulture)))
+                    Return parent.SelectNodes(String.Format("./*[translate({0},'abcdefghijklmnopqrstuvwxyz', 'ABCDEFGHIJKLMNOPQRSTUVWXYZ') = '{1}']", attributeName, internalName.ToUpper(System.Globalization.CultureInfo.InvariantCulture)))
                 Else
                     Return parent.SelectNodes(String.Format("./*[{0}='{1}']", attributeName, internalName))
                 End If
@@ -584,7 +584,7 @@ Namespace Designer
                 columnElement = FindByAttribute(Me.CurrentElement, InternalNameAttribute, internalName)
                 columnElement.SetAttribute(PriorityAttribute, 0)
                 RenumberPriorities(Me.CurrentElement)
-                currentSortVal = GetColumnValue(Me.CurrentElement, sortCol, internalName).ToLower(Globalization.CultureInfo.InvariantCulture)
+                currentSortVal = GetColumnValue(Me.CurrentElement, sortCol, internalName).ToLower(System.Globalization.CultureInfo.InvariantCulture)
                 ' At the last position no element has priority ctr + 1, so that pass finds nothing
                 ' and does nothing. Setting ctr above the bound ends the inner loop early.
                 For ctr = 1 To sortedNames.Count
@@ -592,7 +592,7 @@ Namespace Designer
                     If Not IsNothing(nextColEle) Then
                         nextColumnsInternalName = nextColEle.GetAttribute(InternalNameAttribute)
                         If nextColumnsInternalName.Trim.Length > 0 Then
-                            nextSortVal = Me.GetColumnValue(Me.CurrentElement, sortCol, nextColumnsInternalName).ToLower(Globalization.CultureInfo.InvariantCulture)
+                            nextSortVal = Me.GetColumnValue(Me.CurrentElement, sortCol, nextColumnsInternalName).ToLower(System.Globalization.CultureInfo.InvariantCulture)
                             If descending Then
                                 If currentSortVal > nextSortVal Then
                                     columnElement.SetAttribute(PriorityAttribute, ctr + 1)
@@ -775,6 +775,88 @@ Namespace Designer
             End If
 
         End Sub
+
+        ''' <summary>
+        ''' Reads the definition from its XML text: the root is the definition element, its
+        ''' ColumnDefinition child (made when missing) the current element whose children are
+        ''' the columns, and the whole definition is the selected element.
+        ''' </summary>
+        Friend Sub Initialize(ByVal definitionString As String)
+            _elementCache.Clear()
+            _document = New XmlDocument()
+            _document.XmlResolver = Nothing
+            _document.LoadXml(definitionString)
+            Me.DefinitionElement = _document.DocumentElement
+            Dim columns As XmlElement = Me.DefinitionElement.Item(ColumnDefinitionTag)
+            If IsNothing(columns) Then
+                columns = _document.CreateElement(ColumnDefinitionTag)
+                Me.DefinitionElement.PrependChild(columns)
+            End If
+            Me.CurrentElement = columns
+            Me.SelectedElement = Me.DefinitionElement
+            CopyColumnInternalNames(columns)
+            AssignMissingPriorities(columns)
+        End Sub
+
+        ''' <summary>
+        ''' The source (Database or User) recorded on one of the definition's own settings;
+        ''' UnSpecified when none is recorded.
+        ''' </summary>
+        Protected Function GetMiscEnumValue(ByVal tagName As String) As DataSources
+            Dim element As XmlElement = Me.DefinitionElement.Item(tagName)
+            If IsNothing(element) OrElse element.GetAttribute(SourceAttribute) = "" Then
+                Return DataSources.UnSpecified
+            End If
+            Return CType([Enum].Parse(GetType(DataSources), element.GetAttribute(SourceAttribute)), DataSources)
+        End Function
+
+        Protected Sub SetMiscEnumValue(ByVal tag As TableDefinition2.miscTags, ByVal source As String)
+            SetMiscPropertyValue(Me.DefinitionElement, TableDefinition2.GetMiscTagName(tag), Nothing, Nothing).SetAttribute(SourceAttribute, source)
+        End Sub
+
+        ''' <summary>
+        ''' Sets the text of parent's child tagName (made when missing) and returns the child;
+        ''' Nothing as value leaves the text as it is.
+        ''' </summary>
+        Protected Function SetMiscPropertyValue(ByVal parent As XmlElement, ByVal tagName As String, ByVal value As String) As XmlElement
+            Return SetMiscPropertyValue(parent, tagName, Nothing, value)
+        End Function
+
+        ''' <summary>
+        ''' As above, for the child of that name whose InternalName is key (any child of that
+        ''' name when key is Nothing).
+        ''' </summary>
+        Protected Function SetMiscPropertyValue(ByVal parent As XmlElement, ByVal tagName As String, ByVal key As String, ByVal value As String) As XmlElement
+            Dim element As XmlElement
+            If IsNothing(key) Then
+                element = parent.Item(tagName)
+            Else
+                element = FindByAttribute(parent, InternalNameAttribute, key)
+                If Not IsNothing(element) AndAlso element.Name <> tagName Then element = Nothing
+            End If
+            If IsNothing(element) Then
+                element = _document.CreateElement(tagName)
+                If Not IsNothing(key) Then element.SetAttribute(InternalNameAttribute, key)
+                parent.AppendChild(element)
+            End If
+            If Not IsNothing(value) Then element.InnerText = value
+            Return element
+        End Function
+
+        ''' <summary>
+        ''' Sets the childTagName text of the parentTagName child of parent whose InternalName
+        ''' is key, making the column (at the end, with the next priority) and the child when
+        ''' missing. Returns the column element.
+        ''' </summary>
+        Protected Function SetColumnPropertyValue(ByVal parent As XmlElement, ByVal parentTagName As String, ByVal childTagName As String, ByVal key As String, ByVal value As String) As XmlElement
+            Dim column As XmlElement = SetMiscPropertyValue(parent, parentTagName, key, Nothing)
+            If column.GetAttribute(PriorityAttribute) = "" Then
+                column.SetAttribute(PriorityAttribute, CStr(GetMaxPriority(parent) + 1))
+            End If
+            _elementCache(parent.Name() & "<>" & key) = column
+            SetMiscPropertyValue(column, childTagName, value)
+            Return column
+        End Function
 #End Region
 
     End Class

@@ -139,6 +139,10 @@ Namespace Designer
 
 #End Region
 
+        Friend Sub New(ByVal definitionString As String)
+            MyBase.New(definitionString)
+        End Sub
+
 #Region "Public Static Methods"
 
         Friend Shared Function IsUserTableType(ByVal tableType As TABLETYPES) As Boolean
@@ -501,7 +505,7 @@ Namespace Designer
         End Function
 
         Friend Sub SetRequiredFlag(ByRef column As XmlElement, ByVal required As Boolean)
-            Dim reqStr As String = Switch(required = True, "Y", required = False, "N")
+            Dim reqStr As String = Interaction.Switch(required = True, "Y", required = False, "N")
             column.SetAttribute(GetColumnTagName(columnTags.REQUIRED), reqStr)
         End Sub
 
