@@ -9,19 +9,19 @@ Namespace Designer
     ''' This class can be used to build definition documents in memory or to read them in from a file.
     ''' </summary>
     ''' <remarks></remarks>
-    Partial Friend Class DefinitionDocument
+    Partial Public Class DefinitionDocument
         ''' <summary>
         ''' Values are stored by name in the Source attribute and read back with Enum.Parse, so
         ''' renaming a member makes existing documents fail to load that source. UnSpecified is what
         ''' GetDataSource returns when nothing is stored, and SetDataSource never writes it.
         ''' </summary>
-        Friend Enum DataSources
+        Public Enum DataSources
             UnSpecified = 0
             Database
             User
         End Enum
 
-        Friend Enum DocTypes
+        Public Enum DocTypes
             UI = 0
             Table = 1
             Dashboard = 2

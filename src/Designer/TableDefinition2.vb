@@ -8,7 +8,7 @@ Namespace Designer
 
 #Region "TableDefinition2"
 
-    Partial Friend Class TableDefinition2
+    Partial Public Class TableDefinition2
         Inherits DefinitionDocument
 
 #Region "Public Constants"
@@ -23,7 +23,7 @@ Namespace Designer
 
 #Region "Public Enums"
 
-        Friend Enum TABLETYPES
+        Public Enum TABLETYPES
             GENERIC
             VIEW
             USER
@@ -34,13 +34,13 @@ Namespace Designer
             USERVIEW
         End Enum
 
-        Friend Enum TABLEFUNCTIONTYPE
+        Public Enum TABLEFUNCTIONTYPE
             NORMAL
             USER
             USER_ROLE
         End Enum
 
-        Friend Enum columnTags
+        Public Enum columnTags
             INTERNAL_NAME
             DISPLAY_NAME
             DEFAULT_UI_NAME
@@ -76,7 +76,7 @@ Namespace Designer
             PK_VIRTUAL
         End Enum  ' columnTags
 
-        Friend Enum miscTags
+        Public Enum miscTags
             COLUMN_DEFINITION
             APP_SHORT_NAME
             CONCURRENCY_METHOD
@@ -102,7 +102,7 @@ Namespace Designer
             TABLE_STATUS
         End Enum  ' miscTags
 
-        Friend Enum parentTags
+        Public Enum parentTags
             COLUMN
         End Enum
 

@@ -58,7 +58,7 @@ Public Class SchemaTests
         Assert.Equal(New String() {"id", "customer_id", "total", "placed"}, orders.GetColumns().Select(Function(c) c.DisplayName).ToArray())
         Assert.Equal(New Object() {"id"}, orders.GetPrimaryColumns().ToArray())
         Assert.Equal("Number", orders.GetColumnByAnyName("Total").Type)
-        Assert.Equal("10.2", Definition.GetColumnValue(orders.GetColumnByAnyName("total").Element, Definition.columnTags.LENGTH_SET))
+        Assert.Equal("10.2", Definition.ReadColumnTag(orders.GetColumnByAnyName("total").Element, Definition.columnTags.LENGTH_SET))
         Assert.Equal("Date", orders.GetColumnByAnyName("placed").Type)
 
         Dim keys As ArrayList = orders.GetForeignKeys(False, ForeignKey.ForeignKeyType.Explicit)

@@ -28,7 +28,7 @@ Namespace Designer.Schema
         End Property
 
         Private Function GetTag(ByVal tag As Definition.columnTags) As String
-            Return Definition.GetColumnValue(_element, tag)
+            Return Definition.ReadColumnTag(_element, tag)
         End Function
 
         Friend ReadOnly Property InternalName() As String
@@ -81,16 +81,16 @@ Namespace Designer.Schema
                 Return GetTag(Definition.columnTags.PK).ToUpperInvariant() = "Y"
             End Get
             Set(ByVal value As Boolean)
-                Definition.SetColumnValue(_element, Definition.columnTags.PK, If(value, "Y", "N"))
+                Definition.WriteColumnTag(_element, Definition.columnTags.PK, If(value, "Y", "N"))
             End Set
         End Property
 
         ''' <summary>The name of the column's first foreign key, "" when it has none.</summary>
         Friend ReadOnly Property ForeignKeyName() As String
             Get
-                Dim fk As XmlElement = _element.Item(Definition.TagName(Definition.columnTags.FK))
+                Dim fk As XmlElement = _element.Item(Definition.GetColumnTagName(Definition.columnTags.FK))
                 If fk Is Nothing Then Return ""
-                Return Definition.GetColumnValue(fk, Definition.columnTags.FKNAME)
+                Return Definition.ReadColumnTag(fk, Definition.columnTags.FKNAME)
             End Get
         End Property
 
@@ -100,7 +100,7 @@ Namespace Designer.Schema
         ''' </summary>
         Friend Function GetForeignKeys(ByVal includeVirtual As Boolean, ByVal keyType As SchemaManagement.ForeignKey.ForeignKeyType) As ArrayList
             Dim result As New ArrayList()
-            For Each fk As XmlElement In _element.SelectNodes(Definition.TagName(Definition.columnTags.FK))
+            For Each fk As XmlElement In _element.SelectNodes(Definition.GetColumnTagName(Definition.columnTags.FK))
                 Dim key As SchemaManagement.ForeignKey = SchemaManagement.ForeignKey.FromElement(fk, Me)
                 If key.KeyType = keyType AndAlso (includeVirtual OrElse Not key.IsVirtual) Then
                     result.Add(key)
@@ -120,20 +120,20 @@ Namespace Designer.Schema
         Friend Sub SetForeignKey(ByVal name As String, ByVal parentTable As String, ByVal parentOwner As String, _
                                  ByVal keyType As SchemaManagement.ForeignKey.ForeignKeyType, _
                                  ByVal parentColumn As String, ByVal parentDisplayColumn As String)
-            Dim fkTag As String = Definition.TagName(Definition.columnTags.FK)
+            Dim fkTag As String = Definition.GetColumnTagName(Definition.columnTags.FK)
             For Each existing As XmlElement In _element.SelectNodes(fkTag)
-                If Definition.GetColumnValue(existing, Definition.columnTags.FKNAME) = name Then
+                If Definition.ReadColumnTag(existing, Definition.columnTags.FKNAME) = name Then
                     _element.RemoveChild(existing)
                 End If
             Next
             Dim fk As XmlElement = _element.OwnerDocument.CreateElement(fkTag)
             _element.AppendChild(fk)
-            Definition.SetColumnValue(fk, Definition.columnTags.FKNAME, name)
-            Definition.SetColumnValue(fk, Definition.columnTags.FKTABLE, parentTable)
-            Definition.SetColumnValue(fk, Definition.columnTags.FKOWNER, parentOwner)
-            Definition.SetColumnValue(fk, Definition.columnTags.FKCOLUMN, parentColumn)
-            Definition.SetColumnValue(fk, Definition.columnTags.FKCOLUMN_DISPLAY, parentDisplayColumn)
-            Definition.SetColumnValue(fk, Definition.columnTags.FK_TYPE, keyType.ToString())
+            Definition.WriteColumnTag(fk, Definition.columnTags.FKNAME, name)
+            Definition.WriteColumnTag(fk, Definition.columnTags.FKTABLE, parentTable)
+            Definition.WriteColumnTag(fk, Definition.columnTags.FKOWNER, parentOwner)
+            Definition.WriteColumnTag(fk, Definition.columnTags.FKCOLUMN, parentColumn)
+            Definition.WriteColumnTag(fk, Definition.columnTags.FKCOLUMN_DISPLAY, parentDisplayColumn)
+            Definition.WriteColumnTag(fk, Definition.columnTags.FK_TYPE, keyType.ToString())
         End Sub
 
     End Class
@@ -248,13 +248,13 @@ Namespace Designer.SchemaManagement
         ''' <summary>Reads one foreignKey element of a column.</summary>
         Friend Shared Function FromElement(ByVal fk As XmlElement, ByVal column As Schema.ColumnDefinition) As ForeignKey
             Dim key As New ForeignKey()
-            key._name = Definition.GetColumnValue(fk, Definition.columnTags.FKNAME)
-            key._parentTable = Definition.GetColumnValue(fk, Definition.columnTags.FKTABLE)
-            key._parentOwner = Definition.GetColumnValue(fk, Definition.columnTags.FKOWNER)
-            key._keyType = If(Definition.GetColumnValue(fk, Definition.columnTags.FK_TYPE).ToUpperInvariant() = "IMPLICIT", _
+            key._name = Definition.ReadColumnTag(fk, Definition.columnTags.FKNAME)
+            key._parentTable = Definition.ReadColumnTag(fk, Definition.columnTags.FKTABLE)
+            key._parentOwner = Definition.ReadColumnTag(fk, Definition.columnTags.FKOWNER)
+            key._keyType = If(Definition.ReadColumnTag(fk, Definition.columnTags.FK_TYPE).ToUpperInvariant() = "IMPLICIT", _
                               ForeignKeyType.Implicit, ForeignKeyType.Explicit)
             key._childTable = column.TableDef
-            key._columns.Add(New ForeignKeyColumn(column.DisplayName, Definition.GetColumnValue(fk, Definition.columnTags.FKCOLUMN)))
+            key._columns.Add(New ForeignKeyColumn(column.DisplayName, Definition.ReadColumnTag(fk, Definition.columnTags.FKCOLUMN)))
             Return key
         End Function
 

@@ -129,7 +129,7 @@ Namespace Designer
         ''' </summary>
         Friend ReadOnly Property TableClassName() As String
             Get
-                Dim className As String = Definition.GetColumnValue(_column.Element, Definition.columnTags.TABLE_CLASS_NAME)
+                Dim className As String = Definition.ReadColumnTag(_column.Element, Definition.columnTags.TABLE_CLASS_NAME)
                 If className <> "" Then Return className
                 Return _column.TableDef.TableName
             End Get

@@ -278,7 +278,7 @@ Namespace Designer.SchemaManagement
 
             Dim result As New XmlTableDefinition()
             Dim definition As Designer.Definition = result.Definition
-            Dim document As XmlDocument = definition.Document
+            Dim document As XmlDocument = definition.XmlDocument
             definition.SetTableType(If(isView, Designer.Definition.TABLETYPES.VIEW, Designer.Definition.TABLETYPES.GENERIC))
             definition.SetMiscValue("Owner", owner)
             definition.SetMiscValue("TableName", tableName)
@@ -295,7 +295,7 @@ Namespace Designer.SchemaManagement
                 definition.ColumnDefinition.AppendChild(column)
                 column.SetAttribute("InternalName", CStr(number))
                 column.SetAttribute("Priority", CStr(number + 1))
-                column.SetAttribute(Designer.Definition.ColumnNumAttribute, CStr(number))
+                column.SetAttribute(Designer.Definition.ColumnNumAttributeName, CStr(number))
                 Dim isIdentity As Boolean = Text(row, "IS_IDENTITY") = "1"
                 Dim notNull As Boolean = Text(row, "IS_NULLABLE").ToUpperInvariant() = "NO"
                 Dim length As String = Text(row, "CHAR_LENGTH")
@@ -326,7 +326,7 @@ Namespace Designer.SchemaManagement
         End Function
 
         Private Shared Sub SetTag(ByVal column As XmlElement, ByVal tag As Designer.Definition.columnTags, ByVal value As String)
-            Designer.Definition.SetColumnValue(column, tag, value)
+            Designer.Definition.WriteColumnTag(column, tag, value)
         End Sub
 
 #End Region

@@ -148,20 +148,20 @@ Namespace Designer.SchemaManagement
         ''' <summary>The saved query of a virtual table (its XML), "" when there is none.</summary>
         Friend ReadOnly Property GetQueryDefinition() As String
             Get
-                Dim query As XmlElement = _definition.Document.DocumentElement.Item(QueryDefinitionTag)
+                Dim query As XmlElement = _definition.XmlDocument.DocumentElement.Item(QueryDefinitionTag)
                 If query Is Nothing Then Return ""
                 Return query.OuterXml
             End Get
         End Property
 
         Friend Sub SetQueryDefinition(ByVal queryXml As String)
-            Dim root As XmlElement = _definition.Document.DocumentElement
+            Dim root As XmlElement = _definition.XmlDocument.DocumentElement
             Dim old As XmlElement = root.Item(QueryDefinitionTag)
             If old IsNot Nothing Then root.RemoveChild(old)
             If queryXml Is Nothing OrElse queryXml.Trim() = "" Then Return
             Dim fragment As New XmlDocument()
             fragment.LoadXml(queryXml)
-            root.AppendChild(_definition.Document.ImportNode(fragment.DocumentElement, True))
+            root.AppendChild(_definition.XmlDocument.ImportNode(fragment.DocumentElement, True))
         End Sub
 
         ''' <summary>Turns this definition into a new, empty virtual table (a saved query).</summary>
@@ -269,20 +269,20 @@ Namespace Designer.SchemaManagement
             Dim highest As Integer = -1
             For Each column As ColumnDefinition In GetColumns()
                 Dim number As Integer
-                If Integer.TryParse(column.Element.GetAttribute(Designer.Definition.ColumnNumAttribute), number) AndAlso number > highest Then
+                If Integer.TryParse(column.Element.GetAttribute(Designer.Definition.ColumnNumAttributeName), number) AndAlso number > highest Then
                     highest = number
                 End If
             Next
-            Dim copy As XmlElement = CType(_definition.Document.ImportNode(source.Column.Element, True), XmlElement)
-            For Each fk As XmlNode In copy.SelectNodes(Designer.Definition.TagName(Designer.Definition.columnTags.FK))
+            Dim copy As XmlElement = CType(_definition.XmlDocument.ImportNode(source.Column.Element, True), XmlElement)
+            For Each fk As XmlNode In copy.SelectNodes(Designer.Definition.GetColumnTagName(Designer.Definition.columnTags.FK))
                 copy.RemoveChild(fk)
             Next
-            copy.SetAttribute(Designer.Definition.TagName(Designer.Definition.columnTags.INTERNAL_NAME), CStr(highest + 1))
-            copy.SetAttribute(Designer.Definition.ColumnNumAttribute, CStr(highest + 1))
+            copy.SetAttribute(Designer.Definition.GetColumnTagName(Designer.Definition.columnTags.INTERNAL_NAME), CStr(highest + 1))
+            copy.SetAttribute(Designer.Definition.ColumnNumAttributeName, CStr(highest + 1))
             copy.SetAttribute("Priority", CStr(highest + 2))
-            Designer.Definition.SetColumnValue(copy, Designer.Definition.columnTags.PK, "N")
-            Designer.Definition.SetColumnValue(copy, Designer.Definition.columnTags.TABLE_ALIAS_NAME, tableAlias)
-            Designer.Definition.SetColumnValue(copy, Designer.Definition.columnTags.TABLE_CLASS_NAME, tableName)
+            Designer.Definition.WriteColumnTag(copy, Designer.Definition.columnTags.PK, "N")
+            Designer.Definition.WriteColumnTag(copy, Designer.Definition.columnTags.TABLE_ALIAS_NAME, tableAlias)
+            Designer.Definition.WriteColumnTag(copy, Designer.Definition.columnTags.TABLE_CLASS_NAME, tableName)
             columns.AppendChild(copy)
             Return New ColumnDefinition(copy, Me)
         End Function
