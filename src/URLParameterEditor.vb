@@ -1,6 +1,6 @@
 Imports GalvaVik.DesignerUI
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.Definition
 Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.Designer.SchemaManagement.Common
@@ -1638,7 +1638,7 @@ Partial Public Class URLParameterEditor
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        HelpMenuHandler.ShowHelp(Me, "URLParameterProperties")
+        HelpLauncher.ShowHelpTopic(Me, "URLParameterProperties")
     End Sub
 
 

@@ -281,7 +281,7 @@ Partial Public Class CustomizationSelectionStep
             Return _controlList
         End If
         If exist Then
-            Dim compositor As GalvaVik.Designer.Cdf.ComponentAttributeGroup = CustomizationWizardDialog.Instance.ComponentDefinition.GetCompositor(CustomizationWizardDialog.Instance.ControlName)
+            Dim compositor As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup = CustomizationWizardDialog.Instance.ComponentDefinition.GetCompositor(CustomizationWizardDialog.Instance.ControlName)
             Dim controlType As String = compositor.GetAttribute("Type")
             ' FieldValue and FieldFilter controls add two entries, the type and its
             ' FieldDisplayStyle. Any other type adds just the Type attribute.
@@ -486,7 +486,7 @@ Partial Public Class CustomizationSelectionStep
         Else
             ' Every generated description goes to the same tempDescription.html, which is
             ' overwritten on each selection.
-            DescriptionFilePath = CommonUtils.GetCodeCustomizationsPath("", "") & "\tempDescription.html"
+            DescriptionFilePath = DesignerUtilities.GetCodeCustomizationsPath("", "") & "\tempDescription.html"
             Dim baseString As String
             Dim styleSheet As String = "<link rel=""stylesheet"" rev=""stylesheet"" type=""text/css"" href=""customization.css"">"
             Dim originalFileInfo As System.IO.FileInfo = New System.IO.FileInfo(cc.FilePath)

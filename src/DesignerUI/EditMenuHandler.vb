@@ -230,7 +230,7 @@ Public Class EditMenuHandler
                     result = True
 
                 Catch ex As Exception
-                    WizardUtils.ShowError(frmMain, WizardName, " Failed to delete. " + ex.Message)
+                    DesignerUtilities2.ShowMessage(frmMain, WizardName, " Failed to delete. " + ex.Message)
 
                     Return result
 
@@ -250,7 +250,7 @@ Public Class EditMenuHandler
             End If
 
         Catch ex As Exception
-            WizardUtils.ShowError(frmMain, WizardName, " Failed to delete. " + ex.Message)
+            DesignerUtilities2.ShowMessage(frmMain, WizardName, " Failed to delete. " + ex.Message)
 
             Return result
         End Try
@@ -288,7 +288,7 @@ Public Class EditMenuHandler
             ' Supporting paths are worked out only when a generated file path exists. Otherwise
             ' the list shows only the layout file and the bindings file.
             If Not IsNothing(designerPath) Then
-                codeLanguageExtension = CommonUtils.GetCodeFileExtension(ApplicationFunctions.GetApplicationCodeLanguage)
+                codeLanguageExtension = DesignerUtilities.GetCodeLanguageExtension(ApplicationFunctions.GetApplicationCodeLanguage)
                 pagePath = Path.GetDirectoryName(designerPath)
                 ' App_Code\ goes in before the last folder name. For example, C:\Site\Pages
                 ' becomes C:\Site\App_Code\Pages.
@@ -365,7 +365,7 @@ Public Class EditMenuHandler
                     result = True
 
                 Catch ex As Exception
-                    WizardUtils.ShowError(frmMain, messageLabel, " Failed to delete. " + ex.Message)
+                    DesignerUtilities2.ShowMessage(frmMain, messageLabel, " Failed to delete. " + ex.Message)
 
                     Return result
 

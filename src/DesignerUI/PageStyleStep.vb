@@ -26,7 +26,7 @@ Partial Public Class PageStyleStep
             Initialize()
         Catch ex As Exception
             ' Errors while showing the step are reported to the user and are not rethrown.
-            Designer.WizardUtils.ShowError(Wizard.Parent, "Application Wizard", ex.Message)
+            Designer.DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
         End Try
     End Sub
 
@@ -205,7 +205,7 @@ Partial Public Class PageStyleStep
             End If
 
         Catch ex As Exception
-            WizardUtils.ShowError(Wizard.Parent, "Application Wizard", "Failed to display themes. " & ex.Message)
+            DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", "Failed to display themes. " & ex.Message)
             result = False
         Finally
             Me.Wizard.Cursor = Cursors.Default
@@ -334,7 +334,7 @@ Partial Public Class PageStyleStep
 
         Catch ex As Exception
             e.Cancel = True
-            WizardUtils.ShowError(Wizard.Parent, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
         Finally
             Me.Wizard.Cursor = Cursors.Default
         End Try
@@ -399,7 +399,7 @@ Partial Public Class PageStyleStep
             Dim componentName = "Menu"
             Dim fileName As String = ApplicationFunctions.GetSetLanguagePageCdfPath()
             If System.IO.File.Exists(fileName) Then
-                Dim cdf As Designer.Cdf.ComponentDefinition = New Designer.Cdf.ComponentDefinition(fileName)
+                Dim cdf As Designer.ComponentDefinitions.ComponentDefinition = New Designer.ComponentDefinitions.ComponentDefinition(fileName)
                 If cdf.IsCompositorExisting(componentName) Then
                     cdf.RenameCompositor(componentName, "MenuV")
                     cdf.PrintToFile(fileName)
@@ -487,7 +487,7 @@ Partial Public Class PageStyleStep
             End If
 
         Catch ex As Exception
-            WizardUtils.ShowError(Wizard.Parent, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
             Throw ex
         End Try
 
