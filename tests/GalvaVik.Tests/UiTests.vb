@@ -59,4 +59,26 @@ Public Class UiTests
         Assert.True(form.IsDisposed)
     End Sub
 
+    Private Const OrdersPageCode As String =
+        "Public Class OrdersPage" & vbCrLf &
+        "    Private Class Helper" & vbCrLf &
+        "    End Class" & vbCrLf &
+        "    Public Sub New()" & vbCrLf &
+        "    End Sub" & vbCrLf &
+        "    Private Sub Page_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load" & vbCrLf &
+        "    End Sub" & vbCrLf &
+        "End Class" & vbCrLf
+
+    <Fact>
+    Public Sub VisualBasicCodeFileKnowsItsMembersAndTakesConstructorCode()
+        Dim document As New VisualBasicSourceProcessor(OrdersPageCode, False)
+        Assert.True(document("OrdersPage", "Page_Load"))
+        Assert.False(document("OrdersPage", "Page_PreRender"))
+        Assert.True(document.InsertCode("OrdersPage", "OrdersPage", "x = 1", False))
+        Dim text As String = document.Contents
+        Assert.True(text.IndexOf("x = 1") > text.IndexOf("Public Sub New()"))
+        Assert.True(text.IndexOf("x = 1") < text.IndexOf("Private Sub Page_Load"))
+        Assert.False(document.InsertCode("OrdersPage", "Page_Unload", "y = 2", False))
+    End Sub
+
 End Class
