@@ -68,14 +68,14 @@ Partial Public Class MainForm
 
     Friend Sub HandleLockDesignerUI()
 
-        Dim lockDialog As AAl = Nothing
-        AAt.A(lockDialog)
+        Dim lockDialog As StatusDialog = Nothing
+        ContextManager.LockDesignerUI(lockDialog)
 
     End Sub
 
     Friend Sub HandleUnLockDesignerUI()
 
-        AAt.G()
+        ContextManager.UnLockDesignerUI()
 
     End Sub
 
@@ -225,7 +225,7 @@ Partial Public Class MainForm
     ''' </summary>
     Public Property CanOverwriteReadOnlyFiles() As Boolean
         Get
-            If Not Designer.Au.C(Designer.Au.Features.SourceControl) Then Return True
+            If Not Designer.EditionManager.IsFeatureAvailable(Designer.EditionManager.Features.SourceControl) Then Return True
 
             ' -1 means not yet decided. The OverrideReadOnly setting is read only on the first
             ' get. After that, 1 or 0 is kept, and the setter can override the setting for the
@@ -721,8 +721,8 @@ Partial Public Class MainForm
         ' The handler is attached before Application.Run so unhandled exceptions on the UI thread
         ' reach it while the form runs. Exceptions thrown by the MainForm constructor escape Run
         ' instead and are sent to the same handler in the Catch below.
-        Dim exceptionHandler As New AAAC
-        AddHandler Application.ThreadException, AddressOf exceptionHandler.A
+        Dim exceptionHandler As New ThreadExceptionHandler
+        AddHandler Application.ThreadException, AddressOf exceptionHandler.OnThreadException
         ' Add runtime checks
         If RunSystemChecks() Then
             ' retry is cleared at the top of every pass, so a normal return from Application.Run
@@ -736,7 +736,7 @@ Partial Public Class MainForm
                 Catch t As Exception
 
                     Dim exceptionEventArgs As New ThreadExceptionEventArgs(t)
-                    exceptionHandler.A(Nothing, exceptionEventArgs)
+                    exceptionHandler.OnThreadException(Nothing, exceptionEventArgs)
 
                     Dim formDeleteSound As New Q
                     formDeleteSound.ShowDialog()
@@ -780,7 +780,7 @@ Partial Public Class MainForm
 
         Try
             ' Check for directory security permissions
-            GalvaVik.DesignerUI.Main.D.A()
+            StartupChecks.VerifyPermissions()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Initialization Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
@@ -788,7 +788,7 @@ Partial Public Class MainForm
 
         Try
             ' Check for Designer Shortcuts in WinStart
-            GalvaVik.DesignerUI.Main.D.B()
+            StartupChecks.CheckEnvironment()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Initialization Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
@@ -815,8 +815,8 @@ Partial Public Class MainForm
         ' Temporarily disable internet connections are available to prevent accidental invocations by background threads
         _isInternetAvailable = False
         Dim connectionThread As New ThreadStart(AddressOf CheckForInternetAvailability)
-        Dim r As New Designer.AF
-        r.A(connectionThread, 20, ThreadPriority.Lowest)
+        Dim r As New Designer.TimeoutThread
+        r.Run(connectionThread, 20, ThreadPriority.Lowest)
     End Sub
 #End Region
 
@@ -824,15 +824,15 @@ Partial Public Class MainForm
 
     Private Sub LoadPageXSLCompilerThread()
         Dim xslCompileThread As New ThreadStart(AddressOf PageXSLCompileTransfrom)
-        Dim r As New Designer.AF
-        r.A(xslCompileThread, 200, ThreadPriority.Normal)
+        Dim r As New Designer.TimeoutThread
+        r.Run(xslCompileThread, 200, ThreadPriority.Normal)
     End Sub
 
 
     Private Sub LoadMenuXSLCompilerThread()
         Dim xslCompileThread As New ThreadStart(AddressOf MenuXSLCompileTransform)
-        Dim r As New Designer.AF
-        r.A(xslCompileThread, 200, ThreadPriority.Normal)
+        Dim r As New Designer.TimeoutThread
+        r.Run(xslCompileThread, 200, ThreadPriority.Normal)
     End Sub
 
 #End Region
