@@ -38,7 +38,7 @@ Partial Public Class MWCodeCustomizationStep
     ''' </summary>
     Protected Sub SetSyntaxFile(ByRef rootInfo As DirectoryInfo, ByVal sDoc As SyntaxDocument)
         Dim syntaxFileNamePart As String
-        Dim codeLanguageFolder As String = GalvaVik.Designer.CommonUtils.GetCodeCustomizationsPath("", "")
+        Dim codeLanguageFolder As String = GalvaVik.Designer.DesignerUtilities.GetCodeCustomizationsPath("", "")
         Dim codeLanguageSubFolder As String = ""
 
         Select Case GalvaVik.Designer.DesignerSettings.Current.CodeLanguage
@@ -49,7 +49,7 @@ Partial Public Class MWCodeCustomizationStep
                 codeLanguageSubFolder = "\vb"
                 syntaxFileNamePart = "VB.NET"
             Case Else
-                GalvaVik.Designer.CommonUtils.LogEvent("Invalid code language setting: " & GalvaVik.Designer.DesignerSettings.Current.CodeLanguage, "Code language is not VB or CSharp", "CustomizationSelectionStep.PopulateCustomizationTree()", Nothing, EventLogEntryType.Error)
+                GalvaVik.Designer.DesignerUtilities.WriteEventLog("Invalid code language setting: " & GalvaVik.Designer.DesignerSettings.Current.CodeLanguage, "Code language is not VB or CSharp", "CustomizationSelectionStep.PopulateCustomizationTree()", Nothing, EventLogEntryType.Error)
                 Return
         End Select
 
@@ -125,7 +125,7 @@ Partial Public Class MWCodeCustomizationStep
             Wizard.Cursor = Cursors.WaitCursor
             MigrateCodeCustomizations(True)
         Catch ex As Exception
-            GalvaVik.Designer.WizardUtils.ShowError(Wizard, "Code Customization Migration Failed", _
+            GalvaVik.Designer.DesignerUtilities2.ShowMessage(Wizard, "Code Customization Migration Failed", _
             "Failed to migrate code customizations for the application." & vbCrLf & vbCrLf & "Exception: " & ex.Message & _
             vbCrLf & vbCrLf & "Please fix the errors and retry migrating code customizations.")
         Finally

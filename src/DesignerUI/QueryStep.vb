@@ -1,4 +1,4 @@
-Imports GalvaVik.Designer.Cdf
+Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer
 Imports System.ComponentModel
 Imports TSWizards
@@ -46,7 +46,7 @@ Partial Public Class QueryStep
             ResumeLayout(True)
 
         Catch ex As Exception
-            WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
         Finally
             CurrentWizard.Cursor = System.Windows.Forms.Cursors.Default
         End Try
@@ -59,7 +59,7 @@ Partial Public Class QueryStep
 
 
         Catch ex As Exception
-            WizardUtils.ShowError(Me, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Me, "Application Wizard", ex.Message)
 
         Finally
             ' The cursor is reset here too, so the wait cursor ends before OnShowStep resumes
@@ -73,7 +73,7 @@ Partial Public Class QueryStep
 
         Dim [alias] As String
         Dim tableName As String
-        Dim qDef As Cdf.ComponentDefinitionTypes.QueryDefinition
+        Dim qDef As ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition
         Dim tableNames As ArrayList
 
 

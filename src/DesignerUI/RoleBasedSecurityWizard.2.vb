@@ -184,17 +184,17 @@ Partial Public Class RoleBasedSecurityWizard
 		Dim step1 As TSWizards.BaseStep = GetCurrentStep()
 
 		If (step1 Is _step1) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep1")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep1")
 		ElseIf (step1 Is _step2) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep2")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep2")
 		ElseIf (step1 Is _step3) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep3")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep3")
 		ElseIf (step1 Is _step4) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep4")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep4")
 		ElseIf (step1 Is _step5) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep5")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep5")
 		ElseIf (step1 Is _step6) Then
-			HelpMenuHandler.ShowHelp(Me, "RBSStep6")
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep6")
 		End If
 	End Sub
 
@@ -489,9 +489,9 @@ Partial Public Class RoleBasedSecurityWizard
                 OldTableDef.SetUserPasswordField("")
 
                 If (Not Designer.ApplicationFunctions.SaveSourceXML(OldTableDef)) Then
-                    Designer.StatusMessage.Show(Designer.StatusMessage.MessageLevel.InternalError, _
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.InternalError, _
                         "Unable to update security table settings for " & tableName, _
-                        Designer.StatusMessage.MessagePriority.Normal, False)
+                        Designer.MessageHub.MessagePriority.Normal, False)
                 End If
             End If
         End If
@@ -511,9 +511,9 @@ Partial Public Class RoleBasedSecurityWizard
                 tDef.SetUserUserNameField(_step1.UserNameField)
                 tDef.SetUserPasswordField(_step1.UserPasswordField)
                 If (Not Designer.ApplicationFunctions.SaveSourceXML(tDef)) Then
-                    Designer.StatusMessage.Show(Designer.StatusMessage.MessageLevel.InternalError, _
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.InternalError, _
                         "Unable to update security table settings for " & tableName, _
-                        Designer.StatusMessage.MessagePriority.Normal, False)
+                        Designer.MessageHub.MessagePriority.Normal, False)
                 End If
             End If
         End If
@@ -538,9 +538,9 @@ Partial Public Class RoleBasedSecurityWizard
                 OldTableDef.SetRoleUserIDField("")
                 OldTableDef.SetRoleRoleIDField("")
                 If (Not Designer.ApplicationFunctions.SaveSourceXML(OldTableDef)) Then
-                    Designer.StatusMessage.Show(Designer.StatusMessage.MessageLevel.InternalError, _
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.InternalError, _
                         "Unable to update security table settings for " & tableName, _
-                        Designer.StatusMessage.MessagePriority.Normal, False)
+                        Designer.MessageHub.MessagePriority.Normal, False)
                 End If
 
             End If
@@ -573,9 +573,9 @@ Partial Public Class RoleBasedSecurityWizard
                     NewTableDef.SetRoleUserIDField(_step2.UserIDField)
                 End If
                 If (Not Designer.ApplicationFunctions.SaveSourceXML(NewTableDef)) Then
-                    Designer.StatusMessage.Show(Designer.StatusMessage.MessageLevel.InternalError, _
+                    Designer.MessageHub.PostMessage(Designer.MessageHub.MessageLevel.InternalError, _
                         "Unable to update security table settings for " & tableName, _
-                        Designer.StatusMessage.MessagePriority.Normal, False)
+                        Designer.MessageHub.MessagePriority.Normal, False)
                 End If
             End If
         End If
@@ -756,7 +756,7 @@ Partial Public Class RoleBasedSecurityWizard
 #End Region
 
 	Protected Overrides Sub OnVideoClicked(ByVal e As EventArgs)
-        HelpMenuHandler.ShowVideo("Video:RoleBasedSecurity")
+        HelpLauncher.OpenVideos("Video:RoleBasedSecurity")
     End Sub
 
 End Class

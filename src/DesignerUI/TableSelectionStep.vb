@@ -60,7 +60,7 @@ Partial Public Class TableSelectionStep
 
       Me.ResumeLayout(True)
     Catch ex As Exception
-      Call WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", ex.Message)
+      Call DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", ex.Message)
     Finally
       ' The cursor is restored even when initialisation fails.
       Me.Wizard.Cursor = Cursors.Default
@@ -209,8 +209,8 @@ Partial Public Class TableSelectionStep
         Me.HandleUnlinkTablesProcessingDoneDelegate(True, New ArrayList(), tablesToRemoveList)
       End If
     Catch ex As Exception
-      Call WizardUtils.ShowError(Me.Wizard.Parent, "Application Wizard", "Failed to remove selected tables.")
-      CommonUtils.LogEvent("Failed to remove selected tables.", ex.Message, CStr(logDetails), ex, EventLogEntryType.Error)
+      Call DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", "Failed to remove selected tables.")
+      DesignerUtilities.WriteEventLog("Failed to remove selected tables.", ex.Message, CStr(logDetails), ex, EventLogEntryType.Error)
 
       Me.Wizard.Cursor = Cursors.Default
       appWizardForm.EnableWizardFinish(False)
@@ -242,7 +242,7 @@ Partial Public Class TableSelectionStep
     Try
       If (Not success) Then
         ' Display the errors
-        WizardUtils.ShowErrors(Wizard.Parent, "Application Wizard", errors)
+        DesignerUtilities2.ShowErrorList(Wizard.Parent, "Application Wizard", errors)
         Exit Sub
       End If
 
@@ -267,7 +267,7 @@ Partial Public Class TableSelectionStep
       RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.Menu, EntityChangeEventArgs.EntityAction.Changed, "", False)
       RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.StartPage, EntityChangeEventArgs.EntityAction.Changed, "", False)
     Catch ex As Exception
-      WizardUtils.ShowError(Wizard.Parent, "Application Wizard", "Failed to remove tables " & _
+      DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", "Failed to remove tables " & _
                             "Error: " & ex.Message)
     Finally
       Dim selectTables() As DatabaseTable = userDatabaseTableSelection.GetSelectedTables()
@@ -313,7 +313,7 @@ Partial Public Class TableSelectionStep
         ' Use the directory across the file system to find pages, and the application
         ' directory for the controls file
         Dim genFileDirAcrossFS As String = System.IO.Path.GetDirectoryName(genFilePathAcrossFS)
-        Dim extension As String = CommonUtils.GetCodeFileExtension(ApplicationFunctions.GetApplicationCodeLanguage())
+        Dim extension As String = DesignerUtilities.GetCodeLanguageExtension(ApplicationFunctions.GetApplicationCodeLanguage())
 
         Dim genFileDirForApp As String = genFileDirAcrossFS
         ' For framework versions other than v1_1, the controls file lives under App_Code in a

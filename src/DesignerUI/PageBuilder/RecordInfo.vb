@@ -1,7 +1,7 @@
 Imports BaseClasses.Utils
 Imports GalvaVik.Designer
-Imports GalvaVik.Designer.Cdf
-Imports GalvaVik.Designer.Cdf.ComponentDefinitionTypes
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports GalvaVik.Designer.PanelTemplate
 Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.DesignerUI.PageBuilder.FilterInfo
@@ -570,7 +570,7 @@ Namespace DesignerUI.PageBuilder
                             _panelType = Value
                         End If
 
-                        CommonUtils.LogEvent( _
+                        DesignerUtilities.WriteEventLog( _
                             "Unexpected panel type " & Value, _
                             "Path:" & PanelPath, _
                             "PageInfo.RecordInfo.PanelType", _
@@ -585,7 +585,7 @@ Namespace DesignerUI.PageBuilder
                             _panelType = Value
                         End If
 
-                        CommonUtils.LogEvent( _
+                        DesignerUtilities.WriteEventLog( _
                             "Unexpected panel type " & Value, _
                             "Path:" & PanelPath, _
                             "PageInfo.RecordInfo.PanelType", _
