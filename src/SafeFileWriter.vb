@@ -19,7 +19,7 @@ Friend Class SafeFileWriter
         If (Not forceWrite) AndAlso fileExists Then
             Dim existingContent As String = GalvaVik.Designer.DesignerUtilities.ToDisplayPath(targetPath)
             If (String.CompareOrdinal(existingContent, filecontent) <> 0) Then
-                If (GalvaVik.DesignerUI.Editing.MigrationHelpers.WriteFileWithChangeDetection(targetPath, False, False, "saved")) Then
+                If (GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(targetPath, False, False, "saved")) Then
                     GalvaVik.Designer.SharedUtils.WriteTextFile(targetPath, filecontent, False, True)
                     Return True
                 Else
@@ -27,7 +27,7 @@ Friend Class SafeFileWriter
                 End If
             End If
         Else
-            If (GalvaVik.DesignerUI.Editing.MigrationHelpers.WriteFileWithChangeDetection(targetPath, False, False, "saved")) Then
+            If (GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(targetPath, False, False, "saved")) Then
                 GalvaVik.Designer.SharedUtils.WriteTextFile(targetPath, filecontent, False, True)
                 Return True
             Else
@@ -40,7 +40,7 @@ Friend Class SafeFileWriter
 
     Friend Function WriteTextFileName(ByVal str As String, ByVal targetPath As String, Optional ByVal err As String = "") As Boolean
         Try
-            If (GalvaVik.DesignerUI.Editing.MigrationHelpers.WriteFileWithChangeDetection(targetPath, False, True, "saved")) Then
+            If (GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(targetPath, False, True, "saved")) Then
                 GalvaVik.Designer.SharedUtils.WriteTextFile(targetPath, str, False, True)
                 Return True
             End If

@@ -469,7 +469,7 @@ Friend Class ApplicationProjectBuilder
             Dim writeProtectedFiles As New List(Of String)()
 
             For Each file As System.IO.FileInfo In filesList
-                If Not MigrationHelpers.FileIsWritable( _
+                If Not MigrationHelpers.CheckIfSaveSuccess( _
                     file.FullName, False, False, "saved") Then
 
                     writeProtectedFiles.Add(file.FullName)
@@ -520,7 +520,7 @@ Friend Class ApplicationProjectBuilder
 
             ' If Web.config cannot be written, the conversion still completes and only an
             ' information message is shown.
-            If MigrationHelpers.FileIsWritable(webConfigFile, False, True, "saved") Then
+            If MigrationHelpers.CheckIfSaveSuccess(webConfigFile, False, True, "saved") Then
                 SharedUtils.WriteTextFile(webConfigFile, newWebConfigText, False, True)
             Else
                 MessageHub.PostMessage(MessageHub.MessageLevel.Information, "GalvaVik Designer is unable to modify Web.Config", MessageHub.MessagePriority.Normal, True)
@@ -634,7 +634,7 @@ Friend Class ApplicationProjectBuilder
 
         Dim writeProtectedFiles As New List(Of String)()
         For Each file As String In files
-            If Not MigrationHelpers.FileIsWritable(file, False, False, "saved") Then
+            If Not MigrationHelpers.CheckIfSaveSuccess(file, False, False, "saved") Then
                 writeProtectedFiles.Add(file)
             End If
         Next
@@ -1002,7 +1002,7 @@ Friend Class ApplicationProjectBuilder
             If changed Then
                 ' Yes writes the file and Cancel stops the whole run. Any other answer skips
                 ' writing this file but still renames it below.
-                Select Case MigrationHelpers.PromptFileWritable(file, False, True, "saved")
+                Select Case MigrationHelpers.CheckIfSaveSuccessWithConfirmation(file, False, True, "saved")
                     Case DialogResult.Yes
                         SharedUtils.WriteTextFile(file, text, False, True)
                     Case DialogResult.Cancel
@@ -1055,7 +1055,7 @@ Friend Class ApplicationProjectBuilder
             Dim ISDVersion As String = SharedUtils.GetVersionMajorMinorBuild()
             appDeployText = appDeployText.Replace(IsdVersionToken, ISDVersion)
             ' If the file is not writable, it is left unchanged and no message is raised.
-            If MigrationHelpers.FileIsWritable(deploymentProject, False, True, "modified") Then
+            If MigrationHelpers.CheckIfSaveSuccess(deploymentProject, False, True, "modified") Then
                 SharedUtils.WriteTextFile(deploymentProject, appDeployText, False, True)
             End If
         End If
@@ -1084,7 +1084,7 @@ Friend Class ApplicationProjectBuilder
         Dim deploymentProject As String = GetDeploymentProjectPath()
 
         If System.IO.File.Exists(deploymentProject) Then
-            If Not MigrationHelpers.FileIsWritable(deploymentProject, False, True, "saved") Then
+            If Not MigrationHelpers.CheckIfSaveSuccess(deploymentProject, False, True, "saved") Then
                 Throw New Exception("Can not over write " & deploymentProject)
             End If
 
@@ -1106,7 +1106,7 @@ Friend Class ApplicationProjectBuilder
 
         If System.IO.File.Exists(deploymentProject) Then
             ' This throws before anything is read when the project cannot be written.
-            If Not MigrationHelpers.FileIsWritable(deploymentProject, False, True, "saved") Then
+            If Not MigrationHelpers.CheckIfSaveSuccess(deploymentProject, False, True, "saved") Then
                 Throw New Exception("Can not over write " & deploymentProject)
             End If
 
@@ -1426,7 +1426,7 @@ Friend Class ApplicationProjectBuilder
             End If
         End If
 
-        If MigrationHelpers.FileIsWritable(finalBaseFile, False, True, "saved") Then    'prompts here
+        If MigrationHelpers.CheckIfSaveSuccess(finalBaseFile, False, True, "saved") Then    'prompts here
             SharedUtils.WriteTextFile(finalBaseFile, updatedString, False, True)
         End If
     End Sub
@@ -1554,7 +1554,7 @@ Friend Class ApplicationProjectBuilder
         ' Nothing is written unless the document changed. If the file is not writable, it is left
         ' as it is.
         If changed Then
-            If MigrationHelpers.FileIsWritable(webConfig, False, True, "saved") Then
+            If MigrationHelpers.CheckIfSaveSuccess(webConfig, False, True, "saved") Then
                 SharedUtils.WriteXmlFile(webConfig, document, System.Text.Encoding.UTF8)
             End If
         End If

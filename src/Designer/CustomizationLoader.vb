@@ -529,7 +529,7 @@ Namespace Designer
 
                 ' The reference is added only after the source control check passes. An exception
                 ' from either step gives False instead of propagating.
-                If MigrationHelpers.CheckSourceControlForSave(projectFile, False, True, "saved") Then
+                If MigrationHelpers.CheckIfSaveSuccess(projectFile, False, True, "saved") Then
 
                     ret = ApplicationProjectBuilder.AddReferenceToRsp(projectFile)
                 Else

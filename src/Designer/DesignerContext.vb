@@ -270,7 +270,7 @@ Namespace Designer
                 ' The result of ToDisplayPath is searched as the stylesheet's text.
                 Dim existingCSS As String = DesignerUtilities.ToDisplayPath(cssApplicationFilePath)
                 If StringUtils.InvariantUCase(existingCSS).IndexOf(StringUtils.InvariantUCase(strPageStyleName), StringComparison.InvariantCulture) < 0 Then
-                    If MigrationHelpers.EnsureFileWritable(cssApplicationFilePath, False, True, "modified") Then
+                    If MigrationHelpers.CheckIfSaveSuccess(cssApplicationFilePath, False, True, "modified") Then
                         SharedUtils.WriteTextFile(cssApplicationFilePath, strPageStyleName, True, True)
                     Else
                         Return False
@@ -1355,7 +1355,7 @@ Namespace Designer
             ElseIf menuStyle.Equals("DefaultToTheme") Then
                 isVertical = IsThemeMenuVertical(appDirectory)
             End If
-            If File.Exists(languagePagePath) AndAlso MigrationHelpers.EnsureFileWritable(languagePagePath, False, True, "saved") Then
+            If File.Exists(languagePagePath) AndAlso MigrationHelpers.CheckIfSaveSuccess(languagePagePath, False, True, "saved") Then
                 Dim content As String = DesignerUtilities.ToDisplayPath(languagePagePath)
                 If isVertical Then
                     content = content.Replace("<Name>Menu</Name>", "<Name>MenuV</Name>")
@@ -2391,7 +2391,7 @@ Namespace Designer
             Dim startIndex, endIndex, semicolonIndex As Integer
             Dim appDirectory As String = SharedUtils.GetApplicationDirectory()
             scriptFile = New FileInfo(appDirectory & "\" & scriptFileName)
-            If Not MigrationHelpers.EnsureFileWritable(scriptFile.FullName, False, True, "saved") Then
+            If Not MigrationHelpers.CheckIfSaveSuccess(scriptFile.FullName, False, True, "saved") Then
                 Return
             End If
             If Not scriptFile.Exists Then

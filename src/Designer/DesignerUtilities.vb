@@ -268,7 +268,7 @@ Partial Friend Class DesignerUtilities
         If Not System.IO.Directory.Exists(sFileFolder) Then System.IO.Directory.CreateDirectory(sFileFolder)
 
         ' Create or overwrite the file 
-        If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.T(FilePath, False, True, "saved") Then
+        If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(FilePath, False, True, "saved") Then
             ' When the check on the target file returns False, the method ends here: nothing is
             ' written and no cache entry is removed.
             Return

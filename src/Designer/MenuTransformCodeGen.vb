@@ -160,7 +160,7 @@ Partial Public Class MenuTransformCodeGen
         If (CBFLayoutFile IsNot Nothing) Then
             CBFLayoutFile = SharedUtils.GetApplicationPath("", GetFilePath(CBFLayoutFile))
         End If
-        If (System.IO.File.Exists(CBFLayoutFile)) AndAlso (GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckFileWritable(CBFLayoutFile, False, True, "saved")) Then
+        If (System.IO.File.Exists(CBFLayoutFile)) AndAlso (GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(CBFLayoutFile, False, True, "saved")) Then
             Try
                 CDF = New GalvaVik.Designer.ComponentDefinitions.ComponentDefinition(CBFLayoutFile)
                 If CDF IsNot Nothing Then

@@ -770,12 +770,12 @@ Namespace Designer
         End Function
 #End Region
         ''' <summary>
-        ''' Layout is a file path. The file is rewritten from its parsed form only when it holds
-        ''' valid XML and is otherwise left untouched.
+        ''' Layout is a file path. The file is rewritten from its parsed form only when it may be
+        ''' written and is otherwise left untouched.
         ''' </summary>
         Friend Shared Sub PrettyXMLWriter(ByVal Layout As String)
             Dim MyXmlDoc As XmlDocument
-            If MigrationHelpers.IsValidXmlString(Layout, False, True, "saved") Then
+            If MigrationHelpers.CheckIfSaveSuccess(Layout, False, True, "saved") Then
                 MyXmlDoc = New XmlDocument
                 MyXmlDoc.XmlResolver = Nothing
                 MyXmlDoc.LoadXml(DesignerCache.ReadCachedFile(Layout))

@@ -292,7 +292,7 @@ Partial Public Class PageDefinition
         Dim sw As StreamWriter
 
         ' When the file cannot be made writable, nothing is written and False is returned.
-        If MigrationHelpers.EnsureFileWritable(filePath, False, True, "saved") Then
+        If MigrationHelpers.CheckIfSaveSuccess(filePath, False, True, "saved") Then
             defType = GetType(PageDefinition)
             serializer = New XmlSerializer(defType)
             ' Creates the file or overwrites an existing one, writing UTF-8.

@@ -88,7 +88,7 @@ Friend Class PageFileOperations
     Private Shared Sub UpdatePageTitle(ByVal htmlFile As String, ByVal title As String)
         Dim pageText As String = DesignerUtilities.ToDisplayPath(htmlFile)
         Dim updatedText As String = DesignTemplateHelper.SetElementValue(pageText, "title", Path.GetFileNameWithoutExtension(title), -1)
-        If MigrationHelpers.PromptForWritableImpl(htmlFile, False, True, "saved") = True Then
+        If MigrationHelpers.CheckIfSaveSuccess(htmlFile, False, True, "saved") = True Then
             SharedUtils.WriteTextFile(htmlFile, updatedText, False, True)
         End If
     End Sub
@@ -125,7 +125,7 @@ Friend Class PageFileOperations
             Case PageOperation.Copy
                 ' The layout is copied only when the target can be written. Read-only is cleared
                 ' so the copy is editable even when the source was read-only.
-                If MigrationHelpers.PromptForWritableImpl(newLayoutFileName, renameIfBackingFilesExist, True, "saved") Then
+                If MigrationHelpers.CheckIfSaveSuccess(newLayoutFileName, renameIfBackingFilesExist, True, "saved") Then
                     File.Copy(layoutFileName, newLayoutFileName)
                     DesignerCache.RemoveCachedFile(newLayoutFileName)
                     BaseClasses.Utils.FileUtils.SetFileReadOnly(newLayoutFileName, False)
@@ -164,7 +164,7 @@ Friend Class PageFileOperations
 
             Case PageOperation.Rename
                 ' Cancel aborts before any definition or generated file is touched.
-                Select Case MigrationHelpers.PromptIfOverwritingAndUpdate(layoutFileName, newLayoutFileName, renameIfBackingFilesExist, True)
+                Select Case MigrationHelpers.MoveFileWithPrompt(layoutFileName, newLayoutFileName, renameIfBackingFilesExist, True)
                     Case DialogResult.Cancel
                         Return False
                     Case DialogResult.Yes
@@ -200,7 +200,7 @@ Friend Class PageFileOperations
                 newDef = ReplaceComponentNames(newDef, oldDefFile, newDefFile)
                 Dim defn As New ComponentDefinitions.ComponentDefinition
                 defn.FromStrXml(newDef)
-                If MigrationHelpers.PromptForWritableImpl(newDefFileName, renameIfBackingFilesExist, True, "saved") = True Then
+                If MigrationHelpers.CheckIfSaveSuccess(newDefFileName, renameIfBackingFilesExist, True, "saved") = True Then
                     defn.PrintToFile(newDefFileName)
                 End If
             End If
@@ -244,7 +244,7 @@ Friend Class PageFileOperations
         'If there is a sitemap file, rename, delete or copy it as well.
         If File.Exists(sitemapFileName) Then
             If operationType = PageOperation.Rename Then
-                Select Case MigrationHelpers.PromptIfOverwritingAndUpdate(sitemapFileName, newSitemapFileName, renameIfBackingFilesExist, True)
+                Select Case MigrationHelpers.MoveFileWithPrompt(sitemapFileName, newSitemapFileName, renameIfBackingFilesExist, True)
                     Case DialogResult.Cancel
                         Return False
                 End Select
@@ -322,19 +322,19 @@ Friend Class PageFileOperations
                 ' The first pass collects every file that isn't writable and asks about them once,
                 ' in a single dialog. Cancel returns before anything has been deleted.
                 If Not renameIfBackingFilesExist Then
-                    If Not MigrationHelpers.PromptForWritableImpl(pageFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(pageFileName, False, False, "saved") Then
                         readOnlyFiles.Add(pageFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(classFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(classFileName, False, False, "saved") Then
                         readOnlyFiles.Add(classFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(codeBehindFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(codeBehindFileName, False, False, "saved") Then
                         readOnlyFiles.Add(codeBehindFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(controlsFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(controlsFileName, False, False, "saved") Then
                         readOnlyFiles.Add(controlsFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(interfaceFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(interfaceFileName, False, False, "saved") Then
                         readOnlyFiles.Add(interfaceFileName)
                     End If
                     If readOnlyFiles IsNot Nothing AndAlso readOnlyFiles.Count > 0 Then
@@ -352,11 +352,11 @@ Friend Class PageFileOperations
 
                 ' The second pass runs for every file whatever the dialog answered, and its
                 ' results are not checked.
-                MigrationHelpers.PromptForWritableImpl(pageFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(classFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(codeBehindFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(controlsFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(interfaceFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(pageFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(classFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(codeBehindFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(controlsFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(interfaceFileName, True, False, "saved")
 
                 If File.Exists(pageFileName) Then
                     File.Delete(pageFileName)
@@ -388,40 +388,40 @@ Friend Class PageFileOperations
                 Dim readOnlyFiles As New List(Of String)
                 Dim result As DialogResult
                 If Not renameIfBackingFilesExist Then
-                    If Not MigrationHelpers.PromptForWritableImpl(pageFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(pageFileName, False, False, "saved") Then
                         readOnlyFiles.Add(pageFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(newPageFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(newPageFileName, False, False, "saved") Then
                         readOnlyFiles.Add(newPageFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(classFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(classFileName, False, False, "saved") Then
                         readOnlyFiles.Add(classFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(newClassFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(newClassFileName, False, False, "saved") Then
                         readOnlyFiles.Add(newClassFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(codeBehindFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(codeBehindFileName, False, False, "saved") Then
                         readOnlyFiles.Add(codeBehindFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(newCodeBehindFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(newCodeBehindFileName, False, False, "saved") Then
                         readOnlyFiles.Add(newCodeBehindFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(controlsFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(controlsFileName, False, False, "saved") Then
                         readOnlyFiles.Add(controlsFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(newControlsFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(newControlsFileName, False, False, "saved") Then
                         readOnlyFiles.Add(newControlsFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(interfaceFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(interfaceFileName, False, False, "saved") Then
                         readOnlyFiles.Add(interfaceFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(newInterfaceFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(newInterfaceFileName, False, False, "saved") Then
                         readOnlyFiles.Add(newInterfaceFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(defFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(defFileName, False, False, "saved") Then
                         readOnlyFiles.Add(defFileName)
                     End If
-                    If Not MigrationHelpers.PromptForWritableImpl(newDefFileName, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(newDefFileName, False, False, "saved") Then
                         readOnlyFiles.Add(newDefFileName)
                     End If
                     If readOnlyFiles IsNot Nothing AndAlso readOnlyFiles.Count > 0 Then
@@ -439,18 +439,18 @@ Friend Class PageFileOperations
 
                 ' The second pass runs for every old and new path whatever the dialog answered,
                 ' and its results are not checked.
-                MigrationHelpers.PromptForWritableImpl(pageFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(newPageFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(classFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(newClassFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(codeBehindFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(newCodeBehindFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(controlsFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(newControlsFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(interfaceFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(newInterfaceFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(defFileName, True, False, "saved")
-                MigrationHelpers.PromptForWritableImpl(newDefFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(pageFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(newPageFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(classFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(newClassFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(codeBehindFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(newCodeBehindFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(controlsFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(newControlsFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(interfaceFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(newInterfaceFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(defFileName, True, False, "saved")
+                MigrationHelpers.CheckIfSaveSuccess(newDefFileName, True, False, "saved")
 
                 ' The definition is moved before any generated file, and unconditionally.
                 ' File.Move throws if newDefFileName already exists. After this move, defFileName
@@ -513,7 +513,7 @@ Friend Class PageFileOperations
                     If shortFileName.StartsWith(oldPageName) And shortFileName.EndsWith(".report") Then
                         Dim suffix As String = shortFileName.Substring(oldPageName.Length)
                         newReportFileName = appPath & "\" & generateDirectory & "\" & newPageName & suffix
-                        Select Case MigrationHelpers.PromptIfOverwritingAndUpdate(fullFileName, newReportFileName, False, True)
+                        Select Case MigrationHelpers.MoveFileWithPrompt(fullFileName, newReportFileName, False, True)
                             ' Only Cancel stops the rename. Every other answer moves on to the
                             ' next file.
                             Case DialogResult.Abort
@@ -548,7 +548,7 @@ Friend Class PageFileOperations
                     If shortFileName2.StartsWith(oldPageName) And shortFileName2.EndsWith(".word") Then
                         Dim suffix2 As String = shortFileName2.Substring(oldPageName.Length)
                         newWordFileName = appPath & "\" & generateDirectory & "\" & newPageName & suffix2
-                        Select Case MigrationHelpers.PromptIfOverwritingAndUpdate(fullFileName2, newWordFileName, False, True)
+                        Select Case MigrationHelpers.MoveFileWithPrompt(fullFileName2, newWordFileName, False, True)
                             Case DialogResult.Abort
                                 'Do nothing...
                             Case DialogResult.Retry

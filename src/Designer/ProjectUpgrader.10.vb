@@ -192,7 +192,7 @@ Namespace Designer
                     ' Web.Config that cannot be written is queued. Web.Config can be queued once
                     ' for each matching connection.
                     If DeferWrites = True Then
-                        If Not DesignerFileOperations.MigrationHelpers.EnsureFileWritable(ProjectPath & "\Web.Config", False, False, "saved") Then
+                        If Not MigrationHelpers.CheckIfSaveSuccess(ProjectPath & "\Web.Config", False, False, "saved") Then
                             PendingFiles.Add(ProjectPath & "\Web.Config")
                         End If
                     Else
@@ -218,7 +218,7 @@ Namespace Designer
                     Dim compDef As New ComponentDefinitions.ComponentDefinition(layoutFile)
                     If MigrateImageButtonAttributes(compDef) Then
                         If DeferWrites = True Then
-                            If Not DesignerFileOperations.MigrationHelpers.EnsureFileWritable(layoutFile, False, False, "saved") Then
+                            If Not MigrationHelpers.CheckIfSaveSuccess(layoutFile, False, False, "saved") Then
                                 PendingFiles.Add(layoutFile)
                             End If
                         Else
@@ -346,7 +346,7 @@ Namespace Designer
                 componentDef.CreateOrUpdateSelfAttribute("CheckSum", onchangejs_version)
 
                 If DeferWrites = True Then
-                    If Not DesignerFileOperations.MigrationHelpers.EnsureFileWritable(layoutFile, False, False, "saved") Then
+                    If Not MigrationHelpers.CheckIfSaveSuccess(layoutFile, False, False, "saved") Then
                         PendingFiles.Add(layoutFile)
                     End If
                 Else

@@ -275,9 +275,9 @@ Partial Friend Class ProjectUpgrader
                     End If
                     If dirtyFlag Then
                         ' With deferred writes nothing is saved here. The path goes to
-                        ' PendingFiles only when CanWriteFile returns False.
+                        ' PendingFiles only when CheckIfSaveSuccess returns False.
                         If DeferWrites Then
-                            If Not MigrationHelpers.CanWriteFile(file, False, False, "saved") Then
+                            If Not MigrationHelpers.CheckIfSaveSuccess(file, False, False, "saved") Then
                                 PendingFiles.Add(file)
                             End If
                         Else
@@ -390,7 +390,7 @@ Partial Friend Class ProjectUpgrader
                         ' second time.
                         pageDef.SetPageDefinition(PageDefinition.SerializeToXml(myPageDef), True)
                         If DeferWrites Then
-                            If Not MigrationHelpers.CanWriteFile(file, False, False, "saved") Then
+                            If Not MigrationHelpers.CheckIfSaveSuccess(file, False, False, "saved") Then
                                 PendingFiles.Add(file)
                             End If
                         Else

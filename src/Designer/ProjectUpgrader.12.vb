@@ -398,7 +398,7 @@ Namespace Designer
 		''' </summary>
 		Private Sub CopyFileIfExists(ByVal sourceFile As String, ByVal targetFile As String)
 			If File.Exists(sourceFile) Then
-				If DeferWrites AndAlso Not MigrationHelpers.IsFileWritable(targetFile, False, False, "saved") Then
+				If DeferWrites AndAlso Not MigrationHelpers.CheckIfSaveSuccess(targetFile, False, False, "saved") Then
 					PendingFiles.Add(targetFile)
 				End If
 				CopyFileForce(sourceFile, targetFile)
@@ -476,7 +476,7 @@ Namespace Designer
 		''' </summary>
 		Private Sub CopyFileForce(ByVal sourceFile As String, ByVal targetFile As String, Optional ByVal overwrite As Boolean = True)
 			If DeferWrites Then
-				If Not MigrationHelpers.IsFileWritable(targetFile, False, False, "saved") Then
+				If Not MigrationHelpers.CheckIfSaveSuccess(targetFile, False, False, "saved") Then
 					PendingFiles.Add(targetFile)
 				End If
 			Else
@@ -491,10 +491,10 @@ Namespace Designer
 		''' </summary>
 		Private Sub ReplaceFile(ByVal sourceFile As String, ByVal targetFile As String, Optional ByVal overwrite As Boolean = True)
 			If DeferWrites Then
-				If Not MigrationHelpers.IsFileWritable(targetFile, False, False, "saved") Then
+				If Not MigrationHelpers.CheckIfSaveSuccess(targetFile, False, False, "saved") Then
 					PendingFiles.Add(targetFile)
 				End If
-				If Not MigrationHelpers.IsFileWritable(sourceFile, False, False, "saved") Then
+				If Not MigrationHelpers.CheckIfSaveSuccess(sourceFile, False, False, "saved") Then
 					PendingFiles.Add(sourceFile)
 				End If
 			Else
@@ -513,7 +513,7 @@ Namespace Designer
 		Private Sub DeleteFileIfExists(ByVal sourceFile As String, Optional ByVal logDelete As Boolean = True)
 			If File.Exists(sourceFile) Then
 				If DeferWrites Then
-					If Not MigrationHelpers.IsFileWritable(sourceFile, False, False, "saved") Then
+					If Not MigrationHelpers.CheckIfSaveSuccess(sourceFile, False, False, "saved") Then
 						PendingFiles.Add(sourceFile)
 					End If
 				Else
@@ -528,7 +528,7 @@ Namespace Designer
 
 		Private Sub WriteFileText(ByVal targetFile As String, ByVal contents As String, Optional ByVal addBom As Boolean = False)
 			If DeferWrites Then
-				If Not MigrationHelpers.IsFileWritable(targetFile, False, False, "saved") Then
+				If Not MigrationHelpers.CheckIfSaveSuccess(targetFile, False, False, "saved") Then
 					PendingFiles.Add(targetFile)
 				End If
 			Else
@@ -953,10 +953,10 @@ Namespace Designer
 			' to newFile.back instead, replacing any earlier .back. Example: with A.ascx present,
 			' the result is A.ascx.back.
 			If DeferWrites Then
-				If Not MigrationHelpers.IsFileWritable(newFile & ".back", False, False, "saved") Then
+				If Not MigrationHelpers.CheckIfSaveSuccess(newFile & ".back", False, False, "saved") Then
 					PendingFiles.Add(newFile)
 				End If
-				If Not MigrationHelpers.IsFileWritable(backupFile, False, False, "saved") Then
+				If Not MigrationHelpers.CheckIfSaveSuccess(backupFile, False, False, "saved") Then
 					PendingFiles.Add(backupFile)
 				End If
 			Else

@@ -350,10 +350,10 @@ Partial Friend Class ProjectUpgrader
     End Function
 
     Private Sub ConvertPageTemplate(ByVal htmlfile As String, ByVal xmlfile As String, ByVal buffer As StringBuilder, ByVal addFrmTmplt As Boolean)
-        ' In deferred mode nothing is converted. Only xml files that CanModifyFile rejects are
+        ' In deferred mode nothing is converted. Only xml files that CheckIfSaveSuccess rejects are
         ' queued, and PendingFiles must already be assigned.
         If DeferWrites Then
-            If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.CanModifyFile(xmlfile, False, False, "saved") Then
+            If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(xmlfile, False, False, "saved") Then
                 PendingFiles.Add(xmlfile)
             End If
             Return
@@ -661,7 +661,7 @@ Partial Friend Class ProjectUpgrader
                     If DeferWrites Then
                         'Bug 54173 ,No need of check out the xml files.  Instead trac the count of 
                         'components for which we run in to this method (number of missing attributes).
-                        If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.CanModifyFile(htmlComponent, False, False, "saved") Then
+                        If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(htmlComponent, False, False, "saved") Then
                             PendingFiles.Add(htmlComponent)
                         End If
 

@@ -276,7 +276,7 @@ Namespace Designer
 					' In deferred mode the XML is only queued and the page content is left as is.
 					' Returning True makes the caller treat the page as changed.
 					If (DeferWrites) Then
-						If Not MigrationHelpers.getSourceControlStatus(uiXMLFileName, False, False, "saved") Then
+						If Not MigrationHelpers.CheckIfSaveSuccess(uiXMLFileName, False, False, "saved") Then
 							PendingFiles.Add(uiXMLFileName)
 						End If
 						Return True
@@ -548,7 +548,7 @@ Namespace Designer
 								Dim uiXMLFileName As String = Path.GetDirectoryName(fileName) & "\" & Path.GetFileNameWithoutExtension(fileName) & ".xml"
 								If (File.Exists(uiXMLFileName)) Then
 									If (DeferWrites) Then
-										If Not MigrationHelpers.getSourceControlStatus(uiXMLFileName, False, False, "saved") Then
+										If Not MigrationHelpers.CheckIfSaveSuccess(uiXMLFileName, False, False, "saved") Then
 											PendingFiles.Add(uiXMLFileName)
 										End If
 										' Returning here in deferred mode also skips the
@@ -622,7 +622,7 @@ Namespace Designer
 						' In deferred mode the file is only queued, and the bindings are not
 						' converted in this pass.
 						If (DeferWrites) Then
-							If Not MigrationHelpers.getSourceControlStatus(fileName, False, False, "saved") Then
+							If Not MigrationHelpers.CheckIfSaveSuccess(fileName, False, False, "saved") Then
 								PendingFiles.Add(fileName)
 							End If
 							Return True

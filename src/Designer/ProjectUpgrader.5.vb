@@ -411,7 +411,7 @@ Namespace Designer
 
 				If DeferWrites Then
 					' Add files to inventory list...
-					Dim isAlreadyPresent As Boolean = MigrationHelpers.T(startPageInSecDirLayout, False, False, "saved")
+					Dim isAlreadyPresent As Boolean = MigrationHelpers.CheckIfSaveSuccess(startPageInSecDirLayout, False, False, "saved")
 					If isAlreadyPresent = False Then
 						PendingFiles.Add(startPageInSecDirLayout)
 					End If
@@ -455,7 +455,7 @@ Namespace Designer
 
 				If DeferWrites Then
 					' Add files to inventory list...
-					Dim isAlreadyPresent As Boolean = MigrationHelpers.T(startPageInSecDirLayout, False, False, "saved")
+					Dim isAlreadyPresent As Boolean = MigrationHelpers.CheckIfSaveSuccess(startPageInSecDirLayout, False, False, "saved")
 					If isAlreadyPresent = False Then
 						PendingFiles.Add(startPageInSecDirLayout)
 					End If

@@ -120,10 +120,10 @@ Namespace Designer
 
             Me.CollectGenNames(xmlref, currentCdf, nsmgr)
 
-            ' With deferred writes, the definition is not printed here. If TrySaveFile fails, the
+            ' With deferred writes, the definition is not printed here. If CheckIfSaveSuccess fails, the
             ' path is recorded in PendingFiles, which must already exist.
             If ProjectUpgrader.DeferWrites = True Then
-                If GalvaVik.DesignerUI.Editing.MigrationHelpers.TrySaveFile(xmlFile, False, False, "saved") = False Then
+                If GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(xmlFile, False, False, "saved") = False Then
                     ProjectUpgrader.PendingFiles.Add(xmlFile)
                 End If
             Else
@@ -616,7 +616,7 @@ Namespace Designer
             Next
             ' The same deferred-write rule applies as in UpgradePageDesign.
             If ProjectUpgrader.DeferWrites = True Then
-                If GalvaVik.DesignerUI.Editing.MigrationHelpers.TrySaveFile(currentFile, False, False, "saved") = False Then
+                If GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(currentFile, False, False, "saved") = False Then
                     ProjectUpgrader.PendingFiles.Add(currentFile)
                 End If
             Else

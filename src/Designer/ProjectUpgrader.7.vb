@@ -230,7 +230,7 @@ Partial Friend Class ProjectUpgrader
     Dim applicationConfigFile As String = String.Concat(ProjectPath, "\", "Web.Config")
     If DeferWrites Then
       ' The same deferral rule applies as for definition files.
-      If Not DesignerUI.Editing.MigrationHelpers.T(applicationConfigFile, False, False, "saved") Then
+      If Not DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(applicationConfigFile, False, False, "saved") Then
         ProjectUpgrader.PendingFiles.Add(applicationConfigFile)
       End If
     Else
@@ -286,9 +286,9 @@ Partial Friend Class ProjectUpgrader
 
           If hasChanged Then
             If DeferWrites = True Then
-              ' When writes are deferred, the file is queued in PendingFiles unless T returns
+              ' When writes are deferred, the file is queued in PendingFiles unless CheckIfSaveSuccess returns
               ' True. PendingFiles must already exist, or Add throws.
-              If Not DesignerUI.Editing.MigrationHelpers.T(layoutFile, False, False, "saved") Then
+              If Not DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(layoutFile, False, False, "saved") Then
                 ProjectUpgrader.PendingFiles.Add(layoutFile)
               End If
             Else

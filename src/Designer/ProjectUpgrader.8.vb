@@ -162,9 +162,9 @@ Partial Friend Class ProjectUpgrader
 					End If
 					If (fileChangeNeeded) Then
 						' With DeferWrites only the path is queued; the edits held in compDef are
-						' not saved here, and read-only files are not queued.
+						' not saved here, and only files that cannot be written are queued.
 						If DeferWrites Then
-							If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.IsFileReadOnly(pageFilePath, False, False, "saved") Then
+							If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(pageFilePath, False, False, "saved") Then
 								PendingFiles.Add(pageFilePath)
 							End If
 						Else
@@ -304,7 +304,7 @@ Partial Friend Class ProjectUpgrader
 					End If
 					If (fileChangeNeeded) Then
 						If DeferWrites Then
-							If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.IsFileReadOnly(pageFilePath, False, False, "saved") Then
+							If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(pageFilePath, False, False, "saved") Then
 								PendingFiles.Add(pageFilePath)
 							End If
 						Else

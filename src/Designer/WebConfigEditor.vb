@@ -520,7 +520,7 @@ Friend Class WebConfigEditor
         Try
             ' Returns False without writing when the checkout helper declines. Any other failure
             ' is rethrown with the original exception as its inner exception.
-            If GalvaVik.DesignerUI.Editing.MigrationHelpers.FileCheckoutForSave(FilePath, forceSave, True, "saved") Then
+            If GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(FilePath, forceSave, True, "saved") Then
                 SharedUtils.WriteXmlFile(FilePath, ConfigDocument)
             Else
                 Return False
@@ -578,7 +578,7 @@ Friend Class WebConfigEditor
 
             ' The file is checked out before any write. If the checkout is refused, the outer
             ' handler reports it as an ArgumentException.
-            If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.FileCheckoutForSave(config1.FilePath, False, True, "saved") Then
+            If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(config1.FilePath, False, True, "saved") Then
                 Throw New ArgumentException("The Web.Config file is write protected and could not be updated.")
             End If
             ' The read-only flag is cleared so that Save can overwrite the file after checkout.

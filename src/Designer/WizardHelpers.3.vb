@@ -740,7 +740,7 @@ Partial Friend Class WizardHelpers
                     Dim shimImageFile As String = sharedImagesDirPath & "\" & Path.GetFileName(fileName)
 
                     If getListOnly Then
-                        If MigrationHelpers.WarnFileOfWriteReadOnly(shimImageFile, False, False, "saved") = False Then
+                        If MigrationHelpers.CheckIfSaveSuccess(shimImageFile, False, False, "saved") = False Then
                             out.Add(shimImageFile)
                         End If
                     Else
@@ -770,7 +770,7 @@ Partial Friend Class WizardHelpers
                         Dim shimImageFile As String = sharedHFDirPath & "\" & fileName
 
                         If getListOnly Then
-                            If MigrationHelpers.WarnFileOfWriteReadOnly(shimImageFile, False, False, "saved") = False Then
+                            If MigrationHelpers.CheckIfSaveSuccess(shimImageFile, False, False, "saved") = False Then
                                 out.Add(shimImageFile)
                             End If
                         Else
@@ -804,7 +804,7 @@ Partial Friend Class WizardHelpers
                         Dim shimImageFile As String = sharedSharedDirPath & "\" & fileName
 
                         If getListOnly Then
-                            If MigrationHelpers.WarnFileOfWriteReadOnly(shimImageFile, False, False, "saved") = False Then
+                            If MigrationHelpers.CheckIfSaveSuccess(shimImageFile, False, False, "saved") = False Then
                                 out.Add(shimImageFile)
                             End If
                         Else
@@ -824,7 +824,7 @@ Partial Friend Class WizardHelpers
                                     paginationContentStr = paginationContentStr.Replace("FindControl(""PageSizeButton"")", "FindControl(""_PageSizeButton"")")
 
                                     If getListOnly Then
-                                        If MigrationHelpers.WarnFileOfWriteReadOnly(shimImageFile, False, False, "saved") = False Then
+                                        If MigrationHelpers.CheckIfSaveSuccess(shimImageFile, False, False, "saved") = False Then
                                             out.Add(shimImageFile)
                                         End If
                                     Else
@@ -864,7 +864,7 @@ Partial Friend Class WizardHelpers
 
             If Not File.Exists(appBasePath) OrElse force Then
                 If getListOnly Then
-                    If MigrationHelpers.WarnFileOfWriteReadOnly(appBasePath, False, False, "saved") = False Then
+                    If MigrationHelpers.CheckIfSaveSuccess(appBasePath, False, False, "saved") = False Then
                         out.Add(appBasePath)
                     End If
                 Else
@@ -879,7 +879,7 @@ Partial Friend Class WizardHelpers
         If File.Exists(leftSrc) Then
             If Not File.Exists(leftDst) OrElse force Then
                 If getListOnly Then
-                    If MigrationHelpers.WarnFileOfWriteReadOnly(leftDst, False, False, "saved") = False Then
+                    If MigrationHelpers.CheckIfSaveSuccess(leftDst, False, False, "saved") = False Then
                         out.Add(leftDst)
                     End If
                 Else
@@ -894,7 +894,7 @@ Partial Friend Class WizardHelpers
         If File.Exists(rightSrc) Then
             If Not File.Exists(rightDst) OrElse force Then
                 If getListOnly Then
-                    If MigrationHelpers.WarnFileOfWriteReadOnly(rightDst, False, False, "saved") = False Then
+                    If MigrationHelpers.CheckIfSaveSuccess(rightDst, False, False, "saved") = False Then
                         out.Add(rightDst)
                     End If
                 Else
@@ -952,7 +952,7 @@ Partial Friend Class WizardHelpers
             If File.Exists(srcPDFStylesheet) Then
                 If Not File.Exists(dstPDFStylesheet) OrElse force Then
                     If getListOnly Then
-                        If MigrationHelpers.WarnFileOfWriteReadOnly(dstPDFStylesheet, False, False, "saved") = False Then
+                        If MigrationHelpers.CheckIfSaveSuccess(dstPDFStylesheet, False, False, "saved") = False Then
                             fullCreatedFiles.Add(dstPDFStylesheet)
                         End If
                     Else
@@ -987,7 +987,7 @@ Partial Friend Class WizardHelpers
         If File.Exists(srcWordStylesheet) Then
             If Not File.Exists(dstWordStylesheet) OrElse force Then
                 If getListOnly Then
-                    If MigrationHelpers.WarnFileOfWriteReadOnly(dstWordStylesheet, False, False, "saved") = False Then
+                    If MigrationHelpers.CheckIfSaveSuccess(dstWordStylesheet, False, False, "saved") = False Then
                         fullCreatedFiles.Add(dstWordStylesheet)
                     End If
                 Else
@@ -1030,7 +1030,7 @@ Partial Friend Class WizardHelpers
         ' both names are the same, and the second block finds the file already copied.
         If File.Exists(srcFilePath) And Not File.Exists(dstFilePath) Then
             If getListOnly Then
-                If MigrationHelpers.WarnFileOfWriteReadOnly(dstFilePath, False, force, "saved") = False Then
+                If MigrationHelpers.CheckIfSaveSuccess(dstFilePath, False, force, "saved") = False Then
                     out.Add(dstFilePath)
                 End If
             Else
@@ -1042,7 +1042,7 @@ Partial Friend Class WizardHelpers
 
         If File.Exists(srcBaseFilePath) And Not File.Exists(dstBaseFilePath) Then
             If getListOnly Then
-                If MigrationHelpers.WarnFileOfWriteReadOnly(dstBaseFilePath, False, force, "saved") = False Then
+                If MigrationHelpers.CheckIfSaveSuccess(dstBaseFilePath, False, force, "saved") = False Then
                     out.Add(dstBaseFilePath)
                 End If
             Else
@@ -1076,7 +1076,7 @@ Partial Friend Class WizardHelpers
 
         If File.Exists(srcFilePath) And Not File.Exists(dstFilePath) Then
             If getListOnly Then
-                If MigrationHelpers.WarnFileOfWriteReadOnly(dstFilePath, False, force, "saved") = False Then
+                If MigrationHelpers.CheckIfSaveSuccess(dstFilePath, False, force, "saved") = False Then
                     out.Add(dstFilePath)
                 End If
             Else
@@ -1088,7 +1088,7 @@ Partial Friend Class WizardHelpers
 
         If File.Exists(srcBaseFilePath) And Not File.Exists(dstBaseFilePath) Then
             If getListOnly Then
-                If MigrationHelpers.WarnFileOfWriteReadOnly(dstBaseFilePath, False, force, "saved") = False Then
+                If MigrationHelpers.CheckIfSaveSuccess(dstBaseFilePath, False, force, "saved") = False Then
                     out.Add(dstBaseFilePath)
                 End If
             Else
@@ -1177,7 +1177,7 @@ Partial Friend Class WizardHelpers
             End If
 
             ' The definition is written only when its destination passes the read-only check.
-            If MigrationHelpers.WarnFileOfWriteReadOnly(definitionPath, False, True, "saved") Then
+            If MigrationHelpers.CheckIfSaveSuccess(definitionPath, False, True, "saved") Then
                 definition.PrintToFile(definitionPath)
             End If
         End If
@@ -1330,7 +1330,7 @@ Partial Friend Class WizardHelpers
             If Not oldAPPInfoDirPath Is Nothing AndAlso Not oldAPPInfoDirPath = "" Then
                 ' With a current application, settings are saved only when its AppInfo file passes
                 ' the read-only check. When the check fails, nothing is written.
-                If MigrationHelpers.WarnFileOfWriteReadOnly(oldAPPInfoDirPath, False, True, "saved") Then
+                If MigrationHelpers.CheckIfSaveSuccess(oldAPPInfoDirPath, False, True, "saved") Then
                     settings.SaveAppSettings()
                 End If
             Else
@@ -1418,7 +1418,7 @@ Partial Friend Class WizardHelpers
                 Throw New InvalidOperationException("Unable to setup the language direction because the file [" & srcBaseCSSFileName & "] does not exist.")
             End If
             If getListOnly Then
-                If MigrationHelpers.WarnFileOfWriteReadOnly(dstBaseCSSFileName, False, False, "saved") = False Then
+                If MigrationHelpers.CheckIfSaveSuccess(dstBaseCSSFileName, False, False, "saved") = False Then
                     fullCreatedFiles.Add(dstBaseCSSFileName)
                 End If
             Else
@@ -1581,7 +1581,7 @@ Partial Friend Class WizardHelpers
                 Throw New InvalidOperationException("Unable to setup the language direction because the file [" & srcBaseCSSFileName & "] does not exist.")
             End If
             If getListOnly Then
-                If MigrationHelpers.WarnFileOfWriteReadOnly(dstBaseCSSFileName, False, False, "saved") = False Then
+                If MigrationHelpers.CheckIfSaveSuccess(dstBaseCSSFileName, False, False, "saved") = False Then
                     fullCreatedFiles.Add(dstBaseCSSFileName)
                 End If
             Else
@@ -1735,10 +1735,10 @@ Partial Friend Class WizardHelpers
         ' The date selector is rewritten whenever it exists, even when no arrows were swapped.
         If dateSelectorTextFound Then
             If getListOnly Then
-                If MigrationHelpers.WarnFileOfWriteReadOnly(appDateSelectorFileHTML, False, False, "saved") = False Then
+                If MigrationHelpers.CheckIfSaveSuccess(appDateSelectorFileHTML, False, False, "saved") = False Then
                     fullCreatedFiles.Add(appDateSelectorFileHTML)
                 End If
-            ElseIf MigrationHelpers.WarnFileOfWriteReadOnly(appDateSelectorFileHTML, Not userForced, userForced, "saved") Then
+            ElseIf MigrationHelpers.CheckIfSaveSuccess(appDateSelectorFileHTML, Not userForced, userForced, "saved") Then
                 SharedUtils.WriteTextFile(appDateSelectorFileHTML, appDateSelectorBuilderHTML.ToString(), False, True)
             End If
         End If
@@ -1759,7 +1759,7 @@ Partial Friend Class WizardHelpers
         If File.Exists(srcImageName) AndAlso File.Exists(dstImageName) Then
 
             If overwrite Then
-                If MigrationHelpers.WarnFileOfWriteReadOnly(dstImageName, False, False, "saved") = False Then
+                If MigrationHelpers.CheckIfSaveSuccess(dstImageName, False, False, "saved") = False Then
                     Return False
                 End If
             Else

@@ -427,7 +427,7 @@ Namespace DesignerUI
                         ' overwriteConfirmed is passed through so the second pass can write locked
                         ' files. A page that still fails is only added to the list again, and the
                         ' loop ends after this pass anyway.
-                        If MigrationHelpers.CheckFileEditable(imlFile, overwriteConfirmed, False, "saved") Then
+                        If MigrationHelpers.CheckIfSaveSuccess(imlFile, overwriteConfirmed, False, "saved") Then
                             Dim pageTextOfFileA As String = DirectoryValidator.LoadFileText(imlFile)
                             ' Only the LoginRequired attribute is read and replaced; the rest of
                             ' the page text is written back as loaded.

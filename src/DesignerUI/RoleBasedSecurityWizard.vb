@@ -269,7 +269,7 @@ Partial Friend Class SecurityModeStep
         If appDirectory IsNot Nothing AndAlso appDirectory.Trim() <> "" Then
             Dim appInfoPath As String = GalvaVik.Designer.AppInfoSettings.GetFilePath(appDirectory)
             If appInfoPath IsNot Nothing AndAlso appInfoPath <> "" Then
-                If GalvaVik.DesignerUI.Editing.MigrationHelpers.EnsureFileWritable(appInfoPath, False, True, "saved") Then
+                If GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(appInfoPath, False, True, "saved") Then
                     GalvaVik.Designer.AppInfoSettings.Current.SaveAppSettings()
                 End If
             Else

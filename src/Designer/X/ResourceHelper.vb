@@ -240,8 +240,8 @@ Partial Friend Class ResourceHelper
         Else
             output.Append("END(Lowercase of " & text & ")" & vbCrLf)
         End If
-        ' If CanWriteFile refuses, the report is dropped and nothing is written.
-        If MigrationHelpers.CanWriteFile(fileName, False, True, "saved") Then
+        ' If CheckIfSaveSuccess refuses, the report is dropped and nothing is written.
+        If MigrationHelpers.CheckIfSaveSuccess(fileName, False, True, "saved") Then
             SharedUtils.WriteTextFile(fileName, output.ToString(), False, True)
         End If
     End Sub
@@ -260,7 +260,7 @@ Partial Friend Class ResourceHelper
             End Try
         Next
         output.Append("END(" & dateToPrint.ToString() & ")" & vbCrLf)
-        If MigrationHelpers.CanWriteFile(fileName, False, True, "saved") Then
+        If MigrationHelpers.CheckIfSaveSuccess(fileName, False, True, "saved") Then
             SharedUtils.WriteTextFile(fileName, output.ToString(), False, True)
         End If
     End Sub
@@ -278,7 +278,7 @@ Partial Friend Class ResourceHelper
             End Try
         Next
         output.Append("END(" & number.ToString() & ")" & vbCrLf)
-        If MigrationHelpers.CanWriteFile(fileName, False, True, "saved") Then
+        If MigrationHelpers.CheckIfSaveSuccess(fileName, False, True, "saved") Then
             SharedUtils.WriteTextFile(fileName, output.ToString(), False, True)
         End If
     End Sub

@@ -1,0 +1,16 @@
+Namespace DesignerUI
+    Partial Class ColumnFilterTabPage
+        Partial Class ColumnFilterDragItem
+            Private _caption As String
+            Private _controlType As String
+            Private _columnName As String
+            Private _canDrop As Boolean
+            Private _filterField As String
+            Private _buttonName As String
+            Private _labelName As String
+            Private _secondFilterName As String
+            Private _fieldName As String
+            Private _table As GalvaVik.Designer.ColumnInfo
+        End Class
+    End Class
+End Namespace
