@@ -18,7 +18,7 @@ Partial Class LicenseNoticeForm
 			ElseIf StringUtils.InvariantUCase(linkData).IndexOf(StringUtils.InvariantUCase("ACCOUNT")) >= 0 Then
 				GalvaVik.DesignerUI.HelpLauncher.OpenMyAccount()
 			Else
-				GalvaVik.DesignerUI.HelpLauncher.a()
+				GalvaVik.DesignerUI.HelpLauncher.OpenMyAccount()
 			End If
 		End If
 	End Sub

@@ -34,8 +34,8 @@ Partial Friend Class PurchaseDialog
             ElseIf StringUtils.InvariantUCase(LinkName).IndexOf(StringUtils.InvariantUCase("ACCOUNT")) >= 0 Then
                 HelpLauncher.OpenMyAccount()
             Else
-                ' Any other non-empty LinkData opens the registration key page.
-                HelpLauncher.OpenMyRegistrationKey()
+                ' Any other non-empty LinkData opens My Account, which holds the registration key.
+                HelpLauncher.OpenMyAccount()
             End If
         End If
     End Sub

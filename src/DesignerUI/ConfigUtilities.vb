@@ -137,7 +137,7 @@ Partial Friend Class ConfigUtilities
 #Region "Designer Output Window"
 
   Friend Shared Sub OpenInitialPage()
-    OpenBrowserWindow(SharedUtils.GetDesignerPath("DesignerUI", "Html") & "\Initialize.html")
+    WebBrowserUtils.Browse(SharedUtils.GetDesignerPath("DesignerUI", "Html") & "\Initialize.html")
   End Sub
 
 #End Region

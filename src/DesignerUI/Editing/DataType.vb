@@ -63,7 +63,7 @@ Namespace DesignerUI.Editing
 				Return Me.InitializingFlag
 			End Get
 			Set(ByVal Value As Boolean)
-				If (Not Me.CheckInitializing("Set Initializing")) Then
+				If (Not Me.CheckCallAllowed("Set Initializing")) Then
 					Return
 				End If
 				' This setter can only clear the flag. Assigning True is ignored, so once False it
@@ -100,7 +100,7 @@ Namespace DesignerUI.Editing
 				Return Me.NameValue
 			End Get
 			Set(ByVal Value As String)
-				If (Not Me.CheckInitializing("Set Name")) Then
+				If (Not Me.CheckCallAllowed("Set Name")) Then
 					Return
 				End If
 				Me.NameValue = Value
@@ -146,7 +146,7 @@ Namespace DesignerUI.Editing
 				Return Me.ForceBindingFlag
 			End Get
 			Set(ByVal Value As Boolean)
-				If (Not Me.CheckInitializing("Set ForceBinding")) Then
+				If (Not Me.CheckCallAllowed("Set ForceBinding")) Then
 					Return
 				End If
 				Me.ForceBindingFlag = Value
@@ -168,7 +168,7 @@ Namespace DesignerUI.Editing
 				Return Me.IndexValue
 			End Get
 			Set(ByVal Value As Long)
-				If (Not Me.CheckInitializing("Set Index")) Then
+				If (Not Me.CheckCallAllowed("Set Index")) Then
 					Return
 				End If
 				Me.IndexValue = Value
@@ -180,7 +180,7 @@ Namespace DesignerUI.Editing
 				Return Me.OriginalIndexValue
 			End Get
 			Set(ByVal Value As Long)
-				If (Not Me.CheckInitializing("Set OriginalIndex")) Then
+				If (Not Me.CheckCallAllowed("Set OriginalIndex")) Then
 					Return
 				End If
 				Me.OriginalIndexValue = Value
@@ -198,7 +198,7 @@ Namespace DesignerUI.Editing
 				Return Me.WasShownFlag
 			End Get
 			Set(ByVal Value As Boolean)
-				If (Not Me.CheckInitializing("Set WasOriginallyShown")) Then
+				If (Not Me.CheckCallAllowed("Set WasOriginallyShown")) Then
 					Return
 				End If
 				Me.WasShownFlag = Value
@@ -240,7 +240,7 @@ Namespace DesignerUI.Editing
 			End If
 
 			' Only Create inserts; None and any other value fall through to False.
-			Select Case Me.GetAction()
+			Select Case Me.GetActionType()
 				Case ActionType.Create
 					Return True
 				Case ActionType.Delete
@@ -288,7 +288,7 @@ Namespace DesignerUI.Editing
 				Return Me.TableAliasValue
 			End Get
 			Set(ByVal Value As String)
-				If (Not Me.CheckInitializing("Set TableAlias")) Then
+				If (Not Me.CheckCallAllowed("Set TableAlias")) Then
 					Return
 				End If
 				Me.TableAliasValue = Value
@@ -300,7 +300,7 @@ Namespace DesignerUI.Editing
 				Return Me.FieldNameValue
 			End Get
 			Set(ByVal Value As String)
-				If (Not Me.CheckInitializing("Set FieldName")) Then
+				If (Not Me.CheckCallAllowed("Set FieldName")) Then
 					Return
 				End If
 				Me.FieldNameValue = Value

@@ -274,7 +274,7 @@ Friend Class ConditionItem
     End Function
 End Class
 
-Friend Class ButtonItem
+Partial Friend Class ButtonItem
     Inherits FieldRecord
     Friend ButtonActionValue As ButtonActionTypes
 

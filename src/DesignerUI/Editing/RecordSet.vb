@@ -88,7 +88,7 @@ Namespace DesignerUI.Editing
 
 		Friend Sub FieldLookup(ByVal recordName As String)
 			If Not Me.CheckCallAllowed("RemoveRecord") Then Return
-			Dim record As QueryPanel = Me.FindRecord(recordName)
+			Dim record As QueryPanel = Me.FindByName(recordName)
 			If Not IsNothing(record) Then
 				' ArrayList.Remove drops only the first occurrence, and an unknown name leaves the
 				' list as it is.

@@ -209,11 +209,11 @@ Namespace DesignerUI.PageBuilder
 			Dim correspondingHelpButtonImageURL As String = ""
 
 			If search.CorrespondingLabel IsNot Nothing Then
-				correspondingLabelName = search.CorrespondingLabel.Item("NAME")
+				correspondingLabelName = search.CorrespondingLabel.Attribute("NAME")
 			End If
 			If search.CorrespondingButton IsNot Nothing Then
-				correspondingHelpButtonName = search.CorrespondingButton.Item("NAME")
-				correspondingHelpButtonImageURL = search.CorrespondingButton.Item("IMAGEURL")
+				correspondingHelpButtonName = search.CorrespondingButton.Attribute("NAME")
+				correspondingHelpButtonImageURL = search.CorrespondingButton.Attribute("IMAGEURL")
 			End If
 
 			If search.CorrespondingButton IsNot Nothing Then

@@ -64,7 +64,7 @@ Namespace DesignerUI.PageBuilder
                 Return Nothing
             End If
 
-            fieldName = fieldValue.Item("NAME")
+            fieldName = fieldValue.Attribute("NAME")
             If fieldName = "" Then
                 Return Nothing
             End If
@@ -109,7 +109,7 @@ Namespace DesignerUI.PageBuilder
                     If htmlItem.FindNearestTable() Is cell OrElse _
                     IsNothing(correspondingHTMLItem) OrElse _
                     correspondingHTMLItem.FindNearestTable() IsNot result.FindNearestTable() Then
-                        correspondingFieldName = htmlItem.Item("NAME")
+                        correspondingFieldName = htmlItem.Attribute("NAME")
                         If correspondingFieldName = "" Then
                             Continue Do
                         End If
@@ -205,7 +205,7 @@ Namespace DesignerUI.PageBuilder
                             If htmlItem.FindNearestTable() Is cell OrElse _
                             IsNothing(correspondingHTMLItem) OrElse _
                             correspondingHTMLItem.FindNearestTable() IsNot result.FindNearestTable() Then
-                                correspondingFieldName = htmlItem.Item("NAME")
+                                correspondingFieldName = htmlItem.Attribute("NAME")
                                 If correspondingFieldName = "" Then
                                     Continue Do
                                 End If
@@ -364,7 +364,7 @@ SkipField:
                 result = enumerator.Current.Value
                 If result.TagName = "GEN:FIELDFILTER" Then
                     htmlItem = CType(result, HTMLItem)
-                    correspondingFieldName = htmlItem.Item("NAME")
+                    correspondingFieldName = htmlItem.Attribute("NAME")
                     If correspondingFieldName = "" Then
                         Continue Do
                     End If
@@ -441,7 +441,7 @@ SkipField:
 
             ' The filter is matched to the value's binding first, then looked up in the panel's
             ' own filter list so that its format can be checked.
-            Dim fieldName As String = fieldValue.Item("NAME")
+            Dim fieldName As String = fieldValue.Attribute("NAME")
             If fieldName = "" Then
                 Return Nothing
             End If
@@ -471,7 +471,7 @@ SkipField:
                 Dim result As BaseItem = enumerator.Current.Value
                 If result.TagName = "GEN:FIELDFILTER" Then
                     Dim htmlItem As HTMLItem = CType(result, HTMLItem)
-                    Dim correspondingFieldName As String = htmlItem.Item("NAME")
+                    Dim correspondingFieldName As String = htmlItem.Attribute("NAME")
                     If correspondingFieldName <> "" Then
                         Dim attributes As ComponentAttributeGroup
                         attributes = PagePropertiesPageUtils.GetCompositor(Me.ComponentBinding, correspondingFieldName)
@@ -538,7 +538,7 @@ SkipField:
 
             ' Only values with declared Table and Field attributes can have totals. The search
             ' itself is done by the overload below.
-            Dim fieldValueName As String = fieldValue.Item("NAME")
+            Dim fieldValueName As String = fieldValue.Attribute("NAME")
             If fieldValueName = "" Then
                 Return Nothing
             End If
@@ -585,8 +585,8 @@ SkipField:
                 Dim result As BaseItem = enumerator.Current.Value
                 If result.TagName = "GEN:FIELDSTATISTIC" Then
                     Dim htmlItem As HTMLItem = CType(result, HTMLItem)
-                    Dim correspondingFieldName As String = htmlItem.Item("NAME")
-                    If correspondingFieldName <> "" AndAlso htmlItem.Item("SCOPE") = withDefaultScope Then
+                    Dim correspondingFieldName As String = htmlItem.Attribute("NAME")
+                    If correspondingFieldName <> "" AndAlso htmlItem.Attribute("SCOPE") = withDefaultScope Then
                         Dim attributes As ComponentAttributeGroup
                         attributes = PagePropertiesPageUtils.GetCompositor(Me.ComponentBinding, correspondingFieldName)
                         If Not IsNothing(attributes) Then

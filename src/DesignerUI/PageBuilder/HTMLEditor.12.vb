@@ -184,7 +184,7 @@ Namespace DesignerUI.PageBuilder
                 If item.IsStartTag AndAlso item.IsHTML AndAlso item.TagName.StartsWith("GEN:") Then
                     Dim htmlItem As HTMLItem = CType(item, HTMLItem)
 
-                    If htmlItem.Item("NAME") = name Then
+                    If htmlItem.Attribute("NAME") = name Then
                         Return htmlItem
                     End If
                 End If
@@ -211,7 +211,7 @@ Namespace DesignerUI.PageBuilder
 
                     ' The item must both start with the prefix and belong to this same panel
                     ' object; the test is reference equality, not name equality.
-                    If htmlItem.Item("NAME").StartsWith(namePrefix) AndAlso htmlItem.RecordPanel Is panel Then
+                    If htmlItem.Attribute("NAME").StartsWith(namePrefix) AndAlso htmlItem.RecordPanel Is panel Then
                         Return htmlItem
                     End If
                 End If
@@ -502,7 +502,7 @@ Namespace DesignerUI.PageBuilder
                                 ' A single-record panel placed over a "RecordPanelRecord" item
                                 ' replaces the enclosing panel group, and the panel index is
                                 ' recomputed to match.
-                                If htmlItem.Item("NAME").StartsWith("RecordPanelRecord") AndAlso Not record.CanHaveMultipleRecords Then
+                                If htmlItem.Attribute("NAME").StartsWith("RecordPanelRecord") AndAlso Not record.CanHaveMultipleRecords Then
                                     Dim groupItem As BaseItem = FindPreviousPanelGroupTag(item.ID)
                                     If Not IsNothing(groupItem) Then
                                         item = groupItem

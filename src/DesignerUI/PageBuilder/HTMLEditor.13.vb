@@ -565,7 +565,7 @@ Namespace DesignerUI.PageBuilder
 			Dim item As BaseItem = CType(Me._lookupTable(ID), BaseItem)
 			If Not IsNothing(item) AndAlso item.IsHTML Then
 				Dim htmlItem As HTMLItem = CType(item, HTMLItem)
-				Return htmlItem.Attributes("NAME")
+				Return htmlItem.Attribute("NAME")
 			End If
 			Return ""
 		End Function 'GetTagName

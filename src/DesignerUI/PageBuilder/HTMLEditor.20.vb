@@ -144,11 +144,11 @@ Namespace DesignerUI.PageBuilder
               Dim strSkipPreprocess As Boolean = False
               Dim strText As String
               If (Me.TagName = "IMG") Then
-                strText = Me.Item("SRC")
+                strText = Me.Attribute("SRC")
                 If (strText <> "") Then
                   ' A spacer image whose WIDTH is not "1" skips preprocessing, so its preview
                   ' stays empty.
-                  If (strText = "../Images/space.gif") AndAlso (Me.Item("WIDTH") <> "1") Then
+                  If (strText = "../Images/space.gif") AndAlso (Me.Attribute("WIDTH") <> "1") Then
                     strSkipPreprocess = True
                   Else
                     Dim SrcText As String = strText.ToUpper(System.Globalization.CultureInfo.InvariantCulture)
@@ -272,7 +272,7 @@ Namespace DesignerUI.PageBuilder
 
           ' Order matters: a named component without a compositor returns before the tag-name
           ' checks below.
-          Dim componentName As String = Me.Item("NAME")
+          Dim componentName As String = Me.Attribute("NAME")
           Dim groupCdf As ComponentAttributeGroup = Nothing
           If componentName <> "" Then
             groupCdf = PagePropertiesPageUtils.GetCompositor(Me.Editor.ComponentBinding, componentName)

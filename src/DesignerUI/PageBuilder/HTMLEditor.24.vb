@@ -554,7 +554,7 @@ Namespace DesignerUI.PageBuilder
                         ' inside a GEN:ITEMTEMPLATE gives False. The match is tested before this
                         ' item opens its own scope.
                         If itemHTML.IsAttributePresent(attr) AndAlso _
-                                (StringUtils.InvariantUCase(itemHTML.Item(attr)).Equals(StringUtils.InvariantUCase(item.Item(attr)))) Then
+                                (StringUtils.InvariantUCase(itemHTML.Attribute(attr)).Equals(StringUtils.InvariantUCase(item.Attribute(attr)))) Then
                             If parentStack.Count > 0 Then
                                 Dim parent As String = parentStack.Pop
                                 If StringUtils.InvariantUCase(parent).Equals(StringUtils.InvariantUCase("GEN:ITEMTEMPLATE")) Then

@@ -194,7 +194,7 @@ Partial Public Class HTMLEditor
                         'to confirm that they want to delete *all* buttons of this type.
 
                         bi = CType(CType(tagItem, HTMLEditor.HTMLItem), HTMLEditor.HTMLItem)
-                        keyString = bi.Item("NAME")
+                        keyString = bi.Attribute("NAME")
                         ' A button counts when its NAME starts or ends with one of the listed
                         ' action type names.
                         If keyString.StartsWith(PanelTemplate.ButtonActionTypes.AddButton.ToString) OrElse _

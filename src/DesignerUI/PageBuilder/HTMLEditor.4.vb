@@ -736,7 +736,7 @@ Partial Public Class HTMLEditor
             If currentItem.TagName = "GEN:FIELDSTATISTIC" Then
                 genHTMLItem = CType(currentItem, HTMLItem)
                 If genHTMLItem.RecordPanelID = record.Item.RecordPanelID AndAlso _
-                   genHTMLItem.Attributes("SCOPE") = "CurrentPage" Then
+                   genHTMLItem.Attribute("SCOPE") = "CurrentPage" Then
                     lastPageTotal = currentItem
                 End If
             End If
@@ -768,7 +768,7 @@ Partial Public Class HTMLEditor
             If currentItem.TagName = "GEN:FIELDSTATISTIC" Then
                 genHTMLItem = CType(currentItem, HTMLItem)
                 If genHTMLItem.RecordPanelID = record.Item.RecordPanelID AndAlso _
-                   genHTMLItem.Attributes("SCOPE") = "AllPages" Then
+                   genHTMLItem.Attribute("SCOPE") = "AllPages" Then
                     lastGrandTotal = currentItem
                 End If
             End If
@@ -804,7 +804,7 @@ Partial Public Class HTMLEditor
                 labelText = ""
 
                 dynamicTextTag = CType(currentItem, HTMLItem)
-                Dim name As String = dynamicTextTag.Attributes.Item("NAME")
+                Dim name As String = dynamicTextTag.Attribute("NAME")
                 If name <> "" Then
                     Dim compositor As Designer.ComponentDefinitions.ComponentAttributeGroup = PagePropertiesUIUtils.GetCompositor(ComponentBinding, name)
                     If (Not IsNothing(compositor)) AndAlso compositor.IsPassthroughAttributePresent("Text", True) Then

@@ -245,7 +245,7 @@ Partial Public Class HTMLEditor
                         ' Get the type of GEN:Button
                         buttonItem = item
                         Dim buttonName As String
-                        buttonName = buttonItem.Item("NAME")
+                        buttonName = buttonItem.Attribute("NAME")
 
                         ' This is a substring match, so a name such as "OrdersEditButton1" counts
                         ' as an edit button.
@@ -660,7 +660,7 @@ ContinueDo:
                                 ' The selection is remembered by NAME, because the reload replaces
                                 ' every item. If no item of that name comes back, the initial
                                 ' selection is used instead.
-                                mostRecentlyUsedControl = selectedHtmlItem.Item("NAME")
+                                mostRecentlyUsedControl = selectedHtmlItem.Attribute("NAME")
                             End If
                         End If
                     End If
