@@ -15,7 +15,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/Designer/" & versionStr & "/GalvaVik_Designer_Page_Styles.exe"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:DownloadPageStyles", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:DownloadPageStyles", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
