@@ -68,14 +68,14 @@ Partial Friend Class MainForm
 
     Friend Sub HandleLockDesignerUI()
 
-        Dim lockDialog As AAl = Nothing
-        AAt.A(lockDialog)
+        Dim lockDialog As StatusDialog = Nothing
+        ContextManager.LockDesignerUI(lockDialog)
 
     End Sub
 
     Friend Sub HandleUnLockDesignerUI()
 
-        AAt.G()
+        ContextManager.UnLockDesignerUI()
 
     End Sub
 
@@ -721,8 +721,8 @@ Partial Friend Class MainForm
         ' The handler is attached before Application.Run so unhandled exceptions on the UI thread
         ' reach it while the form runs. Exceptions thrown by the MainForm constructor escape Run
         ' instead and are sent to the same handler in the Catch below.
-        Dim exceptionHandler As New AAAC
-        AddHandler Application.ThreadException, AddressOf exceptionHandler.A
+        Dim exceptionHandler As New ThreadExceptionHandler
+        AddHandler Application.ThreadException, AddressOf exceptionHandler.OnThreadException
         ' Add runtime checks
         If RunSystemChecks() Then
             ' retry is cleared at the top of every pass, so a normal return from Application.Run
@@ -736,7 +736,7 @@ Partial Friend Class MainForm
                 Catch t As Exception
 
                     Dim exceptionEventArgs As New ThreadExceptionEventArgs(t)
-                    exceptionHandler.A(Nothing, exceptionEventArgs)
+                    exceptionHandler.OnThreadException(Nothing, exceptionEventArgs)
 
                     Dim formDeleteSound As New Q
                     formDeleteSound.ShowDialog()
@@ -780,7 +780,7 @@ Partial Friend Class MainForm
 
         Try
             ' Check for directory security permissions
-            GalvaVik.DesignerUI.Main.D.A()
+            StartupChecks.VerifyPermissions()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Initialization Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
@@ -788,7 +788,7 @@ Partial Friend Class MainForm
 
         Try
             ' Check for Designer Shortcuts in WinStart
-            GalvaVik.DesignerUI.Main.D.B()
+            StartupChecks.CheckEnvironment()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Initialization Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
