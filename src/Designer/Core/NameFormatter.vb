@@ -234,9 +234,9 @@ Namespace Designer
             Return CodeFile(GetTableClassName(tableName), language)
         End Function
 
-        ''' <summary>The table class file in the language of the open application.</summary>
+        ''' <summary>The definition (XML) file of a table, the same file as GetDefinitionFileName.</summary>
         Friend Shared Function GetTableFileName(ByVal tableName As String) As String
-            Return GetTableFileName(tableName, AppInfoSettings.Current.GetCodeLanguageFromString())
+            Return GetDefinitionFileName(tableName)
         End Function
 
         Friend Shared Function GetRecordFileName(ByVal tableName As String, ByVal language As CodeLanguage) As String
@@ -259,9 +259,9 @@ Namespace Designer
             Return CodeFile(GetInterfaceClassName(tableName), language)
         End Function
 
-        ''' <summary>The definition (XML) of a table: T.xml.</summary>
+        ''' <summary>The definition (XML) file of a table in the data access folder (NamingPolicy.GetTbfFileName).</summary>
         Friend Shared Function GetDefinitionFileName(ByVal tableName As String) As String
-            Return NamingPolicy.GetClassName(tableName) & ".xml"
+            Return NamingPolicy.GetTbfFileName(tableName)
         End Function
 
         ''' <summary>Where the component definition of a table is kept, relative to the data access folder.</summary>

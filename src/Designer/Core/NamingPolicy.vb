@@ -90,9 +90,9 @@ Namespace Designer
             Return FileOf(GetTableAccessDefinitionClassName(tableName), language)
         End Function
 
-        ''' <summary>The table definition file of a table: T.tbf.</summary>
+        ''' <summary>The definition file of a table (XML, read by the table loaders): T.xml.</summary>
         Friend Shared Function GetTbfFileName(ByVal tableName As String) As String
-            Return GetClassName(tableName) & ".tbf"
+            Return GetClassName(tableName) & ".xml"
         End Function
 
         ''' <summary>The code-behind class of a page or control the user may edit.</summary>
