@@ -11,7 +11,7 @@ Namespace Designer
   ''' <summary>
   ''' Loads table definitions from XML and caches them so each table is built once per loader.
   ''' </summary>
-  Class TableDefinitionLoader
+  Public Class TableDefinitionLoader
 
     Friend Sub New()
     End Sub
