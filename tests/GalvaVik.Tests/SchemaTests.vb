@@ -150,6 +150,13 @@ Public Class SchemaTests
         Assert.Empty(query.GetForeignKeys(False, ForeignKey.ForeignKeyType.Implicit))
         Assert.Single(query.GetForeignKeys(True, ForeignKey.ForeignKeyType.Implicit).Cast(Of ForeignKey)())
 
+        ' A key the user set in the wizard is marked as the user's.
+        added.PrimaryKey = True
+        added(DefinitionDocument.DataSources.User) = True
+        Dim reread As New XmlTableDefinition(query.f.GetOuterXml())
+        Assert.True(reread.GetColumn("name", "A1")(DefinitionDocument.DataSources.User))
+        Assert.False(reread.GetColumn("name", "A1")(DefinitionDocument.DataSources.Database))
+
         query.DeleteColumn(added)
         Assert.Empty(query.GetColumns())
     End Sub

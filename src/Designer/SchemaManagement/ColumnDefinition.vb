@@ -85,6 +85,24 @@ Namespace Designer.Schema
             End Set
         End Property
 
+        ''' <summary>
+        ''' Whether the column's primary key setting comes from that source (the database, or
+        ''' the user who set a key in the designer).
+        ''' </summary>
+        Default Friend Property Item(ByVal source As DefinitionDocument.DataSources) As Boolean
+            Get
+                Return _table.f.GetDataSource(Definition.columnTags.PK, InternalName) = source
+            End Get
+            Set(ByVal value As Boolean)
+                If value Then
+                    If _element.Item(Definition.GetColumnTagName(Definition.columnTags.PK)) Is Nothing Then PrimaryKey = False
+                    _table.f.SetDataSource(Definition.columnTags.PK, InternalName, source)
+                ElseIf Item(source) Then
+                    _element.Item(Definition.GetColumnTagName(Definition.columnTags.PK)).RemoveAttribute(DefinitionDocument.SourceAttribute)
+                End If
+            End Set
+        End Property
+
         ''' <summary>The name of the column's first foreign key, "" when it has none.</summary>
         Friend ReadOnly Property ForeignKeyName() As String
             Get
