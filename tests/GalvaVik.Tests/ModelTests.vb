@@ -11,7 +11,7 @@ Public Class ModelTests
     Public Sub ImlPageIsReadChangedAndWrittenBack()
         Dim file As String = Path.GetTempFileName()
         IO.File.WriteAllText(file, Page)
-        Dim root As IsdRootElement = New Parser().ParseFile(file)
+        Dim root As IsdRootElement = New FastImlParser().ParseFile(file)
         Dim serializer As New IsdXmlSerializer
         Dim doc As XmlElement = serializer.Visit(root)
         Dim ns As New XmlNamespaceManager(doc.OwnerDocument.NameTable)
@@ -23,7 +23,7 @@ Public Class ModelTests
 
     <Fact>
     Public Sub UnclosedImlTagIsRejected()
-        Dim ex As ImlParseException = Assert.Throws(Of ImlParseException)(Function() New TemplateParser().Parse("<GEN:RECORD NAME=""A""><GEN:TABLE NAME=""B""></GEN:RECORD>"))
+        Dim ex As ImlParseException = Assert.Throws(Of ImlParseException)(Function() New FastImlParser().Parse("<GEN:RECORD NAME=""A""><GEN:TABLE NAME=""B""></GEN:RECORD>"))
         Assert.Contains("does not match", ex.Message)
     End Sub
 
@@ -44,6 +44,22 @@ Public Class ModelTests
         Assert.Equal("OrdersRecord", group.GetAttribute("Name"))
         Assert.Equal("ref", group.GetProperty("text", True).Type)
         Assert.Equal("Txt:Orders", group.GetPassthroughAttribute("Text"))
+    End Sub
+
+    <Fact>
+    Public Sub PageCodeIsGeneratedFromItsDefinition()
+        Dim def As New ComponentDefinition
+        def.CreateOrUpdateSelfAttribute("Name", "ShowOrders")
+        def.AddCompositor("Orders Table", New ComponentAttributeGroup("Orders Table", "Table"))
+        def.AddCompositor("Save", New ComponentAttributeGroup("Save", "PushButton"))
+        GalvaVik.Designer.CodeGenerator.XslCodeGenerator.LoadPageTransform()
+        Dim generator As New GalvaVik.Designer.CodeGenerator.XslCodeGenerator
+        generator.LanguageValue = System.Management.CodeLanguage.CSharp
+        generator.PageClassNameValue = "ShowOrders"
+        Dim code As String = generator.CodeFunctions(def)
+        Assert.Contains("public partial class ShowOrders : System.Web.UI.Page", code)
+        Assert.Contains("protected System.Web.UI.WebControls.Repeater OrdersTable;", code)
+        Assert.Contains("protected System.Web.UI.WebControls.Button Save;", code)
     End Sub
 
 End Class
