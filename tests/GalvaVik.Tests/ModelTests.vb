@@ -62,4 +62,14 @@ Public Class ModelTests
         Assert.Contains("protected System.Web.UI.WebControls.Button Save;", code)
     End Sub
 
+    <Fact>
+    Public Sub AspxMarkupKeepsItsTextWhenATagIsReplaced()
+        Dim parser As New Global.GalvaVik.Parser.ASPXParser()
+        parser.Parse("<td class=""x""><GEN:FIELDFILTER NAME=""F1""/> <%# Eval(""A>B"") %></td>")
+        Dim filter As Global.GalvaVik.Parser.Tag = CType(parser.GetTagByName("FieldFilter")(0), Global.GalvaVik.Parser.Tag)
+        parser.InsertAbove("F1", "<div>new</div>")
+        parser.Remove(filter, True)
+        Assert.Equal("<td class=""x""><div>new</div> <%# Eval(""A>B"") %></td>", parser.ConvertToString())
+    End Sub
+
 End Class
