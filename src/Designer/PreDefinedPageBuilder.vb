@@ -180,7 +180,7 @@ Namespace Designer
             ' The title is the layout file name without its extension, e.g.
             ' "C:\Pages\Orders\AddOrder.xml" gives "AddOrder". An empty result leaves pageHTML
             ' unchanged.
-            Dim mergedPageHtmlWithTitle As String = PanelTemplateManager.AddTagContents(pageHTML, "Title", layoutFileName, -1)
+            Dim mergedPageHtmlWithTitle As String = DesignTemplateHelper.SetElementValue(pageHTML, "Title", layoutFileName, -1)
 
             If mergedPageHtmlWithTitle <> "" Then
                 pageHTML = mergedPageHtmlWithTitle

@@ -87,7 +87,7 @@ Partial Public Class ApplicationOptionsDialog
             tbxImagePercentSize.Enabled = False
         End If
 
-        Dim themes() As ThemeProperties = PanelTemplateManager.GetAvailableThemes(DesignerApplicationSettings.Current.Theme)
+        Dim themes() As ThemeProperties = DesignTemplateHelper.GetAvailableThemes(DesignerApplicationSettings.Current.Theme)
 
         PopulatePageLocationList()
 

@@ -187,7 +187,7 @@ Partial Public Class ButtonStep
     ''' </summary>
     Private Sub LoadButtonImage(ByVal buttonType As String, ByVal button As PictureBox)
 
-        Dim buttonImagePaths As String() = PanelTemplateManager.GetButtonThumbnails()
+        Dim buttonImagePaths As String() = DesignTemplateHelper.GetDefaultButtonImages()
 
         Dim buttonImagePath As String
         For Each buttonImagePath In buttonImagePaths

@@ -103,7 +103,7 @@ Partial Public Class PageStyleStep
                 ' This is the baseline that SuccessfulProcessingCleanup compares against to decide
                 ' whether to raise change events.
                 _initialTheme = SelectedTheme
-                Dim allThemes() As Designer.ThemeProperties = Designer.PanelTemplateManager.GetAvailableThemes(selectedTh)
+                Dim allThemes() As Designer.ThemeProperties = DesignTemplateHelper.GetAvailableThemes(selectedTh)
 
                 Dim x0 As Integer = pnlThemes.Location.X
                 Dim y0 As Integer = 3
@@ -420,14 +420,14 @@ Partial Public Class PageStyleStep
 
             'result was read from preferences file but it may no longer exist if a theme CSS was removed from Styles dir
             Dim found As Boolean = False
-            For Each t As String In PanelTemplateManager.GetAvailableThemeNames()
+            For Each t As String In SharedUtils.GetAvailableThemeNames()
                 If result = t Then
                     found = True
                     Exit For
                 End If
             Next
             If Not found Then
-                result = PanelTemplateManager.GetAvailableThemeNames()(0)
+                result = SharedUtils.GetAvailableThemeNames()(0)
             End If
 
             If Not (pnlThemes Is Nothing) Then
@@ -480,7 +480,7 @@ Partial Public Class PageStyleStep
             ' before the events are raised.
             If _initialTheme <> SelectedTheme Then
                 _initialTheme = SelectedTheme
-                PanelTemplateManager.ClearCache()
+                DesignTemplateHelper.ClearCaches()
                 RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.Theme, EntityChangeEventArgs.EntityAction.Changed, SelectedTheme, False)
                 RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.PageBindings, EntityChangeEventArgs.EntityAction.Changed, "", False)
                 RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.PageLayout, EntityChangeEventArgs.EntityAction.Changed, "", False)

@@ -284,7 +284,7 @@ Partial Public Class PagesSecurityStep
             permissions = ""
             If (File.Exists(filename) AndAlso (Not IsSignInOrSignOutPage(folderName))) Then
                 ' Get permissions from the file and store the code for them
-                permissions = PanelTemplateManager.GetAttributeValue(RoleBasedSecurityWizardUtils.GetLayoutHTML(filename), "BaseClasses:BasePageSettings", _
+                permissions = DesignTemplateHelper.GetAttributeValue(RoleBasedSecurityWizardUtils.GetLayoutHTML(filename), "BaseClasses:BasePageSettings", _
                     "LoginRequired")
                 _x = ConvertCodedRoleToString(permissions)
                 rowData = pageTable.NewRow

@@ -370,7 +370,7 @@ Partial Public Class RoleBasedSecurityWizard
         prevPageProp.ApplicationSourceDirectory = ApplicationFunctions.GetApplicationDirectory()
         prevPageProp.DestinationLayoutPageName = _step4.SignInFileName
 
-        prevPageProp.PagePanelProps.PanelTemplateObj = PanelTemplateManager.GetStandardPageTemplate(DesignerApplicationSettings.Current.Theme)
+        prevPageProp.PagePanelProps.PanelTemplateObj = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme)
         prevPageProp.MenuName = _step4.SignInMenuText
         prevPageProp.PanelProps.PanelTemplateObj.FilePath = _step4.SignInTemplate
         prevPageProp.PanelProps.PanelTemplateObj.PanelType = "Sign In"
@@ -409,7 +409,7 @@ Partial Public Class RoleBasedSecurityWizard
         prevPageProp.ApplicationSourceDirectory = ApplicationFunctions.GetApplicationDirectory()
         prevPageProp.DestinationLayoutPageName = _step5.SignOutFileName
 
-        prevPageProp.PagePanelProps.PanelTemplateObj = PanelTemplateManager.GetStandardPageTemplate(DesignerApplicationSettings.Current.Theme)
+        prevPageProp.PagePanelProps.PanelTemplateObj = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme)
         prevPageProp.MenuName = _step5.SignOutMenuText
         prevPageProp.PanelProps.PanelTemplateObj.FilePath = _step5.SignOutTemplate
         prevPageProp.PanelProps.PanelTemplateObj.PanelType = "Sign Out"
@@ -643,7 +643,7 @@ Partial Public Class RoleBasedSecurityWizard
             'Get the HTML for the page layout file
 			layoutHTML = RoleBasedSecurityWizardUtils.GetLayoutHTML(layoutFullPath)
             'Set the LoginRequired attribute of the page settings in the HTML
-            updatedHTML = Designer.PanelTemplateManager.SetAttributeValue(layoutHTML, "BaseClasses:BasePageSettings", "LoginRequired", requiresLoginFlag)
+            updatedHTML = DesignTemplateHelper.SetAttributeValue(layoutHTML, "BaseClasses:BasePageSettings", "LoginRequired", requiresLoginFlag)
 
             'Write out the updated HTML file
 			Designer.CommonUtils.WriteTextFile(layoutFullPath, updatedHTML, False)

@@ -158,7 +158,7 @@ Partial Public Class SignInStep
         ' not require one, so the list can be hidden.
         If Me.lbxTemplateList.Items.Count = 1 Then
             templateName = CType(Me.lbxTemplateList.Items(0), System.Web.UI.WebControls.ListItem).Value
-            Dim img As Image = GalvaVik.Designer.PanelTemplateManager.GetTemplateThumbnail(templateName)
+            Dim img As Image = GalvaVik.Designer.DesignTemplateHelper.LoadPreviewImage(templateName)
             If Not img Is Nothing Then
                 pbxSignInImage.Image = img
             End If
@@ -178,7 +178,7 @@ Partial Public Class SignInStep
             End If
             ' templateName can still be "" here. The picture is only replaced when a thumbnail
             ' comes back.
-            Dim img As Image = GalvaVik.Designer.PanelTemplateManager.GetTemplateThumbnail(templateName)
+            Dim img As Image = GalvaVik.Designer.DesignTemplateHelper.LoadPreviewImage(templateName)
             If Not img Is Nothing Then
                 pbxSignInImage.Image = img
             End If

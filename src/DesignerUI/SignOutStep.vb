@@ -177,7 +177,7 @@ Namespace DesignerUI
 			' hidden and the thumbnail takes the list's place.
 			If Me.lbxTemplateList.Items.Count = 1 Then
 				selectedTemplate = CType(Me.lbxTemplateList.Items(0), System.Web.UI.WebControls.ListItem).Value
-				Dim image As System.Drawing.Image = PanelTemplateManager.GetTemplateThumbnail(selectedTemplate)
+				Dim image As System.Drawing.Image = DesignTemplateHelper.LoadPreviewImage(selectedTemplate)
 				If (Not image Is Nothing) Then
 					Me.pbxSignOutImage.Image = image
 				End If
@@ -191,7 +191,7 @@ Namespace DesignerUI
 				ElseIf Not IsNothing(_currentSignOutTemplate) Then
 					selectedTemplate = _currentSignOutTemplate
 				End If
-				Dim image As System.Drawing.Image = PanelTemplateManager.GetTemplateThumbnail(selectedTemplate)
+				Dim image As System.Drawing.Image = DesignTemplateHelper.LoadPreviewImage(selectedTemplate)
 				If (Not image Is Nothing) Then
 					Me.pbxSignOutImage.Image = image
 				End If

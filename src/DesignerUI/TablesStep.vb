@@ -1034,7 +1034,7 @@ Namespace DesignerUI
             ' Templates are looked up by their path relative to the current theme's design root,
             ' so the dialog's full template path is converted first.
             Dim themeRelativeTemplateName As String = BaseClasses.Utils.FileUtils.GetRelativePathFromFullPath(designThemesRoot, templateName)
-            Dim templateVar As PanelTemplate = PanelTemplateManager.GetTemplateByRelativePath(themeRelativeTemplateName)
+            Dim templateVar As PanelTemplate = DesignTemplateHelper.GetThemeTemplate(themeRelativeTemplateName)
             Dim propslist As TablePropertiesList = AppWizardUtils.GetDefaultTableProps(defFile, templateVar, Nothing, True, False, CurrentWizardDialog.SchemaManager)
 
 

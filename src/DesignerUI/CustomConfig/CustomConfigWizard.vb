@@ -313,7 +313,7 @@ Namespace DesignerUI.CustomConfig
                 HTMLEditor.MostRecentlySelectedItem = parentitem
 
                 Dim themeName As String = DesignerApplicationSettings.Current.Theme
-                Dim panelTemplate As PanelTemplate = PanelTemplateManager.InstantiatePanel(controlFilePath, themeName)
+                Dim panelTemplate As PanelTemplate = DesignTemplateHelper.LoadTemplate(themeName, controlFilePath, False)
                 HTMLEditor.DoDropXMLPanel(panelTemplate, selectedItemIndex, False, _parameterSubstitutionStep.SubstitutionBindings, CustomConfigWizardDialog.Instance.CurrentWizard._parameterSubstitutionStep.GetResourceList)
                 Return True
 

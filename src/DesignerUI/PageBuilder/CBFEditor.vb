@@ -50,7 +50,7 @@ Namespace DesignerUI.PageBuilder
 			End If
 
 			' The table-panel flag comes from the field's own parent record, not from RecInfo.
-			PanelBinderObj.BindFieldValue(fieldValue.Name, columnDef, editable, False, RecInfo.Name, PanelTemplateManager.IsTablePanel(fieldValue.ParentRecord.PanelType))
+			PanelBinderObj.BindFieldValue(fieldValue.Name, columnDef, editable, False, RecInfo.Name, DesignTemplateHelper.IsMultipleRecordsPanel(fieldValue.ParentRecord.PanelType))
 		End Sub
 
 		''' <summary>
@@ -330,7 +330,7 @@ Namespace DesignerUI.PageBuilder
 					buttonValue = "Btn:Save"
 					buttonAction = "UpdateData"
 					buttonValidate = "True"
-					If PanelTemplateManager.IsRecordPanel(RecInfo.PanelType) Then
+					If DesignTemplateHelper.IsOneRecordPanel(RecInfo.PanelType) Then
 						redirectURL = "Back"
 						normalText = "updatedata"
 						actionContext = Nothing

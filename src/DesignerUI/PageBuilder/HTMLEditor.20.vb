@@ -405,17 +405,17 @@ Namespace DesignerUI.PageBuilder
         strPanelTemplateName = Me.Editor.GetHtmlAttrib("Template", TagHTML)
 
         If Not IsNothing(strPanelTemplateName) AndAlso strPanelTemplateName <> "" Then
-          strImagePath = PanelTemplateManager.GetImageThumbnailPath(strPanelTemplateName)
+          strImagePath = DesignTemplateHelper.GetThumbnailPath(strPanelTemplateName)
           ' Thumbnail paths are resolved against the designer folder.
           strImagePath = FileUtils.GetFullPathFromRelativePath(CommonUtils.GetDesignerPath("", ""), strImagePath)
           If strImagePath <> "" AndAlso System.IO.File.Exists(strImagePath) Then
             strImagePath = """" & strImagePath & """"
           Else
-            strImagePath = PanelTemplateManager.GetNoImageThumbnailPath()
+            strImagePath = SharedUtils.GetNoImageThumbnailPath()
             strImagePath = """" & strImagePath & """"
           End If
         Else
-          strImagePath = PanelTemplateManager.GetNoImageThumbnailPath()
+          strImagePath = SharedUtils.GetNoImageThumbnailPath()
           strImagePath = """" & strImagePath & """"
         End If
 
