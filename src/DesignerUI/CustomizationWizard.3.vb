@@ -16,10 +16,10 @@ Partial Public Class CustomizationWizard
     Public Const FinishStepName As String = "CustomizationFinishStep"
 
 #Region "Step Variables"
-    Public _introductionStep As CustomizationIntroductionStep
+    Public _introductionStep As OnlineHelpPanel
     Public _customizationSelectionStep As CustomizationSelectionStep
     Public _parameterSubsitutionStep As CustomizationParameterSubstitutionStep
-    Public _finishStep As CustomizationFinishStep
+    Public _finishStep As FinishStep2
 #End Region
 
     'Message Box Titles
@@ -183,7 +183,7 @@ Partial Public Class CustomizationWizard
 
         'Introduction
         If _introductionStep Is Nothing Then
-            _introductionStep = New CustomizationIntroductionStep
+            _introductionStep = New OnlineHelpPanel
             AddStep(IntroductionStepName, _introductionStep, introStepImage, introStepDisabledImage, "Introduction", False)
         End If
 
@@ -201,7 +201,7 @@ Partial Public Class CustomizationWizard
 
         'Finish
         If _finishStep Is Nothing Then
-            _finishStep = New CustomizationFinishStep
+            _finishStep = New FinishStep2
             AddStep(FinishStepName, _finishStep, finishStepImage, finishStepDisabledImage, "Finish", False)
         End If
     End Sub

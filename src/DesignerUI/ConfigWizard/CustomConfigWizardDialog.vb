@@ -64,7 +64,7 @@ Partial Friend Class CustomConfigWizardDialog
     ''' <summary>
     ''' Shared, so all callers in the process see the same single dialog reference.
     ''' </summary>
-    Friend Shared ReadOnly Property Current() As CustomConfigWizardDialog
+    Friend Shared ReadOnly Property Instance() As CustomConfigWizardDialog
         Get
             Return CurrentInstance
         End Get

@@ -7,6 +7,7 @@ Imports BaseClasses.Utils.StringUtils
 Imports GalvaVik.DesignerUI.Main
 Imports System.ComponentModel
 Imports GalvaVik.DesignerUI.CustomConfig
+Imports GalvaVik.DesignerUI.ConfigWizard
 Imports GalvaVik.Designer.ImlParser
 Imports System.Xml
 Imports System.Web.UI.WebControls
@@ -492,7 +493,7 @@ Namespace DesignerUI.CustomConfig
 
             parser = New FastImlParser
 
-            Dim path As String = GalvaVik.DesignerUI.CustomConfig.CustomConfigWizardDialog.Instance.HtmlFilePath()
+            Dim path As String = GalvaVik.DesignerUI.ConfigWizard.CustomConfigWizardDialog.Instance.HtmlFilePath()
             If path Is Nothing Then
                 Return False
             Else

@@ -3,6 +3,7 @@ Imports TSWizards
 Imports Compona.SourceCode
 Imports Compona.Windows.Forms
 Imports GalvaVik.Designer
+Imports GalvaVik.DesignerUI.ConfigWizard
 Imports System.IO
 
 Namespace DesignerUI.CustomConfig

@@ -171,9 +171,9 @@ Namespace DesignerUI.Main
         ''' fields pair with CloseStatusDialog, BuildComplete and BuildStart just above. Each is
         ''' Nothing until assigned, and invoking it while Nothing throws NullReferenceException.
         ''' </summary>
-        Private _CloseStatusDialog As CloseStatusDialogDelegate
-        Private _RaiseBuildCompleteEvent As RaiseBuildCompleteDelegate
-        Private _RaiseBuildStartEvent As RaiseBuildStartDelegate
+        Private _CloseStatusDialog As CloseStatusDialogCallback
+        Private _RaiseBuildCompleteEvent As BuildCompleteCallback
+        Private _RaiseBuildStartEvent As BuildStartCallback
 
 #End Region
 
