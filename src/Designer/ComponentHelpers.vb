@@ -294,7 +294,7 @@ Partial Friend Class ApplicationBuildTask
     End Sub
 
     Friend Overrides Sub StartWorker()
-        DesignerCache.IsCachingEnabled = False
+        DesignerCache.CachingEnabled = False
         ' DoneSignal must exist before the worker starts, because Process sets it in its Finally
         ' block.
         Me.DoneSignal = New System.Threading.AutoResetEvent(False)

@@ -89,7 +89,7 @@ Namespace Designer
 
     Friend Function GetConnection(ByVal connectionName As String) As DatabaseConnection
       Dim result As DatabaseConnection = Nothing
-      Dim item As AppSettingsItem = Settings.ConfigFilePath(connectionName)
+      Dim item As AppSettingsItem = Settings.GetSetting(connectionName)
       If Not IsNothing(item) Then
         result = DatabaseConnection.Parse(connectionName, item.Value, SharedUtils.GetApplicationDirectory())
       End If
@@ -119,7 +119,7 @@ Namespace Designer
       If connection Is Nothing Then
         Return False
       End If
-      Dim item As AppSettingsItem = Settings.ConfigFilePath(connection.ConnectionName)
+      Dim item As AppSettingsItem = Settings.GetSetting(connection.ConnectionName)
       If IsNothing(item) Then
         Return False
       End If
@@ -135,7 +135,7 @@ Namespace Designer
     ''' Returns False, and leaves the file untouched, when no entry has that name.
     ''' </summary>
     Friend Function RemoveConnection(ByVal connectionName As String) As Boolean
-      Dim item As AppSettingsItem = Settings.ConfigFilePath(connectionName)
+      Dim item As AppSettingsItem = Settings.GetSetting(connectionName)
       If Not IsNothing(item) Then
         Settings.RemoveSetting(item.Key)
         Settings.Save(False)

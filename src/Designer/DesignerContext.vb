@@ -685,7 +685,7 @@ Namespace Designer
         Friend Shared Function GetHttpBaseUrl() As String
             Dim appSettings As New WebConfigEditor()
             Dim strBasePagePath As String = Nothing
-            Dim item As AppSettingsItem = appSettings.ConfigFilePath(ApplicationSettings.ConfigurationKey.BaseApplicationPage.ToString())
+            Dim item As AppSettingsItem = appSettings.GetSetting(ApplicationSettings.ConfigurationKey.BaseApplicationPage.ToString())
 
             If Not (IsNothing(item)) Then
                 Dim appPage As String = item.Value.Trim
@@ -1367,7 +1367,7 @@ Namespace Designer
             End If
         End Sub
 
-        Private Shared Function IsThemeMenuVertical(ByVal appDirectory As String) As Boolean
+        Friend Shared Function IsThemeMenuVertical(ByVal appDirectory As String) As Boolean
             Dim menuFilePath As String = appDirectory & "\Menu Panels\Menu.html"
             If File.Exists(menuFilePath) Then
                 Dim content As String = DesignerUtilities.ToDisplayPath(menuFilePath)
@@ -1631,7 +1631,7 @@ Namespace Designer
             Dim databaseManager As New DatabaseConnectionManager()
             Dim dbConnection As DatabaseConnection
 
-            For Each dbConnection In databaseManager.GetAvailableConnections()
+            For Each dbConnection In databaseManager.GetConnections()
                 If Not (IsNothing(dbConnection.DatabaseServer)) AndAlso StringUtils.InvariantUCase(dbConnection.DatabaseServer).Equals(StringUtils.InvariantUCase(strServerName)) Then
                     If Not (IsNothing(dbConnection.DatabaseName)) AndAlso StringUtils.InvariantUCase(dbConnection.DatabaseName).Equals(StringUtils.InvariantUCase(strDatabaseName)) Then
                         Return dbConnection
@@ -1648,7 +1648,7 @@ Namespace Designer
         Friend Shared Function GetRoleSecurityProvider() As String
             Dim item As AppSettingsItem
             Dim appSettings As New WebConfigEditor()
-            item = appSettings.ConfigFilePath(ApplicationSettings.ConfigurationKey.AppInfoAdminRoles.ToString())
+            item = appSettings.GetSetting(ApplicationSettings.ConfigurationKey.AppInfoAdminRoles.ToString())
             If (IsNothing(item)) Then
                 Return "ProprietoryRoles"
             End If
@@ -1661,7 +1661,7 @@ Namespace Designer
         Friend Shared Function HasSecurityProviderSetting() As Boolean
             Dim item As AppSettingsItem
             Dim appSettings As New WebConfigEditor()
-            item = appSettings.ConfigFilePath(ApplicationSettings.ConfigurationKey.AdminRoles.ToString())
+            item = appSettings.GetSetting(ApplicationSettings.ConfigurationKey.AdminRoles.ToString())
             If (IsNothing(item)) Then
                 Return False
             End If
@@ -1676,7 +1676,7 @@ Namespace Designer
             Dim proprietaryRoles As AppSettingsItem
             Dim appSettings As New WebConfigEditor()
             proprietaryRoles = appSettings.GetSetting(ApplicationSettings.ConfigurationKey.AppInfoAdminRoles)
-            Dim item As AppSettingsItem = appSettings.ConfigFilePath(ApplicationSettings.ConfigurationKey.AdminRoles.ToString())
+            Dim item As AppSettingsItem = appSettings.GetSetting(ApplicationSettings.ConfigurationKey.AdminRoles.ToString())
 
             If (IsNothing(item)) AndAlso (IsNothing(proprietaryRoles)) Then
                 Return False
@@ -2058,7 +2058,7 @@ Namespace Designer
             If IsStoredProcedureFeatureEnabled() Then
                 Dim index As Integer
                 Dim connectionManager As New DatabaseConnectionManager()
-                Dim connections As ArrayList = connectionManager.GetAvailableConnections()
+                Dim connections As ArrayList = connectionManager.GetConnections()
                 Dim found As Boolean = False
                 index = 0
                 While index <= connections.Count - 1 And Not found

@@ -883,7 +883,7 @@ Namespace DesignerUI
                 Else
                     Dim DOT_SLASH As String = "\"
                     Dim projfile As New VSProjectFile()
-                    For Each temp As String In projfile.GetAllFileReferences()
+                    For Each temp As String In projfile.GetFileRelPaths()
                         ' The match is on lower-cased text, so ".rpt" in any letter case is found.
                         If StringUtils.InvariantLCase(temp).IndexOf(REPORT_EXTENSION) > -1 Then
                             Dim filename As String = temp

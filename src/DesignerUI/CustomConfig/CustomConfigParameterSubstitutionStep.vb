@@ -1042,7 +1042,7 @@ Namespace DesignerUI.CustomConfig
                 ' Get Files from VSProject
                 Dim proj As New VSProjectFile()
                 Dim file As String
-                For Each file In proj.GetAllFileReferences()
+                For Each file In proj.GetFileRelPaths()
                     ' Matches ".rpt" anywhere in the lower-cased path, so "Reports\Sales.rpt"
                     ' gives "Sales". Only an all-lower or all-upper extension is removed.
                     If InvariantLCase(file).IndexOf(rptext) > -1 Then
