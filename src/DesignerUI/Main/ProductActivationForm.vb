@@ -137,7 +137,7 @@ Partial Friend Class ProductActivationForm
     End Function
 
     Private Sub btnPurchaseLicense_Click(ByVal sender As Object, ByVal e As EventArgs)
-        GalvaVik.Designer.U.ActivationLogger.LogAction("Activate:Buy", False)
+        GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Activate:Buy", False)
         HelpLauncher.OpenBuyPage()
     End Sub
 
@@ -149,7 +149,7 @@ Partial Friend Class ProductActivationForm
     ''' Only records the cancel action.
     ''' </summary>
     Private Sub CancelButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CancelButton.Click
-        GalvaVik.Designer.U.ActivationLogger.LogAction("Activate:Cancel", False)
+        GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Activate:Cancel", False)
     End Sub
 
     Private Sub HelpButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpButton.Click
