@@ -1,0 +1,57 @@
+Imports System.IO
+Imports System.Xml
+Imports GalvaVik.Designer
+
+Public Class DesignerMembersTests
+
+    <Fact>
+    Public Sub ReservedWordsComeFromTheShippedFileKeyedInUpperCase()
+        Dim registry As ReservedWordRegistry = ReservedWordRegistry.ActiveInstance
+        Assert.Equal("_", registry.Suffix)
+        Assert.Equal("", registry.GlobalPrefix)
+        Assert.True(registry.ReservedWords.ContainsKey("CLASS"))
+        Assert.False(registry.ReservedWords.ContainsKey("Class"))
+    End Sub
+
+    <Fact>
+    Public Sub SiteMapRemoveNodeDropsOnlyTheNodeWithThatUrl()
+        Dim builder As New SiteMapBuilder()
+        builder._xmlDocument = New XmlDocument()
+        builder._xmlDocument.LoadXml("<siteMap><siteMapNode title=""Home"" url=""Default.aspx"">" &
+                                     "<siteMapNode title=""Orders"" url=""Orders/ShowOrders.aspx"" />" &
+                                     "<siteMapNode title=""Customers"" url=""Customers/ShowCustomers.aspx"" /></siteMapNode></siteMap>")
+
+        builder.RemoveNode("Orders/ShowOrders.aspx")
+        builder.RemoveNode("Nowhere.aspx")
+
+        Dim urls As New List(Of String)
+        For Each node As XmlElement In builder._xmlDocument.GetElementsByTagName("siteMapNode")
+            urls.Add(node.GetAttribute("url"))
+        Next
+        Assert.Equal(New String() {"Default.aspx", "Customers/ShowCustomers.aspx"}, urls.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub DesignerOptionsStartFromDesignerConfigAndKeepDefaultsForMissingKeys()
+        Dim options As DesignerOptions = DesignerOptions.Current
+        Assert.Equal(SharedUtils.GetDesignerPath("", "Designer.config"), DesignerOptions.SettingsFilePath)
+        ' Designer.config holds FrameworkVersion "3.5" and CodeLanguage "VB"; OutputNamespace is absent.
+        Assert.Equal(DesignerSettings.WhichFrameworkVersion.V3_5, options.FrameworkVersion)
+        Assert.Equal(System.Management.CodeLanguage.VB, options.Language)
+        Assert.Equal("", options.OutputNamespace)
+        Assert.True(options.GenerateSampleCode)
+    End Sub
+
+    <Fact>
+    Public Sub CaseIsApplicableOnlyToFieldTypesThatOfferCaseOptions()
+        Dim doc As New XmlDocument()
+        Dim stringColumn As XmlElement = doc.CreateElement("Column")
+        Definition.WriteColumnTag(stringColumn, Definition.columnTags.TYPE, FieldTypeRegistry.StringType)
+        Dim numberColumn As XmlElement = doc.CreateElement("Column")
+        Definition.WriteColumnTag(numberColumn, Definition.columnTags.TYPE, FieldTypeRegistry.NumberType)
+
+        Assert.True(FieldTypeRegistry.IsCaseApplicable(New Schema.ColumnDefinition(stringColumn, Nothing)))
+        Assert.False(FieldTypeRegistry.IsCaseApplicable(New Schema.ColumnDefinition(numberColumn, Nothing)))
+    End Sub
+
+End Class
