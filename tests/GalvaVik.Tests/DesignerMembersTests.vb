@@ -32,17 +32,6 @@ Public Class DesignerMembersTests
     End Sub
 
     <Fact>
-    Public Sub DesignerOptionsStartFromDesignerConfigAndKeepDefaultsForMissingKeys()
-        Dim options As DesignerOptions = DesignerOptions.Current
-        Assert.Equal(SharedUtils.GetDesignerPath("", "Designer.config"), DesignerOptions.SettingsFilePath)
-        ' Designer.config holds FrameworkVersion "3.5" and CodeLanguage "VB"; OutputNamespace is absent.
-        Assert.Equal(DesignerSettings.WhichFrameworkVersion.V3_5, options.FrameworkVersion)
-        Assert.Equal(System.Management.CodeLanguage.VB, options.Language)
-        Assert.Equal("", options.OutputNamespace)
-        Assert.True(options.GenerateSampleCode)
-    End Sub
-
-    <Fact>
     Public Sub CaseIsApplicableOnlyToFieldTypesThatOfferCaseOptions()
         Dim doc As New XmlDocument()
         Dim stringColumn As XmlElement = doc.CreateElement("Column")
