@@ -35,4 +35,13 @@ Namespace DesignerUI.Editing
 		End Function
 
 	End Class
+
+	Partial Friend Class FieldRecord
+
+		''' <summary>
+		''' The value the record carries, such as a flag's setting; "" while none is set.
+		''' </summary>
+		Friend Property Value As String = ""
+
+	End Class
 End Namespace

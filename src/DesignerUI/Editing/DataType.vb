@@ -263,7 +263,7 @@ Namespace DesignerUI.Editing
 	''' <summary>
 	''' A field record is identified by its table alias together with its field name.
 	''' </summary>
-	Friend Class FieldRecord
+	Partial Friend Class FieldRecord
 		Inherits RecordItem
 
 #Region "Member Variables"
