@@ -1,0 +1,56 @@
+Imports System.Linq
+Imports System.Threading
+Imports System.Windows.Forms
+Imports GalvaVik.DesignerUI
+
+Public Class UiMembersTests
+
+    <Fact>
+    Public Sub CookieSettingsFormOpensWithTheRoleManagerDefaults()
+        Using form As New CookieSettingsForm()
+            Assert.True(form.IsLoaded)
+            Assert.Equal(".ASPXROLES", form.tbxCookieName.Text)
+            Assert.Equal(New Object() {"true", "false"}, form.cbxCacheRolesInCookie.Items.Cast(Of Object)().ToArray())
+            Assert.Equal("false", form.cbxCacheRolesInCookie.SelectedItem)
+            Assert.Equal("true", form.cbxCookieSlidingExpiration.SelectedItem)
+            Assert.Equal("All", form.cbxCookieProtection.SelectedItem)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DomainListSkipsDomainsTheBoxAlreadyHoldsIgnoringCaseAndSpaces()
+        Using stepControl As New DomainSourceStep()
+            stepControl.DoPopulateStringListBox(New List(Of String) From {"corp.example", " CORP.EXAMPLE ", "lab.example"}, True)
+            stepControl.DoPopulateStringListBox(New List(Of String) From {"Lab.Example", "new.example"}, False)
+            Assert.Equal(New Object() {"corp.example", "lab.example", "new.example"}, stepControl.cbxStrings.Items.Cast(Of Object)().ToArray())
+            Assert.True(stepControl.cbxStrings.GetItemChecked(1))
+            Assert.False(stepControl.cbxStrings.GetItemChecked(2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WizardStepThatCannotProceedFailsAndStillSignals()
+        Using stepControl As New WizardStep()
+            Dim failed As WizardStep = Nothing
+            Dim changed As Boolean = False
+            AddHandler stepControl.StepFailed, Sub(s) failed = s
+            AddHandler stepControl.StepChanged, Sub(s, nextName) changed = True
+            Dim signal As New AutoResetEvent(False)
+            stepControl.ProcessAndSignal(Nothing, Nothing, signal)
+            Assert.Same(stepControl, failed)
+            Assert.False(changed)
+            Assert.False(stepControl.IsFinished)
+            Assert.True(signal.WaitOne(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewQueryNameDialogOkClosesWithOk()
+        Dim dialog As New NewQueryNameDialog()
+        dialog.Show()
+        dialog.btnOK.PerformClick()
+        Assert.Equal(DialogResult.OK, dialog.DialogResult)
+        dialog.Dispose()
+    End Sub
+
+End Class
