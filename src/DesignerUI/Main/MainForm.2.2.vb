@@ -23,9 +23,9 @@ Partial Friend Class MainForm
     Delegate Sub UnLockDesignerUIDelegate()
     Delegate Sub RefreshTreeDelegate()
     Delegate Sub RunApplicationDelegate()
-    Delegate Sub BuildApplicationDelegate(Optional ByRef done As Threading.AutoResetEvent = Nothing, _
-                        Optional ByRef owner As Form = Nothing, _
-                        Optional ByRef buildDlg As Designer.BuildProgressForm = Nothing)
+    Delegate Sub BuildApplicationDelegate(ByRef done As Threading.AutoResetEvent, _
+                        ByRef owner As Form, _
+                        ByRef buildDlg As Designer.BuildProgressForm)
     ''' <summary>
     ''' Each delegate is created once with the form, and the properties below always return that
     ''' same instance.
@@ -114,9 +114,9 @@ Partial Friend Class MainForm
 
     End Sub
 
-    Public ReadOnly Property ProcessBuildApplicationOnAppwizProp() As G
+    Public ReadOnly Property ProcessBuildApplicationOnAppwizProp() As BuildWaitHandler
         Get
-            Return New G(AddressOf ProcessBuildApplicationOnAppwiz)
+            Return New BuildWaitHandler(AddressOf ProcessBuildApplicationOnAppwiz)
         End Get
     End Property
 
@@ -212,11 +212,11 @@ Partial Friend Class MainForm
             _pageBuilderWizardLocation = Value
         End Set
     End Property
-    Friend Property CurrentPageBuilderPanel() As AAAY
+    Friend Property CurrentPageBuilderPanel() As PageBuilderPanel
         Get
             Return _currentPageBuilderPanel
         End Get
-        Set(ByVal Value As AAAY)
+        Set(ByVal Value As PageBuilderPanel)
             _currentPageBuilderPanel = Value
         End Set
     End Property
@@ -269,27 +269,27 @@ Partial Friend Class MainForm
             _numberOfTables = Value
         End Set
     End Property
-    Friend Property CurrentStateManager() As AAAH
+    Friend Property CurrentStateManager() As PageStateManager
         Get
             Return _currentStateManager
         End Get
-        Set(ByVal Value As AAAH)
+        Set(ByVal Value As PageStateManager)
             _currentStateManager = Value
         End Set
     End Property
-    Friend Property CurrentDesignAndPreviewPage() As AAAAH
+    Friend Property CurrentDesignAndPreviewPage() As DesignAndPreviewPage
         Get
             Return _currentDesignAndPreviewPage
         End Get
-        Set(ByVal Value As AAAAH)
+        Set(ByVal Value As DesignAndPreviewPage)
             _currentDesignAndPreviewPage = Value
         End Set
     End Property
-    Friend Property LastBinderTab() As AG.StartingTab
+    Friend Property LastBinderTab() As DesignerStartup.StartingTab
         Get
             Return _lastBinderTab
         End Get
-        Set(ByVal Value As AG.StartingTab)
+        Set(ByVal Value As DesignerStartup.StartingTab)
             _lastBinderTab = Value
         End Set
     End Property
@@ -301,11 +301,11 @@ Partial Friend Class MainForm
             _dotNetProjectResolver = value
         End Set
     End Property
-    Friend Property LastBinderMode() As AG.BindingMode
+    Friend Property LastBinderMode() As DesignerStartup.BindingMode
         Get
             Return _lastBinderMode
         End Get
-        Set(ByVal Value As AG.BindingMode)
+        Set(ByVal Value As DesignerStartup.BindingMode)
             _lastBinderMode = Value
         End Set
     End Property
@@ -475,8 +475,8 @@ Partial Friend Class MainForm
     Private Sub MainForm_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseWheel
         'called to call ExitCurrentEntryField
         If Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.C() Is Nothing Then
-            Dim propSourcePage As AAAAU = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.C(), "PagePropertiesSourcePage"), AAAAU)
-            If Not IsNothing(propSourcePage) Then propSourcePage.N()
+            Dim propSourcePage As PagePropertiesSourcePage = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.C(), "PagePropertiesSourcePage"), PagePropertiesSourcePage)
+            If Not IsNothing(propSourcePage) Then propSourcePage.ExitCurrentEntryField()
         End If
 
     End Sub
@@ -486,8 +486,8 @@ Partial Friend Class MainForm
         If (Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.C() Is Nothing) Then
             ' The properties page is not touched while the tree view has focus.
             If (Not objTreeView.Focused) Then
-                Dim propSourcePage As AAAAU = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.C(), "PagePropertiesSourcePage"), AAAAU)
-                If Not IsNothing(propSourcePage) Then propSourcePage.N()
+                Dim propSourcePage As PagePropertiesSourcePage = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.C(), "PagePropertiesSourcePage"), PagePropertiesSourcePage)
+                If Not IsNothing(propSourcePage) Then propSourcePage.ExitCurrentEntryField()
             End If
         End If
 
@@ -604,14 +604,14 @@ Partial Friend Class MainForm
 
         ' A failure here is rethrown wrapped, with the original as InnerException.
         Try
-            objPagePropertiesTabControl = New AAAAR(Me)
+            objPagePropertiesTabControl = New PagePropertiesTabControl(Me)
             objPagePropertiesSourcePage = Nothing
         Catch ex As Exception
             Throw New Exception("Unable to instantiate PagePropertiesPage.", ex)
         End Try
 
         _instance = Me
-        _currentStateManager = New AAAH
+        _currentStateManager = New PageStateManager
 
         InitializeComponent()
 
@@ -636,10 +636,10 @@ Partial Friend Class MainForm
 
         CurrentSourcePanelHeight = -1
 
-        ' The registration with AAz is keyed by the type name. Dispose removes it with the same
+        ' The registration with HandlerRegistry is keyed by the type name. Dispose removes it with the same
         ' key, so both places must build the key the same way.
-        AddHandler MainEntityChangeHandler.A, AddressOf HandleEntityChange
-        AAz.A(Me.GetType().ToString(), New AAz.ey(AddressOf HandleEntityChange))
+        AddHandler MainEntityChangeHandler.EntityChangeEvent, AddressOf HandleEntityChange
+        HandlerRegistry.Register(Me.GetType().ToString(), New HandlerRegistry.RegistrationHandler(AddressOf HandleEntityChange))
 
         ' KeyPreview lets the form's KeyDown handler see keys before the focused child control
         ' does.
@@ -738,7 +738,7 @@ Partial Friend Class MainForm
                     Dim exceptionEventArgs As New ThreadExceptionEventArgs(t)
                     exceptionHandler.OnThreadException(Nothing, exceptionEventArgs)
 
-                    Dim formDeleteSound As New Q
+                    Dim formDeleteSound As New SupportForm
                     formDeleteSound.ShowDialog()
                     retry = False
                     ' A socket error, found in either the message or the stack trace, gets its own
@@ -871,15 +871,15 @@ Partial Friend Class MainForm
 
         ' These static cleanups and the resolver disposal run on every Dispose call, including
         ' when disposing is False.
-        AAAAU.E()
+        PagePropertiesSourcePage.E()
 
-        AAAY.B()
+        PageBuilderPanel.B()
 
         Instance.DotNetProjectResolver.Dispose()
-        ' Managed components and the AAz registration are released only on an explicit Dispose.
+        ' Managed components and the HandlerRegistry registration are released only on an explicit Dispose.
         If disposing Then
             ' #1749 - When the host process kills Design Studio, it's silent
-            AAz.A(Me.GetType().ToString())
+            HandlerRegistry.Unregister(Me.GetType().ToString())
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If

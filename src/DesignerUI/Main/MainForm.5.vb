@@ -86,7 +86,7 @@ Namespace DesignerUI.Main
 
             ' Called after every submenu exists and before the menu is attached to the form. Keep
             ' it between those two steps.
-            AAAA.F()
+            FileMenuHandler.UpdateRecentApplications()
 
             ' The edit manager is handed miEdit only after InitializeEditMenu has filled it, so it
             ' sees the finished item list.

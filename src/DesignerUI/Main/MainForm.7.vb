@@ -55,7 +55,7 @@ Partial Friend Class MainForm
         Dim xmlDoc As New XmlDocument()
         ' This read is not wrapped in a Try, so a read failure or malformed XML propagates to the
         ' caller, unlike the readers below.
-        xmlDoc.LoadXml(IronWebCommon.ReadFile(designerConfigFilePath))
+        xmlDoc.LoadXml(CommonUtils.ReadTextFile(designerConfigFilePath))
 
         'Locate the appSettings element
         Dim appSettingsNode As XmlNode = GetAppSettingsNode(xmlDoc)
@@ -223,7 +223,7 @@ Partial Friend Class MainForm
 
             ' Read in the Designer.config and load the contents into an XML Document object
             Dim xmlDoc As New XmlDocument()
-            xmlDoc.LoadXml(IronWebCommon.ReadFile(designerConfigFilePath))
+            xmlDoc.LoadXml(CommonUtils.ReadTextFile(designerConfigFilePath))
 
             ' Locate the appSettings element
             Dim appSettingsNode As XmlNode = GetAppSettingsNode(xmlDoc)
@@ -290,7 +290,7 @@ Partial Friend Class MainForm
 
             ' Read in the Designer.config and load the contents into an XML Document object
             Dim xmlDoc As New XmlDocument()
-            xmlDoc.LoadXml(IronWebCommon.ReadFile(designerConfigFilePath))
+            xmlDoc.LoadXml(CommonUtils.ReadTextFile(designerConfigFilePath))
 
             ' Locate the appSettings element
             Dim appSettingsNode As XmlNode = GetAppSettingsNode(xmlDoc)
@@ -354,7 +354,7 @@ Partial Friend Class MainForm
 
             ' Read in the Designer.config and load the contents into an XML Document object
             Dim xmlDoc As New XmlDocument()
-            xmlDoc.LoadXml(IronWebCommon.ReadFile(designerConfigFilePath))
+            xmlDoc.LoadXml(CommonUtils.ReadTextFile(designerConfigFilePath))
 
             ' Locate the appSettings element
             Dim appSettingsNode As XmlNode = GetAppSettingsNode(xmlDoc)
@@ -418,7 +418,7 @@ Partial Friend Class MainForm
 
             ' Read in the Designer.config and load the contents into an XML Document object
             Dim xmlDoc As New XmlDocument()
-            xmlDoc.LoadXml(IronWebCommon.ReadFile(designerConfigFilePath))
+            xmlDoc.LoadXml(CommonUtils.ReadTextFile(designerConfigFilePath))
 
             ' Locate the appSettings element
             Dim appSettingsNode As XmlNode = GetAppSettingsNode(xmlDoc)
@@ -484,7 +484,7 @@ Partial Friend Class MainForm
 
             ' Read in the Designer.config and load the contents into an XML Document object
             Dim xmlDoc As New XmlDocument()
-            xmlDoc.LoadXml(IronWebCommon.ReadFile(designerConfigFilePath))
+            xmlDoc.LoadXml(CommonUtils.ReadTextFile(designerConfigFilePath))
 
             ' Locate the appSettings element
             Dim appSettingsNode As XmlNode = GetAppSettingsNode(xmlDoc)
@@ -635,7 +635,7 @@ Partial Friend Class MainForm
 
             ' Read in the Designer.config and load the contents into an XML Document object
             Dim xmlDoc As New XmlDocument()
-            xmlDoc.LoadXml(IronWebCommon.ReadFile(designerConfigFilePath))
+            xmlDoc.LoadXml(CommonUtils.ReadTextFile(designerConfigFilePath))
 
             ' Locate the appSettings element
             Dim appSettingsNode As XmlNode = GetAppSettingsNode(xmlDoc)
@@ -706,7 +706,7 @@ Partial Friend Class MainForm
             ' Read in the Designer.config and load the contents into an XML Document object
             Dim xmlDoc As New XmlDocument()
             Dim strDGDESConfig As String
-            strDGDESConfig = IronWebCommon.ReadFile(designerConfigFilePath)
+            strDGDESConfig = CommonUtils.ReadTextFile(designerConfigFilePath)
             xmlDoc.LoadXml(strDGDESConfig)
 
             ' Locate the appSettings element

@@ -45,9 +45,9 @@ Namespace DesignerUI.Main
         ''' The binder fields here keep the dialog's last tab, mode, size, location and maximized
         ''' state, so it reopens as it was left.
         ''' </summary>
-        Private _lastBinderTab As ComponentBindingsDialog.StartingTab
+        Private _lastBinderTab As DesignerStartup.StartingTab
         Private _dotNetProjectResolver As AdvanceDotNetProjectResolver
-        Private _lastBinderMode As ComponentBindingsDialog.BindingMode
+        Private _lastBinderMode As DesignerStartup.BindingMode
         ''' <summary>
         ''' This is Size.Empty, 0 by 0, until the binder has been sized once.
         ''' </summary>
@@ -171,9 +171,9 @@ Namespace DesignerUI.Main
         ''' fields pair with CloseStatusDialog, BuildComplete and BuildStart just above. Each is
         ''' Nothing until assigned, and invoking it while Nothing throws NullReferenceException.
         ''' </summary>
-        Private _CloseStatusDialog As CloseStatusDialogDelegate
-        Private _RaiseBuildCompleteEvent As RaiseBuildCompleteDelegate
-        Private _RaiseBuildStartEvent As RaiseBuildStartDelegate
+        Private _CloseStatusDialog As CloseStatusDialogCallback
+        Private _RaiseBuildCompleteEvent As BuildCompleteCallback
+        Private _RaiseBuildStartEvent As BuildStartCallback
 
 #End Region
 

@@ -60,9 +60,9 @@ Partial Friend Class MainForm
             ' Any failure while building the proxy clears hasProxy, and the page is then tested
             ' and fetched without a proxy.
             Try
-                If UseCustomProxy() Then
-                    proxy = GetCustomProxy()
-                    proxy.Credentials = CType(GetProxyCredentials(), ICredentials)
+                If useCustomProxyCredentials() Then
+                    proxy = GetCustomProxyObject()
+                    proxy.Credentials = CType(GetCustomProxyCredentials(), ICredentials)
                     usedCustomProxy = True
                 Else
                     ' CType throws when the default proxy is not a WebProxy; the Catch below turns
@@ -84,7 +84,7 @@ Partial Friend Class MainForm
             If Not hasProxy Then
                 urlReachable = BaseClasses.Utils.NetUtils.TestUrl(url, True, timeout, userAgent, Nothing)
             ElseIf Not usedCustomProxy Then
-                TestUrlWithProxy(urlReachable, url, True, timeout, userAgent, proxy)
+                FindOutIfDefaultCredentialNeeded(urlReachable, url, True, timeout, userAgent, proxy)
             Else
                 urlReachable = BaseClasses.Utils.NetUtils.TestUrl(url, True, timeout, userAgent, proxy)
             End If

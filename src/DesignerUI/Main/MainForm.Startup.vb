@@ -1,0 +1,345 @@
+Imports System.Net
+Imports System.Threading
+Imports System.Xml
+Imports GalvaVik.Designer
+
+Namespace DesignerUI.Main
+
+    ''' <summary>
+    ''' The start of the main window: the panes its constructor builds, the background work it
+    ''' starts, and the one-time work of its first activation (proxy keys in Designer.config, the
+    ''' splash screen, the licence check, the last application).
+    ''' </summary>
+    Partial Friend Class MainForm
+        Inherits System.Windows.Forms.Form
+
+        ''' <summary>The Toolbox pane, docked with the tree and See Also panes.</summary>
+        Friend WithEvents objToolboxContent As Crownwood.DotNetMagic.Docking.Content
+
+        ''' <summary>
+        ''' The worker of OpenApplicationThread hands its result to EndOpenApplication through this,
+        ''' on the UI thread.
+        ''' </summary>
+        Friend Delegate Sub EndOpenApplicationDelegate(ByVal success As Boolean, ByVal openApplicationEx As Exception, ByVal enableMenus As Boolean, ByVal openApplicationTab As Boolean, ByVal clearAppWizard As Boolean, ByVal usedFolderSelectionDialog As Boolean)
+
+        ''' <summary>
+        ''' Which toolbar commands the page editor allows; EnableOrDisableButtons applies it.
+        ''' </summary>
+        Friend Class ToolbarEnableState
+            Friend Property Save As Boolean
+            Friend Property Undo As Boolean
+            Friend Property Redo As Boolean
+            Friend Property MoveUp As Boolean
+            Friend Property MoveDown As Boolean
+            Friend Property MoveLeft As Boolean
+            Friend Property MoveRight As Boolean
+            Friend Property Delete As Boolean
+            Friend Property InsertFilter As Boolean
+            Friend Property EditHTML As Boolean
+            Friend Property ComponentProperties As Boolean
+            Friend Property PanelProperties As Boolean
+            Friend Property InsertColumn As Boolean
+            Friend Property InsertRow As Boolean
+            Friend Property InsertGENItem As Boolean
+            Friend Property InsertPanel As Boolean
+            Friend Property ConfigurationWizard As Boolean
+            Friend Property CustomizationWizard As Boolean
+        End Class
+
+#Region " Panes built by the constructor "
+
+        ''' <summary>
+        ''' The main tab control, with its Start Page, fills the work area between the toolbar and
+        ''' the status bar.
+        ''' </summary>
+        Private Sub InitializeMainTabControl()
+            Me.objMainTabControl = New MainTabControl()
+            Me.objMainTabControl.Dock = DockStyle.Fill
+            Me.objMainPanel.Controls.Add(Me.objMainTabControl)
+        End Sub
+
+        ''' <summary>
+        ''' The Output pane at the bottom of the work area: a read-only rich text box that build
+        ''' and status messages go to. It stays hidden until View > Output or a message shows it.
+        ''' </summary>
+        Private Sub InitializeOutputArea()
+            Me.statusManager = New StatusBarManager()
+            Me.objOutputArea = New Khendys.Controls.ExRichTextBox()
+            Me.objOutputArea.ReadOnly = True
+            Me.objOutputArea.WordWrap = False
+            Me.objOutputAreaDockingManager = New Crownwood.DotNetMagic.Docking.DockingManager(Me.objMainPanel)
+            Me.objOutputAreaContent = Me.objOutputAreaDockingManager.AddContent(New Crownwood.DotNetMagic.Docking.Content(Me.objOutputArea, "Output"), DockStyle.Bottom, 150)
+            Me.objOutputAreaDockingManager.HideAllContents()
+            Me.miView_Output.Checked = False
+        End Sub
+
+        ''' <summary>
+        ''' The docked panes of the work area: the Application Explorer tree and the Toolbox on the
+        ''' left, See Also on the right. Each shows only when its View menu item is checked.
+        ''' </summary>
+        Private Sub InitializeDockingManager()
+            Me.objDockingManager = New Crownwood.DotNetMagic.Docking.DockingManager(Me.objMainPanel)
+
+            Me.objTreeView = New AppExplorerTreeView()
+            Me.objTreeViewContent = Me.objDockingManager.AddContent(New Crownwood.DotNetMagic.Docking.Content(Me.objTreeView, "Application Explorer"), DockStyle.Left, 250)
+
+            Me.objToolboxContent = Me.objDockingManager.AddContent(New Crownwood.DotNetMagic.Docking.Content(New TreeView(), "Toolbox"), DockStyle.Left, 180)
+
+            Me.seeAlsoCtl = New SeeAlsoControl()
+            Me.objSeeAlsoContent = Me.objDockingManager.AddContent(New Crownwood.DotNetMagic.Docking.Content(Me.seeAlsoCtl, "See Also"), DockStyle.Right, 200)
+
+            If Not Me.miView_ApplicationExplorer.Checked Then Me.objDockingManager.HideContent(Me.objTreeViewContent)
+            If Not Me.miView_Toolbox.Checked Then Me.objDockingManager.HideContent(Me.objToolboxContent)
+            If Not Me.miView_SeeAlso.Checked Then Me.objDockingManager.HideContent(Me.objSeeAlsoContent)
+        End Sub
+
+        ''' <summary>
+        ''' The knowledge-base search at the right end of the toolbar: label, text box and Go
+        ''' button. Enter in the box and Go both search.
+        ''' </summary>
+        Private Sub InitializeMainToolBarSearchPanel()
+            Dim searchPanel As New Panel()
+            searchPanel.Dock = DockStyle.Right
+            searchPanel.Width = Me.btnGo.Right + 8
+            searchPanel.Controls.Add(Me.lblSearch)
+            searchPanel.Controls.Add(Me.tbxSearchString)
+            searchPanel.Controls.Add(Me.btnGo)
+            Me.objMainToolbarPanel.Controls.Add(searchPanel)
+            ' The toolbar fills what the search panel leaves, so it is laid out after it.
+            Me.objMainToolbar.BringToFront()
+        End Sub
+
+        Private Sub btnGo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGo.Click
+            Me.SearchOnline()
+        End Sub
+
+        Private Sub tbxSearchString_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles tbxSearchString.KeyDown
+            If e.KeyCode = Keys.Enter Then
+                e.Handled = True
+                Me.SearchOnline()
+            End If
+        End Sub
+
+        ''' <summary>Searches the user forum for the text of the toolbar search box.</summary>
+        Private Sub SearchOnline()
+            If Me.tbxSearchString.Text.Trim() <> "" Then
+                HelpLauncher.SearchUserForum(Me.tbxSearchString.Text.Trim())
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' The New drop-down shows the images of its items (LoadImages) at their own 16 x 16 size.
+        ''' </summary>
+        Private Sub LoadNewButtonContextMenuImages()
+            Me.ContextMenuNew.ImageScalingSize = New Size(16, 16)
+        End Sub
+
+        ''' <summary>
+        ''' The page image of the Current Page item of the Run drop-down; the other Run images come
+        ''' from LoadImages.
+        ''' </summary>
+        Private Sub LoadRunButtonContextMenuImages()
+            Me.imageAspxPage = LoadImageResource("aspx_page.gif")
+            Me.ContextMenuRun.ImageScalingSize = New Size(16, 16)
+        End Sub
+
+        ''' <summary>
+        ''' Fills the Run drop-down: the application, the current page, and the troubleshooting
+        ''' wizard. Current Page is enabled only when a page is selected (ContextManager).
+        ''' </summary>
+        Private Sub SetupRunButtonContextMenu()
+            Me.miRun_Application2 = New ToolStripMenuItem("&Application")
+            Me.miRun_Application2.Image = Me.imageRun
+            Me.miRun_Current_Page2 = New ToolStripMenuItem("Current &Page")
+            Me.miRun_Current_Page2.Image = Me.imageAspxPage
+            Me.miRun_Current_Page2.Enabled = False
+            Me.miRun_RuntTroubleShootingWizard2 = New ToolStripMenuItem("Run &Troubleshooting Wizard...")
+            Me.miRun_RuntTroubleShootingWizard2.Image = Me.imageExclamation
+
+            Me.ContextMenuRun.Items.Clear()
+            Me.ContextMenuRun.Items.Add(Me.miRun_Application2)
+            Me.ContextMenuRun.Items.Add(Me.miRun_Current_Page2)
+            Me.ContextMenuRun.Items.Add(New ToolStripSeparator())
+            Me.ContextMenuRun.Items.Add(Me.miRun_RuntTroubleShootingWizard2)
+            Me.tbbRunMenu.DropDown = Me.ContextMenuRun
+        End Sub
+
+#End Region
+
+#Region " Background work started by the constructor "
+
+        ''' <summary>
+        ''' Whether the vendor start page can be reached, directly or through the proxy of
+        ''' Designer.config (UseCustomProxySettings) or of the system. Sets IsInternetAvailable,
+        ''' UseProxy, ProxyObj and RequestTimeOutValue.
+        ''' </summary>
+        Private Sub CheckForInternetAvailability()
+            Dim online As Boolean = False
+            Dim proxy As WebProxy = Nothing
+            Dim url As String = StartPageControl._startPageUrl
+            Try
+                _requestTimeOutValue = GetRequestTimeOut()
+                If useCustomProxyCredentials() Then
+                    proxy = GetCustomProxyObject()
+                    proxy.Credentials = GetCustomProxyCredentials()
+                    online = BaseClasses.Utils.NetUtils.TestUrl(url, True, _requestTimeOutValue, userAgent, proxy)
+                Else
+                    proxy = TryCast(WebRequest.DefaultWebProxy, WebProxy)
+                    If proxy IsNot Nothing AndAlso proxy.Address IsNot Nothing Then
+                        proxy.Credentials = CredentialCache.DefaultCredentials
+                        FindOutIfDefaultCredentialNeeded(online, url, True, _requestTimeOutValue, userAgent, proxy)
+                    Else
+                        proxy = Nothing
+                        online = BaseClasses.Utils.NetUtils.TestUrl(url, True, _requestTimeOutValue, userAgent, Nothing)
+                    End If
+                End If
+            Catch ex As Exception
+                online = False
+            End Try
+            _proxyObj = proxy
+            _useProxy = proxy IsNot Nothing
+            _isInternetAvailable = online
+        End Sub
+
+        ''' <summary>Compiles the page and layout templates (PageTemplates\Page.xsl) ahead of use.</summary>
+        Private Sub PageXSLCompileTransfrom()
+            Try
+                Designer.NewPageTransform.Initialize()
+            Catch ex As Exception
+                ' Compiled again on first use, where the error is reported.
+            End Try
+        End Sub
+
+        ''' <summary>Compiles the menu template (CodeGenerator\PageTemplates\Menu.xsl) ahead of use.</summary>
+        Private Sub MenuXSLCompileTransform()
+            Try
+                Designer.PageTemplate.LoadMenu()
+            Catch ex As Exception
+                ' Compiled again on first use, where the error is reported.
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Ends the splash screen process started before the designer (its id came with /pid), if
+        ''' it is still running.
+        ''' </summary>
+        Friend Shared Sub KillSplashScreen()
+            If SplashProcessId = 0 Then Return
+            Try
+                Dim splash As Process = Process.GetProcessById(SplashProcessId)
+                If Not splash.HasExited Then splash.Kill()
+            Catch ex As Exception
+                ' Already gone.
+            End Try
+            SplashProcessId = 0
+        End Sub
+
+#End Region
+
+#Region " Activation "
+
+        ''' <summary>
+        ''' The first activation does the one-time work of the start: the proxy keys of
+        ''' Designer.config, the splash screen, the licence check, and the last application.
+        ''' Without a valid licence the window stays in its no-licence state, where only File >
+        ''' Exit and Help > Activate work.
+        ''' </summary>
+        Private Sub MainForm_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
+            _isActivated = True
+            If _initialActivation Then Return
+            _initialActivation = True
+
+            Try
+                CreateProxySettingsInDesignerConfig()
+            Catch ex As Exception
+                MessageBox.Show(Me, ex.Message, "GalvaVik Designer", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End Try
+
+            KillSplashScreen()
+
+            If Not GalvaVik.Tools.M.A(False) Then
+                ContextManager.SetNoValidLicense()
+            ElseIf DesignerSettings.Current.LastOpenApplication <> "" Then
+                ApplicationFolderHelper.OpenApplication(DesignerSettings.Current.LastOpenApplication, False)
+            Else
+                ContextManager.SetNoOpenApplication()
+            End If
+        End Sub
+
+        Private Sub MainForm_Deactivate(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Deactivate
+            _isActivated = False
+        End Sub
+
+#End Region
+
+#Region " Entity changes "
+
+        ''' <summary>
+        ''' The hub through which the wizards and panes tell each other what they changed.
+        ''' </summary>
+        Friend ReadOnly Property MainEntityChangeHandler() As EntityChangeEventHandler
+            Get
+                If _MainEntityChangeHandler Is Nothing Then _MainEntityChangeHandler = New EntityChangeEventHandler()
+                Return _MainEntityChangeHandler
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' A change to what the Application Explorer shows (database servers, connections,
+        ''' tables, pages, or everything) refreshes the tree, unless the change is deferred.
+        ''' </summary>
+        Private Sub HandleEntityChange(ByVal sender As Object, ByVal e As EntityChangeEventArgs)
+            If e.Defer OrElse e.Action = EntityChangeEventArgs.EntityAction.Selected Then Return
+            Select Case e.Type
+                Case EntityChangeEventArgs.EntityType.DBServer, EntityChangeEventArgs.EntityType.DBConnection, _
+                     EntityChangeEventArgs.EntityType.Table, EntityChangeEventArgs.EntityType.ASPXFile, _
+                     EntityChangeEventArgs.EntityType.All
+                    HandleRefreshTree()
+            End Select
+        End Sub
+
+        ''' <summary>The same, for a sender that waits on done.</summary>
+        Private Sub HandleEntityChange(ByVal sender As Object, ByVal e As EntityChangeEventArgs, ByRef done As AutoResetEvent)
+            Try
+                HandleEntityChange(sender, e)
+            Finally
+                If done IsNot Nothing Then done.Set()
+            End Try
+        End Sub
+
+#End Region
+
+#Region " Helpers the other parts call "
+
+        ''' <summary>The appSettings element of a configuration file, or Nothing.</summary>
+        Private Shared Function GetAppSettingsNode(ByVal configDocument As XmlDocument) As XmlNode
+            Return configDocument.SelectSingleNode("configuration/appSettings")
+        End Function
+
+        ''' <summary>The page a browser shows while the next one is written.</summary>
+        Private Shared Function GetBlankPageUrl() As String
+            Return "about:blank"
+        End Function
+
+        ''' <summary>
+        ''' The Application Wizard builds the new application like Build does, with the wizard as
+        ''' the owner of the build dialog.
+        ''' </summary>
+        Private Sub ProcessBuildApplicationOnAppwiz(ByRef buildDlg As BuildProgressForm, ByVal appwiz As AppWizard, ByVal wait As AutoResetEvent)
+            Dim owner As Form = appwiz
+            HandleBuildApplication(wait, owner, buildDlg)
+        End Sub
+
+        ''' <summary>
+        ''' The result of opening an application, from OpenApplicationThread's worker, on the UI
+        ''' thread.
+        ''' </summary>
+        Friend Sub EndOpenApplication(ByVal success As Boolean, ByVal openApplicationEx As Exception, ByVal enableMenus As Boolean, ByVal openApplicationTab As Boolean, ByVal clearAppWizard As Boolean, ByVal usedFolderSelectionDialog As Boolean)
+            ForwardOpenResult(success, openApplicationEx, enableMenus, openApplicationTab, clearAppWizard, usedFolderSelectionDialog, False)
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace
