@@ -17,12 +17,6 @@ Namespace DesignerUI.Main
         Friend WithEvents objToolboxContent As Crownwood.DotNetMagic.Docking.Content
 
         ''' <summary>
-        ''' The worker of OpenApplicationThread hands its result to EndOpenApplication through this,
-        ''' on the UI thread.
-        ''' </summary>
-        Friend Delegate Sub EndOpenApplicationDelegate(ByVal success As Boolean, ByVal openApplicationEx As Exception, ByVal enableMenus As Boolean, ByVal openApplicationTab As Boolean, ByVal clearAppWizard As Boolean, ByVal usedFolderSelectionDialog As Boolean)
-
-        ''' <summary>
         ''' Which toolbar commands the page editor allows; EnableOrDisableButtons applies it.
         ''' </summary>
         Friend Class ToolbarEnableState
@@ -107,24 +101,6 @@ Namespace DesignerUI.Main
             Me.objMainToolbarPanel.Controls.Add(searchPanel)
             ' The toolbar fills what the search panel leaves, so it is laid out after it.
             Me.objMainToolbar.BringToFront()
-        End Sub
-
-        Private Sub btnGo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGo.Click
-            Me.SearchOnline()
-        End Sub
-
-        Private Sub tbxSearchString_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles tbxSearchString.KeyDown
-            If e.KeyCode = Keys.Enter Then
-                e.Handled = True
-                Me.SearchOnline()
-            End If
-        End Sub
-
-        ''' <summary>Searches the user forum for the text of the toolbar search box.</summary>
-        Private Sub SearchOnline()
-            If Me.tbxSearchString.Text.Trim() <> "" Then
-                HelpLauncher.SearchUserForum(Me.tbxSearchString.Text.Trim())
-            End If
         End Sub
 
         ''' <summary>
@@ -328,14 +304,6 @@ Namespace DesignerUI.Main
         Private Sub ProcessBuildApplicationOnAppwiz(ByRef buildDlg As BuildProgressForm, ByVal appwiz As AppWizard, ByVal wait As AutoResetEvent)
             Dim owner As Form = appwiz
             HandleBuildApplication(wait, owner, buildDlg)
-        End Sub
-
-        ''' <summary>
-        ''' The result of opening an application, from OpenApplicationThread's worker, on the UI
-        ''' thread.
-        ''' </summary>
-        Friend Sub EndOpenApplication(ByVal success As Boolean, ByVal openApplicationEx As Exception, ByVal enableMenus As Boolean, ByVal openApplicationTab As Boolean, ByVal clearAppWizard As Boolean, ByVal usedFolderSelectionDialog As Boolean)
-            ForwardOpenResult(success, openApplicationEx, enableMenus, openApplicationTab, clearAppWizard, usedFolderSelectionDialog, False)
         End Sub
 
 #End Region

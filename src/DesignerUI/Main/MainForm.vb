@@ -37,11 +37,11 @@ Namespace DesignerUI.Main
 
 		Friend Property RightPaneLocation As Point
 
-		Friend Property Store As PageBuilderPanel
+		Friend Property Store As ProjectStore
 
-		Friend Property SettingsHolder As PageStateManager
+		Friend Property SettingsHolder As AppSettingsHolder
 
-		Friend Property AppState As DesignAndPreviewPage
+		Friend Property AppState As Designer.SessionState
 
 		Friend Property IsInitialized As Boolean
 
@@ -215,7 +215,7 @@ Namespace DesignerUI.Main
 		End Property
 
 		Friend Sub ResetSession()
-			Dim aMaster As StatusDialog = Nothing
+			Dim aMaster As LanguageResources = Nothing
 			MenuStateManager.LoadLanguageResources(aMaster)
 		End Sub
 
@@ -224,7 +224,7 @@ Namespace DesignerUI.Main
 		End Sub
 
 		Friend Sub ShowStartPage() Handles ActiveTabIndex.Click
-			objTreeView.A("", True)
+			ProjectSettingsController.OpenProjectSettingsFile("", True)
 		End Sub
 
 		Friend Sub RestoreLastProject() Handles ActiveTabIndex.Click

@@ -5,22 +5,31 @@ Namespace DesignerUI.Main
     Public Delegate Sub AppExplorerEventHandler()
     Public Delegate Sub BuildStartEventHandler()
     Public Delegate Sub BuildStartCallback()
-    Public Delegate Sub RaiseBuildStartDelegate()
     Public Delegate Sub BuildCompleteEventHandler(ByVal sender As Object, ByVal args As BuildCompleteEventArg)
     Public Delegate Sub BuildCompleteCallback(ByVal sender As Object, ByVal args As BuildCompleteEventArg)
-    Public Delegate Sub RaiseBuildCompleteDelegate(ByVal sender As Object, ByVal args As BuildCompleteEventArg)
     Public Delegate Sub CloseStatusDialogEventHandler()
     Public Delegate Sub CloseStatusDialogCallback()
-    Public Delegate Sub CloseStatusDialogDelegate()
     Public Delegate Sub ProcessingDoneEventHandler(ByVal success As Boolean, ByVal errors As ArrayList)
     Public Delegate Sub AddStatusMessage(ByVal message As String)
     Public Delegate Sub StatusMessageShow()
 
     ''' <summary>
-    ''' Tells the BuildComplete handlers that a build has ended.
+    ''' Tells the BuildComplete handlers that a build has ended, and whether it succeeded.
     ''' </summary>
     Public Class BuildCompleteEventArg
         Inherits EventArgs
+
+        Private ReadOnly _success As Boolean
+
+        Public Sub New(ByVal success As Boolean)
+            _success = success
+        End Sub
+
+        Public ReadOnly Property Success() As Boolean
+            Get
+                Return _success
+            End Get
+        End Property
     End Class
 
     ''' <summary>
