@@ -189,7 +189,7 @@ Namespace DesignerUI.Main
         ''' <summary>Compiles the menu template (CodeGenerator\PageTemplates\Menu.xsl) ahead of use.</summary>
         Private Sub MenuXSLCompileTransform()
             Try
-                Designer.PageTemplate.LoadMenu()
+                Designer.MenuTransformer.LoadMenu()
             Catch ex As Exception
                 ' Compiled again on first use, where the error is reported.
             End Try

@@ -76,8 +76,8 @@ Partial Class MainForm
 	Friend RestoreLocation1 As System.Drawing.Point
 	Friend RestoreSize2 As System.Drawing.Size
 	Friend RestoreLocation2 As System.Drawing.Point
-	Friend CurrentProjectStore As ProjectStore
-	Friend CurrentAppSettings As AppSettingsHolder
+	Friend CurrentProjectStore As PageBuilderPanel
+	Friend CurrentAppSettings As PageStateManager
 	Friend CurrentApplicationState As Designer.SessionState
 
 	Friend _stateFlag1 As Boolean
@@ -395,7 +395,7 @@ Partial Class MainForm
 	' this is used to store the dialog box that is opened from the wizard's first screen
 	Friend _appWizardDialog As AppWizardDialog
 
-    Friend _languageResources As LanguageResources
+    Friend _languageResources As StatusDialog
 
 	Friend EventHandlerHolderZ As BuildDialogHandler
 

@@ -37,9 +37,9 @@ Namespace DesignerUI.Main
 
 		Friend Property RightPaneLocation As Point
 
-		Friend Property Store As ProjectStore
+		Friend Property Store As PageBuilderPanel
 
-		Friend Property SettingsHolder As AppSettingsHolder
+		Friend Property SettingsHolder As PageStateManager
 
 		Friend Property AppState As Designer.SessionState
 
@@ -215,7 +215,7 @@ Namespace DesignerUI.Main
 		End Property
 
 		Friend Sub ResetSession()
-			Dim aMaster As LanguageResources = Nothing
+			Dim aMaster As StatusDialog = Nothing
 			MenuStateManager.LoadLanguageResources(aMaster)
 		End Sub
 
@@ -224,7 +224,7 @@ Namespace DesignerUI.Main
 		End Sub
 
 		Friend Sub ShowStartPage() Handles ActiveTabIndex.Click
-			ProjectSettingsController.OpenProjectSettingsFile("", True)
+			objTreeView.A("", True)
 		End Sub
 
 		Friend Sub RestoreLastProject() Handles ActiveTabIndex.Click
