@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Holds activation dialog choices. A text option counts as set only when it is non-blank.
 ''' </summary>
-Class ActivationOptions
+Partial Class ActivationOptions
   ''' <summary>
   ''' These flags are Friend and can be set directly, bypassing the blank checks in the setters.
   ''' </summary>

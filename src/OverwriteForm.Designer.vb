@@ -43,6 +43,7 @@ Partial Class OverwriteForm
         Me.WarningLabel = New System.Windows.Forms.Label()
         Me.OverwriteYesButton = New System.Windows.Forms.Button()
         Me.NoButton = New System.Windows.Forms.Button()
+        Me.CancelButton = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'ToDoLabel
@@ -105,10 +106,19 @@ Partial Class OverwriteForm
         Me.NoButton.Text = "No"
         Me.Controls.Add(Me.NoButton)
         '
+        'CancelButton
+        '
+        Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Location = New System.Drawing.Point(8, 350)
+        Me.CancelButton.Size = New System.Drawing.Size(90, 24)
+        Me.CancelButton.TabIndex = 7
+        Me.CancelButton.Text = "Cancel"
+        Me.Controls.Add(Me.CancelButton)
+        '
         'OverwriteForm
         '
         Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 358)
+        Me.ClientSize = New System.Drawing.Size(480, 388)
         Me.Name = "OverwriteForm"
         Me.ResumeLayout(False)
     End Sub

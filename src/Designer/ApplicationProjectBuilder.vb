@@ -498,7 +498,7 @@ Friend Class ApplicationProjectBuilder
                 file.Delete()
                 Dim message As StatusMessageEventArgs
                 message = New StatusMessageEventArgs(String.Format("Deleted {0}", fileName), MessageHub.MessageLevel.Success, MessageHub.MessagePriority.Normal)
-                progressForm.HandleBuildStep(message)
+                progressForm.HandleBuildStep(message, BuildProgressForm.Increment.None)
             Next
 
             ' project file and folder info
@@ -527,7 +527,7 @@ Friend Class ApplicationProjectBuilder
             End If
             Dim message2 As StatusMessageEventArgs
             message2 = New StatusMessageEventArgs(String.Format("Updated {0}", webConfigFile), MessageHub.MessageLevel.Success, MessageHub.MessagePriority.Normal)
-            progressForm.HandleBuildStep(message2)
+            progressForm.HandleBuildStep(message2, BuildProgressForm.Increment.None)
 
         Catch ex As Exception
             ' Every failure reaches the caller with the same message. An exception that already

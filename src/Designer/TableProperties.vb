@@ -553,7 +553,7 @@ End Class
 ''' AddTableProperties only narrows the type for its own callers.
 ''' </summary>
 <Serializable()> _
-Friend Class TablePropertiesList
+Partial Friend Class TablePropertiesList
     Inherits ArrayList
 
     ''' <summary>

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Xml
+Imports System.Windows.Forms
 Imports GalvaVik.Designer
 
 Public Class DesignerMembersTests
@@ -41,6 +42,19 @@ Public Class DesignerMembersTests
 
         Assert.True(FieldTypeRegistry.IsCaseApplicable(New Schema.ColumnDefinition(stringColumn, Nothing)))
         Assert.False(FieldTypeRegistry.IsCaseApplicable(New Schema.ColumnDefinition(numberColumn, Nothing)))
+    End Sub
+
+    <Fact>
+    Public Sub OverwritePromptShowsOnlyTheChoicesGivenAndAnswersYesNoOrCancel()
+        Dim files As New List(Of String)(New String() {"C:\Shop\Orders.aspx", "C:\Shop\Orders.aspx.vb"})
+        Using prompt As New OverwriteForm("Overwrite these files?", "They are read-only.", files, "Save Changes?", New ActivationOptions(New String() {"Overwrite", "", "Cancel"}))
+            Assert.Equal("Save Changes?", prompt.Text)
+            Assert.Equal("C:\Shop\Orders.aspx" & Environment.NewLine & "C:\Shop\Orders.aspx.vb", prompt.FilesTextBox.Text)
+            Assert.Equal("Overwrite", prompt.OverwriteYesButton.Text)
+            Assert.Equal(DialogResult.Yes, prompt.OverwriteYesButton.DialogResult)
+            Assert.False(prompt.NoButton.Visible)
+            Assert.Equal(DialogResult.Cancel, prompt.CancelButton.DialogResult)
+        End Using
     End Sub
 
 End Class
