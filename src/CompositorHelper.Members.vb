@@ -1,5 +1,6 @@
 Imports GalvaVik.Designer
 Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ComponentDefinitions.Generated
 
 Partial Friend Class CompositorHelper
 
