@@ -45,6 +45,24 @@ Public Class UiMembersTests
     End Sub
 
     <Fact>
+    Public Sub CustomCodeStepStaysWhileItsCodeIsInvalid()
+        Using stepControl As New CustomCodeStep()
+            stepControl.IsCodeValid = False
+            stepControl.ErrorList = New ArrayList From {"Line 3: ')' expected.", "Line 9: Name 'x' is not declared."}
+            Dim e As New System.ComponentModel.CancelEventArgs()
+            stepControl.OnValidateStep(e)
+            Assert.True(e.Cancel)
+            Assert.Contains("Line 9", stepControl.ErrorProviderControl.GetError(stepControl.CompletedLabelControl))
+
+            stepControl.IsCodeValid = True
+            e = New System.ComponentModel.CancelEventArgs()
+            stepControl.OnValidateStep(e)
+            Assert.False(e.Cancel)
+            Assert.Equal("", stepControl.ErrorProviderControl.GetError(stepControl.CompletedLabelControl))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NewQueryNameDialogOkClosesWithOk()
         Dim dialog As New NewQueryNameDialog()
         dialog.Show()
