@@ -275,8 +275,8 @@ Namespace DesignerUI
 			MyBase.InitializeBindings()
 
 			Me.PageState = 1
-			Me.DataSourceKind = _owner.SGetStringValue(DataSourceInternal)
-			Me.DataSourceArgument = _owner.SGetStringValue(DataSourceArgInternal)
+			Me.DataSourceKind = _owner.GetValueString(DataSourceInternal)
+			Me.DataSourceArgument = _owner.GetValueString(DataSourceArgInternal)
 
 			' For a URL source the stored argument is the URL text, so it is copied back into
 			' UrlText to stay in step with the button handler.

@@ -70,7 +70,7 @@ Partial Public Class SearchStep
         validOperators.Add(New DropDownListItemProperties("starts with", "Starts_With"))
         validOperators.Add(New DropDownListItemProperties("ends with", "Ends_With"))
 
-        TagBinderBase.PopulateDropDownList(initialOperatorValue, validOperators, operatorList, True, False, False)
+        TagBinderBase.PopulateComboBox(initialOperatorValue, validOperators, operatorList, True, False, False)
 
     End Sub
 

@@ -145,15 +145,15 @@ Namespace DesignerUI
                 ' Add all of the pairs in the specified list.
                 For Each pair In list
                     If pair.Value = EmptyText AndAlso addBlankChoice Then
-                        SetListItemIfMatch(EmptyText, pair.Name, pair.Value, dropDownList)
+                        SetListItemIfMatch(EmptyText, pair.Text, pair.Value, dropDownList)
                     Else
-                        SetListItemIfMatch(valueToMatch, pair.Name, pair.Value, dropDownList)
+                        SetListItemIfMatch(valueToMatch, pair.Text, pair.Value, dropDownList)
                     End If
 
                     ' VB string equality treats Nothing as "", so a Nothing valueToMatch matches
                     ' empty-valued pairs. When several pairs match, the last one wins.
                     If pair.Value = valueToMatch Then
-                        searchValue = pair.Name
+                        searchValue = pair.Text
                     End If
                 Next pair
 
@@ -183,9 +183,9 @@ Namespace DesignerUI
 
             For Each pair In list
                 If pair.Value = EmptyText Then
-                    SetListItemIfMatch(EmptyText, pair.Name, pair.Value, dropDownList)
+                    SetListItemIfMatch(EmptyText, pair.Text, pair.Value, dropDownList)
                 Else
-                    SetListItemIfMatch(valueToMatch, pair.Name, pair.Value, dropDownList)
+                    SetListItemIfMatch(valueToMatch, pair.Text, pair.Value, dropDownList)
                 End If
             Next pair
 

@@ -1903,7 +1903,7 @@ Namespace DesignerUI.CustomConfig
         Public Sub SavePassthrough(ByRef currentBindingControl As TagBinderBase, ByVal attrName As String)
             ' Bound Value
 
-            If Not currentBindingControl Is Nothing AndAlso currentBindingControl.ComponentDef IsNot Nothing AndAlso currentBindingControl.ComponentDef.IsCompositorExisting(currentBindingControl.CurrentCompositorName) Then
+            If Not currentBindingControl Is Nothing AndAlso currentBindingControl.ComponentDefinition IsNot Nothing AndAlso currentBindingControl.ComponentDefinition.IsCompositorExisting(currentBindingControl.TagName) Then
                 If Not Me.cmbResourceList.SelectedItem Is Nothing Then
                     ' A picked key and typed text are saved with different passthrough types.
                     currentBindingControl.SetTypedPassthrough(attrName, New PassthroughValue(BinderUtils.GetSelectedItemValue(Me.cmbResourceList), 0))
