@@ -17,7 +17,7 @@ Namespace DesignerUI
     ''' Catalogue of the code browser tree: node kinds, layer and sublevel enums, the level list for
     ''' each view, and lookups that turn a level into a display name or a help or icon file name.
     ''' </summary>
-    Friend Class DesignerCatalog
+    Public Class DesignerCatalog
 
         ''' <summary>
         ''' Display names for the layer nodes. ItemName returns these, and ItemDescription also
@@ -38,7 +38,7 @@ Namespace DesignerUI
         ''' reports Invalid until its type is set. Inserting or reordering members shifts the number
         ''' of every later member, which breaks any value kept or cast as an integer.
         ''' </summary>
-        Friend Enum NodeTypes
+        Public Enum NodeTypes
             'Invalid type
             Invalid
             'NODE TYPES THAT ARE USED IN TREE
@@ -462,7 +462,7 @@ Namespace DesignerUI
         ''' Tree node that carries a node kind, an arbitrary payload and a title on top of the
         ''' standard TreeNode state.
         ''' </summary>
-        Friend Class DesignerTreeNode
+        Public Class DesignerTreeNode
             Inherits System.Windows.Forms.TreeNode
 
             'Fields

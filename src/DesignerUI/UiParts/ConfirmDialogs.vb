@@ -87,11 +87,4 @@ Namespace DesignerUI
 
     End Class
 
-    ''' <summary>
-    ''' Which parts of the code telescope are shown.
-    ''' </summary>
-    Friend Enum TelescopeSettings
-        ShowAll
-    End Enum
-
 End Namespace

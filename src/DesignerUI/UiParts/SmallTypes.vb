@@ -31,7 +31,7 @@ Namespace DesignerUI
     ''' <summary>
     ''' The lenses of the code telescope that its layers share.
     ''' </summary>
-    Friend Class SharedLenseCollection
+    Public Class SharedLenseCollection
     End Class
 
 End Namespace
