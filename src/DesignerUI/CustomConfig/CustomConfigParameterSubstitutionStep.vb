@@ -7,6 +7,7 @@ Imports BaseClasses.Utils.StringUtils
 Imports GalvaVik.DesignerUI.Main
 Imports System.ComponentModel
 Imports GalvaVik.DesignerUI.CustomConfig
+Imports GalvaVik.DesignerUI.ConfigWizard
 Imports GalvaVik.Designer.ImlParser
 Imports System.Xml
 Imports System.Web.UI.WebControls
@@ -492,7 +493,7 @@ Namespace DesignerUI.CustomConfig
 
             parser = New FastImlParser
 
-            Dim path As String = GalvaVik.DesignerUI.CustomConfig.CustomConfigWizardDialog.Instance.HtmlFilePath()
+            Dim path As String = GalvaVik.DesignerUI.ConfigWizard.CustomConfigWizardDialog.Instance.HtmlFilePath()
             If path Is Nothing Then
                 Return False
             Else
@@ -1042,7 +1043,7 @@ Namespace DesignerUI.CustomConfig
                 ' Get Files from VSProject
                 Dim proj As New VSProjectFile()
                 Dim file As String
-                For Each file In proj.GetAllFileReferences()
+                For Each file In proj.GetFileRelPaths()
                     ' Matches ".rpt" anywhere in the lower-cased path, so "Reports\Sales.rpt"
                     ' gives "Sales". Only an all-lower or all-upper extension is removed.
                     If InvariantLCase(file).IndexOf(rptext) > -1 Then
