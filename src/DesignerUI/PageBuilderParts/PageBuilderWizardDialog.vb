@@ -165,8 +165,8 @@ Namespace DesignerUI
             End If
             For Each name As String In names
                 If IsNothing(SchemaManager.GetCurrentlyLinkedTableDefinition(name)) Then
-                    Dim scanned As TableSchemaManager = SchemaManager.ScanTable(name, CurrentDBConnection)
-                    If Not IsNothing(scanned) Then SchemaManager.Link(scanned.TableDefintionAccordingToSchema)
+                    Dim definition As XmlTableDefinition = SchemaManagement.SchemaManager.GetTableSchema(name, CurrentDBConnection.ConnectionName, CurrentDBConnection)
+                    If Not IsNothing(definition) Then SchemaManager.Link(definition)
                 End If
             Next
         End Sub
