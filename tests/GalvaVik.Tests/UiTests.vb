@@ -81,4 +81,11 @@ Public Class UiTests
         Assert.False(document.InsertCode("OrdersPage", "Page_Unload", "y = 2", False))
     End Sub
 
+    <Fact>
+    Public Sub WizardStepReadsItsPictureFromTheFormResources()
+        Using wizardStep As New AddPanelBaseStep()
+            Assert.NotNull(wizardStep.BulbPicture.Image)
+        End Using
+    End Sub
+
 End Class
