@@ -67,7 +67,7 @@ Namespace DesignerUI
                     Wizard.FinishEnabled = True
                 End If
 
-                GalvaVik.Designer.U.ActivationLogger.V("Application Wizard:" & Me.Name & ": Finished Initialization Successfully.", False)
+                GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Application Wizard:" & Me.Name & ": Finished Initialization Successfully.", False)
             Catch ex As Exception
                 GalvaVik.Designer.DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
             Finally

@@ -179,7 +179,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/Designer/" & versionStr & "/pdf/Iron%20Speed%20Designer%20Application%20Developers%20Guide.pdf"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:ADG", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:ADG", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -192,7 +192,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/Designer/" & versionStr & "/pdf/Iron%20Speed%20Designer%20Installation%20Guide.pdf"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:InstallationGuide", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:InstallationGuide", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -210,7 +210,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/MyAccount"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:MyAccount", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:MyAccount", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -222,7 +222,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/support"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:TechnicalSupport", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:TechnicalSupport", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -234,7 +234,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/privacy"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:PrivacyPolicy", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:PrivacyPolicy", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -282,7 +282,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/forums"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:UserForum", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:UserForum", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -350,7 +350,7 @@ Namespace DesignerUI
             Dim url As String = "http://sjc.galvavik.example/tool/mb?keywords=" & m_versionDesc.Replace(" ", "+") & "&searchin=message&replies=atleast&numreplies=0&Search=Search&username=galvavik&action=doSearch"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:UserForum", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:UserForum", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -362,7 +362,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/download"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:DownloadLatest", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:DownloadLatest", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -377,7 +377,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/Designer/" & versionStr & "/GalvaVik_Designer_Sample_Applications.exe"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:DownloadSamples", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:DownloadSamples", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -391,7 +391,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/Designer/" & versionStr & "/GalvaVik_Designer_Online_Help.exe"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:DownloadHelp", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:DownloadHelp", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -403,7 +403,7 @@ Namespace DesignerUI
             Dim url As String = "http://www.galvavik.example/buy"
             WebBrowserUtils.Browse(url)
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:Buy", False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:Buy", False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub
@@ -612,7 +612,7 @@ Namespace DesignerUI
                 Help.ShowHelp(owner, helpFileUrl, HelpNavigator.Topic, topicId)
             End If
 
-            GalvaVik.Designer.U.ActivationLogger.V("Help:" & topic, False)
+            GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:" & topic, False)
 
             System.Windows.Forms.Cursor.Current = Cursor
         End Sub

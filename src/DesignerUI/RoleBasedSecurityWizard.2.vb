@@ -370,7 +370,7 @@ Partial Public Class RoleBasedSecurityWizard
         prevPageProp.ApplicationSourceDirectory = ApplicationFunctions.GetApplicationDirectory()
         prevPageProp.DestinationLayoutPageName = _step4.SignInFileName
 
-        prevPageProp.PagePanelProps.PanelTemplateObj = PanelTemplateManager.GetStandardPageTemplate(DesignerApplicationSettings.Current.Theme)
+        prevPageProp.PagePanelProps.PanelTemplateObj = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme)
         prevPageProp.MenuName = _step4.SignInMenuText
         prevPageProp.PanelProps.PanelTemplateObj.FilePath = _step4.SignInTemplate
         prevPageProp.PanelProps.PanelTemplateObj.PanelType = "Sign In"
@@ -409,7 +409,7 @@ Partial Public Class RoleBasedSecurityWizard
         prevPageProp.ApplicationSourceDirectory = ApplicationFunctions.GetApplicationDirectory()
         prevPageProp.DestinationLayoutPageName = _step5.SignOutFileName
 
-        prevPageProp.PagePanelProps.PanelTemplateObj = PanelTemplateManager.GetStandardPageTemplate(DesignerApplicationSettings.Current.Theme)
+        prevPageProp.PagePanelProps.PanelTemplateObj = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme)
         prevPageProp.MenuName = _step5.SignOutMenuText
         prevPageProp.PanelProps.PanelTemplateObj.FilePath = _step5.SignOutTemplate
         prevPageProp.PanelProps.PanelTemplateObj.PanelType = "Sign Out"
@@ -643,7 +643,7 @@ Partial Public Class RoleBasedSecurityWizard
             'Get the HTML for the page layout file
 			layoutHTML = RoleBasedSecurityWizardUtils.GetLayoutHTML(layoutFullPath)
             'Set the LoginRequired attribute of the page settings in the HTML
-            updatedHTML = Designer.PanelTemplateManager.SetAttributeValue(layoutHTML, "BaseClasses:BasePageSettings", "LoginRequired", requiresLoginFlag)
+            updatedHTML = DesignTemplateHelper.SetAttributeValue(layoutHTML, "BaseClasses:BasePageSettings", "LoginRequired", requiresLoginFlag)
 
             'Write out the updated HTML file
 			Designer.CommonUtils.WriteTextFile(layoutFullPath, updatedHTML, False)
@@ -659,7 +659,7 @@ Partial Public Class RoleBasedSecurityWizard
 	''' </summary>
 	Private Sub ConfirmRebuildingMenus()
 
-		Dim SignOutAskOverwrite As String = CType(Designer.SessionState("SECURITY_WIZARD_ASK_OVERWRITE_MENUS"), String)
+		Dim SignOutAskOverwrite As String = CType(Designer.SessionState.Item("SECURITY_WIZARD_ASK_OVERWRITE_MENUS"), String)
 
 		If (SignOutAskOverwrite Is Nothing OrElse SignOutAskOverwrite.Trim() = "" OrElse InvariantUCase(SignOutAskOverwrite).Equals(InvariantUCase("YES"))) Then
 
@@ -685,9 +685,9 @@ Partial Public Class RoleBasedSecurityWizard
 				End If
 				' "NO" is stored when the checkbox is ticked, so later Finish clicks in this
 				' session neither prompt nor rebuild.
-				Designer.SessionState("SECURITY_WIZARD_ASK_OVERWRITE_MENUS") = "YES"
+				Designer.SessionState.Item("SECURITY_WIZARD_ASK_OVERWRITE_MENUS") = "YES"
 				If (confirmOverwriteDlg.cbxAlwaysOverwrite.Checked) Then
-					Designer.SessionState("SECURITY_WIZARD_ASK_OVERWRITE_MENUS") = "NO"
+					Designer.SessionState.Item("SECURITY_WIZARD_ASK_OVERWRITE_MENUS") = "NO"
 				End If
 			End If
 
