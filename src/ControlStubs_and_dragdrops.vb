@@ -159,6 +159,15 @@ Partial Friend Class OtherTabPage
             End Set
         End Property
 
+        ''' <summary>
+        ''' The drop carries the name/value pair set in Payload.
+        ''' </summary>
+        Private ReadOnly Property DropPayload() As Object Implements IDragNDropObject.Payload
+            Get
+                Return Me.m_payload
+            End Get
+        End Property
+
         Friend ReadOnly Property GetGenTagPrototype() As String Implements IDragNDropObject.GetGenTagPrototype
             Get
                 Return Me.m_genTagPrototype

@@ -96,6 +96,21 @@ Namespace DesignerUI
                 End Get
             End Property
 
+            ''' <summary>
+            ''' A row button may be dropped wherever DropAllowed says, whatever the section.
+            ''' </summary>
+            Friend Function CanDrop(ByVal sectionName As GalvaVik.Designer.SectionNameType) As Boolean _
+            Implements IDragNDropObject.CanDrop
+                Return _dropAllowed
+            End Function
+
+            Friend ReadOnly Property GetGenTagPrototype() As String _
+            Implements IDragNDropObject.GetGenTagPrototype
+                Get
+                    Return "<GEN:IMAGEBUTTON Name=""" + _itemName + """ />"
+                End Get
+            End Property
+
             Friend Property Annotation() As String
                 Get
                     Return _annotation

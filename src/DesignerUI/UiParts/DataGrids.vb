@@ -1,10 +1,10 @@
 Namespace DesignerUI.DataGrid
 
     ''' <summary>
-    ''' The data grid of the page security step, whose columns are formattable text columns.
+    ''' The pages grid of the page security step, whose columns are formattable text columns.
     ''' </summary>
     Friend Class FormattableDataGrid
-        Inherits System.Windows.Forms.DataGrid
+        Inherits DesignerUI.U.PagesGridControl
     End Class
 
     ''' <summary>
