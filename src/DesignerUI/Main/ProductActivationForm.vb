@@ -142,7 +142,7 @@ Partial Friend Class ProductActivationForm
     End Sub
 
     Private Sub SupportLink_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles SupportLink.LinkClicked
-        HelpLauncher.OpenSupportPage()
+        HelpLauncher.OpenTechnicalSupport()
     End Sub
 
     ''' <summary>
