@@ -14,7 +14,9 @@ Public Class CoreTests
         Dim configPath As String = SharedUtils.GetDesignerPath("", "Designer.config")
         Assert.Equal(Path.Combine(SharedUtils.GetCodePath(), "Designer", "Designer.config"), configPath)
         Assert.True(File.Exists(configPath))
-        Assert.StartsWith("http://127.0.0.1:", New DesignerSettings(configPath).ActivateURL)
+        Dim server As New GalvaVik.Tools.ActivationServer()
+        WebServiceConfigurator.ApplyActivationUrl(server)
+        Assert.StartsWith("http://127.0.0.1:", server.Url)
         Assert.True(File.Exists(SharedUtils.GetDesignerPath("Xml", "Migration60.xml")))
     End Sub
 
