@@ -456,9 +456,6 @@ End Namespace
 
 Namespace Designer
 
-    ''' <summary>Receives the status messages of a generation run (e is a StatusMessageEventArgs).</summary>
-    Public Delegate Sub StatusMessageEventHandler(ByVal sender As Object, ByVal e As EventArgs)
-
     ''' <summary>The page template of a page being designed.</summary>
     Public Class PageTemplate
         Inherits ButtonActionCatalog
