@@ -95,7 +95,7 @@ Partial Friend Class MainForm
     End Sub
 
     ''' <summary>
-    ''' done, owner and buildDlg are ByRef Optional to match BuildApplicationDelegate.
+    ''' done, owner and buildDlg are ByRef to match BuildApplicationDelegate, and Optional for direct callers.
     ''' </summary>
     Friend Sub HandleBuildApplication(Optional ByRef done As Threading.AutoResetEvent = Nothing, _
                                       Optional ByRef owner As Form = Nothing, _
