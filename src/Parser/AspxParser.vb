@@ -1,6 +1,6 @@
 Imports System.Text
 
-Namespace Parser
+Namespace Global.Parser
 
     ''' <summary>What a markup node is: an element with content (Start), a self-closed or void element (Empty), or text.</summary>
     Public Enum TagType
@@ -390,7 +390,7 @@ Namespace Parser
 
 End Namespace
 
-Namespace Designer.ComponentDefinitions.ComponentDefinitionTypes
+Namespace Global.GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 
     ''' <summary>The tags added to and removed from a layout by an edit in the layout grid.</summary>
     Public Class ChangeOnQEEventArgs

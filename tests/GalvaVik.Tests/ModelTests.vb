@@ -64,12 +64,30 @@ Public Class ModelTests
 
     <Fact>
     Public Sub AspxMarkupKeepsItsTextWhenATagIsReplaced()
-        Dim parser As New Global.GalvaVik.Parser.ASPXParser()
+        Dim parser As New Global.Parser.ASPXParser()
         parser.Parse("<td class=""x""><GEN:FIELDFILTER NAME=""F1""/> <%# Eval(""A>B"") %></td>")
-        Dim filter As Global.GalvaVik.Parser.Tag = CType(parser.GetTagByName("FieldFilter")(0), Global.GalvaVik.Parser.Tag)
+        Dim filter As Global.Parser.Tag = CType(parser.GetTagByName("FieldFilter")(0), Global.Parser.Tag)
         parser.InsertAbove("F1", "<div>new</div>")
         parser.Remove(filter, True)
         Assert.Equal("<td class=""x""><div>new</div> <%# Eval(""A>B"") %></td>", parser.ConvertToString())
+    End Sub
+
+    <Fact>
+    Public Sub DocumentationCommentsOfTheSourcesAreWrittenAsXml()
+        Dim app As String = Path.Combine(Path.GetTempPath(), "DocApp" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(app)
+        Directory.CreateDirectory(app & "\bin")
+        IO.File.WriteAllText(Path.Combine(app, "Orders.vb"), "Namespace UI" & vbLf & "''' <summary>Shows orders.</summary>" & vbLf & "Public Class OrdersPage" & vbLf & _
+            "    ''' <summary>Loads one.</summary>" & vbLf & "    Public Sub Load(ByVal id As Integer, ByRef name As String)" & vbLf & "    End Sub" & vbLf & "End Class" & vbLf & "End Namespace")
+        Dim current As String = Directory.GetCurrentDirectory()
+        Try
+            Call New GalvaVik.Designer.DocumentationGenerator().ExtractVBComments(app, "Shop", "Shop", Nothing)
+        Finally
+            Directory.SetCurrentDirectory(current)
+        End Try
+        Dim xml As String = IO.File.ReadAllText(app & "\bin\Shop.xml")
+        Assert.Contains("<member name=""T:Shop.UI.OrdersPage""> <summary>Shows orders.</summary>", xml)
+        Assert.Contains("<member name=""M:Shop.UI.OrdersPage.Load(System.Int32,System.String@)"">", xml)
     End Sub
 
 End Class
