@@ -86,6 +86,7 @@ Public Class ModelTests
             Directory.SetCurrentDirectory(current)
         End Try
         Dim xml As String = IO.File.ReadAllText(app & "\bin\Shop.xml")
+        IO.File.Delete(app & "\bin\Shop.xml")
         Directory.Delete(app & "\bin", True)
         If Directory.Exists(app) Then Directory.Delete(app, True)
         Assert.Contains("<member name=""T:Shop.UI.OrdersPage""> <summary>Shows orders.</summary>", xml)
