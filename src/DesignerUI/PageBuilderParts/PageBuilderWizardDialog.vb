@@ -49,7 +49,7 @@ Namespace DesignerUI
         Public ThumbnailPath As String = ""
         Public DataSource As String
         Public DataSourceArg As String
-        Public ParentForeignKey As Object
+        Public ParentForeignKey As RecordPanelForeignKey
         Public RemoveChildTables As Boolean
         Public VPKsSetByUser As Boolean
         Public SearchOperator As String
@@ -243,11 +243,11 @@ Namespace DesignerUI
 
 #Region "Sorts, filters and searches"
 
-        Public Sub AddSort(ByVal sort As Object)
+        Public Sub AddSort(ByVal sort As SortObject)
             SortList.Add(sort)
         End Sub
 
-        Public Sub AddFilter(ByVal filter As Object)
+        Public Sub AddFilter(ByVal filter As FilterObject)
             FilterList.Add(filter)
         End Sub
 

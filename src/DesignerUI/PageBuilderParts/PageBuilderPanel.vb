@@ -1,0 +1,62 @@
+Namespace DesignerUI
+
+    ''' <summary>
+    ''' The page builder's source panel: the layout source of the item selected in the layout editor
+    ''' (ItemID), in a syntax box. The panel is dirty while its text differs from the text it was
+    ''' given (OriginalText).
+    ''' </summary>
+    Public Class PageBuilderPanel
+        Inherits System.Windows.Forms.UserControl
+
+        Friend WithEvents SyntaxBoxControl1 As New Compona.Windows.Forms.SyntaxBoxControl
+        Private ReadOnly _document As New Compona.SourceCode.SyntaxDocument
+
+        ''' <summary>The id of the layout item whose source is shown.</summary>
+        Public ItemID As String
+        ''' <summary>The source as it was given, before the user's edits.</summary>
+        Public OriginalText As String = ""
+
+        Public Sub New()
+            MyBase.New()
+            SyntaxBoxControl1.Dock = DockStyle.Fill
+            SyntaxBoxControl1.Document = _document
+            Me.Controls.Add(SyntaxBoxControl1)
+        End Sub
+
+        Public Property SourceText() As String
+            Get
+                Return _document.Text
+            End Get
+            Set(ByVal value As String)
+                _document.Text = value
+            End Set
+        End Property
+
+        Public ReadOnly Property ItemIsDirty() As Boolean
+            Get
+                Return SourceText <> OriginalText
+            End Get
+        End Property
+
+        ''' <summary>Takes the edited source as the item's source: the panel is no longer dirty.</summary>
+        Public Sub SaveSyntaxBoxContents()
+            OriginalText = SourceText
+        End Sub
+
+        ''' <summary>Scrolls the source to the line that holds the character at selectionStart.</summary>
+        Public Sub SetCursorPosition(ByVal selectionStart As Integer, ByVal selectionEnd As Integer)
+            Dim text As String = SourceText
+            If selectionStart < 0 OrElse selectionStart > text.Length Then Return
+            Dim row As Integer = text.Substring(0, selectionStart).Split(ControlChars.Lf).Length - 1
+            SyntaxBoxControl1.ScrollIntoView(row)
+        End Sub
+
+        ''' <summary>Shows the source panel at the given place, or hides it.</summary>
+        Public Sub ToggleLayoutSourcePanelVisibility(ByVal selectionStart As Integer, ByVal selectionEnd As Integer, ByVal showSource As Boolean)
+            Me.Visible = showSource
+            If showSource Then SetCursorPosition(selectionStart, selectionEnd)
+        End Sub
+
+    End Class
+
+End Namespace
