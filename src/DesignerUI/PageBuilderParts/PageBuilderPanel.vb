@@ -51,10 +51,17 @@ Namespace DesignerUI
             SyntaxBoxControl1.ScrollIntoView(row)
         End Sub
 
-        ''' <summary>Shows the source panel at the given place, or hides it.</summary>
-        Public Sub ToggleLayoutSourcePanelVisibility(ByVal selectionStart As Integer, ByVal selectionEnd As Integer, ByVal showSource As Boolean)
-            Me.Visible = showSource
-            If showSource Then SetCursorPosition(selectionStart, selectionEnd)
+        ''' <summary>
+        ''' Shows the source panel with the caret at the given place; when hideIfShown is set, a panel
+        ''' already shown is hidden instead.
+        ''' </summary>
+        Public Sub ToggleLayoutSourcePanelVisibility(ByVal selectionStart As Integer, ByVal selectionEnd As Integer, ByVal hideIfShown As Boolean)
+            If hideIfShown AndAlso Me.Visible Then
+                Me.Visible = False
+                Return
+            End If
+            Me.Visible = True
+            SetCursorPosition(selectionStart, selectionEnd)
         End Sub
 
     End Class
