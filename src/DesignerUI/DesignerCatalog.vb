@@ -474,6 +474,36 @@ Namespace DesignerUI
             Friend LabelText As String
             '============================================================================
 
+            ''' <summary>
+            ''' A node with its text (also its title), kind, value (a file path or a table name) and
+            ''' payload.
+            ''' </summary>
+            Public Sub New(ByVal text As String, ByVal type As NodeTypes, ByVal value As String, ByVal data As Object)
+                MyBase.New(text)
+                LabelText = text
+                KindValue = type
+                ValueText = value
+                DataValue = data
+            End Sub
+
+            Public Sub New()
+            End Sub
+
+            Friend ValueText As String
+
+            Public ReadOnly Property Value() As String
+                Get
+                    Return ValueText
+                End Get
+            End Property
+
+            Public ReadOnly Property Type() As NodeTypes
+                Get
+                    Return KindValue
+                End Get
+            End Property
+            '============================================================================
+
             'Properties
             '############################################################################
             Friend Property NodeData() As Object
