@@ -45,9 +45,9 @@ Namespace DesignerUI.Main
         ''' The binder fields here keep the dialog's last tab, mode, size, location and maximized
         ''' state, so it reopens as it was left.
         ''' </summary>
-        Private _lastBinderTab As ComponentBindingsDialog.StartingTab
+        Private _lastBinderTab As DesignerStartup.StartingTab
         Private _dotNetProjectResolver As AdvanceDotNetProjectResolver
-        Private _lastBinderMode As ComponentBindingsDialog.BindingMode
+        Private _lastBinderMode As DesignerStartup.BindingMode
         ''' <summary>
         ''' This is Size.Empty, 0 by 0, until the binder has been sized once.
         ''' </summary>
