@@ -14,7 +14,7 @@ Namespace Designer
     ''' A template is named for the class it makes and the language's extension, with
     ''' ".template" after it (TableAccessBase.vb.template); the markers below are replaced in it.
     ''' </summary>
-    Friend Class DataAccessBuilder
+    Public Class DataAccessBuilder
 
         Friend Const AppNamespaceMarker As String = "<!-- APP_NAMESPACE -->"
         Friend Const AppNameMarker As String = "<!-- APP_NAME -->"
@@ -37,7 +37,7 @@ Namespace Designer
         Friend Const ColumnIndexMarker As String = "<!-- COLUMN_INDEX -->"
 
         ''' <summary>What the builder reads for one table: its definition file, parsed.</summary>
-        Friend Class CacheEntry
+        Public Class CacheEntry
             Friend ReadOnly TableName As String
             Friend ReadOnly FilePath As String
             Friend ReadOnly DefinitionXml As String

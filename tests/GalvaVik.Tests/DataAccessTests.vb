@@ -71,3 +71,59 @@ Public Class DataAccessTests
     End Sub
 
 End Class
+
+''' <summary>
+''' Table definitions read from a small database of its own on the MariaDB server that
+''' .ci/mariadb-start starts, as SchemaLookup hands them to the designer.
+''' </summary>
+Public Class SchemaLookupTests
+    Implements IDisposable
+
+    Private ReadOnly _database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+
+    Public Sub New()
+        Execute(Nothing, "CREATE DATABASE " & _database)
+        Execute(_database, "CREATE TABLE orders (id INT AUTO_INCREMENT PRIMARY KEY, total DECIMAL(10,2)) ENGINE=InnoDB")
+        Execute(_database, "CREATE VIEW big_orders AS SELECT id, total FROM orders WHERE total > 100")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Execute(Nothing, "DROP DATABASE IF EXISTS " & _database)
+    End Sub
+
+    Private Shared Sub Execute(ByVal database As String, ByVal sql As String)
+        Using connection As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik" & If(database Is Nothing, "", ";Database=" & database))
+            connection.Open()
+            Using command As New MySql.Data.MySqlClient.MySqlCommand(sql, connection)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Private Function Load(ByVal tableName As String) As GalvaVik.Designer.Schema.TableDefinition2
+        Dim connection As New BaseClasses.Configuration.DatabaseConnection()
+        connection.TypeOfServer = BaseClasses.Configuration.DatabaseConnection.ServerType.MySqlServer
+        connection.ConnectionName = "Shop"
+        connection.DatabaseServer = "127.0.0.1"
+        connection.DatabaseName = _database
+        connection.UserName = "galvavik"
+        connection.Password = "galvavik"
+        Return SchemaLookup.LoadTableDefinition(tableName, Nothing, connection, True, False)
+    End Function
+
+    <Fact>
+    Public Sub AViewReadFromTheDatabaseCannotBeMadeWritableWhileATableCan()
+        Dim user As DefinitionDocument.DataSources = DefinitionDocument.DataSources.User
+        Dim view As GalvaVik.Designer.Schema.TableDefinition2 = Load("big_orders")
+        Assert.Throws(Of ArgumentException)(Sub() view.Columns(False))
+        Assert.False(view.CanEditRecords(user))
+
+        Dim table As GalvaVik.Designer.Schema.TableDefinition2 = Load("orders")
+        table.Columns(True)
+        Assert.False(table.CanViewRecords(user))
+        table.Columns(False)
+        Assert.True(table.CanEditRecords(user) AndAlso table(user))
+        Assert.Equal(2, table.ColumnDefinitions.Length)
+    End Sub
+
+End Class

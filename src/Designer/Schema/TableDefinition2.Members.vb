@@ -16,6 +16,13 @@ Namespace Designer.Schema
             _xml = New SchemaManagement.XmlTableDefinition(content)
         End Sub
 
+        ''' <summary>A definition over a table definition document (as read from a database).</summary>
+        Friend Sub New(ByVal definition As SchemaManagement.XmlTableDefinition)
+            Me.New()
+            _xml = definition
+            Connection = definition.Connection
+        End Sub
+
         Friend Function GetTableName() As String
             Return _xml.TableName
         End Function

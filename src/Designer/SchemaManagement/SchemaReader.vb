@@ -284,6 +284,11 @@ Namespace Designer.SchemaManagement
             definition.SetMiscValue("TableName", tableName)
             definition.SetMiscValue("ConnectionName", connectionName)
             result.SetReadOnlyInformation(isView)
+            ' The database set these flags (a view takes no new, changed or deleted records).
+            definition.SetCanCreateRecords(DefinitionDocument.DataSources.Database)
+            definition.SetCanEditRecords(DefinitionDocument.DataSources.Database)
+            definition.SetCanDeleteRecords(DefinitionDocument.DataSources.Database)
+            definition.SetCanViewRecords(DefinitionDocument.DataSources.Database)
 
             Dim primaryKeys As ArrayList = GetPrimaryKeyColumns(tableName, owner)
             Dim foreignKeys As DataTable = GetForeignKeys(tableName, owner)
