@@ -1,0 +1,93 @@
+Namespace DesignerUI.Main
+
+    ''' <summary>
+    ''' The main window's primary tabs: the start page and the open application.
+    ''' </summary>
+    Friend Class MainTabControl
+        Inherits System.Windows.Forms.UserControl
+
+        Friend ReadOnly tabctrlTabs As New Crownwood.DotNetMagic.Controls.TabControl()
+        Friend ReadOnly tabpageStartPage As New Crownwood.DotNetMagic.Controls.TabPage()
+        Friend ReadOnly tabpageApplication As New Crownwood.DotNetMagic.Controls.TabPage()
+
+        Friend Sub New()
+            tabpageStartPage.Title = "Start"
+            tabpageStartPage.Name = "tabpageStartPage"
+            tabpageApplication.Title = "Application"
+            tabpageApplication.Name = "tabpageApplication"
+            tabctrlTabs.Dock = DockStyle.Fill
+            tabctrlTabs.Controls.Add(tabpageStartPage)
+            tabctrlTabs.Controls.Add(tabpageApplication)
+            Me.Controls.Add(tabctrlTabs)
+        End Sub
+
+        ''' <summary>
+        ''' The page now shown, in which the main window looks for the controls of the open page.
+        ''' </summary>
+        Friend Function C() As Control
+            Return tabctrlTabs.SelectedTab
+        End Function
+
+        ''' <summary>
+        ''' Has the start page reload what it shows (licence, recent applications).
+        ''' </summary>
+        Friend Sub UpdateStartPage()
+            For Each content As Control In tabpageStartPage.Controls
+                content.Refresh()
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Brings the application tab to the front.
+        ''' </summary>
+        Friend Sub EditApplication()
+            tabctrlTabs.SelectedTab = tabpageApplication
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' The tabs of the open page: its design, its layout source and its code customizations.
+    ''' IsRefreshing is set while the tabs are being filled again.
+    ''' </summary>
+    Friend Class PagePropertiesTabControl
+        Inherits Crownwood.DotNetMagic.Controls.TabControl
+
+        Friend ReadOnly tabpageDesign As New Crownwood.DotNetMagic.Controls.TabPage()
+        Friend ReadOnly tabpageSource As New Crownwood.DotNetMagic.Controls.TabPage()
+        Friend ReadOnly tabpageCodeCustomizations As New Crownwood.DotNetMagic.Controls.TabPage()
+        Private _isRefreshing As Boolean
+
+        Friend Sub New()
+            tabpageDesign.Title = "Design"
+            tabpageDesign.Name = "tabpageDesign"
+            tabpageSource.Title = "Source"
+            tabpageSource.Name = "tabpageSource"
+            tabpageCodeCustomizations.Title = "Code Customizations"
+            tabpageCodeCustomizations.Name = "tabpageCodeCustomizations"
+            Me.Controls.Add(tabpageDesign)
+            Me.Controls.Add(tabpageSource)
+            Me.Controls.Add(tabpageCodeCustomizations)
+        End Sub
+
+        Friend Property IsRefreshing() As Boolean
+            Get
+                Return _isRefreshing
+            End Get
+            Set(ByVal value As Boolean)
+                _isRefreshing = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Has the code customizations tab reload what it shows.
+        ''' </summary>
+        Friend Sub RefreshCodeCustomizationsTab()
+            For Each content As Control In tabpageCodeCustomizations.Controls
+                content.Refresh()
+            Next
+        End Sub
+
+    End Class
+
+End Namespace
