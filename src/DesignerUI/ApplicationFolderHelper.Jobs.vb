@@ -79,6 +79,15 @@ Partial Friend Class ApplicationFolderHelper
         Return Not _folderDialogActive AndAlso Not ContextManager.IsUILocked
     End Function
 
+    ''' <summary>
+    ''' An item of File > Recent Applications: "&amp;n path", opening the folder when clicked.
+    ''' </summary>
+    Friend Shared Function NewRecentApplicationMenuItem(ByVal number As Integer, ByVal applicationPath As String) As Genghis.Windows.Forms.CoolMenuItem
+        Dim item As New Genghis.Windows.Forms.CoolMenuItem("&" & number & " " & applicationPath)
+        AddHandler item.Click, AddressOf RecentApplicationMenuItem_Click
+        Return item
+    End Function
+
     Friend Shared Function IsApplicationLoaded() As Boolean
         Return SharedUtils.GetApplicationDirectory() <> ""
     End Function

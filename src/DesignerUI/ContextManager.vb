@@ -446,13 +446,13 @@ Namespace DesignerUI
         .EnableOrDisableComponentPropertiesButton(selected)
         .miTools_PanelWizard.Enabled = selected
         .miView_LayoutSource.Enabled = selected
-        ' DirectCast requires every node in objTreeView to be a DesignerTreeNode. Nothing passes
+        ' DirectCast requires every node in objTreeView to be a TypedTreeNode. Nothing passes
         ' the cast and leaves the parameter unchanged.
-        Dim tnNode As DesignerTreeNode = DirectCast(.objTreeView.SelectedNode, DesignerTreeNode)
+        Dim tnNode As TypedTreeNode = DirectCast(.objTreeView.SelectedNode, TypedTreeNode)
 
         If Not IsNothing(tnNode) Then
           Select Case tnNode.NodeType
-            Case DesignerTreeNode.TreeNodeType.Aspx, DesignerTreeNode.TreeNodeType.Html
+            Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Html
               ' does not change selected status
             Case Else
               selected = False
@@ -469,12 +469,12 @@ Namespace DesignerUI
     ''' <summary>
     ''' Only Aspx and Html nodes can be run as the current page. Nothing gives False.
     ''' </summary>
-    Public Shared Function CanEnableRunCurrentPage(ByVal node As DesignerTreeNode) As Boolean
+    Friend Shared Function CanEnableRunCurrentPage(ByVal node As TypedTreeNode) As Boolean
       If IsNothing(node) Then
         Return False
       End If
       Select Case node.NodeType
-        Case DesignerTreeNode.TreeNodeType.Aspx, DesignerTreeNode.TreeNodeType.Html
+        Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Html
           Return True
         Case Else
           Return False
@@ -489,7 +489,7 @@ Namespace DesignerUI
         .miBuild_RunCurrentPage.Enabled = .miRun_Current_Page.Enabled
       End With
     End Sub
-    Public Shared Sub SetDesignerTreeNodeSelected(ByVal treeNode As DesignerTreeNode, Optional ByVal forceRefresh As Boolean = False)
+    Friend Shared Sub SetDesignerTreeNodeSelected(ByVal treeNode As TypedTreeNode, Optional ByVal forceRefresh As Boolean = False)
       ' The database connectivity check comes before the lock check, so no menu changes happen
       ' when the designer database cannot be reached.
       If Not MainForm.Instance.CanConnectToDesignerDatabse() Then
@@ -504,7 +504,7 @@ Namespace DesignerUI
       ' previous selection.
       If Not IsNothing(treeNode) Then
         'ignore folder clicks
-        If treeNode.NodeType = DesignerTreeNode.TreeNodeType.Folder Then
+        If treeNode.NodeType = TypedTreeNode.TreeNodeType.Folder Then
           Return
         End If
         With MainForm.Instance
@@ -521,46 +521,46 @@ Namespace DesignerUI
           EnableDisableRunCurrentPage(runCurrentPageEnabled)
 
           Select Case treeNode.NodeType
-            Case DesignerTreeNode.TreeNodeType.Ascx
+            Case TypedTreeNode.TreeNodeType.Ascx
               SetLayoutPageSelected(Not IsNothing(treeNode.LayoutFile))
-            Case DesignerTreeNode.TreeNodeType.Aspx
+            Case TypedTreeNode.TreeNodeType.Aspx
               SetLayoutPageSelected(Not IsNothing(treeNode.LayoutFile))
-            Case DesignerTreeNode.TreeNodeType.DatabaseQuery
+            Case TypedTreeNode.TreeNodeType.DatabaseQuery
               .EnableOrDisableDeleteButton(True)
               ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.DatabaseConnection
+            Case TypedTreeNode.TreeNodeType.DatabaseConnection
               .EnableOrDisableDeleteButton(True)
               ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.DatabaseTable
+            Case TypedTreeNode.TreeNodeType.DatabaseTable
               ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.DatabaseView
+            Case TypedTreeNode.TreeNodeType.DatabaseView
               ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.Generic
+            Case TypedTreeNode.TreeNodeType.Generic
               ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.Folder
+            Case TypedTreeNode.TreeNodeType.Folder
               If .objTreeView.CanDeleteFolder(treeNode) Then
                 .EnableOrDisableDeleteButton(True)
               End If
               ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.Html
+            Case TypedTreeNode.TreeNodeType.Html
               SetLayoutPageSelected(Not IsNothing(treeNode.LayoutFile))
-            Case DesignerTreeNode.TreeNodeType.VisualBasicClass
+            Case TypedTreeNode.TreeNodeType.VisualBasicClass
               ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.VisualBasicCodeBehind
-              ShowMainToolbox(False, False)
-              SetLayoutPageSelected(Not IsNothing(treeNode.LayoutFile))
-            Case DesignerTreeNode.TreeNodeType.Sql
-              ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.CSharpClass
-              ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.CSharpCodeBehind
+            Case TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
               ShowMainToolbox(False, False)
               SetLayoutPageSelected(Not IsNothing(treeNode.LayoutFile))
-            Case DesignerTreeNode.TreeNodeType.Image
+            Case TypedTreeNode.TreeNodeType.Sql
               ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.StyleSheet
+            Case TypedTreeNode.TreeNodeType.CSharpClass
               ShowMainToolbox(False, False)
-            Case DesignerTreeNode.TreeNodeType.Config
+            Case TypedTreeNode.TreeNodeType.CSharpCodeBehind
+              ShowMainToolbox(False, False)
+              SetLayoutPageSelected(Not IsNothing(treeNode.LayoutFile))
+            Case TypedTreeNode.TreeNodeType.Image
+              ShowMainToolbox(False, False)
+            Case TypedTreeNode.TreeNodeType.StyleSheet
+              ShowMainToolbox(False, False)
+            Case TypedTreeNode.TreeNodeType.Config
               ShowMainToolbox(False, False)
             Case Else
               ShowMainToolbox(False, False)
@@ -851,15 +851,15 @@ Namespace DesignerUI
       End With
     End Sub
     ''' <summary>
-    ''' The TypeOf check comes before DirectCast, so a selected node that is not a DesignerTreeNode
+    ''' The TypeOf check comes before DirectCast, so a selected node that is not a TypedTreeNode
     ''' disables Run Current Page instead of throwing. mf is never reassigned.
     ''' </summary>
     Friend Shared Sub UpdateRunCurrentPageEnableStatus(ByRef mf As MainForm)
       If IsNothing(mf) Then
         Return
       End If
-      If Not IsNothing(mf.objTreeView) AndAlso Not IsNothing(mf.objTreeView.SelectedNode) AndAlso TypeOf mf.objTreeView.SelectedNode Is DesignerTreeNode Then
-        Dim tnSelectedNode As DesignerTreeNode = DirectCast(mf.objTreeView.SelectedNode, DesignerTreeNode)
+      If Not IsNothing(mf.objTreeView) AndAlso Not IsNothing(mf.objTreeView.SelectedNode) AndAlso TypeOf mf.objTreeView.SelectedNode Is TypedTreeNode Then
+        Dim tnSelectedNode As TypedTreeNode = DirectCast(mf.objTreeView.SelectedNode, TypedTreeNode)
         Dim isEnabled As Boolean = CanEnableRunCurrentPage(tnSelectedNode)
         EnableDisableRunCurrentPage(isEnabled)
       Else

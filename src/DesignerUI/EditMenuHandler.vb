@@ -19,7 +19,7 @@ Public Class EditMenuHandler
     Public Shared Sub Edit_Popup(ByVal sender As Object, ByVal e As EventArgs)
         Dim frmMain As Main.MainForm = Main.MainForm.Instance
         Dim wndTemp As Control
-        Dim currentTreeNode As DesignerTreeNode
+        Dim currentTreeNode As TypedTreeNode
         Dim hFocus As IntPtr
 
         ' While a build can be cancelled, the menu is left exactly as it is, so no item changes
@@ -63,26 +63,26 @@ Public Class EditMenuHandler
                 ' type-specific one.
                 If (Not IsNothing(currentTreeNode)) AndAlso (Not currentTreeNode.IsEditing) Then
                     Select Case currentTreeNode.NodeType
-                        Case DesignerTreeNode.TreeNodeType.Ascx
+                        Case TypedTreeNode.TreeNodeType.Ascx
                             frmMain.miEdit_Delete.Text = "&Delete User Control"
 
-                        Case DesignerTreeNode.TreeNodeType.Aspx, _
-                            DesignerTreeNode.TreeNodeType.CSharpCodeBehind, _
-                            DesignerTreeNode.TreeNodeType.Html, _
-                            DesignerTreeNode.TreeNodeType.VisualBasicCodeBehind
+                        Case TypedTreeNode.TreeNodeType.Aspx, _
+                            TypedTreeNode.TreeNodeType.CSharpCodeBehind, _
+                            TypedTreeNode.TreeNodeType.Html, _
+                            TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
                             frmMain.miEdit_Delete.Text = "&Delete Page"
 
-                        Case DesignerTreeNode.TreeNodeType.Folder
+                        Case TypedTreeNode.TreeNodeType.Folder
                             ' The folder caption is set only when the tree allows this folder to
                             ' be deleted.
                             If (frmMain.objTreeView.CanDeleteFolder(currentTreeNode)) Then
                                 frmMain.miEdit_Delete.Text = "&Delete Folder"
                             End If
 
-                        Case DesignerTreeNode.TreeNodeType.DatabaseQuery
+                        Case TypedTreeNode.TreeNodeType.DatabaseQuery
                             frmMain.miEdit_Delete.Text = "&Delete Custom Query"
 
-                        Case DesignerTreeNode.TreeNodeType.DatabaseConnection
+                        Case TypedTreeNode.TreeNodeType.DatabaseConnection
                             frmMain.miEdit_Delete.Text = "&Remove DB Connection"
                     End Select
 
@@ -118,7 +118,7 @@ Public Class EditMenuHandler
     Public Shared Sub Edit_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim frmMain As Main.MainForm
         Dim miTemp As MenuItem
-        Dim currentTreeNode As DesignerTreeNode
+        Dim currentTreeNode As TypedTreeNode
 
         frmMain = Main.MainForm.Instance
 
@@ -154,24 +154,24 @@ Public Class EditMenuHandler
             If (Not currentTreeNode.IsEditing) Then
                  If (CType(sender, MenuItem) Is frmMain.miEdit_Delete) Then
                     Select Case currentTreeNode.NodeType
-                        Case DesignerTreeNode.TreeNodeType.Ascx, _
-                            DesignerTreeNode.TreeNodeType.Aspx, _
-                            DesignerTreeNode.TreeNodeType.CSharpCodeBehind, _
-                            DesignerTreeNode.TreeNodeType.Html, _
-                            DesignerTreeNode.TreeNodeType.VisualBasicCodeBehind
+                        Case TypedTreeNode.TreeNodeType.Ascx, _
+                            TypedTreeNode.TreeNodeType.Aspx, _
+                            TypedTreeNode.TreeNodeType.CSharpCodeBehind, _
+                            TypedTreeNode.TreeNodeType.Html, _
+                            TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
 
                             DeletePage()
                             Exit Sub
 
-                        Case DesignerTreeNode.TreeNodeType.Folder
+                        Case TypedTreeNode.TreeNodeType.Folder
                             DeleteFolder()
                             Exit Sub
 
-                        Case DesignerTreeNode.TreeNodeType.DatabaseQuery
+                        Case TypedTreeNode.TreeNodeType.DatabaseQuery
                             TableHandler.DeleteQuery()
                             Exit Sub
 
-                        Case DesignerTreeNode.TreeNodeType.DatabaseConnection
+                        Case TypedTreeNode.TreeNodeType.DatabaseConnection
                             TableHandler.DeleteDatabaseConnection()
                             Exit Sub
                     End Select
@@ -213,7 +213,7 @@ Public Class EditMenuHandler
         Dim frmMain As Main.MainForm = Main.MainForm.Instance
 
         Try
-            Dim currentTreeNode As DesignerTreeNode = frmMain.objTreeView.SelectedNode
+            Dim currentTreeNode As TypedTreeNode = frmMain.objTreeView.SelectedNode
             classPath = currentTreeNode.Tag
             Dim response As Integer = MessageBox.Show("Are you sure you want to delete " & currentTreeNode.Text & "?", _
                WizardName, iDelete, MessageBoxIcon.Question)
@@ -270,7 +270,7 @@ Public Class EditMenuHandler
         Dim cbfLayoutPath As String
         Dim controlsPath As String
         Dim frmMain As Main.MainForm = Main.MainForm.Instance
-        Dim currentTreeNode As DesignerTreeNode = frmMain.objTreeView.SelectedNode
+        Dim currentTreeNode As TypedTreeNode = frmMain.objTreeView.SelectedNode
         Dim result As Boolean = False
         Dim codeLanguageExtension As String
         Dim prefix As String
@@ -345,7 +345,7 @@ Public Class EditMenuHandler
                 sb.Append("- " & interfacePath & " (interface)")
             End If
             ' Set the messagebox title
-            If currentTreeNode.NodeType = DesignerTreeNode.TreeNodeType.Ascx Then
+            If currentTreeNode.NodeType = TypedTreeNode.TreeNodeType.Ascx Then
                 messageLabel = "Delete User Control"
             Else
                 messageLabel = "Delete Page"
@@ -396,11 +396,11 @@ Public Class EditMenuHandler
         Dim result As Boolean = False
 
         Dim frmMain As Main.MainForm = Main.MainForm.Instance
-        Dim currentTreeNode As DesignerTreeNode = frmMain.objTreeView.SelectedNode
+        Dim currentTreeNode As TypedTreeNode = frmMain.objTreeView.SelectedNode
 
 
         If Not IsNothing(currentTreeNode) AndAlso _
-        (currentTreeNode.NodeType = DesignerTreeNode.TreeNodeType.Folder) Then
+        (currentTreeNode.NodeType = TypedTreeNode.TreeNodeType.Folder) Then
 
             Dim response As Integer = MessageBox.Show("Are you sure you want to delete the " & currentTreeNode.Text & " folder and all its contents?", _
             "Delete Folder", MessageBoxButtons.YesNo, MessageBoxIcon.Question)

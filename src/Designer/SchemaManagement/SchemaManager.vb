@@ -64,6 +64,15 @@ Namespace Designer.SchemaManagement
             End Try
         End Function
 
+        ''' <summary>Reads a table from the database and keeps it as a scanned table.</summary>
+        Friend Function ScanTable(ByVal tableName As String, ByVal connection As BaseClasses.Configuration.DatabaseConnection) As TableSchemaManager
+            Dim definition As XmlTableDefinition = GetTableSchema(tableName, connection.ConnectionName, connection)
+            If definition Is Nothing Then Return Nothing
+            Dim result As New TableSchemaManager(definition)
+            _scanned(TableKey(connection.DatabaseServer, connection.DatabaseName, definition.TableName)) = result
+            Return result
+        End Function
+
         ''' <summary>The scanned table, or Nothing when it was not scanned (since the last refresh).</summary>
         Friend Function GetCachedTableSchemaManager(ByVal server As String, ByVal database As String, ByVal tableName As String) As TableSchemaManager
             If _isNeedsRefresh Then

@@ -60,11 +60,11 @@ Partial Friend Class MainForm
     ''' Adds a panel to the page selected in the Application Explorer, at no particular position.
     ''' </summary>
     Private Sub OnNewPanelClick(ByVal sender As Object, ByVal e As EventArgs) Handles miFile_New_Panel.Click, miFile_New_Panel2a.Click
-        Dim pageNode As DesignerTreeNode = SelectedPageNode()
+        Dim pageNode As TypedTreeNode = SelectedPageNode()
         If IsNothing(pageNode) Then
             Return
         End If
-        Dim compDef As ComponentDefinitions.ComponentDefinition = ComponentDefinitionCache.GetComponentDefinition(FileManager.GetCBFFilePath(pageNode.LayoutFile), False)
+        Dim compDef As ComponentDefinitions.ComponentDefinition = ComponentDefinitionCache.GetComponentDefinition(FileManager.GetCBFFilePath(PageFileOperations.GetLayoutFilePath(CStr(pageNode.Tag))), False)
         AddPanelWizardDialog.ShowWizard(objTreeView, compDef, AddPanelWizardDialog.InsertPanelPosition.None, "")
     End Sub
 
@@ -344,7 +344,7 @@ Partial Friend Class MainForm
     ''' start page.
     ''' </summary>
     Private Sub OnRunCurrentPageClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_RunCurrentPage.Click, miRun_Current_Page2.Click
-        Dim pageNode As DesignerTreeNode = SelectedPageNode()
+        Dim pageNode As TypedTreeNode = SelectedPageNode()
         If IsNothing(pageNode) OrElse Not ContextManager.CanEnableRunCurrentPage(pageNode) Then
             Return
         End If
@@ -576,15 +576,15 @@ Partial Friend Class MainForm
     ''' The page (Aspx, Ascx, Html or code-behind node) selected in the Application Explorer, or
     ''' Nothing.
     ''' </summary>
-    Private Function SelectedPageNode() As DesignerTreeNode
-        If IsNothing(objTreeView) OrElse Not TypeOf objTreeView.SelectedNode Is DesignerTreeNode Then
+    Private Function SelectedPageNode() As TypedTreeNode
+        If IsNothing(objTreeView) OrElse Not TypeOf objTreeView.SelectedNode Is TypedTreeNode Then
             Return Nothing
         End If
-        Dim node As DesignerTreeNode = DirectCast(objTreeView.SelectedNode, DesignerTreeNode)
+        Dim node As TypedTreeNode = DirectCast(objTreeView.SelectedNode, TypedTreeNode)
         Select Case node.NodeType
-            Case DesignerTreeNode.TreeNodeType.Aspx, DesignerTreeNode.TreeNodeType.Ascx, _
-                DesignerTreeNode.TreeNodeType.Html, DesignerTreeNode.TreeNodeType.CSharpCodeBehind, _
-                DesignerTreeNode.TreeNodeType.VisualBasicCodeBehind
+            Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Ascx, _
+                TypedTreeNode.TreeNodeType.Html, TypedTreeNode.TreeNodeType.CSharpCodeBehind, _
+                TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
                 Return node
         End Select
         Return Nothing

@@ -1,0 +1,79 @@
+Imports System.IO
+
+Namespace DesignerUI
+
+    ''' <summary>
+    ''' The main window's work area on the Application tab: it shows the file of the node selected
+    ''' in the Application Explorer in the page tabs (Design, Source, Code Customizations).
+    ''' </summary>
+    Friend NotInheritable Class WorkAreaManager
+
+        ' The node whose file the work area shows.
+        Private Shared _currentNode As TypedTreeNode
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>The page tabs of the work area.</summary>
+        Friend Shared ReadOnly Property PagePropPage() As Main.PagePropertiesTabControl
+            Get
+                Return Main.MainForm.Instance.objPagePropertiesTabControl
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Shows the node's file: a page on the Design tab, any other file on the Source tab.
+        ''' The same node again is shown anew only with forceRefresh. A node without a file
+        ''' leaves the work area empty.
+        ''' </summary>
+        Friend Shared Sub SetDesignerTreeNodeSelected(ByVal treeNode As TypedTreeNode, ByVal forceRefresh As Boolean)
+            If treeNode Is _currentNode AndAlso Not forceRefresh Then
+                Return
+            End If
+            ClearWorkArea()
+            If IsNothing(treeNode) OrElse Not TypeOf treeNode.Tag Is String OrElse Not File.Exists(CStr(treeNode.Tag)) Then
+                Return
+            End If
+            _currentNode = treeNode
+
+            Dim frmMain As Main.MainForm = Main.MainForm.Instance
+            Dim tabs As Main.PagePropertiesTabControl = PagePropPage
+            Dim sourcePage As New PagePropertiesSourcePage()
+            sourcePage.Dock = DockStyle.Fill
+            Dim document As New Compona.SourceCode.SyntaxDocument()
+            document.Text = File.ReadAllText(CStr(treeNode.Tag))
+            sourcePage.tbxSourceCode.Document = document
+            sourcePage.tbxSourceCode.ShowLineNumbers = Designer.DesignerSettings.Current.ShowLineNumbers
+            tabs.tabpageSource.Controls.Add(sourcePage)
+            If Not frmMain.objMainTabControl.tabpageApplication.Controls.Contains(tabs) Then
+                tabs.Dock = DockStyle.Fill
+                frmMain.objMainTabControl.tabpageApplication.Controls.Add(tabs)
+            End If
+            Select Case treeNode.NodeType
+                Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Ascx, TypedTreeNode.TreeNodeType.Html, _
+                    TypedTreeNode.TreeNodeType.CSharpCodeBehind, TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
+                    tabs.SelectedTab = tabs.tabpageDesign
+                Case Else
+                    tabs.SelectedTab = tabs.tabpageSource
+            End Select
+            tabs.Visible = True
+            frmMain.objMainTabControl.tabctrlTabs.SelectedTab = frmMain.objMainTabControl.tabpageApplication
+        End Sub
+
+        ''' <summary>Empties the page tabs and hides them.</summary>
+        Friend Shared Sub ClearWorkArea()
+            _currentNode = Nothing
+            Dim tabs As Main.PagePropertiesTabControl = PagePropPage
+            If IsNothing(tabs) Then
+                Return
+            End If
+            For Each content As Control In New ArrayList(tabs.tabpageSource.Controls)
+                tabs.tabpageSource.Controls.Remove(content)
+                content.Dispose()
+            Next
+            tabs.Visible = False
+        End Sub
+
+    End Class
+
+End Namespace
