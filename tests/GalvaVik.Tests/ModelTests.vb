@@ -12,6 +12,7 @@ Public Class ModelTests
         Dim file As String = Path.GetTempFileName()
         IO.File.WriteAllText(file, Page)
         Dim root As IsdRootElement = New FastImlParser().ParseFile(file)
+        IO.File.Delete(file)
         Dim serializer As New IsdXmlSerializer
         Dim doc As XmlElement = serializer.Visit(root)
         Dim ns As New XmlNamespaceManager(doc.OwnerDocument.NameTable)
@@ -38,6 +39,7 @@ Public Class ModelTests
         def.PrintToFile(file)
 
         Dim loaded As New ComponentDefinition(file)
+        IO.File.Delete(file)
         Assert.Equal("Page", loaded.GetSelfAttribute("Type"))
         Assert.False(loaded.IsCompositorExisting("Orders"))
         Dim group As ComponentAttributeGroup = loaded.GetCompositor("OrdersRecord")
