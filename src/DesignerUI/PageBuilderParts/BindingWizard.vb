@@ -1,4 +1,6 @@
 Imports System.IO
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 
 Namespace DesignerUI
 
@@ -19,6 +21,18 @@ Namespace DesignerUI
         End Enum
 
         Private Shared _instance As BindingWizard
+
+        ''' <summary>Raised when the dialog is about to close, so that the panes save what they show.</summary>
+        Public Event BinderExiting(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        ''' <summary>Raised when a pane changed the component's bindings (sender is that pane).</summary>
+        Public Event EventsChanged(ByVal sender As Object, ByVal e As BinderTreeNodeArgs)
+        Public Event NodeBound(ByVal sender As Object, ByVal e As BinderTreeNodeArgs)
+        Public Event NodeUnBound(ByVal sender As Object, ByVal e As BinderTreeNodeArgs)
+
+        ''' <summary>Whether the bindings (the component definition file) have unsaved changes.</summary>
+        Public CbfIsDirty As Boolean
+
+        Private _componentBinding As ComponentDefinition
 
         Friend WithEvents treeBinderMain As System.Windows.Forms.TreeView
         Private ReadOnly _fullLayoutPath As String
@@ -47,6 +61,24 @@ Namespace DesignerUI
                 Return _fullLayoutPath
             End Get
         End Property
+
+        ''' <summary>The component definition (bindings) of the layout, read once and shared by the panes.</summary>
+        Public ReadOnly Property ComponentBinding() As ComponentDefinition
+            Get
+                If IsNothing(_componentBinding) Then _componentBinding = PagePropertiesPageUtils.GetComponentDefinition(_fullLayoutPath)
+                Return _componentBinding
+            End Get
+        End Property
+
+        ''' <summary>Tells the panes that the component's bindings changed.</summary>
+        Public Sub OnComponentPassthroughAttributesChanged(ByVal sender As Object, ByVal e As BinderTreeNodeArgs)
+            RaiseEvent EventsChanged(sender, e)
+        End Sub
+
+        Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+            RaiseEvent BinderExiting(Me, e)
+            MyBase.OnFormClosing(e)
+        End Sub
 
         Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
             If _instance Is Me Then _instance = Nothing
