@@ -16,11 +16,28 @@ Namespace DesignerUI
         ''' <summary>The source as it was given, before the user's edits.</summary>
         Public OriginalText As String = ""
 
+        ''' <summary>The panels made and not yet disposed.</summary>
+        Private Shared ReadOnly _openPanels As New ArrayList
+
         Public Sub New()
             MyBase.New()
             SyntaxBoxControl1.Dock = DockStyle.Fill
             SyntaxBoxControl1.Document = _document
             Me.Controls.Add(SyntaxBoxControl1)
+            _openPanels.Add(Me)
+        End Sub
+
+        ''' <summary>The static cleanup the main window runs when it is disposed: disposes every panel still open.</summary>
+        Friend Shared Sub B()
+            For Each panel As PageBuilderPanel In _openPanels.ToArray()
+                panel.Dispose()
+            Next
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            _openPanels.Remove(Me)
+            If disposing Then _document.Dispose()
+            MyBase.Dispose(disposing)
         End Sub
 
         Public Property SourceText() As String
