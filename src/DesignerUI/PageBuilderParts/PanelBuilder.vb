@@ -48,6 +48,30 @@ Namespace Designer
             Return NameFormatter.ToIdentifier(tableName) & "GrandTotalGroup"
         End Function
 
+        ''' <summary>
+        ''' The address a button goes to for the generated page of a table's record: the page
+        ''' prefix, table and suffix name it in the table's folder, and the record's key is passed
+        ''' under the table's name; "Edit", "Orders", "Record" give "../Orders/EditOrdersRecord.aspx?Orders={PK}".
+        ''' </summary>
+        Public Shared Function GetEditPageRedirectURL(ByVal tableName As String, ByVal pagePrefix As String, ByVal pageSuffix As String) As String
+            Return GetPageURL(tableName, pagePrefix, pageSuffix) & "?" & NameFormatter.ToIdentifier(tableName) & "={PK}"
+        End Function
+
+        Public Shared Function GetViewPageRedirectURL(ByVal tableName As String, ByVal pagePrefix As String, ByVal pageSuffix As String) As String
+            Return GetPageURL(tableName, pagePrefix, pageSuffix) & "?" & NameFormatter.ToIdentifier(tableName) & "={PK}"
+        End Function
+
+        ''' <summary>The page that adds a record takes no key: "../Orders/AddOrdersRecord.aspx".</summary>
+        Public Shared Function GetNewPageRedirectURL(ByVal tableName As String, ByVal pagePrefix As String, ByVal pageSuffix As String) As String
+            Return GetPageURL(tableName, pagePrefix, pageSuffix)
+        End Function
+
+        Private Shared Function GetPageURL(ByVal tableName As String, ByVal pagePrefix As String, ByVal pageSuffix As String) As String
+            Dim table As String = NameFormatter.ToIdentifier(tableName)
+            Return "../" & table & "/" & pagePrefix & table & pageSuffix & ".aspx"
+        End Function
+
+
     End Class
 
 End Namespace
