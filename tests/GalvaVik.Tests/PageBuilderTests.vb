@@ -34,6 +34,25 @@ Public Class PageBuilderTests
         Assert.Null(PageBuilderWizardDialog.Instance)
     End Sub
 
+    <Fact>
+    Public Sub FinishingTheWizardEndsTheDialogUnlessTheWizardKeepsItOpen()
+        Dim wizard As New Form()
+        Dim finish As New Button() With {.DialogResult = DialogResult.OK}
+        Dim keepOpen As Boolean = True
+        AddHandler finish.Click, Sub()
+                                     If keepOpen Then PageBuilderWizardDialog.Instance.DialogResult = DialogResult.None
+                                 End Sub
+        wizard.Controls.Add(finish)
+        Using dialog As New PageBuilderWizardDialog(wizard, PageBuilderWizardDialog.WizardType.Table, Nothing)
+            dialog.Show()
+            finish.PerformClick()
+            Assert.Equal(DialogResult.None, dialog.DialogResult)
+            keepOpen = False
+            finish.PerformClick()
+            Assert.Equal(DialogResult.OK, dialog.DialogResult)
+        End Using
+    End Sub
+
     Private Class PanelRecord
         Public Fields As New ArrayList
         Public Name As String

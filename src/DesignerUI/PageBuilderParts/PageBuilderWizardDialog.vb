@@ -31,6 +31,8 @@ Namespace DesignerUI
         Private ReadOnly _record As Object
         Private ReadOnly _recordSnapshot As Object
         Private _rebuildAccepted As Boolean
+        Private _wizard As System.Windows.Forms.Form
+        Private _resultSetByWizardCode As Boolean
 
         Public CurrentDBConnection As BaseClasses.Configuration.DatabaseConnection
         Public DBConnectionList As Object
@@ -97,7 +99,44 @@ Namespace DesignerUI
             wizard.Dock = DockStyle.Fill
             Me.Controls.Add(wizard)
             wizard.Show()
+            _wizard = wizard
+            WatchButtons(wizard)
             _instance = Me
+        End Sub
+
+        ''' <summary>
+        ''' The dialog's result. Set by the wizard's own code while it handles a click (None keeps the
+        ''' dialog open after a failed finish), it takes the place of the result the wizard ends with.
+        ''' </summary>
+        Public Shadows Property DialogResult() As DialogResult
+            Get
+                Return MyBase.DialogResult
+            End Get
+            Set(ByVal value As DialogResult)
+                _resultSetByWizardCode = True
+                MyBase.DialogResult = value
+            End Set
+        End Property
+
+        Private Sub WatchButtons(ByVal parent As Control)
+            For Each child As Control In parent.Controls
+                If TypeOf child Is Button Then AddHandler child.Click, AddressOf WizardButton_Click
+                WatchButtons(child)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' After the wizard has handled a click of one of its buttons: when the wizard ended (finish
+        ''' or cancel set its result), the dialog ends with that result, unless the wizard's code set
+        ''' the dialog's result itself meanwhile.
+        ''' </summary>
+        Private Sub WizardButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+            Dim wizardResult As DialogResult = _wizard.DialogResult
+            If wizardResult <> DialogResult.None Then
+                _wizard.DialogResult = DialogResult.None
+                If Not _resultSetByWizardCode Then MyBase.DialogResult = wizardResult
+            End If
+            _resultSetByWizardCode = False
         End Sub
 
         ''' <summary>The dialog now open, or Nothing once it is closed.</summary>
