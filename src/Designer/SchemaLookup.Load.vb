@@ -7,6 +7,8 @@ Namespace Designer
         ''' <summary>
         ''' The table (or view) as read from the database through the connection, with the
         ''' connection set on it; Nothing when the database is not ready or holds no such table.
+        ''' The owner is the one the database reports for the table (schemaName is not needed to
+        ''' find it), and no definition linked in the application is compared (skipSyncCheck).
         ''' </summary>
         Friend Shared Function LoadTableDefinition(ByVal mTableName As String, ByVal schemaName As String, ByVal dbConnection As BaseClasses.Configuration.DatabaseConnection, ByVal isReady As Boolean, ByVal skipSyncCheck As Boolean) As Schema.TableDefinition2
             If Not isReady Then Return Nothing
