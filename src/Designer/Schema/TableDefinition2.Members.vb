@@ -134,7 +134,7 @@ Namespace Designer.Schema
 
     End Class
 
-    ''' <summary>The layout a table definition keeps for its pages (none is set yet).</summary>
+    ''' <summary>The layout of a table definition's pages (Layout, CurrentLayout); nothing sets one yet.</summary>
     Friend Class TableLayout
     End Class
 
