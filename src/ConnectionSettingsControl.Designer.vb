@@ -96,6 +96,15 @@ Partial Friend Class ConnectionSettingsControl
         '
         'ConnectionSettingsControl
         '
+        Me.cmbDatabase = New GalvaVik.Designer.DropDownTooltipComboBox()
+        Me.cmbDatabase.Name = "cmbDatabase"
+        Me.Controls.Add(Me.cmbDatabase)
+        Me.cmbTable = New GalvaVik.Designer.DropDownTooltipComboBox()
+        Me.cmbTable.Name = "cmbTable"
+        Me.Controls.Add(Me.cmbTable)
+        Me.cmbServers = New GalvaVik.Designer.DropDownTooltipComboBox()
+        Me.cmbServers.Name = "cmbServers"
+        Me.Controls.Add(Me.cmbServers)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 190)
         Me.Name = "ConnectionSettingsControl"

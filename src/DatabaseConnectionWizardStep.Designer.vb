@@ -100,6 +100,9 @@ Partial Class DatabaseConnectionWizardStep
         '
         'DatabaseConnectionWizardStep
         '
+        Me.UserDatabaseServerSelectionField = New GalvaVik.DesignerUI.DatabaseServerSelection()
+        Me.UserDatabaseServerSelectionField.Name = "UserDatabaseServerSelectionField"
+        Me.Controls.Add(Me.UserDatabaseServerSelectionField)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 514)
         Me.Name = "DatabaseConnectionWizardStep"

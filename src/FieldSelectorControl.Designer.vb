@@ -46,6 +46,12 @@ Partial Class FieldSelectorControl
         '
         'FieldSelectorControl
         '
+        Me.FieldSelectorComboBoxField = New GalvaVik.Designer.DropDownTooltipComboBox()
+        Me.FieldSelectorComboBoxField.Name = "FieldSelectorComboBoxField"
+        Me.Controls.Add(Me.FieldSelectorComboBoxField)
+        Me.DatabaseGroupTableField = New ConnectionSettingsControl()
+        Me.DatabaseGroupTableField.Name = "DatabaseGroupTableField"
+        Me.Controls.Add(Me.DatabaseGroupTableField)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)
         Me.Name = "FieldSelectorControl"

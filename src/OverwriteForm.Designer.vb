@@ -107,6 +107,10 @@ Partial Class OverwriteForm
         '
         'OverwriteForm
         '
+        Me.CancelButton = New System.Windows.Forms.Button()
+        Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Text = "Cancel"
+        Me.Controls.Add(Me.CancelButton)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 358)
         Me.Name = "OverwriteForm"

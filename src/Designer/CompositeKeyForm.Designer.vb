@@ -148,6 +148,22 @@ Namespace Designer
             '
             'CompositeKeyForm
             '
+            Me.DbftGroup = New FieldSelectorControl()
+            Me.DbftGroup.Name = "DbftGroup"
+            Me.Controls.Add(Me.DbftGroup)
+            Me.CancelButton = New System.Windows.Forms.Button()
+            Me.CancelButton.Name = "CancelButton"
+            Me.CancelButton.Text = "Cancel"
+            Me.Controls.Add(Me.CancelButton)
+            Me.CompositeKeyField4Combo = New DropDownTooltipComboBox()
+            Me.CompositeKeyField4Combo.Name = "CompositeKeyField4Combo"
+            Me.Controls.Add(Me.CompositeKeyField4Combo)
+            Me.CompositeKeyField3Combo = New DropDownTooltipComboBox()
+            Me.CompositeKeyField3Combo.Name = "CompositeKeyField3Combo"
+            Me.Controls.Add(Me.CompositeKeyField3Combo)
+            Me.CompositeKeyField2Combo = New DropDownTooltipComboBox()
+            Me.CompositeKeyField2Combo.Name = "CompositeKeyField2Combo"
+            Me.Controls.Add(Me.CompositeKeyField2Combo)
             Me.AutoScroll = True
             Me.ClientSize = New System.Drawing.Size(480, 374)
             Me.Name = "CompositeKeyForm"

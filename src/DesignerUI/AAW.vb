@@ -605,6 +605,36 @@ Partial Friend Class ButtonsTabPage
         '
         'ButtonsTabPage
         '
+        Me.FieldTabField = New FieldValueTabPage()
+        Me.FieldTabField.Name = "FieldTabField"
+        Me.Controls.Add(Me.FieldTabField)
+        Me.LabelTabField = New FieldLabelTabPage()
+        Me.LabelTabField.Name = "LabelTabField"
+        Me.Controls.Add(Me.LabelTabField)
+        Me.PanelTabField = New PanelsTabPage()
+        Me.PanelTabField.Name = "PanelTabField"
+        Me.Controls.Add(Me.PanelTabField)
+        Me.OtherTabField = New OtherTabPage()
+        Me.OtherTabField.Name = "OtherTabField"
+        Me.Controls.Add(Me.OtherTabField)
+        Me.RecordTabField = New NoObjectTabPage()
+        Me.RecordTabField.Name = "RecordTabField"
+        Me.Controls.Add(Me.RecordTabField)
+        Me.FilterTabField = New FiltersTabPage()
+        Me.FilterTabField.Name = "FilterTabField"
+        Me.Controls.Add(Me.FilterTabField)
+        Me.ButtonsTabField = New ButtonsTabPage()
+        Me.ButtonsTabField.Name = "ButtonsTabField"
+        Me.Controls.Add(Me.ButtonsTabField)
+        Me.RowButtonsTabField = New FieldsTabPage()
+        Me.RowButtonsTabField.Name = "RowButtonsTabField"
+        Me.Controls.Add(Me.RowButtonsTabField)
+        Me.AboveFilterTabField = New ColumnFilterTabPage()
+        Me.AboveFilterTabField.Name = "AboveFilterTabField"
+        Me.Controls.Add(Me.AboveFilterTabField)
+        Me.TotalsTabField = New FieldTreePage()
+        Me.TotalsTabField.Name = "TotalsTabField"
+        Me.Controls.Add(Me.TotalsTabField)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)
         Me.Name = "ButtonsTabPage"

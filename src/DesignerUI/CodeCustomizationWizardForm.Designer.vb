@@ -151,6 +151,9 @@ Partial Friend Class CodeCustomizationWizardForm
         '
         'CodeCustomizationWizardForm
         '
+        Me.SelectionStepEditorControl = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
+        Me.SelectionStepEditorControl.Name = "SelectionStepEditorControl"
+        Me.Controls.Add(Me.SelectionStepEditorControl)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)
         Me.Name = "CodeCustomizationWizardForm"

@@ -257,6 +257,15 @@ Partial Class CodeTelescopeControl
         '
         'CodeTelescopeControl
         '
+        Me._editCodeItem = New Genghis.Windows.Forms.CoolMenuItem()
+        Me._insertCodeItem = New Genghis.Windows.Forms.CoolMenuItem()
+        Me._customizeItem = New Genghis.Windows.Forms.CoolMenuItem()
+        Me._pagePropsItem = New Genghis.Windows.Forms.CoolMenuItem()
+        Me._deleteItem = New Genghis.Windows.Forms.CoolMenuItem()
+        Me._commentItem = New Genghis.Windows.Forms.CoolMenuItem()
+        Me._browser = New AxSHDocVw.AxWebBrowser()
+        Me._browser.Name = "_browser"
+        Me.Controls.Add(Me._browser)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)
         Me.Name = "CodeTelescopeControl"

@@ -83,6 +83,9 @@ Partial Friend Class CustomCodeStep
         '
         'CustomCodeStep
         '
+        Me.CodeEditor = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
+        Me.CodeEditor.Name = "CodeEditor"
+        Me.Controls.Add(Me.CodeEditor)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)
         Me.Name = "CustomCodeStep"

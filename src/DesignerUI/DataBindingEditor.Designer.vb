@@ -181,6 +181,12 @@ Namespace DesignerUI
             '
             'DataBindingEditor
             '
+            Me.DbTableGroupControl = New GalvaVik.ConnectionSettingsControl()
+            Me.DbTableGroupControl.Name = "DbTableGroupControl"
+            Me.Controls.Add(Me.DbTableGroupControl)
+            Me.DbAddTableGroupControl = New GalvaVik.ConnectionSettingsControl()
+            Me.DbAddTableGroupControl.Name = "DbAddTableGroupControl"
+            Me.Controls.Add(Me.DbAddTableGroupControl)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 640)
             Me.Name = "DataBindingEditor"

@@ -36,6 +36,9 @@ Partial Friend Class DatabaseServerDialog
         '
         'DatabaseServerDialog
         '
+        Me._serverSelector = New DatabaseServerSelection()
+        Me._serverSelector.Name = "_serverSelector"
+        Me.Controls.Add(Me._serverSelector)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)
         Me.Name = "DatabaseServerDialog"

@@ -85,6 +85,10 @@ Partial Friend Class DatabaseTypeForm
         '
         'DatabaseTypeForm
         '
+        Me.CancelButton = New System.Windows.Forms.Button()
+        Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Text = "Cancel"
+        Me.Controls.Add(Me.CancelButton)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 252)
         Me.Name = "DatabaseTypeForm"

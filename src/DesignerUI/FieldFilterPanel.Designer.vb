@@ -86,6 +86,9 @@ Partial Friend Class FieldFilterPanel
         '
         'FieldFilterPanel
         '
+        Me.PageBuilderOrderedFieldSelector1 = New FieldPickerControl()
+        Me.PageBuilderOrderedFieldSelector1.Name = "PageBuilderOrderedFieldSelector1"
+        Me.Controls.Add(Me.PageBuilderOrderedFieldSelector1)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 245)
         Me.Name = "FieldFilterPanel"

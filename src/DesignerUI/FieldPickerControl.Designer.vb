@@ -112,6 +112,14 @@ Partial Friend Class FieldPickerControl
         '
         'FieldPickerControl
         '
+        Me.AddFieldsControl = New Genghis.Windows.Forms.ThemedButton()
+        Me.AddFieldsControl.Name = "AddFieldsControl"
+        Me.AddFieldsControl.Text = "Add Fields"
+        Me.Controls.Add(Me.AddFieldsControl)
+        Me.RemoveFieldsControl = New Genghis.Windows.Forms.ThemedButton()
+        Me.RemoveFieldsControl.Name = "RemoveFieldsControl"
+        Me.RemoveFieldsControl.Text = "Remove Fields"
+        Me.Controls.Add(Me.RemoveFieldsControl)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 380)
         Me.Name = "FieldPickerControl"

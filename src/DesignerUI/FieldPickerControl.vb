@@ -56,6 +56,55 @@ Partial Friend Class FieldPickerControl
         MoveItemBack(sender, e)
     End Sub
 
+    ''' <summary>
+    ''' Fills the two lists: the selected fields in their order, and every other field sorted by
+    ''' value.
+    ''' </summary>
+    Friend Sub LoadFields()
+        AvailableFieldsBox.Items.Clear()
+        SelectedFieldsBox.Items.Clear()
+        If SelectedFieldItems IsNot Nothing Then
+            For Each item As WebCtrl.ListItem In SelectedFieldItems
+                SelectedFieldsBox.Items.Add(item)
+            Next
+        End If
+        If AllFieldItems IsNot Nothing Then
+            For Each item As WebCtrl.ListItem In AllFieldItems
+                If SelectedFieldItems Is Nothing OrElse Not SelectedFieldItems.Contains(item) Then
+                    AvailableFieldsBox.Items.Insert(FindInsertIndex(AvailableFieldsBox, item), item)
+                End If
+            Next
+        End If
+    End Sub
+
+    Friend Sub Initialize()
+        LoadFields()
+    End Sub
+
+    ''' <summary>
+    ''' Moves the fields chosen in the available list to the end of the selected list.
+    ''' </summary>
+    Private Sub MoveItem(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddFieldsControl.Click
+        If SelectedFieldItems Is Nothing Then SelectedFieldItems = New ArrayList()
+        For Each item As WebCtrl.ListItem In New ArrayList(AvailableFieldsBox.SelectedItems)
+            AvailableFieldsBox.Items.Remove(item)
+            SelectedFieldsBox.Items.Add(item)
+            SelectedFieldItems.Add(item)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Moves the fields chosen in the selected list back to their sorted place in the available
+    ''' list.
+    ''' </summary>
+    Private Sub MoveItemBack(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveFieldsControl.Click
+        For Each item As WebCtrl.ListItem In New ArrayList(SelectedFieldsBox.SelectedItems)
+            SelectedFieldsBox.Items.Remove(item)
+            If SelectedFieldItems IsNot Nothing Then SelectedFieldItems.Remove(item)
+            AvailableFieldsBox.Items.Insert(FindInsertIndex(AvailableFieldsBox, item), item)
+        Next
+    End Sub
+
     Friend Sub SetWarning(ByVal strMessage As String, ByVal nWidth As Integer)
         Me.WarningCaption.Text = strMessage
         Me.WarningCaption.Width = nWidth

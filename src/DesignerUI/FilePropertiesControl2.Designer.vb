@@ -77,6 +77,10 @@ Namespace DesignerUI
             '
             'FilePropertiesControl2
             '
+            Me.BindButton = New Genghis.Windows.Forms.ThemedButton()
+            Me.BindButton.Name = "BindButton"
+            Me.BindButton.Text = "Bind"
+            Me.Controls.Add(Me.BindButton)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 222)
             Me.Name = "FilePropertiesControl2"

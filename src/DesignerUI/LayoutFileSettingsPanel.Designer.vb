@@ -74,6 +74,15 @@ Partial Class LayoutFileSettingsPanel
         '
         'LayoutFileSettingsPanel
         '
+        Me.FilePageView = New FilePropertiesControl()
+        Me.FilePageView.Name = "FilePageView"
+        Me.Controls.Add(Me.FilePageView)
+        Me.ComponentBindingPageView = New FilePropertiesControl2()
+        Me.ComponentBindingPageView.Name = "ComponentBindingPageView"
+        Me.Controls.Add(Me.ComponentBindingPageView)
+        Me.GeneratedFilesPageView = New CodeBehindPanel()
+        Me.GeneratedFilesPageView.Name = "GeneratedFilesPageView"
+        Me.Controls.Add(Me.GeneratedFilesPageView)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 178)
         Me.Name = "LayoutFileSettingsPanel"

@@ -99,6 +99,17 @@ Partial Friend Class MenuItemForm
         '
         'MenuItemForm
         '
+        Me.HelpButton = New System.Windows.Forms.Button()
+        Me.HelpButton.Name = "HelpButton"
+        Me.HelpButton.Text = "Help"
+        Me.Controls.Add(Me.HelpButton)
+        Me.CancelButton = New System.Windows.Forms.Button()
+        Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Text = "Cancel"
+        Me.Controls.Add(Me.CancelButton)
+        Me.UserFilesTree = New Genghis.Windows.Forms.CustomStateTreeView()
+        Me.UserFilesTree.Name = "UserFilesTree"
+        Me.Controls.Add(Me.UserFilesTree)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 202)
         Me.Name = "MenuItemForm"

@@ -103,6 +103,9 @@ Partial Friend Class MigrationFinishStep
         '
         'MigrationFinishStep
         '
+        Me.FinishEditorControl = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
+        Me.FinishEditorControl.Name = "FinishEditorControl"
+        Me.Controls.Add(Me.FinishEditorControl)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)
         Me.Name = "MigrationFinishStep"

@@ -44,6 +44,13 @@ Partial Class OrderedFieldSelectorDialog
         '
         'OrderedFieldSelectorDialog
         '
+        Me.FieldSelectorField = New FieldPickerControl()
+        Me.FieldSelectorField.Name = "FieldSelectorField"
+        Me.Controls.Add(Me.FieldSelectorField)
+        Me.CancelButton = New System.Windows.Forms.Button()
+        Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Text = "Cancel"
+        Me.Controls.Add(Me.CancelButton)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 120)
         Me.Name = "OrderedFieldSelectorDialog"

@@ -374,6 +374,18 @@ Partial Class PageConfiguratorControl
         '
         'PageConfiguratorControl
         '
+        Me.PageTree = New Crownwood.DotNetMagic.Controls.TreeControl()
+        Me.PageTree.Name = "PageTree"
+        Me.Controls.Add(Me.PageTree)
+        Me.PreviewBrowser = New BrowserPanel()
+        Me.PreviewBrowser.Name = "PreviewBrowser"
+        Me.Controls.Add(Me.PreviewBrowser)
+        Me.BlockEditor = New PageDesignerPanel()
+        Me.BlockEditor.Name = "BlockEditor"
+        Me.Controls.Add(Me.BlockEditor)
+        Me.PreviewTitleBar = New Crownwood.DotNetMagic.Controls.TitleBar()
+        Me.PreviewTitleBar.Name = "PreviewTitleBar"
+        Me.Controls.Add(Me.PreviewTitleBar)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)
         Me.Name = "PageConfiguratorControl"

@@ -50,6 +50,12 @@ Partial Class PageEditorControl
         '
         'PageEditorControl
         '
+        Me.ShortcutPanel = New PageToolbarControl()
+        Me.ShortcutPanel.Name = "ShortcutPanel"
+        Me.Controls.Add(Me.ShortcutPanel)
+        Me.CodeBehindSyntaxEditor = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
+        Me.CodeBehindSyntaxEditor.Name = "CodeBehindSyntaxEditor"
+        Me.Controls.Add(Me.CodeBehindSyntaxEditor)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 220)
         Me.Name = "PageEditorControl"

@@ -98,6 +98,9 @@ Partial Class PageFolderSettingsControl
         '
         'PageFolderSettingsControl
         '
+        Me.FieldGroupField = New GalvaVik.FieldSelectorControl()
+        Me.FieldGroupField.Name = "FieldGroupField"
+        Me.Controls.Add(Me.FieldGroupField)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 228)
         Me.Name = "PageFolderSettingsControl"

@@ -35,6 +35,9 @@ Partial Friend Class PageGeneralPropertiesPanel
         '
         'PageGeneralPropertiesPanel
         '
+        Me._shortcutToWebPage = New PageToolbarControl()
+        Me._shortcutToWebPage.Name = "_shortcutToWebPage"
+        Me.Controls.Add(Me._shortcutToWebPage)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)
         Me.Name = "PageGeneralPropertiesPanel"

@@ -56,6 +56,9 @@ Partial Friend Class PagePropertiesControl
         '
         'PagePropertiesControl
         '
+        Me._tabController = New Global.GalvaVik.DesignerUI.TabPageHost()
+        Me._tabController.Name = "_tabController"
+        Me.Controls.Add(Me._tabController)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 220)
         Me.Name = "PagePropertiesControl"

@@ -445,6 +445,9 @@ Namespace DesignerUI
             '
             'PageSecurityForm
             '
+            Me.SecuritySettings = New ValueResolverControl()
+            Me.SecuritySettings.Name = "SecuritySettings"
+            Me.Controls.Add(Me.SecuritySettings)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 640)
             Me.Name = "PageSecurityForm"

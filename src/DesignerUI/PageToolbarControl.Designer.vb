@@ -64,6 +64,18 @@ Partial Class PageToolbarControl
         '
         'PageToolbarControl
         '
+        Me.TutorialButtonControl = New Genghis.Windows.Forms.ThemedButton()
+        Me.TutorialButtonControl.Name = "TutorialButtonControl"
+        Me.TutorialButtonControl.Text = "Tutorial Button"
+        Me.Controls.Add(Me.TutorialButtonControl)
+        Me.DocumentationButtonControl = New Genghis.Windows.Forms.ThemedButton()
+        Me.DocumentationButtonControl.Name = "DocumentationButtonControl"
+        Me.DocumentationButtonControl.Text = "Documentation Button"
+        Me.Controls.Add(Me.DocumentationButtonControl)
+        Me.CcwButtonControl = New Genghis.Windows.Forms.ThemedButton()
+        Me.CcwButtonControl.Name = "CcwButtonControl"
+        Me.CcwButtonControl.Text = "Ccw Button"
+        Me.Controls.Add(Me.CcwButtonControl)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 170)
         Me.Name = "PageToolbarControl"

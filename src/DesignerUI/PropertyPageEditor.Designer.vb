@@ -16,6 +16,12 @@ Partial Class PropertyPageEditor
         '
         'PropertyPageEditor
         '
+        Me.PropertySheetField = New GalvaVik.Designer.PropertyGridControl()
+        Me.PropertySheetField.Name = "PropertySheetField"
+        Me.Controls.Add(Me.PropertySheetField)
+        Me.FieldGroupField = New GalvaVik.FieldSelectorControl()
+        Me.FieldGroupField.Name = "FieldGroupField"
+        Me.Controls.Add(Me.FieldGroupField)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)
         Me.Name = "PropertyPageEditor"

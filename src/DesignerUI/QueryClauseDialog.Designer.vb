@@ -236,6 +236,12 @@ Namespace DesignerUI
             '
             'QueryClauseDialog
             '
+            Me.LeftFieldGroupControl = New FieldSelectorControl()
+            Me.LeftFieldGroupControl.Name = "LeftFieldGroupControl"
+            Me.Controls.Add(Me.LeftFieldGroupControl)
+            Me.RightFieldGroupControl = New FieldSelectorControl()
+            Me.RightFieldGroupControl.Name = "RightFieldGroupControl"
+            Me.Controls.Add(Me.RightFieldGroupControl)
             Me.AutoScroll = True
             Me.ClientSize = New System.Drawing.Size(480, 621)
             Me.Name = "QueryClauseDialog"

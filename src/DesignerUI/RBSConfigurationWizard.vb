@@ -907,6 +907,9 @@ Namespace DesignerUI
             '
             'RoleUserStep
             '
+            Me.DbGroupTableField = New ConnectionSettingsControl()
+            Me.DbGroupTableField.Name = "DbGroupTableField"
+            Me.Controls.Add(Me.DbGroupTableField)
             Me.AutoScroll = True
             Me.ClientSize = New System.Drawing.Size(480, 469)
             Me.Name = "RoleUserStep"

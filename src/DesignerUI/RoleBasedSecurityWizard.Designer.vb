@@ -538,6 +538,12 @@ Partial Friend Class SecurityModeStep
         '
         'SecurityModeStep
         '
+        Me.SecuritySettings1 = New ValueResolverControl()
+        Me.SecuritySettings1.Name = "SecuritySettings1"
+        Me.Controls.Add(Me.SecuritySettings1)
+        Me.dgPages = New GalvaVik.DesignerUI.U.PagesGridControl()
+        Me.dgPages.Name = "dgPages"
+        Me.Controls.Add(Me.dgPages)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)
         Me.Name = "SecurityModeStep"

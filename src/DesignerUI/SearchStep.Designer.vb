@@ -24,7 +24,7 @@ Partial Class SearchStep
 
     'This call is required by the Windows Form Designer.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.PageBuilderOrderedFieldSelector1 = New PageBuilderOrderedFieldSelector
+        Me.PageBuilderOrderedFieldSelector1 = New FieldPickerControl
         Me.cbxCaseSensitive = New System.Windows.Forms.CheckBox
         Me.lblOperator = New System.Windows.Forms.Label
         Me.cmbOperator = New System.Windows.Forms.ComboBox
@@ -101,7 +101,7 @@ Partial Class SearchStep
 
     End Sub
 
-    Friend WithEvents PageBuilderOrderedFieldSelector1 As PageBuilderOrderedFieldSelector
+    Friend WithEvents PageBuilderOrderedFieldSelector1 As FieldPickerControl
     Friend WithEvents cbxCaseSensitive As System.Windows.Forms.CheckBox
     Friend WithEvents lblOperator As System.Windows.Forms.Label
     Friend WithEvents cmbOperator As System.Windows.Forms.ComboBox

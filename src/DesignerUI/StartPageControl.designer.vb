@@ -360,6 +360,18 @@ Partial Class StartPageControl
         '
         'StartPageControl
         '
+        Me._newApplicationButton = New Genghis.Windows.Forms.ThemedButton()
+        Me._newApplicationButton.Name = "_newApplicationButton"
+        Me._newApplicationButton.Text = "New Application"
+        Me.Controls.Add(Me._newApplicationButton)
+        Me._trainingVideoButton = New Genghis.Windows.Forms.ThemedButton()
+        Me._trainingVideoButton.Name = "_trainingVideoButton"
+        Me._trainingVideoButton.Text = "Training Video"
+        Me.Controls.Add(Me._trainingVideoButton)
+        Me._supportButton = New Genghis.Windows.Forms.ThemedButton()
+        Me._supportButton.Name = "_supportButton"
+        Me._supportButton.Text = "Support"
+        Me.Controls.Add(Me._supportButton)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)
         Me.Name = "StartPageControl"

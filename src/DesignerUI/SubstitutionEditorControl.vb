@@ -704,6 +704,12 @@ Namespace DesignerUI
             '
             'SubstitutionEditorControl
             '
+            Me.DatabaseTableFieldGroup1 = New FieldSelectorControl()
+            Me.DatabaseTableFieldGroup1.Name = "DatabaseTableFieldGroup1"
+            Me.Controls.Add(Me.DatabaseTableFieldGroup1)
+            Me.custParamStepSyntaxEditor = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
+            Me.custParamStepSyntaxEditor.Name = "custParamStepSyntaxEditor"
+            Me.Controls.Add(Me.custParamStepSyntaxEditor)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 640)
             Me.Name = "SubstitutionEditorControl"

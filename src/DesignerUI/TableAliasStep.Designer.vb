@@ -87,6 +87,9 @@ Partial Friend Class TableAliasStep
         '
         'TableAliasStep
         '
+        Me.DatabaseTableSelection1 = New TableSelectionPanel()
+        Me.DatabaseTableSelection1.Name = "DatabaseTableSelection1"
+        Me.Controls.Add(Me.DatabaseTableSelection1)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 252)
         Me.Name = "TableAliasStep"

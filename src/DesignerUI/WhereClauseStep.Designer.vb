@@ -23,6 +23,9 @@ Namespace DesignerUI
             '
             'WhereClauseStep
             '
+            Me.PageBuilderQueryPanel1 = New GalvaVik.DesignerUI.WhereClauseEditor()
+            Me.PageBuilderQueryPanel1.Name = "PageBuilderQueryPanel1"
+            Me.Controls.Add(Me.PageBuilderQueryPanel1)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 120)
             Me.Name = "WhereClauseStep"

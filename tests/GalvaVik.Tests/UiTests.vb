@@ -88,4 +88,24 @@ Public Class UiTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FieldPickerMovesFieldsBetweenItsListsKeepingTheAvailableOnesSorted()
+        Dim c As New System.Web.UI.WebControls.ListItem("City", "City")
+        Dim a As New System.Web.UI.WebControls.ListItem("Address", "Address")
+        Dim n As New System.Web.UI.WebControls.ListItem("Name", "Name")
+        Using picker As New FieldPickerControl()
+            picker.AllFieldItems = New ArrayList({c, a, n})
+            picker.SelectedFieldItems = New ArrayList({n})
+            picker.LoadFields()
+            Assert.Equal(New Object() {a, c}, picker.AvailableFieldsBox.Items.Cast(Of Object)().ToArray())
+            picker.AvailableFieldsBox.SelectedItem = c
+            picker.AddFieldsControl.PerformClick()
+            Assert.Equal(New Object() {n, c}, picker.SelectedFieldsBox.Items.Cast(Of Object)().ToArray())
+            picker.SelectedFieldsBox.SelectedItem = n
+            picker.RemoveFieldsControl.PerformClick()
+            Assert.Equal(New Object() {a, n}, picker.AvailableFieldsBox.Items.Cast(Of Object)().ToArray())
+            Assert.Equal(New Object() {c}, picker.SelectedFieldItems.ToArray())
+        End Using
+    End Sub
+
 End Class

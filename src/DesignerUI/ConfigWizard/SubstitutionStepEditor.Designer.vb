@@ -387,6 +387,9 @@ Partial Class SubstitutionStepEditor
         '
         'SubstitutionStepEditor
         '
+        Me.TableFieldGroup = New FieldSelectorControl()
+        Me.TableFieldGroup.Name = "TableFieldGroup"
+        Me.Controls.Add(Me.TableFieldGroup)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)
         Me.Name = "SubstitutionStepEditor"

@@ -89,6 +89,10 @@ Partial Class TableAliasDialog
         '
         'TableAliasDialog
         '
+        Me.CancelButton = New System.Windows.Forms.Button()
+        Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Text = "Cancel"
+        Me.Controls.Add(Me.CancelButton)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 332)
         Me.Name = "TableAliasDialog"

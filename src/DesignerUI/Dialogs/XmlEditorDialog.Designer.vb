@@ -87,6 +87,9 @@ Partial Class XmlEditorDialog
         '
         'XmlEditorDialog
         '
+        Me.XmlEditorValue = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
+        Me.XmlEditorValue.Name = "XmlEditorValue"
+        Me.Controls.Add(Me.XmlEditorValue)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 226)
         Me.Name = "XmlEditorDialog"

@@ -885,6 +885,9 @@ Partial Friend Class FieldPropertiesPanel
         '
         'FieldPropertiesPanel
         '
+        Me.ShortcutToWebPagePanelControl = New PageToolbarControl()
+        Me.ShortcutToWebPagePanelControl.Name = "ShortcutToWebPagePanelControl"
+        Me.Controls.Add(Me.ShortcutToWebPagePanelControl)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)
         Me.Name = "FieldPropertiesPanel"

@@ -455,6 +455,9 @@ Namespace DesignerUI.FieldEditor
 	        '
 	        'QueryDesignerControl
 	        '
+	        Me.pnlShortcutToWebPage = New PageToolbarControl()
+	        Me.pnlShortcutToWebPage.Name = "pnlShortcutToWebPage"
+	        Me.Controls.Add(Me.pnlShortcutToWebPage)
 	        Me.AutoScroll = True
 	        Me.Size = New System.Drawing.Size(480, 640)
 	        Me.Name = "QueryDesignerControl"

@@ -158,6 +158,12 @@ Namespace DesignerUI.FieldEditor
             '
             'TablePropertiesPage
             '
+            Me.QueryPageHost = New FieldPropertiesPanel()
+            Me.QueryPageHost.Name = "QueryPageHost"
+            Me.Controls.Add(Me.QueryPageHost)
+            Me.DisplayPageHost = New FieldPropertiesPanel()
+            Me.DisplayPageHost.Name = "DisplayPageHost"
+            Me.Controls.Add(Me.DisplayPageHost)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 384)
             Me.Name = "TablePropertiesPage"

@@ -72,6 +72,12 @@ Namespace DesignerUI.FieldEditor
             '
             'TableSettingsPage
             '
+            Me.QueryPageField = New QueryDesignerControl()
+            Me.QueryPageField.Name = "QueryPageField"
+            Me.Controls.Add(Me.QueryPageField)
+            Me.DisplayPageField = New FieldPropertiesPanel()
+            Me.DisplayPageField.Name = "DisplayPageField"
+            Me.Controls.Add(Me.DisplayPageField)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 220)
             Me.Name = "TableSettingsPage"
