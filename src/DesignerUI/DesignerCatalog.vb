@@ -17,7 +17,7 @@ Namespace DesignerUI
     ''' Catalogue of the code browser tree: node kinds, layer and sublevel enums, the level list for
     ''' each view, and lookups that turn a level into a display name or a help or icon file name.
     ''' </summary>
-    Friend Class DesignerCatalog
+    Public Class DesignerCatalog
 
         ''' <summary>
         ''' Display names for the layer nodes. ItemName returns these, and ItemDescription also
@@ -38,7 +38,7 @@ Namespace DesignerUI
         ''' reports Invalid until its type is set. Inserting or reordering members shifts the number
         ''' of every later member, which breaks any value kept or cast as an integer.
         ''' </summary>
-        Friend Enum NodeTypes
+        Public Enum NodeTypes
             'Invalid type
             Invalid
             'NODE TYPES THAT ARE USED IN TREE
@@ -462,7 +462,7 @@ Namespace DesignerUI
         ''' Tree node that carries a node kind, an arbitrary payload and a title on top of the
         ''' standard TreeNode state.
         ''' </summary>
-        Friend Class DesignerTreeNode
+        Public Class DesignerTreeNode
             Inherits System.Windows.Forms.TreeNode
 
             'Fields
@@ -472,6 +472,36 @@ Namespace DesignerUI
             Friend KindValue As NodeTypes
             '============================================================================
             Friend LabelText As String
+            '============================================================================
+
+            ''' <summary>
+            ''' A node with its text (also its title), kind, value (a file path or a table name) and
+            ''' payload.
+            ''' </summary>
+            Public Sub New(ByVal text As String, ByVal type As NodeTypes, ByVal value As String, ByVal data As Object)
+                MyBase.New(text)
+                LabelText = text
+                KindValue = type
+                ValueText = value
+                DataValue = data
+            End Sub
+
+            Public Sub New()
+            End Sub
+
+            Friend ValueText As String
+
+            Public ReadOnly Property Value() As String
+                Get
+                    Return ValueText
+                End Get
+            End Property
+
+            Public ReadOnly Property Type() As NodeTypes
+                Get
+                    Return KindValue
+                End Get
+            End Property
             '============================================================================
 
             'Properties
