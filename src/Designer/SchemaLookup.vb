@@ -121,6 +121,14 @@ Namespace Designer
         End Sub
 
         ''' <summary>
+        ''' View > Refresh: forgets what is known of every database connection, so each is opened
+        ''' and read again on its next use.
+        ''' </summary>
+        Friend Shared Sub RefreshDatabaseConnections()
+            ClearCache()
+        End Sub
+
+        ''' <summary>
         ''' An unknown connection name gives False and a message, and does not throw.
         ''' </summary>
         Friend Shared Function VerifyConnectionByName(ByVal dconnection As String, Optional ByRef Message As String = Nothing, Optional ByRef mdbOnly As Boolean = False) As Boolean
