@@ -66,7 +66,7 @@ Namespace DesignerUI
         ''' <summary>Tables of the panel by alias (DatabaseTable).</summary>
         Public ReadOnly DBTables As New Hashtable
         ''' <summary>The chosen columns in panel order (AliasColumnDefinition).</summary>
-        Public ReadOnly ColumnDefs As New ArrayList
+        Public ColumnDefs As New ArrayList
         ''' <summary>Columns the panel needs though the user did not choose them (AliasColumnDefinition).</summary>
         Public ReadOnly RequiredButUnselectedColumns As New ArrayList
         ''' <summary>Virtual primary key columns the user set, as table alias and column name.</summary>
