@@ -98,12 +98,18 @@ Partial Friend Class ConnectionSettingsControl
         '
         Me.cmbDatabase = New GalvaVik.Designer.DropDownTooltipComboBox()
         Me.cmbDatabase.Name = "cmbDatabase"
+        Me.cmbDatabase.Location = New System.Drawing.Point(8, 182)
+        Me.cmbDatabase.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.cmbDatabase)
         Me.cmbTable = New GalvaVik.Designer.DropDownTooltipComboBox()
         Me.cmbTable.Name = "cmbTable"
+        Me.cmbTable.Location = New System.Drawing.Point(8, 284)
+        Me.cmbTable.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.cmbTable)
         Me.cmbServers = New GalvaVik.Designer.DropDownTooltipComboBox()
         Me.cmbServers.Name = "cmbServers"
+        Me.cmbServers.Location = New System.Drawing.Point(8, 386)
+        Me.cmbServers.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.cmbServers)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 190)

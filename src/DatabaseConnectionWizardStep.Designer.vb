@@ -102,6 +102,8 @@ Partial Class DatabaseConnectionWizardStep
         '
         Me.UserDatabaseServerSelectionField = New GalvaVik.DesignerUI.DatabaseServerSelection()
         Me.UserDatabaseServerSelectionField.Name = "UserDatabaseServerSelectionField"
+        Me.UserDatabaseServerSelectionField.Location = New System.Drawing.Point(8, 506)
+        Me.UserDatabaseServerSelectionField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.UserDatabaseServerSelectionField)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 514)

@@ -48,9 +48,13 @@ Partial Class FieldSelectorControl
         '
         Me.FieldSelectorComboBoxField = New GalvaVik.Designer.DropDownTooltipComboBox()
         Me.FieldSelectorComboBoxField.Name = "FieldSelectorComboBoxField"
+        Me.FieldSelectorComboBoxField.Location = New System.Drawing.Point(8, 56)
+        Me.FieldSelectorComboBoxField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.FieldSelectorComboBoxField)
         Me.DatabaseGroupTableField = New ConnectionSettingsControl()
         Me.DatabaseGroupTableField.Name = "DatabaseGroupTableField"
+        Me.DatabaseGroupTableField.Location = New System.Drawing.Point(8, 158)
+        Me.DatabaseGroupTableField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.DatabaseGroupTableField)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)

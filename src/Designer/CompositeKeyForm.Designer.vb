@@ -150,19 +150,29 @@ Namespace Designer
             '
             Me.DbftGroup = New FieldSelectorControl()
             Me.DbftGroup.Name = "DbftGroup"
+            Me.DbftGroup.Location = New System.Drawing.Point(8, 366)
+            Me.DbftGroup.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.DbftGroup)
             Me.CancelButton = New System.Windows.Forms.Button()
             Me.CancelButton.Name = "CancelButton"
+            Me.CancelButton.Location = New System.Drawing.Point(8, 468)
+            Me.CancelButton.Size = New System.Drawing.Size(90, 24)
             Me.CancelButton.Text = "Cancel"
             Me.Controls.Add(Me.CancelButton)
             Me.CompositeKeyField4Combo = New DropDownTooltipComboBox()
             Me.CompositeKeyField4Combo.Name = "CompositeKeyField4Combo"
+            Me.CompositeKeyField4Combo.Location = New System.Drawing.Point(8, 498)
+            Me.CompositeKeyField4Combo.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.CompositeKeyField4Combo)
             Me.CompositeKeyField3Combo = New DropDownTooltipComboBox()
             Me.CompositeKeyField3Combo.Name = "CompositeKeyField3Combo"
+            Me.CompositeKeyField3Combo.Location = New System.Drawing.Point(8, 600)
+            Me.CompositeKeyField3Combo.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.CompositeKeyField3Combo)
             Me.CompositeKeyField2Combo = New DropDownTooltipComboBox()
             Me.CompositeKeyField2Combo.Name = "CompositeKeyField2Combo"
+            Me.CompositeKeyField2Combo.Location = New System.Drawing.Point(8, 702)
+            Me.CompositeKeyField2Combo.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.CompositeKeyField2Combo)
             Me.AutoScroll = True
             Me.ClientSize = New System.Drawing.Size(480, 374)

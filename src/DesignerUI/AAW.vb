@@ -607,33 +607,53 @@ Partial Friend Class ButtonsTabPage
         '
         Me.FieldTabField = New FieldValueTabPage()
         Me.FieldTabField.Name = "FieldTabField"
+        Me.FieldTabField.Location = New System.Drawing.Point(8, 110)
+        Me.FieldTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.FieldTabField)
         Me.LabelTabField = New FieldLabelTabPage()
         Me.LabelTabField.Name = "LabelTabField"
+        Me.LabelTabField.Location = New System.Drawing.Point(8, 212)
+        Me.LabelTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.LabelTabField)
         Me.PanelTabField = New PanelsTabPage()
         Me.PanelTabField.Name = "PanelTabField"
+        Me.PanelTabField.Location = New System.Drawing.Point(8, 314)
+        Me.PanelTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.PanelTabField)
         Me.OtherTabField = New OtherTabPage()
         Me.OtherTabField.Name = "OtherTabField"
+        Me.OtherTabField.Location = New System.Drawing.Point(8, 416)
+        Me.OtherTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.OtherTabField)
         Me.RecordTabField = New NoObjectTabPage()
         Me.RecordTabField.Name = "RecordTabField"
+        Me.RecordTabField.Location = New System.Drawing.Point(8, 518)
+        Me.RecordTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.RecordTabField)
         Me.FilterTabField = New FiltersTabPage()
         Me.FilterTabField.Name = "FilterTabField"
+        Me.FilterTabField.Location = New System.Drawing.Point(8, 620)
+        Me.FilterTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.FilterTabField)
         Me.ButtonsTabField = New ButtonsTabPage()
         Me.ButtonsTabField.Name = "ButtonsTabField"
+        Me.ButtonsTabField.Location = New System.Drawing.Point(8, 722)
+        Me.ButtonsTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.ButtonsTabField)
         Me.RowButtonsTabField = New FieldsTabPage()
         Me.RowButtonsTabField.Name = "RowButtonsTabField"
+        Me.RowButtonsTabField.Location = New System.Drawing.Point(8, 824)
+        Me.RowButtonsTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.RowButtonsTabField)
         Me.AboveFilterTabField = New ColumnFilterTabPage()
         Me.AboveFilterTabField.Name = "AboveFilterTabField"
+        Me.AboveFilterTabField.Location = New System.Drawing.Point(8, 926)
+        Me.AboveFilterTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.AboveFilterTabField)
         Me.TotalsTabField = New FieldTreePage()
         Me.TotalsTabField.Name = "TotalsTabField"
+        Me.TotalsTabField.Location = New System.Drawing.Point(8, 1028)
+        Me.TotalsTabField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.TotalsTabField)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)

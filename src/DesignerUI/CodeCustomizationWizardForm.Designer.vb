@@ -153,6 +153,8 @@ Partial Friend Class CodeCustomizationWizardForm
         '
         Me.SelectionStepEditorControl = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
         Me.SelectionStepEditorControl.Name = "SelectionStepEditorControl"
+        Me.SelectionStepEditorControl.Location = New System.Drawing.Point(8, 643)
+        Me.SelectionStepEditorControl.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.SelectionStepEditorControl)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)

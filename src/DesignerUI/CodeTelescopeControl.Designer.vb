@@ -265,6 +265,8 @@ Partial Class CodeTelescopeControl
         Me._commentItem = New Genghis.Windows.Forms.CoolMenuItem()
         Me._browser = New AxSHDocVw.AxWebBrowser()
         Me._browser.Name = "_browser"
+        Me._browser.Location = New System.Drawing.Point(8, 1333)
+        Me._browser.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me._browser)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)

@@ -85,6 +85,8 @@ Partial Friend Class CustomCodeStep
         '
         Me.CodeEditor = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
         Me.CodeEditor.Name = "CodeEditor"
+        Me.CodeEditor.Location = New System.Drawing.Point(8, 56)
+        Me.CodeEditor.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.CodeEditor)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)

@@ -183,9 +183,13 @@ Namespace DesignerUI
             '
             Me.DbTableGroupControl = New GalvaVik.ConnectionSettingsControl()
             Me.DbTableGroupControl.Name = "DbTableGroupControl"
+            Me.DbTableGroupControl.Location = New System.Drawing.Point(8, 672)
+            Me.DbTableGroupControl.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.DbTableGroupControl)
             Me.DbAddTableGroupControl = New GalvaVik.ConnectionSettingsControl()
             Me.DbAddTableGroupControl.Name = "DbAddTableGroupControl"
+            Me.DbAddTableGroupControl.Location = New System.Drawing.Point(8, 774)
+            Me.DbAddTableGroupControl.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.DbAddTableGroupControl)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 640)

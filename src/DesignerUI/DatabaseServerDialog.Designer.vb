@@ -38,6 +38,8 @@ Partial Friend Class DatabaseServerDialog
         '
         Me._serverSelector = New DatabaseServerSelection()
         Me._serverSelector.Name = "_serverSelector"
+        Me._serverSelector.Location = New System.Drawing.Point(8, 30)
+        Me._serverSelector.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me._serverSelector)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)

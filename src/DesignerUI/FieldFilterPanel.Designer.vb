@@ -88,6 +88,8 @@ Partial Friend Class FieldFilterPanel
         '
         Me.PageBuilderOrderedFieldSelector1 = New FieldPickerControl()
         Me.PageBuilderOrderedFieldSelector1.Name = "PageBuilderOrderedFieldSelector1"
+        Me.PageBuilderOrderedFieldSelector1.Location = New System.Drawing.Point(8, 237)
+        Me.PageBuilderOrderedFieldSelector1.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.PageBuilderOrderedFieldSelector1)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 245)

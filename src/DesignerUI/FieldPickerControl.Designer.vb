@@ -114,10 +114,14 @@ Partial Friend Class FieldPickerControl
         '
         Me.AddFieldsControl = New Genghis.Windows.Forms.ThemedButton()
         Me.AddFieldsControl.Name = "AddFieldsControl"
+        Me.AddFieldsControl.Location = New System.Drawing.Point(8, 372)
+        Me.AddFieldsControl.Size = New System.Drawing.Size(90, 24)
         Me.AddFieldsControl.Text = "Add Fields"
         Me.Controls.Add(Me.AddFieldsControl)
         Me.RemoveFieldsControl = New Genghis.Windows.Forms.ThemedButton()
         Me.RemoveFieldsControl.Name = "RemoveFieldsControl"
+        Me.RemoveFieldsControl.Location = New System.Drawing.Point(8, 402)
+        Me.RemoveFieldsControl.Size = New System.Drawing.Size(90, 24)
         Me.RemoveFieldsControl.Text = "Remove Fields"
         Me.Controls.Add(Me.RemoveFieldsControl)
         Me.AutoScroll = True

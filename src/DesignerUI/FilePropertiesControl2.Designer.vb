@@ -79,6 +79,8 @@ Namespace DesignerUI
             '
             Me.BindButton = New Genghis.Windows.Forms.ThemedButton()
             Me.BindButton.Name = "BindButton"
+            Me.BindButton.Location = New System.Drawing.Point(8, 214)
+            Me.BindButton.Size = New System.Drawing.Size(90, 24)
             Me.BindButton.Text = "Bind"
             Me.Controls.Add(Me.BindButton)
             Me.AutoScroll = True

@@ -76,12 +76,18 @@ Partial Class LayoutFileSettingsPanel
         '
         Me.FilePageView = New FilePropertiesControl()
         Me.FilePageView.Name = "FilePageView"
+        Me.FilePageView.Location = New System.Drawing.Point(8, 170)
+        Me.FilePageView.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.FilePageView)
         Me.ComponentBindingPageView = New FilePropertiesControl2()
         Me.ComponentBindingPageView.Name = "ComponentBindingPageView"
+        Me.ComponentBindingPageView.Location = New System.Drawing.Point(8, 272)
+        Me.ComponentBindingPageView.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.ComponentBindingPageView)
         Me.GeneratedFilesPageView = New CodeBehindPanel()
         Me.GeneratedFilesPageView.Name = "GeneratedFilesPageView"
+        Me.GeneratedFilesPageView.Location = New System.Drawing.Point(8, 374)
+        Me.GeneratedFilesPageView.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.GeneratedFilesPageView)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 178)

@@ -101,14 +101,20 @@ Partial Friend Class MenuItemForm
         '
         Me.HelpButton = New System.Windows.Forms.Button()
         Me.HelpButton.Name = "HelpButton"
+        Me.HelpButton.Location = New System.Drawing.Point(8, 194)
+        Me.HelpButton.Size = New System.Drawing.Size(90, 24)
         Me.HelpButton.Text = "Help"
         Me.Controls.Add(Me.HelpButton)
         Me.CancelButton = New System.Windows.Forms.Button()
         Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Location = New System.Drawing.Point(8, 224)
+        Me.CancelButton.Size = New System.Drawing.Size(90, 24)
         Me.CancelButton.Text = "Cancel"
         Me.Controls.Add(Me.CancelButton)
         Me.UserFilesTree = New Genghis.Windows.Forms.CustomStateTreeView()
         Me.UserFilesTree.Name = "UserFilesTree"
+        Me.UserFilesTree.Location = New System.Drawing.Point(8, 254)
+        Me.UserFilesTree.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.UserFilesTree)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 202)

@@ -105,6 +105,8 @@ Partial Friend Class MigrationFinishStep
         '
         Me.FinishEditorControl = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
         Me.FinishEditorControl.Name = "FinishEditorControl"
+        Me.FinishEditorControl.Location = New System.Drawing.Point(8, 108)
+        Me.FinishEditorControl.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.FinishEditorControl)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)

@@ -46,9 +46,13 @@ Partial Class OrderedFieldSelectorDialog
         '
         Me.FieldSelectorField = New FieldPickerControl()
         Me.FieldSelectorField.Name = "FieldSelectorField"
+        Me.FieldSelectorField.Location = New System.Drawing.Point(8, 38)
+        Me.FieldSelectorField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.FieldSelectorField)
         Me.CancelButton = New System.Windows.Forms.Button()
         Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Location = New System.Drawing.Point(8, 140)
+        Me.CancelButton.Size = New System.Drawing.Size(90, 24)
         Me.CancelButton.Text = "Cancel"
         Me.Controls.Add(Me.CancelButton)
         Me.AutoScroll = True

@@ -376,15 +376,23 @@ Partial Class PageConfiguratorControl
         '
         Me.PageTree = New Crownwood.DotNetMagic.Controls.TreeControl()
         Me.PageTree.Name = "PageTree"
+        Me.PageTree.Location = New System.Drawing.Point(8, 1290)
+        Me.PageTree.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.PageTree)
         Me.PreviewBrowser = New BrowserPanel()
         Me.PreviewBrowser.Name = "PreviewBrowser"
+        Me.PreviewBrowser.Location = New System.Drawing.Point(8, 1392)
+        Me.PreviewBrowser.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.PreviewBrowser)
         Me.BlockEditor = New PageDesignerPanel()
         Me.BlockEditor.Name = "BlockEditor"
+        Me.BlockEditor.Location = New System.Drawing.Point(8, 1494)
+        Me.BlockEditor.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.BlockEditor)
         Me.PreviewTitleBar = New Crownwood.DotNetMagic.Controls.TitleBar()
         Me.PreviewTitleBar.Name = "PreviewTitleBar"
+        Me.PreviewTitleBar.Location = New System.Drawing.Point(8, 1596)
+        Me.PreviewTitleBar.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.PreviewTitleBar)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)

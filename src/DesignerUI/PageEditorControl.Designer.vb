@@ -52,9 +52,13 @@ Partial Class PageEditorControl
         '
         Me.ShortcutPanel = New PageToolbarControl()
         Me.ShortcutPanel.Name = "ShortcutPanel"
+        Me.ShortcutPanel.Location = New System.Drawing.Point(8, 212)
+        Me.ShortcutPanel.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.ShortcutPanel)
         Me.CodeBehindSyntaxEditor = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
         Me.CodeBehindSyntaxEditor.Name = "CodeBehindSyntaxEditor"
+        Me.CodeBehindSyntaxEditor.Location = New System.Drawing.Point(8, 314)
+        Me.CodeBehindSyntaxEditor.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.CodeBehindSyntaxEditor)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 220)

@@ -100,6 +100,8 @@ Partial Class PageFolderSettingsControl
         '
         Me.FieldGroupField = New GalvaVik.FieldSelectorControl()
         Me.FieldGroupField.Name = "FieldGroupField"
+        Me.FieldGroupField.Location = New System.Drawing.Point(8, 220)
+        Me.FieldGroupField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.FieldGroupField)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 228)

@@ -37,6 +37,8 @@ Partial Friend Class PageGeneralPropertiesPanel
         '
         Me._shortcutToWebPage = New PageToolbarControl()
         Me._shortcutToWebPage.Name = "_shortcutToWebPage"
+        Me._shortcutToWebPage.Location = New System.Drawing.Point(8, 110)
+        Me._shortcutToWebPage.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me._shortcutToWebPage)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)

@@ -58,6 +58,8 @@ Partial Friend Class PagePropertiesControl
         '
         Me._tabController = New Global.GalvaVik.DesignerUI.TabPageHost()
         Me._tabController.Name = "_tabController"
+        Me._tabController.Location = New System.Drawing.Point(8, 212)
+        Me._tabController.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me._tabController)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 220)

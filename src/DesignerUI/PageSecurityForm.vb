@@ -447,6 +447,8 @@ Namespace DesignerUI
             '
             Me.SecuritySettings = New ValueResolverControl()
             Me.SecuritySettings.Name = "SecuritySettings"
+            Me.SecuritySettings.Location = New System.Drawing.Point(8, 768)
+            Me.SecuritySettings.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.SecuritySettings)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 640)

@@ -66,14 +66,20 @@ Partial Class PageToolbarControl
         '
         Me.TutorialButtonControl = New Genghis.Windows.Forms.ThemedButton()
         Me.TutorialButtonControl.Name = "TutorialButtonControl"
+        Me.TutorialButtonControl.Location = New System.Drawing.Point(8, 162)
+        Me.TutorialButtonControl.Size = New System.Drawing.Size(90, 24)
         Me.TutorialButtonControl.Text = "Tutorial Button"
         Me.Controls.Add(Me.TutorialButtonControl)
         Me.DocumentationButtonControl = New Genghis.Windows.Forms.ThemedButton()
         Me.DocumentationButtonControl.Name = "DocumentationButtonControl"
+        Me.DocumentationButtonControl.Location = New System.Drawing.Point(8, 192)
+        Me.DocumentationButtonControl.Size = New System.Drawing.Size(90, 24)
         Me.DocumentationButtonControl.Text = "Documentation Button"
         Me.Controls.Add(Me.DocumentationButtonControl)
         Me.CcwButtonControl = New Genghis.Windows.Forms.ThemedButton()
         Me.CcwButtonControl.Name = "CcwButtonControl"
+        Me.CcwButtonControl.Location = New System.Drawing.Point(8, 222)
+        Me.CcwButtonControl.Size = New System.Drawing.Size(90, 24)
         Me.CcwButtonControl.Text = "Ccw Button"
         Me.Controls.Add(Me.CcwButtonControl)
         Me.AutoScroll = True

@@ -18,9 +18,13 @@ Partial Class PropertyPageEditor
         '
         Me.PropertySheetField = New GalvaVik.Designer.PropertyGridControl()
         Me.PropertySheetField.Name = "PropertySheetField"
+        Me.PropertySheetField.Location = New System.Drawing.Point(8, 6)
+        Me.PropertySheetField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.PropertySheetField)
         Me.FieldGroupField = New GalvaVik.FieldSelectorControl()
         Me.FieldGroupField.Name = "FieldGroupField"
+        Me.FieldGroupField.Location = New System.Drawing.Point(8, 108)
+        Me.FieldGroupField.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.FieldGroupField)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 120)

@@ -238,9 +238,13 @@ Namespace DesignerUI
             '
             Me.LeftFieldGroupControl = New FieldSelectorControl()
             Me.LeftFieldGroupControl.Name = "LeftFieldGroupControl"
+            Me.LeftFieldGroupControl.Location = New System.Drawing.Point(8, 613)
+            Me.LeftFieldGroupControl.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.LeftFieldGroupControl)
             Me.RightFieldGroupControl = New FieldSelectorControl()
             Me.RightFieldGroupControl.Name = "RightFieldGroupControl"
+            Me.RightFieldGroupControl.Location = New System.Drawing.Point(8, 715)
+            Me.RightFieldGroupControl.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.RightFieldGroupControl)
             Me.AutoScroll = True
             Me.ClientSize = New System.Drawing.Size(480, 621)

@@ -909,6 +909,8 @@ Namespace DesignerUI
             '
             Me.DbGroupTableField = New ConnectionSettingsControl()
             Me.DbGroupTableField.Name = "DbGroupTableField"
+            Me.DbGroupTableField.Location = New System.Drawing.Point(8, 461)
+            Me.DbGroupTableField.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.DbGroupTableField)
             Me.AutoScroll = True
             Me.ClientSize = New System.Drawing.Size(480, 469)

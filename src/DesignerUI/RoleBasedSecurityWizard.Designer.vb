@@ -540,9 +540,13 @@ Partial Friend Class SecurityModeStep
         '
         Me.SecuritySettings1 = New ValueResolverControl()
         Me.SecuritySettings1.Name = "SecuritySettings1"
+        Me.SecuritySettings1.Location = New System.Drawing.Point(8, 1636)
+        Me.SecuritySettings1.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.SecuritySettings1)
         Me.dgPages = New GalvaVik.DesignerUI.U.PagesGridControl()
         Me.dgPages.Name = "dgPages"
+        Me.dgPages.Location = New System.Drawing.Point(8, 1738)
+        Me.dgPages.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.dgPages)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)

@@ -362,14 +362,20 @@ Partial Class StartPageControl
         '
         Me._newApplicationButton = New Genghis.Windows.Forms.ThemedButton()
         Me._newApplicationButton.Name = "_newApplicationButton"
+        Me._newApplicationButton.Location = New System.Drawing.Point(8, 1338)
+        Me._newApplicationButton.Size = New System.Drawing.Size(90, 24)
         Me._newApplicationButton.Text = "New Application"
         Me.Controls.Add(Me._newApplicationButton)
         Me._trainingVideoButton = New Genghis.Windows.Forms.ThemedButton()
         Me._trainingVideoButton.Name = "_trainingVideoButton"
+        Me._trainingVideoButton.Location = New System.Drawing.Point(8, 1368)
+        Me._trainingVideoButton.Size = New System.Drawing.Size(90, 24)
         Me._trainingVideoButton.Text = "Training Video"
         Me.Controls.Add(Me._trainingVideoButton)
         Me._supportButton = New Genghis.Windows.Forms.ThemedButton()
         Me._supportButton.Name = "_supportButton"
+        Me._supportButton.Location = New System.Drawing.Point(8, 1398)
+        Me._supportButton.Size = New System.Drawing.Size(90, 24)
         Me._supportButton.Text = "Support"
         Me.Controls.Add(Me._supportButton)
         Me.AutoScroll = True

@@ -706,9 +706,13 @@ Namespace DesignerUI
             '
             Me.DatabaseTableFieldGroup1 = New FieldSelectorControl()
             Me.DatabaseTableFieldGroup1.Name = "DatabaseTableFieldGroup1"
+            Me.DatabaseTableFieldGroup1.Location = New System.Drawing.Point(8, 3502)
+            Me.DatabaseTableFieldGroup1.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.DatabaseTableFieldGroup1)
             Me.custParamStepSyntaxEditor = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
             Me.custParamStepSyntaxEditor.Name = "custParamStepSyntaxEditor"
+            Me.custParamStepSyntaxEditor.Location = New System.Drawing.Point(8, 3604)
+            Me.custParamStepSyntaxEditor.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.custParamStepSyntaxEditor)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 640)

@@ -89,6 +89,8 @@ Partial Friend Class TableAliasStep
         '
         Me.DatabaseTableSelection1 = New TableSelectionPanel()
         Me.DatabaseTableSelection1.Name = "DatabaseTableSelection1"
+        Me.DatabaseTableSelection1.Location = New System.Drawing.Point(8, 244)
+        Me.DatabaseTableSelection1.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.DatabaseTableSelection1)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 252)

@@ -25,6 +25,8 @@ Namespace DesignerUI
             '
             Me.PageBuilderQueryPanel1 = New GalvaVik.DesignerUI.WhereClauseEditor()
             Me.PageBuilderQueryPanel1.Name = "PageBuilderQueryPanel1"
+            Me.PageBuilderQueryPanel1.Location = New System.Drawing.Point(8, 6)
+            Me.PageBuilderQueryPanel1.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.PageBuilderQueryPanel1)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 120)

@@ -389,6 +389,8 @@ Partial Class SubstitutionStepEditor
         '
         Me.TableFieldGroup = New FieldSelectorControl()
         Me.TableFieldGroup.Name = "TableFieldGroup"
+        Me.TableFieldGroup.Location = New System.Drawing.Point(8, 1946)
+        Me.TableFieldGroup.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.TableFieldGroup)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)

@@ -91,6 +91,8 @@ Partial Class TableAliasDialog
         '
         Me.CancelButton = New System.Windows.Forms.Button()
         Me.CancelButton.Name = "CancelButton"
+        Me.CancelButton.Location = New System.Drawing.Point(8, 324)
+        Me.CancelButton.Size = New System.Drawing.Size(90, 24)
         Me.CancelButton.Text = "Cancel"
         Me.Controls.Add(Me.CancelButton)
         Me.AutoScroll = True

@@ -89,6 +89,8 @@ Partial Class XmlEditorDialog
         '
         Me.XmlEditorValue = New ActiproSoftware.SyntaxEditor.SyntaxEditor()
         Me.XmlEditorValue.Name = "XmlEditorValue"
+        Me.XmlEditorValue.Location = New System.Drawing.Point(8, 218)
+        Me.XmlEditorValue.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.XmlEditorValue)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(480, 226)

@@ -887,6 +887,8 @@ Partial Friend Class FieldPropertiesPanel
         '
         Me.ShortcutToWebPagePanelControl = New PageToolbarControl()
         Me.ShortcutToWebPagePanelControl.Name = "ShortcutToWebPagePanelControl"
+        Me.ShortcutToWebPagePanelControl.Location = New System.Drawing.Point(8, 3207)
+        Me.ShortcutToWebPagePanelControl.Size = New System.Drawing.Size(320, 96)
         Me.Controls.Add(Me.ShortcutToWebPagePanelControl)
         Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 640)

@@ -457,6 +457,8 @@ Namespace DesignerUI.FieldEditor
 	        '
 	        Me.pnlShortcutToWebPage = New PageToolbarControl()
 	        Me.pnlShortcutToWebPage.Name = "pnlShortcutToWebPage"
+	        Me.pnlShortcutToWebPage.Location = New System.Drawing.Point(8, 1636)
+	        Me.pnlShortcutToWebPage.Size = New System.Drawing.Size(320, 96)
 	        Me.Controls.Add(Me.pnlShortcutToWebPage)
 	        Me.AutoScroll = True
 	        Me.Size = New System.Drawing.Size(480, 640)

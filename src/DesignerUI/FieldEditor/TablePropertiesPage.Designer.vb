@@ -160,9 +160,13 @@ Namespace DesignerUI.FieldEditor
             '
             Me.QueryPageHost = New FieldPropertiesPanel()
             Me.QueryPageHost.Name = "QueryPageHost"
+            Me.QueryPageHost.Location = New System.Drawing.Point(8, 376)
+            Me.QueryPageHost.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.QueryPageHost)
             Me.DisplayPageHost = New FieldPropertiesPanel()
             Me.DisplayPageHost.Name = "DisplayPageHost"
+            Me.DisplayPageHost.Location = New System.Drawing.Point(8, 478)
+            Me.DisplayPageHost.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.DisplayPageHost)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 384)

@@ -74,9 +74,13 @@ Namespace DesignerUI.FieldEditor
             '
             Me.QueryPageField = New QueryDesignerControl()
             Me.QueryPageField.Name = "QueryPageField"
+            Me.QueryPageField.Location = New System.Drawing.Point(8, 212)
+            Me.QueryPageField.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.QueryPageField)
             Me.DisplayPageField = New FieldPropertiesPanel()
             Me.DisplayPageField.Name = "DisplayPageField"
+            Me.DisplayPageField.Location = New System.Drawing.Point(8, 314)
+            Me.DisplayPageField.Size = New System.Drawing.Size(320, 96)
             Me.Controls.Add(Me.DisplayPageField)
             Me.AutoScroll = True
             Me.Size = New System.Drawing.Size(480, 220)
