@@ -2556,5 +2556,102 @@ Namespace Designer
 
 #End Region
 
+
+#Region "Members the context's callers use"
+
+        ''' <summary>
+        ''' The dialog shown while an application opens, closed by CloseAppStartDialog when the open
+        ''' stops; Nothing when none is shown.
+        ''' </summary>
+        Friend Shared AppStartDialog As Form
+
+        Friend Shared Sub CloseAppStartDialog()
+            Dim dialog As Form = AppStartDialog
+            AppStartDialog = Nothing
+            If dialog Is Nothing OrElse dialog.IsDisposed Then Return
+            If dialog.InvokeRequired Then
+                dialog.Invoke(New MethodInvoker(AddressOf dialog.Close))
+            Else
+                dialog.Close()
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' The version an older application (one whose AppInfo.xml has no Version option) records
+        ''' on the root element of AppInfo.xml (its Version attribute). Nothing when the file or the
+        ''' attribute is missing or is no version number.
+        ''' </summary>
+        Friend Shared Function GetVersionFromServiceStart(ByVal strApplicationDirectory As String) As Version
+            Dim appInfoPath As String = AppInfoSettings.GetFilePath(strApplicationDirectory)
+            If Not File.Exists(appInfoPath) Then Return Nothing
+            Dim doc As New XmlDocument()
+            doc.Load(appInfoPath)
+            Dim result As Version = Nothing
+            If doc.DocumentElement Is Nothing OrElse Not Version.TryParse(doc.DocumentElement.GetAttribute("Version").Trim(), result) Then Return Nothing
+            Return result
+        End Function
+
+        ''' <summary>
+        ''' The names of the page templates (file names without extension) in the designer's page
+        ''' templates folder, sorted; the blank templates (names starting "Blank") only with
+        ''' includeBlank.
+        ''' </summary>
+        Friend Shared Function GetPageTemplates(ByVal includeBlank As Boolean) As String()
+            Dim folder As String = DesignerUtilities.GetPageTemplatesPath("")
+            Dim names As New ArrayList()
+            If Directory.Exists(folder) Then
+                For Each templateFile As String In Directory.GetFiles(folder)
+                    Dim name As String = Path.GetFileNameWithoutExtension(templateFile)
+                    If Not includeBlank AndAlso name.StartsWith("Blank", StringComparison.OrdinalIgnoreCase) Then Continue For
+                    If Not names.Contains(name) Then names.Add(name)
+                Next
+            End If
+            names.Sort()
+            Return CType(names.ToArray(GetType(String)), String())
+        End Function
+
+        ''' <summary>
+        ''' Every table definition of the open application: one per definition file in the folder
+        ''' LoadApplicationDefinition reads from. Other XML files there are skipped.
+        ''' </summary>
+        Friend Shared Function GetApplicationTables(ByVal useCache As Boolean) As ArrayList
+            Dim dataAccessPath As String
+            If File.Exists(SharedUtils.GetApplicationPath("Source", "AppInfo.xml")) Then
+                dataAccessPath = SharedUtils.GetApplicationPath("Source", "DataAccess")
+            Else
+                dataAccessPath = DesignerUtilities.GetDataAccessPath("", "")
+            End If
+            Dim tables As New ArrayList()
+            If Not Directory.Exists(dataAccessPath) Then Return tables
+            For Each tableFile As String In Directory.GetFiles(dataAccessPath, "*.xml")
+                Dim content As String = FileUtils.ReadTextFile(tableFile, False)
+                If content Is Nothing OrElse content.IndexOf("<XMLDefinition", StringComparison.Ordinal) < 0 Then Continue For
+                tables.Add(New Schema.TableDefinition2(content))
+            Next
+            Return tables
+        End Function
+
+        ''' <summary>
+        ''' The recently opened applications the settings keep: the last opened one
+        ''' (DesignerSettings.LastOpenApplication). Unless includeMissing, a folder that no longer
+        ''' exists is left out.
+        ''' </summary>
+        Friend Shared Function GetMruList(ByVal includeMissing As Boolean) As ArrayList
+            Dim list As New ArrayList()
+            Dim lastOpened As String = DesignerSettings.Current.LastOpenApplication
+            If lastOpened <> "" AndAlso (includeMissing OrElse Directory.Exists(lastOpened)) Then list.Add(lastOpened)
+            Return list
+        End Function
+
+        ''' <summary>
+        ''' Opens the application ApplicationBuildTask has converted; False when it cannot be
+        ''' opened.
+        ''' </summary>
+        Friend Shared Function IsModelConverted(ByVal applicationDirectory As String, ByVal backupDirectory As String) As Boolean
+            Return OpenApplicationDirectory(applicationDirectory, Nothing)
+        End Function
+
+#End Region
+
     End Class
 End Namespace
