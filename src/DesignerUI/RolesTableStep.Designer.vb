@@ -8,13 +8,13 @@ Partial Public Class RolesTableStep
 #Region "Member Variables related to User Controls in this Wizard Step"
 
     Friend WithEvents lblInstructions As System.Windows.Forms.Label
-    Friend WithEvents usrInfoTipRoleID As TSWizards.InfoTip
+    Friend WithEvents usrInfoTipRoleID As InfoTip
     Friend WithEvents cmbRoleIDField As System.Windows.Forms.ComboBox
     Friend WithEvents tblDBGroup As tableDatabaseGroup
     Friend WithEvents lblUserIDField As System.Windows.Forms.Label
     Friend WithEvents lblRoleIDField As System.Windows.Forms.Label
     Friend WithEvents errProvider As System.Windows.Forms.ErrorProvider
-    Friend WithEvents usrInfoTipUserID As TSWizards.InfoTip
+    Friend WithEvents usrInfoTipUserID As InfoTip
     Friend WithEvents cmbUserIDField As System.Windows.Forms.ComboBox
     Private components As System.ComponentModel.IContainer
 
