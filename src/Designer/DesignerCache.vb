@@ -101,11 +101,11 @@ Partial Friend NotInheritable Class DesignerCache
 		Return "LayoutDefinition:" & StringUtils.InvariantLCase(ldName)
 	End Function
 
-	Private Shared Function GetCachedLD(ByVal key As String) As Global.AAA.LayoutDefinition2
-		Return CType(GetCache(key, True), Global.AAA.LayoutDefinition2)
+	Private Shared Function GetCachedLD(ByVal key As String) As Global.GalvaVik.DataAccess.LayoutDefinitionCache.CacheEntry
+		Return CType(GetCache(key, True), Global.GalvaVik.DataAccess.LayoutDefinitionCache.CacheEntry)
 	End Function
 
-	Private Shared Function CreateLD(ByVal ldName As String) As Global.AAA.LayoutDefinition2
+	Private Shared Function CreateLD(ByVal ldName As String) As Global.GalvaVik.DataAccess.LayoutDefinitionCache.CacheEntry
 		Dim ld As XmlElement
 		Dim loader As Y.MarkupLoader = New Y.MarkupLoader()
 		Dim root As ImlParser.IsdRootElement = loader.LoadDocument(ldName)
@@ -114,13 +114,13 @@ Partial Friend NotInheritable Class DesignerCache
 		' The definition keeps both the parsed root and its XML form.
 		ld = CType(serializer.Visit(root), XmlElement)
 
-		Return New Global.AAA.LayoutDefinition2(ldName, root, ld)
+		Return New Global.GalvaVik.DataAccess.LayoutDefinitionCache.CacheEntry(ldName, root, ld)
 	End Function
 
-	Friend Shared Function GetLayoutDefinition(ByVal ldName As String) As Global.AAA.LayoutDefinition2
+	Friend Shared Function GetLayoutDefinition(ByVal ldName As String) As Global.GalvaVik.DataAccess.LayoutDefinitionCache.CacheEntry
 		Dim key As String = LdKey(ldName)
 
-		Dim ld As Global.AAA.LayoutDefinition2 = GetCachedLD(key)
+		Dim ld As Global.GalvaVik.DataAccess.LayoutDefinitionCache.CacheEntry = GetCachedLD(key)
 		If IsNothing(ld) Then
 			ld = CreateLD(ldName)
 			AddCache(key, ld, ldName)

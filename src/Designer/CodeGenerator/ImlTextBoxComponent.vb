@@ -29,7 +29,7 @@ Public Class ImlTextBoxComponent
             Return False
         End If
 
-        If Not ApplicationFunctions.ShouldGenerateIncrementDecrementButtons(cdfAttributes) Then
+        If Not DesignerContext.IsIncrementDecrementEnabled(cdfAttributes) Then
             Return False
         End If
 

@@ -257,6 +257,34 @@ Namespace DesignerUI.FieldEditor
             End Set
         End Property
 
+        ''' <summary>
+        ''' Whether the open application has the definition file of the table, kept for that
+        ''' connection (its ConnectionName; a definition naming no connection counts for any).
+        ''' </summary>
+        Friend Shared Function TableFileExists(ByVal tableName As String, ByVal connectionName As String) As Boolean
+            Dim filePath As String = DesignerUtilities.GetDataAccessPath("", NameFormatter.GetTableFileName(tableName))
+            If Not System.IO.File.Exists(filePath) Then Return False
+            Dim definitionConnection As String = New SchemaManagement.XmlTableDefinition(filePath).ConnectionName
+            Return definitionConnection = "" OrElse String.Equals(definitionConnection, connectionName, StringComparison.OrdinalIgnoreCase)
+        End Function
+
+        ''' <summary>
+        ''' Whether the definition file of the table is there for the connection. When the file is
+        ''' there but kept for another connection, returnNonCompliantString names that connection.
+        ''' </summary>
+        Friend Shared Function FindDatabaseFile(ByVal tableName As String, ByVal connectionName As String, ByRef returnNonCompliantString As String) As Boolean
+            returnNonCompliantString = ""
+            Dim filePath As String = DesignerUtilities.GetDataAccessPath("", NameFormatter.GetTableFileName(tableName))
+            If Not System.IO.File.Exists(filePath) Then Return False
+            If TableFileExists(tableName, connectionName) Then Return True
+            returnNonCompliantString = New SchemaManagement.XmlTableDefinition(filePath).ConnectionName
+            Return False
+        End Function
+
+        Friend Shared Function FindDatabaseFile(ByVal tableName As String, ByVal dbConnection As BaseClasses.Configuration.DatabaseConnection, ByRef returnNonCompliantString As String) As Boolean
+            Return FindDatabaseFile(tableName, dbConnection.ConnectionName, returnNonCompliantString)
+        End Function
+
     End Class
 
 End Namespace
