@@ -22,7 +22,7 @@ Namespace Compona.Windows.Forms
     Public Class SyntaxBoxControl
         Inherits UserControl
 
-        Friend WithEvents Editor As New RichTextBox()
+        Friend WithEvents Editor As New EditViewControl()
         Private WithEvents _gutter As New Panel()
         Private WithEvents _document As SyntaxDocument
         Private ReadOnly _keyboardActions As New KeyboardActionList()
