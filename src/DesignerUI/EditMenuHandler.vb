@@ -208,7 +208,7 @@ Public Class EditMenuHandler
         Dim result As Boolean = False
 
         Const WizardName As String = "Delete Class"
-        Const iDelete As Integer = MessageBoxButtons.YesNo
+        Const iDelete As MessageBoxButtons = MessageBoxButtons.YesNo
 
         Dim frmMain As Main.MainForm = Main.MainForm.Instance
 
