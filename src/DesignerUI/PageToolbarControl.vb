@@ -75,9 +75,9 @@ Partial Friend Class PageToolbarControl
             Dim savedCursor As System.Windows.Forms.Cursor = System.Windows.Forms.Cursor.Current
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
             If isPreview Then
-                RegenerationManager.PreviewPage(True, False, False, True, pageUrl, DesignerSettings.Current.UsePreCompilation, Nothing, Nothing, Nothing, False, True)
+                RegenerationManager.OpenOrCreateProject(True, False, False, True, pageUrl, DesignerSettings.Current.UsePreCompilation, Nothing, Nothing, Nothing, False, True)
             Else
-                RegenerationManager.RunPage(pageUrl)
+                RegenerationManager.ReopenProject(True, pageUrl)
             End If
             System.Windows.Forms.Cursor.Current = savedCursor
         End If

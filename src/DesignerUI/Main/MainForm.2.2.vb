@@ -88,9 +88,9 @@ Partial Friend Class MainForm
     Friend Sub HandleRunApplication()
 
         ' gen is read and cleared before the call, so one stored value is used for one run only.
-        Dim startPage As String = AAq.gen
-        AAq.gen = Nothing
-        AAq.A(True, startPage)
+        Dim startPage As String = RegenerationManager.StatusMessage
+        RegenerationManager.StatusMessage = Nothing
+        RegenerationManager.ReopenProject(True, startPage)
 
     End Sub
 
@@ -101,12 +101,12 @@ Partial Friend Class MainForm
                                       Optional ByRef owner As Form = Nothing, _
                                       Optional ByRef buildDlg As Designer.BuildProgressForm = Nothing)
 
-        ' With a build dialog, done is passed on to AAq.A. Without one, done is set here after
-        ' AAq.A returns, so a waiter is released in both cases.
+        ' With a build dialog, done is passed on to OpenOrCreateProject. Without one, done is set here after
+        ' OpenOrCreateProject returns, so a waiter is released in both cases.
         If Not IsNothing(buildDlg) Then
-            AAq.A(False, False, False, True, Nothing, Designer.DesignerSettings.Current.UsePreCompilation, owner, buildDlg, done, False, True)
+            RegenerationManager.OpenOrCreateProject(False, False, False, True, Nothing, Designer.DesignerSettings.Current.UsePreCompilation, owner, buildDlg, done, False, True)
         Else
-            AAq.A(False, False, False, True, Nothing, Designer.DesignerSettings.Current.UsePreCompilation, owner, Nothing, Nothing, False, True)
+            RegenerationManager.OpenOrCreateProject(False, False, False, True, Nothing, Designer.DesignerSettings.Current.UsePreCompilation, owner, Nothing, Nothing, False, True)
             If Not IsNothing(done) Then
                 done.Set()
             End If

@@ -193,12 +193,12 @@ Partial Friend Class MainForm
 	End Sub
 
 	Public Sub RaiseBuildCompleteEventHandle(ByVal sender As Object, ByVal args As GalvaVik.DesignerUI.Main.BuildCompleteEventArg)
-		GalvaVik.ThirdParty.BuildManager.Instance.build_in_progress = False
+		GalvaVik.Designer.DesignerCache.BuildInProgress = False
 		If Not _exiting Then RaiseEvent BuildComplete(sender, args)
 	End Sub
 
 	Public Sub RaiseBuildStartEventHandle()
-		GalvaVik.ThirdParty.BuildManager.Instance.build_in_progress = True
+		GalvaVik.Designer.DesignerCache.BuildInProgress = True
 		RaiseEvent BuildStart()
 	End Sub
 

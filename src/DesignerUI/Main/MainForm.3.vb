@@ -17,6 +17,9 @@ Namespace DesignerUI.Main
         Friend WithEvents HowToDeployMenuItem As genghis.Windows.Forms.CoolMenuItem
         Friend WithEvents CommonProblemsMenuItem As genghis.Windows.Forms.CoolMenuItem
         Friend WithEvents HelpMenu As genghis.Windows.Forms.CoolMenuItem
+        Friend WithEvents CodeTopMenuItem As genghis.Windows.Forms.CoolMenuItem
+        Friend WithEvents DeployTopMenuItem As genghis.Windows.Forms.CoolMenuItem
+        Friend WithEvents HelpTopMenuItem As genghis.Windows.Forms.CoolMenuItem
         Friend WithEvents OnlineHelpMenuItem As genghis.Windows.Forms.CoolMenuItem
         Friend WithEvents SearchKnowledgeBaseMenuItem As genghis.Windows.Forms.CoolMenuItem
         Friend WithEvents GettingStartedMenuItem As genghis.Windows.Forms.CoolMenuItem

@@ -352,7 +352,7 @@ Partial Friend Class MainForm
         If IsNothing(pageUrl) OrElse pageUrl.Length = 0 Then
             Return
         End If
-        AAq.gen = pageUrl
+        RegenerationManager.StatusMessage = pageUrl
         HandleRunApplication()
     End Sub
 
@@ -652,6 +652,25 @@ Partial Friend Class MainForm
     Friend Sub EnableOrDisableComponentPropertiesButton(ByVal enable As Boolean)
         miTools_PageProperties.Enabled = enable
         tbbPageProperties.Enabled = enable
+    End Sub
+
+    Friend Delegate Sub ProcessingDoneDelegate(ByVal success As Boolean, ByVal run As Boolean)
+
+    ''' <summary>
+    ''' Called on the UI thread when the Application Wizard's build has ended: the designer locked
+    ''' by Build and Run is unlocked and Cancel withdrawn. After a successful build the application
+    ''' is opened in the browser when run is set or "Always Build and Run in Application Wizard"
+    ''' is on; after a failed one the Output area shows why.
+    ''' </summary>
+    Friend Sub ProcessingDone(ByVal success As Boolean, ByVal run As Boolean)
+        BuildMenuHandler.CancelableThread = Nothing
+        ContextManager.SetCancelEnabled(False)
+        ContextManager.UnLockDesignerUI()
+        If Not success Then
+            ContextManager.ShowOutputArea(True)
+        ElseIf run OrElse DesignerSettings.Current.RunAfterBuild Then
+            WebBrowserUtils.Browse(DesignerContext.BuildApplicationUrl())
+        End If
     End Sub
 
     Private _currentAppWizard As AppWizard

@@ -184,6 +184,13 @@ Namespace DesignerUI.Main
 
 		Public Event ProcessPendingIdeMethodCalls As BuildFinished
 
+		' Each delegate is created once with the form, like the twins in MainForm.2.2.vb.
+		Private mCompletedDelegate As New CompletedCallback(AddressOf ResetSession)
+		Private mMenuDDelegate As New MenuHandlerD(AddressOf CloseSession)
+		Private mMenuEDelegate As New MenuHandlerE(AddressOf ShowStartPage)
+		Private mExportServiceDelegate As New ExportServiceType(AddressOf RestoreLastProject)
+		Private mBuildStartDelegate As New BuildStartHandler(AddressOf OpenDesigner)
+
 		Friend ReadOnly Property CompletedDelegate() As CompletedCallback
 			Get
 				Return mCompletedDelegate
@@ -216,18 +223,18 @@ Namespace DesignerUI.Main
 
 		Friend Sub ResetSession()
 			Dim aMaster As StatusDialog = Nothing
-			MenuStateManager.LoadLanguageResources(aMaster)
+			ContextManager.LockDesignerUI(aMaster)
 		End Sub
 
 		Friend Sub CloseSession()
-			MenuStateManager.CloseLanguageResources()
+			ContextManager.UnLockDesignerUI()
 		End Sub
 
-		Friend Sub ShowStartPage() Handles ActiveTabIndex.Click
+		Friend Sub ShowStartPage()
 			objTreeView.A("", True)
 		End Sub
 
-		Friend Sub RestoreLastProject() Handles ActiveTabIndex.Click
+		Friend Sub RestoreLastProject()
 			' The stored project name is read and then cleared before reopening, so this call uses
 			' it up.
 			Dim designerProjectName As String = RegenerationManager.StatusMessage
@@ -251,11 +258,11 @@ Namespace DesignerUI.Main
 
 		Friend ReadOnly Property OpenDesignerHandler() As BuildWaitHandler
 			Get
-				Return New BuildWaitHandler(AddressOf OpenDesigner)
+				Return New BuildWaitHandler(AddressOf ProcessBuildApplicationOnAppwiz)
 			End Get
 		End Property
 
-		Friend Sub RaiseProjectSaved() Handles ActiveTabSubIndex.Click
+		Friend Sub RaiseProjectSaved()
 			RaiseEvent ProcessPendingIdeMethodCalls()
 		End Sub
 
@@ -263,24 +270,26 @@ Namespace DesignerUI.Main
 
 		Friend Property MyWindowInfoFromLastSession() As Hashtable
 
-		Private Sub StartBackgroundLoad() Handles QuaternaryToolButton.Click
+		Private ObjectsDefinedDuringInitializeComponent As Boolean
+
+		Private Sub StartBackgroundLoad()
 			' The flag is cleared before the worker starts, so the worker always sees the new
 			' value.
-			BackgroundThreadShouldDisplayProjectDialog = False
+			_isInternetAvailable = False
 
-			Dim del3 As New ThreadStart(AddressOf OpenOrCreateProject)
+			Dim del3 As New ThreadStart(AddressOf CheckForInternetAvailability)
 			Dim backgroundthread3 As New GalvaVik.Designer.TimeoutRunner
 			backgroundthread3.Start(del3, 20, System.Threading.ThreadPriority.Lowest)
 		End Sub
 
 		Private Sub StartSyncWorker()
-			Dim del33 As New ThreadStart(AddressOf OpenOrCreateProjectAfterStartup)
+			Dim del33 As New ThreadStart(AddressOf PageXSLCompileTransfrom)
 			Dim backgroundthread33 As New GalvaVik.Designer.TimeoutRunner
 			backgroundthread33.Start(del33, 200, System.Threading.ThreadPriority.Normal)
 		End Sub
 
 		Private Sub StartRefreshWorker()
-			Dim del333 As New ThreadStart(AddressOf InvokeTransientWindowWithBrowser)
+			Dim del333 As New ThreadStart(AddressOf MenuXSLCompileTransform)
 			Dim backgroundthread333 As New GalvaVik.Designer.TimeoutRunner
 			backgroundthread333.Start(del333, 200, System.Threading.ThreadPriority.Normal)
 		End Sub
@@ -320,6 +329,10 @@ Namespace DesignerUI.Main
 		Friend Event RightPaneMessageUpdateDone As LoadCompletedHandler
 
 		Friend Event ProcessingFinished As ProcessingFinishedHandler
+
+		Private mClosedDelegate As New Closed(AddressOf RaiseProcessingFinished)
+		Private mActionDelegate As New ActionHandler(AddressOf OnNodeSelected)
+		Private mOpenedDelegate As New Opened(AddressOf RaiseLoadCompleted)
 
 		Friend ReadOnly Property ClosedDelegate() As Closed
 			Get

@@ -480,6 +480,10 @@ Partial Friend Class MainForm
 #End Region
 
 #Region "Quick Code Menu Event Handlers"
+    Friend WithEvents OnlineCodeCustomizationExamplesButton As Button
+    Friend WithEvents OnlineCodeCustomizationTutorialButton As Button
+    Friend WithEvents ToolbarSearch As ContextMenu
+
     Private Sub OnOnlineExamplesClick(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles OnlineCodeCustomizationExamplesButton.Click
         HelpLauncher.ShowHelpTopic(Me, "OnlineCodeCustomizationExamples")
     End Sub
