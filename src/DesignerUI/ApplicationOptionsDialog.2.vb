@@ -178,7 +178,7 @@ Partial Public Class ApplicationOptionsDialog
 
 #Region " Helper functions "
     Private Function IsReservedFolderName(ByVal folderName As String) As Boolean
-        If (ApplicationFunctions.IsReservedApplicationFolder(folderName, False) _
+        If (DesignerContext.IsReservedFolder(folderName, False) _
             Or ApplicationFunctions.IsReservedPageFolder(folderName, False)) Then
             Return True
         End If

@@ -21,7 +21,7 @@ Partial Public Class MWInfoStep
         Try
             Me._appPath = CType(Wizard, MigrationWizard).ParentDlg.AppPath
 
-            GalvaVik.Designer.ApplicationFunctions.OpenApplicationSetup(Me._appPath, Nothing)
+            GalvaVik.Designer.DesignerContext.OpenApplicationDirectory(Me._appPath, Nothing)
         Catch ex As Exception
 
         End Try

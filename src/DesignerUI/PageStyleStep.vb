@@ -397,7 +397,7 @@ Partial Public Class PageStyleStep
         ' "Menu", so repeating the call leaves the file unchanged.
         If Not predefinedMgr.MenuBuilder.MenuTemplate.IsHorizontalMenu Then
             Dim componentName = "Menu"
-            Dim fileName As String = ApplicationFunctions.GetSetLanguagePageCdfPath()
+            Dim fileName As String = DesignerContext.GetSetLanguagePagePath()
             If System.IO.File.Exists(fileName) Then
                 Dim cdf As Designer.ComponentDefinitions.ComponentDefinition = New Designer.ComponentDefinitions.ComponentDefinition(fileName)
                 If cdf.IsCompositorExisting(componentName) Then

@@ -142,7 +142,7 @@ Namespace DesignerUI
                         dirName = curDir.Substring(curDir.LastIndexOf("\") + 1)
 
                         '' make sure that the directory is not a reserved directory
-                        If Not ApplicationFunctions.IsReservedApplicationFolder(dirName, False) Then
+                        If Not DesignerContext.IsReservedFolder(dirName, False) Then
 
                             '' make sure that the directory is a normal directory (not a ',' containing directory).
                             '' The name of a plain directory will not have ',' in it. Sub-dirs or links will not have 
