@@ -26,6 +26,14 @@ Namespace Designer
             label = NameFormatter.ToDisplayName(label)
         End Sub
 
+        ''' <summary>
+        ''' The folder the pages of a table go in: the table's name made fit for a file name
+        ''' ("Order Details" gives "Order_Details").
+        ''' </summary>
+        Friend Shared Function GetTableDirectoryName(ByVal table As Schema.TableDefinition2) As String
+            Return NameFormatter.ToFileName(table.GetTableName())
+        End Function
+
     End Class
 
 End Namespace
