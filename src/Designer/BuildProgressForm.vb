@@ -118,6 +118,40 @@ Partial Friend Class BuildProgressForm
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' Shows the step's message, and keeps an error or warning for the Errors Or Warnings
+    ''' button. May be called from the build thread.
+    ''' </summary>
+    Private Sub UpdateProgressBar(ByVal e As StatusMessageEventArgs)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of StatusMessageEventArgs)(AddressOf UpdateProgressBar), e)
+            Return
+        End If
+        ProgressMessageLabel.Text = e.Message
+        Select Case e.Level
+            Case MessageHub.MessageLevel.InternalError
+                If ErrorMessages Is Nothing Then ErrorMessages = New System.Collections.ArrayList()
+                ErrorMessages.Add(e.Message)
+            Case MessageHub.MessageLevel.Warning
+                If WarningMessages Is Nothing Then WarningMessages = New System.Collections.ArrayList()
+                WarningMessages.Add(e.Message)
+                HasBuildWarnings = True
+        End Select
+    End Sub
+
+    ''' <summary>Lists the errors, then the warnings, the build has reported so far.</summary>
+    Private Sub ErrorsOrWarningsButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim messages As New System.Collections.ArrayList()
+        If ErrorMessages IsNot Nothing Then messages.AddRange(ErrorMessages)
+        If WarningMessages IsNot Nothing Then messages.AddRange(WarningMessages)
+        DesignerUtilities2.ShowErrorList(Me, Me.Text, messages)
+    End Sub
+
+    ''' <summary>Ticking Auto Close once the build has finished closes the dialog.</summary>
+    Private Sub AutoCloseCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If AutoCloseCheckBox.Checked AndAlso IsBuildFinished Then Me.Close()
+    End Sub
+
 #End Region
 
     Private Sub TestConfigurationButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestConfigurationButton.Click
