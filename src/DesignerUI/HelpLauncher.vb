@@ -432,7 +432,7 @@ Namespace DesignerUI
                 'User wants to continue
 
             Else
-                MenuStateManager.V()
+                MenuStateManager.RefreshMenuState()
                 ' The page style offer appears only when the edition includes the feature and not
                 ' all themes are loaded yet, so it stops once they are installed.
                 If (EditionManager.IsFeatureAvailable(EditionManager.Features.AdditionalPageStyles) = True) Then

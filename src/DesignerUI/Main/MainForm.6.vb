@@ -135,10 +135,10 @@ Partial Friend Class MainForm
         Dim PanelSource As New DesignerUI.TypedTreeNode("", 0, 0, DesignerUI.TypedTreeNode.TreeNodeType.Aspx, DesignerUI.TypedTreeNode.TreeNodeStatusType.Active)
         PanelSource.NodeDesc = Designer.DesignerUtilities.GetProjectTemplatePath(System.Management.CodeLanguage.VB, Designer.ApplicationProjectBuilder.ProjectFileFormatValue.VS2003) & "\Shared\DateSelector.html"
 
-        Dim PanelWizard As New Designer.PanelWizardDialog()
+        Dim PanelWizard As New DesignerUI.PanelWizardDialog()
         ' Starting on the Styles tab means PreLoad goes through that tab's setup now rather than
         ' the first time the user opens the wizard.
-        PanelWizard.PreLoad(PanelSource, Nothing, Designer.PanelWizardDialog.StartingTab.Styles)
+        PanelWizard.PreLoad(PanelSource, Nothing, DesignerUI.PanelWizardDialog.StartingTab.Styles)
         ' The dialog is disposed right away and never shown. Only the loading work done during
         ' PreLoad is meant to carry over.
         PanelWizard.Dispose()
