@@ -94,7 +94,7 @@ Namespace Designer
     ''' </summary>
     Friend Shared Sub GenerateDesignerOutput()
       If DesignerSettings.Current.GenerateOnCreate Then
-        Dim generated As Boolean = FileRegistry.GenerateCode(True, False, False, True, Nothing, Nothing)
+        Dim generated As Boolean = GalvaVik.DesignerUI.RegenerationManager.OpenOrCreateProject(True, False, False, True, Nothing, False, Nothing, Nothing, Nothing, False, False)
       End If
     End Sub
 #End Region

@@ -1113,7 +1113,7 @@ Partial Friend Class WizardHelpers
             If DesignerMode.IsLimitedEdition() AndAlso Not DesignerMode.IsProfessionalEdition() AndAlso Not DesignerMode.IsEnterpriseEdition() Then
                 Return False
             End If
-            success = FileRegistry.Rebuild(rebuildAll, False, False, True, Nothing, Nothing)
+            success = GalvaVik.DesignerUI.RegenerationManager.OpenOrCreateProject(False, rebuildAll, False, True, Nothing, False, Nothing, Nothing, Nothing, False, False)
         Catch ex As Exception
             success = False
         End Try

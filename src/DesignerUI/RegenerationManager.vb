@@ -57,11 +57,6 @@ Partial Friend Class RegenerationManager
         End Get
     End Property
 
-    ''' <summary>Asks the running regeneration to stop (the Cancel button of the build dialog).</summary>
-    Friend Shared Sub Cancel()
-        Cancelled = True
-    End Sub
-
 #End Region
 
     ' Begin a new thread that does the work behind the wizard
