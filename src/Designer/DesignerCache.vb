@@ -411,3 +411,20 @@ Partial Friend NotInheritable Class DesignerCache
 	End Class
 End Class
 End Namespace
+
+Namespace Designer.Schema
+
+	''' <summary>The application's schema cache (DesignerCache.DataCache).</summary>
+	Friend NotInheritable Class ApplicationCache
+
+		Private Sub New()
+		End Sub
+
+		''' <summary>Drops the cached schema; the next DesignerCache.DataCache read starts a new one.</summary>
+		Friend Shared Sub Reset()
+			DesignerCache._stateStore = Nothing
+		End Sub
+
+	End Class
+
+End Namespace
