@@ -14,6 +14,14 @@ Namespace Designer
             Return DesignerUtilities.GetDataAccessPath("", "")
         End Function
 
+        ''' <summary>
+        ''' Opens the application in the folder; False when it cannot be opened. The backup folder
+        ''' belongs to the conversion of older applications, which runs before this.
+        ''' </summary>
+        Friend Shared Function OpenApplicationByDirectory(ByVal applicationDirectory As String, ByVal backupDirectory As String) As Boolean
+            Return DesignerContext.OpenApplicationDirectory(applicationDirectory, Nothing)
+        End Function
+
 
 #Region "Table definitions"
 
