@@ -14,7 +14,7 @@ Namespace Designer
     ''' A template is named for the class it makes and the language's extension, with
     ''' ".template" after it (TableAccessBase.vb.template); the markers below are replaced in it.
     ''' </summary>
-    Public Class DataAccessBuilder
+    Partial Public Class DataAccessBuilder
 
         Friend Const AppNamespaceMarker As String = "<!-- APP_NAMESPACE -->"
         Friend Const AppNameMarker As String = "<!-- APP_NAME -->"

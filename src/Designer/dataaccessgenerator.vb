@@ -375,6 +375,16 @@ Public Class DataAccessGenerator
 	End Function
 
 End Class
+
+''' <summary>
+''' The builder of one table as the generator makes it: the table's definition from the cache,
+''' written with the application's templates into its folders.
+''' </summary>
+Partial Public Class DataAccessBuilder
+	Friend Sub New(ByVal tableName As String, ByVal messageDelegate As SectionHandler)
+		Me.New(CacheUtils.GetDataAccessBuilderData(tableName), messageDelegate, DataAccessGenerator.GetTempalteDir(), DataAccessGenerator.GetDataAccessDir(), DataAccessGenerator.GetBusinessLayerDir())
+	End Sub
+End Class
 End Namespace
 
 #End Region
