@@ -263,6 +263,81 @@ Namespace Designer
         End Sub
 
         ''' <summary>
+        ''' What the generator reads for one table from its definition file: the definition (as
+        ''' the schema and as the table settings) and the table as the data access classes see it.
+        ''' </summary>
+        Friend Shared Function CreateTableContext(ByVal tableName As String, ByVal definitionFilePath As String) As TableContext
+            Dim content As String = System.IO.File.ReadAllText(definitionFilePath)
+            Dim context As New TableContext()
+            context.TableName = tableName
+            context.Config = New Schema.TableDefinition2(content)
+            context.Options = New TableDefinition2(content)
+            context.Table = New TableDefinitionLoader().GetTableDefinition(tableName)
+            Return context
+        End Function
+
+        ''' <summary>The data access classes are written from the DataAccess templates (DataAccessBuilder).</summary>
+        Private ReadOnly Property Builder() As DataAccessBuilder
+            Get
+                If _builder Is Nothing Then _builder = New DataAccessBuilder(TableName, OnMessage)
+                Return _builder
+            End Get
+        End Property
+        Private _builder As DataAccessBuilder
+
+        Private ReadOnly Property IsVirtualKind() As Boolean
+            Get
+                Return TableKind = VirtualKind OrElse TableKind = VirtualKeylessKind
+            End Get
+        End Property
+
+        Private Sub SearchAndReplace_TableDefTemplate()
+            Builder.GenerateEmbeddedDefinition()
+            DisplayProgress("Generated the table definition class of " & TableName, MessageHub.MessageLevel.Information, MessageHub.MessagePriority.Low)
+        End Sub
+
+        Private Sub SearchAndReplace_TableAccessTemplate()
+            Builder.createTableGen()
+            Builder.createTableSafe()
+            DisplayProgress("Generated the table access classes of " & TableName, MessageHub.MessageLevel.Information, MessageHub.MessagePriority.Low)
+        End Sub
+
+        ''' <summary>A query (virtual table) gets its record classes here; a physical table in SearchAndReplace_RecordTemplate.</summary>
+        Private Sub SearchAndReplace_QueryRecordTemplate()
+            If Not IsVirtualKind Then Return
+            Builder.createRecordGen()
+            Builder.createRecordSafe()
+            DisplayProgress("Generated the query record classes of " & TableName, MessageHub.MessageLevel.Information, MessageHub.MessagePriority.Low)
+        End Sub
+
+        Private Sub SearchAndReplace_TableSqlFiles()
+            Builder.createSqlAccessGen()
+            Builder.createSqlAccessSafe()
+            DisplayProgress("Generated the SQL access classes of " & TableName, MessageHub.MessageLevel.Information, MessageHub.MessagePriority.Low)
+        End Sub
+
+        ''' <summary>
+        ''' The DataAccess templates keep the record collection in the table access class, which
+        ''' SearchAndReplace_TableAccessTemplate writes; there is no file of its own to write.
+        ''' </summary>
+        Private Sub SearchAndReplace_RecordCollectionTemplate()
+        End Sub
+
+        ''' <summary>
+        ''' The DataAccess templates keep the shared helper methods in the table access base class,
+        ''' which SearchAndReplace_TableAccessTemplate writes; there is no file of its own to write.
+        ''' </summary>
+        Private Sub SearchAndReplace_SharedHelperMethods()
+        End Sub
+
+        Private Sub SearchAndReplace_RecordTemplate()
+            If IsVirtualKind Then Return
+            Builder.createRecordGen()
+            Builder.createRecordSafe()
+            DisplayProgress("Generated the record classes of " & TableName, MessageHub.MessageLevel.Information, MessageHub.MessagePriority.Low)
+        End Sub
+
+        ''' <summary>
         ''' Holds the values the constructor copies from the designer cache for one source table.
         ''' </summary>
         Friend Class TableContext
