@@ -17,7 +17,7 @@ Partial Friend Class AddPanelFinishStep
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
-        CalloutPicture.Image = MainForm.GetImage("AddPanelFinish.gif")
+        CalloutPicture.Image = MainForm.LoadImageResource("AddPanelFinish.gif")
         CalloutPicture.Location = GetPictureBoxPoint()
     End Sub
 

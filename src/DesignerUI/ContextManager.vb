@@ -287,9 +287,9 @@ Namespace DesignerUI
         .tbbRun.Enabled = False
         .tbbVisualStudio.Enabled = False
         .tbbNew.Enabled = True
-        .miFile_New_Query2.Enabled = False
-        .miFile_New_Page2.Enabled = False
-        .miFile_New_DatabaseConnection2.Enabled = False
+        .miFile_New_Query2a.Enabled = False
+        .miFile_New_Page2a.Enabled = False
+        .miFile_New_DatabaseConnection2a.Enabled = False
         .tbbComponentProperties.Enabled = False
         .tbbDelete.Enabled = False
         .tbbMoveDown.Enabled = False
@@ -415,16 +415,16 @@ Namespace DesignerUI
         .tbbBuild.Enabled = True
         .tbbVisualStudio.Enabled = True
         .tbbRun.Enabled = True
-        .miRun_Application.Enabled = True
+        .miRun_Application2.Enabled = True
         EnableDisableRunCurrentPage(True)
         .miBuild_RunTroubleShootingWizard.Enabled = True
         .miDeploy_RunTroubleShootingWizard.Enabled = True
         .miBuild_RunDebugDialog.Enabled = True
         .miBuild_RunTuningDialog.Enabled = True
         .tbbNew.Enabled = True
-        .miFile_New_Query2.Enabled = True
-        .miFile_New_Page2.Enabled = True
-        .miFile_New_DatabaseConnection2.Enabled = True
+        .miFile_New_Query2a.Enabled = True
+        .miFile_New_Page2a.Enabled = True
+        .miFile_New_DatabaseConnection2a.Enabled = True
         .tbbComponentProperties.Enabled = True
         .tbbDelete.Enabled = True
         .tbbMoveDown.Enabled = True
@@ -485,8 +485,8 @@ Namespace DesignerUI
     ''' </summary>
     Public Shared Sub EnableDisableRunCurrentPage(ByVal isEnabled As Boolean)
       With MainForm.Instance
-        .miRun_Current_Page.Enabled = isEnabled
-        .miBuild_RunCurrentPage.Enabled = .miRun_Current_Page.Enabled
+        .miRun_Current_Page2.Enabled = isEnabled
+        .miBuild_RunCurrentPage.Enabled = .miRun_Current_Page2.Enabled
       End With
     End Sub
     Friend Shared Sub SetDesignerTreeNodeSelected(ByVal treeNode As TypedTreeNode, Optional ByVal forceRefresh As Boolean = False)
@@ -784,9 +784,9 @@ Namespace DesignerUI
         DisableDatabaseOptions(MainForm.Instance)
         .miBuild_RunCurrentPage.Enabled = False
 
-        .miFile_New_Page2.Enabled = False
-        .miFile_New_DatabaseConnection2.Enabled = False
-        .miFile_New_Query2.Enabled = False
+        .miFile_New_Page2a.Enabled = False
+        .miFile_New_DatabaseConnection2a.Enabled = False
+        .miFile_New_Query2a.Enabled = False
         ' These buttons are only turned on here, never off, so with no application open they keep
         ' whatever state they had.
         If Designer.ApplicationFunctions.IsApplicationOpen Then
@@ -835,9 +835,9 @@ Namespace DesignerUI
         EnableDatabaseOptions(MainForm.Instance)
         .miBuild_RunCurrentPage.Enabled = True
         .miBuild_RunCurrentPage.Enabled = True
-        .miFile_New_Page2.Enabled = True
-        .miFile_New_DatabaseConnection2.Enabled = True
-        .miFile_New_Query2.Enabled = True
+        .miFile_New_Page2a.Enabled = True
+        .miFile_New_DatabaseConnection2a.Enabled = True
+        .miFile_New_Query2a.Enabled = True
         .tbbOpenApplication.Enabled = True
         If Designer.ApplicationFunctions.IsApplicationOpen Then
           .tbbRefreshTree.Enabled = True

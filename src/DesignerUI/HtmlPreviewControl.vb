@@ -280,10 +280,10 @@ Partial Friend Class HtmlPreviewControl
     ''' </summary>
     Private Sub CreateCodeImages()
         If IsNothing(CodeImages) Then
-            Dim editCodeImage As Image = Main.MainForm.FindResource("Code_Edit.gif")
-            Dim viewCodeImage As Image = Main.MainForm.FindResource("Code_View.gif")
-            Dim insertCodeImage As Image = Main.MainForm.FindResource("Code_Insert.gif")
-            Dim codeImage As Image = Main.MainForm.FindResource("text_code.gif")
+            Dim editCodeImage As Image = Main.MainForm.LoadImageResource("Code_Edit.gif")
+            Dim viewCodeImage As Image = Main.MainForm.LoadImageResource("Code_View.gif")
+            Dim insertCodeImage As Image = Main.MainForm.LoadImageResource("Code_Insert.gif")
+            Dim codeImage As Image = Main.MainForm.LoadImageResource("text_code.gif")
             CodeImages = New ImageList
             CodeImages.Images.Add(editCodeImage)
             CodeImages.Images.Add(viewCodeImage)
@@ -337,21 +337,21 @@ Partial Friend Class HtmlPreviewControl
 
     Private Sub CreatePagemenuImages()
 
-        PagePropertiesImage = Main.MainForm.FindResource("toolbar_pageproperties.gif")
-        FormBlueImage = Main.MainForm.FindResource("form_blue.png")
-        ArrowUpImage = Main.MainForm.FindResource("arrow_up_blue.png")
-        ArrowDownImage = Main.MainForm.FindResource("arrow_down_blue.png")
-        ArrowLeftImage = Main.MainForm.FindResource("arrow_left_blue.png")
-        ArrowRightImage = Main.MainForm.FindResource("arrow_right_blue.png")
-        DeleteIconImage = Main.MainForm.FindResource("icon_delete.gif")
-        RecordPanelImage = Main.MainForm.FindResource("recordpanel.gif")
-        TableImage = Main.MainForm.FindResource("table.png")
-        RowAddImage = Main.MainForm.FindResource("row_add.png")
-        ColumnAddImage = Main.MainForm.FindResource("column_add.png")
-        TableAddImage = Main.MainForm.FindResource("table_add.png")
-        AlignLeftImage = Main.MainForm.FindResource("AlignLeft.gif")
-        AlignCenterImage = Main.MainForm.FindResource("AlignCenter.gif")
-        AlignRightImage = Main.MainForm.FindResource("AlignRight.gif")
+        PagePropertiesImage = Main.MainForm.LoadImageResource("toolbar_pageproperties.gif")
+        FormBlueImage = Main.MainForm.LoadImageResource("form_blue.png")
+        ArrowUpImage = Main.MainForm.LoadImageResource("arrow_up_blue.png")
+        ArrowDownImage = Main.MainForm.LoadImageResource("arrow_down_blue.png")
+        ArrowLeftImage = Main.MainForm.LoadImageResource("arrow_left_blue.png")
+        ArrowRightImage = Main.MainForm.LoadImageResource("arrow_right_blue.png")
+        DeleteIconImage = Main.MainForm.LoadImageResource("icon_delete.gif")
+        RecordPanelImage = Main.MainForm.LoadImageResource("recordpanel.gif")
+        TableImage = Main.MainForm.LoadImageResource("table.png")
+        RowAddImage = Main.MainForm.LoadImageResource("row_add.png")
+        ColumnAddImage = Main.MainForm.LoadImageResource("column_add.png")
+        TableAddImage = Main.MainForm.LoadImageResource("table_add.png")
+        AlignLeftImage = Main.MainForm.LoadImageResource("AlignLeft.gif")
+        AlignCenterImage = Main.MainForm.LoadImageResource("AlignCenter.gif")
+        AlignRightImage = Main.MainForm.LoadImageResource("AlignRight.gif")
 
         ' Indexes follow this Add order, not the load order above. For example, FormBlueImage is
         ' index 11.

@@ -948,7 +948,7 @@ Partial Friend Class PageConfiguratorControl
         Friend Property Icon() As Image
             Get
                 If IconValue Is Nothing Then
-                    IconValue = Main.MainForm.T("NoImageAvailable.gif")
+                    IconValue = Main.MainForm.LoadImageResource("NoImageAvailable.gif")
                 End If
                 Return IconValue
             End Get

@@ -155,7 +155,7 @@ Namespace DesignerUI.FieldEditor
         End Function
 
         Private Shared Sub DisplayDeleteRelinkIcon(ByRef pX As PictureBox)
-            pX.BackgroundImage = MainForm.GetImage("toolbar_relink_tables.gif")
+            pX.BackgroundImage = MainForm.LoadImageResource("toolbar_relink_tables.gif")
             Dim components As New System.ComponentModel.Container
             Dim toolTip1 As New ToolTip(components)
             toolTip1.SetToolTip(pX, "Field was deleted in the database.  To remove this field to your application, select Databases, Accept Changes for Selected Table")
@@ -163,14 +163,14 @@ Namespace DesignerUI.FieldEditor
 
 
         Private Shared Sub DisplayInsertRelinkIcon(ByRef pX As PictureBox)
-            pX.BackgroundImage = MainForm.GetImage("toolbar_relink_tables.gif")
+            pX.BackgroundImage = MainForm.LoadImageResource("toolbar_relink_tables.gif")
             Dim components As New System.ComponentModel.Container
             Dim toolTip1 As New ToolTip(components)
             toolTip1.SetToolTip(pX, "Field was inserted in the database.  To add this field to your application, select Databases, Accept Changes for Selected Table")
         End Sub
 
         Private Shared Sub DisplayRelinkToolTip(ByRef pX As PictureBox)
-            pX.BackgroundImage = MainForm.GetImage("toolbar_relink_tables.gif")
+            pX.BackgroundImage = MainForm.LoadImageResource("toolbar_relink_tables.gif")
             Dim components As New System.ComponentModel.Container
             Dim toolTip1 As New ToolTip(components)
             toolTip1.SetToolTip(pX, "Field's schema was changed in the database.  To add this field to your application, select Databases, Accept Changes for Selected Table")
@@ -231,11 +231,11 @@ Namespace DesignerUI.FieldEditor
             ' Nothing.
             Select Case tableTypeString
                 Case GalvaVik.Designer.TableDefinition2.TABLETYPES.GENERIC, GalvaVik.Designer.TableDefinition2.TABLETYPES.USER
-                    pbxTableType.Image = MainForm.GetImage("table_normal.gif")
+                    pbxTableType.Image = MainForm.LoadImageResource("table_normal.gif")
                 Case GalvaVik.Designer.TableDefinition2.TABLETYPES.VIEW, GalvaVik.Designer.TableDefinition2.TABLETYPES.USERVIEW
-                    pbxTableType.Image = MainForm.GetImage("view_normal.gif")
+                    pbxTableType.Image = MainForm.LoadImageResource("view_normal.gif")
                 Case GalvaVik.Designer.TableDefinition2.TABLETYPES.VIRTUAL
-                    pbxTableType.Image = MainForm.GetImage("query.gif")
+                    pbxTableType.Image = MainForm.LoadImageResource("query.gif")
             End Select
 
             Return Nothing

@@ -281,6 +281,33 @@ Partial Friend Class MainForm
 		Return Image.FromStream(imageStream)
 	End Function
 
+	''' <summary>
+	''' The embedded image enlarged by the screen's DPI over 96, so it keeps its size on screen.
+	''' </summary>
+	Friend Shared Function GetImageScaledToScreen(ByVal imageName As String) As Image
+		Dim resourceImage As Image = LoadImageResource(imageName)
+		Using screenGraphics As Graphics = Graphics.FromHwnd(IntPtr.Zero)
+			If screenGraphics.DpiX = 96 AndAlso screenGraphics.DpiY = 96 Then
+				Return resourceImage
+			End If
+			Return New Bitmap(resourceImage, CInt(resourceImage.Width * screenGraphics.DpiX / 96), CInt(resourceImage.Height * screenGraphics.DpiY / 96))
+		End Using
+	End Function
+
+	''' <summary>
+	''' The icon a registry DefaultIcon value ("file,index", quoted or not) names, as a bitmap.
+	''' </summary>
+	Friend Shared Function GetBitMapIcon(ByVal iconLocation As String) As Image
+		Dim iconFile As String = iconLocation.Replace("""", "")
+		Dim comma As Integer = iconFile.LastIndexOf(",")
+		If comma > 0 Then
+			iconFile = iconFile.Substring(0, comma)
+		End If
+		Using fileIcon As Icon = Icon.ExtractAssociatedIcon(Environment.ExpandEnvironmentVariables(iconFile))
+			Return fileIcon.ToBitmap()
+		End Using
+	End Function
+
 	Friend Shared Function LoadXmlDocumentResource(ByVal fileName As String) As XmlDocument
 		Dim s As Stream = MainForm.Instance.GetType().Assembly.GetManifestResourceStream(fileName)
 		If IsNothing(s) Then

@@ -106,6 +106,16 @@ Namespace DesignerUI.Main
         Friend WithEvents miHelp_Activate As CoolMenuItem
         Friend WithEvents miHelp_About As CoolMenuItem
 
+        ' Commands ContextManager enables and disables with the application and licence state.
+        ' The menus built here do not show them.
+        Friend WithEvents miHelp_DeActivate As New CoolMenuItem("&Deactivate...")
+        Friend WithEvents miView_LayoutSource As New CoolMenuItem("Layout &Source")
+        Friend WithEvents miTools_PanelWizard As New CoolMenuItem("&Panel Wizard...")
+        Friend WithEvents miTools_ConfigureMenu As New CoolMenuItem("Configure &Menu...")
+        Friend WithEvents miTools_BindPage As New CoolMenuItem("&Bind Page...")
+        Friend WithEvents miBuild_GenerateDocumentation As New CoolMenuItem("Generate &Documentation")
+        Friend WithEvents miBuild_GenerateBaseClassDocumentation As New CoolMenuItem("Generate &Base Class Documentation")
+
 #End Region
 
 #Region " Create File Menu "

@@ -171,6 +171,17 @@ Partial Friend Class MainForm
     Friend WithEvents tbbUndo As ToolStripButton
     Friend WithEvents tbbRedo As ToolStripButton
 
+    ' Layout editor commands ContextManager enables and disables with the application state.
+    ' The main toolbar does not show them.
+    Friend WithEvents tbbComponentProperties As New ToolStripButton("Component Properties")
+    Friend WithEvents tbbPanelProperties As New ToolStripButton("Panel Properties")
+    Friend WithEvents tbbConfigureMenus As New ToolStripButton("Configure Menus")
+    Friend WithEvents tbbDelete As New ToolStripButton("Delete")
+    Friend WithEvents tbbMoveUp As New ToolStripButton("Move Up")
+    Friend WithEvents tbbMoveDown As New ToolStripButton("Move Down")
+    Friend WithEvents tbbMoveLeft As New ToolStripButton("Move Left")
+    Friend WithEvents tbbMoveRight As New ToolStripButton("Move Right")
+
     Friend Sub SetPanelWizardText(ByVal [Text] As String)
         ' quick workaround spring-2006-product-bug-bash
     End Sub

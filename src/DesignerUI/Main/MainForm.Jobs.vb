@@ -654,6 +654,53 @@ Partial Friend Class MainForm
         tbbPageProperties.Enabled = enable
     End Sub
 
+    ''' <summary>
+    ''' Whether the designer's own database (DesignerDB\Designer.mdb) can be opened. Callers stop
+    ''' quietly when it cannot.
+    ''' </summary>
+    Friend Function CanConnectToDesignerDatabse() As Boolean
+        Dim databasePath As String = SharedUtils.GetDesignerPath("DesignerDB", "Designer.mdb")
+        If Not File.Exists(databasePath) Then
+            Return False
+        End If
+        Try
+            Using connection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & databasePath)
+                connection.Open()
+            End Using
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Applies what the page editor allows to the menu items and toolbar buttons of those
+    ''' commands. The editor's insert commands have no item here.
+    ''' </summary>
+    Friend Sub EnableOrDisableButtons(ByVal state As ToolbarEnableState)
+        miFile_Save.Enabled = state.Save
+        tbbSave.Enabled = state.Save
+        EnableOrDisableUndoButton(state.Undo)
+        EnableOrDisableRedoButton(state.Redo)
+        EnableOrDisableDeleteButton(state.Delete)
+        tbbDelete.Enabled = state.Delete
+        tbbMoveUp.Enabled = state.MoveUp
+        tbbMoveDown.Enabled = state.MoveDown
+        tbbMoveLeft.Enabled = state.MoveLeft
+        tbbMoveRight.Enabled = state.MoveRight
+        EnableOrDisableComponentPropertiesButton(state.ComponentProperties)
+        tbbComponentProperties.Enabled = state.ComponentProperties
+        tbbPanelProperties.Enabled = state.PanelProperties
+        miCustomize_CodeCustomizationWizard.Enabled = state.CustomizationWizard
+    End Sub
+
+    ''' <summary>
+    ''' Shows the HTML text in the browser in place of its current page.
+    ''' </summary>
+    Friend Shared Sub WriteToIEDoc(ByVal browser As AxSHDocVw.AxWebBrowser, ByVal html As String)
+        browser.DocumentText = html
+    End Sub
+
     Friend Delegate Sub ProcessingDoneDelegate(ByVal success As Boolean, ByVal run As Boolean)
 
     ''' <summary>
