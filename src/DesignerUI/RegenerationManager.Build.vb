@@ -104,26 +104,7 @@ Partial Friend Class RegenerationManager
         Return True
     End Function
 
-    ''' <summary>
-    ''' Stops the running build before its compile step, and the stored procedure regeneration.
-    ''' </summary>
-    Friend Shared Sub Cancel()
-        Cancelled = True
-        Dim compiler As Process = _compiler
-        If Not IsNothing(compiler) Then
-            Try
-                compiler.Kill()
-            Catch ex As Exception
-                ' it has ended already
-            End Try
-        End If
-        If Not IsNothing(WorkerThread) AndAlso WorkerThread.IsAlive Then
-            WorkerThread.Abort()
-        End If
-    End Sub
-
     Private Shared _buildDialog As Designer.BuildProgressForm
-    Private Shared _compiler As Process
 
     Private Shared Sub OnBuildStep(ByVal sender As Object, ByVal e As Designer.StatusMessageEventArgs)
         Designer.MessageHub.Instance.Notified(e)
@@ -193,9 +174,7 @@ Partial Friend Class RegenerationManager
         info.CreateNoWindow = True
         info.RedirectStandardOutput = True
         info.RedirectStandardError = True
-        Dim compiler As Process = Process.Start(info)
-        _compiler = compiler
-        Try
+        Using compiler As Process = Process.Start(info)
             Dim errorReader As System.Threading.Tasks.Task(Of String) = compiler.StandardError.ReadToEndAsync()
             Dim outputText As String = compiler.StandardOutput.ReadToEnd()
             Dim errorText As String = errorReader.Result
@@ -211,9 +190,7 @@ Partial Friend Class RegenerationManager
             If compiler.ExitCode <> 0 Then
                 Throw New ApplicationException(Path.GetFileName(program) & " ended with exit code " & compiler.ExitCode & ".")
             End If
-        Finally
-            _compiler = Nothing
-        End Try
+        End Using
     End Sub
 
     ''' <summary>
