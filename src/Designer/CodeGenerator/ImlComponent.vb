@@ -247,7 +247,7 @@ Namespace Designer.CodeGenerator
         ''' Writes the panel's markup beside its layout file (Orders.html gives Orders.ascx, or
         ''' Orders.aspx for a page) and reports the file written.
         ''' </summary>
-        Protected Overridable Sub CreateCodeInFront(ByVal messages As IList, ByVal messageDelegate As StatusMessageEventHandler)
+        Protected Overridable Sub CreateCodeInFront(ByVal messages As IList, ByVal messageDelegate As SectionHandler)
             Dim target As String = IO.Path.ChangeExtension(InstanceDefinition.GetLayoutPath(), GetCodeInFrontExtension())
             Using text As New IO.StringWriter
                 Using writer As New BaseClasses.Web.AspxTextWriter(text)
@@ -302,12 +302,6 @@ Namespace Designer.CodeGenerator
 End Namespace
 
 Namespace Designer
-
-    ''' <summary>
-    ''' Receives the status messages of a generation run (e is a StatusMessageEventArgs). Public,
-    ''' as the public panel components take it in a protected member.
-    ''' </summary>
-    Public Delegate Sub StatusMessageEventHandler(ByVal sender As Object, ByVal e As EventArgs)
 
     ''' <summary>
     ''' A table panel: a Repeater whose item template holds the row's controls. Also reads the

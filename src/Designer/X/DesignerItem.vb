@@ -25,6 +25,13 @@ Namespace Designer.X
             End If
         End Sub
 
+        ''' <summary>The resource file.</summary>
+        Friend ReadOnly Property FilePath() As String
+            Get
+                Return m_Path
+            End Get
+        End Property
+
         Friend ReadOnly Property Name() As String
             Get
                 Return m_Culture

@@ -1,3 +1,4 @@
+Imports System.Resources
 Imports GalvaVik.Designer
 Imports GalvaVik.Designer.ComponentDefinitions.Extensions
 Imports GalvaVik.DesignerUI.Editing
@@ -281,6 +282,73 @@ Partial Friend Class ResourceHelper
         If MigrationHelpers.CheckIfSaveSuccess(fileName, False, True, "saved") Then
             SharedUtils.WriteTextFile(fileName, output.ToString(), False, True)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The template resource file of an application resource file: install root\templateFolder\
+    ''' templateName.culture.resx, or the neutral templateName.resx where the culture has none.
+    ''' </summary>
+    Friend Shared Function GetTemplateResourcePath(ByVal item As DesignerItem, ByVal templateName As String, ByVal templateFolder As String) As String
+        Dim neutral As String = SharedUtils.JoinPath(SharedUtils.GetCodePath(), templateFolder, templateName & ".resx")
+        If item.Name = "" Then Return neutral
+        Dim cultured As String = SharedUtils.JoinPath(SharedUtils.GetCodePath(), templateFolder, templateName & "." & item.Name & ".resx")
+        If IO.File.Exists(cultured) Then Return cultured
+        Return neutral
+    End Function
+
+    ''' <summary>The application's resource file of one resource set (Application, BaseClasses, AjaxControlToolkit) in a culture.</summary>
+    Private Shared Function GetExportSourcePath(ByVal resourceSet As String, ByVal cultureName As String) As String
+        Select Case resourceSet
+            Case "Application"
+                Return GetResxPath(cultureName)
+            Case "BaseClasses"
+                Return GetBaseClassesResxPath(cultureName)
+            Case Else
+                Return SharedUtils.GetCodePath() & "\Bin\" & resourceSet & "." & cultureName & ".resx"
+        End Select
+    End Function
+
+    Friend Shared Sub ExportResources(ByVal resourceSet As String, ByVal target As DesignerItem)
+        ExportResources(resourceSet, target, Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Copies the entries of one resource set, in the target's culture, into the target resource
+    ''' file: entries already there are overwritten, others kept. With keys, only those entries are
+    ''' copied; with columns, the named entries take the values given in the set. A set without a
+    ''' file in that culture exports nothing.
+    ''' </summary>
+    Friend Shared Sub ExportResources(ByVal resourceSet As String, ByVal target As DesignerItem, ByVal keys As ArrayList, ByVal columns As ColumnUpdateSet)
+        Dim sourcePath As String = GetExportSourcePath(resourceSet, target.Name)
+        If Not IO.File.Exists(sourcePath) Then Return
+        Dim entries As New SortedList(StringComparer.Ordinal)
+        If IO.File.Exists(target.FilePath) Then ReadResx(target.FilePath, entries)
+        Dim exported As New SortedList(StringComparer.Ordinal)
+        ReadResx(sourcePath, exported)
+        For Each entry As DictionaryEntry In exported
+            If keys Is Nothing OrElse keys.Contains(entry.Key) Then entries(entry.Key) = entry.Value
+        Next
+        If columns IsNot Nothing Then
+            For i As Integer = 0 To columns.GetColumnCount() - 1
+                Dim pair As ArrayList = columns.GetColumnPair(i)
+                If entries.ContainsKey(pair(0)) Then entries(pair(0)) = pair(1)
+            Next
+        End If
+        ClearReadOnlyFlag(target.FilePath)
+        Using writer As New ResXResourceWriter(target.FilePath)
+            For Each entry As DictionaryEntry In entries
+                writer.AddResource(CStr(entry.Key), entry.Value)
+            Next
+            writer.Generate()
+        End Using
+    End Sub
+
+    Private Shared Sub ReadResx(ByVal filePath As String, ByVal entries As SortedList)
+        Using reader As New ResXResourceReader(filePath)
+            For Each entry As DictionaryEntry In reader
+                entries(entry.Key) = entry.Value
+            Next
+        End Using
     End Sub
 
     Friend Enum ResxUpdateStatus
