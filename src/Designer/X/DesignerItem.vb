@@ -25,7 +25,6 @@ Namespace Designer.X
             End If
         End Sub
 
-        ''' <summary>The resource file.</summary>
         Friend ReadOnly Property FilePath() As String
             Get
                 Return m_Path
