@@ -68,6 +68,14 @@ Namespace Designer
             End Try
         End Function
 
+        ''' <summary>
+        ''' The application's table as the generated classes see it (BaseClasses), read from its
+        ''' definition file; the connection is the one the definition names.
+        ''' </summary>
+        Friend Shared Function GetBaseClassTableDefinition(ByVal tableName As String, ByVal connection As BaseClasses.Configuration.DatabaseConnection) As BaseClasses.Data.TableDefinition
+            Return New TableDefinitionLoader().GetTableDefinition(tableName)
+        End Function
+
         ''' <summary>The definition of a table that is not in the application, read from the database.</summary>
         Friend Shared Function GetTableDefinitionForNonLinkedTable(ByVal tableName As String, ByVal dbConnection As BaseClasses.Configuration.DatabaseConnection) As SchemaManagement.XmlTableDefinition
             Return SchemaManagement.SchemaManager.GetTableSchema(tableName, dbConnection.ConnectionName, dbConnection)

@@ -16,6 +16,16 @@ Namespace Designer
             Return False
         End Function
 
+        ''' <summary>
+        ''' The name a column goes by in generated code: the Visual Basic name of the table's column
+        ''' found by any of its names, or of columnName itself when the table has no such column.
+        ''' </summary>
+        Friend Shared Function GetColumnCodeName(ByVal table As BaseClasses.Data.TableDefinition, ByVal columnName As String) As String
+            Dim column As BaseClasses.Data.BaseColumn = Nothing
+            If table IsNot Nothing Then column = table.ColumnList.GetByAnyName(columnName)
+            Return BaseClasses.Data.BaseColumn.GetVbName(If(column Is Nothing, columnName, column.UniqueName))
+        End Function
+
     End Class
 
 End Namespace
