@@ -16,10 +16,10 @@ Partial Public Class CustomizationWizard
     Public Const FinishStepName As String = "CustomizationFinishStep"
 
 #Region "Step Variables"
-    Public _introductionStep As OnlineHelpPanel
+    Friend _introductionStep As OnlineHelpPanel
     Public _customizationSelectionStep As CustomizationSelectionStep
     Public _parameterSubsitutionStep As CustomizationParameterSubstitutionStep
-    Public _finishStep As FinishStep2
+    Friend _finishStep As FinishStep2
 #End Region
 
     'Message Box Titles

@@ -8,14 +8,14 @@ Imports BaseClasses
 Imports BaseClasses.Data
 
 Namespace DesignerUI
-Partial Friend Class CustomizationWizardForm
+Partial Friend Class CustomizationWizardDialog
     Inherits System.Windows.Forms.Form
     Friend WizardControl As CustomizationWizard
     ''' <summary>
     ''' Shared, so CurrentDialog returns the same reference to every caller, whichever form last set
     ''' it.
     ''' </summary>
-    Friend Shared Instance As CustomizationWizardForm
+    Friend Shared Instance As CustomizationWizardDialog
 
     Friend DesignerComponentRef As GalvaVik.Designer.CustomizationLoader
     Friend ComponentDefinitionRef As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition
@@ -59,7 +59,7 @@ Partial Friend Class CustomizationWizardForm
         End Get
     End Property
 
-    Friend Shared ReadOnly Property CurrentDialog() As CustomizationWizardForm
+    Friend Shared ReadOnly Property CurrentDialog() As CustomizationWizardDialog
         Get
             Return Instance
         End Get

@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Windows.Forms
 
 Namespace DesignerUI
-Partial Class CustomizationWizardForm
+Partial Class CustomizationWizardDialog
     Inherits System.Windows.Forms.Form
 
     Friend ComponentContainer As System.ComponentModel.IContainer
@@ -24,7 +24,7 @@ Partial Class CustomizationWizardForm
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(CustomizationWizardForm))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(CustomizationWizardDialog))
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(696, 485)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)

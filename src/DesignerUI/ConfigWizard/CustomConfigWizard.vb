@@ -263,7 +263,7 @@ Partial Friend Class CustomConfigWizard
 
     Friend Shared Sub ApplySubstitutions(ByVal parameterSubsHash As Hashtable, ByVal generatedFileInfo As ArrayList, ByVal resourceDictionary As SortedList, Optional ByVal isEverything As Boolean = False)
 
-        Dim resourceSubst As New ValueResolver()
+        Dim resourceSubst As New TableAccessInfo()
 
         Dim defaultResourceDictionary As SortedList = resourceDictionary
         Dim substitutedReferencePath As String = ""
@@ -311,14 +311,14 @@ Partial Friend Class CustomConfigWizard
                         Dim tableRecordControllValue As String = String.Concat("${${", key.Name, "}RecordClassName}")
 
                         If StringUtils.InvariantUCase(currentFileCurrentReference).IndexOf(StringUtils.InvariantUCase(tableControllValue)) >= 0 Then
-                            currentFileCurrentReference = currentFileCurrentReference.Replace(tableControllValue, resourceSubst.SubstituteTableControlName(substitutedReferencePath, substtitutionVariableInformation.Connection))
+                            currentFileCurrentReference = currentFileCurrentReference.Replace(tableControllValue, resourceSubst.GetTableAccessClassName(substitutedReferencePath, substtitutionVariableInformation.Connection))
 
 
                         End If
 
                         If StringUtils.InvariantUCase(currentFileCurrentReference).IndexOf(StringUtils.InvariantUCase(tableRecordControllValue)) >= 0 Then
 
-                            currentFileCurrentReference = currentFileCurrentReference.Replace(tableRecordControllValue, resourceSubst.SubstituteDBTableName(substitutedReferencePath))
+                            currentFileCurrentReference = currentFileCurrentReference.Replace(tableRecordControllValue, resourceSubst.GetRecordClassName(substitutedReferencePath))
 
 
                         End If

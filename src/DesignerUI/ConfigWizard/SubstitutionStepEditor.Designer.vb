@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace DesignerUI.ConfigWizard
 Partial Class SubstitutionStepEditor
-	Inherits SubstitutionBaseControl
+	Inherits CodeEditorStep
 
 	Private components As System.ComponentModel.IContainer
 
