@@ -107,7 +107,8 @@ Namespace DesignerUI.Main
         Friend WithEvents miHelp_About As CoolMenuItem
 
         ' Commands ContextManager enables and disables with the application and licence state.
-        ' The menus built here do not show them.
+        ' Deactivate, Layout Source and the documentation items are placed with their menus; the
+        ' Tools items are not shown.
         Friend WithEvents miHelp_DeActivate As New CoolMenuItem("&Deactivate...")
         Friend WithEvents miView_LayoutSource As New CoolMenuItem("Layout &Source")
         Friend WithEvents miTools_PanelWizard As New CoolMenuItem("&Panel Wizard...")
@@ -254,7 +255,7 @@ Namespace DesignerUI.Main
                 miView_LineNumbers, _
                 New CoolMenuItem("-"), _
                 miView_SafeCodeFilesOnly, miView_AllCodeFiles, New CoolMenuItem("-"), _
-                miView_LivePreview, miView_DesignMode, miView_HTMLTab, New CoolMenuItem("-"), miView_BuildDialog, New CoolMenuItem("-"), miView_Refresh})
+                miView_LivePreview, miView_DesignMode, miView_HTMLTab, miView_LayoutSource, New CoolMenuItem("-"), miView_BuildDialog, New CoolMenuItem("-"), miView_Refresh})
 
             ' Checked states are applied from the saved settings after the items are added, so the
             ' menu opens matching the last session.
@@ -446,6 +447,11 @@ Namespace DesignerUI.Main
                 Case Else
                     Me.miBuild_UsePreCompilation.Visible = False
             End Select
+            ' The documentation items are shown only when Designer.config enables document generation.
+            miBuild_GenerateDocumentation.Visible = enableDocumentGeneration()
+            miBuild_GenerateBaseClassDocumentation.Visible = miBuild_GenerateDocumentation.Visible
+            miBuild.MenuItems.Add(miBuild_GenerateDocumentation)
+            miBuild.MenuItems.Add(miBuild_GenerateBaseClassDocumentation)
             ' The Cancel separator and Cancel are added after the framework check and always end
             ' the Build menu.
             miBuild.MenuItems.Add(miBuild_CancelSeperator)

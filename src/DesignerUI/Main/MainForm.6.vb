@@ -122,6 +122,7 @@ Partial Friend Class MainForm
             New Genghis.Windows.Forms.CoolMenuItem("-"), _
             Me.miHelp_Buy, _
             Me.miHelp_Activate, _
+            Me.miHelp_DeActivate, _
             New Genghis.Windows.Forms.CoolMenuItem("-"), _
             Me.miHelp_About _
         })
