@@ -87,6 +87,13 @@ Partial Friend Class MainForm
     End Sub
 
     ''' <summary>
+    ''' The page editor's Component Properties button does what Tools &gt; Properties does.
+    ''' </summary>
+    Private Sub OnComponentPropertiesButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles tbbComponentProperties.Click
+        miTools_PageProperties.PerformClick()
+    End Sub
+
+    ''' <summary>
     ''' Deletes the components selected in the page being designed.
     ''' </summary>
     Private Sub OnDeleteButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles tbbDelete.Click
