@@ -62,4 +62,20 @@ Public Class Model2Tests
         Assert.Equal("", updator.GetHtmlAttrib("Group", "<GEN:GROUP SubGroup=""B"">"))
     End Sub
 
+    <Fact>
+    Public Sub PaginationTemplateIsCopiedWithItsDefinitionOverAReadOnlyCopy()
+        Dim theme As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Dim app As String = IO.Path.Combine(theme, "App", "Shared")
+        IO.Directory.CreateDirectory(app)
+        IO.File.WriteAllText(IO.Path.Combine(theme, "Pagination.html"), "<GEN:PAGINATION/>")
+        IO.File.WriteAllText(IO.Path.Combine(theme, "Pagination.xml"), "<ComponentDefinition/>")
+        Dim target As String = IO.Path.Combine(app, "Pagination.html")
+        IO.File.WriteAllText(target, "old")
+        IO.File.SetAttributes(target, IO.FileAttributes.ReadOnly)
+        GalvaVik.Designer.ButtonLabelBuilder.CopyPaginationTemplate(IO.Path.Combine(theme, "Pagination.html"), target)
+        Assert.Equal("<GEN:PAGINATION/>", IO.File.ReadAllText(target))
+        Assert.True(IO.File.Exists(IO.Path.Combine(app, "Pagination.xml")))
+        IO.Directory.Delete(theme, True)
+    End Sub
+
 End Class
