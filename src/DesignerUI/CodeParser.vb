@@ -525,11 +525,13 @@ Namespace DesignerUI
             Dim open As New Stack(Of Object())
             Dim namespaces As New List(Of String)
             Dim methodsOf As New Dictionary(Of Integer, ArrayList)
+            ' Preprocessor lines (#region ...) are no part of any header.
+            masked = Regex.Replace(masked, "^[ \t]*#[^\r\n]*", Function(found As Match) New String(" "c, found.Length), RegexOptions.Multiline)
             For i As Integer = 0 To masked.Length - 1
                 Dim c As Char = masked(i)
                 If c = "{"c Then
                     Dim boundary As Integer = If(i = 0, 0, masked.LastIndexOfAny(New Char() {";"c, "{"c, "}"c}, i - 1) + 1)
-                    Dim headerText As String = Regex.Replace(masked.Substring(boundary, i - boundary), "^[ \t]*#.*$", "", RegexOptions.Multiline)
+                    Dim headerText As String = masked.Substring(boundary, i - boundary)
                     Dim header As String = Regex.Replace(headerText, "\[[^\[\]]*\]", " ").Trim()
                     Dim headerStart As Integer = LineStart(boundary + (headerText.Length - headerText.TrimStart().Length))
                     Dim kind As String = "O"

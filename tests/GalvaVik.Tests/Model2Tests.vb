@@ -46,12 +46,25 @@ Public Class Model2Tests
     End Sub
 
     <Fact>
-    Public Sub CSharpSnippetMethodsStandInTheUnnamedClass()
-        Dim parser As CodeParser = CodeManager.GetParsedString("public override void OnLoad(EventArgs e) : base()" & vbCrLf & "{" & vbCrLf & "    if (x) { y(); }" & vbCrLf & "    string s = ""}"";" & vbCrLf & "}" & vbCrLf)
-        Dim method As CodeParser.MethodInfo = CType(parser.FindClass("").Methods(0), CodeParser.MethodInfo)
-        Assert.Equal(1, parser.FindClass("").Methods.Count)
-        Assert.Equal("OnLoad", method.Name)
-        Assert.Equal("    if (x) { y(); }" & vbCrLf & "    string s = ""}"";" & vbCrLf, parser.GetMethodCode("", "OnLoad", True))
+    Public Sub CSharpFileAndSnippetAreParsedIntoTheirClassesAndMethods()
+        Dim file As CodeParser = CodeManager.GetParsedString(
+            "namespace Shop {" & vbCrLf &
+            "public partial class ShowOrders : BaseApplicationPage {" & vbCrLf &
+            "#region ""Section 1""" & vbCrLf &
+            "    public class OrdersRecordControl : BaseOrdersRecordControl {" & vbCrLf &
+            "        public OrdersRecordControl() : base() { }" & vbCrLf &
+            "    }" & vbCrLf &
+            "#endregion" & vbCrLf &
+            "    protected void LoadData(int x) {" & vbCrLf &
+            "        if (x > 0) { Bind(); }" & vbCrLf &
+            "        string s = ""}"";" & vbCrLf &
+            "    }" & vbCrLf &
+            "}" & vbCrLf & "}" & vbCrLf)
+        Assert.Equal(New String() {"OrdersRecordControl"}, file.GetSectionClasses("Section 1", False, True).Keys.Cast(Of String)().ToArray())
+        Assert.Equal(New String() {"LoadData"}, (From m As CodeParser.MethodInfo In file.FindClass("ShowOrders").Methods Select m.Name).ToArray())
+        Assert.Equal("        if (x > 0) { Bind(); }" & vbCrLf & "        string s = ""}"";" & vbCrLf, file.GetMethodCode("ShowOrders", "LoadData", True))
+        Dim snippet As CodeParser = CodeManager.GetParsedString("public override void OnLoad(EventArgs e)" & vbCrLf & "{" & vbCrLf & "    Init();" & vbCrLf & "}" & vbCrLf)
+        Assert.Equal("OnLoad", CType(snippet.FindClass("").Methods(0), CodeParser.MethodInfo).Name)
     End Sub
 
     <Fact>
