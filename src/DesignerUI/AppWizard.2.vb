@@ -288,7 +288,7 @@ Namespace DesignerUI
         ReadOnly Property DefaultConnections() As BaseClasses.Configuration.DatabaseConnection()
             Get
                 Dim dbStep As DatabaseServerStep = CType(Steps(DatabaseServerStepName), DatabaseServerStep)
-                Return dbStep.GetFirstConnection(True)
+                Return dbStep.DefaultConnections(True)
             End Get
         End Property
 
@@ -319,7 +319,7 @@ Namespace DesignerUI
                 End If
 
                 Dim dbStep As DatabaseServerStep = CType(Steps(DatabaseServerStepName), DatabaseServerStep)
-                Dim firstConnections() As BaseClasses.Configuration.DatabaseConnection = dbStep.GetFirstConnection(True)
+                Dim firstConnections() As BaseClasses.Configuration.DatabaseConnection = dbStep.DefaultConnections(True)
                 Dim defaultConnectionForDifferentDatabase As BaseClasses.Configuration.DatabaseConnection
                 For Each defaultConnectionForDifferentDatabase In firstConnections
                     If StringUtils.InvariantUCase(defaultConnectionForDifferentDatabase.DatabaseServer).Equals(StringUtils.InvariantUCase(serverName)) Then
@@ -993,8 +993,8 @@ Namespace DesignerUI
         End Function
 
         Public Overrides Sub FinishStep()
-            ' The wizard's parent must be an AppWizardDlg or this cast throws.
-            Dim parent As AppWizardDlg = CType(Me.Parent, AppWizardDlg)
+            ' The wizard's parent must be an AppWizardDialog or this cast throws.
+            Dim parent As AppWizardDialog = CType(Me.Parent, AppWizardDialog)
             'Store the current step being finished, since this can change
             parent.InitialVisibleStep = parent.CurrentStepName()
             Dim finalStep As FinishStep = GetFinishStep()

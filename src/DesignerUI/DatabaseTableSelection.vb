@@ -6,7 +6,7 @@ Imports BaseClasses.Utils
 Namespace DesignerUI
 Partial Public Class DatabaseTableSelection
 
-    Public Event TablesSelectionChanging(ByVal sender As Object, ByVal e As TablesSelectionChangingEventArgs)
+    Public Event TablesSelectionChanging(ByVal sender As Object, ByVal e As TablesSelectionEventsArgs)
 
     ''' <summary>
     ''' These texts are the root group names that FindParentNode matches by exact text. Changing one

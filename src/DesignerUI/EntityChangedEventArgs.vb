@@ -4,7 +4,7 @@ Namespace DesignerUI
 	''' Carries which entity changed, how it changed, its name and the default flag to event
 	''' handlers.
 	''' </summary>
-	Friend Class EntityChangeEventArgs
+	Public Class EntityChangeEventArgs
 		Inherits EventArgs
 
 		Friend EntityTypeValue As EntityType
@@ -76,7 +76,7 @@ Namespace DesignerUI
 			End Set
 		End Property
 
-		Friend Enum EntityAction
+		Public Enum EntityAction
 			Added = 0
 			Deleted = 1
 			Changed = 2
@@ -88,7 +88,7 @@ Namespace DesignerUI
 		''' Explicit values: All sits at 10 between Theme and Culture, so new members need fresh
 		''' numbers rather than a slot chosen by grouping.
 		''' </summary>
-		Friend Enum EntityType
+		Public Enum EntityType
 			BuildOptions = 0
 			DBServer = 1
 			DBConnection = 2

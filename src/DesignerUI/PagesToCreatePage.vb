@@ -22,7 +22,7 @@ Partial Friend Class PagesToCreatePage
             OnNext()
             e.Handled = True
         ElseIf e.KeyCode = Keys.Escape Then
-            CType(Wizard, AppWizard).CancelWizard()
+            CType(Wizard, AppWizard).CancelClicked()
         End If
     End Sub
 
@@ -32,12 +32,12 @@ Partial Friend Class PagesToCreatePage
     ''' </summary>
     Friend Sub DisableNavigation()
         Dim currentWizard As AppWizard = CType(Wizard, AppWizard)
-        currentWizard.SetNavigationEnabled(False)
+        currentWizard.EnableWizardFinish(False)
     End Sub
 
     Friend Sub EnableNavigation()
         Dim currentWizard As AppWizard = CType(Wizard, AppWizard)
-        currentWizard.SetNavigationEnabled(True)
+        currentWizard.EnableWizardFinish(True)
     End Sub
 
 End Class

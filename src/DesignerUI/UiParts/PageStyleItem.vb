@@ -5,7 +5,7 @@ Namespace DesignerUI
     ''' its name beneath, framed when Selected. A click selects it, a double click selects and
     ''' accepts it, and the navigation keys are passed on to the step, which moves the selection.
     ''' </summary>
-    Friend Class PageStyleItem
+    Public Class PageStyleItem
         Inherits System.Windows.Forms.UserControl
 
         Friend Event StyleSelected(ByVal sender As PageStyleItem)
