@@ -57,6 +57,14 @@ Partial Friend Class RegenerationManager
         End Get
     End Property
 
+    ''' <summary>
+    ''' Stops the running build before its compile step, and the stored procedure regeneration
+    ''' (the Cancel button of the build dialog).
+    ''' </summary>
+    Friend Shared Sub Cancel()
+        Cancelled = True
+    End Sub
+
 #End Region
 
     ' Begin a new thread that does the work behind the wizard
