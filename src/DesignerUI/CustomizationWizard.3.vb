@@ -420,7 +420,7 @@ Partial Public Class CustomizationWizard
             Case "BasePage"
                 Dim filePath As String = ProjectUtils.GetApplicationBasePagePath()
                 Select Case DesignerSettings.Current.CodeLanguage
-                    Case CodeLanguage.CS
+                    Case CodeLanguage.CSharp
                         filePath = filePath & ".cs"
                     Case CodeLanguage.VB
                         filePath = filePath & ".vb"
@@ -608,7 +608,7 @@ Partial Public Class CustomizationWizard
         Dim regionStart As String = ""
         Dim regionEnd As String = ""
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 regionStart = "#region"
                 regionEnd = "#endregion"
             Case CodeLanguage.VB
@@ -708,7 +708,7 @@ Partial Public Class CustomizationWizard
 
         ' C# constructors are named after the class, and VB constructors are named New.
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 methodName = className
             Case CodeLanguage.VB
                 methodName = "New"
@@ -734,7 +734,7 @@ Partial Public Class CustomizationWizard
     Private Function GetConstructorCode(ByVal className As String, ByVal customization As String) As String
         Dim code As New System.Text.StringBuilder
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 code.Append(vbCrLf & PUBLIC_CONST & " " & className & OPEN_CLOSE_PAREN)
                 code.Append(vbCrLf & OPEN_CURLY_BRACKET & customization & CLOSE_CURLY_BRACKET)
             Case CodeLanguage.VB
@@ -789,7 +789,7 @@ Partial Public Class CustomizationWizard
 
         inserted = False
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 methodName = className
             Case CodeLanguage.VB
                 methodName = "New"
@@ -843,7 +843,7 @@ Partial Public Class CustomizationWizard
         Dim dataAccessPath As String = ApplicationFunctions.GetDataAccessPath()
         Dim fileExtension As String = ""
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 fileExtension = fileExtension & ".cs"
             Case CodeLanguage.VB
                 fileExtension = fileExtension & ".vb"
@@ -861,7 +861,7 @@ Partial Public Class CustomizationWizard
         Dim dataAccessPath As String = ApplicationFunctions.GetBussinessLayerPath()
         Dim fileExtension As String = ""
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 fileExtension = fileExtension & ".cs"
             Case CodeLanguage.VB
                 fileExtension = fileExtension & ".vb"
@@ -936,7 +936,7 @@ Partial Public Class CustomizationWizard
         Dim dataAccessPath As String = ApplicationFunctions.GetBussinessLayerPath()
         Dim fileExtension As String = ""
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 fileExtension = fileExtension & ".cs"
             Case CodeLanguage.VB
                 fileExtension = fileExtension & ".vb"
@@ -984,7 +984,7 @@ Partial Public Class CustomizationWizard
         Dim methodName As String
 
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 methodName = className
             Case CodeLanguage.VB
                 methodName = "New"
