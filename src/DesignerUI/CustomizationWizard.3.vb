@@ -418,7 +418,7 @@ Partial Public Class CustomizationWizard
                 Return GetSQLDataAccessFile(className)
 
             Case "BasePage"
-                Dim filePath As String = ProjectUtils.GetApplicationBasePagePath()
+                Dim filePath As String = ApplicationProjectBuilder.GetBaseApplicationPagePath()
                 Select Case DesignerSettings.Current.CodeLanguage
                     Case CodeLanguage.CSharp
                         filePath = filePath & ".cs"
@@ -655,7 +655,7 @@ Partial Public Class CustomizationWizard
 
     ''' <summary>
     ''' True means safeClassPath is already the file to edit and is returned unchanged. False maps a
-    ''' control file to its class file through GetClassFilePath.
+    ''' control file to its class file through GetTargetControlsPath.
     ''' </summary>
     Public Shared Function GetCodeBehindFilePath(ByVal safeClassPath As String, ByVal pageClassCustomization As Boolean) As String
 
@@ -672,7 +672,7 @@ Partial Public Class CustomizationWizard
         If pageClassCustomization Then
             filePath = safeClassPath
         Else
-            filePath = ApplicationFunctions.GetClassFilePath(safeClassPath)
+            filePath = DesignerContext.GetTargetControlsPath(safeClassPath)
         End If
 
         Return filePath
@@ -1333,10 +1333,10 @@ Partial Public Class CustomizationWizard
                             If cachedTableDefinitions.ContainsKey(subsituteInfo.TableName) Then
                                 tableDefinition = cachedTableDefinitions(subsituteInfo.TableName)
                             Else
-                                tableDefinition = ApplicationFunctions.GetBaseClassTableDefinition(subsituteInfo.TableName, subsituteInfo.Connection)
+                                tableDefinition = GetTableDefinition(subsituteInfo.TableName)
                                 cachedTableDefinitions.Add(subsituteInfo.TableName, tableDefinition)
                             End If
-                            ReplaceText = ApplicationFunctions.GetColumnCodeName(CType(tableDefinition, BaseClasses.Data.TableDefinition), subsituteInfo.SubstitutionValue)
+                            ReplaceText = DesignerContext.GetColumnFormatForTable(CType(tableDefinition, BaseClasses.Data.TableDefinition), subsituteInfo.SubstitutionValue)
 
                             'Note - variables can be a "TABLE" or a "FIELD"
                         ElseIf StringUtils.InvariantUCase(key).IndexOf(StringUtils.InvariantUCase("TABLE")) >= 0 Then
