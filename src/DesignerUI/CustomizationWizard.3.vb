@@ -418,9 +418,9 @@ Partial Public Class CustomizationWizard
                 Return GetSQLDataAccessFile(className)
 
             Case "BasePage"
-                Dim filePath As String = ProjectUtils.GetApplicationBasePagePath()
+                Dim filePath As String = ApplicationProjectBuilder.GetBaseApplicationPagePath()
                 Select Case DesignerSettings.Current.CodeLanguage
-                    Case CodeLanguage.CS
+                    Case CodeLanguage.CSharp
                         filePath = filePath & ".cs"
                     Case CodeLanguage.VB
                         filePath = filePath & ".vb"
@@ -608,7 +608,7 @@ Partial Public Class CustomizationWizard
         Dim regionStart As String = ""
         Dim regionEnd As String = ""
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 regionStart = "#region"
                 regionEnd = "#endregion"
             Case CodeLanguage.VB
@@ -655,7 +655,7 @@ Partial Public Class CustomizationWizard
 
     ''' <summary>
     ''' True means safeClassPath is already the file to edit and is returned unchanged. False maps a
-    ''' control file to its class file through GetClassFilePath.
+    ''' control file to its class file through GetTargetControlsPath.
     ''' </summary>
     Public Shared Function GetCodeBehindFilePath(ByVal safeClassPath As String, ByVal pageClassCustomization As Boolean) As String
 
@@ -672,7 +672,7 @@ Partial Public Class CustomizationWizard
         If pageClassCustomization Then
             filePath = safeClassPath
         Else
-            filePath = ApplicationFunctions.GetClassFilePath(safeClassPath)
+            filePath = DesignerContext.GetTargetControlsPath(safeClassPath)
         End If
 
         Return filePath
@@ -708,7 +708,7 @@ Partial Public Class CustomizationWizard
 
         ' C# constructors are named after the class, and VB constructors are named New.
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 methodName = className
             Case CodeLanguage.VB
                 methodName = "New"
@@ -734,7 +734,7 @@ Partial Public Class CustomizationWizard
     Private Function GetConstructorCode(ByVal className As String, ByVal customization As String) As String
         Dim code As New System.Text.StringBuilder
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 code.Append(vbCrLf & PUBLIC_CONST & " " & className & OPEN_CLOSE_PAREN)
                 code.Append(vbCrLf & OPEN_CURLY_BRACKET & customization & CLOSE_CURLY_BRACKET)
             Case CodeLanguage.VB
@@ -789,7 +789,7 @@ Partial Public Class CustomizationWizard
 
         inserted = False
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 methodName = className
             Case CodeLanguage.VB
                 methodName = "New"
@@ -843,7 +843,7 @@ Partial Public Class CustomizationWizard
         Dim dataAccessPath As String = ApplicationFunctions.GetDataAccessPath()
         Dim fileExtension As String = ""
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 fileExtension = fileExtension & ".cs"
             Case CodeLanguage.VB
                 fileExtension = fileExtension & ".vb"
@@ -861,7 +861,7 @@ Partial Public Class CustomizationWizard
         Dim dataAccessPath As String = ApplicationFunctions.GetBussinessLayerPath()
         Dim fileExtension As String = ""
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 fileExtension = fileExtension & ".cs"
             Case CodeLanguage.VB
                 fileExtension = fileExtension & ".vb"
@@ -936,7 +936,7 @@ Partial Public Class CustomizationWizard
         Dim dataAccessPath As String = ApplicationFunctions.GetBussinessLayerPath()
         Dim fileExtension As String = ""
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 fileExtension = fileExtension & ".cs"
             Case CodeLanguage.VB
                 fileExtension = fileExtension & ".vb"
@@ -984,7 +984,7 @@ Partial Public Class CustomizationWizard
         Dim methodName As String
 
         Select Case DesignerSettings.Current.CodeLanguage
-            Case CodeLanguage.CS
+            Case CodeLanguage.CSharp
                 methodName = className
             Case CodeLanguage.VB
                 methodName = "New"
@@ -1333,10 +1333,10 @@ Partial Public Class CustomizationWizard
                             If cachedTableDefinitions.ContainsKey(subsituteInfo.TableName) Then
                                 tableDefinition = cachedTableDefinitions(subsituteInfo.TableName)
                             Else
-                                tableDefinition = ApplicationFunctions.GetBaseClassTableDefinition(subsituteInfo.TableName, subsituteInfo.Connection)
+                                tableDefinition = GetTableDefinition(subsituteInfo.TableName)
                                 cachedTableDefinitions.Add(subsituteInfo.TableName, tableDefinition)
                             End If
-                            ReplaceText = ApplicationFunctions.GetColumnCodeName(CType(tableDefinition, BaseClasses.Data.TableDefinition), subsituteInfo.SubstitutionValue)
+                            ReplaceText = DesignerContext.GetColumnFormatForTable(CType(tableDefinition, BaseClasses.Data.TableDefinition), subsituteInfo.SubstitutionValue)
 
                             'Note - variables can be a "TABLE" or a "FIELD"
                         ElseIf StringUtils.InvariantUCase(key).IndexOf(StringUtils.InvariantUCase("TABLE")) >= 0 Then
