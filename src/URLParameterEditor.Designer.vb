@@ -1,4 +1,4 @@
-Partial Public Class URLParameterEditor
+Partial Friend Class URLParameterEditor
     Inherits System.Windows.Forms.Form
 
     Private components As System.ComponentModel.IContainer

@@ -14,7 +14,7 @@ Imports BaseClasses.Utils
 ''' Binder and AllParameters. Mode equal to MODE_ADD means add mode; any other value means edit
 ''' mode. After OK, Parameter holds the name, key, KeyValue, ControlName and ValueString.
 ''' </summary>
-Partial Public Class URLParameterEditor
+Partial Friend Class URLParameterEditor
 
 #Region "Private Fields"
     Private _mode As String

@@ -142,9 +142,15 @@ Namespace Designer.ComponentDefinitions
             Return m_Self.eventBindings
         End Function
 
-        Public Sub setEventBindingsInSelf(ByVal bindings As ArrayList)
-            m_Self.eventBindings = bindings
+        Public Sub setEventBindingsInSelf(ByVal bindings As ICollection)
+            m_Self.eventBindings = AsArrayList(bindings)
         End Sub
+
+        ''' <summary>A list of bindings as the ArrayList the groups keep: an ArrayList itself, else a copy (of an array).</summary>
+        Private Shared Function AsArrayList(ByVal bindings As ICollection) As ArrayList
+            If bindings Is Nothing OrElse TypeOf bindings Is ArrayList Then Return CType(bindings, ArrayList)
+            Return New ArrayList(bindings)
+        End Function
 
         Public Function GetPageDefinition() As String
             Return m_PageDefinition
@@ -259,8 +265,8 @@ Namespace Designer.ComponentDefinitions
             If IsCompositorExisting(compositorName) Then GetCompositor(compositorName).RemoveProperty(attributeName, ignoreCase)
         End Sub
 
-        Public Sub setEventBindingsInCompositor(ByVal compositorName As String, ByVal bindings As ArrayList)
-            GetRequiredCompositor(compositorName).eventBindings = bindings
+        Public Sub setEventBindingsInCompositor(ByVal compositorName As String, ByVal bindings As ICollection)
+            GetRequiredCompositor(compositorName).eventBindings = AsArrayList(bindings)
         End Sub
 
         Public Sub setQueryDefinitionInCompositor(ByVal compositorName As String, ByVal query As QueryDefinition)
