@@ -20,7 +20,7 @@ Partial Public Class PagesSecurityStep
 
 #End Region
 
-	Friend WithEvents SecuritySettings1 As ValueResolverControl
+	Friend WithEvents SecuritySettings1 As SecuritySettings
 	Friend WithEvents pnlMainBody As System.Windows.Forms.Panel
 	Friend WithEvents pnlPages As System.Windows.Forms.Panel
 	Friend WithEvents pnlSecurity As System.Windows.Forms.Panel
@@ -538,7 +538,7 @@ Partial Friend Class SecurityModeStep
         '
         'SecurityModeStep
         '
-        Me.SecuritySettings1 = New ValueResolverControl()
+        Me.SecuritySettings1 = New SecuritySettings()
         Me.SecuritySettings1.Name = "SecuritySettings1"
         Me.SecuritySettings1.Location = New System.Drawing.Point(8, 1636)
         Me.SecuritySettings1.Size = New System.Drawing.Size(320, 96)

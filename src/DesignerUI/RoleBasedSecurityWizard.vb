@@ -257,6 +257,100 @@ Partial Friend Class SecurityModeStep
     Private Sub rbtnWindowsSecurity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtnWindowsSecurity.CheckedChanged
     End Sub
 
+    ''' <summary>The AppInfo options the step keeps the chosen user store and role store in.</summary>
+    Friend Const UserSourceOption As String = "UserSource"
+    Friend Const RoleSourceOption As String = "RoleSource"
+
+    Private Sub rbtnRoleBasedSecurity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnSelectionChanged(sender)
+    End Sub
+
+    Private Sub rbtnActiveDirectorySecurity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnSelectionChanged(sender)
+    End Sub
+
+    Private Sub rbtnNoneSecurity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnSelectionChanged(sender)
+    End Sub
+
+    Private Sub rbtnProprietoryRoles_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnSelectionChanged(sender)
+    End Sub
+
+    Private Sub rbtnAzMan_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnSelectionChanged(sender)
+    End Sub
+
+    Private Sub rbtnWindowsRoles_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnSelectionChanged(sender)
+    End Sub
+
+    Private Sub rbtnNoneRoles_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        OnSelectionChanged(sender)
+    End Sub
+
+    ''' <summary>A choice the user checks (not one set while loading) is a pending change.</summary>
+    Private Sub OnSelectionChanged(ByVal sender As Object)
+        If Not IsLoading AndAlso CType(sender, RadioButton).Checked Then HasChanges = True
+    End Sub
+
+    ''' <summary>The user store of the checked security button; Nothing when none is checked.</summary>
+    Private Function GetSelectedSecurity() As String
+        If rbtnRoleBasedSecurity.Checked Then Return "RoleBased"
+        If rbtnActiveDirectorySecurity.Checked Then Return "ActiveDirectory"
+        If rbtnWindowsSecurity.Checked Then Return "Windows"
+        If rbtnASPMemSecurity.Checked Then Return "ASPMembership"
+        If rbtnNoneSecurity.Checked Then Return "None"
+        Return Nothing
+    End Function
+
+    ''' <summary>The role store of the checked roles button; Nothing when none is checked.</summary>
+    Private Function GetSelectedRoles() As String
+        If rbtnProprietoryRoles.Checked Then Return "Proprietory"
+        If rbtnAzMan.Checked Then Return "AzMan"
+        If rbtnWindowsRoles.Checked Then Return "Windows"
+        If rbtnASPMemRoles.Checked Then Return "ASPMembership"
+        If rbtnNoneRoles.Checked Then Return "None"
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Writes the checked user store and role store into the application's settings. A group
+    ''' with nothing checked keeps its stored value, or the default when none is stored.
+    ''' </summary>
+    Friend Sub ApplySecuritySelections()
+        Dim settings As GalvaVik.Designer.AppInfoSettings = GalvaVik.Designer.AppInfoSettings.Current
+        Dim security As String = GetSelectedSecurity()
+        If security Is Nothing Then security = settings.GetOptionString(UserSourceOption, Nothing, DefaultSecurity)
+        Dim roles As String = GetSelectedRoles()
+        If roles Is Nothing Then roles = settings.GetOptionString(RoleSourceOption, Nothing, DefaultRoles)
+        settings.SetOptionValue(UserSourceOption, security, Nothing)
+        settings.SetOptionValue(RoleSourceOption, roles, Nothing)
+        HasChanges = False
+    End Sub
+
+    ''' <summary>Checks the buttons of the stored user store and role store.</summary>
+    Friend Sub UpdateUserStoreType()
+        Dim settings As GalvaVik.Designer.AppInfoSettings = GalvaVik.Designer.AppInfoSettings.Current
+        Dim wasLoading As Boolean = IsLoading
+        IsLoading = True
+        Select Case settings.GetOptionString(UserSourceOption, Nothing, DefaultSecurity)
+            Case "RoleBased" : rbtnRoleBasedSecurity.Checked = True
+            Case "ActiveDirectory" : rbtnActiveDirectorySecurity.Checked = True
+            Case "Windows" : rbtnWindowsSecurity.Checked = True
+            Case "ASPMembership" : rbtnASPMemSecurity.Checked = True
+            Case Else : rbtnNoneSecurity.Checked = True
+        End Select
+        Select Case settings.GetOptionString(RoleSourceOption, Nothing, DefaultRoles)
+            Case "Proprietory" : rbtnProprietoryRoles.Checked = True
+            Case "AzMan" : rbtnAzMan.Checked = True
+            Case "Windows" : rbtnWindowsRoles.Checked = True
+            Case "ASPMembership" : rbtnASPMemRoles.Checked = True
+            Case Else : rbtnNoneRoles.Checked = True
+        End Select
+        IsLoading = wasLoading
+    End Sub
+
     ''' <summary>
     ''' The selections are applied before saving so the saved settings include them. The writable
     ''' check runs only when both the application directory and the settings path resolve. If the
