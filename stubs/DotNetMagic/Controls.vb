@@ -86,6 +86,16 @@ Namespace Crownwood.DotNetMagic.Controls
             End Set
         End Property
 
+        ''' <summary>The selected page, as this library's TabPage (with its Title).</summary>
+        Public Shadows Property SelectedTab() As TabPage
+            Get
+                Return TryCast(MyBase.SelectedTab, TabPage)
+            End Get
+            Set(ByVal value As TabPage)
+                MyBase.SelectedTab = value
+            End Set
+        End Property
+
         Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
             MyBase.OnSelectedIndexChanged(e)
             Dim oldPage As TabPage = _selectedPage

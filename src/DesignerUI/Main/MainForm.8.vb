@@ -380,7 +380,7 @@ Namespace DesignerUI.Main
         ''' <summary>
         ''' Like objOutputArea, this is not WithEvents, so event wiring must go through AddHandler.
         ''' </summary>
-        Friend objTreeView As AppExplorerTreeView
+        Friend objTreeView As ProjectTreeView
 #End Region
 
 #Region " Scrap Code Window (See Also) "

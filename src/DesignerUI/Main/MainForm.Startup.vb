@@ -74,7 +74,7 @@ Namespace DesignerUI.Main
         Private Sub InitializeDockingManager()
             Me.objDockingManager = New Crownwood.DotNetMagic.Docking.DockingManager(Me.objMainPanel)
 
-            Me.objTreeView = New AppExplorerTreeView()
+            Me.objTreeView = New ProjectTreeView()
             Me.objTreeViewContent = Me.objDockingManager.AddContent(New Crownwood.DotNetMagic.Docking.Content(Me.objTreeView, "Application Explorer"), DockStyle.Left, 250)
 
             Me.objToolboxContent = Me.objDockingManager.AddContent(New Crownwood.DotNetMagic.Docking.Content(New TreeView(), "Toolbox"), DockStyle.Left, 180)
