@@ -1,5 +1,5 @@
 Imports System.Globalization
-Imports GalvaVik.Designer.Globalization
+Imports GalvaVik.Designer
 
 Namespace DesignerUI
     ''' <summary>

@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.IO
 Imports System.Xml
 
-Namespace Designer.Globalization
+Namespace Designer
     ''' <summary>
     ''' One language of the application's messages: a culture and, for a translation shipped with
     ''' the designer, its resource file ProjectTemplates\Resources\ProjectTemplate.&lt;culture&gt;.resx

@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.IO
 
-Namespace Designer.Globalization
+Namespace Designer
     ''' <summary>
     ''' The languages the designer offers for an application: the formatting cultures, the
     ''' translations shipped in ProjectTemplates\Resources (the resource library) and the
