@@ -14,7 +14,7 @@ Namespace DesignerUI
 			Try
 				' Invoke runs the build on the UI thread and waits for it. An exception there
 				' comes back here, so RegenerateAll is cleared only after a successful build.
-				Main.MainForm.Instance.Invoke(New Main.MainForm.BuildApplicationDelegate(AddressOf Main.MainForm.Instance.BuildApplication))
+				Main.MainForm.Instance.Invoke(Main.MainForm.Instance.BuildApplication, New Object() {Nothing, Nothing, Nothing})
 				DesignerApplicationSettings.Current.RegenerateAll = False
 			Catch ex As Exception
 				success = False
