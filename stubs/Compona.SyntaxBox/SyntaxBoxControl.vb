@@ -1,6 +1,7 @@
 ' Stand-in for Compona SyntaxBox's Compona.Windows.Forms.SyntaxBoxControl (with its ActiveView and
 ' BorderStyle enums): a code view over a WinForms RichTextBox showing a SyntaxDocument, written
-' from the program's callers: document binding, read-only, font, go to line (ScrollIntoView),
+' from the program's callers: document binding, read-only, font, go to line (GotoLine, ScrollIntoView),
+' clipboard editing and undo state,
 ' a find dialog (ShowFind), keyboard actions and a line-number gutter. No syntax colouring.
 Imports Compona.SourceCode
 Imports Compona.Windows.Forms.SyntaxBox
@@ -139,6 +140,61 @@ Namespace Compona.Windows.Forms
             Editor.SelectionLength = 0
             Editor.ScrollToCaret()
             _gutter.Invalidate()
+        End Sub
+
+        ''' <summary>Puts the caret at the start of the given zero-based line.</summary>
+        Public Sub GotoLine(ByVal rowIndex As Integer)
+            If Editor.Lines.Length = 0 Then Return
+            Dim line As Integer = Math.Max(0, Math.Min(rowIndex, Editor.Lines.Length - 1))
+            Editor.SelectionStart = Editor.GetFirstCharIndexFromLine(line)
+            Editor.SelectionLength = 0
+            _gutter.Invalidate()
+        End Sub
+
+        ' Clipboard editing of the text view: copying needs a selection, cutting and pasting
+        ' also an editable view, pasting text on the clipboard.
+        Public ReadOnly Property CanCopy() As Boolean
+            Get
+                Return Editor.SelectionLength > 0
+            End Get
+        End Property
+
+        Public ReadOnly Property CanPaste() As Boolean
+            Get
+                Return Not Editor.ReadOnly AndAlso Clipboard.ContainsText()
+            End Get
+        End Property
+
+        Public ReadOnly Property CanUndo() As Boolean
+            Get
+                Return Editor.CanUndo
+            End Get
+        End Property
+
+        Public ReadOnly Property CanRedo() As Boolean
+            Get
+                Return Editor.CanRedo
+            End Get
+        End Property
+
+        Public Sub Copy()
+            If Editor.SelectionLength = 0 Then Return
+            If CopyAsRTF Then
+                Clipboard.SetText(Editor.SelectedRtf, TextDataFormat.Rtf)
+            Else
+                Clipboard.SetText(Editor.SelectedText)
+            End If
+        End Sub
+
+        Public Sub Cut()
+            If Editor.SelectionLength = 0 OrElse Editor.ReadOnly Then Return
+            Copy()
+            Editor.SelectedText = ""
+        End Sub
+
+        Public Sub Paste()
+            If Not CanPaste Then Return
+            Editor.SelectedText = Clipboard.GetText()
         End Sub
 
         ''' <summary>Opens the find dialog over this control.</summary>

@@ -6,7 +6,7 @@ Namespace DesignerUI
     ''' CleanupTempFiles removes; the scroll position can be saved before new content comes in and
     ''' is put back once it has loaded.
     ''' </summary>
-    Friend Class WebBrowserControl
+    Public Class WebBrowserControl
         Inherits System.Windows.Forms.UserControl
 
         ''' <summary>

@@ -1,0 +1,352 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.IO
+Imports GalvaVik.Designer
+Imports GalvaVik.Designer.ComponentDefinitions
+
+Namespace DesignerUI.PageBuilder
+
+    ' Members of the page designer that its other parts call and that work on its own private
+    ' fields: opening a page, the render flag, the page information, the code-behind and controls
+    ' code, the empty-cell clean-up rule, panel ranges, undo state and the selected item.
+    Partial Public Class HTMLEditor
+        Inherits HTMLUpdator
+
+        ''' <summary>
+        ''' The line break the editor itself puts after a GEN tag in a tabular cell; only breaks
+        ''' written in exactly this form are taken out again when the tag moves.
+        ''' </summary>
+        Public Const SpecialBRTag As String = "<br/>"
+
+        ''' <summary>Opens a page for editing (or only showing) in a preview pane.</summary>
+        Public Sub New(ByVal fullFilePath As String, ByRef browser As WebBrowserControl, ByVal editable As Boolean, Optional ByVal selectable As Boolean = True, Optional ByVal highlightMenu As Boolean = True)
+            Restart(fullFilePath, browser, editable, selectable, highlightMenu)
+        End Sub
+
+        ''' <summary>Shows a page, read-only, in the document of a web browser.</summary>
+        Public Sub New(ByVal fullFilePath As String, ByVal browserControl As AxSHDocVw.AxWebBrowser)
+            If Not IsNothing(browserControl) AndAlso Not IsNothing(browserControl.Document) Then
+                _doc = New MsHtmlInterop.HtmlDocumentAdapter(browserControl.Document)
+            End If
+            Restart(fullFilePath, Nothing, False, False, False)
+        End Sub
+
+#Region " Rendering "
+
+        ''' <summary>The next Render rewrites the whole page instead of patching changed items.</summary>
+        Public Sub ForceSlowRender()
+            _doSlowRender = True
+        End Sub
+
+        ''' <summary>
+        ''' The document the page is rendered into: the one given at construction, else the
+        ''' document of the preview pane's browser. Nothing before a page has loaded.
+        ''' </summary>
+        Public ReadOnly Property IEDocumentObject() As MsHtmlInterop.IHTMLDocument2
+            Get
+                If Not IsNothing(_doc) Then
+                    Return _doc
+                End If
+                If IsNothing(_browser) OrElse IsNothing(_browser.Browser.Document) Then
+                    Return Nothing
+                End If
+                Return New MsHtmlInterop.HtmlDocumentAdapter(_browser.Browser.Document)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' After a save: a changed file header means the page must be read again for the
+        ''' preview to show it.
+        ''' </summary>
+        Public Sub TriggerRefresh(ByVal isFileHeaderDirty As Boolean)
+            If isFileHeaderDirty Then
+                Refresh()
+            End If
+        End Sub
+
+#End Region
+
+#Region " Page information "
+
+        ''' <summary>
+        ''' The records (GEN:RECORD and GEN:TABLE panels) of the page and the names of its GEN tags,
+        ''' built from the layout when there is none yet or a rebuild was asked for.
+        ''' </summary>
+        Public Function GetPageInfo() As PageInfo
+            If Not IsNothing(_pageinfo) AndAlso Not _forcePageInfoRebuild Then
+                Return _pageinfo
+            End If
+            _forcePageInfoRebuild = False
+
+            Dim page As New PageInfo(_fullFilePath)
+            Dim isFirstPanel As Boolean = True
+            Dim openRecords As New Stack
+
+            For Each obj As Object In LookupList()
+                Dim item As BaseItem = CType(obj, BaseItem)
+                If Not item.IsHTML OrElse Not item.TagName.StartsWith("GEN:") Then
+                    Continue For
+                End If
+
+                Dim isPanel As Boolean = (item.TagName = "GEN:RECORD" OrElse item.TagName = "GEN:TABLE")
+                If Not item.IsStartTag Then
+                    ' The end tag of a panel closes the record opened by its start tag.
+                    If isPanel AndAlso openRecords.Count > 0 Then
+                        CType(openRecords.Pop(), RecordInfo).EndingID = item.ID
+                    End If
+                    Continue For
+                End If
+
+                Dim name As String = CType(item, HTMLItem).Attribute("NAME")
+                If isPanel Then
+                    Dim tableName As String = ""
+                    Dim defaultSortOrder As String = ""
+                    Dim secondarySortOrder As String = ""
+                    GetTableName(name, tableName)
+                    GetSortOrder(name, defaultSortOrder, secondarySortOrder)
+                    Dim record As RecordInfo = page.CreateRecord(name, "", _fullFilePath, item.ID, tableName, item, False, isFirstPanel, Nothing, defaultSortOrder, secondarySortOrder, ComponentBinding)
+                    isFirstPanel = False
+                    openRecords.Push(record)
+                Else
+                    page.AddToMasterDictionary(name)
+                End If
+            Next
+
+            page.Initializing = False
+            _pageinfo = page
+            Return page
+        End Function
+
+#End Region
+
+#Region " Code-behind and controls code "
+
+        ''' <summary>The page's code-behind text, as kept in memory until the page is saved.</summary>
+        Public Property SourceCode() As String
+            Get
+                Return _sourceCode
+            End Get
+            Set(ByVal value As String)
+                _sourceCode = value
+            End Set
+        End Property
+
+        ''' <summary>The controls code that goes into the page's controls (.designer) file.</summary>
+        Public Property ControlsCode() As String
+            Get
+                Return _controlsCode
+            End Get
+            Set(ByVal value As String)
+                _controlsCode = value
+            End Set
+        End Property
+
+        Private Sub LoadSourceCodeIntoMemory(ByVal sourceCodeFilePath As String)
+            _sourceCode = ReadCodeFile(sourceCodeFilePath)
+        End Sub
+
+        Private Sub LoadControlsCodeIntoMemory(ByVal controlsCodeFilePath As String)
+            _controlsCode = ReadCodeFile(controlsCodeFilePath)
+        End Sub
+
+        ' A page without the file has no code of that kind.
+        Private Shared Function ReadCodeFile(ByVal filePath As String) As String
+            If filePath = "" OrElse Not File.Exists(filePath) Then
+                Return ""
+            End If
+            Return CommonUtils.ReadTextFile(filePath)
+        End Function
+
+#End Region
+
+#Region " Empty rows and columns "
+
+        ''' <summary>What happens to table rows and columns an edit leaves empty.</summary>
+        Public Property AutoDelete() As DeleteEmptyStatus
+            Get
+                Return _autoDelete
+            End Get
+            Set(ByVal value As DeleteEmptyStatus)
+                _autoDelete = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Whether empty rows and columns may be deleted. When the rule is to ask, the user is asked
+        ''' once; the answer becomes the rule for the rest of the edit.
+        ''' </summary>
+        Public ReadOnly Property OkayToDeleteEmptyStuff() As Boolean
+            Get
+                Select Case _autoDelete
+                    Case DeleteEmptyStatus.Delete
+                        Return True
+                    Case DeleteEmptyStatus.DeleteWithPrompting
+                        If MessageBox.Show("Would you like to delete the empty table row(s) or column(s) after the objects are moved?", _
+                                           "Confirm Table Cell Cleanup", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
+                            _autoDelete = DeleteEmptyStatus.Delete
+                            Return True
+                        End If
+                        _autoDelete = DeleteEmptyStatus.DoNotDelete
+                        Return False
+                End Select
+                Return False
+            End Get
+        End Property
+
+#End Region
+
+#Region " Panels "
+
+        ''' <summary>
+        ''' The IDs of the start and end tag of a panel, by the 1-based panel index GetPanelIndex
+        ''' gives. A GEN:MENU panel has no end tag of its own: both IDs are its tag's. False when
+        ''' there is no such panel or its end tag is missing.
+        ''' </summary>
+        Private Function GetPanelTagIDRange(ByVal goalPanelIndex As Integer, ByRef startPanelTagID As String, ByRef endPanelTagID As String) As Boolean
+            startPanelTagID = ""
+            endPanelTagID = ""
+            If goalPanelIndex < 1 Then
+                Return False
+            End If
+
+            Dim panelIndex As Integer = 0
+            Dim nestingLevel As Integer = 0
+            Dim goalNestingLevel As Integer = -1
+
+            For Each obj As Object In Me.LookupList
+                Dim item As BaseItem = CType(obj, BaseItem)
+                If item.IsAPanel AndAlso Not item.IsGroupAHiddenSpecialOne Then
+                    If item.IsStartTag Then
+                        nestingLevel += 1
+                        panelIndex += 1
+                        If panelIndex = goalPanelIndex Then
+                            startPanelTagID = item.ID
+                            goalNestingLevel = nestingLevel
+                        End If
+                    End If
+                    If Not item.IsStartTag OrElse item.TagName = "GEN:MENU" Then
+                        If nestingLevel = goalNestingLevel Then
+                            endPanelTagID = item.ID
+                            Return True
+                        End If
+                        nestingLevel -= 1
+                    End If
+                End If
+            Next
+
+            Return False
+        End Function
+
+#End Region
+
+#Region " Selection and undo "
+
+        ''' <summary>Selects the first panel of a newly loaded page, else its first selectable item.</summary>
+        Private Sub SetInitialSelection()
+            If Not _isSelectable Then
+                Return
+            End If
+            Dim firstSelectable As BaseItem = Nothing
+            For Each obj As Object In LookupList()
+                Dim item As BaseItem = CType(obj, BaseItem)
+                If item.IsSelectable Then
+                    If item.IsStartTag AndAlso item.IsAPanel AndAlso Not item.IsGroupAHiddenSpecialOne Then
+                        item.Selected = True
+                        Return
+                    End If
+                    If IsNothing(firstSelectable) Then
+                        firstSelectable = item
+                    End If
+                End If
+            Next
+            If Not IsNothing(firstSelectable) Then
+                firstSelectable.Selected = True
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Records the page as it now stands as the starting frame of the undo buffer, so that
+        ''' undo returns to it and a page just loaded has no unsaved changes.
+        ''' </summary>
+        Private Sub SaveState()
+            If Not _isEditable Then
+                Return
+            End If
+            Dim cbf As String = ""
+            If Not IsNothing(Me.ComponentBinding) Then
+                cbf = Me.ComponentBinding.ToStrXml()
+            End If
+            _undoBuffer.Push(Me.LayoutHTML(), Me.GetSelectedItems(True), cbf, Me.ScrollLeft, Me.ScrollTop, GetCollapsedGroups(), _sourceCode, _controlsCode)
+        End Sub
+
+        ''' <summary>True when the selected item is a GEN tag, which the binding wizard edits.</summary>
+        Private Function IsSelectedItemBindable() As Boolean
+            Dim item As BaseItem = MostRecentlySelectedItem
+            Return Not IsNothing(item) AndAlso item.TagName.StartsWith("GEN:")
+        End Function
+
+        ''' <summary>True when the selected item lies inside a record or table panel.</summary>
+        Private Function IsSelectedItemInsidePanel() As Boolean
+            Dim item As BaseItem = MostRecentlySelectedItem
+            Return Not IsNothing(item) AndAlso Not IsNothing(item.RecordPanel)
+        End Function
+
+        ''' <summary>True when the selected item is a GEN:CONTROL (a configurable user control).</summary>
+        Public Function IsSelectedItemGenControl() As Boolean
+            Dim item As BaseItem = MostRecentlySelectedItem
+            Return Not IsNothing(item) AndAlso item.TagName = "GEN:CONTROL"
+        End Function
+
+        ''' <summary>True when the item is inside a GEN:ITEMTEMPLATE (a repeated table row).</summary>
+        Public Function IsSelectedItemInsideItemTemplate(ByVal item As BaseItem) As Boolean
+            Dim parent As BaseItem = item
+            Do While Not IsNothing(parent)
+                If parent.TagName = "GEN:ITEMTEMPLATE" Then
+                    Return True
+                End If
+                parent = parent.ParentItem
+            Loop
+            Return False
+        End Function
+
+#End Region
+
+#Region " Text alignment "
+
+        ''' <summary>The ALIGN of a table cell; Unknown when the cell has none.</summary>
+        Private Function GetTextAlignment(ByVal cell As BaseItem) As TextAlignmentType
+            If IsNothing(cell) OrElse Not cell.IsHTML Then
+                Return TextAlignmentType.Unknown
+            End If
+            Select Case CType(cell, HTMLItem).Attribute("ALIGN").ToUpperInvariant()
+                Case "LEFT"
+                    Return TextAlignmentType.Left
+                Case "CENTER"
+                    Return TextAlignmentType.Center
+                Case "JUSTIFY"
+                    Return TextAlignmentType.Justify
+                Case "RIGHT"
+                    Return TextAlignmentType.Right
+            End Select
+            Return TextAlignmentType.Unknown
+        End Function
+
+        ''' <summary>Sets the ALIGN of a table cell; Unknown takes it away.</summary>
+        Private Sub SetTextAlignment(ByVal cell As BaseItem, ByVal alignment As TextAlignmentType)
+            If IsNothing(cell) OrElse Not cell.IsHTML Then
+                Return
+            End If
+            Dim htmlCell As HTMLItem = CType(cell, HTMLItem)
+            If alignment = TextAlignmentType.Unknown Then
+                htmlCell.RemoveAttribute("ALIGN")
+            Else
+                htmlCell.ReplaceAttribute("ALIGN", alignment.ToString().ToLowerInvariant())
+            End If
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace
