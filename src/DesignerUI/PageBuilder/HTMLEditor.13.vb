@@ -33,12 +33,12 @@ Namespace DesignerUI.PageBuilder
 						Dim closeBracketIndex As Integer = html.IndexOf(" ", openBracketIndex)
 
 						If closeBracketIndex >= 0 AndAlso (closeBracketIndex - openBracketIndex - 1) > 0 Then
-							tag = html.Substring(openBracketIndex + 1, closeBracketIndex - openBracketIndex - 1).ToUpper(Globalization.CultureInfo.InvariantCulture)
+							tag = html.Substring(openBracketIndex + 1, closeBracketIndex - openBracketIndex - 1).ToUpper(System.Globalization.CultureInfo.InvariantCulture)
 						End If
 					End If
 				End If
-				tag = tag.ToUpper(Globalization.CultureInfo.InvariantCulture)
-				Dim upperHTML As String = html.ToUpper(Globalization.CultureInfo.InvariantCulture)
+				tag = tag.ToUpper(System.Globalization.CultureInfo.InvariantCulture)
+				Dim upperHTML As String = html.ToUpper(System.Globalization.CultureInfo.InvariantCulture)
 
 				' The isSingleItem argument is always replaced here. Markup holding a table, row
 				' or cell tag, or a GEN:CONTROL tag, counts as multi-item. Everything else counts

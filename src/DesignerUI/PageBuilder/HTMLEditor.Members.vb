@@ -312,6 +312,168 @@ Namespace DesignerUI.PageBuilder
 
 #End Region
 
+#Region " Field layout in a panel's table "
+
+        ' The cell of the table that holds the item, directly or through tables nested in it;
+        ' Nothing when the item is not inside the table.
+        Private Shared Function CellInTable(ByVal item As BaseItem, ByVal table As BaseItem) As BaseItem
+            If IsNothing(item) OrElse IsNothing(table) Then
+                Return Nothing
+            End If
+            Dim cell As BaseItem = item.FindNearestCell()
+            Do While Not IsNothing(cell)
+                If cell.FindNearestTable() Is table Then
+                    Return cell
+                End If
+                If IsNothing(cell.ParentItem) Then
+                    Return Nothing
+                End If
+                cell = cell.ParentItem.FindNearestCell()
+            Loop
+            Return Nothing
+        End Function
+
+        ' The column indices, in the table, of the cells that hold the given items, each once and
+        ' in ascending order.
+        Private Shared Function ColumnIndicesOf(ByVal items As ArrayList, ByVal table As BaseItem) As ArrayList
+            Dim indices As New ArrayList
+            For Each item As BaseItem In items
+                Dim cell As BaseItem = CellInTable(item, table)
+                If Not IsNothing(cell) AndAlso Not indices.Contains(cell.ColumnIndex()) Then
+                    indices.Add(cell.ColumnIndex())
+                End If
+            Next
+            indices.Sort()
+            Return indices
+        End Function
+
+        Private Shared Function FieldValueItems(ByVal record As RecordInfo) As ArrayList
+            Dim items As New ArrayList
+            Dim i As Integer = 0
+            Dim fieldValue As FieldValueInfo = record.GetFieldValue(i)
+            Do While Not IsNothing(fieldValue)
+                If Not IsNothing(fieldValue.Item) Then items.Add(fieldValue.Item)
+                i += 1
+                fieldValue = record.GetFieldValue(i)
+            Loop
+            Return items
+        End Function
+
+        Private Shared Function FieldLabelItems(ByVal record As RecordInfo) As ArrayList
+            Dim items As New ArrayList
+            Dim i As Integer = 0
+            Dim fieldLabel As FieldLabelInfo = record.GetFieldLabel(i)
+            Do While Not IsNothing(fieldLabel)
+                If Not IsNothing(fieldLabel.Item) Then items.Add(fieldLabel.Item)
+                i += 1
+                fieldLabel = record.GetFieldLabel(i)
+            Loop
+            Return items
+        End Function
+
+        ' The filters of the record and, for each, the label of the same field.
+        Private Shared Sub FilterItems(ByVal record As RecordInfo, ByVal filters As ArrayList, ByVal labels As ArrayList)
+            Dim i As Integer = 0
+            Dim filter As FilterInfo = record.GetFilter(i)
+            Do While Not IsNothing(filter)
+                If Not IsNothing(filter.Item) Then filters.Add(filter.Item)
+                Dim label As FieldLabelInfo = record.GetFieldLabel(filter.TableAlias, filter.FieldName)
+                If Not IsNothing(label) AndAlso Not IsNothing(label.Item) Then labels.Add(label.Item)
+                i += 1
+                filter = record.GetFilter(i)
+            Loop
+        End Sub
+
+        ''' <summary>The columns of the panel's table that hold field labels.</summary>
+        Private Function DetermineFieldLabelColumnIndices(ByVal record As RecordInfo, ByVal table As BaseItem) As ArrayList
+            Return ColumnIndicesOf(FieldLabelItems(record), table)
+        End Function
+
+        ''' <summary>The columns of the panel's table that hold field values.</summary>
+        Private Function DetermineFieldValueColumnIndices(ByVal record As RecordInfo, ByVal table As BaseItem) As ArrayList
+            Return ColumnIndicesOf(FieldValueItems(record), table)
+        End Function
+
+        ''' <summary>The columns of the filter table that hold the labels of the filtered fields.</summary>
+        Private Function DetermineFilterFieldLabelColumnIndices(ByVal record As RecordInfo, ByVal table As BaseItem) As ArrayList
+            Dim filters As New ArrayList
+            Dim labels As New ArrayList
+            FilterItems(record, filters, labels)
+            Return ColumnIndicesOf(labels, table)
+        End Function
+
+        ''' <summary>The columns of the filter table that hold filters.</summary>
+        Private Function DetermineFilterColumnIndices(ByVal record As RecordInfo, ByVal table As BaseItem) As ArrayList
+            Dim filters As New ArrayList
+            Dim labels As New ArrayList
+            FilterItems(record, filters, labels)
+            Return ColumnIndicesOf(filters, table)
+        End Function
+
+        ''' <summary>How many columns of the panel's table hold field values.</summary>
+        Private Function DetermineNumberOfFieldValueColumns(ByVal record As RecordInfo, ByVal table As BaseItem) As Integer
+            Return DetermineFieldValueColumnIndices(record, table).Count
+        End Function
+
+        ''' <summary>Marks each field value that has a label for the same field.</summary>
+        Private Sub MatchupFieldValuesWithFieldLabels(ByVal record As RecordInfo)
+            Dim i As Integer = 0
+            Dim fieldValue As FieldValueInfo = record.GetFieldValue(i)
+            Do While Not IsNothing(fieldValue)
+                Dim label As FieldLabelInfo = record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName)
+                fieldValue.HasAConnectedFieldLabel = Not IsNothing(label) AndAlso Not IsNothing(label.Item)
+                i += 1
+                fieldValue = record.GetFieldValue(i)
+            Loop
+        End Sub
+
+        ''' <summary>
+        ''' How field values stand to their labels: in one cell, side by side in a row, or below
+        ''' them; below them with the values across one row is the horizontal form. The field value
+        ''' in the cell of cursorPoint is looked at when there is one, else the first with a label.
+        ''' </summary>
+        Private Function DetermineFieldValuesFieldLabelsFormat(ByVal record As RecordInfo, ByVal cursorPoint As BaseItem) As RecordInfo.FieldValueOrientationType
+            Dim cursorCell As BaseItem = Nothing
+            If Not IsNothing(cursorPoint) Then cursorCell = cursorPoint.FindNearestCell()
+            Dim valueCell As BaseItem = Nothing
+            Dim labelCell As BaseItem = Nothing
+            Dim valueRows As New ArrayList
+
+            Dim i As Integer = 0
+            Dim fieldValue As FieldValueInfo = record.GetFieldValue(i)
+            Do While Not IsNothing(fieldValue)
+                If Not IsNothing(fieldValue.Item) Then
+                    Dim cell As BaseItem = fieldValue.Item.FindNearestCell()
+                    If Not IsNothing(cell) AndAlso Not valueRows.Contains(cell.RowIndex()) Then valueRows.Add(cell.RowIndex())
+                    Dim label As FieldLabelInfo = record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName)
+                    If Not IsNothing(cell) AndAlso Not IsNothing(label) AndAlso Not IsNothing(label.Item) Then
+                        If IsNothing(valueCell) OrElse cell Is cursorCell Then
+                            valueCell = cell
+                            labelCell = label.Item.FindNearestCell()
+                        End If
+                    End If
+                End If
+                i += 1
+                fieldValue = record.GetFieldValue(i)
+            Loop
+
+            If IsNothing(valueCell) OrElse IsNothing(labelCell) Then
+                Return RecordInfo.FieldValueOrientationType.Unknown
+            End If
+            If valueCell Is labelCell Then
+                Return RecordInfo.FieldValueOrientationType.SingleCell
+            End If
+            If valueCell.RowIndex() = labelCell.RowIndex() Then
+                Return RecordInfo.FieldValueOrientationType.SideBySide
+            End If
+            If valueRows.Count = 1 Then
+                Return RecordInfo.FieldValueOrientationType.AboveAndBelowHorizontal
+            End If
+            Return RecordInfo.FieldValueOrientationType.AboveAndBelowVertical
+        End Function
+
+#End Region
+
 #Region " Text alignment "
 
         ''' <summary>The ALIGN of a table cell; Unknown when the cell has none.</summary>
@@ -346,6 +508,27 @@ Namespace DesignerUI.PageBuilder
         End Sub
 
 #End Region
+
+        Partial Public MustInherit Class BaseItem
+
+            ''' <summary>
+            ''' True for an item with nothing to show: text of spaces, tabs and line breaks only
+            ''' (and &amp;nbsp; when treatNbspAsWhitespace is set).
+            ''' </summary>
+            Default Public ReadOnly Property IsEmptyItem(ByVal treatNbspAsWhitespace As Boolean) As Boolean
+                Get
+                    Return IsWhiteSpace(treatNbspAsWhitespace)
+                End Get
+            End Property
+
+            ''' <summary>Text that may be left out of a layout: it holds only whitespace.</summary>
+            Public ReadOnly Property IsOptional() As Boolean
+                Get
+                    Return IsEmptyItem(True)
+                End Get
+            End Property
+
+        End Class
 
     End Class
 
