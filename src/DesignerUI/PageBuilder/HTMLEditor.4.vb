@@ -806,7 +806,7 @@ Partial Public Class HTMLEditor
                 dynamicTextTag = CType(currentItem, HTMLItem)
                 Dim name As String = dynamicTextTag.Attribute("NAME")
                 If name <> "" Then
-                    Dim compositor As Designer.ComponentDefinitions.ComponentAttributeGroup = PagePropertiesUIUtils.GetCompositor(ComponentBinding, name)
+                    Dim compositor As Designer.ComponentDefinitions.ComponentAttributeGroup = PagePropertiesPageUtils.GetCompositor(ComponentBinding, name)
                     If (Not IsNothing(compositor)) AndAlso compositor.IsPassthroughAttributePresent("Text", True) Then
                         labelText = compositor.Attributes.GetAttribute("Text")
                     End If

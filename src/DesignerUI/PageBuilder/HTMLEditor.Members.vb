@@ -238,6 +238,81 @@ Namespace DesignerUI.PageBuilder
             Return False
         End Function
 
+        ' The items of a panel, from its start tag to its end tag, as they stand in the start tag's
+        ' container; Nothing when the range cannot be found or does not share one container.
+        Private Function GetPanelItems(ByVal panelIndex As Integer) As ArrayList
+            Dim startID As String = ""
+            Dim endID As String = ""
+            If Not GetPanelTagIDRange(panelIndex, startID, endID) Then
+                Return Nothing
+            End If
+            Dim startItem As BaseItem = CType(_lookupTable(startID), BaseItem)
+            Dim endItem As BaseItem = CType(_lookupTable(endID), BaseItem)
+            If IsNothing(startItem) OrElse IsNothing(endItem) OrElse IsNothing(startItem.ParentItem) _
+               OrElse Not startItem.ParentItem Is endItem.ParentItem OrElse Not startItem.ParentItem.IsNested Then
+                Return Nothing
+            End If
+            Dim siblings As ArrayList = CType(startItem.ParentItem, NestedHTMLItem).ItemList
+            Dim first As Integer = siblings.IndexOf(startItem)
+            Dim last As Integer = siblings.IndexOf(endItem)
+            If first < 0 OrElse last < first Then
+                Return Nothing
+            End If
+            Return siblings.GetRange(first, last - first + 1)
+        End Function
+
+        ''' <summary>Moves a panel, by its 1-based index, to the end of a table cell.</summary>
+        Private Function MovePanelToCell(ByVal panelIndex As Integer, ByVal cell As BaseItem) As Boolean
+            Dim items As ArrayList = GetPanelItems(panelIndex)
+            If IsNothing(items) OrElse IsNothing(cell) OrElse Not cell.IsNested Then
+                Return False
+            End If
+            For Each item As BaseItem In items
+                cell.AddItem(item)
+            Next
+            ForceSlowRender()
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' Moves a panel next to another one, both by their 1-based index: a panel moved down the
+        ''' page goes after the target panel, one moved up goes before it. A panel cannot be moved
+        ''' next to itself or into one of its children.
+        ''' </summary>
+        Private Function MovePanelRelativeToPanel(ByVal panelIndex As Integer, ByVal targetPanelIndex As Integer) As Boolean
+            If panelIndex = targetPanelIndex Then
+                Return False
+            End If
+            Dim items As ArrayList = GetPanelItems(panelIndex)
+            Dim targetItems As ArrayList = GetPanelItems(targetPanelIndex)
+            If IsNothing(items) OrElse IsNothing(targetItems) Then
+                Return False
+            End If
+            Dim targetStart As BaseItem = CType(targetItems(0), BaseItem)
+            For Each item As BaseItem In items
+                If item Is targetStart OrElse IsItemADescendent(item, targetStart) Then
+                    Return False
+                End If
+            Next
+
+            Dim container As NestedHTMLItem = CType(targetStart.ParentItem, NestedHTMLItem)
+            Dim movingDown As Boolean = panelIndex < targetPanelIndex
+            Dim anchor As BaseItem = CType(targetItems(targetItems.Count - 1), BaseItem)
+            For Each item As BaseItem In items
+                item.ParentItem.RemoveItem(item)
+                Dim position As Integer
+                If movingDown Then
+                    position = container.ItemList.IndexOf(anchor) + 1
+                    anchor = item
+                Else
+                    position = container.ItemList.IndexOf(targetStart)
+                End If
+                container.InsertItem(position, item)
+            Next
+            ForceSlowRender()
+            Return True
+        End Function
+
 #End Region
 
 #Region " Selection and undo "

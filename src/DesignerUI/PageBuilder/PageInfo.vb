@@ -591,7 +591,7 @@ Namespace DesignerUI.PageBuilder
 
         End Sub
 
-        Public Function GetJustification(ByVal recInfo As DesignerUI.PageBuilder.RecordInfo, ByVal colName As String) As JustificationChoices
+        Friend Function GetJustification(ByVal recInfo As DesignerUI.PageBuilder.RecordInfo, ByVal colName As String) As JustificationChoices
             Return AppWizardUtils.GetJustification(recInfo.TableDefinition, colName, Common.SchemaMgr)
         End Function
 
