@@ -1,6 +1,8 @@
 Option Strict On
 Option Explicit On 
 
+Imports System.IO
+Imports System.Text.RegularExpressions
 Imports System.Threading
 
 Namespace DesignerUI
@@ -91,6 +93,98 @@ Partial Friend Class RegenerationManager
         Designer.DesignerCache.BuildInProgress = True
         WorkerThread.Start()
 
+    End Sub
+
+    ''' <summary>Asks the running build or regeneration to stop (the Cancel button of the build dialog).</summary>
+    Friend Shared Sub Cancel()
+        Cancelled = True
+    End Sub
+
+    ''' <summary>
+    ''' The worker of Start (Build, Regenerate Stored Procedures): installs again, in the database of
+    ''' each linked table, the stored procedures generated for it (the .sql files of the
+    ''' application's StoredProcedures\table folder). Regenerated is set when every script ran; ErrorOccurred and
+    ''' StatusMessage tell of a failure; IsStopped and Pending of a cancelled run, with scripts
+    ''' left to run. CompletionSignal is set when it ends, however it ends.
+    ''' </summary>
+    Private Shared Sub AlterPrepToMigrate()
+        IsRunning = True
+        Cancelled = False
+        Try
+            If Not Designer.DesignerContext.ShouldGenerateAnyStoredProcedures() Then
+                StatusMessage = "This application does not use stored procedures."
+                Report(Designer.MessageHub.MessageLevel.Information, StatusMessage)
+                Return
+            End If
+            Report(Designer.MessageHub.MessageLevel.Information, "Regenerating stored procedures...")
+            Dim tables As Designer.Schema.TableDefinition2() = Designer.DesignerContext.GetLinkedTables()
+            If Not IsNothing(tables) Then
+                For Each table As Designer.Schema.TableDefinition2 In tables
+                    If Not InstallTableProcedures(table) Then
+                        IsStopped = True
+                        Pending = True
+                        StatusMessage = "The stored procedure regeneration was cancelled."
+                        Report(Designer.MessageHub.MessageLevel.Warning, StatusMessage)
+                        Return
+                    End If
+                Next
+            End If
+            Regenerated = True
+            StatusMessage = "Stored procedures regenerated successfully."
+            Report(Designer.MessageHub.MessageLevel.Success, StatusMessage)
+        Catch ex As ThreadAbortException
+            IsStopped = True
+            Pending = True
+            StatusMessage = "The stored procedure regeneration was cancelled."
+        Catch ex As Exception
+            ErrorOccurred = True
+            StatusMessage = ex.Message
+            Report(Designer.MessageHub.MessageLevel.Warning, "Stored procedure regeneration failed: " & ex.Message)
+        Finally
+            ResultLogged = True
+            Designer.DesignerCache.BuildInProgress = False
+            IsRunning = False
+            If Not IsNothing(CompletionSignal) Then
+                CompletionSignal.Set()
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs the table's scripts on its connection, each GO-separated batch as one command.
+    ''' Returns False when cancelled before the last one.
+    ''' </summary>
+    Private Shared Function InstallTableProcedures(ByVal table As Designer.Schema.TableDefinition2) As Boolean
+        Dim folder As String = Designer.DesignerUtilities.GetStoredProceduresPath(table.GetTableName(), Nothing)
+        If Not Directory.Exists(folder) OrElse IsNothing(table.Connection) Then
+            Return True
+        End If
+        Dim scripts As String() = Directory.GetFiles(folder, "*.sql")
+        Array.Sort(scripts)
+        For Each script As String In scripts
+            If Cancelled Then
+                Return False
+            End If
+            Report(Designer.MessageHub.MessageLevel.Information, "Installing " & Path.GetFileNameWithoutExtension(script))
+            For Each batch As String In Regex.Split(File.ReadAllText(script), "^\s*GO\s*$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
+                If batch.Trim() <> "" Then
+                    Designer.CodeGenerator.StoredProcedureInstaller.ExecuteSql(batch, table.Connection.ConnectionName)
+                End If
+            Next
+            LogEntries.Add(script)
+            If Not IsNothing(Callback) Then
+                Callback(Designer.BuildProgressForm.Increment.StoreProcedure)
+            End If
+        Next
+        Return True
+    End Function
+
+    Private Shared Sub Report(ByVal level As Designer.MessageHub.MessageLevel, ByVal message As String)
+        If IsNothing(ProgressReporter) Then
+            Post(level, message)
+        Else
+            ProgressReporter(Nothing, New Designer.StatusMessageEventArgs(message, level, Designer.MessageHub.MessagePriority.High))
+        End If
     End Sub
 
     Friend Shared Sub DisableLeaseTime()

@@ -301,6 +301,46 @@ Partial Class Activation
 
   End Function
 
+  ''' <summary>
+  ''' The request every call to the activation server sends: this version of the program, this
+  ''' machine (name, MAC and IP address, licence machine key), the Nexus key stored by an earlier
+  ''' reply, and keyCode (Nothing sends the key of the current licence).
+  ''' </summary>
+  Friend Shared Function BuildLicenseRequest(ByVal keyCode As String, ByVal version As Integer) As LicenseRequest
+    Dim tr As New LicenseRequest()
+    tr.Version = version
+    tr.ProductVersion = GalvaVik.Designer.SharedUtils.GetVersionMajorMinorBuild()
+    If IsNothing(keyCode) Then
+      keyCode = GetProductCode()
+    End If
+    tr.KeyCode = keyCode
+    tr.MachineName = GalvaVik.Designer.HostInfo.GetHostName()
+    tr.MachineAddress = GalvaVik.Designer.HostInfo.GetMACAddress()
+    tr.IpAddress = GalvaVik.Designer.HostInfo.GetIPAddress()
+    tr.HardwareKey = GalvaVik.Designer.Licensing.LicenseManager.GetXheoMachineKey()
+    tr.RequestNexusKey = GalvaVik.Designer.Licensing.LicenseManager.GetNexusKeySaved
+    Return tr
+  End Function
+
+  ''' <summary>
+  ''' Asks the activation server to verify this machine's licence (AV) and stores the Nexus key of
+  ''' its reply. The reply says whether the licence holds; a server that cannot be reached throws.
+  ''' </summary>
+  Friend Shared Function FetchLicenseWithOnlineActivation() As ActivationResult
+    Dim asServer As ActivationServer = New ActivationServer()
+    GalvaVik.Designer.WebServiceConfigurator.ApplyActivationUrl(asServer)
+    GalvaVik.Designer.WebServiceConfigurator.ConfigureSoapProxy(asServer)
+
+    Dim rc As ActivationResult = asServer.AV(BuildLicenseRequest(Nothing, 0))
+    If IsNothing(rc) Then
+      rc = New ActivationResult()
+      rc.Success = False
+      rc.Message = "The activation server sent no reply."
+    End If
+    ClearNexusKeys(rc)
+    Return rc
+  End Function
+
 #Region "Nexus ID Storing and retrieval from the registry."
 
   ''' <summary>
