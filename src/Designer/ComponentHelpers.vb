@@ -324,6 +324,11 @@ Partial Friend Class ApplicationBuildTask
         End Try
     End Sub
 
+    ''' <summary>Hands the outcome to the main window, as OpenApplicationThread does.</summary>
+    Private Sub OnDone()
+        DesignerUI.Main.MainForm.Instance.EndOpenApplication(Me.Succeeded, Me.[Error], Me.EnableMenus, Me.OpenApplicationTab, Me.ClearAppWizard, Me.UsedFolderSelectionDialog)
+    End Sub
+
     Friend ReadOnly Property Context() As ApplicationBuildTask.CompletionHandler
         Get
             Return AddressOf Me.OnDone
@@ -419,6 +424,18 @@ Friend Class QueryParameter
         Kind = QueryParameter.KeyType.PK
         Note = Nothing
     End Sub
+
+    ''' <summary>
+    ''' One name=value pair of a query string, split at the first "=" ("a=b=c" gives a and b=c);
+    ''' a pair without "=" is a name with an empty value.
+    ''' </summary>
+    Friend Shared Function FromString(ByVal pair As String) As QueryParameter
+        Dim pos As Integer = pair.IndexOf("=")
+        If pos < 0 Then
+            Return New QueryParameter(pair, "")
+        End If
+        Return New QueryParameter(pair.Substring(0, pos), pair.Substring(pos + 1))
+    End Function
 
     Friend Property ParameterName() As String
         Get

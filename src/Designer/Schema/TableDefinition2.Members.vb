@@ -27,6 +27,13 @@ Namespace Designer.Schema
             Return _xml.TableName
         End Function
 
+        ''' <summary>The TemplateName setting of the definition, "" when it has none.</summary>
+        Friend ReadOnly Property TemplateName() As String
+            Get
+                Return _xml.Definition.GetMiscValue("TemplateName")
+            End Get
+        End Property
+
         ''' <summary>The table type's name (GENERIC, VIRTUAL …).</summary>
         Friend Function GetTableType() As String
             Return _xml.GetTableType().ToString()

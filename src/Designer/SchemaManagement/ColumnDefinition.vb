@@ -15,6 +15,17 @@ Namespace Designer.Schema
             _table = table
         End Sub
 
+        ''' <summary>The column of the table definition with that internal name (no element when none has it).</summary>
+        Friend Sub New(ByVal internalName As String, ByVal table As TableDefinition2)
+            For Each column As ColumnDefinition In table.ColumnDefinitions
+                If column.InternalName = internalName Then
+                    _element = column.Element
+                    _table = column.TableDef
+                    Return
+                End If
+            Next
+        End Sub
+
         Friend ReadOnly Property Element() As XmlElement
             Get
                 Return _element
