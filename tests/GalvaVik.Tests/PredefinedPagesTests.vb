@@ -1,0 +1,76 @@
+Imports System.IO
+Imports GalvaVik.Designer
+Imports GalvaVik.Designer.SchemaManagement
+
+Public Class PredefinedPagesTests
+
+    Private Shared Function TempFolder() As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "predef-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    Private Shared Function Table(ByVal name As String) As XmlTableDefinition
+        Return New XmlTableDefinition("<XMLDefinition Generator=""GalvaVik Designer"" Version=""1.3.9"" DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition /><TableName>" & name & "</TableName></XMLDefinition>")
+    End Function
+
+    <Fact>
+    Public Sub EachPageKindOfPageDefinitionsIsPlannedOnceForATableInItsOwnFolder()
+        Dim app As String = TempFolder()
+        Dim manager As New PredefinedPageManger(app, Nothing)
+        Dim pages() As PreDefinedPageProperties = manager.GetTablePages(Table("Order Details"), Nothing)
+
+        Assert.Equal(New String() {"ShowOrder_DetailsTable", "ShowOrder_DetailsRecord", "EditOrder_DetailsTable", "EditOrder_DetailsRecord", "AddOrder_DetailsRecord"}, _
+                     Array.ConvertAll(pages, Function(p) p.DestinationLayoutPageName))
+        Assert.Equal(Path.Combine(app, "Order_Details", "EditOrder_DetailsRecord.html"), pages(3).DestinationLaoutPageFullPath)
+        Assert.Equal("Edit One Record", pages(3).PanelProps.PanelTemplateObj.PanelType)
+        Assert.Equal("Show Multiple Records", pages(0).PanelProps.PanelTemplateObj.PanelType)
+        ' Only the list page is reached from the menu.
+        Assert.Equal(1, Array.FindAll(pages, Function(p) p.MenuName <> "").Length)
+        Assert.Equal("../Order_Details/ShowOrder_DetailsTable.aspx", pages(0).RedirectURL)
+        Assert.Same(pages(0), manager.GetTablePages(Table("Order Details"), Nothing)(0))
+        Assert.Equal(5, manager.GetAllPages().Length)
+    End Sub
+
+    <Fact>
+    Public Sub PagesAnApplicationHasAreFoundAndTakeThePlaceOfThePlannedOnes()
+        Dim app As String = TempFolder()
+        Directory.CreateDirectory(Path.Combine(app, "Orders"))
+        File.WriteAllText(Path.Combine(app, "Orders", "EditOrdersRecord.html"), "<div></div>")
+        Directory.CreateDirectory(Path.Combine(app, "Styles"))
+
+        Dim found() As PreDefinedPageProperties = New PreDefinedPageScanner(app).GetAllPages()
+        Assert.Equal("EditOrdersRecord", Assert.Single(found).DestinationLayoutPageName)
+
+        Dim manager As New PredefinedPageManger(app, found)
+        Assert.Same(found(0), Assert.Single(manager.GetTablePages(Table("Orders"), Nothing)))
+        manager.DeleteSelectedTablePages("", "", "Orders")
+        Assert.Empty(manager.GetAllPages())
+    End Sub
+
+    <Fact>
+    Public Sub MenuIsWrittenReadBackAndLeftAloneOnceEditedOutsideTheWizard()
+        Dim menuPath As String = Path.Combine(TempFolder(), "Shared", "Menu.html")
+        Dim builder As New PredefinedMenuBuilder(menuPath, "", "")
+        Dim manager As New PredefinedPageManger(Path.GetDirectoryName(Path.GetDirectoryName(menuPath)), Nothing)
+        manager.GetTablePages(Table("Orders"), Nothing)
+        builder.AddMenu(New MenuProperties("Home", "../Default.aspx"))
+        builder.Process(manager.GetAllPages())
+
+        Dim reread As New PredefinedMenuBuilder(menuPath, "", "")
+        Assert.Equal(New String() {"Home", "Orders"}, Array.ConvertAll(reread.MenuPropertiesList.ToArray(), Function(m) CType(m, MenuProperties).MenuText))
+        Assert.Equal("../Orders/ShowOrdersTable.aspx", CType(reread.MenuPropertiesList(1), MenuProperties).RedirectURL)
+        Assert.False(reread.IsReadonly)
+
+        File.AppendAllText(menuPath, "<p>edited</p>")
+        Assert.True(reread.IsReadonly)
+        reread.Update(PredefinedMenuBuilder.Actions.Delete, 0)
+        reread.Process(Nothing)
+        Assert.EndsWith("<p>edited</p>", File.ReadAllText(menuPath))
+        reread.OverwriteReadonly = True
+        reread.Process(Nothing)
+        Assert.DoesNotContain("edited", File.ReadAllText(menuPath))
+        Assert.False(New PredefinedMenuBuilder(menuPath, "", "").IsReadonly)
+    End Sub
+
+End Class
