@@ -392,7 +392,7 @@ Namespace DesignerUI
             Dim hashTableOfPageSettings As Hashtable
 
             ' Keys are page file paths; values are the role lists chosen for each page.
-            hashTableOfPageSettings = Me.DataSourceStepField.getListOfDefaultValuesSetting()
+            hashTableOfPageSettings = Me.DataSourceStepField.GetChangedPagePermissions()
 
             ' Save the files that could not be saved in a list so that
             ' we can ask once for all files for overwriting ....

@@ -304,11 +304,14 @@ Partial Friend Class SecurityModeStep
         Return Nothing
     End Function
 
-    ''' <summary>The role store of the checked roles button; Nothing when none is checked.</summary>
+    ''' <summary>
+    ''' The role store of the checked roles button, named as the wizard's page settings name it;
+    ''' Nothing when none is checked.
+    ''' </summary>
     Private Function GetSelectedRoles() As String
-        If rbtnProprietoryRoles.Checked Then Return "Proprietory"
+        If rbtnProprietoryRoles.Checked Then Return "ProprietoryRoles"
         If rbtnAzMan.Checked Then Return "AzMan"
-        If rbtnWindowsRoles.Checked Then Return "Windows"
+        If rbtnWindowsRoles.Checked Then Return "WindowsUsersGroups"
         If rbtnASPMemRoles.Checked Then Return "ASPMembership"
         If rbtnNoneRoles.Checked Then Return "None"
         Return Nothing
@@ -342,9 +345,9 @@ Partial Friend Class SecurityModeStep
             Case Else : rbtnNoneSecurity.Checked = True
         End Select
         Select Case settings.GetOptionString(RoleSourceOption, Nothing, DefaultRoles)
-            Case "Proprietory" : rbtnProprietoryRoles.Checked = True
+            Case "ProprietoryRoles" : rbtnProprietoryRoles.Checked = True
             Case "AzMan" : rbtnAzMan.Checked = True
-            Case "Windows" : rbtnWindowsRoles.Checked = True
+            Case "WindowsUsersGroups" : rbtnWindowsRoles.Checked = True
             Case "ASPMembership" : rbtnASPMemRoles.Checked = True
             Case Else : rbtnNoneRoles.Checked = True
         End Select

@@ -137,6 +137,34 @@ Partial Friend Class RoleStoreForm
         Return True
     End Function
 
+    ''' <summary>
+    ''' Keeps the typed store in the shared entry and confirms: a connection string must name an
+    ''' msxml or msldap store; a raw &lt;add name="..." connectionString="..."/&gt; entry must pass
+    ''' ValidateAuthorizationManagerString. Anything else shows a message and leaves the form open.
+    ''' </summary>
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButtonControl.Click
+        Dim connect As String = ConnectionStringTextBoxControl.Text.Trim()
+        If connect.StartsWith("<") Then
+            If Not ValidateAuthorizationManagerString(connect) Then
+                MessageBox.Show("The entry must be of the form <add name=""..."" connectionString=""...""/>.", "Role Store", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Return
+            End If
+            SharedSettingsStore.IsRaw = True
+            SharedSettingsStore.RawXml = connect
+        ElseIf CleanUpString(connect) = "" Then
+            MessageBox.Show("Please enter a connection string starting with " & MsxmlProvider & ":// or " & MsldapProvider & "://.", "Role Store", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return
+        Else
+            SharedSettingsStore.IsRaw = False
+            SharedSettingsStore.ConnectionString = connect
+        End If
+        If RoleStoreNameControl.Text.Trim() <> "" Then SharedSettingsStore.Name = RoleStoreNameControl.Text.Trim()
+        SelectedConnectionString = connect
+        IsConfirmed = True
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
     Private Sub RoleStoreForm_FormClosing(ByVal sender As Object, _
                                     ByVal e As System.Windows.Forms.FormClosingEventArgs)
 

@@ -10,7 +10,7 @@ Partial Public Class RolesTableStep
     Friend WithEvents lblInstructions As System.Windows.Forms.Label
     Friend WithEvents usrInfoTipRoleID As InfoTip
     Friend WithEvents cmbRoleIDField As System.Windows.Forms.ComboBox
-    Friend WithEvents tblDBGroup As tableDatabaseGroup
+    Friend WithEvents tblDBGroup As ConnectionSettingsControl
     Friend WithEvents lblUserIDField As System.Windows.Forms.Label
     Friend WithEvents lblRoleIDField As System.Windows.Forms.Label
     Friend WithEvents errProvider As System.Windows.Forms.ErrorProvider
@@ -48,7 +48,7 @@ Partial Public Class RolesTableStep
         Me.cmbUserIDField = New System.Windows.Forms.ComboBox
         Me.lblUserIDField = New System.Windows.Forms.Label
         Me.errProvider = New System.Windows.Forms.ErrorProvider
-        Me.tblDBGroup = New tableDatabaseGroup
+        Me.tblDBGroup = New ConnectionSettingsControl
         Me.pnlStepDescription.SuspendLayout()
         Me.SuspendLayout()
         '

@@ -22,7 +22,7 @@ Namespace DesignerUI
         Friend WithEvents usrInfoTipPassword As InfoTip
         Friend WithEvents usrInfoTipUserID As InfoTip
         Friend WithEvents errProvider As System.Windows.Forms.ErrorProvider
-        Friend WithEvents tblDBGroup As tableDatabaseGroup
+        Friend WithEvents tblDBGroup As ConnectionSettingsControl
         Friend WithEvents lblWarning As System.Windows.Forms.Label
 
         'Required by the Windows Form Designer
@@ -44,7 +44,7 @@ Namespace DesignerUI
             Me.usrInfoTipPassword = New InfoTip
             Me.usrInfoTipUserID = New InfoTip
             Me.errProvider = New System.Windows.Forms.ErrorProvider
-            Me.tblDBGroup = New tableDatabaseGroup
+            Me.tblDBGroup = New ConnectionSettingsControl
             Me.lblWarning = New System.Windows.Forms.Label
             Me.pnlStepDescription.SuspendLayout()
             Me.SuspendLayout()
