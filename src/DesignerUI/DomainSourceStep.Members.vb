@@ -12,5 +12,15 @@ Partial Friend Class DomainSourceStep
         Next
     End Sub
 
+    ''' <summary>
+    ''' Loads the Active Directory domains kept in the application's settings into the list box.
+    ''' </summary>
+    Friend Sub UpdateRoleStoreObjects()
+        If DomainList Is Nothing Then DomainList = New List(Of String)
+        GetADDomains()
+        PopulateDomainComboBox()
+        DomainsLoaded = True
+    End Sub
+
 End Class
 End Namespace

@@ -505,6 +505,30 @@ notFound:
 
     End Function
 
+    ''' <summary>
+    ''' Reloads the roleManager section and the connection strings from Web.config and lists them:
+    ''' each role provider by name, the default one marked with DefaultSuffix, and each connection
+    ''' string by name.
+    ''' </summary>
+    Friend Sub RefreshRoleSettings()
+        CurrentConfig = LoadRoleManagerConfig()
+        ConnectionStrings = LoadConnectionStrings()
+        RolesList.Items.Clear()
+        For Each provider As RoleProviderEntry In CurrentConfig.Providers
+            If provider.Name = CurrentConfig.DefaultProvider Then
+                RolesList.Items.Add(provider.Name & DefaultSuffix)
+            Else
+                RolesList.Items.Add(provider.Name)
+            End If
+        Next
+        ConnectionStringsList.Items.Clear()
+        For Each entry As ConnectionStringEntry In ConnectionStrings
+            ConnectionStringsList.Items.Add(entry.Name)
+        Next
+        IsDirty = False
+        IsReady = True
+    End Sub
+
     Private Sub GenStep_ShowStep(ByVal sender As Object, ByVal e As TSWizards.ShowStepEventArgs)
 
     End Sub
