@@ -257,9 +257,12 @@ Partial Friend Class SecurityModeStep
     Private Sub rbtnWindowsSecurity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtnWindowsSecurity.CheckedChanged
     End Sub
 
-    ''' <summary>The AppInfo options the step keeps the chosen user store and role store in.</summary>
-    Friend Const UserSourceOption As String = "UserSource"
-    Friend Const RoleSourceOption As String = "RoleSource"
+    ''' <summary>
+    ''' The AppInfo options the step keeps the chosen user store and role store in, named as the
+    ''' application settings keys ProprietorySecurity and ProprietoryRoles.
+    ''' </summary>
+    Friend Const UserSourceOption As String = "ProprietorySecurity"
+    Friend Const RoleSourceOption As String = "ProprietoryRoles"
 
     Private Sub rbtnRoleBasedSecurity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         OnSelectionChanged(sender)
@@ -296,7 +299,7 @@ Partial Friend Class SecurityModeStep
 
     ''' <summary>The user store of the checked security button; Nothing when none is checked.</summary>
     Private Function GetSelectedSecurity() As String
-        If rbtnRoleBasedSecurity.Checked Then Return "RoleBased"
+        If rbtnRoleBasedSecurity.Checked Then Return "ProprietorySecurity"
         If rbtnActiveDirectorySecurity.Checked Then Return "ActiveDirectory"
         If rbtnWindowsSecurity.Checked Then Return "Windows"
         If rbtnASPMemSecurity.Checked Then Return "ASPMembership"
@@ -338,7 +341,7 @@ Partial Friend Class SecurityModeStep
         Dim wasLoading As Boolean = IsLoading
         IsLoading = True
         Select Case settings.GetOptionString(UserSourceOption, Nothing, DefaultSecurity)
-            Case "RoleBased" : rbtnRoleBasedSecurity.Checked = True
+            Case "ProprietorySecurity" : rbtnRoleBasedSecurity.Checked = True
             Case "ActiveDirectory" : rbtnActiveDirectorySecurity.Checked = True
             Case "Windows" : rbtnWindowsSecurity.Checked = True
             Case "ASPMembership" : rbtnASPMemSecurity.Checked = True
