@@ -137,14 +137,14 @@ Namespace DesignerUI
                     If BaseApplicationForm.isRunningInGalvaVikConsole Then
                         pProprietoryRoles = ConsoleApplication.ProprietoryRoles
                     Else
-                        Dim appsrvc As New ApplicationSettingService
-                        Dim appitem As AppSettingsItem = appsrvc.GetAppSettingsItem(ApplicationSettings.ConfigurationKey.ProprietoryRoles)
+                        Dim appsrvc As New WebConfigEditor
+                        Dim appitem As AppSettingsItem = appsrvc.GetSetting(ApplicationSettings.ConfigurationKey.ProprietoryRoles)
                         ' When the setting is missing, the default is stored and saved. A failed
                         ' save is ignored, and the default is still used by this instance.
                         If appitem Is Nothing Then
                             pProprietoryRoles = "ProprietoryRoles"
                             Try
-                                appsrvc.SetAppSettingsItem(ApplicationSettings.ConfigurationKey.ProprietoryRoles, "ProprietoryRoles")
+                                appsrvc.SetSetting(ApplicationSettings.ConfigurationKey.ProprietoryRoles, "ProprietoryRoles")
                                 appsrvc.Save(False)
                             Catch exa As Exception
 
@@ -179,12 +179,12 @@ Namespace DesignerUI
                     If BaseApplicationForm.isRunningInGalvaVikConsole Then
                         pProprietorySecurity = ConsoleApplication.ProprietorySecurity
                     Else
-                        Dim appsrvc As New ApplicationSettingService
-                        Dim appitem As AppSettingsItem = appsrvc.GetAppSettingsItem(ApplicationSettings.ConfigurationKey.ProprietorySecurity)
+                        Dim appsrvc As New WebConfigEditor
+                        Dim appitem As AppSettingsItem = appsrvc.GetSetting(ApplicationSettings.ConfigurationKey.ProprietorySecurity)
                         If appitem Is Nothing Then
                             pProprietorySecurity = "ProprietorySecurity"
                             Try
-                                appsrvc.SetAppSettingsItem(ApplicationSettings.ConfigurationKey.ProprietorySecurity, "ProprietorySecurity")
+                                appsrvc.SetSetting(ApplicationSettings.ConfigurationKey.ProprietorySecurity, "ProprietorySecurity")
                                 appsrvc.Save(False)
                             Catch exa As Exception
 
@@ -213,6 +213,47 @@ Namespace DesignerUI
 
             Return roles
         End Function
+
+        ''' <summary>
+        ''' A choice the user checks marks the panel changed, unless ignoreTreeViewCheckChanges is
+        ''' set; the group tree is open only for "specific groups".
+        ''' </summary>
+        Private Sub OnAccessChoiceChanged(ByVal sender As Object)
+            ProprietorySecurityGroupBox.Enabled = SpecificGroupsRadioButton.Checked
+            If CType(sender, RadioButton).Checked AndAlso Not ignoreTreeViewCheckChanges Then
+                m_hasChanged = True
+            End If
+        End Sub
+
+        Private Sub OpenAccessRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+            OnAccessChoiceChanged(sender)
+        End Sub
+
+        Private Sub UnrestrictedAccessRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+            OnAccessChoiceChanged(sender)
+        End Sub
+
+        Private Sub SpecificGroupsRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+            OnAccessChoiceChanged(sender)
+        End Sub
+
+        Private Sub UserAppAccessRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+            OnAccessChoiceChanged(sender)
+        End Sub
+
+        Private Sub DenyAllAccessRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+            OnAccessChoiceChanged(sender)
+        End Sub
+
+        ''' <summary>
+        ''' The space bar checks a group node, so a key press marks the panel changed like a mouse
+        ''' press, unless ignoreTreeViewCheckChanges is set.
+        ''' </summary>
+        Private Sub ProprietorySecurityGroupBox_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+            If Not ignoreTreeViewCheckChanges Then
+                m_hasChanged = True
+            End If
+        End Sub
 
         ''' <summary>
         ''' Any mouse press marks the panel changed unless ignoreTreeViewCheckChanges is set.
