@@ -46,12 +46,25 @@ Public Class Model2Tests
     End Sub
 
     <Fact>
-    Public Sub CSharpSnippetMethodsStandInTheUnnamedClass()
-        Dim parser As CodeParser = CodeManager.GetParsedString("public override void OnLoad(EventArgs e) : base()" & vbCrLf & "{" & vbCrLf & "    if (x) { y(); }" & vbCrLf & "    string s = ""}"";" & vbCrLf & "}" & vbCrLf)
-        Dim method As CodeParser.MethodInfo = CType(parser.FindClass("").Methods(0), CodeParser.MethodInfo)
-        Assert.Equal(1, parser.FindClass("").Methods.Count)
-        Assert.Equal("OnLoad", method.Name)
-        Assert.Equal("    if (x) { y(); }" & vbCrLf & "    string s = ""}"";" & vbCrLf, parser.GetMethodCode("", "OnLoad", True))
+    Public Sub CSharpFileAndSnippetAreParsedIntoTheirClassesAndMethods()
+        Dim file As CodeParser = CodeManager.GetParsedString(
+            "namespace Shop {" & vbCrLf &
+            "public partial class ShowOrders : BaseApplicationPage {" & vbCrLf &
+            "#region ""Section 1""" & vbCrLf &
+            "    public class OrdersRecordControl : BaseOrdersRecordControl {" & vbCrLf &
+            "        public OrdersRecordControl() : base() { }" & vbCrLf &
+            "    }" & vbCrLf &
+            "#endregion" & vbCrLf &
+            "    protected void LoadData(int x) {" & vbCrLf &
+            "        if (x > 0) { Bind(); }" & vbCrLf &
+            "        string s = ""}"";" & vbCrLf &
+            "    }" & vbCrLf &
+            "}" & vbCrLf & "}" & vbCrLf)
+        Assert.Equal(New String() {"OrdersRecordControl"}, file.GetSectionClasses("Section 1", False, True).Keys.Cast(Of String)().ToArray())
+        Assert.Equal(New String() {"LoadData"}, (From m As CodeParser.MethodInfo In file.FindClass("ShowOrders").Methods Select m.Name).ToArray())
+        Assert.Equal("        if (x > 0) { Bind(); }" & vbCrLf & "        string s = ""}"";" & vbCrLf, file.GetMethodCode("ShowOrders", "LoadData", True))
+        Dim snippet As CodeParser = CodeManager.GetParsedString("public override void OnLoad(EventArgs e)" & vbCrLf & "{" & vbCrLf & "    Init();" & vbCrLf & "}" & vbCrLf)
+        Assert.Equal("OnLoad", CType(snippet.FindClass("").Methods(0), CodeParser.MethodInfo).Name)
     End Sub
 
     <Fact>
@@ -60,6 +73,22 @@ Public Class Model2Tests
         Assert.Equal("Orders Panel", updator.GetHtmlAttrib("template", "<GEN:RECORD NAME=""A"" Template='Orders Panel'>"))
         Assert.Equal("B", updator.GetHtmlAttrib("Group", "<GEN:GROUP Group=B>"))
         Assert.Equal("", updator.GetHtmlAttrib("Group", "<GEN:GROUP SubGroup=""B"">"))
+    End Sub
+
+    <Fact>
+    Public Sub PaginationTemplateIsCopiedWithItsDefinitionOverAReadOnlyCopy()
+        Dim theme As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Dim app As String = IO.Path.Combine(theme, "App", "Shared")
+        IO.Directory.CreateDirectory(app)
+        IO.File.WriteAllText(IO.Path.Combine(theme, "Pagination.html"), "<GEN:PAGINATION/>")
+        IO.File.WriteAllText(IO.Path.Combine(theme, "Pagination.xml"), "<ComponentDefinition/>")
+        Dim target As String = IO.Path.Combine(app, "Pagination.html")
+        IO.File.WriteAllText(target, "old")
+        IO.File.SetAttributes(target, IO.FileAttributes.ReadOnly)
+        GalvaVik.Designer.ButtonLabelBuilder.CopyPaginationTemplate(IO.Path.Combine(theme, "Pagination.html"), target)
+        Assert.Equal("<GEN:PAGINATION/>", IO.File.ReadAllText(target))
+        Assert.True(IO.File.Exists(IO.Path.Combine(app, "Pagination.xml")))
+        IO.Directory.Delete(theme, True)
     End Sub
 
 End Class
