@@ -198,7 +198,7 @@ Namespace DesignerUI
         .tbbUndo.Enabled = False
         TabInterface.RemoveTabs(False)
         .objMainTabControl.UpdateStartPage()
-        .objTreeView.Clear()
+        .objTreeView.ClearTree()
         ShowMainTreeView(False)
         ShowMainToolbox(False, False)
       End With
@@ -302,7 +302,7 @@ Namespace DesignerUI
         ' The tree is emptied and the panels are hidden before the tabs are removed. The start
         ' page is then selected, the work area is cleared, and the title is rebuilt without an
         ' application name.
-        .objTreeView.Clear()
+        .objTreeView.ClearTree()
         ShowMainTreeView(False)
         ShowMainToolbox(False, False)
         TabInterface.RemoveTabs(False)

@@ -167,7 +167,7 @@ Partial Friend Class StartPageControl
     Private Sub btnSupport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles _supportButton.Click
 
-        HelpLauncher.OpenSupport()
+        HelpLauncher.OpenTechnicalSupport()
 
     End Sub
 

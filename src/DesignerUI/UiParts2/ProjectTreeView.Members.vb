@@ -1,0 +1,146 @@
+Imports GalvaVik.Designer
+
+Namespace DesignerUI
+    Partial Friend Class ProjectTreeView
+
+        Friend Sub New()
+            MyBase.New()
+            InitializeImageList()
+            TreeMenu = New ContextMenu()
+            ScanChangesMenuItem = New Genghis.Windows.Forms.CoolMenuItem("&Scan for Changes")
+            AcceptChangesMenuItem = New Genghis.Windows.Forms.CoolMenuItem("&Accept Changes")
+            IncludeTableMenuItem = New Genghis.Windows.Forms.CoolMenuItem("&Include Table")
+            miAllowEditing = New Genghis.Windows.Forms.CoolMenuItem("Allow &Editing")
+            CodeCustomizationsItem = New Genghis.Windows.Forms.CoolMenuItem("Code &Customizations")
+            CodeTelescopeMenuItem = New Genghis.Windows.Forms.CoolMenuItem("Code &Telescope")
+            TreeMenu.MenuItems.AddRange(New MenuItem() {ScanChangesMenuItem, AcceptChangesMenuItem, IncludeTableMenuItem, miAllowEditing, CodeCustomizationsItem, CodeTelescopeMenuItem})
+            ContextMenu = TreeMenu
+            HideSelection = False
+            AddHandler MouseDown, AddressOf OnTreeMouseDown
+            AddHandler Click, AddressOf OnTreeClick
+        End Sub
+
+        ''' <summary>A node added by a change to save makes the tree dirty.</summary>
+        Friend Overrides Sub OnNodesChanged()
+            IsDirty = True
+        End Sub
+
+        ''' <summary>A newly selected node is remembered and sets the menus of the main window.</summary>
+        Protected Overrides Sub OnAfterSelect(ByVal e As TreeViewEventArgs)
+            MyBase.OnAfterSelect(e)
+            Dim node As TypedTreeNode = TryCast(e.Node, TypedTreeNode)
+            If node Is Nothing Then Return
+            LastSelectedNodeField = node
+            ContextManager.SetDesignerTreeNodeSelected(node)
+        End Sub
+
+        ''' <summary>The menu items that depend on the node under the pointer.</summary>
+        Private Sub UpdateContextMenuItems()
+            UpdateCodeCustomizationsMenu()
+            CodeTelescopeMenuItem.Enabled = ApplicationFolderHelper.IsApplicationLoaded()
+        End Sub
+
+        ''' <summary>Code customizations apply to a node of a loaded application.</summary>
+        Friend Function CanShowCodeCustomizations() As Boolean
+            Return ApplicationFolderHelper.IsApplicationLoaded() AndAlso Not FindSelectedNode() Is Nothing
+        End Function
+
+        Friend Function CanCCMenuBeEnabled() As Boolean
+            Return CanShowCodeCustomizations()
+        End Function
+
+        ''' <summary>
+        ''' A folder may be deleted when it is below the root and is not one of the application's
+        ''' standard folders.
+        ''' </summary>
+        Friend Function CanDeleteFolder(ByVal node As TypedTreeNode) As Boolean
+            Return Not node Is Nothing AndAlso node.NodeType = TypedTreeNode.TreeNodeType.Folder AndAlso _
+                Not node.Parent Is Nothing AndAlso Not DesignerContext.IsStandardFolder(node.Text, False)
+        End Function
+
+        ''' <summary>
+        ''' Loads the tree again from the application folder: an empty tree gets the application's
+        ''' root first. The selected node stays selected when it is still there.
+        ''' </summary>
+        Friend Sub RefreshTree()
+            If RefreshSuspended OrElse Not ApplicationFolderHelper.IsApplicationLoaded() Then Return
+            Dim selected As TypedTreeNode = FindSelectedNode()
+            If Nodes.Count = 0 Then
+                Dim root As TypedTreeNode = AddNode(Nothing, DesignerContext.GetApplicationShortName(), TreeImage.myapp_gif, TreeImage.myapp_gif, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active)
+                RefreshFromApplicationFolder(root)
+                PagesNodeField = root
+                root.Expand()
+            Else
+                RefreshNodeTree(Nothing)
+            End If
+            If Not selected Is Nothing AndAlso Not selected.TreeView Is Nothing Then SelectTreeNode(selected, False)
+        End Sub
+
+        ''' <summary>
+        ''' Refreshes the tree when asked, then selects the node of the file at filePath (when one
+        ''' is given and found).
+        ''' </summary>
+        Friend Sub A(ByVal filePath As String, ByVal refresh As Boolean)
+            If refresh Then RefreshTree()
+            If Not String.IsNullOrEmpty(filePath) Then
+                Dim node As TypedTreeNode = FindNodeByPath(filePath)
+                If Not node Is Nothing Then SelectTreeNode(node, True)
+            End If
+        End Sub
+
+        Friend Sub RefreshRoot(ByVal filePath As String)
+            A(filePath, True)
+        End Sub
+
+        ''' <summary>After the application wizard, the tree shows the generated application.</summary>
+        Friend Sub RefreshGeneratedApplicationNode()
+            RefreshTree()
+        End Sub
+
+        Friend Sub SelectStartPageNode()
+            If Not StartPageNodeField Is Nothing AndAlso StartPageNodeField.TreeView Is Me Then SelectTreeNode(StartPageNodeField, True)
+        End Sub
+
+        ''' <summary>The node of the application folder, under which the pages are.</summary>
+        Friend ReadOnly Property PresentationLayerNode() As TypedTreeNode
+            Get
+                Return PagesNodeField
+            End Get
+        End Property
+
+        ''' <summary>A page name needs a name before its extension and only characters a file name may hold.</summary>
+        Friend Function ValidatePageName(ByVal pageName As String) As Boolean
+            If String.IsNullOrEmpty(pageName) OrElse System.IO.Path.GetFileNameWithoutExtension(pageName).Trim() = "" Then Return False
+            Return pageName.IndexOfAny(System.IO.Path.GetInvalidFileNameChars()) < 0
+        End Function
+
+        ''' <summary>A plain folder: its name holds no ',' and it is visible.</summary>
+        Friend Function IsValidDirectory(ByVal folderPath As String) As Boolean
+            Return Not folderPath Is Nothing AndAlso folderPath.IndexOf(","c) < 0 AndAlso IsVisibleDirectory(folderPath)
+        End Function
+
+        Friend Function FindSelectedNode() As TypedTreeNode
+            Dim node As TypedTreeNode = TryCast(SelectedNode, TypedTreeNode)
+            If node Is Nothing Then Return FindActiveNode()
+            Return node
+        End Function
+
+        ''' <summary>The node last selected, while it is still in the tree.</summary>
+        Friend Function FindActiveNode() As TypedTreeNode
+            If Not LastSelectedNodeField Is Nothing AndAlso LastSelectedNodeField.TreeView Is Me Then Return LastSelectedNodeField
+            Return Nothing
+        End Function
+
+        ''' <summary>The default node, else the start page, else the root.</summary>
+        Friend Function FindDefaultNode() As TypedTreeNode
+            Dim node As TypedTreeNode = TryCast(DefaultTreeNode, TypedTreeNode)
+            If node Is Nothing Then node = StartPageNodeField
+            If node Is Nothing AndAlso Nodes.Count > 0 Then node = TryCast(Nodes(0), TypedTreeNode)
+            Return node
+        End Function
+
+        Private Sub ResetSelection()
+            LastSelectedNodeField = Nothing
+        End Sub
+    End Class
+End Namespace
