@@ -70,7 +70,8 @@ Namespace DesignerUI.PageBuilder
 #Region " Page information "
 
         ''' <summary>
-        ''' The records (GEN:RECORD and GEN:TABLE panels) of the page and the names of its GEN tags,
+        ''' The records (GEN:RECORD and GEN:TABLE panels) of the page, with the field values, labels
+        ''' and filters bound to their tables, and the names of its GEN tags,
         ''' built from the layout when there is none yet or a rebuild was asked for.
         ''' </summary>
         Public Function GetPageInfo() As PageInfo
@@ -104,10 +105,34 @@ Namespace DesignerUI.PageBuilder
                     Dim defaultSortOrder As String = ""
                     Dim secondarySortOrder As String = ""
                     GetTableName(name, tableName)
+                    Dim queryDef As ComponentDefinitionTypes.QueryDefinition = Nothing
                     GetSortOrder(name, defaultSortOrder, secondarySortOrder)
-                    Dim record As RecordInfo = page.CreateRecord(name, "", _fullFilePath, item.ID, tableName, item, False, isFirstPanel, Nothing, defaultSortOrder, secondarySortOrder, ComponentBinding)
+                    GetQueryDef(name, queryDef)
+                    Dim record As RecordInfo = page.CreateRecord(name, "", _fullFilePath, item.ID, tableName, item, False, isFirstPanel, queryDef, defaultSortOrder, secondarySortOrder, ComponentBinding)
                     isFirstPanel = False
                     openRecords.Push(record)
+                ElseIf openRecords.Count > 0 Then
+                    ' Fields, labels and filters belong to the innermost open panel, when they
+                    ' are bound to its table.
+                    Dim record As RecordInfo = CType(openRecords.Peek(), RecordInfo)
+                    Dim tableName As String = ""
+                    Dim fieldName As String = ""
+                    GetTableName(name, tableName)
+                    GetFieldName(name, fieldName)
+                    Dim created As Object = Nothing
+                    If tableName <> "" AndAlso tableName = record.TableAlias Then
+                        Select Case item.TagName
+                            Case "GEN:FIELDVALUE"
+                                created = record.CreateFieldValue(name, tableName, fieldName, item)
+                            Case "GEN:FIELDLABEL"
+                                created = record.CreateFieldLabel(name, tableName, fieldName, item, False)
+                            Case "GEN:FIELDFILTER", "GEN:DATEFILTER", "GEN:CATEGORYFILTER"
+                                created = record.CreateFilter(name, tableName, fieldName, FilterInfo.FilterFormatType.Unknown, item)
+                        End Select
+                    End If
+                    If IsNothing(created) Then
+                        page.AddToMasterDictionary(name)
+                    End If
                 Else
                     page.AddToMasterDictionary(name)
                 End If
