@@ -29,7 +29,7 @@ Namespace DesignerUI.PageBuilder
             If Not IsNothing(browserControl) AndAlso Not IsNothing(browserControl.Document) Then
                 _doc = New MsHtmlInterop.HtmlDocumentAdapter(browserControl.Document)
             End If
-            Restart(fullFilePath, Nothing, False, False, False)
+            Restart(fullFilePath, Nothing, False, False, True)
         End Sub
 
 #Region " Rendering "
