@@ -103,11 +103,6 @@ Partial Friend Class RegenerationManager
 
     End Sub
 
-    ''' <summary>Asks the running build or regeneration to stop (the Cancel button of the build dialog).</summary>
-    Friend Shared Sub Cancel()
-        Cancelled = True
-    End Sub
-
     ''' <summary>
     ''' The worker of Start (Build, Regenerate Stored Procedures): installs again, in the database of
     ''' each linked table, the stored procedures generated for it (the .sql files of the
