@@ -2199,7 +2199,7 @@ Namespace Designer
         Friend Shared Function GetColumnFormatForConnection(ByVal strTableName As String, ByVal strColumnName As String, ByVal dbConnection As DatabaseConnection) As String
             If strTableName <> "" AndAlso strColumnName <> "" AndAlso Not IsNothing(dbConnection) Then
                 Dim tableLoader As New TableDefinitionLoader()
-                Dim tableDefinition As TableDefinition = CreateDatabaseDesigner(strTableName, dbConnection)
+                Dim tableDefinition As TableDefinition = tableLoader.GetTableDefinition(strTableName)
                 Return GetColumnFormatForTable(tableDefinition, strColumnName)
             End If
             Return ""
