@@ -128,10 +128,10 @@ Namespace Designer
             Next
         End Sub
 
-        ''' <summary>The page whose layout is at pagePath (or all pages, for "") is read again when next shown.</summary>
+        ''' <summary>The page whose layout is at pagePath is read again when next shown.</summary>
         Public Sub RefreshPages(ByVal pagePath As String, ByVal schemaMgr As SchemaManager)
             For Each page As PreDefinedPageProperties In GetAllPages()
-                If pagePath = "" OrElse String.Compare(page.DestinationLaoutPageFullPath, pagePath, True) = 0 Then
+                If String.Compare(page.DestinationLaoutPageFullPath, pagePath, True) = 0 Then
                     page.ForceInitialize = True
                 End If
             Next
