@@ -72,4 +72,16 @@ Public Class SecurityWizardTests
         End Using
     End Sub
 
+    ' A page permission is kept tagged by role store (<AM> AzMan, <WUG> Windows groups); each
+    ' permission panel reads only the roles of its own store.
+    <Fact>
+    Public Sub EachPermissionPanelReadsTheRolesOfItsOwnStore()
+        Dim routes As IronSecurityPermissionsBase = New IronRoutePermissions()
+        Dim dataAccess As IronSecurityPermissionsBase = New IronDataAccessPermissions()
+        Assert.Equal("Admin;Sales", routes.ExtractRoles("<AM>Admin;Sales</AM>"))
+        Assert.Equal("", dataAccess.ExtractRoles("<AM>Admin;Sales</AM>"))
+        Assert.Equal("SHOP\Staff", dataAccess.ExtractRoles("<WUG>SHOP\Staff</WUG>"))
+        Assert.Equal("", routes.ExtractRoles("<WUG>SHOP\Staff</WUG>"))
+    End Sub
+
 End Class
