@@ -469,6 +469,37 @@ Namespace Designer
             Return LoadTableDefinition(mTableName, schemaName, dbConnection, IsDatabaseReady(dbConnection), SkipSyncCheck)
         End Function
 
+        ''' <summary>
+        ''' The columns of the table as the database reports them, in their order; Nothing when the
+        ''' connection fails verification, its server type has no schema reader, or the read fails.
+        ''' </summary>
+        Friend Shared Function GetColumns(ByVal tableName As String, ByVal dbConnection As BaseClasses.Configuration.DatabaseConnection) As ColumnInfo()
+            If VerifyConnection(dbConnection, Nothing, False) = False Then
+                Return Nothing
+            End If
+            Dim provider As SchemaProvider = SchemaProvider.ForConnection(dbConnection)
+            If provider Is Nothing Then
+                Return Nothing
+            End If
+            Try
+                provider.Initialize()
+                Dim columns As New ArrayList()
+                For Each row As DataRow In provider.Reader.GetColumns(tableName, provider.Reader.GetOwner()).Rows
+                    Dim column As New ColumnInfo()
+                    column.ColumnName = CStr(row("COLUMN_NAME"))
+                    column.DisplayName = column.ColumnName
+                    columns.Add(column)
+                Next
+                Return CType(columns.ToArray(GetType(ColumnInfo)), ColumnInfo())
+            Catch
+                Return Nothing
+            Finally
+                If provider.IsInitialized() Then
+                    provider.Uninitialize()
+                End If
+            End Try
+        End Function
+
         Friend Shared Function GetColumnsByConnectionName(ByVal mTableName As String, ByVal dconnection As String) As ColumnInfo()
 
             Dim connection As BaseClasses.Configuration.DatabaseConnection
