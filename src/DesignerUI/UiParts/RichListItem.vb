@@ -2,7 +2,7 @@
 ''' An item of a server, database or table list box: the text it shows, the value it stands for,
 ''' and the database connection it belongs to.
 ''' </summary>
-Friend Class RichListItem
+Public Class RichListItem
 
     Private ReadOnly _text As String
     Private ReadOnly _value As String
