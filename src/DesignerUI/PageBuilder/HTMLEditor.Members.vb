@@ -574,6 +574,70 @@ Namespace DesignerUI.PageBuilder
 
 #End Region
 
+#Region " Binding "
+
+        ''' <summary>
+        ''' Opens the binding wizard on the page, with the tag of the selected item chosen in its
+        ''' tree (and opened when expandSelectedBinderTreeNode is set). Changes the wizard makes to
+        ''' the page's bindings become one undoable edit and the page is drawn again. The wizard
+        ''' has one tab and one mode, so defaultStart, startTab and bindMode choose nothing more.
+        ''' True when the bindings changed.
+        ''' </summary>
+        Public Function Bind(ByVal defaultStart As Boolean, ByVal startTab As BindingWizard.StartingTab, ByVal bindMode As BindingWizard.BindingMode, ByVal expandSelectedBinderTreeNode As Boolean) As Boolean
+            If Not _isEditable OrElse _fullFilePath = "" Then
+                Return False
+            End If
+
+            Dim changed As Boolean = False
+            Dim wizard As New BindingWizard(_fullFilePath)
+            Try
+                Dim selected As BaseItem = MostRecentlySelectedItem
+                If Not IsNothing(selected) AndAlso selected.IsHTML Then
+                    Dim node As TreeNode = FindBinderNode(wizard.treeBinderMain.Nodes, CType(selected, HTMLItem).Attribute("NAME"))
+                    If Not IsNothing(node) Then
+                        wizard.treeBinderMain.SelectedNode = node
+                        If expandSelectedBinderTreeNode Then node.Expand()
+                    End If
+                End If
+
+                BeginEdit()
+                Try
+                    wizard.ShowDialog()
+                    changed = wizard.CbfIsDirty
+                    If changed Then
+                        _componentBinding = wizard.ComponentBinding
+                        ForceSlowRender()
+                    End If
+                Finally
+                    ' A changed binding is a change of the edit, so EndEdit redraws the page.
+                    EndEdit(True)
+                End Try
+            Finally
+                wizard.Dispose()
+            End Try
+
+            Return changed
+        End Function
+
+        ' The node of the binding wizard's tree that stands for the named tag.
+        Private Shared Function FindBinderNode(ByVal nodes As TreeNodeCollection, ByVal name As String) As TreeNode
+            If name = "" Then
+                Return Nothing
+            End If
+            For Each node As TreeNode In nodes
+                If String.Compare(node.Text, name, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    Return node
+                End If
+                Dim found As TreeNode = FindBinderNode(node.Nodes, name)
+                If Not IsNothing(found) Then
+                    Return found
+                End If
+            Next
+            Return Nothing
+        End Function
+
+#End Region
+
 #Region " Text alignment "
 
         ''' <summary>The ALIGN of a table cell; Unknown when the cell has none.</summary>
