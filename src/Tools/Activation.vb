@@ -324,14 +324,23 @@ Partial Class Activation
 
   ''' <summary>
   ''' Asks the activation server to verify this machine's licence (AV) and stores the Nexus key of
-  ''' its reply. The reply says whether the licence holds; a server that cannot be reached throws.
+  ''' its reply. The reply (or the server's refusal) says whether the licence holds; a server that
+  ''' cannot be reached throws.
   ''' </summary>
   Friend Shared Function FetchLicenseWithOnlineActivation() As ActivationResult
     Dim asServer As ActivationServer = New ActivationServer()
     GalvaVik.Designer.WebServiceConfigurator.ApplyActivationUrl(asServer)
     GalvaVik.Designer.WebServiceConfigurator.ConfigureSoapProxy(asServer)
 
-    Dim rc As ActivationResult = asServer.AV(BuildLicenseRequest(Nothing, 0))
+    Dim rc As ActivationResult
+    Try
+      rc = asServer.AV(BuildLicenseRequest(Nothing, 0))
+    Catch ex As System.Web.Services.Protocols.SoapException
+      ' The server refused the request: an answer, not a failure to reach it.
+      rc = New ActivationResult()
+      rc.Success = False
+      rc.Message = ex.Message
+    End Try
     If IsNothing(rc) Then
       rc = New ActivationResult()
       rc.Success = False
