@@ -5,7 +5,7 @@ Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Imports GalvaVik.Designer.PanelTemplate
 Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.DesignerUI.PageBuilder.FilterInfo
-Imports HTMLEditor
+Imports GalvaVik.DesignerUI.PageBuilder.HTMLEditor
 
 Namespace DesignerUI.PageBuilder
 
