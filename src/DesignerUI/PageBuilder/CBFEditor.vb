@@ -1,6 +1,6 @@
 Imports GalvaVik.Designer
 Imports GalvaVik.Designer.SchemaManagement
-Imports GalvaVik.Designer.BaseInfo
+Imports GalvaVik.DesignerUI.PageBuilder.BaseInfo
 Imports GalvaVik.Designer.PanelTemplate
 Imports BaseClasses.Utils
 
