@@ -9,7 +9,7 @@ Namespace Designer
         Friend Const ButtonName As String = "Button"
         Friend Const ColumnTypeName As String = "ColumnType"
         ''' <summary>
-        ''' ControlName here is "Control", while CustomizationLoader.ControlNameNode is a different
+        ''' ControlName here is "Control", while CodeCustomization.ControlNameNode is a different
         ''' string, "ControlName".
         ''' </summary>
         Friend Const ControlName As String = "Control"

@@ -5,7 +5,7 @@ Imports GalvaVik.DesignerUI.Editing
 
 Namespace Designer
 
-    Partial Class CustomizationLoader
+    Partial Class CodeCustomization
 
         'This is the constant, represents the default context type
         Friend Const CodeCustomizationNode As String = "CodeCustomization"
@@ -148,7 +148,7 @@ Namespace Designer
             End Set
         End Property
 
-        Friend Property TypeName() As String
+        Friend Property CustomizationType() As String
             Get
                 Return _typeName
             End Get
@@ -386,9 +386,9 @@ Namespace Designer
 
         'this function reads the substitutions context from the XmlDocument object passed
         Private Function ReadSubstitutionsContext(ByVal dom As XmlDocument) As ArrayList
-            ' The array list contains objects of type 'Substitution'
+            ' The array list contains objects of type 'CodeSubstitution'
 
-            Dim substitution As Substitution
+            Dim substitution As CodeSubstitution
             Dim substitutionNode As XmlNode
             Dim substitutions As ArrayList
             Dim substitutionsNode As XmlNode
@@ -602,7 +602,7 @@ Namespace Designer
 
                 For Each curNode As XmlNode In node.ChildNodes
                     If curNode.LocalName = CodeNode Then
-                        Dim customizationContent As New CodeItem(curNode)
+                        Dim customizationContent As New CodeFragment(curNode)
 
                         'A node without a language or framework applies to all of them.
                         If Not IsNothing(customizationContent.Language) Then
@@ -628,7 +628,7 @@ Namespace Designer
                         'Perform variable substitution
                         Dim variable As String = "${Application Name}"
 
-                        customizationContent.Content = customizationContent.Content.Replace(variable, DesignerContext.GetApplicationShortName())
+                        customizationContent.ContentParam = customizationContent.ContentParam.Replace(variable, DesignerContext.GetApplicationShortName())
 
                         items.Add(customizationContent)
                     End If
@@ -655,7 +655,7 @@ Namespace Designer
 
                 For Each curNode As XmlNode In node.ChildNodes
                     If curNode.LocalName = HtmlNode Then
-                        Dim customizationContent As New CodeItem(curNode)
+                        Dim customizationContent As New CodeFragment(curNode)
 
                         'A node without a language or framework applies to all of them.
                         If Not IsNothing(customizationContent.Language) Then
@@ -703,7 +703,7 @@ Namespace Designer
 
                 For Each curNode As XmlNode In node.ChildNodes
                     If curNode.LocalName = BindingsNode Then
-                        Dim customizationContent As New CodeItem(curNode)
+                        Dim customizationContent As New CodeFragment(curNode)
 
                         'Add logic for filtering on framework.
                         If Not IsNothing(customizationContent.Framework) Then

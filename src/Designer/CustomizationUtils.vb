@@ -3,7 +3,7 @@ Imports System.Xml
 Namespace Designer
 
     'Represents a substitution read from a customization file.
-    Friend Class Substitution
+    Friend Class CodeSubstitution
         Friend _name As String
         Friend _template As String
         Friend _replacement As String
@@ -12,8 +12,11 @@ Namespace Designer
         Friend _lines As String()
         Friend _language As String
         Friend _content As String
+        Friend _typeParam As String
+        Friend _descriptionParam As String
+        Friend _fileExtension As String
 
-        Friend Property Name() As String
+        Friend Property NameParam() As String
             Get
                 Return _name
             End Get
@@ -58,7 +61,7 @@ Namespace Designer
             End Set
         End Property
 
-        Friend Property Lines() As String()
+        Friend Property SpecifiedItems() As String()
             Get
                 Return _lines
             End Get
@@ -82,6 +85,33 @@ Namespace Designer
             End Get
             Set(ByVal value As String)
                 _content = value
+            End Set
+        End Property
+
+        Friend Property TypeParam() As String
+            Get
+                Return _typeParam
+            End Get
+            Set(ByVal value As String)
+                _typeParam = value
+            End Set
+        End Property
+
+        Friend Property DescriptionParam() As String
+            Get
+                Return _descriptionParam
+            End Get
+            Set(ByVal value As String)
+                _descriptionParam = value
+            End Set
+        End Property
+
+        Friend Property FileExtension() As String
+            Get
+                Return _fileExtension
+            End Get
+            Set(ByVal value As String)
+                _fileExtension = value
             End Set
         End Property
     End Class
@@ -116,7 +146,7 @@ Namespace Designer
         End Function
     End Class
 
-    Friend Class CodeItem
+    Friend Class CodeFragment
         Friend _language As String
         Friend _className As String
         Friend _typeName As String
@@ -126,8 +156,8 @@ Namespace Designer
 
         Friend Sub New(ByVal itemNode As XmlNode)
             Language = GetParameterValue("Language", itemNode)
-            ClassName = GetParameterValue("Class", itemNode)
-            TypeName = GetParameterValue("Type", itemNode)
+            ClassParam = GetParameterValue("Class", itemNode)
+            TypeParam = GetParameterValue("Type", itemNode)
             Framework = GetParameterValue("Framework", itemNode)
             ' A Framework attribute is used only when there is no non-empty Framework child
             ' element; the child wins when both are present.
@@ -142,7 +172,7 @@ Namespace Designer
             End If
             ' InnerText drops child element tags, so markup inside Content survives only as CDATA
             ' or escaped text.
-            Content = GetParameterValue("Content", itemNode)
+            ContentParam = GetParameterValue("Content", itemNode)
         End Sub
 
         Friend Property Language() As String
@@ -154,7 +184,7 @@ Namespace Designer
             End Set
         End Property
 
-        Friend Property ClassName() As String
+        Friend Property ClassParam() As String
             Get
                 Return _className
             End Get
@@ -163,7 +193,7 @@ Namespace Designer
             End Set
         End Property
 
-        Friend Property TypeName() As String
+        Friend Property TypeParam() As String
             Get
                 Return _typeName
             End Get
@@ -181,7 +211,7 @@ Namespace Designer
             End Set
         End Property
 
-        Friend Property Content() As String
+        Friend Property ContentParam() As String
             Get
                 Return _content
             End Get
@@ -190,7 +220,7 @@ Namespace Designer
             End Set
         End Property
 
-        Friend Property Extra() As String
+        Friend Property UpdatedCode() As String
             Get
                 Return _extra
             End Get

@@ -375,7 +375,7 @@ Namespace Designer
             If pageExtension = ".xml" Then
                 ' Only a lower-case ".xml" extension reaches this content check. Other casings
                 ' return True without it.
-                If Not CustomizationLoader.HasCustomization(New FileInfo(panelFile)) AndAlso Not GalvaVik.DesignerUI.PageDesignerHelpers.IsPageDefinitionFile(New FileInfo(panelFile)) Then
+                If Not CodeCustomization.HasCustomization(New FileInfo(panelFile)) AndAlso Not GalvaVik.DesignerUI.PageDesignerHelpers.IsPageDefinitionFile(New FileInfo(panelFile)) Then
                     Return False
                 End If
             End If

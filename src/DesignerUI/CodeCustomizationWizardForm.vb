@@ -83,7 +83,7 @@ Partial Friend Class CodeCustomizationWizardForm
     ''' ElementType names not listed here fall back to PageType. All four C# constructor kinds share
     ''' ConstructorType.
     ''' </summary>
-    Private Function GetTypeImageIndex(ByVal loader As CustomizationLoader) As Integer
+    Private Function GetTypeImageIndex(ByVal loader As CodeCustomization) As Integer
         Dim typeName As String = loader.ElementType
         ' Names must match one of these strings exactly to get their own index. Anything else
         ' falls through to the default below.

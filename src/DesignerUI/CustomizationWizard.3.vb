@@ -503,7 +503,7 @@ Partial Public Class CustomizationWizard
         Return CustomizationWizardDialog.Instance.SafeClassPath
     End Function
 
-    Public Function SelectInsertCodeMethod(ByVal parsedFile As CodeParser, ByVal cf As CodeFragment, ByVal varName As String) As Boolean
+    Friend Function SelectInsertCodeMethod(ByVal parsedFile As CodeParser, ByVal cf As CodeFragment, ByVal varName As String) As Boolean
         Dim res As Boolean = False
         Dim code As String = cf.UpdatedCode
         ' These keys must match the cases in GetFilePathToSourceCodeToUpdate. That method chooses

@@ -17,7 +17,7 @@ Partial Friend Class CustomizationWizardDialog
     ''' </summary>
     Friend Shared Instance As CustomizationWizardDialog
 
-    Friend DesignerComponentRef As GalvaVik.Designer.CustomizationLoader
+    Friend DesignerComponentRef As GalvaVik.Designer.CodeCustomization
     Friend ComponentDefinitionRef As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition
 
     Friend FieldsSource As TypedTreeNode
@@ -65,11 +65,11 @@ Partial Friend Class CustomizationWizardDialog
         End Get
     End Property
 
-    Friend Property DesignerComponent() As GalvaVik.Designer.CustomizationLoader
+    Friend Property DesignerComponent() As GalvaVik.Designer.CodeCustomization
         Get
             Return DesignerComponentRef
         End Get
-        Set(ByVal value As GalvaVik.Designer.CustomizationLoader)
+        Set(ByVal value As GalvaVik.Designer.CodeCustomization)
             DesignerComponentRef = value
         End Set
     End Property

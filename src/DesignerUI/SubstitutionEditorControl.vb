@@ -56,7 +56,7 @@ Namespace DesignerUI
         Friend WithEvents cmbParentControl As System.Windows.Forms.ComboBox
         Friend ComponentGroupValue As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup
         Friend XmlSerializerValue As GalvaVik.Designer.ImlParser.IsdXmlSerializer
-        Friend DesignerContextValue As GalvaVik.Designer.CustomizationLoader
+        Friend DesignerContextValue As GalvaVik.Designer.CodeCustomization
         Friend SubstitutionTableValue As System.Collections.Hashtable
 
         Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog

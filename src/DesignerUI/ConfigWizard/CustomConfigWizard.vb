@@ -275,11 +275,11 @@ Partial Friend Class CustomConfigWizard
         ' It is used to cache the table object.
         Dim connectionToTableDefinitionMap As New Hashtable()
 
-        Dim generatedFileInfoI As CodeItem
-        ' Each item's Content is only read. The result goes to Extra, so running this again starts
-        ' from the original template. With no parameters, Extra receives Content unchanged.
+        Dim generatedFileInfoI As CodeFragment
+        ' Each item's ContentParam is only read. The result goes to UpdatedCode, so running this again starts
+        ' from the original template. With no parameters, UpdatedCode receives ContentParam unchanged.
         For Each generatedFileInfoI In generatedFileInfo
-            currentFileCurrentReference = generatedFileInfoI.Content
+            currentFileCurrentReference = generatedFileInfoI.ContentParam
 
             If Not (parameterSubsHash Is Nothing) Then
                 Dim key As TypeNameHashkey
@@ -403,7 +403,7 @@ Partial Friend Class CustomConfigWizard
 
                 Next
             End If
-            generatedFileInfoI.Extra = currentFileCurrentReference
+            generatedFileInfoI.UpdatedCode = currentFileCurrentReference
 
         Next
 

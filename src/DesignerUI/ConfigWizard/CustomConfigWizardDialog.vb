@@ -25,7 +25,7 @@ Partial Friend Class CustomConfigWizardDialog
     Friend WizardInstance As CustomConfigWizard
     Friend Shared CurrentInstance As CustomConfigWizardDialog
     Friend ConfigNameValue As String
-    Friend AppInfoValue As CustomizationLoader
+    Friend AppInfoValue As CodeCustomization
     Friend DefinitionValue As ComponentDefinition
     Friend ContentHostValue As TypedTreeNode
     Friend TitleText As String
@@ -79,11 +79,11 @@ Partial Friend Class CustomConfigWizardDialog
         End Set
     End Property
 
-    Friend Property AppInfo() As CustomizationLoader
+    Friend Property AppInfo() As CodeCustomization
         Get
             Return AppInfoValue
         End Get
-        Set(ByVal value As CustomizationLoader)
+        Set(ByVal value As CodeCustomization)
             AppInfoValue = value
         End Set
     End Property

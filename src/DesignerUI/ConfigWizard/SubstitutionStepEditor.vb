@@ -22,7 +22,7 @@ Partial Class SubstitutionStepEditor
 	Friend _isDirty As Boolean = False
     Friend _namespaceManager As System.Xml.XmlNamespaceManager
 
-    Friend _designerSettings As GalvaVik.Designer.CustomizationLoader
+    Friend _designerSettings As GalvaVik.Designer.CodeCustomization
 
     Friend Const PleaseSelectText As String = "<Please Select>"
     Friend _isValueChanged As Boolean

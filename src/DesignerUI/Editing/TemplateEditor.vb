@@ -159,7 +159,7 @@ Namespace DesignerUI.Editing
         Friend Sub InsertElement(ByVal action As ButtonActionCatalog, Optional ByVal position As Integer = 0, Optional ByVal selectAfter As Boolean = True, Optional ByVal attributes As Hashtable = Nothing, Optional ByVal options As SortedList = Nothing)
         End Sub
 
-        Friend Function TryApplyItem(ByVal item As CodeItem, ByVal name As String, ByVal target As String, ByVal values As Hashtable, Optional ByVal prompt As Boolean = True) As Boolean
+        Friend Function TryApplyItem(ByVal item As CodeFragment, ByVal name As String, ByVal target As String, ByVal values As Hashtable, Optional ByVal prompt As Boolean = True) As Boolean
         End Function
 
         Friend Function GetSelection() As Object
