@@ -84,7 +84,7 @@ Partial Friend Class CodeCustomizationWizardForm
     ''' ConstructorType.
     ''' </summary>
     Private Function GetTypeImageIndex(ByVal loader As CodeCustomization) As Integer
-        Dim typeName As String = loader.ElementType
+        Dim typeName As String = loader.CustomizationType
         ' Names must match one of these strings exactly to get their own index. Anything else
         ' falls through to the default below.
         Select Case typeName
