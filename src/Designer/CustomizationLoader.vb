@@ -64,6 +64,69 @@ Namespace Designer
         Friend _appliesTo As String
         Friend _dataMap As Hashtable
 
+        Friend _filePath As String
+        Friend _selectedFiles As New ArrayList
+        Friend _selectedFileTypes As New Hashtable
+
+        'Reads the customization file: its context values, its Code customizations and its substitutions.
+        'A file that is not well formed or fails the schema throws, so the caller can leave it out.
+        Friend Sub New(ByVal fileInfo As IO.FileInfo)
+            _filePath = fileInfo.FullName
+            _baseDirectory = fileInfo.DirectoryName
+
+            Dim content As String = DesignerCache.ReadCachedFile(fileInfo.FullName)
+            ValidateXml(New XmlTextReader(New IO.StringReader(content)))
+
+            Dim dom As New XmlDocument
+            dom.XmlResolver = Nothing
+            dom.LoadXml(content)
+            _configDocument = dom
+
+            _controlName = GetContextValue(ControlNameNode, dom)
+            _provider = GetContextValue(ProviderNode, dom)
+            _toolDescription = GetContextValue(ToolDescriptionNode, dom)
+            _version = GetContextValue(VersionNode, dom)
+            _typeName = GetContextValue(TypeNode, dom)
+            _className = GetContextValue(ClassNode, dom)
+            _description = GetContextValue(DescriptionNode, dom)
+            _finishDescription = GetContextValue(FinishDescriptionNode, dom)
+            _appliesTo = GetContextValue(AppliesToNode, dom)
+            _customizations = ReadCodeItems(CustomizationsNode, dom)
+            _htmlItems = ReadHtmlItems(CustomizationsNode, dom)
+            _substitutions = ReadSubstitutionsContext(dom)
+        End Sub
+
+        'The full path of the customization file this was read from.
+        Friend ReadOnly Property FilePath() As String
+            Get
+                Return _filePath
+            End Get
+        End Property
+
+        'The files the user picked for file substitutions, each full path once.
+        Friend ReadOnly Property SelectedFiles() As ArrayList
+            Get
+                Return _selectedFiles
+            End Get
+        End Property
+
+        'The file type of each picked file, keyed by its full path.
+        Friend ReadOnly Property SelectedFileTypes() As Hashtable
+            Get
+                Return _selectedFileTypes
+            End Get
+        End Property
+
+        'Returns the substitution of the given name, or Nothing when there is none.
+        Friend Function GetCodeSubstitution(ByVal name As String) As CodeSubstitution
+            For Each substitution As CodeSubstitution In _substitutions
+                If substitution.NameParam = name Then
+                    Return substitution
+                End If
+            Next
+            Return Nothing
+        End Function
+
         'Returns the hash code of the given name qualified by the application name
         Friend Shared Function ComputeKeyHash(ByVal paramString As String, ByVal appName As String) As Integer
             Dim dllNameSpaceClassTableControl As String = String.Concat(appName, ".", paramString)
