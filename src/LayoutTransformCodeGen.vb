@@ -290,7 +290,7 @@ Public Class LayoutTransformCodeGen
         ElseIf fieldName <> "" Then
             Try
                 Dim tableDef As GalvaVik.Designer.Schema.TableDefinition2 = SchemaMgr.GetTable(tableName)
-                Dim testString As String = BaseClasses.Utils.StringUtils.InvariantLCase(GalvaVik.Designer.WizardHelpers.GetJustification(tableDef, fieldName, SchemaMgr).ToString())
+                Dim testString As String = BaseClasses.Utils.StringUtils.InvariantLCase(GalvaVik.Designer.AppWizardUtils.GetJustification(tableDef, fieldName, SchemaMgr).ToString())
                 If (testString.Equals("right")) Then
                     Return True
                 End If

@@ -514,7 +514,7 @@ Public Class NewPageTransformCodeGen
             Else
                 ' Right-aligned only when the default justification, lowercased, is "right". An
                 ' unknown table gives False.
-                If (StringUtils.InvariantLCase(WizardHelpers.GetDefaultJustify(Table, fieldName, SchemaMgr).ToString). _
+                If (StringUtils.InvariantLCase(AppWizardUtils.GetJustification(Table, fieldName, SchemaMgr).ToString). _
                 Equals("right")) Then
                     Return True
                 End If
