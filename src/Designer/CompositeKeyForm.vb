@@ -58,6 +58,11 @@ Namespace Designer
 
         End Sub
 
+        ''' <summary>Loads the fields of the connections (and DbServersMap's tables) into the field selector.</summary>
+        Private Sub inityabity(ByVal dbConnections As BaseClasses.Configuration.DatabaseConnection())
+            DbftGroup.LoadConnections(dbConnections, DbServersMap)
+        End Sub
+
         Private Sub ShowHelpButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowHelpButton.Click
             HelpLauncher.ShowHelpTopic(Me, "VirtualPrimaryKeys")
         End Sub
