@@ -106,9 +106,9 @@ Partial Friend Class RegenerationManager
     ''' <summary>
     ''' The worker of Start (Build, Regenerate Stored Procedures): installs again, in the database of
     ''' each linked table, the stored procedures generated for it (the .sql files of the
-    ''' application's StoredProcedures\table folder). Regenerated is set when every script ran; ErrorOccurred and
-    ''' StatusMessage tell of a failure; IsStopped and Pending of a cancelled run, with scripts
-    ''' left to run. CompletionSignal is set when it ends, however it ends.
+    ''' application's StoredProcedures\table folder). Regenerated is set when every script ran;
+    ''' ErrorOccurred and StatusMessage tell of a failure; IsStopped and Pending of a cancelled run,
+    ''' with scripts left to run. CompletionSignal is set when it ends, however it ends.
     ''' </summary>
     Private Shared Sub AlterPrepToMigrate()
         IsRunning = True
