@@ -253,7 +253,7 @@ Namespace Designer.Schema
 
 			' A pending refresh is applied here only while the component cache is disabled;
 			' otherwise stale entries may be returned.
-			If Not DesignerCache.ComponentCacheEnabled Then _
+			If Not DesignerCache.ComponentDefinitionCachingEnabled Then _
 					RefreshIfNeeded()
 
 			Dim foundIt As ColumnDefinition = GetDatabaseCache(databaseConnectionName, tableName)
@@ -307,7 +307,7 @@ Namespace Designer.Schema
 		''' </summary>
 		Friend Function FindTable(ByVal databaseName As String, ByVal databaseConnectionName As String) As TableDefinition2
 
-			If Not DesignerCache.ComponentCacheEnabled Then _
+			If Not DesignerCache.ComponentDefinitionCachingEnabled Then _
 					RefreshIfNeeded()
 
 			Dim databaseServer As String = ""
@@ -445,6 +445,136 @@ Namespace Designer.Schema
 			Return String.Concat(metadataKey).GetHashCode
 		End Function
 
+
+		''' <summary>
+		''' Shared start of every constructor. An existing application is marked for a refresh so
+		''' its definitions are read on first use; a new one has nothing to read yet.
+		''' </summary>
+		Private Sub initMe(ByVal applicationName As String, ByVal reportStatus As FieldPropertiesForm.StatusReporter, Optional ByVal isNewApp As Boolean = False)
+			_applicationName = applicationName
+			_reporter = reportStatus
+			_changeQueue = New Queue()
+			_viewMap = New Hashtable()
+			_needsRefresh = Not isNewApp
+		End Sub
+
+		Friend Sub Dispose() Implements IDisposable.Dispose
+			ClearSchemaStore()
+			_objectMap.Clear()
+			_viewMap.Clear()
+			_changeQueue.Clear()
+		End Sub
+
+		''' <summary>
+		''' Drops every cached definition, store and data source, so each is read again on its
+		''' next use. A reload already running is not started twice.
+		''' </summary>
+		Private Sub ReloadMetadata()
+			If IsRefreshing Then Return
+			IsRefreshing = True
+			Try
+				If Not IsNothing(Reporter) Then Reporter.Invoke("Reloading the table definitions of " & Path)
+				ClearSchemaStore()
+				ObjectMap.Clear()
+				Metadata.Clear()
+				IsNeedsRefresh = False
+			Finally
+				IsRefreshing = False
+			End Try
+		End Sub
+
+		''' <summary>
+		''' The data source of a table on a server's database, one per server, database and table
+		''' (names compared without case): the same instance is returned until the next reload.
+		''' </summary>
+		Friend Function GetDataSourceForServer(ByVal databaseServer As String, ByVal databaseName As String, ByVal tableName As String) As DesignerOptions
+			Dim key As Integer = ComputeKeyHash(databaseServer, databaseName, tableName)
+			Dim source As DesignerOptions = CType(Metadata(key), DesignerOptions)
+			If IsNothing(source) Then
+				source = New DesignerOptions()
+				source.ServerName = databaseServer
+				source.DatabaseName = databaseName
+				source.TableName = tableName
+				Metadata(key) = source
+			End If
+			Return source
+		End Function
+
+		''' <summary>
+		''' The schema store of a connection, made over the connection of that name on first use
+		''' and kept until ClearSchemaStore.
+		''' </summary>
+		Private Function GetOrCreateSchemaStore(ByVal dbName As String) As TableDefinition2
+			Dim store As TableDefinition2 = GetSchemaStore(dbName)
+			If IsNothing(store) Then
+				Dim connection As BaseClasses.Configuration.DatabaseConnection = New DatabaseConnectionManager().GetConnection(dbName)
+				If IsNothing(connection) Then Return Nothing
+				store = New TableDefinition2()
+				store.Connection = connection
+				SetOrAddSchemaStore(dbName, store)
+			End If
+			Return store
+		End Function
+
+		''' <summary>
+		''' The table as the database on that server describes it, read once per server, database
+		''' and table and kept until the next reload; Nothing when no connection reaches that
+		''' database or the table cannot be read.
+		''' </summary>
+		Friend Function FindTableForServer(ByVal databaseServer As String, ByVal databaseName As String, ByVal tableName As String) As TableDefinition2
+			Dim key As Integer = ComputeKeyHash(databaseServer, databaseName, tableName)
+			Dim table As TableDefinition2 = CType(ObjectMap(key), TableDefinition2)
+			If Not IsNothing(table) Then Return table
+
+			Dim conn As BaseClasses.Configuration.DatabaseConnection
+			For Each conn In New DatabaseConnectionManager().GetConnections()
+				If String.Equals(conn.DatabaseServer, databaseServer, StringComparison.OrdinalIgnoreCase) AndAlso _
+				   String.Equals(conn.DatabaseName, databaseName, StringComparison.OrdinalIgnoreCase) Then
+					table = SchemaLookup.CreateSchemaLookup(tableName, conn.ConnectionName, conn)
+					If Not IsNothing(table) Then ObjectMap(key) = table
+					Return table
+				End If
+			Next conn
+			Return Nothing
+		End Function
+
+		''' <summary>
+		''' The application's own definition of the table (its table file), read once and kept
+		''' until the next reload; Nothing when the application has no file for it.
+		''' </summary>
+		Friend Function GetTable(ByVal tableName As String) As TableDefinition2
+			If Not DesignerCache.ComponentDefinitionCachingEnabled Then RefreshIfNeeded()
+			Dim key As String = BaseClasses.Utils.StringUtils.InvariantUCase(tableName)
+			Dim table As TableDefinition2 = CType(ObjectMap(key), TableDefinition2)
+			If IsNothing(table) Then
+				table = DesignerContext.LoadApplicationDefinition(tableName, False)
+				If Not IsNothing(table) Then ObjectMap(key) = table
+			End If
+			Return table
+		End Function
+
+		Private Sub AddToUpdateQueue(ByVal entry As TableEntry)
+			ChangeQueue.Enqueue(entry)
+		End Sub
+
+		''' <summary>
+		''' Applies the queued entries in order: an entry to remove drops the store of that name
+		''' (and every cached view, which may come from it); any other one gets its store made over
+		''' the entry's connection when it has none.
+		''' </summary>
+		Private Sub ProcessUpdateQueue()
+			While ChangeQueue.Count > 0
+				Dim entry As TableEntry = CType(ChangeQueue.Dequeue(), TableEntry)
+				If entry.ToRemove Then
+					_tableCacheTable.Remove(entry.Name)
+					ClearDatabaseCache()
+				ElseIf IsNothing(GetSchemaStore(entry.Name)) Then
+					Dim store As New TableDefinition2()
+					store.Connection = entry.Connection
+					SetOrAddSchemaStore(entry.Name, store)
+				End If
+			End While
+		End Sub
 
 		Friend _reporter As FieldPropertiesForm.StatusReporter
 		Friend _projectInfo As BuildProgressForm.IncrementHandler
