@@ -64,16 +64,40 @@ Namespace Designer
             End Set
         End Property
 
-        Friend ReadOnly Property Company() As String
+        Friend Property Company() As String
             Get
                 Return GetValue("AssemblyCompany")
             End Get
+            Set(ByVal value As String)
+                SetValue("AssemblyCompany", value)
+            End Set
         End Property
 
-        Friend ReadOnly Property AssemblyVersion() As String
+        Friend Property AssemblyVersion() As String
             Get
                 Return GetValue("AssemblyVersion")
             End Get
+            Set(ByVal value As String)
+                SetValue("AssemblyVersion", value)
+            End Set
+        End Property
+
+        Friend Property Description() As String
+            Get
+                Return GetValue("AssemblyDescription")
+            End Get
+            Set(ByVal value As String)
+                SetValue("AssemblyDescription", value)
+            End Set
+        End Property
+
+        Friend Property Trademark() As String
+            Get
+                Return GetValue("AssemblyTrademark")
+            End Get
+            Set(ByVal value As String)
+                SetValue("AssemblyTrademark", value)
+            End Set
         End Property
 
         Friend Sub SaveChanges()
