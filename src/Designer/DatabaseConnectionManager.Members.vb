@@ -38,5 +38,15 @@ Namespace Designer
       Return result
     End Function
 
+    ''' <summary>
+    ''' The application's first connection, the one its pages use unless they name another;
+    ''' Nothing when it has none.
+    ''' </summary>
+    Friend Function GetActiveConnection() As DatabaseConnection
+      Dim connections As ArrayList = GetConnections()
+      If connections.Count = 0 Then Return Nothing
+      Return CType(connections(0), DatabaseConnection)
+    End Function
+
   End Class
 End Namespace

@@ -219,7 +219,7 @@ Namespace DesignerUI
 				Dim message As String = "This feature is not available in GalvaVik Designer " & EditionManager.GetEdition() & " Edition."
 				message &= vbCrLf
 				message &= "To upgrade, contact GalvaVik at sales@vendor.example."
-				DesignerUtilities2.ShowWarning(Me.Parent, "Application Wizard", message)
+				DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", message)
 				Return False
 			End If
 			Return True

@@ -86,7 +86,7 @@ Partial Public Class PageBuilderBaseWizard
 			' Throws if the step registered under this name is not a
 			' PageBuilderDatabaseServerStep.
 			db = CType(Steps(DatabaseServerStepName), PageBuilderDatabaseServerStep)
-			Return db.GetDatabaseConnections(True)
+			Return db.DefaultConnections(True)
 		End Get
 	End Property
 

@@ -434,11 +434,11 @@ Namespace DesignerUI
 #End Region
 
 #Region " Public Functions and Properties "
-        Default Public ReadOnly Property DefaultConnections(Optional ByVal showList As Boolean = True) As BaseClasses.Configuration.DatabaseConnection()
+        Public ReadOnly Property DefaultConnections(Optional ByVal showList As Boolean = True) As BaseClasses.Configuration.DatabaseConnection()
             Get
                 ' showList is passed through unchanged to the selection control's default
                 ' property.
-                Return Me.DatabaseServerSelection1(showList)
+                Return Me.DatabaseServerSelection1.DefaultConnections(showList)
             End Get
         End Property
 #End Region

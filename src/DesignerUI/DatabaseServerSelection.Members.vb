@@ -1,0 +1,258 @@
+Imports BaseClasses
+Imports BaseClasses.Utils
+Imports BaseClasses.Configuration
+Imports GalvaVik.Designer
+
+Namespace DesignerUI
+
+	Partial Friend Class DatabaseServerSelection
+
+		Friend Event StartProcessing(ByVal sender As Object, ByVal e As EventArgs)
+		Friend Event EndProcessing(ByVal sender As Object, ByVal e As EventArgs)
+		Friend Event ChangingDatabaseInConnection(ByVal sender As Object, ByVal e As EventArgs)
+		Friend Event ConnectionChanged(ByVal sender As Object, ByVal e As EventArgs)
+		Friend Event ConnectionValidationFailed(ByVal sender As Object, ByVal e As EventArgs)
+
+		Private _connectionInfoControl As Control
+		Private _connectionInformationChanged As Boolean
+
+		''' <summary>
+		''' The control showing the details of the selected connection; it fills the connection
+		''' information panel.
+		''' </summary>
+		Friend Property ConnectionInfoControl() As Control
+			Get
+				Return _connectionInfoControl
+			End Get
+			Set(ByVal Value As Control)
+				If _connectionInfoControl IsNot Nothing Then
+					_connectionInfoPanel.Controls.Remove(_connectionInfoControl)
+				End If
+				_connectionInfoControl = Value
+				If Value IsNot Nothing Then
+					Value.Dock = DockStyle.Fill
+					_connectionInfoPanel.Controls.Add(Value)
+				End If
+			End Set
+		End Property
+
+		''' <summary>
+		''' True once the user changed the connection information since the last validation.
+		''' </summary>
+		Friend Property ConnectionInformationChanged() As Boolean
+			Get
+				Return _connectionInformationChanged
+			End Get
+			Set(ByVal Value As Boolean)
+				_connectionInformationChanged = Value
+			End Set
+		End Property
+
+		''' <summary>
+		''' Index of the selected entry of the connected servers list; -2 until the list is loaded.
+		''' </summary>
+		Friend Property CurrentListIndex() As Integer
+			Get
+				Return _wizardState
+			End Get
+			Set(ByVal Value As Integer)
+				_wizardState = Value
+			End Set
+		End Property
+
+		Friend ReadOnly Property CurrentConnection() As DatabaseConnection
+			Get
+				Return TryCast(_connectedServersList.SelectedItem, DatabaseConnection)
+			End Get
+		End Property
+
+		Friend ReadOnly Property CurrentServer() As String
+			Get
+				Dim connection As DatabaseConnection = Me.CurrentConnection
+				If connection Is Nothing Then Return ""
+				Return connection.DatabaseServer
+			End Get
+		End Property
+
+		''' <summary>
+		''' The first connection of each server, in list order. showList takes the servers shown in
+		''' the list; otherwise every connection of the application is looked at.
+		''' </summary>
+		Friend ReadOnly Property DefaultConnections(Optional ByVal showList As Boolean = True) As DatabaseConnection()
+			Get
+				Dim source As IEnumerable
+				If showList Then
+					source = _connectedServersList.Items
+				Else
+					source = DesignerUtilities2.CreateDataAccess().GetConnections()
+				End If
+				Dim seen As New Hashtable
+				Dim result As New ArrayList
+				For Each connection As DatabaseConnection In source
+					Dim key As String = StringUtils.InvariantUCase(connection.DatabaseServer)
+					If Not seen.Contains(key) Then
+						seen.Add(key, Nothing)
+						result.Add(connection)
+					End If
+				Next
+				Return CType(result.ToArray(GetType(DatabaseConnection)), DatabaseConnection())
+			End Get
+		End Property
+
+		Private Sub InitializeControls()
+			_connectedServersList.DisplayMember = "DatabaseServerDisplayName"
+		End Sub
+
+		''' <summary>
+		''' Fills the list with the application's connections. reload=False keeps a list already
+		''' filled and its selection.
+		''' </summary>
+		Friend Sub Initialize(ByVal reload As Boolean)
+			If Not reload AndAlso _connectedServersList.Items.Count > 0 Then Return
+			RaiseEvent StartProcessing(Me, EventArgs.Empty)
+			BeginLoad()
+			Try
+				_connectedServersList.Items.Clear()
+				Me.ServerList = DesignerUtilities2.CreateDataAccess().GetConnections()
+				For Each connection As DatabaseConnection In Me.ServerList
+					_connectedServersList.Items.Add(connection)
+				Next
+				If _connectedServersList.Items.Count > 0 Then _connectedServersList.SelectedIndex = 0
+				Me.CurrentListIndex = _connectedServersList.SelectedIndex
+				_removeButton.Enabled = (_connectedServersList.Items.Count > 0)
+			Finally
+				EndLoad()
+				RaiseEvent EndProcessing(Me, EventArgs.Empty)
+			End Try
+		End Sub
+
+		''' <summary>
+		''' Selects the entry of the connection's name, adding the connection when the list has none.
+		''' </summary>
+		Friend Sub LoadConnection(ByVal connection As DatabaseConnection)
+			If connection Is Nothing Then Return
+			Dim index As Integer = IndexOfConnection(connection.ConnectionName)
+			If index < 0 Then index = _connectedServersList.Items.Add(connection)
+			_connectedServersList.SelectedIndex = index
+			Me.CurrentListIndex = index
+			_removeButton.Enabled = True
+			OnConnectionChanged()
+		End Sub
+
+		''' <summary>
+		''' Selects the list entry on the connection's server (and database when one matches too).
+		''' Nothing leaves the selection as it is.
+		''' </summary>
+		Friend Sub SelectSpecifiedServer(ByVal connection As DatabaseConnection)
+			If connection Is Nothing Then Return
+			Dim serverMatch As Integer = -1
+			For index As Integer = 0 To _connectedServersList.Items.Count - 1
+				Dim item As DatabaseConnection = CType(_connectedServersList.Items(index), DatabaseConnection)
+				If String.Compare(item.DatabaseServer, connection.DatabaseServer, True) = 0 Then
+					If String.Compare(item.DatabaseName, connection.DatabaseName, True) = 0 Then
+						serverMatch = index
+						Exit For
+					End If
+					If serverMatch < 0 Then serverMatch = index
+				End If
+			Next
+			If serverMatch >= 0 Then
+				_connectedServersList.SelectedIndex = serverMatch
+				Me.CurrentListIndex = serverMatch
+			End If
+		End Sub
+
+		''' <summary>
+		''' Removes the selected connection from the application and the list; confirm asks first.
+		''' </summary>
+		Friend Sub RemoveSelectedConnection(ByVal confirm As Boolean)
+			Dim connection As DatabaseConnection = Me.CurrentConnection
+			If connection Is Nothing Then Return
+			If confirm AndAlso MessageBox.Show(Me, "Remove the connection to " & connection.DatabaseServerDisplayName & "?", "Application Wizard", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then
+				Return
+			End If
+			DesignerUtilities2.CreateDataAccess().RemoveConnection(connection.ConnectionName)
+			Dim index As Integer = _connectedServersList.SelectedIndex
+			_connectedServersList.Items.RemoveAt(index)
+			Me.ServerList.Remove(connection)
+			If _connectedServersList.Items.Count > 0 Then
+				_connectedServersList.SelectedIndex = Math.Min(index, _connectedServersList.Items.Count - 1)
+			End If
+			Me.CurrentListIndex = _connectedServersList.SelectedIndex
+			_removeButton.Enabled = (_connectedServersList.Items.Count > 0)
+			OnConnectionChanged()
+		End Sub
+
+		''' <summary>
+		''' The wizard menu's commands: a new connection entry, or removing the selected one.
+		''' </summary>
+		Friend Sub MenuHandler(ByVal createNewConnection As Boolean)
+			If createNewConnection Then
+				Dim connection As New DatabaseConnection()
+				connection.ConnectionName = DatabaseConnectionManager.NewConnectionLabel
+				LoadConnection(connection)
+			Else
+				RemoveSelectedConnection(True)
+			End If
+		End Sub
+
+		''' <summary>
+		''' A copy of the selected connection, so the caller can set credentials without changing
+		''' the listed one. Nothing when none is selected.
+		''' </summary>
+		Friend Function GetCurrentConnectionWithCredentials() As DatabaseConnection
+			Dim connection As DatabaseConnection = Me.CurrentConnection
+			If connection Is Nothing Then Return Nothing
+			Return New DatabaseConnection(connection)
+		End Function
+
+		''' <summary>
+		''' False, after raising ConnectionValidationFailed, when no server is selected.
+		''' </summary>
+		Friend Function ValidateCurrentServer() As Boolean
+			If String.IsNullOrEmpty(Me.CurrentServer) Then
+				RaiseEvent ConnectionValidationFailed(Me, EventArgs.Empty)
+				Return False
+			End If
+			Return True
+		End Function
+
+		Friend Function ValidateSelection() As Boolean
+			If Not ValidateCurrentServer() Then Return False
+			Me.ConnectionInformationChanged = False
+			Return True
+		End Function
+
+		Private Function IndexOfConnection(ByVal connectionName As String) As Integer
+			For index As Integer = 0 To _connectedServersList.Items.Count - 1
+				If String.Compare(CType(_connectedServersList.Items(index), DatabaseConnection).ConnectionName, connectionName, True) = 0 Then
+					Return index
+				End If
+			Next
+			Return -1
+		End Function
+
+		Private Sub OnConnectionChanged()
+			If IsLoading() Then Return
+			Me.ConnectionInformationChanged = True
+			RaiseEvent ConnectionChanged(Me, EventArgs.Empty)
+		End Sub
+
+		Private Sub lstConnectedServers_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _connectedServersList.SelectedIndexChanged
+			If IsLoading() Then Return
+			Me.CurrentListIndex = _connectedServersList.SelectedIndex
+			OnConnectionChanged()
+		End Sub
+
+	End Class
+
+	Friend Class DatabaseServerInfo
+	End Class
+
+	Friend Class ConnectionSettings
+	End Class
+
+	Friend Class LookupCache
+	End Class
+
+End Namespace
