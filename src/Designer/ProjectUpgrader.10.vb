@@ -211,7 +211,7 @@ Namespace Designer
         Private Function UpdateComponentDefinitions() As Boolean
             Dim fileInfos() As System.IO.FileInfo = BaseClasses.Utils.FileUtils.FindFiles(New DirectoryInfo(ProjectPath), "*.html", True)
 
-            For Each fileInfo In fileInfos
+            For Each fileInfo As System.IO.FileInfo In fileInfos
                 ' For example, "C:\App\Orders\Show.html" maps to "C:\App\Orders\Show.xml".
                 Dim layoutFile As String = System.IO.Path.GetDirectoryName(fileInfo.FullName) & "\" & System.IO.Path.GetFileNameWithoutExtension(fileInfo.FullName) & ".xml"
                 If System.IO.File.Exists(layoutFile) Then
@@ -290,7 +290,7 @@ Namespace Designer
             Dim startTagIdx, endTagIdx, newStartTagIdx, newEndTagIdx As Integer
             ' Any exception ends the loop, and the remaining menu files are not processed.
             Try
-                For Each fileInfo In fileInfos
+                For Each fileInfo As System.IO.FileInfo In fileInfos
                     layoutContents = DesignerUtilities.ToDisplayPath(fileInfo.FullName)
 
                     startTagIdx = FindMatchIndex(layoutContents, "<td\s*class\s*=\s*""menus""\s*", 0, False)
@@ -429,7 +429,7 @@ Namespace Designer
             Dim files() As String =
             System.IO.Directory.GetFiles(Me.ProjectPath & "\Styles\", "Style.*")
 
-            For Each styleFile In files
+            For Each styleFile As String In files
                 If File.Exists(styleFile) Then
                     DeleteFileIfExists(styleFile, True)
                     LogDelete(styleFile)
@@ -446,14 +446,14 @@ Namespace Designer
             files = System.IO.Directory.GetFiles(Me.ProjectPath & "\Shared\", "DateSelector.*")
             llsFiles = System.IO.Directory.GetFiles(Me.ProjectPath & "\App_Code\Shared\", "FvDsHyperlink.*")
 
-            For Each selectorFile In files
+            For Each selectorFile As String In files
                 If File.Exists(selectorFile) Then
                     DeleteFileIfExists(selectorFile, True)
                     LogDelete(selectorFile)
                 End If
             Next
 
-            For Each llsFile In llsFiles
+            For Each llsFile As String In llsFiles
                 If File.Exists(llsFile) Then
                     DeleteFileIfExists(llsFile, True)
                     LogDelete(llsFile)
@@ -511,7 +511,7 @@ Namespace Designer
             Next
             fileInfos = BaseClasses.Utils.FileUtils.FindFiles(New DirectoryInfo(Me.ProjectPath & _
             "\Shared"), "*.aspx", True)
-            For Each fileInfo In fileInfos
+            For Each fileInfo As System.IO.FileInfo In fileInfos
                 Dim filename As String = GetFileNameWithoutExtension(fileInfo)
                 ' Only the LargeListSelector page is taken from Shared. Its links are rewritten
                 ' before it is added to the list.
@@ -537,7 +537,7 @@ Namespace Designer
                 arlFileNames.Add(GetFileNameWithoutExtension(file1))
             Next
             fileInfos = BaseClasses.Utils.FileUtils.FindFiles(New DirectoryInfo(Me.ProjectPath), "*.html", True)
-            For Each fileInfo In fileInfos
+            For Each fileInfo As System.IO.FileInfo In fileInfos
                 Dim filename As String = GetFileNameWithoutExtension(fileInfo)
                 ' Only pages that NeedsPageRegionFix accepts are rewritten and collected.
                 If Not arlFileNames.Contains(filename) AndAlso (NeedsPageRegionFix(fileInfo.FullName, True)) Then
@@ -633,7 +633,7 @@ Namespace Designer
             Dim files() As String =
             System.IO.Directory.GetFiles(Me.ProjectPath & "\Styles\", "BaseStyles.*")
 
-            For Each styleFile In files
+            For Each styleFile As String In files
                 If File.Exists(styleFile) Then
                     DeleteFileIfExists(styleFile, True)
                     LogDelete(styleFile)

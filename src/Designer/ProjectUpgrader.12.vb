@@ -520,7 +520,7 @@ Namespace Designer
 					FileUtils.SetFileReadOnly(sourceFile, False)
 					File.Delete(sourceFile)
 					If logDelete Then
-						LogDelete(sourceFile)
+						Me.LogDelete(sourceFile)
 					End If
 				End If
 			End If

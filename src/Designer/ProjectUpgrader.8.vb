@@ -440,7 +440,7 @@ Partial Friend Class ProjectUpgrader
 		Dim pageFileInfo As FileInfo
 		For Each pageFileInfo In pageFileInfos
             If Me.NeedsPageRegionFix(pageFileInfo.FullName, False) Then
-                Me.FixPageRegions(pageFileInfo.FullName)
+                Me.AddToggleRegionIcon(pageFileInfo.FullName)
             End If
         Next
         Return isChanged

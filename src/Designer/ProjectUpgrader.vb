@@ -138,7 +138,7 @@ Partial Class ProjectUpgrader
             AppInfo = AppInfoSettings.GetApplicationSettings(ProjectPath)
         Catch ex As Exception
             Dim shortName, configPath As String
-            Dim applicationVersion As Version = DesignerContext.GetApplicationVersion(ProjectPath)
+            Dim applicationVersion As Version = DesignerContext.ReadApplicationVersion(ProjectPath)
             ' Rebuilding the settings is only attempted for applications older than 5.2.0. For
             ' newer or unknown versions the load error is raised again.
             If IsNothing(applicationVersion) OrElse applicationVersion.CompareTo(New Version(5, 2, 0)) >= 0 Then
