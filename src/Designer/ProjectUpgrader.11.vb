@@ -270,7 +270,7 @@ Partial Friend Class ProjectUpgrader
                 ' the next one.
                 Try
                     pageDef = New GalvaVik.Designer.ComponentDefinitions.ComponentDefinition(file)
-                    If Me.UpdateComponentDefinition(pageDef) Then
+                    If Me.HasRecordDataSource(pageDef) Then
                         dirtyFlag = True
                     End If
                     If dirtyFlag Then
@@ -742,7 +742,7 @@ SkipCol:
 
         WebConfigEditor.ApplyCompilerSettings()
 
-        Me.UpgradeProjectSettings()
+        Me.UpdateCompileSettings()
 
         WebConfigEditor.ApplyFrameworkSettings()
 
