@@ -124,5 +124,33 @@ Partial Friend Class CodeTelescopeControl
         Return True
     End Function
 
+    ''' <summary>
+    ''' True when the code-behind file holds the class and the method the goto item names.
+    ''' </summary>
+    Friend Shared Function ContainsCodeItem(ByVal codeFileName As String, ByVal item As HtmlPreviewControl.GotoItem) As Boolean
+        Return CodeTelescopeControl.ContainsClassMember(codeFileName, item.ClassName, item.MethodName)
+    End Function
+
+    Friend Shared Function T(ByVal codeFileName As String, ByVal target As PageConfiguratorControl.GotoItemInfo) As Boolean
+        Return CodeTelescopeControl.ContainsClassMember(codeFileName, target.ClassName, target.MethodName)
+    End Function
+
+    ''' <summary>
+    ''' Reads the file as C# (.cs) or Visual Basic code and looks for both names among its
+    ''' classes and procedures. False when the file is missing.
+    ''' </summary>
+    Private Shared Function ContainsClassMember(ByVal codeFileName As String, ByVal className As String, ByVal methodName As String) As Boolean
+        If Information.IsNothing(codeFileName) OrElse Not File.Exists(codeFileName) Then
+            Return False
+        End If
+        Dim document As CodeDocument
+        If String.Equals(Path.GetExtension(codeFileName), ".cs", StringComparison.OrdinalIgnoreCase) Then
+            document = New CSharpCodeFile(codeFileName, True)
+        Else
+            document = New VisualBasicSourceProcessor(codeFileName)
+        End If
+        Return Not Information.IsNothing(document.FindElement(className)) AndAlso Not Information.IsNothing(document.FindElement(methodName))
+    End Function
+
 End Class
 End Namespace
