@@ -79,8 +79,8 @@ Namespace DesignerUI
     Friend ReadOnly Property default_ConnectionParams() As BaseClasses.Configuration.DatabaseConnection()
       Get
         ' CType fails if the step registered under DatabaseServerStepName is not a
-        ' DatabaseServerDialog.
-        Dim s As DatabaseServerDialog = CType(Steps(DatabaseServerStepName), DatabaseServerDialog)
+        ' PageBuilderDatabaseServerStep.
+        Dim s As PageBuilderDatabaseServerStep = CType(Steps(DatabaseServerStepName), PageBuilderDatabaseServerStep)
         Return s(True)
       End Get
     End Property

@@ -604,7 +604,7 @@ Partial Friend Class MainForm
 
         ' A failure here is rethrown wrapped, with the original as InnerException.
         Try
-            objPagePropertiesTabControl = New PagePropertiesTabControl(Me)
+            objPagePropertiesTabControl = New PagePropertiesTabControl()
             objPagePropertiesSourcePage = Nothing
         Catch ex As Exception
             Throw New Exception("Unable to instantiate PagePropertiesPage.", ex)

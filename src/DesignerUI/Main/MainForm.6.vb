@@ -137,9 +137,9 @@ Partial Friend Class MainForm
         PanelSource.NodeDesc = Designer.DesignerUtilities.GetProjectTemplatePath(System.Management.CodeLanguage.VB, Designer.ApplicationProjectBuilder.ProjectFileFormatValue.VS2003) & "\Shared\DateSelector.html"
 
         Dim PanelWizard As New DesignerUI.PanelWizardDialog()
-        ' Starting on the Styles tab means PreLoad goes through that tab's setup now rather than
-        ' the first time the user opens the wizard.
-        PanelWizard.PreLoad(PanelSource, Nothing, DesignerUI.PanelWizardDialog.StartingTab.Styles)
+        ' PreLoad reads the layout's bindings once now rather than the first
+        ' time the user opens the wizard; the wizard has no tabs, so Styles chooses nothing more.
+        PanelWizard.PreLoad(PanelSource, Nothing, DesignerUI.DesignerStartup.StartingTab.Styles)
         ' The dialog is disposed right away and never shown. Only the loading work done during
         ' PreLoad is meant to carry over.
         PanelWizard.Dispose()

@@ -8,10 +8,26 @@ Namespace DesignerUI
 
         Friend WithEvents tbxSourceCode As New Compona.Windows.Forms.SyntaxBoxControl()
 
+        ''' <summary>The source pages made and not yet disposed.</summary>
+        Private Shared ReadOnly _openPages As New ArrayList
+
         Friend Sub New()
             Me.Name = "PagePropertiesSourcePage"
             tbxSourceCode.Dock = DockStyle.Fill
             Me.Controls.Add(tbxSourceCode)
+            _openPages.Add(Me)
+        End Sub
+
+        ''' <summary>The static cleanup the main window runs when it is disposed: disposes every source page still open.</summary>
+        Friend Shared Sub E()
+            For Each page As PagePropertiesSourcePage In _openPages.ToArray()
+                page.Dispose()
+            Next
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            _openPages.Remove(Me)
+            MyBase.Dispose(disposing)
         End Sub
 
         ''' <summary>
