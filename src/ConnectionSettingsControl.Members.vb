@@ -2,6 +2,7 @@ Partial Friend Class ConnectionSettingsControl
 
     Private _addServerDialog As GalvaVik.DesignerUI.DatabaseServerDialog
     Private _isSelectedTableLinked As Boolean
+    Private _fields As New ArrayList
 
     ''' <summary>
     ''' The dialog used to add a database server to the server list.
@@ -62,6 +63,135 @@ Partial Friend Class ConnectionSettingsControl
             IsPopulating = wasPopulating
         End Try
         Return index
+    End Function
+
+    ''' <summary>
+    ''' Fills the server list with one entry per server of the application's connections;
+    ''' each entry carries the server's first connection. reload=False keeps a list already filled.
+    ''' </summary>
+    Friend Sub InitializeServerList(ByVal reload As Boolean)
+        If IsInitialized AndAlso Not reload Then Return
+        CursorBegin()
+        IsPopulating = True
+        Try
+            ConnectionListField = GalvaVik.Designer.DesignerUtilities2.CreateDataAccess().GetConnections()
+            Connections = CType(ConnectionListField.ToArray(GetType(BaseClasses.Configuration.DatabaseConnection)), BaseClasses.Configuration.DatabaseConnection())
+            cmbServers.Items.Clear()
+            cmbDatabase.Items.Clear()
+            cmbTable.Items.Clear()
+            For Each connection As BaseClasses.Configuration.DatabaseConnection In Connections
+                If cmbServers.FindStringExact(connection.DatabaseServer) < 0 Then
+                    cmbServers.Items.Add(New RichListItem(connection.DatabaseServer, connection.DatabaseServer, connection))
+                End If
+            Next
+            cmbServers.Enabled = (cmbServers.Items.Count > 0)
+            InitializedFlag = True
+        Finally
+            IsPopulating = False
+            CursorEnd()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills the database list with the databases of the application's connections on the
+    ''' selected server, and empties the table list.
+    ''' </summary>
+    Friend Sub OnCmbServer_SelectedIndexChanged()
+        Dim server As String = SelectedText(cmbServers)
+        SetCurrentServer(server)
+        cmbDatabase.Items.Clear()
+        cmbTable.Items.Clear()
+        If Connections IsNot Nothing Then
+            For Each connection As BaseClasses.Configuration.DatabaseConnection In Connections
+                If String.Compare(connection.DatabaseServer, server, True) = 0 AndAlso cmbDatabase.FindStringExact(connection.DatabaseName) < 0 Then
+                    cmbDatabase.Items.Add(New RichListItem(connection.DatabaseName, connection.DatabaseName, connection))
+                End If
+            Next
+        End If
+        cmbDatabase.Enabled = (cmbDatabase.Items.Count > 0)
+        cmbTable.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' Records the selected database and, when loadTables is set, fills the table list with
+    ''' the tables read through its connection.
+    ''' </summary>
+    Friend Sub On_CmbDatabase_SelectedIndexChanged(ByVal loadTables As Boolean)
+        SetCurrentDatabase(SelectedText(cmbDatabase))
+        cmbTable.Items.Clear()
+        If loadTables AndAlso SelectedConnection() IsNot Nothing Then
+            CursorBegin()
+            Try
+                Dim tables As ArrayList = GalvaVik.Designer.SchemaLookup.GetTableNames(SelectedConnection())
+                If tables IsNot Nothing Then
+                    For Each table As Object In tables
+                        cmbTable.Items.Add(New RichListItem(table.ToString(), table.ToString(), SelectedConnection()))
+                    Next
+                End If
+            Finally
+                CursorEnd()
+            End Try
+        End If
+        cmbTable.Enabled = (cmbTable.Items.Count > 0)
+    End Sub
+
+    ''' <summary>
+    ''' Reads the selected table's column names into Fields. False when no table is selected or
+    ''' its columns cannot be read; with reportError the user is told why.
+    ''' </summary>
+    Friend Function OnCmbTable_SelectedIndexChanged(ByVal reportError As Boolean) As Boolean
+        Dim table As String = SelectedText(cmbTable)
+        CurrentTableField = table
+        _fields = New ArrayList
+        UpdateIsTableLinkedFlag()
+        If table = "" OrElse SelectedConnection() Is Nothing Then Return False
+        Dim columns As Array = GalvaVik.Designer.SchemaLookup.GetColumns(table, SelectedConnection())
+        If columns Is Nothing Then
+            If reportError Then
+                GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me, "Table", "The columns of table " & table & " could not be read.")
+            End If
+            Return False
+        End If
+        For Each column As Object In columns
+            _fields.Add(column.ColumnName)
+        Next
+        Return True
+    End Function
+
+    ''' <summary>The column names of the selected table, read by OnCmbTable_SelectedIndexChanged.</summary>
+    Friend ReadOnly Property Fields() As ArrayList
+        Get
+            Return _fields
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Links the selected table into the application: its connection is kept in the
+    ''' configuration and its definition, read from the database, joins the linked tables.
+    ''' False when its definition cannot be read; with reportError the user is told.
+    ''' </summary>
+    Friend Function LinkSelectedTable(ByVal reportError As Boolean) As Boolean
+        Dim table As String = SelectedText(cmbTable)
+        Dim connection As BaseClasses.Configuration.DatabaseConnection = SelectedConnection()
+        If table = "" OrElse connection Is Nothing Then Return False
+        Dim definition As GalvaVik.Designer.SchemaManagement.XmlTableDefinition = _
+            GalvaVik.Designer.SchemaManagement.SchemaManager.GetTableSchema(table, connection.ConnectionName, connection)
+        If definition Is Nothing Then
+            If reportError Then
+                GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me, "Table", "Table " & table & " could not be linked.")
+            End If
+            Return False
+        End If
+        GalvaVik.Designer.DesignerUtilities2.CreateDataAccess().CheckConnection(connection)
+        GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.Link(definition)
+        UpdateIsTableLinkedFlag()
+        Return True
+    End Function
+
+    Private Function SelectedConnection() As BaseClasses.Configuration.DatabaseConnection
+        Dim item As RichListItem = TryCast(cmbDatabase.SelectedItem, RichListItem)
+        If item Is Nothing Then Return Nothing
+        Return TryCast(item.Info, BaseClasses.Configuration.DatabaseConnection)
     End Function
 
     Private Shared Function SelectedText(ByVal box As ComboBox) As String
