@@ -81,7 +81,7 @@ Namespace DesignerUI
         ' CType fails if the step registered under DatabaseServerStepName is not a
         ' PageBuilderDatabaseServerStep.
         Dim s As PageBuilderDatabaseServerStep = CType(Steps(DatabaseServerStepName), PageBuilderDatabaseServerStep)
-        Return s(True)
+        Return s.DefaultConnections(True)
       End Get
     End Property
 
