@@ -212,7 +212,7 @@ Namespace Designer
             Return "I" & NamingPolicy.GetClassName(tableName)
         End Function
 
-        Private Shared Function CodeFile(ByVal className As String, ByVal language As CodeLanguage) As String
+        Friend Shared Function CodeFile(ByVal className As String, ByVal language As CodeLanguage) As String
             Return className & "." & GetFileExtension(GeneratedFileType.PageGeneratedClass, language)
         End Function
 

@@ -20,10 +20,6 @@ Namespace Designer
 
         Friend Const BasePrefix As String = "Base"
 
-        Private Shared Function FileOf(ByVal className As String, ByVal language As CodeLanguage) As String
-            Return className & "." & If(language = CodeLanguage.CSharp, "cs", "vb")
-        End Function
-
         Friend Shared Function GetClassName(ByVal name As String) As String
             Return NameFormatter.ToIdentifier(name)
         End Function
@@ -63,31 +59,31 @@ Namespace Designer
         End Function
 
         Friend Shared Function GetRecordClassFileName(ByVal tableName As String, ByVal language As CodeLanguage) As String
-            Return FileOf(GetRecordClassName(tableName), language)
+            Return NameFormatter.CodeFile(GetRecordClassName(tableName), language)
         End Function
 
         Friend Shared Function GetRecordBaseClassFileName(ByVal tableName As String, ByVal language As CodeLanguage) As String
-            Return FileOf(GetRecordBaseClassName(tableName), language)
+            Return NameFormatter.CodeFile(GetRecordBaseClassName(tableName), language)
         End Function
 
         Friend Shared Function GetTableAccessClassFileName(ByVal tableName As String, ByVal language As CodeLanguage) As String
-            Return FileOf(GetTableAccessClassName(tableName), language)
+            Return NameFormatter.CodeFile(GetTableAccessClassName(tableName), language)
         End Function
 
         Friend Shared Function GetTableAccessBaseClassFileName(ByVal tableName As String, ByVal language As CodeLanguage) As String
-            Return FileOf(GetTableAccessBaseClassName(tableName), language)
+            Return NameFormatter.CodeFile(GetTableAccessBaseClassName(tableName), language)
         End Function
 
         Friend Shared Function GetTableSqlAccessClassFileName(ByVal tableName As String, ByVal language As CodeLanguage) As String
-            Return FileOf(GetTableSqlAccessClassName(tableName), language)
+            Return NameFormatter.CodeFile(GetTableSqlAccessClassName(tableName), language)
         End Function
 
         Friend Shared Function GetTableSqlAccessBaseClassFileName(ByVal tableName As String, ByVal language As CodeLanguage) As String
-            Return FileOf(GetTableSqlAccessBaseClassName(tableName), language)
+            Return NameFormatter.CodeFile(GetTableSqlAccessBaseClassName(tableName), language)
         End Function
 
         Friend Shared Function GetTableAccessDefinitionClassFileName(ByVal tableName As String, ByVal language As CodeLanguage) As String
-            Return FileOf(GetTableAccessDefinitionClassName(tableName), language)
+            Return NameFormatter.CodeFile(GetTableAccessDefinitionClassName(tableName), language)
         End Function
 
         ''' <summary>The definition file of a table (XML, read by the table loaders): T.xml.</summary>
