@@ -35,10 +35,11 @@ Namespace DesignerUI
             End Property
         End Class
 
-        Public Class RegionInfo
+        ''' <summary>A named block: its outer span runs from the start of its opening line (#Region, or a
+        ''' method's header) to the end of its closing line; innerBlock is what it holds.</summary>
+        Public MustInherit Class NamedBlockInfo
             Private ReadOnly _name As String
             Private ReadOnly _inner As BlockInfo
-            ''' <summary>From the start of the #Region line to the end of the #End Region line.</summary>
             Friend ReadOnly OuterStart, OuterEnd As Integer
 
             Friend Sub New(ByVal name As String, ByVal inner As BlockInfo, ByVal outerStart As Integer, ByVal outerEnd As Integer)
@@ -61,30 +62,18 @@ Namespace DesignerUI
             End Property
         End Class
 
-        Public Class MethodInfo
-            Private ReadOnly _name As String
-            Private ReadOnly _inner As BlockInfo
-            ''' <summary>From the start of the header line to the end of the closing line.</summary>
-            Friend ReadOnly OuterStart, OuterEnd As Integer
-
+        Public Class RegionInfo
+            Inherits NamedBlockInfo
             Friend Sub New(ByVal name As String, ByVal inner As BlockInfo, ByVal outerStart As Integer, ByVal outerEnd As Integer)
-                _name = name
-                _inner = inner
-                Me.OuterStart = outerStart
-                Me.OuterEnd = outerEnd
+                MyBase.New(name, inner, outerStart, outerEnd)
             End Sub
+        End Class
 
-            Public ReadOnly Property Name() As String
-                Get
-                    Return _name
-                End Get
-            End Property
-
-            Public ReadOnly Property innerBlock() As BlockInfo
-                Get
-                    Return _inner
-                End Get
-            End Property
+        Public Class MethodInfo
+            Inherits NamedBlockInfo
+            Friend Sub New(ByVal name As String, ByVal inner As BlockInfo, ByVal outerStart As Integer, ByVal outerEnd As Integer)
+                MyBase.New(name, inner, outerStart, outerEnd)
+            End Sub
         End Class
 
         Public Class ClassInfo
