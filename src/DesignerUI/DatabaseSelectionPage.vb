@@ -24,12 +24,12 @@ Partial Friend Class DatabaseSelectionPage
 
     'CONSTRUCTOR
     Friend Sub New(ByVal isEditMode As Boolean)
-        ' InitAllObj must run before StepChanged is set and before InitLocals.
+        ' InitAllObj must run before IsEditMode is set and before InitLocals.
         MyBase.New()
 
         InitAllObj()
 
-        Me.StepChanged = isEditMode
+        Me.IsEditMode = isEditMode
 
         InitLocals()
 

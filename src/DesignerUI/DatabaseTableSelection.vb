@@ -87,12 +87,12 @@ Partial Public Class DatabaseTableSelection
         End Set
     End Property
 
-    Private _IsEditMode As WizardPages.EditMode = WizardPages.EditMode.EditAppliction
-    Public Property IsEditMode() As WizardPages.EditMode
+    Private _IsEditMode As AppWizard.EditMode = AppWizard.EditMode.EditAppliction
+    Public Property IsEditMode() As AppWizard.EditMode
         Get
             Return _IsEditMode
         End Get
-        Set(ByVal Value As WizardPages.EditMode)
+        Set(ByVal Value As AppWizard.EditMode)
             _IsEditMode = Value
         End Set
     End Property
@@ -286,7 +286,7 @@ Partial Public Class DatabaseTableSelection
             InitializeDatabaseList()
         Catch ex As Exception
             ' Errors are shown to the user instead of escaping the event handler.
-            MessageBoxShow(Me.Parent, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", ex.Message)
         End Try
     End Sub
 
@@ -423,7 +423,7 @@ Partial Public Class DatabaseTableSelection
     ''' </summary>
     Default Public ReadOnly Property DefaultConnection(ByVal serverDisplayName As String, ByVal databaseName As String) As BaseClasses.Configuration.DatabaseConnection
         Get
-            If Me.IsEditMode = WizardPages.EditMode.EditAppliction Then
+            If Me.IsEditMode = AppWizard.EditMode.EditAppliction Then
                 Dim dataMgr As New Designer.DatabaseConnectionManager
                 ' GetConnections is called again for the loop below.
                 If dataMgr.GetConnections().Count > 0 Then

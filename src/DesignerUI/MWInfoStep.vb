@@ -19,7 +19,7 @@ Partial Public Class MWInfoStep
     ''' </summary>
     Private Sub MWInfoStep_ValidateStep(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.ValidateStep
         Try
-            Me._appPath = CType(Wizard, MigrationWizard).ParentDlg.AppPath
+            Me._appPath = CType(Wizard, MigrationWizard).ParentDlg.Path
 
             GalvaVik.Designer.DesignerContext.OpenApplicationDirectory(Me._appPath, Nothing)
         Catch ex As Exception

@@ -562,7 +562,7 @@ Partial Public Class MenuConfigurationStep
         Dim predef As PredefinedPageManger = appWiz.PredefinedMgr
 
         If (Not selectedMenuItemRow Is Nothing) Then
-            Dim editDialog As New AddEditMenuItem(selectedMenuItemRow.MenuProps, Nothing)
+            Dim editDialog As New MenuItemForm(selectedMenuItemRow.MenuProps, Nothing)
             Dim previousMenuText As String = selectedMenuItemRow.MenuProps.MenuText
             If (editDialog.ShowDialog(Me) = DialogResult.OK) Then
                 selectedMenuItemRow.InitializeUI(editDialog.MenuProps)
@@ -600,7 +600,7 @@ Partial Public Class MenuConfigurationStep
         Dim predef As PredefinedPageManger = appWiz.PredefinedMgr
         Dim menuBuilder As PredefinedMenuBuilder = predef.MenuBuilder
 
-        Dim editDialog As New AddEditMenuItem(Nothing, Nothing)
+        Dim editDialog As New MenuItemForm(Nothing, Nothing)
         If (editDialog.ShowDialog(Me) = DialogResult.OK) Then
 
             If (Not selectedMenuItemRow Is Nothing) Then

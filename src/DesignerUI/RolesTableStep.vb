@@ -724,7 +724,7 @@ Partial Public Class RolesTableStep
 
         ' errorMessage is filled only when the table cannot be linked, and it is shown in the
         ' message.
-        Dim linkable As Boolean = TableProperties.TabUtils.IsTableLinkable(Me.tblDBGroup.CurrentTable, dbConn, errorMessage)
+        Dim linkable As Boolean = Designer.TableProperties.TabUtils.IsTableLinkable(Me.tblDBGroup.CurrentTable, dbConn, errorMessage)
 
         If Not linkable Then
             e.Cancel = True

@@ -330,7 +330,7 @@ Namespace DesignerUI
 
                             'Add fields manually from query
                             'Add tables if there is a foreign key between an aliased table and a normal table 
-                            Dim query As QueryDefinition = TableDefinitionRoutines.GetQueryDefinitionFromXmlStr( _
+                            Dim query As QueryDefinition = Designer.V.QueryDefinitionParser.Parse( _
                                                                 virtualTableDef.GetQueryDefinition)
                             Dim tableAlias As String
                             ' DBTables receives one entry per alias the query refers to, keyed by
@@ -807,7 +807,7 @@ Namespace DesignerUI
                         " Explorer and check the " & vbCrLf & _
                         "  ""Allow insert, update, and delete on table/view"" checkbox."
 
-                        If Licensing.LicenseManager.IsFeatureEnabled(Licensing.LicenseManager.Features.VirtualPrimaryKey) Then
+                        If Designer.Licensing.LicenseManager.IsFeatureEnabled(Designer.Licensing.LicenseManager.Features.VirtualPrimaryKey) Then
                             msg = msg & vbCrLf & "- " & _
                             "You may add a ""Virtual Primary Key"" by clicking on the " & table.TableName & _
                             " node in the Databases" & vbCrLf & _

@@ -31,7 +31,7 @@ Partial Friend Class ThemeWizardStep
 
         Me.InitializeComponent()
 
-        Me.StepChanged = isEditMode
+        Me.IsEditMode = isEditMode
 
         ' The description panel is only taken out of the Controls collection; this line does not
         ' dispose it.
@@ -82,7 +82,7 @@ Partial Friend Class ThemeWizardStep
             e.Handled = True
         ElseIf e.KeyCode = System.Windows.Forms.Keys.Escape Then
             'Exit from the wizard
-            CType(Me.Wizard, AppWizard).DoCancel()
+            CType(Me.Wizard, AppWizard).CancelClicked()
         End If
     End Sub
 

@@ -5,7 +5,7 @@ Namespace CSharpUtilities.CustomControls
     ''' adds or removes a node, Shift+click selects the visible nodes between the last clicked node
     ''' and this one. The selected nodes are drawn highlighted and listed in SelectedNodes.
     ''' </summary>
-    Friend Class MultiSelectTreeView
+    Public Class MultiSelectTreeView
         Inherits System.Windows.Forms.TreeView
 
         Private _selectedNodes As New ArrayList()

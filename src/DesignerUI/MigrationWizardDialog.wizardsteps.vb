@@ -1,0 +1,21 @@
+Namespace DesignerUI
+
+Partial Friend Class MigrationWizardDialog
+
+    ''' <summary>
+    ''' On its first activation the dialog creates the migration wizard and hosts it, filling the
+    ''' dialog; later activations keep that wizard.
+    ''' </summary>
+    Private Sub MigrationWizardDialog_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Wizard IsNot Nothing Then Return
+        Wizard = New MigrationWizard(Me)
+        Wizard.TopLevel = False
+        Wizard.FormBorderStyle = FormBorderStyle.None
+        Wizard.Dock = DockStyle.Fill
+        Controls.Add(Wizard)
+        Wizard.Show()
+    End Sub
+
+End Class
+
+End Namespace
