@@ -64,9 +64,9 @@ Partial Friend Class DatabaseSelectionPage
         Dim dbTableStruct As BaseClasses.Configuration.DatabaseConnection
         For Each selectedDatabase As Designer.ColumnInfo In GetDatabaseEntries()
             dbTableStruct = Nothing
-            ' The wizard's indexer must return a connection. If it returns Nothing, the next line
-            ' throws NullReferenceException.
-            dbTableStruct = db(selectedDatabase)
+            ' The wizard's DefaultConnection must return a connection. If it returns Nothing, the
+            ' next line throws NullReferenceException.
+            dbTableStruct = db.DefaultConnection(selectedDatabase.DisplayName, selectedDatabase.Caption)
             ' This sets DatabaseName on the connection object returned by the wizard.
             dbTableStruct.DatabaseName = selectedDatabase.Caption
             Dim table_Structure As New TableEntry(selectedDatabase.[Alias], dbTableStruct, False)
