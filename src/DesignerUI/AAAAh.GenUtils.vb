@@ -352,7 +352,7 @@ Namespace DesignerUI
 			ElseIf (dirUp = StringUtils.InvariantUCase(SharedUtils.GetApplicationPath("bin", Nothing))) Then
 				msg = "The bin folder is reserved for binary files. Please select a different folder under the application folder " & appDir & "."
 				isReserved = True
-			ElseIf (dirUp = StringUtils.InvariantUCase(DBSchema.GetDbClassFolder(Nothing, Nothing))) Then
+			ElseIf (dirUp = StringUtils.InvariantUCase(DesignerUtilities.GetDataAccessPath(Nothing, Nothing))) Then
 				msg = "The DataAccess folder is reserved for data access class files. Please select a different folder under the application folder " & appDir & "."
 				isReserved = True
 			ElseIf (dirUp = StringUtils.InvariantUCase(SharedUtils.GetApplicationPath("doc", Nothing))) Then
@@ -376,10 +376,10 @@ Namespace DesignerUI
 			ElseIf (dirUp = StringUtils.InvariantUCase(SharedUtils.GetApplicationPath("Troubleshooting", Nothing))) Then
 				msg = "The TroubleShootingWizard folder is reserved for a test application used to test your system configuration. Please select a different folder under the application folder " & appDir & "."
 				isReserved = True
-			ElseIf ProjectUtil.IsReservedFolder(dirUp, True) Then
+			ElseIf DesignerContext.IsReservedFolder(dirUp, True) Then
 				msg = "The selected folder is reserved. Please select a different folder under the application folder " & appDir & "."
 				isReserved = True
-			ElseIf ProjectUtil.IsBaseClass(dirUp, True) Then
+			ElseIf DesignerContext.IsStandardFolder(dirUp, True) Then
 				msg = "The selected folder is reserved. Please select a different folder under the application folder " & appDir & "."
 				isReserved = True
 			End If
@@ -444,7 +444,7 @@ Namespace DesignerUI
 		''' </summary>
 		Public Shared Function GetMenuItemDisplayTextForMenu(ByVal componentName As String) As String
 			Try
-				Dim layoutFile As String = LayoutFileUtils.GetLayoutFile(componentName)
+				Dim layoutFile As String = PageFileOperations.GetLayoutXmlPath(componentName)
 				If Not IsNothing(layoutFile) AndAlso File.Exists(layoutFile) Then
 					Dim menuDF As ComponentDefinitions.ComponentDefinition = New ComponentDefinitions.ComponentDefinition(layoutFile)
 					If Not IsNothing(menuDF) Then
@@ -466,7 +466,7 @@ Namespace DesignerUI
 								' gives -1, so the whole value is used.
 								Dim styleSheetFile As String = Path.Combine(appDir, layoutAttr.Substring(layoutAttr.IndexOf("\") + 1))
 								If File.Exists(styleSheetFile) Then
-									Dim menuItemDF As String = LayoutFileUtils.GetLayoutFile(styleSheetFile)
+									Dim menuItemDF As String = PageFileOperations.GetLayoutXmlPath(styleSheetFile)
 									If File.Exists(menuItemDF) Then
 										Dim menuItemCDF As ComponentDefinitions.ComponentDefinition = New ComponentDefinitions.ComponentDefinition(menuItemDF)
 
@@ -506,6 +506,70 @@ Namespace DesignerUI
 			Else
 				Return ""
 			End If
+		End Function
+
+	End Class
+
+	''' <summary>
+	''' A column of a table of the open application: its name and its field type ("String",
+	''' "Image", "Very Large String" ...). Columns sort by name, case ignored.
+	''' </summary>
+	Friend Class DesignDBColumn
+		Implements IComparable
+
+		Friend ReadOnly Name As String
+		Friend ReadOnly DataType As String
+
+		Friend Sub New(ByVal name As String, ByVal dataType As String)
+			Me.Name = name
+			Me.DataType = dataType
+		End Sub
+
+		Friend Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo
+			Return String.Compare(Me.Name, CType(obj, DesignDBColumn).Name, StringComparison.InvariantCultureIgnoreCase)
+		End Function
+	End Class
+
+	Friend NotInheritable Class DBTableInfo
+
+		Private Sub New()
+		End Sub
+
+		''' <summary>
+		''' The columns (DesignDBColumn) of the application's table, in the order of its
+		''' definition; an empty list when the application has no such table.
+		''' </summary>
+		Friend Shared Function GetStats(ByVal tableName As String) As ArrayList
+			Dim result As New ArrayList()
+			Dim definition As Schema.TableDefinition2 = Nothing
+			Dim fileName As String = Nothing
+			If DesignerContext.TryLoadApplicationDefinition(tableName, definition, fileName) AndAlso definition.ColumnDefinitions IsNot Nothing Then
+				For Each column As Schema.ColumnDefinition In definition.ColumnDefinitions
+					result.Add(New DesignDBColumn(column.DisplayName, column.Type))
+				Next
+			End If
+			Return result
+		End Function
+
+	End Class
+
+	Friend NotInheritable Class DBSchema
+
+		Private Sub New()
+		End Sub
+
+		''' <summary>
+		''' The table schema held in a definition file: its column definitions element as XML, or
+		''' "" when the file has none. A file that cannot be read as XML throws.
+		''' </summary>
+		Friend Shared Function GetTableSchema(ByVal definitionFile As String) As String
+			Dim document As New XmlDocument()
+			document.Load(definitionFile)
+			Dim schemaNode As XmlNode = document.SelectSingleNode("//" & DefinitionDocument.ColumnDefinitionTag)
+			If schemaNode Is Nothing Then
+				Return ""
+			End If
+			Return schemaNode.OuterXml
 		End Function
 
 	End Class

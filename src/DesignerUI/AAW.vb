@@ -522,6 +522,177 @@ Partial Friend Class PageDesignerPanel
 
     End Sub
 
+    ''' <summary>Loads the panel the page configurator picked (by its control name).</summary>
+    Friend Sub LoadControlsInit(ByVal info As PageConfiguratorControl.PanelInfo, ByVal startingTab As DesignerStartup.StartingTab, ByVal goToAttributeTab As Boolean)
+        Dim panelName As String = Nothing
+        If info IsNot Nothing Then
+            panelName = info.ControlName
+        End If
+        Me.LoadControlsInit(panelName, startingTab, goToAttributeTab)
+    End Sub
+
+    ''' <summary>
+    ''' Makes the named panel of the current page the one being designed: the names already
+    ''' used on the page are taken over (so new tags get fresh names) and the buttons tab shows
+    ''' the panel's buttons. A blank name, or one the page lacks, designs the page itself.
+    ''' </summary>
+    Friend Sub LoadControlsInit(ByVal panelName As String, ByVal startingTab As DesignerStartup.StartingTab, ByVal goToAttributeTab As Boolean)
+        ActivePanelName = panelName
+        CurrentPanelField = Nothing
+        UsedNames = Nothing
+        If PageField IsNot Nothing Then
+            If panelName IsNot Nothing AndAlso panelName.Trim() <> "" Then
+                CurrentPanelField = PageField.FindPanelByName(panelName)
+            End If
+            UsedNames = PageField.GetUniqueNameList()
+        End If
+        If UsedNames Is Nothing Then
+            UsedNames = New System.Collections.Hashtable()
+        End If
+        If ButtonsTabField IsNot Nothing Then
+            ButtonsTabField.Owner(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Tags taken out of the layout give their names back, so a later tag may use them again.
+    ''' The grid reports one removal both as a layout change and as a cell removal; the second
+    ''' report finds the names already gone.
+    ''' </summary>
+    Friend Sub CdfAddDependency(ByVal removedTags As Parser.Tag())
+        If removedTags Is Nothing OrElse UsedNames Is Nothing Then
+            Return
+        End If
+        For Each t As Parser.Tag In removedTags
+            If t IsNot Nothing AndAlso t.HasIdentifier Then
+                UsedNames.Remove(StringUtils.InvariantUCase(t.Identifier))
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The panel type ("table", "record" or "page") heads the item's own text, e.g.
+    ''' "Table Display Style..."; a blank type (a panel of no known kind) disables the item.
+    ''' </summary>
+    Friend Sub SetPropertyMenuString(ByVal menuItem As System.Windows.Forms.ToolStripMenuItem, ByVal panelType As String)
+        If menuItem Is Nothing Then
+            Return
+        End If
+        ' The item's own text is kept in its Tag at the first call, so the type is not added twice.
+        Dim ownText As String = TryCast(menuItem.Tag, String)
+        If ownText Is Nothing Then
+            ownText = menuItem.Text
+            menuItem.Tag = ownText
+        End If
+        If panelType Is Nothing OrElse panelType.Trim() = "" Then
+            menuItem.Text = ownText
+            menuItem.Enabled = False
+        Else
+            menuItem.Text = StrConv(panelType.Trim(), VbStrConv.ProperCase) & " " & ownText
+            menuItem.Enabled = True
+        End If
+    End Sub
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Components = New System.ComponentModel.Container()
+        Me.TabControlField = New System.Windows.Forms.TabControl()
+        Me.FieldTabField = New FieldValueTabPage()
+        Me.LabelTabField = New FieldLabelTabPage()
+        Me.PanelTabField = New PanelsTabPage()
+        Me.OtherTabField = New OtherTabPage()
+        Me.RecordTabField = New NoObjectTabPage()
+        Me.FilterTabField = New FiltersTabPage()
+        Me.ButtonsTabField = New ButtonsTabPage()
+        Me.RowButtonsTabField = New FieldsTabPage()
+        Me.AboveFilterTabField = New ColumnFilterTabPage()
+        Me.TotalsTabField = New FieldTreePage()
+        Me.DataGridPanelField = New System.Windows.Forms.Panel()
+        Me.DataGridEditorField = New GalvaVik.Designer.CustomDataGrid.DataGridEditor()
+        Me.DisplayStyleMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.InitialValueMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DataBindingMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.QueryMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ComponentSecurityMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ApplicationSecurityMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SecurityMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AttributesMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.TabControlField.SuspendLayout()
+        Me.DataGridPanelField.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'TabControlField
+        '
+        Me.TabControlField.Controls.Add(Me.FieldTabField)
+        Me.TabControlField.Controls.Add(Me.LabelTabField)
+        Me.TabControlField.Controls.Add(Me.PanelTabField)
+        Me.TabControlField.Controls.Add(Me.OtherTabField)
+        Me.TabControlField.Controls.Add(Me.RecordTabField)
+        Me.TabControlField.Controls.Add(Me.FilterTabField)
+        Me.TabControlField.Controls.Add(Me.ButtonsTabField)
+        Me.TabControlField.Controls.Add(Me.RowButtonsTabField)
+        Me.TabControlField.Controls.Add(Me.AboveFilterTabField)
+        Me.TabControlField.Controls.Add(Me.TotalsTabField)
+        Me.TabControlField.Dock = System.Windows.Forms.DockStyle.Left
+        Me.TabControlField.Name = "TabControlField"
+        Me.TabControlField.Size = New System.Drawing.Size(240, 400)
+        Me.TabControlField.TabIndex = 0
+        Me.FieldTabField.Name = "FieldTabField"
+        Me.FieldTabField.Text = "Field Values"
+        Me.LabelTabField.Name = "LabelTabField"
+        Me.LabelTabField.Text = "Field Labels"
+        Me.PanelTabField.Name = "PanelTabField"
+        Me.PanelTabField.Text = "Panels"
+        Me.OtherTabField.Name = "OtherTabField"
+        Me.OtherTabField.Text = "Other"
+        Me.RecordTabField.Name = "RecordTabField"
+        Me.RecordTabField.Text = "Record"
+        Me.FilterTabField.Name = "FilterTabField"
+        Me.FilterTabField.Text = "Filters"
+        Me.ButtonsTabField.Name = "ButtonsTabField"
+        Me.ButtonsTabField.Text = "Buttons"
+        Me.RowButtonsTabField.Name = "RowButtonsTabField"
+        Me.RowButtonsTabField.Text = "Row Buttons"
+        Me.AboveFilterTabField.Name = "AboveFilterTabField"
+        Me.AboveFilterTabField.Text = "Column Filters"
+        Me.TotalsTabField.Name = "TotalsTabField"
+        Me.TotalsTabField.Text = "Totals"
+        '
+        'DataGridPanelField
+        '
+        Me.DataGridPanelField.Controls.Add(Me.DataGridEditorField)
+        Me.DataGridPanelField.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.DataGridPanelField.Name = "DataGridPanelField"
+        Me.DataGridPanelField.TabIndex = 1
+        '
+        'DataGridEditorField
+        '
+        Me.DataGridEditorField.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.DataGridEditorField.Name = "DataGridEditorField"
+        Me.DataGridEditorField.TabIndex = 0
+        '
+        'Menu items
+        '
+        Me.DisplayStyleMenuItemField.Text = "Display Style..."
+        Me.InitialValueMenuItemField.Text = "Initial Value..."
+        Me.DataBindingMenuItemField.Text = "Data Binding..."
+        Me.QueryMenuItemField.Text = "Query..."
+        Me.ComponentSecurityMenuItemField.Text = "Component Security..."
+        Me.ApplicationSecurityMenuItemField.Text = "Application Security..."
+        Me.SecurityMenuItemField.Text = "Security..."
+        Me.AttributesMenuItem.Text = "Attributes..."
+        '
+        'PageDesignerPanel
+        '
+        Me.Controls.Add(Me.DataGridPanelField)
+        Me.Controls.Add(Me.TabControlField)
+        Me.Name = "PageDesignerPanel"
+        Me.Size = New System.Drawing.Size(640, 400)
+        Me.TabControlField.ResumeLayout(False)
+        Me.DataGridPanelField.ResumeLayout(False)
+        Me.ResumeLayout(False)
+    End Sub
+
 End Class
 
 Friend Class SettingsWrapper
@@ -565,6 +736,30 @@ Partial Friend Class ButtonsTabPage
     Private Sub OnItemDrag(ByVal node As TreeNode)
     End Sub
 
+    ''' <summary>
+    ''' One node a button of the designer's current panel; each node carries the drag item
+    ''' that drops the button on the layout.
+    ''' </summary>
+    Friend Sub PopulateTree()
+        FieldTreeView.BeginUpdate()
+        FieldTreeView.Nodes.Clear()
+        Dim panel As GalvaVik.Designer.PanelControl = Nothing
+        If OwnerField IsNot Nothing Then
+            panel = OwnerField.CurrentPanel
+        End If
+        If panel IsNot Nothing AndAlso panel.Buttons IsNot Nothing Then
+            Dim tableName As String = panel.TableName
+            Dim tableCode As String = GalvaVik.Designer.NamingPolicy.GetClassName(tableName)
+            For Each btn As GalvaVik.Designer.ButtonControl In panel.Buttons
+                Dim item As New ButtonDragItem(tableName, tableCode, btn, True)
+                Dim node As New TreeNode(If(btn.Text, btn.Name))
+                node.Tag = item
+                FieldTreeView.Nodes.Add(node)
+            Next
+        End If
+        FieldTreeView.EndUpdate()
+    End Sub
+
 
 #End Region
 
@@ -576,88 +771,21 @@ Partial Friend Class ButtonsTabPage
 
     'Required by the Windows Form Designer: creates the controls the class uses.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.DisplayStyleMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
-        Me.InitialValueMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
-        Me.DataBindingMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
-        Me.QueryMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ComponentSecurityMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ApplicationSecurityMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SecurityMenuItemField = New System.Windows.Forms.ToolStripMenuItem()
-        Me.AttributesMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FieldTreeView = New System.Windows.Forms.TreeView()
         Me.SuspendLayout()
-        Me.DisplayStyleMenuItemField.Text = "Display Style Menu Item"
-        Me.InitialValueMenuItemField.Text = "Initial Value Menu Item"
-        Me.DataBindingMenuItemField.Text = "Data Binding Menu Item"
-        Me.QueryMenuItemField.Text = "Query Menu Item"
-        Me.ComponentSecurityMenuItemField.Text = "Component Security Menu Item"
-        Me.ApplicationSecurityMenuItemField.Text = "Application Security Menu Item"
-        Me.SecurityMenuItemField.Text = "Security Menu Item"
-        Me.AttributesMenuItem.Text = "Attributes Menu Item"
         '
         'FieldTreeView
         '
         Me.FieldTreeView.Name = "FieldTreeView"
-        Me.FieldTreeView.Location = New System.Drawing.Point(8, 8)
-        Me.FieldTreeView.Size = New System.Drawing.Size(320, 96)
+        Me.FieldTreeView.Dock = System.Windows.Forms.DockStyle.Fill
         Me.FieldTreeView.TabIndex = 0
         Me.Controls.Add(Me.FieldTreeView)
         '
         'ButtonsTabPage
         '
-        Me.FieldTabField = New FieldValueTabPage()
-        Me.FieldTabField.Name = "FieldTabField"
-        Me.FieldTabField.Location = New System.Drawing.Point(8, 110)
-        Me.FieldTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.FieldTabField)
-        Me.LabelTabField = New FieldLabelTabPage()
-        Me.LabelTabField.Name = "LabelTabField"
-        Me.LabelTabField.Location = New System.Drawing.Point(8, 212)
-        Me.LabelTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.LabelTabField)
-        Me.PanelTabField = New PanelsTabPage()
-        Me.PanelTabField.Name = "PanelTabField"
-        Me.PanelTabField.Location = New System.Drawing.Point(8, 314)
-        Me.PanelTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.PanelTabField)
-        Me.OtherTabField = New OtherTabPage()
-        Me.OtherTabField.Name = "OtherTabField"
-        Me.OtherTabField.Location = New System.Drawing.Point(8, 416)
-        Me.OtherTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.OtherTabField)
-        Me.RecordTabField = New NoObjectTabPage()
-        Me.RecordTabField.Name = "RecordTabField"
-        Me.RecordTabField.Location = New System.Drawing.Point(8, 518)
-        Me.RecordTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.RecordTabField)
-        Me.FilterTabField = New FiltersTabPage()
-        Me.FilterTabField.Name = "FilterTabField"
-        Me.FilterTabField.Location = New System.Drawing.Point(8, 620)
-        Me.FilterTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.FilterTabField)
-        Me.ButtonsTabField = New ButtonsTabPage()
-        Me.ButtonsTabField.Name = "ButtonsTabField"
-        Me.ButtonsTabField.Location = New System.Drawing.Point(8, 722)
-        Me.ButtonsTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.ButtonsTabField)
-        Me.RowButtonsTabField = New FieldsTabPage()
-        Me.RowButtonsTabField.Name = "RowButtonsTabField"
-        Me.RowButtonsTabField.Location = New System.Drawing.Point(8, 824)
-        Me.RowButtonsTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.RowButtonsTabField)
-        Me.AboveFilterTabField = New ColumnFilterTabPage()
-        Me.AboveFilterTabField.Name = "AboveFilterTabField"
-        Me.AboveFilterTabField.Location = New System.Drawing.Point(8, 926)
-        Me.AboveFilterTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.AboveFilterTabField)
-        Me.TotalsTabField = New FieldTreePage()
-        Me.TotalsTabField.Name = "TotalsTabField"
-        Me.TotalsTabField.Location = New System.Drawing.Point(8, 1028)
-        Me.TotalsTabField.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.TotalsTabField)
         Me.AutoScroll = True
-        Me.Size = New System.Drawing.Size(480, 120)
         Me.Name = "ButtonsTabPage"
+        Me.Text = "Buttons"
         Me.ResumeLayout(False)
     End Sub
 End Class

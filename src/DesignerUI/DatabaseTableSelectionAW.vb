@@ -34,10 +34,10 @@ Partial Public Class DatabaseTableSelectionAW
     Dim _initializing As Boolean = False
     Dim _SelectedQueryNode As System.Windows.Forms.TreeNode = Nothing
     Dim _tablesTreeHeight As Integer = 0
-    Dim _allTemplates() As Template
-    Dim _defaultTemplates() As Template
+    Dim _allTemplates() As ButtonActionCatalog
+    Dim _defaultTemplates() As ButtonActionCatalog
 
-    Dim _AppWiz As AppWiz
+    Dim _AppWiz As AppWizard
     Dim _err As ArrayList = New ArrayList
     Dim _errConnection As ArrayList = New ArrayList
     Dim _errCount As Integer = 0
@@ -351,12 +351,12 @@ Partial Public Class DatabaseTableSelectionAW
         End Set
     End Property
 
-    Private _selectedTables As HyperTable() = Nothing
-    Public Property SelectedTables() As HyperTable()
+    Private _selectedTables As DatabaseTable() = Nothing
+    Public Property SelectedTables() As DatabaseTable()
         Get
             Return _selectedTables
         End Get
-        Set(ByVal value As HyperTable())
+        Set(ByVal value As DatabaseTable())
             _selectedTables = value
         End Set
     End Property
@@ -371,17 +371,17 @@ Partial Public Class DatabaseTableSelectionAW
         End Set
     End Property
 
-    Private _IsEditMode As AppWiz.EditMode = AppWiz.EditMode.EditAppliction
-    Public Property IsEditMode() As AppWiz.EditMode
+    Private _IsEditMode As AppWizard.EditMode = AppWizard.EditMode.EditAppliction
+    Public Property IsEditMode() As AppWizard.EditMode
         Get
             Return _IsEditMode
         End Get
-        Set(ByVal value As AppWiz.EditMode)
+        Set(ByVal value As AppWizard.EditMode)
             _IsEditMode = value
         End Set
     End Property
 
-    Public Sub Initialize(ByVal AppWiz As AppWiz, ByVal dbConnections() As DatabaseConnection, ByVal schemaManager As SchemaManagement.SchemaManager, _
+    Public Sub Initialize(ByVal AppWiz As AppWizard, ByVal dbConnections() As DatabaseConnection, ByVal schemaManager As SchemaManagement.SchemaManager, _
                                ByVal forceInitialize As Boolean, ByVal expandCustomQry As Boolean, Optional ByVal hideQueryNode As Boolean = False)
         ' These flags are reset before the early exit below, so even a call that leaves the tree
         ' alone drops pending licence messages.
@@ -565,8 +565,8 @@ Partial Public Class DatabaseTableSelectionAW
         Return checkCount
     End Function
 
-    Public Function GetCheckedTemplates() As Template()
-        Dim templates As New List(Of Template)
+    Public Function GetCheckedTemplates() As ButtonActionCatalog()
+        Dim templates As New List(Of ButtonActionCatalog)
         ' A missing or empty panel tree returns Nothing. A tree with nothing checked returns an
         ' empty array.
         If (Me.trPanelTypes Is Nothing OrElse Me.trPanelTypes.Nodes Is Nothing OrElse Me.trPanelTypes.Nodes.Count = 0) Then
@@ -579,12 +579,12 @@ Partial Public Class DatabaseTableSelectionAW
                 ' group. Deeper nodes are not read, and a checked group node is not itself added.
                 If childNode.Nodes.Count = 0 Then
                     If childNode.Checked Then
-                        templates.Add(CType(childNode.Tag, Template))
+                        templates.Add(CType(childNode.Tag, ButtonActionCatalog))
                     End If
                 Else
                     For Each grandChildNode As TreeNode In childNode.Nodes
                         If grandChildNode.Checked Then
-                            templates.Add(CType(grandChildNode.Tag, Template))
+                            templates.Add(CType(grandChildNode.Tag, ButtonActionCatalog))
                         End If
                     Next
                 End If
@@ -618,12 +618,12 @@ Partial Public Class DatabaseTableSelectionAW
             ' dbList and serverList hold the database and server names of the tables captured
             ' before the reload.
             If (SelectedTables IsNot Nothing AndAlso SelectedTables.Length > 0) Then
-                For Each tbl As HyperTable In SelectedTables
-                    If Not dbList.Contains(tbl.dbName) Then
-                        dbList.Add(tbl.dbName)
+                For Each tbl As DatabaseTable In SelectedTables
+                    If Not dbList.Contains(tbl.DatabaseName) Then
+                        dbList.Add(tbl.DatabaseName)
                     End If
-                    If Not serverList.Contains(tbl.svName) Then
-                        serverList.Add(tbl.svName)
+                    If Not serverList.Contains(tbl.DatabaseServer) Then
+                        serverList.Add(tbl.DatabaseServer)
                     End If
                 Next
             End If
@@ -637,7 +637,7 @@ Partial Public Class DatabaseTableSelectionAW
                 serverNode = AddNode(Me.tvAvailableTables.Nodes, connection.DatabaseServerDisplayName)
 
                 ' Loop through the database connections to find all DBs on this server
-                For Each Conn As DatabaseConnection In DatabaseConnectionUtils.GetDatabaseAsList(connection, False)
+                For Each Conn As DatabaseConnection In BuilderUtils.GetAllDatabases(connection, False)
                     ' If database server node does not exist, add it.
                     Dim newDBConn As DatabaseConnection = GetDatabaseConnectionDefinition(Conn)
                     ' AddNode matches names case-insensitively. Databases whose names differ only
@@ -710,9 +710,9 @@ Partial Public Class DatabaseTableSelectionAW
         ' Outside EditAppliction mode, an existing connection with the same server display name
         ' and database name is reused (compared case-insensitively). The copy keeps dbConn's
         ' spelling of the database name.
-        If Me._IsEditMode <> AppWiz.EditMode.EditAppliction Then
+        If Me._IsEditMode <> AppWizard.EditMode.EditAppliction Then
 
-            Dim connEditor As ConnectionsEditor = New ConnectionsEditor()
+            Dim connEditor As DatabaseConnectionManager = New DatabaseConnectionManager()
             If connEditor.GetConnections().Count > 0 Then
                 For Each cn As DatabaseConnection In connEditor.GetConnections()
                     If StringUtils.InvariantUCase(cn.DatabaseServerDisplayName).Equals(StringUtils.InvariantUCase(dbConn.DatabaseServerDisplayName)) _
@@ -791,7 +791,7 @@ Partial Public Class DatabaseTableSelectionAW
             SetOverTableTreeLabel()
         Catch ex As Exception
             ' Errors are shown to the user rather than passed on to the caller.
-            DesignerUtils.ShowMessage(Me.Parent, "Application Wizard", ex.Message)
+            DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", ex.Message)
         End Try
     End Sub
 
@@ -822,12 +822,12 @@ Partial Public Class DatabaseTableSelectionAW
 
     Private Function MultipleDatabaseSupportedNew(ByVal node As TreeNode) As Boolean
         ' When multiple databases are allowed, the table limit is not checked here at all.
-        If DesignerUtils.GetMultipleDBStatus() = False Then
+        If DesignerUtilities2.HasMultipleDatabaseFeature() = False Then
             Dim dbName As String
             Dim svName As String
 
             'Check for number of tables selected
-            Dim tableLimit As Integer = LicenseUtils.GetLimitAsInt(LicenseUtils.LimitType.Tables)
+            Dim tableLimit As Integer = EditionManager.GetCurrentLimit(EditionManager.LimitType.Tables)
             ' A limit of zero or less means there is no table limit. The check uses the cached
             ' CheckedTablesCount. With a limit of 5 and 5 tables already counted, the next check
             ' is refused, so the count must be current before this runs. The flag is reported
@@ -893,7 +893,7 @@ Partial Public Class DatabaseTableSelectionAW
         End If
 
         Dim dbc As DatabaseConnection
-        Dim tbl As HyperTable
+        Dim tbl As DatabaseTable
 
         ' A database node (its parent is a server node) adds or removes its own pair.
         If (node.Parent.Parent Is Nothing AndAlso TypeOf node.Tag Is DatabaseConnection) Then
@@ -927,10 +927,10 @@ Partial Public Class DatabaseTableSelectionAW
                     End If
             End Select
         Else
-            tbl = CType(node.Tag, HyperTable)
+            tbl = CType(node.Tag, DatabaseTable)
             Select Case node.Checked
                 Case False
-                    _SelectedDBConnList.Remove(tbl.dbName, tbl.svName)
+                    _SelectedDBConnList.Remove(tbl.DatabaseName, tbl.DatabaseServer)
                     Me.CheckedTablesCount = Me.CheckedTablesCount + 1
                 Case isChecked
                     Dim i As Integer = 0
@@ -949,7 +949,7 @@ Partial Public Class DatabaseTableSelectionAW
                     Next
 
                     If i = 1 Then
-                        _SelectedDBConnList.Add(tbl.dbName, tbl.svName)
+                        _SelectedDBConnList.Add(tbl.DatabaseName, tbl.DatabaseServer)
                     End If
                     Me.CheckedTablesCount = Me.CheckedTablesCount - 1
             End Select
@@ -974,7 +974,7 @@ Partial Public Class DatabaseTableSelectionAW
         Next
     End Sub
 
-    Public Function GetSelectedTablesNew() As HyperTable()
+    Public Function GetSelectedTablesNew() As DatabaseTable()
         If Me.tvAvailableTables Is Nothing OrElse Me.tvAvailableTables.Nodes Is Nothing OrElse _
            Me.tvAvailableTables.Nodes.Count = 0 Then
             ' An empty tree returns Nothing, while a tree with no checked tables returns an empty
@@ -992,11 +992,11 @@ Partial Public Class DatabaseTableSelectionAW
                         For Each typeNode As TreeNode In dbNode.Nodes
                             If typeNode IsNot Nothing Then
                                 ' Only the fourth level (server, database, type, table) is read.
-                                ' Each checked node there must carry a HyperTable tag, or CType
+                                ' Each checked node there must carry a DatabaseTable tag, or CType
                                 ' throws.
                                 For Each tableNode As TreeNode In typeNode.Nodes
                                     If tableNode IsNot Nothing AndAlso tableNode.Checked Then
-                                        Dim tbl As HyperTable = CType(tableNode.Tag, HyperTable)
+                                        Dim tbl As DatabaseTable = CType(tableNode.Tag, DatabaseTable)
                                         tables.Add(tbl)
                                     End If
                                 Next
@@ -1007,7 +1007,7 @@ Partial Public Class DatabaseTableSelectionAW
             End If
         Next
 
-        Return CType(tables.ToArray(GetType(HyperTable)), HyperTable())
+        Return CType(tables.ToArray(GetType(DatabaseTable)), DatabaseTable())
     End Function
 
     Public Shared Function FindNode(ByRef nodeList As System.Windows.Forms.TreeNodeCollection, _
@@ -1103,12 +1103,12 @@ Partial Public Class DatabaseTableSelectionAW
             ' run.
             _errCount -= 1
             If ((_errConnection.Count > 0) And (_errCount = 0)) Then
-                DesignerUtils.ShowMessage(Me.Parent, "Application Wizard", _errConnection)
+                DesignerUtilities2.ShowErrorList(Me.Parent, "Application Wizard", _errConnection)
                 _errConnection.Clear()
             End If
 
             If ((_err.Count > 0) And (_errCount = 0)) Then
-                DesignerUtils.ShowMessage(Me.Parent, "Application Wizard", _err)
+                DesignerUtilities2.ShowErrorList(Me.Parent, "Application Wizard", _err)
                 _err.Clear()
             End If
 
@@ -1129,7 +1129,7 @@ Partial Public Class DatabaseTableSelectionAW
                     ' The flag is cleared only when the dialog is actually shown, so it carries
                     ' over AfterCheck calls made while _errCount is not zero.
                     _multipleDBErr = False
-                    Features.DisplayDialog(LicenseUtils.Features.MultipleDB)
+                    MessageBox.Show(EditionManager.GetFeatureUnavailableMessage(EditionManager.Features.MultipleDB), "Enhanced Capability", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             End If
 
@@ -1141,7 +1141,7 @@ Partial Public Class DatabaseTableSelectionAW
                     ' As above, the flag is kept until _errCount reaches zero. The count shown is
                     ' the one SetOverTableTreeLabel stored just above.
                     _tooManytables = False
-                    tmpstr = LicenseUtils.GetUsageLimitDisplayString(LicenseUtils.LimitType.Tables, CheckedTablesCount)
+                    tmpstr = EditionManager.GetLimitMessage(EditionManager.LimitType.Tables, CheckedTablesCount)
                     MessageBox.Show(tmpstr, "Enhanced Capability", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             End If
@@ -1357,7 +1357,7 @@ Partial Public Class DatabaseTableSelectionAW
 
                     ' Declining the prompt cancels the expansion and restores the cursor before
                     ' leaving, so InitializeTablesForNode is not reached.
-                    If Not (AppWiz.GetPasswordFromUser(dbc, tmp, tmpBool)) Then
+                    If Not (SchemaLookup.VerifyConnection(dbc, tmp, tmpBool)) Then
                         e.Cancel = True
                         Cursor = Cursors.Default
                         Exit Sub
@@ -1415,6 +1415,175 @@ Partial Public Class DatabaseTableSelectionAW
         Me.Cursor = Cursors.Default
         _initializing = False
 
+    End Sub
+
+    ''' <summary>
+    ''' Reads the tables and views of the node's database and puts them under its Tables and
+    ''' Views nodes (the Custom Queries node is kept unless HideCustomQueryNode). Each table node
+    ''' carries its DatabaseTable; tables captured in SelectedTables come back checked. False when
+    ''' the database cannot be read.
+    ''' </summary>
+    Private Function InitializeTablesForNode(ByVal dbNode As TreeNode, ByVal dbConn As DatabaseConnection, ByVal tableType As IncludedTableType) As Boolean
+        Dim provider As SchemaProvider = SchemaProvider.ForConnection(dbConn)
+        If provider Is Nothing Then
+            Return False
+        End If
+        Dim tables As DataTable
+        Try
+            provider.Initialize()
+            tables = provider.Reader.GetTables()
+        Catch ex As Exception
+            DesignerUtilities.WriteEventLog("Application Wizard", ex.Message, "DatabaseTableSelectionAW.InitializeTablesForNode", ex, EventLogEntryType.Warning)
+            Return False
+        Finally
+            provider.Uninitialize()
+        End Try
+
+        ' Restoring the checks must not run the check handlers.
+        Dim wasInitializing As Boolean = _initializing
+        _initializing = True
+        Try
+            Dim tablesNode As TreeNode = AddNode(dbNode.Nodes, NodeTypeTables)
+            Dim viewsNode As TreeNode = AddNode(dbNode.Nodes, NodeTypeViews)
+            If Not Me.HideCustomQueryNode Then
+                AddNode(dbNode.Nodes, NodeTypeQueries)
+            End If
+            For Each row As DataRow In tables.Rows
+                Dim tableName As String = CStr(row("TABLE_NAME"))
+                Dim isView As Boolean = StringUtils.InvariantUCase(CStr(row("TABLE_TYPE"))) = "VIEW"
+                ' The server is kept under its display name, as the server nodes show it.
+                Dim table As New DatabaseTable(dbConn.DatabaseServerDisplayName, dbConn.DatabaseName, tableName, tableName, _
+                    If(isView, Definition.TABLETYPES.VIEW, Definition.TABLETYPES.GENERIC))
+                Dim tableNode As TreeNode = AddNode(If(isView, viewsNode, tablesNode).Nodes, tableName)
+                tableNode.Tag = table
+                tableNode.Checked = IsCapturedTable(table)
+            Next
+        Finally
+            _initializing = wasInitializing
+        End Try
+        Return True
+    End Function
+
+    Private Function IsCapturedTable(ByVal table As DatabaseTable) As Boolean
+        If SelectedTables Is Nothing Then
+            Return False
+        End If
+        For Each captured As DatabaseTable In SelectedTables
+            If StringUtils.InvariantEquals(captured.DatabaseServer, table.DatabaseServer, True) AndAlso _
+               StringUtils.InvariantEquals(captured.DatabaseName, table.DatabaseName, True) AndAlso _
+               StringUtils.InvariantEquals(captured.TableName, table.TableName, True) Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Every check change raises _errCount, and its AfterCheck lowers it again, so the messages,
+    ''' the label and the cursor wait until a whole cascade is done. A change the licence refuses
+    ''' (a second database, too many tables) is cancelled. Checking a database not loaded yet
+    ''' loads its tables first; the new check state is then passed down to the children.
+    ''' </summary>
+    Private Sub tvAvailableTables_BeforeCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs)
+        If _initializing Then
+            Exit Sub
+        End If
+
+        If _errCount = 0 Then
+            Me.SuspendLayout()
+            Me.Cursor = Cursors.WaitCursor
+        End If
+        _errCount += 1
+
+        Dim check As Boolean = Not e.Node.Checked
+        If check AndAlso Not MultipleDatabaseSupportedNew(e.Node) Then
+            e.Cancel = True
+            ' A cancelled change gets no AfterCheck, so its count is taken back (and the
+            ' licence message shown) here.
+            tvAvailableTables_AfterCheck(sender, New TreeViewEventArgs(e.Node, e.Action))
+            Exit Sub
+        End If
+
+        AppendSelectedDBList(e.Node)
+
+        If check AndAlso e.Node.Parent IsNot Nothing AndAlso e.Node.Parent.Parent Is Nothing AndAlso _
+           TypeOf e.Node.Tag Is DatabaseConnection AndAlso _
+           (e.Node.Nodes.Count = 0 OrElse e.Node.Nodes(0).Nodes.Count = 0) Then
+            Dim dbc As DatabaseConnection = CType(e.Node.Tag, DatabaseConnection)
+            Dim message As String = ""
+            If Not SchemaLookup.VerifyConnection(dbc, message, False) Then
+                _errConnection.Add(dbc.DatabaseName & ": " & message)
+            ElseIf Not InitializeTablesForNode(e.Node, dbc, IncludedTableType.iPrimaryTable) Then
+                _errConnection.Add(dbc.DatabaseName & ": the tables could not be read.")
+            End If
+        End If
+
+        For Each child As TreeNode In e.Node.Nodes
+            If child.Checked <> check Then
+                child.Checked = check
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Checks the panel types of the default page templates, and only those.
+    ''' </summary>
+    Private Sub btnSelectDefault_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        If _defaultTemplates Is Nothing Then
+            _defaultTemplates = DesignTemplateHelper.GetDefaultTemplateList()
+        End If
+        ' As with Clear, the cascade handlers stay quiet; the label is refreshed once at the end.
+        _initializing = True
+        ClearCheckedBoxes(Me.trPanelTypes)
+        For Each node As TreeNode In Me.trPanelTypes.Nodes
+            CheckDefaultTemplates(node)
+        Next
+        _initializing = False
+        SetOverPanelTreeLabel()
+        RaiseEvent TablesSelectionChanging()
+    End Sub
+
+    Private Sub CheckDefaultTemplates(ByVal node As TreeNode)
+        If node.Name = NodeDisabled Then
+            Return
+        End If
+        Dim template As ButtonActionCatalog = TryCast(node.Tag, ButtonActionCatalog)
+        If template IsNot Nothing AndAlso _defaultTemplates IsNot Nothing Then
+            For Each defaultTemplate As ButtonActionCatalog In _defaultTemplates
+                If StringUtils.InvariantEquals(defaultTemplate.FilePath, template.FilePath, True) Then
+                    node.Checked = True
+                    Exit For
+                End If
+            Next
+        End If
+        For Each child As TreeNode In node.Nodes
+            CheckDefaultTemplates(child)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows the selected panel type's preview and description, and the mark of the edition it
+    ''' needs. A group node (no template) clears them.
+    ''' </summary>
+    Private Sub trPanelTypes_SelectedChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+        Dim template As ButtonActionCatalog = Nothing
+        If e.Node IsNot Nothing Then
+            template = TryCast(e.Node.Tag, ButtonActionCatalog)
+        End If
+        If template Is Nothing Then
+            imgPage.Image = Nothing
+            lblUnderPicture.Text = ""
+            imgFreeEdition.Visible = False
+            imgProEdition.Visible = False
+            imgEnterpriseEdition.Visible = False
+            Return
+        End If
+        imgPage.Image = DesignTemplateHelper.LoadPreviewImage(template.FilePath)
+        lblUnderPicture.Text = template.Description
+        Dim edition As String = EditionManager.GetPageEdition(template.Description)
+        imgFreeEdition.Visible = (edition = EditionManager.EditionNames.FreeName)
+        imgProEdition.Visible = (edition = EditionManager.EditionNames.ProfessionalName)
+        imgEnterpriseEdition.Visible = (edition = EditionManager.EditionNames.EnterpriseName)
     End Sub
 
 End Class

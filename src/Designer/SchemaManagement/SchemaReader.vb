@@ -8,7 +8,7 @@ Namespace Designer.SchemaManagement
     ''' connection, and turns one table into the application's table definition XML.
     ''' Values go into the queries as parameters.
     ''' </summary>
-    Public Class SchemaReader
+    Partial Public Class SchemaReader
 
         Public Enum DatabaseKind
             SqlServer
