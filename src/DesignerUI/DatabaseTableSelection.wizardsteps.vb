@@ -32,7 +32,7 @@ Partial Public Class DatabaseTableSelection
 
     ''' <summary>
     ''' Moves the selected leaves of the selected tree back to the available tree when they belong
-    ''' to the database shown there. Listeners of TablesSelectionChanging can cancel the removal,
+    ''' to the database shown there; the held query returns when the selected list empties. Listeners of TablesSelectionChanging can cancel the removal,
     ''' unless it was started with shouldThrowEvent cleared.
     ''' </summary>
     Private Sub btnRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -50,11 +50,9 @@ Partial Public Class DatabaseTableSelection
             Dim table As Designer.TableInfo = CType(node.Tag, Designer.TableInfo)
             Dim group As String = node.Parent.Text
             node.Remove()
-            If table.Type = Definition.TABLETYPES.VIRTUAL Then
-                _SelectedQueryNode = Nothing
-                If HideCustomQueryNode Then Continue For
-            End If
-            If NodeIsAlias(node) Then Continue For
+            ' A query comes back only through _SelectedQueryNode, once the list is empty; an
+            ' alias exists only in the selected list.
+            If table.Type = Definition.TABLETYPES.VIRTUAL OrElse NodeIsAlias(node) Then Continue For
             If shown IsNot Nothing AndAlso StringUtils.InvariantUCase(table.DatabaseName) = StringUtils.InvariantUCase(shown.DatabaseName) Then
                 AddToAvailableTree(node, group)
             End If

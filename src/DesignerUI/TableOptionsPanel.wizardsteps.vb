@@ -23,24 +23,17 @@ Partial Friend Class TableOptionsPanel
         props(propertyName) = spec.Value
     End Sub
 
-    ''' <summary>
-    ''' Any edit in the grid marks the panel changed. Turning ExpandCollapse off locks the two
-    ''' button groups, whose values PopulateExpandCollapseSubProperties gathers.
-    ''' </summary>
+    ''' <summary>Any edit in the grid marks the panel changed.</summary>
     Private Sub PropertySheetField_PropertyValueChanged(ByVal s As Object, ByVal e As System.Windows.Forms.PropertyValueChangedEventArgs)
         HasChanges = True
-        If e.ChangedItem Is Nothing OrElse e.ChangedItem.Label <> "ExpandCollapse" Then Return
-        Dim turnedOff As Boolean = CBool(ExpandCollapsePropertyChanged(e))
-        For Each name As String In PopulateExpandCollapseSubProperties().Keys
-            CurrentPropertyTable(name).ReadOnlyProperty = turnedOff
-        Next
-        PropertySheetField.Refresh()
     End Sub
 
-    ''' <summary>The panel's settings can be edited only while its step is enabled.</summary>
+    ''' <summary>The panel's buttons and settings can be edited only while its step is enabled.</summary>
     Private Sub EnableStepCheckBoxField_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
-        HasChanges = True
+        RecordButtonsPanelField.Enabled = EnableStepCheckBoxField.Checked
+        TableButtonsPanelField.Enabled = EnableStepCheckBoxField.Checked
         If PropertySheetField IsNot Nothing Then PropertySheetField.Enabled = EnableStepCheckBoxField.Checked
+        HasChanges = True
     End Sub
 
 End Class

@@ -51,12 +51,11 @@ Partial Friend Class ThemeWizardStep
     End Sub
 
     ''' <summary>
-    ''' Called with the build dialog that applies the wizard's changes: the step cannot be left
-    ''' while that build runs, and its theme choice counts as applied once it is done.
+    ''' Processes the theme change while the build dialog runs, as AppWizard.ProcessThemeChange
+    ''' does: the step's validation is run again and its result is not read.
     ''' </summary>
     Private Sub HandleBuildDialog(ByVal buildDlg As Designer.BuildProgressForm)
-        IsNavigable = buildDlg Is Nothing OrElse Not buildDlg.IsBuildRunning
-        If IsNavigable Then IsDirty = False
+        Me.OnValidateStep(New System.ComponentModel.CancelEventArgs(False))
     End Sub
 
     ''' <summary>Position of the highlighted theme; -1 when none is.</summary>
