@@ -79,6 +79,16 @@ Namespace DesignerUI
         Private Sub OnEditorLoad(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         End Sub
 
+
+        ''' <summary>One "Consumer Name" row for each consumer the editor lists.</summary>
+        Private Sub AddConsumerTableRows(ByVal consumerTable As DataTable)
+            For Each consumer As Object In Me.ConsumersListControl.Items
+                Dim row As DataRow = consumerTable.NewRow()
+                row("Consumer Name") = Me.ConsumersListControl.GetItemText(consumer)
+                consumerTable.Rows.Add(row)
+            Next
+        End Sub
+
     End Class
 
 End Namespace

@@ -38,10 +38,6 @@ Partial Friend Class FilterOptionsPanel
     'Required by the Windows Form Designer: creates the controls the class uses.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me._filterLabel = New Label()
-        Me._filterableTableCheckBox = New CheckBox()
-        Me._filterableColumnCheckBox = New CheckBox()
-        Me._sortableCheckBox = New CheckBox()
         Me._headerLabel = New System.Windows.Forms.Label()
         Me._secondInfoTip = New GalvaVik.DesignerUI.InfoIconControl()
         Me._sortableAllCheckBox = New System.Windows.Forms.CheckBox()
@@ -60,42 +56,6 @@ Partial Friend Class FilterOptionsPanel
         Me._enableStepCheckBox = New CheckBox()
         Me._firstInfoTip = New InfoIconControl()
         Me.SuspendLayout()
-        '
-        '_filterLabel
-        '
-        Me._filterLabel.Name = "_filterLabel"
-        Me._filterLabel.Location = New System.Drawing.Point(8, 8)
-        Me._filterLabel.Size = New System.Drawing.Size(320, 20)
-        Me._filterLabel.TabIndex = 0
-        Me._filterLabel.Text = "Filter"
-        Me.Controls.Add(Me._filterLabel)
-        '
-        '_filterableTableCheckBox
-        '
-        Me._filterableTableCheckBox.Name = "_filterableTableCheckBox"
-        Me._filterableTableCheckBox.Location = New System.Drawing.Point(8, 34)
-        Me._filterableTableCheckBox.Size = New System.Drawing.Size(320, 20)
-        Me._filterableTableCheckBox.TabIndex = 1
-        Me._filterableTableCheckBox.Text = "Filterable Table"
-        Me.Controls.Add(Me._filterableTableCheckBox)
-        '
-        '_filterableColumnCheckBox
-        '
-        Me._filterableColumnCheckBox.Name = "_filterableColumnCheckBox"
-        Me._filterableColumnCheckBox.Location = New System.Drawing.Point(8, 60)
-        Me._filterableColumnCheckBox.Size = New System.Drawing.Size(320, 20)
-        Me._filterableColumnCheckBox.TabIndex = 2
-        Me._filterableColumnCheckBox.Text = "Filterable Column"
-        Me.Controls.Add(Me._filterableColumnCheckBox)
-        '
-        '_sortableCheckBox
-        '
-        Me._sortableCheckBox.Name = "_sortableCheckBox"
-        Me._sortableCheckBox.Location = New System.Drawing.Point(8, 86)
-        Me._sortableCheckBox.Size = New System.Drawing.Size(320, 20)
-        Me._sortableCheckBox.TabIndex = 3
-        Me._sortableCheckBox.Text = "Sortable"
-        Me.Controls.Add(Me._sortableCheckBox)
         '
         '_headerLabel
         '

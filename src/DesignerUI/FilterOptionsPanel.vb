@@ -167,7 +167,62 @@ Partial Friend Class FilterOptionsPanel
         Friend Const ControlWidth As Integer = 194
         Friend Const TopMargin As Integer = 10
 
+        Friend Sub SetChecked(ByVal key As String, ByVal value As Boolean)
+            Dim box As CheckBox = Nothing
+            Select Case key
+                Case FilterableAboveTableKey : box = _filterableTableCheckBox
+                Case FilterableAboveColumnKey : box = _filterableColumnCheckBox
+                Case SortableKey : box = _sortableCheckBox
+            End Select
+            If box IsNot Nothing AndAlso box.Enabled Then
+                box.Checked = value
+            End If
+        End Sub
+
     End Class
+
+
+    ''' <summary>
+    ''' The step starts switched off: its content follows the enable check box, and the three
+    ''' "all" boxes start cleared.
+    ''' </summary>
+    Private Sub InitializeUI()
+        _sortableAllCheckBox.Checked = False
+        _filterableAllTableCheckBox.Checked = False
+        _filterableAllColumnCheckBox.Checked = False
+        _contentPanel.Enabled = _enableStepCheckBox.Checked
+        _fieldRowsPanel.Enabled = _enableStepCheckBox.Checked
+        _isInitialized = True
+    End Sub
+
+    Private Sub EnableStepCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        _contentPanel.Enabled = _enableStepCheckBox.Checked
+        _fieldRowsPanel.Enabled = _enableStepCheckBox.Checked
+        _hasChanges = True
+    End Sub
+
+    Private Sub SortableAllCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        CheckAllRows(FilterRowPanel.SortableKey, _sortableAllCheckBox.Checked)
+    End Sub
+
+    Private Sub FilterableAllTableCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        CheckAllRows(FilterRowPanel.FilterableAboveTableKey, _filterableAllTableCheckBox.Checked)
+    End Sub
+
+    Private Sub FilterableAllColumnCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        CheckAllRows(FilterRowPanel.FilterableAboveColumnKey, _filterableAllColumnCheckBox.Checked)
+    End Sub
+
+    ''' <summary>Sets the named check box (by its key) of every field row.</summary>
+    Private Sub CheckAllRows(ByVal key As String, ByVal value As Boolean)
+        For Each row As Control In _fieldRowsPanel.Controls
+            If TypeOf row Is FilterRowPanel Then
+                CType(row, FilterRowPanel).SetChecked(key, value)
+            End If
+        Next
+        _hasChanges = True
+    End Sub
+
 
 End Class
 End Namespace

@@ -226,17 +226,17 @@ Partial Public Class OrderByStep
     Public Sub UpdateOrderByInfo()
 
         If (BinderUtils.GetSelectedItemValue(cmbSortOrder) <> "") Then
-            PageBuilderWizardDialog.Instance.Record.DefaultSortOrder = BinderUtils.GetSelectedItemValue(cmbSortOrder) + _
+            DirectCast(PageBuilderWizardDialog.Instance.Record, PageBuilder.RecordInfo).DefaultSortOrder = BinderUtils.GetSelectedItemValue(cmbSortOrder) + _
             " " + CType(IIf(Me.rbtnSortByAscending.Checked, "ASC", "DESC"), String)
         Else
-            PageBuilderWizardDialog.Instance.Record.DefaultSortOrder = ""
+            DirectCast(PageBuilderWizardDialog.Instance.Record, PageBuilder.RecordInfo).DefaultSortOrder = ""
         End If
 
         If (BinderUtils.GetSelectedItemValue(cmbSecondarySortOrder) <> "") Then
-            PageBuilderWizardDialog.Instance.Record.SecondarySortOrder = BinderUtils.GetSelectedItemValue(cmbSecondarySortOrder) + _
+            DirectCast(PageBuilderWizardDialog.Instance.Record, PageBuilder.RecordInfo).SecondarySortOrder = BinderUtils.GetSelectedItemValue(cmbSecondarySortOrder) + _
             " " + CType(IIf(Me.rbtnAlwaysSortByAscending.Checked, "ASC", "DESC"), String)
         Else
-            PageBuilderWizardDialog.Instance.Record.SecondarySortOrder = ""
+            DirectCast(PageBuilderWizardDialog.Instance.Record, PageBuilder.RecordInfo).SecondarySortOrder = ""
         End If
 
     End Sub

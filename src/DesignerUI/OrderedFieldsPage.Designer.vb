@@ -19,5 +19,36 @@ Partial Friend Class OrderedFieldsPage
     Friend WithEvents OrderedFieldSelector As GalvaVik.DesignerUI.FieldSelectionPage
     Friend WithEvents CategoriesGroupBox As GalvaVik.DesignerUI.LineEditorControl
 #End Region
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me._components = New System.ComponentModel.Container()
+        Me.CategoriesGroupBox = New GalvaVik.DesignerUI.LineEditorControl()
+        Me.OrderedFieldSelector = New GalvaVik.DesignerUI.FieldSelectionPage()
+        Me.SuspendLayout()
+        '
+        'CategoriesGroupBox
+        '
+        Me.CategoriesGroupBox.Name = "CategoriesGroupBox"
+        Me.CategoriesGroupBox.Location = New System.Drawing.Point(8, 8)
+        Me.CategoriesGroupBox.Size = New System.Drawing.Size(320, 20)
+        Me.CategoriesGroupBox.TabIndex = 0
+        Me.Controls.Add(Me.CategoriesGroupBox)
+        '
+        'OrderedFieldSelector
+        '
+        Me.OrderedFieldSelector.Name = "OrderedFieldSelector"
+        Me.OrderedFieldSelector.Location = New System.Drawing.Point(8, 34)
+        Me.OrderedFieldSelector.Size = New System.Drawing.Size(320, 240)
+        Me.OrderedFieldSelector.TabIndex = 1
+        Me.Controls.Add(Me.OrderedFieldSelector)
+        '
+        'OrderedFieldsPage
+        '
+        Me.AutoScroll = True
+        Me.Size = New System.Drawing.Size(480, 290)
+        Me.Name = "OrderedFieldsPage"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

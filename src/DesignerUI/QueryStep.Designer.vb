@@ -3,7 +3,7 @@ Namespace DesignerUI
 Partial Class QueryStep
     Inherits GalvaVik.DesignerUI.PageBuilderBaseWizardStep
 
-    Friend WithEvents PageBuilderQueryPanel1 As PageBuilderQueryPanel
+    Friend WithEvents PageBuilderQueryPanel1 As WhereClauseEditor
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -25,7 +25,7 @@ Partial Class QueryStep
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(QueryStep))
-        Me.PageBuilderQueryPanel1 = New PageBuilderQueryPanel
+        Me.PageBuilderQueryPanel1 = New WhereClauseEditor
         Me.pnlStepDescription.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -52,7 +52,7 @@ Partial Class QueryStep
         'PageBuilderQueryPanel1
         '
         Me.PageBuilderQueryPanel1.AutoScroll = True
-        Me.PageBuilderQueryPanel1.CurrentBindingContext = PageBuilderQueryPanel.BindingType.FieldValue
+        Me.PageBuilderQueryPanel1.BindingMode = WhereClauseEditor.BindingType.FieldValue
         Me.PageBuilderQueryPanel1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PageBuilderQueryPanel1.FKClausesAdded = False
         Me.PageBuilderQueryPanel1.Location = New System.Drawing.Point(0, 0)

@@ -171,10 +171,10 @@ Partial Public Class TotalsStep
                 ' the qualified "Table.Field" as its field name. Otherwise it belongs to the table
                 ' itself.
                 If (PageBuilderWizardDialog.Instance.MultipleTablesUsed() OrElse Not PageBuilderWizardDialog.Instance.QueryName = "") Then
-                    PageBuilderWizardDialog.Instance.record.CreatePageTotal(PageBuilderWizardDialog.Instance.QueryName, r.TableName + "." + r.FieldName)
+                    DirectCast(PageBuilderWizardDialog.Instance.Record, PageBuilder.RecordInfo).CreatePageTotal(PageBuilderWizardDialog.Instance.QueryName, r.TableName + "." + r.FieldName)
 
                 Else
-                    PageBuilderWizardDialog.Instance.record.CreatePageTotal(r.TableName, r.FieldName)
+                    DirectCast(PageBuilderWizardDialog.Instance.Record, PageBuilder.RecordInfo).CreatePageTotal(r.TableName, r.FieldName)
                 End If
 
             End If
@@ -186,10 +186,10 @@ Partial Public Class TotalsStep
         For Each r As TotalsRow In Me.pnlFieldRows.Controls
             If (r.GrandTotalChecked = True) Then
                 If (PageBuilderWizardDialog.Instance.MultipleTablesUsed() OrElse Not PageBuilderWizardDialog.Instance.QueryName = "") Then
-                    PageBuilderWizardDialog.Instance.record.CreateGrandTotal(PageBuilderWizardDialog.Instance.QueryName, r.TableName + "." + r.FieldName)
+                    DirectCast(PageBuilderWizardDialog.Instance.Record, PageBuilder.RecordInfo).CreateGrandTotal(PageBuilderWizardDialog.Instance.QueryName, r.TableName + "." + r.FieldName)
 
                 Else
-                    PageBuilderWizardDialog.Instance.record.CreateGrandTotal(r.TableName, r.FieldName)
+                    DirectCast(PageBuilderWizardDialog.Instance.Record, PageBuilder.RecordInfo).CreateGrandTotal(r.TableName, r.FieldName)
                 End If
             End If
         Next

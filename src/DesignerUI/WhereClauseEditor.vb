@@ -211,5 +211,133 @@ Namespace DesignerUI
 
 		Friend Delegate Sub ClauseAddedHandler(ByVal sender As Object, ByVal e As EventArgs)
 		Friend Delegate Sub ClauseRemovedHandler(ByVal sender As Object, ByVal e As EventArgs)
+
+		Private _fkClausesAdded As Boolean
+
+		''' <summary>Set once AddFKClauses has put the join clauses of the panel's tables into its query.</summary>
+		Friend Property FKClausesAdded() As Boolean
+			Get
+				Return _fkClausesAdded
+			End Get
+			Set(ByVal value As Boolean)
+				_fkClausesAdded = value
+			End Set
+		End Property
+
+		''' <summary>Shows the page builder's query: its name, its tables and its WHERE clauses.</summary>
+		Friend Sub Initialize()
+			LockBindingView()
+			Try
+				IsLoading = True
+				Dim wizard As PageBuilderWizardDialog = PageBuilderWizardDialog.Instance
+				QueryName = wizard.QueryName
+				QueryNameLabel.Text = QueryName
+				Dim tables As New ArrayList
+				For Each aliasName As String In wizard.DBTables.Keys
+					tables.Add(aliasName)
+				Next
+				SelectRecordsTableNameControl.Text = String.Join(", ", CType(tables.ToArray(GetType(String)), String()))
+				DisplayCriteria()
+			Finally
+				IsLoading = False
+				UnlockBindingView()
+			End Try
+		End Sub
+
+		''' <summary>
+		''' Adds to the wizard's query (made when it has none) one "child.column = parent.column"
+		''' clause for each column of each foreign key that joins two tables of the panel, then shows
+		''' the clauses again.
+		''' </summary>
+		Friend Sub AddFKClauses()
+			Dim wizard As PageBuilderWizardDialog = PageBuilderWizardDialog.Instance
+			If wizard.QueryDef Is Nothing Then
+				wizard.QueryDef = New ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition()
+			End If
+			For Each child As Global.GalvaVik.Designer.DatabaseTable In wizard.DBTables.Values
+				Dim childDef As SchemaManagement.XmlTableDefinition = Nothing
+				If wizard.SchemaManager IsNot Nothing Then
+					childDef = wizard.SchemaManager.GetCurrentlyLinkedTableDefinition(child.TableName)
+				End If
+				If childDef Is Nothing Then
+					Continue For
+				End If
+				For Each parent As Global.GalvaVik.Designer.DatabaseTable In wizard.DBTables.Values
+					If parent Is child Then
+						Continue For
+					End If
+					For Each keyType As SchemaManagement.ForeignKey.ForeignKeyType In New SchemaManagement.ForeignKey.ForeignKeyType() {SchemaManagement.ForeignKey.ForeignKeyType.Explicit, SchemaManagement.ForeignKey.ForeignKeyType.Implicit}
+						For Each key As SchemaManagement.ForeignKey In childDef.GetForeignKeys(True, keyType)
+							If String.Equals(key.ParentTable, parent.TableName, StringComparison.OrdinalIgnoreCase) Then
+								For Each column As SchemaManagement.ForeignKeyColumn In key.Columns
+									AddJoinClause(wizard.QueryDef, child.TableAlias, column.Name, parent.TableAlias, column.ParentColumn)
+								Next
+							End If
+						Next
+					Next
+				Next
+			Next
+			FKClausesAdded = True
+			DisplayCriteria()
+			OnClauseAdded(EventArgs.Empty)
+		End Sub
+
+		''' <summary>Adds the clause at the next position unless the query already has it.</summary>
+		Private Shared Sub AddJoinClause(ByVal query As ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition, ByVal childAlias As String, ByVal childColumn As String, ByVal parentAlias As String, ByVal parentColumn As String)
+			Dim field As String = "[" & childAlias & "].[" & childColumn & "]"
+			Dim operand As String = "[" & parentAlias & "].[" & parentColumn & "]"
+			Dim lastPosition As Integer = 0
+			For Each entry As DictionaryEntry In query.whereClauses
+				Dim clause As IDictionary = CType(entry.Value, IDictionary)
+				If CStr(clause("Field")) = field AndAlso CStr(clause("Operand.Value")) = operand Then
+					Return
+				End If
+				lastPosition = Math.Max(lastPosition, CInt(entry.Key))
+			Next
+			Dim fields As New SortedList
+			fields("TableAlias") = childAlias
+			fields("Field") = field
+			fields("Operator") = "="
+			fields("Operand.Type") = FieldReferenceKind
+			fields("Operand.Value") = operand
+			query.whereClauses(lastPosition + 1) = fields
+		End Sub
+
+		''' <summary>One line for each WHERE clause of the wizard's query, in position order, joined by AND.</summary>
+		Private Sub DisplayCriteria()
+			WhereClausesPanelControl.SuspendLayout()
+			WhereClausesPanelControl.Controls.Clear()
+			ClauseCount = 0
+			Dim query As ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition = Nothing
+			If PageBuilderWizardDialog.Instance IsNot Nothing Then
+				query = PageBuilderWizardDialog.Instance.QueryDef
+			End If
+			If query IsNot Nothing Then
+				For Each entry As DictionaryEntry In query.whereClauses
+					Dim clause As IDictionary = CType(entry.Value, IDictionary)
+					Dim text As String = CStr(clause("Field")) & " " & CStr(clause("Operator"))
+					Select Case CStr(clause("Operand.Type"))
+						Case ConstantKind
+							text &= " '" & CStr(clause("Operand.Value")) & "'"
+						Case QueryStringKind
+							text &= " QueryString(""" & CStr(clause("Operand.Value")) & """)"
+						Case Else
+							text &= " " & CStr(clause("Operand.Value"))
+					End Select
+					If ClauseCount < query.whereClauses.Count - 1 Then
+						text &= " AND"
+					End If
+					Dim line As New Label()
+					line.Name = GeneratedPrefix & "Clause" & ClauseCount.ToString()
+					line.AutoSize = True
+					line.Text = text.Trim()
+					line.Location = New Point(IndentOffset, Margin + ClauseCount * RowSpacing)
+					WhereClausesPanelControl.Controls.Add(line)
+					ClauseCount += 1
+				Next
+			End If
+			WhereClausesPanelControl.ResumeLayout(True)
+		End Sub
+
 	End Class
 End Namespace

@@ -164,7 +164,7 @@ Namespace Designer.ComponentDefinitions.ComponentDefinitionTypes
     ''' the clause position (from 1) to the clause's fields (TableAlias, Field, Operator,
     ''' Operand.Type, Operand.Value). Saved in the form of Designer.QueryDefinitionType.
     ''' </summary>
-    Public Class QueryDefinition
+    Partial Public Class QueryDefinition
 
         Private m_TableAliases As New SortedList(StringComparer.OrdinalIgnoreCase)
         Public whereClauses As New SortedList

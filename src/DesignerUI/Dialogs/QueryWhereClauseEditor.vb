@@ -16,7 +16,7 @@ Partial Friend Class QueryWhereClauseEditor
     Friend IsNewClause As Boolean
 
     Friend QueryDefinitionField As QueryDefinition
-    Friend TableInfo As GalvaVik.Designer.Schema.DesignerOptions
+    Friend TableInfo As GalvaVik.Designer.DesignerOptions
     Friend Schema As GalvaVik.Designer.Schema.TableDefinition2
     Friend ConnectionName As String
     Friend QueryNameField As String
@@ -53,7 +53,7 @@ Partial Friend Class QueryWhereClauseEditor
     Friend IsValidField As Boolean = False
     Friend LoggedInUserItem As New System.Web.UI.WebControls.ListItem("LoggedInUserID", "LoggedInUserID")
 
-    Friend Sub New(ByRef queryDefinition As QueryDefinition, ByRef tableInfoValue As GalvaVik.Designer.Schema.DesignerOptions, _
+    Friend Sub New(ByRef queryDefinition As QueryDefinition, ByRef tableInfoValue As GalvaVik.Designer.DesignerOptions, _
                    ByRef schemaValue As GalvaVik.Designer.Schema.TableDefinition2, ByVal connectionNameValue As String, ByVal queryName As String, _
                    ByVal mode As String, ByVal clauseIdValue As Integer, ByVal title As String)
         MyBase.New()

@@ -248,7 +248,6 @@ Namespace DesignerUI.FieldEditor
 	        Me.lblSelectRecordsFromText = New System.Windows.Forms.Label()
 	        Me.btnReturnToTree = New System.Windows.Forms.Button()
 	        Me.btnReturnToTree2 = New System.Windows.Forms.Button()
-	        Me.whereClauseControl = New System.Windows.Forms.UserControl()
 	        Me.SuspendLayout()
 	        '
 	        'tbxViewSource
@@ -445,14 +444,6 @@ Namespace DesignerUI.FieldEditor
 	        Me.btnReturnToTree2.Text = "Return To Tree2"
 	        Me.Controls.Add(Me.btnReturnToTree2)
 	        '
-	        'whereClauseControl
-	        '
-	        Me.whereClauseControl.Name = "whereClauseControl"
-	        Me.whereClauseControl.Location = New System.Drawing.Point(8, 1534)
-	        Me.whereClauseControl.Size = New System.Drawing.Size(320, 96)
-	        Me.whereClauseControl.TabIndex = 23
-	        Me.Controls.Add(Me.whereClauseControl)
-	        '
 	        'QueryDesignerControl
 	        '
 	        Me.pnlShortcutToWebPage = New PageToolbarControl()
@@ -465,6 +456,58 @@ Namespace DesignerUI.FieldEditor
 	        Me.Name = "QueryDesignerControl"
 	        Me.ResumeLayout(False)
 	    End Sub
+
+		''' <summary>
+		''' Lists the query's columns as "alias.column" (a column of no alias shows its name alone) and
+		''' puts the query's name and table type at the top.
+		''' </summary>
+		Private Sub SetSelectValues()
+			Me.lbSelect.Items.Clear()
+			If IsNothing(Me.SourceDocumentValue) Then
+				Return
+			End If
+			Me.lblTableName.Text = Me.SourceDocumentValue.Name
+			SchemaHelpers.SetTableTypeIcon(GalvaVik.Designer.TableDefinition2.TABLETYPES.VIRTUAL, Me.pictTableType)
+			Dim columns() As GalvaVik.Designer.Schema.ColumnDefinition = Me.SourceDocumentValue.ColumnDefinitions
+			If IsNothing(columns) Then
+				Return
+			End If
+			For Each column As GalvaVik.Designer.Schema.ColumnDefinition In columns
+				If column.TableAliasName <> "" Then
+					Me.lbSelect.Items.Add(column.TableAliasName & "." & column.DisplayName)
+				Else
+					Me.lbSelect.Items.Add(column.DisplayName)
+				End If
+			Next
+		End Sub
+
+		''' <summary>
+		''' Lists the query's tables as "table alias", or the table alone where alias and table are
+		''' one name. The query's own entry (its name under its name) is left out.
+		''' </summary>
+		Private Sub SetFromCommand()
+			Me.lbFrom.Items.Clear()
+			If IsNothing(Me.QueryDefinitionValue) Then
+				Return
+			End If
+			Dim queryName As String = ""
+			If Not IsNothing(Me.SourceDocumentValue) Then
+				queryName = Me.SourceDocumentValue.Name
+			End If
+			For Each entry As DictionaryEntry In Me.QueryDefinitionValue.GetAllTableAliases()
+				Dim aliasName As String = CStr(entry.Key)
+				Dim tableName As String = CStr(entry.Value)
+				If String.Equals(aliasName, queryName, StringComparison.OrdinalIgnoreCase) Then
+					Continue For
+				End If
+				If String.Equals(aliasName, tableName, StringComparison.OrdinalIgnoreCase) Then
+					Me.lbFrom.Items.Add(tableName)
+				Else
+					Me.lbFrom.Items.Add(tableName & " " & aliasName)
+				End If
+			Next
+		End Sub
+
 	End Class
 
 End Namespace

@@ -8,7 +8,7 @@ Partial Friend Class WhereClauseEditor
 
     Friend Query As QueryDefinition
     Friend Designer As QueryDesignerControl
-    Friend Fields As GalvaVik.Designer.Schema.DesignerOptions
+    Friend Fields As GalvaVik.Designer.DesignerOptions
     Friend Values As GalvaVik.Designer.Schema.TableDefinition2
 
     Friend PendingText As String
@@ -78,7 +78,7 @@ Partial Friend Class WhereClauseEditor
         If result = DialogResult.OK Then
             ' Removal happens only after OK; Cancel leaves the query unchanged.
             Query.RemoveWhereClause(ClauseIndex)
-            Designer.SelectBottomPanel()
+            Designer.RefreshAll()
 
         End If
     End Sub
@@ -86,6 +86,42 @@ Partial Friend Class WhereClauseEditor
     Private Sub lblWhereClauseText_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles WhereClauseTextLabel.DoubleClick
         ' Passes Nothing for sender and e, so the edit handler must not depend on them.
         btnEdit_Click(Nothing, Nothing)
+    End Sub
+
+
+    ''' <summary>
+    ''' One row of the query designer's WHERE list: the text of the query's clause at clauseIndex,
+    ''' followed by AND unless it is the last clause.
+    ''' </summary>
+    Friend Sub New(ByVal designerControl As QueryDesignerControl, ByVal tableInfo As Global.GalvaVik.Designer.DesignerOptions, _
+                   ByVal definition As Global.GalvaVik.Designer.Schema.TableDefinition2, ByVal queryDefinition As QueryDefinition, _
+                   ByVal lastClause As Boolean, ByVal clauseIndex As Integer)
+        Me.New()
+        Me.Designer = designerControl
+        Me.Fields = tableInfo
+        Me.Values = definition
+        Me.Query = queryDefinition
+        Me.ClauseIndex = clauseIndex
+        Me.PendingText = GenerateWhereClauseText(New DictionaryEntry(clauseIndex, queryDefinition.GetWhereClause(clauseIndex)))
+        If Not lastClause Then
+            Me.PendingText = Me.PendingText & " AND"
+        End If
+        Me.WhereClauseTextLabel.Text = Me.PendingText
+    End Sub
+
+    ''' <summary>Edits the clause in the where clause dialog; an accepted edit redraws the designer's clauses.</summary>
+    Private Sub btnEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditButtonControl.Click
+        ChangeCursor()
+        Dim dialog As GalvaVik.DesignerUI.Dialogs.QueryWhereClauseEditor
+        Try
+            dialog = New GalvaVik.DesignerUI.Dialogs.QueryWhereClauseEditor(Query, Fields, Values, Fields.ComponentName, Values.Name, _
+                GalvaVik.DesignerUI.Dialogs.QueryWhereClauseEditor.EditMode, ClauseIndex, "Edit WHERE Clause")
+        Finally
+            RestoreCursor()
+        End Try
+        If dialog.ShowDialog(Me) = DialogResult.OK AndAlso dialog.queryExchangeDialogIsOk Then
+            Designer.RefreshAll()
+        End If
     End Sub
 
 End Class

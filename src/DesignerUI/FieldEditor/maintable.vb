@@ -48,7 +48,7 @@ Namespace DesignerUI.FieldEditor
     '=======================================================================================
     ' Utility class that facilitates communication between this class and the ui classes.
     '=======================================================================================
-    Friend Class SchemaHelpers
+    Partial Friend Class SchemaHelpers
 
         Friend Shared BusyFlag As Boolean
         Private Shared ColumnList As ArrayList
