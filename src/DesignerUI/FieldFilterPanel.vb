@@ -25,5 +25,44 @@ Partial Friend Class FieldFilterPanel
         TagBinderBase.PopulateComboBox(selectedValue, items, combo, True, False, False)
     End Sub
 
+
+    ''' <summary>The operator the search uses (an operator list value such as "Contains").</summary>
+    Friend SearchOperator As String = "Contains"
+    Friend IsCaseSensitive As Boolean
+
+    ''' <summary>
+    ''' Fills the operator list (its items are kept in OperatorItems) with the saved operator
+    ''' selected, and enables the step's controls as the enable box says.
+    ''' </summary>
+    Private Sub InitializeStep()
+        CaseSensitiveCheckBox(SearchOperator, cmbOperator)
+        OperatorItems.Clear()
+        OperatorItems.AddRange(cmbOperator.Items)
+        cbxCaseSensitive.Checked = IsCaseSensitive
+        EnableStepControls()
+    End Sub
+
+    Private Sub EnableStepControls()
+        PageBuilderOrderedFieldSelector1.Enabled = EnableStep.Checked
+        cmbOperator.Enabled = EnableStep.Checked
+        cbxCaseSensitive.Enabled = EnableStep.Checked
+    End Sub
+
+    Private Sub cbxCaseSensitive_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        IsCaseSensitive = cbxCaseSensitive.Checked
+    End Sub
+
+    Private Sub EnableStep_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        EnableStepControls()
+    End Sub
+
+    ''' <summary>Keeps the chosen item's value (e.g. "Starts_With"), not its text.</summary>
+    Private Sub cmbOperator_SelectedValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Dim item As System.Web.UI.WebControls.ListItem = TryCast(cmbOperator.SelectedItem, System.Web.UI.WebControls.ListItem)
+        If item IsNot Nothing Then
+            SearchOperator = item.Value
+        End If
+    End Sub
+
 End Class
 End Namespace

@@ -242,7 +242,7 @@ Namespace DesignerUI
                 If (BaseClasses.Utils.StringUtils.InvariantLCase(key) = BaseClasses.Utils.StringUtils.InvariantLCase(tableNameConstant)) Then
 
                     ' Get the value (Alias).
-                    Dim aliasName As String = CStr(query.TableAliases(tableNameConstant))
+                    Dim aliasName As String = CStr(query.TableAliases()(tableNameConstant))
                     Return aliasName
                 End If
 
@@ -409,6 +409,140 @@ Namespace DesignerUI
             HelpLauncher.OpenVideos("Video:CreatingDataFilter")
 
         End Sub
+
+        ''' <summary>
+        ''' Fills the operator list. A field reference operand joins to another table of the query,
+        ''' so without a query (NeedQuery False) the table field operand is not offered.
+        ''' </summary>
+        Private Sub SetupSupportedOperators(ByVal needQuery As Boolean)
+            OperatorListControl.Items.Clear()
+            For Each item As System.Web.UI.WebControls.ListItem In New System.Web.UI.WebControls.ListItem() { _
+                    OperatorEqual, OperatorNotEqual, OperatorLessThan, OperatorGreaterThan, OperatorLessOrEqual, OperatorGreaterOrEqual, _
+                    OperatorIsNull, OperatorIsNotNull, OperatorLike, OperatorNotLike, OperatorStartsWith, OperatorEndsWith, _
+                    OperatorContains, OperatorNotContains}
+                OperatorListControl.Items.Add(item)
+            Next
+            OperatorListControl.SelectedItem = OperatorEqual
+            TableFieldOptionControl.Enabled = needQuery
+            If Not needQuery Then
+                ConstantOptionControl.Checked = True
+            End If
+            SetControlAbility()
+        End Sub
+
+        Private Sub OperatorListControl_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+            SetControlAbility()
+        End Sub
+
+        Private Sub TableFieldOptionControl_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+            SetControlAbility()
+        End Sub
+
+        Private Sub ConstantOptionControl_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+            SetControlAbility()
+        End Sub
+
+        Private Sub UrlQueryStringOptionControl_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+            SetControlAbility()
+        End Sub
+
+        Private Sub CustomFunctionOptionControl_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+            SetControlAbility()
+        End Sub
+
+        ''' <summary>The operator is one that compares the field with an operand (not IS NULL or IS NOT NULL).</summary>
+        Private Function TakesOperand() As Boolean
+            Dim op As System.Web.UI.WebControls.ListItem = TryCast(OperatorListControl.SelectedItem, System.Web.UI.WebControls.ListItem)
+            Return op Is Nothing OrElse (op.Value <> OperatorIsNull.Value AndAlso op.Value <> OperatorIsNotNull.Value)
+        End Function
+
+        ''' <summary>Only the input of the chosen operand kind is enabled; none when the operator takes no operand.</summary>
+        Private Sub SetControlAbility()
+            Dim takes As Boolean = TakesOperand()
+            ConstantOptionControl.Enabled = takes
+            UrlQueryStringOptionControl.Enabled = takes
+            CustomFunctionOptionControl.Enabled = takes
+            LoggedInUserOptionControl.Enabled = takes
+            RightFieldGroupControl.Enabled = takes AndAlso TableFieldOptionControl.Enabled AndAlso TableFieldOptionControl.Checked
+            ConstantTextControl.Enabled = takes AndAlso ConstantOptionControl.Checked
+            UrlQueryStringTextControl.Enabled = takes AndAlso UrlQueryStringOptionControl.Checked
+            CustomFunctionTextControl.Enabled = takes AndAlso CustomFunctionOptionControl.Checked
+        End Sub
+
+        ''' <summary>
+        ''' Writes the clause into the query at Position (a new last position when Position is 0 or
+        ''' free), sets Expression to its text and IsModified, and closes with OK. A missing field or
+        ''' operand keeps the dialog open.
+        ''' </summary>
+        Private Sub OkButtonControl_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+            Dim tableName As String = LeftFieldGroupControl.DatabaseGroupTableField.CurrentTable
+            Dim fieldName As String = SelectedFieldName(LeftFieldGroupControl)
+            Dim op As System.Web.UI.WebControls.ListItem = TryCast(OperatorListControl.SelectedItem, System.Web.UI.WebControls.ListItem)
+            If tableName = "" OrElse fieldName = "" OrElse op Is Nothing Then
+                MessageBox.Show(Me, "Please select a table, a field and an operator.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Return
+            End If
+            Dim aliasName As String = ResolveTableAlias(Me.Query, tableName)
+            Dim fields As New SortedList
+            fields("TableAlias") = aliasName
+            fields("Field") = "[" & aliasName & "].[" & fieldName & "]"
+            fields("Operator") = op.Value
+            Dim text As String = aliasName & "." & fieldName & " " & op.Value
+            If TakesOperand() Then
+                Dim operandType As String
+                Dim operandValue As String
+                If TableFieldOptionControl.Checked AndAlso TableFieldOptionControl.Enabled Then
+                    Dim operandTable As String = RightFieldGroupControl.DatabaseGroupTableField.CurrentTable
+                    Dim operandField As String = SelectedFieldName(RightFieldGroupControl)
+                    operandType = "FieldReference"
+                    operandValue = ""
+                    If operandTable <> "" AndAlso operandField <> "" Then
+                        operandValue = "[" & ResolveTableAlias(Me.Query, operandTable) & "].[" & operandField & "]"
+                    End If
+                ElseIf UrlQueryStringOptionControl.Checked Then
+                    operandType = "QueryString"
+                    operandValue = UrlQueryStringTextControl.Text.Trim()
+                ElseIf CustomFunctionOptionControl.Checked Then
+                    operandType = "CustomFunction"
+                    operandValue = CustomFunctionTextControl.Text.Trim()
+                ElseIf LoggedInUserOptionControl.Checked Then
+                    operandType = OperatorLoggedInUser.Value
+                    operandValue = OperatorLoggedInUser.Value
+                Else
+                    operandType = "Constant"
+                    operandValue = ConstantTextControl.Text
+                End If
+                If operandValue = "" AndAlso operandType <> "Constant" Then
+                    MessageBox.Show(Me, "Please enter the value to compare the field with.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Return
+                End If
+                fields("Operand.Type") = operandType
+                fields("Operand.Value") = operandValue
+                text &= " " & operandValue
+            End If
+            If Me.Query Is Nothing Then
+                Me.Query = New ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition()
+            End If
+            If Me.Position <= 0 OrElse Me.Query.GetWhereClause(Me.Position) Is Nothing Then
+                Dim lastPosition As Integer = 0
+                For Each key As Object In Me.Query.whereClauses.Keys
+                    lastPosition = Math.Max(lastPosition, CInt(key))
+                Next
+                If Me.Position <= 0 Then Me.Position = lastPosition + 1
+            End If
+            Me.Query.whereClauses(Me.Position) = fields
+            Me.Expression = text
+            Me.IsModified = True
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        End Sub
+
+        ''' <summary>The field chosen in the selector, "" while its placeholder is selected.</summary>
+        Private Shared Function SelectedFieldName(ByVal selector As FieldSelectorControl) As String
+            If selector.FieldSelectorComboBoxField.SelectedIndex <= 0 Then
+                Return ""
+            End If
+            Return selector.FieldSelectorComboBoxField.Text
+        End Function
 
         ''' <summary>
         ''' The values are explicit, so stored numbers keep their meaning if members are reordered.

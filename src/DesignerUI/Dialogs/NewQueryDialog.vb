@@ -19,7 +19,7 @@ Partial Friend Class QueryNameDialog
         Dim nameStr As String
         For i = 1 To 20000
             nameStr = "Query" & i.ToString()
-            If Not queryNameExists(nameStr, False, ExistingItems, ReservedItems, Nothing, True, ExistingNames) Then
+            If Not IsComponentNameTaken(nameStr, False, ExistingItems, ReservedItems, Nothing, True, ExistingNames) Then
                 Return (nameStr)
             End If
         Next i
@@ -43,6 +43,50 @@ Partial Friend Class QueryNameDialog
     ''' </summary>
     Friend Function GetQueryName() As String
         Return Me.QueryName
+    End Function
+
+
+    ''' <summary>
+    ''' Whether the name is taken: by a table of existingItems or reservedItems, by an entry of
+    ''' existingNames (these compared with or without case as ignoreCase says), or by a table, view
+    ''' or query of the application (linked, or with its definition file there; always without
+    ''' case). The connection list does not narrow the check: the definition file is named after
+    ''' the table alone, so one name serves every connection. With showError a taken name is
+    ''' reported in a message.
+    ''' </summary>
+    Friend Shared Function IsComponentNameTaken(ByVal componentName As String, ByVal showError As Boolean, _
+            ByVal existingItems As GalvaVik.Designer.Schema.TableDefinition2(), ByVal reservedItems As GalvaVik.Designer.Schema.TableDefinition2(), _
+            ByVal connectionList As Object, ByVal ignoreCase As Boolean, ByVal existingNames As ArrayList) As Boolean
+        Dim comparison As StringComparison = StringComparison.Ordinal
+        If ignoreCase Then
+            comparison = StringComparison.OrdinalIgnoreCase
+        End If
+        Dim taken As Boolean = False
+        For Each items As GalvaVik.Designer.Schema.TableDefinition2() In New GalvaVik.Designer.Schema.TableDefinition2()() {existingItems, reservedItems}
+            If Not IsNothing(items) Then
+                For Each item As GalvaVik.Designer.Schema.TableDefinition2 In items
+                    If Not IsNothing(item) AndAlso String.Equals(item.GetTableName(), componentName, comparison) Then
+                        taken = True
+                    End If
+                Next
+            End If
+        Next
+        If Not taken AndAlso Not IsNothing(existingNames) Then
+            For Each existingName As String In existingNames
+                If String.Equals(existingName, componentName, comparison) Then
+                    taken = True
+                End If
+            Next
+        End If
+        If Not taken Then
+            taken = Not IsNothing(GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinition(componentName)) OrElse _
+                System.IO.File.Exists(GalvaVik.Designer.DesignerUtilities.GetDataAccessPath("", GalvaVik.Designer.NameFormatter.GetTableFileName(componentName)))
+        End If
+        If taken AndAlso showError Then
+            System.Windows.Forms.MessageBox.Show("There is already a table, view, or query named '" & componentName & "' in this application.", _
+                "Duplicate Name", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        End If
+        Return taken
     End Function
 
 End Class

@@ -195,5 +195,227 @@ Partial Friend Class QueryWhereClauseEditor
         HelpLauncher.ShowHelpTopic(Me, "UsingURLParameters")
     End Sub
 
+
+    Private Sub QueryWhereClauseEditor_Load(ByVal sender As Object, ByVal e As EventArgs)
+        For Each item As ListItem In New ListItem() {EqualsItem, NotEqualItem, LessThanItem, GreaterThanItem, LessThanOrEqualItem, _
+                GreaterThanOrEqualItem, IsNullItem, IsNotNullItem, LikeItem, NotLikeItem, StartsWithItem, EndsWithItem, ContainsItem, DoesNotContainItem}
+            cmbOperator.Items.Add(item)
+        Next
+        Dim clause As IDictionary = Nothing
+        If ModeField = EditMode Then
+            clause = QueryDefinitionField.GetWhereClause(ClauseIdField)
+        End If
+        If clause Is Nothing Then
+            PopulateTableDropDown("", cmbTableViewQuery)
+            PopulateTableDropDown("", cmbTableFieldTable)
+            cmbOperator.SelectedItem = EqualsItem
+            rbtnConstant.Checked = True
+        Else
+            PopulateTableDropDown(CStr(clause("TableAlias")), cmbTableViewQuery)
+            PopulateFieldDropDown(cmbTableViewQuery, cmbField, FieldPart(CStr(clause("Field"))))
+            SelectOperator(CStr(clause("Operator")))
+            Dim operandValue As String = CStr(clause("Operand.Value"))
+            PopulateTableDropDown("", cmbTableFieldTable)
+            Select Case CStr(clause("Operand.Type"))
+                Case FieldReferenceOperand
+                    rbtnTableField.Checked = True
+                    PopulateTableDropDown(TablePart(operandValue), cmbTableFieldTable)
+                    PopulateFieldDropDown(cmbTableFieldTable, cmbTableFieldField, FieldPart(operandValue))
+                Case QueryStringOperand
+                    rbtnURLQueryString.Checked = True
+                    txtURLQueryString.Text = operandValue
+                Case BuiltInFunctionOperand
+                    BuiltInFunctionRadioButton.Checked = True
+                    BuiltInFunctionComboBox.Text = operandValue
+                Case CustomFunctionOperand
+                    CustomFunctionRadioButton.Checked = True
+                    CustomFunctionTextBox.Text = operandValue
+                Case LoggedInUserOperand
+                    rbtnLoggedInUser.Checked = True
+                Case Else
+                    rbtnConstant.Checked = True
+                    txtConstant.Text = operandValue
+            End Select
+        End If
+        UpdateControlStates()
+    End Sub
+
+    ''' <summary>Escape closes the dialog as Cancel.</summary>
+    Private Sub QueryWhereClauseEditor_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+        If e.KeyCode = Keys.Escape Then
+            Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+            Me.Close()
+        End If
+    End Sub
+
+    Private Sub cmbTableViewQuery_SelectedValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        PopulateFieldDropDown(cmbTableViewQuery, cmbField, "")
+    End Sub
+
+    Private Sub cmbTableFieldTable_SelectedValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        PopulateFieldDropDown(cmbTableFieldTable, cmbTableFieldField, "")
+    End Sub
+
+    Private Sub cmbOperator_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateControlStates()
+    End Sub
+
+    Private Sub rbtnTableField_Click(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateControlStates()
+    End Sub
+
+    Private Sub rbtnConstant_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateControlStates()
+    End Sub
+
+    Private Sub rbtnConstant_Click(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateControlStates()
+    End Sub
+
+    Private Sub rbtnURLQueryString_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateControlStates()
+    End Sub
+
+    Private Sub rbtnURLQueryString_Click(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateControlStates()
+    End Sub
+
+    Private Sub BuiltInFunctionRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateControlStates()
+    End Sub
+
+    Private Sub BuiltInFunctionRadioButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateControlStates()
+    End Sub
+
+    Private Sub CustomFunctionRadioButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateControlStates()
+    End Sub
+
+    ''' <summary>
+    ''' Only the input of the chosen operand kind is enabled. IS NULL and IS NOT NULL take no
+    ''' operand, so with them every operand input is disabled.
+    ''' </summary>
+    Private Sub UpdateControlStates()
+        Dim takesOperand As Boolean = OperatorTakesOperand(TryCast(cmbOperator.SelectedItem, ListItem))
+        For Each radio As System.Windows.Forms.RadioButton In New System.Windows.Forms.RadioButton() {rbtnTableField, rbtnConstant, rbtnURLQueryString, BuiltInFunctionRadioButton, CustomFunctionRadioButton, rbtnLoggedInUser}
+            radio.Enabled = takesOperand
+        Next
+        cmbTableFieldTable.Enabled = takesOperand AndAlso rbtnTableField.Checked
+        cmbTableFieldField.Enabled = takesOperand AndAlso rbtnTableField.Checked
+        txtConstant.Enabled = takesOperand AndAlso rbtnConstant.Checked
+        txtURLQueryString.Enabled = takesOperand AndAlso rbtnURLQueryString.Checked
+        BuiltInFunctionComboBox.Enabled = takesOperand AndAlso BuiltInFunctionRadioButton.Checked
+        CustomFunctionTextBox.Enabled = takesOperand AndAlso CustomFunctionRadioButton.Checked
+    End Sub
+
+    Private Function OperatorTakesOperand(ByVal op As ListItem) As Boolean
+        Return op Is Nothing OrElse (op.Value <> IsNullItem.Value AndAlso op.Value <> IsNotNullItem.Value)
+    End Function
+
+    ''' <summary>
+    ''' Writes the clause into the query: at a new last position in Add mode, in place of the
+    ''' edited one in Edit mode. A missing field, operator or operand keeps the dialog open.
+    ''' </summary>
+    Private Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim table As ListItem = TryCast(cmbTableViewQuery.SelectedItem, ListItem)
+        Dim op As ListItem = TryCast(cmbOperator.SelectedItem, ListItem)
+        If table Is Nothing OrElse cmbField.Text = "" OrElse op Is Nothing Then
+            MessageBox.Show(Me, "Please select a table, a field and an operator.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return
+        End If
+        Dim fields As New SortedList
+        fields("TableAlias") = table.Text
+        fields("Field") = "[" & table.Text & "].[" & cmbField.Text & "]"
+        fields("Operator") = op.Value
+        If OperatorTakesOperand(op) Then
+            Dim operandType As String
+            Dim operandValue As String = ""
+            If rbtnTableField.Checked Then
+                operandType = FieldReferenceOperand
+                Dim operandTable As ListItem = TryCast(cmbTableFieldTable.SelectedItem, ListItem)
+                If operandTable IsNot Nothing AndAlso cmbTableFieldField.Text <> "" Then
+                    operandValue = "[" & operandTable.Text & "].[" & cmbTableFieldField.Text & "]"
+                End If
+            ElseIf rbtnURLQueryString.Checked Then
+                operandType = QueryStringOperand
+                operandValue = txtURLQueryString.Text.Trim()
+            ElseIf BuiltInFunctionRadioButton.Checked Then
+                operandType = BuiltInFunctionOperand
+                operandValue = BuiltInFunctionComboBox.Text.Trim()
+            ElseIf CustomFunctionRadioButton.Checked Then
+                operandType = CustomFunctionOperand
+                operandValue = CustomFunctionTextBox.Text.Trim()
+            ElseIf rbtnLoggedInUser.Checked Then
+                operandType = LoggedInUserOperand
+                operandValue = LoggedInUserItem.Value
+            Else
+                ' A constant may be empty: the field is then compared with the empty string.
+                operandType = ConstantOperand
+                operandValue = txtConstant.Text
+            End If
+            If operandValue = "" AndAlso operandType <> ConstantOperand Then
+                MessageBox.Show(Me, "Please enter the value to compare the field with.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Return
+            End If
+            fields("Operand.Type") = operandType
+            fields("Operand.Value") = operandValue
+        End If
+        If ModeField <> EditMode OrElse QueryDefinitionField.GetWhereClause(ClauseIdField) Is Nothing Then
+            Dim lastPosition As Integer = 0
+            For Each key As Object In QueryDefinitionField.whereClauses.Keys
+                lastPosition = Math.Max(lastPosition, CInt(key))
+            Next
+            ClauseIdField = lastPosition + 1
+        End If
+        QueryDefinitionField.whereClauses(ClauseIdField) = fields
+        IsValidField = True
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    ''' <summary>Fills the field list with the columns of the table the alias list has selected.</summary>
+    Private Sub PopulateFieldDropDown(ByVal aliasComboBox As System.Windows.Forms.ComboBox, ByVal fieldComboBox As System.Windows.Forms.ComboBox, ByVal selectedField As String)
+        fieldComboBox.Items.Clear()
+        Dim table As ListItem = TryCast(aliasComboBox.SelectedItem, ListItem)
+        If table Is Nothing Then
+            Return
+        End If
+        Dim definition As GalvaVik.Designer.Schema.TableDefinition2 = DesignerContext.ResolveDesignerApplication(table.Value, ConnectionName)
+        If definition Is Nothing OrElse definition.ColumnDefinitions Is Nothing Then
+            Return
+        End If
+        For Each column As GalvaVik.Designer.Schema.ColumnDefinition In definition.ColumnDefinitions
+            fieldComboBox.Items.Add(column.DisplayName)
+        Next
+        fieldComboBox.SelectedIndex = fieldComboBox.FindStringExact(selectedField)
+    End Sub
+
+    Private Sub SelectOperator(ByVal operatorValue As String)
+        For Each item As ListItem In cmbOperator.Items
+            If item.Value = operatorValue Then
+                cmbOperator.SelectedItem = item
+                Return
+            End If
+        Next
+    End Sub
+
+    ''' <summary>"[Orders].[Id]" gives "Orders".</summary>
+    Private Shared Function TablePart(ByVal qualifiedField As String) As String
+        Return ImlTableComponent.ExtractUniqueFieldValueAliasFromOperandValue(qualifiedField)
+    End Function
+
+    ''' <summary>"[Orders].[Id]" gives "Id".</summary>
+    Private Shared Function FieldPart(ByVal qualifiedField As String) As String
+        Return ImlTableComponent.ExtractFieldValueFromOperandValue(qualifiedField)
+    End Function
+
+    ' The operand kinds a clause stores as its Operand.Type.
+    Private Const FieldReferenceOperand As String = "FieldReference"
+    Private Const ConstantOperand As String = "Constant"
+    Private Const QueryStringOperand As String = "QueryString"
+    Private Const BuiltInFunctionOperand As String = "BuiltInFunction"
+    Private Const CustomFunctionOperand As String = "CustomFunction"
+    Private Const LoggedInUserOperand As String = "LoggedInUserID"
 End Class
 End Namespace
