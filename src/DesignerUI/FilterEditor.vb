@@ -79,7 +79,6 @@ Namespace DesignerUI
         Private Sub OnEditorLoad(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         End Sub
 
-
         ''' <summary>One "Consumer Name" row for each consumer the editor lists.</summary>
         Private Sub AddConsumerTableRows(ByVal consumerTable As DataTable)
             For Each consumer As Object In Me.ConsumersListControl.Items

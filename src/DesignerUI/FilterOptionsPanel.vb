@@ -181,7 +181,6 @@ Partial Friend Class FilterOptionsPanel
 
     End Class
 
-
     ''' <summary>
     ''' The step starts switched off: its content follows the enable check box, and the three
     ''' "all" boxes start cleared.
@@ -222,7 +221,6 @@ Partial Friend Class FilterOptionsPanel
         Next
         _hasChanges = True
     End Sub
-
 
 End Class
 End Namespace

@@ -22,7 +22,6 @@ Partial Friend Class ItemComparer
         Return 0
     End Function
 
-
     ''' <summary>The panel types in the order templates are offered (see PanelTemplate).</summary>
     Private Shared ReadOnly PanelTypeOrder() As String = { _
         "Show Multiple Records", "Edit Multiple Records", "Show One Record", "Edit One Record", "Add One Record"}

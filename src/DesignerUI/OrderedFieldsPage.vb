@@ -11,7 +11,6 @@ Partial Friend Class OrderedFieldsPage
         OnNext()
     End Sub
 
-
     ''' <summary>Moves the focus on to the next control of the page (the field selector when nothing has it).</summary>
     Private Sub OnNext()
         Me.SelectNextControl(Me.ActiveControl, True, True, True, True)

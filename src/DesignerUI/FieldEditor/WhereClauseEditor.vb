@@ -88,7 +88,6 @@ Partial Friend Class WhereClauseEditor
         btnEdit_Click(Nothing, Nothing)
     End Sub
 
-
     ''' <summary>
     ''' One row of the query designer's WHERE list: the text of the query's clause at clauseIndex,
     ''' followed by AND unless it is the last clause.
