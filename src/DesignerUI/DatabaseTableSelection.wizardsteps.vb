@@ -20,6 +20,7 @@ Partial Public Class DatabaseTableSelection
         If Not AllowChange(TablesSelectionEventsArgs.ChangeAction.Add, tables) Then Return
 
         tvSelectedTables.SuspendLayout()
+        tvAvailableTables.SelectedNodes = New ArrayList()
         tvSelectedTables.SelectedNodes = New ArrayList()
         For Each node As TreeNode In nodes
             Dim table As Designer.TableInfo = CType(node.Tag, Designer.TableInfo)
@@ -32,8 +33,9 @@ Partial Public Class DatabaseTableSelection
 
     ''' <summary>
     ''' Moves the selected leaves of the selected tree back to the available tree when they belong
-    ''' to the database shown there; the held query returns when the selected list empties. Listeners of TablesSelectionChanging can cancel the removal,
-    ''' unless it was started with shouldThrowEvent cleared.
+    ''' to the database shown there; the held query returns when the selected list empties.
+    ''' Listeners of TablesSelectionChanging can cancel the removal, unless it was started with
+    ''' shouldThrowEvent cleared.
     ''' </summary>
     Private Sub btnRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim nodes As ArrayList = SelectedLeaves(tvSelectedTables)
@@ -111,7 +113,6 @@ Partial Public Class DatabaseTableSelection
         Dim node As TreeNode = AddNode(groupNode.Nodes, info.TableAlias)
         node.Tag = info
         groupNode.Expand()
-        tvSelectedTables.SelectedNodes.Add(node)
         Return node
     End Function
 
@@ -140,7 +141,6 @@ Partial Public Class DatabaseTableSelection
                 Dim node As TreeNode = AddToSelectedTree(table)
                 If table.Type = Definition.TABLETYPES.VIRTUAL Then _SelectedQueryNode = node
             Next
-            tvSelectedTables.SelectedNodes = New ArrayList()
         Finally
             tvSelectedTables.EndUpdate()
         End Try
