@@ -7,7 +7,7 @@ Namespace Designer
     ''' The theme's shared button and pagination controls, put into an application: their markup
     ''' is copied from the theme and each gets its component definition.
     ''' </summary>
-    Friend Class ButtonLabelBuilder
+    Partial Friend Class ButtonLabelBuilder
 
         ''' <summary>
         ''' Copies the theme's Pagination.html over the application's, and its Pagination.xml

@@ -174,7 +174,7 @@ Namespace Designer
 
             ' Folders and entries without a definition file generate nothing.
             If Type <> "(folder)" AndAlso CDFFile.Length <> 0 Then
-                Dim messages As IList = CodeGenerator.ComponentGenerator.GenerateCodeForComponentAndCDF(CDFFile, _
+                Dim messages As IList = CodeGenerator.ComponentGenerator2.GenerateCodeForComponentAndCDF(CDFFile, _
                         Timestamp, TopLevelTemplateCDF, ReportStatus, MessageOnly)
 
                 Dim totalMessage As String = ""

@@ -5,7 +5,7 @@ Imports System.Xml
 
 Namespace Designer
 
-Friend Class WebConfigEditor
+Partial Friend Class WebConfigEditor
 
 
 #Region "Public Methods"

@@ -17,7 +17,7 @@ Namespace Designer.CodeGenerator
         End Function
     End Class
 
-    Friend Class ComponentGenerator2
+    Partial Friend Class ComponentGenerator2
 
         Public Sub New()
         End Sub

@@ -189,16 +189,17 @@ Namespace Designer
 
         ''' <summary>
         ''' Sets the option, making the elements of its path as needed. The file is written only
-        ''' by SaveAppSettings.
+        ''' by SaveAppSettings. True once the value is stored.
         ''' </summary>
-        Friend Sub SetOptionValue(ByVal name As String, ByVal value As String, ByVal optionPath As String)
+        Friend Function SetOptionValue(ByVal name As String, ByVal value As String, ByVal optionPath As String) As Boolean
             Dim element As XmlElement = FindOption(name, optionPath)
             If element Is Nothing Then
                 element = _document.CreateElement(name)
                 FindPath(optionPath, True).AppendChild(element)
             End If
             element.InnerText = If(value, "")
-        End Sub
+            Return True
+        End Function
 
         ''' <summary>
         ''' Copies every option under oldPath that is not yet under newPath; returns the names
