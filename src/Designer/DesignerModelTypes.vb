@@ -81,7 +81,7 @@ Namespace Designer
     ''' A panel template: what a panel of its PanelType ("Show Multiple Records", "Edit Multiple
     ''' Records", "Show One Record", "Edit One Record", "Add One Record") supports.
     ''' </summary>
-    Public Class PanelTemplate
+    Partial Public Class PanelTemplate
         Inherits ButtonActionCatalog
 
         Private m_PanelType As String = ""

@@ -260,7 +260,7 @@ Namespace Designer
                         ' Without a table list, the generic name "Table" is used, e.g. "Add Table
                         ' record page."
                         If Me.PreDefinedPageProps.PanelProps.TablePropsList IsNot Nothing Then
-                            tableName = DesignerUtilities.FormatDisplayName(Me.PreDefinedPageProps.PanelProps.TablePropsList.TableDef.TableName)
+                            tableName = DesignerUtilities.FormatDisplayName(Me.PreDefinedPageProps.PanelProps.TablePropsList.TableDef.GetTableName())
                         End If
 
                         If Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Add One Record" Then

@@ -6,7 +6,7 @@ Namespace Designer
     ''' the field's name ("UnitPrice"), its label "UnitPriceLabel", its filter "UnitPriceFilter", a
     ''' table's search "OrdersSearch", totals "UnitPricePageTotal", "OrdersPageTotalGroup" and so on.
     ''' </summary>
-    Public Class PanelBuilder
+    Partial Public Class PanelBuilder
 
         Public Shared Function GetFieldValueName(ByVal fieldName As String) As String
             Return NameFormatter.ToIdentifier(fieldName)

@@ -1,0 +1,157 @@
+Imports System.IO
+Imports System.Text
+Imports System.Text.RegularExpressions
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.DesignerUI.PageBuilder
+
+Namespace Designer
+
+    Partial Public Class PanelBuilder
+
+        ''' <summary>
+        ''' The control tags of a design theme template: &lt;GEN:CONTROL NAME="PageContent" /&gt;
+        ''' and the like, matched whatever the case and spacing.
+        ''' </summary>
+        Private Const ControlTagPattern As String = "<GEN:CONTROL\s+NAME\s*=\s*""{0}""\s*/>"
+
+        Private ReadOnly _templatePath As String
+        Private ReadOnly _fieldNames As New List(Of String)
+        Private ReadOnly _definition As ComponentDefinition
+
+        ''' <summary>A builder of the panel panelProps describes: its template and the shown fields of its table.</summary>
+        Friend Sub New(ByVal panelProps As PanelProperties, ByVal definition As ComponentDefinition)
+            _definition = definition
+            If panelProps.PanelTemplateObj IsNot Nothing Then
+                _templatePath = panelProps.PanelTemplateObj.FilePath
+            End If
+            If panelProps.TablePropsList IsNot Nothing Then
+                For Each field As TableProperties In panelProps.TablePropsList
+                    If field.ShowField Then _fieldNames.Add(field.FieldName)
+                Next
+            End If
+        End Sub
+
+        ''' <summary>A builder of the panel of record: its template (PanelPath) and the columns of its table.</summary>
+        Friend Sub New(ByVal record As RecordInfo, ByVal definition As ComponentDefinition, ByVal schemaMgr As SchemaManagement.SchemaManager)
+            _definition = definition
+            _templatePath = record.PanelPath
+            If record.TableDefinition IsNot Nothing Then
+                For Each column As Schema.ColumnDefinition In record.TableDefinition.GetColumns()
+                    _fieldNames.Add(column.FieldName)
+                Next
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' The template's markup with its field placeholders filled: RecordFields gets a row of
+        ''' label and value per field, TableRows a header row of labels and a row of values.
+        ''' </summary>
+        Friend Function GetHTML() As String
+            Dim html As String = ReadTemplate()
+            html = ReplaceControlTag(html, "RecordFields", RecordFieldsHtml())
+            html = ReplaceControlTag(html, "TableRows", TableRowsHtml())
+            Return html
+        End Function
+
+        ''' <summary>
+        ''' The template's markup as it is, its placeholders left for the fields to be added later.
+        ''' A template that cannot be read gives "" and its reason in errorMessage.
+        ''' </summary>
+        Friend Function GetPlaceHolderHTML(ByRef errorMessage As String) As String
+            errorMessage = ""
+            Dim path As String = ResolveTemplatePath()
+            If path = "" Then
+                errorMessage = "The template " & _templatePath & " does not exist"
+                Return ""
+            End If
+            Return File.ReadAllText(path)
+        End Function
+
+        ''' <summary>
+        ''' The page markup with the panel in its PageContent placeholder; a page without one gets
+        ''' the panel before its closing body tag, or at its end.
+        ''' </summary>
+        Friend Shared Function MergePanels(ByVal pageHTML As String, ByVal panelHTML As String) As String
+            Dim placeholder As New Regex(String.Format(ControlTagPattern, "PageContent"), RegexOptions.IgnoreCase)
+            If placeholder.IsMatch(pageHTML) Then
+                Return placeholder.Replace(pageHTML, panelHTML.Replace("$", "$$"), 1)
+            End If
+            Dim bodyEnd As Integer = pageHTML.IndexOf("</body>", StringComparison.OrdinalIgnoreCase)
+            If bodyEnd >= 0 Then
+                Return pageHTML.Insert(bodyEnd, panelHTML)
+            End If
+            Return pageHTML & panelHTML
+        End Function
+
+        ''' <summary>The properties of the panel record describes: its template, on the names of its page.</summary>
+        Friend Shared Function InstantiatePanelProps(ByVal record As RecordInfo, ByVal schemeMgr As SchemaManagement.SchemaManager) As PanelProperties
+            Dim props As PanelProperties
+            If record.ParentPage IsNot Nothing AndAlso record.ParentPage.MasterDictionary IsNot Nothing Then
+                props = New PanelProperties(record.ParentPage.MasterDictionary)
+            Else
+                props = New PanelProperties()
+            End If
+            props.PanelTemplateObj = record.Template
+            props.IsNew = record.IsNewPanel
+            props.Changed = True
+            Return props
+        End Function
+
+        ''' <summary>The template file: the path as given when it exists, else the file of that name in the application's theme; "" when neither exists.</summary>
+        Private Function ResolveTemplatePath() As String
+            If String.IsNullOrEmpty(_templatePath) Then Return ""
+            If File.Exists(_templatePath) Then Return _templatePath
+            Dim theme As String = AppInfoSettings.Current.GetOptionString("Theme", Nothing, "")
+            Dim themePath As String = SharedUtils.GetDesignThemesPath(theme, _templatePath)
+            If File.Exists(themePath) Then Return themePath
+            Return ""
+        End Function
+
+        Private Function ReadTemplate() As String
+            Dim path As String = ResolveTemplatePath()
+            If path = "" Then
+                Throw New FileNotFoundException("The template " & _templatePath & " does not exist", _templatePath)
+            End If
+            Return File.ReadAllText(path)
+        End Function
+
+        Private Shared Function ReplaceControlTag(ByVal html As String, ByVal controlName As String, ByVal content As String) As String
+            Return Regex.Replace(html, String.Format(ControlTagPattern, controlName), content.Replace("$", "$$"), RegexOptions.IgnoreCase)
+        End Function
+
+        Private Function RecordFieldsHtml() As String
+            Dim html As New StringBuilder()
+            html.Append("<table cellpadding=""0"" cellspacing=""0"">")
+            For Each fieldName As String In _fieldNames
+                html.Append("<tr><td class=""fieldLabel"">").Append(LabelTag(fieldName)).Append("</td>")
+                html.Append("<td class=""fieldValue"">").Append(ValueTag(fieldName)).Append("</td></tr>")
+            Next
+            html.Append("</table>")
+            Return html.ToString()
+        End Function
+
+        Private Function TableRowsHtml() As String
+            Dim html As New StringBuilder()
+            html.Append("<table cellpadding=""0"" cellspacing=""0""><tr>")
+            For Each fieldName As String In _fieldNames
+                html.Append("<th class=""fieldLabel"">").Append(LabelTag(fieldName)).Append("</th>")
+            Next
+            html.Append("</tr><tr>")
+            For Each fieldName As String In _fieldNames
+                html.Append("<td class=""fieldValue"">").Append(ValueTag(fieldName)).Append("</td>")
+            Next
+            html.Append("</tr></table>")
+            Return html.ToString()
+        End Function
+
+        Private Shared Function LabelTag(ByVal fieldName As String) As String
+            Return "<GEN:FIELDLABEL NAME=""" & GetFieldLabelName(fieldName) & """ />"
+        End Function
+
+        Private Shared Function ValueTag(ByVal fieldName As String) As String
+            Return "<GEN:FIELDVALUE NAME=""" & GetFieldValueName(fieldName) & """ />"
+        End Function
+
+    End Class
+
+End Namespace
