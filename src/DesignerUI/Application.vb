@@ -60,7 +60,7 @@ Namespace DesignerUI
 
                 Me.projectInfoStep_ShowStep()
 
-                Me.StepFailed = True
+                Me.IsInitialized = True
 
                 ' Finish is enabled only when the wizard passed event args.
                 If e IsNot Nothing Then
@@ -200,7 +200,7 @@ Namespace DesignerUI
             'This call is required by the Windows Form Designer.
             InitializeComponent()
 
-            Me.StepChanged = isEditMode
+            Me.IsEditMode = isEditMode
             Me.FrameworkStepInitializeComponent()
             ' The handler is attached after the designer controls exist.
             AddHandler Me.SizeChanged, AddressOf PageSizeChanged
@@ -222,7 +222,7 @@ Namespace DesignerUI
             parentWizard.ShowBreadCrumbs(True)
 
             If e.Cancel Then
-                parentWizard.V()
+                parentWizard.EnableWizardFinish(True)
             End If
         End Sub
 

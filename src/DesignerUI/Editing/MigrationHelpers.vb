@@ -41,7 +41,7 @@ Partial Class MigrationHelpers
         Try
             Dim result As Boolean = False
             If result = False Then
-                Return MigrationHelpers.IsStandardSkin(Nothing, True, DesignerStartup.StartingTab.Styles, DesignerStartup.BindingMode.DefaultMode, False)
+                Return CType(Nothing, TemplateEditor).OpenProperties(True, DesignerStartup.StartingTab.Styles, DesignerStartup.BindingMode.DefaultMode, False)
             End If
             Return result
         Catch e As Exception
