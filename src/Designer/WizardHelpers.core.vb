@@ -1,3 +1,4 @@
+Imports System.Management
 Imports BaseClasses.Utils
 
 Namespace Designer
@@ -60,6 +61,67 @@ Partial Friend Class WizardHelpers
         Next
         Return list
     End Function
+
+    ''' <summary>
+    ''' Creates the application (or, in edit mode, updates it): its folder, its settings (name,
+    ''' namespace, folder, virtual directory and theme, then code language, framework, compiler,
+    ''' SQL generation, the formatting and message cultures, the text direction and the
+    ''' languages), the project from the language's template for a new application, and the
+    ''' theme's files. aiSettings, when given, are the settings to write.
+    ''' </summary>
+    Friend Shared Sub ProcessApplication(ByVal isEditMode As Boolean, ByVal appShortName As String, ByVal appNameSpace As String, ByVal appDir As String, ByVal appVirtualDir As String, ByVal appCodeLang As CodeLanguage, ByVal appTheme As String, ByVal formatting As String, ByVal messages As String, ByVal isRightToLeftLanguage As Boolean, ByVal frameworkVersion As DesignerSettings.WhichFrameworkVersion, ByVal compiler As DesignerSettings.WhichCompilerValue, ByVal generateStoredProcedures As Boolean, ByVal multiLingual As Boolean, ByVal selectedLanguages As ArrayList, Optional ByVal aiSettings As AppInfoSettings = Nothing)
+        If Not isEditMode Then
+            CreateAppDirectory(appDir, appShortName)
+        End If
+        Dim settings As AppInfoSettings = aiSettings
+        If settings Is Nothing Then
+            settings = AppInfoSettings.GetApplicationSettings(appDir)
+        End If
+        settings.SetOptionValue("CodeLanguage", DesignerSettings.GetCodeLanguageString(appCodeLang), Nothing)
+        settings.SetOptionValue("FrameworkVersion", DesignerSettings.GetFrameworkString(frameworkVersion), Nothing)
+        settings.SetOptionValue("CompilerValue", DesignerSettings.GetCompilerString(compiler), Nothing)
+        settings.SetOptionValue("GenerateStoredProcedures", generateStoredProcedures.ToString(), Nothing)
+        settings.SetOptionValue("Culture", formatting, Nothing)
+        settings.SetOptionValue("UICulture", messages, Nothing)
+        settings.SetOptionValue("RightToLeft", isRightToLeftLanguage.ToString(), Nothing)
+        settings.SetOptionValue("MultiLingual", multiLingual.ToString(), Nothing)
+        ' SaveNewApplication writes the settings with the name, folder and theme entries.
+        SaveNewApplication(isEditMode, appShortName, appNameSpace, appDir, appVirtualDir, appTheme, settings)
+        If multiLingual AndAlso selectedLanguages IsNot Nothing Then
+            ResxManager.Instance.SelectedLanguages = selectedLanguages
+        End If
+        If Not isEditMode Then
+            Dim format As ApplicationProjectBuilder.ProjectFileFormatValue = ApplicationProjectBuilder.MapFrameworkToFormat(frameworkVersion)
+            ApplicationProjectBuilder.CreateProject(appShortName, appNameSpace, appCodeLang, format, appDir, DesignerUtilities.GetProjectTemplatePath(appCodeLang, format))
+            MessageHub.PostMessage(MessageHub.MessageLevel.Information, "Created the project of " & appShortName & ".", MessageHub.MessagePriority.Trace, True)
+        End If
+        CopyThemeFiles(appDir, appTheme, False, True, Not isEditMode, False, Nothing, isRightToLeftLanguage, False)
+        UpdateThemeButtons()
+    End Sub
+
+    ''' <summary>
+    ''' Writes the pages of each table, one of each kind the page definitions list (PageKinds),
+    ''' into the table's folder; overwrite also rewrites definitions that exist. onGenerated is
+    ''' called with each page's definition file as it is written.
+    ''' </summary>
+    Private Shared Sub GeneratePages(ByVal tables As Schema.TableDefinition2(), ByVal dataCache As Schema.ApplicationDataCache, ByVal fileChecksums As Checksums, ByVal onGenerated As Schema.PageGenerator.GenerateCallback, ByVal overwrite As Boolean)
+        Dim appDirectory As String = SharedUtils.GetApplicationDirectory()
+        For Each table As Schema.TableDefinition2 In tables
+            Dim folder As String = Checksums.GetTableDirectoryName(table)
+            For Each kind As String In PreDefinedPageScanner.GetPageKinds()
+                Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(appDirectory, folder, table.GetTableName(), kind)
+                Dim builder As New PreDefinedPageBuilder(page, overwrite, Nothing)
+                builder.Process()
+                If onGenerated IsNot Nothing Then
+                    onGenerated.Invoke(page.DestinationCDFFullPath)
+                End If
+            Next
+        Next
+    End Sub
+
+    Private Shared Sub OnPageGenerated(ByVal pagePath As String)
+        MessageHub.PostMessage(MessageHub.MessageLevel.Information, "Generated " & pagePath & ".", MessageHub.MessagePriority.Trace, True)
+    End Sub
 
 End Class
 
