@@ -94,18 +94,32 @@ Partial Friend Class ProjectUpgrader
     End Sub
 
     ''' <summary>
-    ''' Regenerates the data access classes of the given tables (for projects before 4.0.0).
+    ''' Moves the data access classes of the given tables aside to .back files (projects before
+    ''' 4.0.0), so the next build writes them from the new templates and their custom code can be
+    ''' taken over from the backups (CollectDataAccessBackups, GetBackupTargetPath). Both the
+    ''' older names (OrdersAccess, OrdersSqlAccess) and the current ones (OrdersTable,
+    ''' OrdersSqlTable, OrdersRecord) are moved, from the data access and business layer folders.
     ''' </summary>
     Friend Sub T(ByVal tables As Schema.TableDefinition2())
-        If tables Is Nothing OrElse tables.Length = 0 Then
+        If tables Is Nothing Then
             Return
         End If
-        Dim names As New List(Of String)
+        Dim extension As String = GetCodeFileExtension()
+        Dim folders() As String = {DesignerUtilities.GetDataAccessPath("", ""), DesignerUtilities.GetBusinessLayerPath("", "")}
         For Each table As Schema.TableDefinition2 In tables
-            names.Add(table.GetTableName())
+            Dim tableName As String = table.GetTableName()
+            Dim oldName As String = NameFormatter.convertStringToLegalNetObjectStringBackwardsCompatible(tableName)
+            Dim classNames() As String = {oldName & "Access", oldName & "SqlAccess", NamingPolicy.GetTableAccessClassName(tableName), NamingPolicy.GetTableSqlAccessClassName(tableName), NamingPolicy.GetRecordClassName(tableName)}
+            For Each folder As String In folders
+                For Each className As String In classNames
+                    Dim classFile As String = folder & "\" & className & extension
+                    If File.Exists(classFile) Then
+                        ReplaceFile(classFile, classFile & ".back", True)
+                        LogRename(classFile, classFile & ".back")
+                    End If
+                Next
+            Next
         Next
-        ' MaxValue makes CountOutOfDateFiles rebuild every file of each table.
-        CodeFileGenerator.CountOutOfDateFiles(names.ToArray(), DateTime.MaxValue, True, Context, Nothing)
     End Sub
 
     ''' <summary>
@@ -116,7 +130,7 @@ Partial Friend Class ProjectUpgrader
         ApplySearchFilterDefinitions()
     End Sub
 
-    ''' <summary>The tables of the application, their data access classes regenerated (5.2.0).</summary>
+    ''' <summary>The data access classes of the application's tables, moved aside for 5.2.0 (see T).</summary>
     Private Sub UpgradeTables()
         T(DesignerContext.GetNonLinkedTables())
     End Sub
@@ -133,7 +147,7 @@ Partial Friend Class ProjectUpgrader
         Next
     End Sub
 
-    ''' <summary>The data access (entity) classes of every table, regenerated for 6.0.0.</summary>
+    ''' <summary>The data access (entity) classes of every table, moved aside for 6.0.0 (see T).</summary>
     Private Sub MigrateEntityFiles()
         UpgradeTables()
     End Sub
