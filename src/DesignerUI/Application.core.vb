@@ -6,12 +6,14 @@ Namespace DesignerUI
     Partial Friend Class ApplicationSettingsStep
 
         ''' <summary>
-        ''' Fills the step from the application: an edited application shows its name, folder and
-        ''' namespace read-only, a new one gets a new name, its folder under the default folder
-        ''' and the name as namespace. Code language, framework and SQL generation follow the
+        ''' Fills the step from the application. When the wizard edits one, its name, folder and
+        ''' namespace are shown read-only; a new one gets a new name, its folder under the default
+        ''' folder and the name as namespace. Code language, framework and SQL generation follow the
         ''' application's settings.
         ''' </summary>
         Private Sub projectInfoStep_ShowStep()
+            Dim parentWizard As AppWizard = TryCast(Me.Wizard, AppWizard)
+            _isEditing = parentWizard IsNot Nothing AndAlso parentWizard.Mode = AppWizard.EditMode.EditAppliction
             If _isEditing Then
                 _appName = ApplicationFunctions.GetApplicationName
                 _appDirectory = CommonUtils.GetApplicationPath("", "")

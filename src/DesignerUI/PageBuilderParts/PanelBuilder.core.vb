@@ -16,11 +16,12 @@ Namespace Designer
 
         Private ReadOnly _templatePath As String
         Private ReadOnly _fieldNames As New List(Of String)
-        Private ReadOnly _definition As ComponentDefinition
 
-        ''' <summary>A builder of the panel panelProps describes: its template and the shown fields of its table.</summary>
+        ''' <summary>
+        ''' A builder of the panel panelProps describes: its template and the shown fields of its
+        ''' table. The page's component definition does not change the markup.
+        ''' </summary>
         Friend Sub New(ByVal panelProps As PanelProperties, ByVal definition As ComponentDefinition)
-            _definition = definition
             If panelProps.PanelTemplateObj IsNot Nothing Then
                 _templatePath = panelProps.PanelTemplateObj.FilePath
             End If
@@ -31,9 +32,11 @@ Namespace Designer
             End If
         End Sub
 
-        ''' <summary>A builder of the panel of record: its template (PanelPath) and the columns of its table.</summary>
+        ''' <summary>
+        ''' A builder of the panel of record: its template (PanelPath) and the columns of its
+        ''' table. The component definition and the schema manager do not change the markup.
+        ''' </summary>
         Friend Sub New(ByVal record As RecordInfo, ByVal definition As ComponentDefinition, ByVal schemaMgr As SchemaManagement.SchemaManager)
-            _definition = definition
             _templatePath = record.PanelPath
             If record.TableDefinition IsNot Nothing Then
                 For Each column As Schema.ColumnDefinition In record.TableDefinition.GetColumns()
