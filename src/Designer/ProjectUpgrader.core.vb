@@ -60,7 +60,7 @@ Partial Friend Class ProjectUpgrader
         UpgradeToVersion600()
         UpgradeLegacyFiles()
         RecordGenerationSettings()
-        AppInfoSettings.Current.SetOptionValue("Version", TargetVersion.ToString(), Nothing)
+        AppInfoSettings.Current.SetOptionValue("Version", SharedUtils.GetVersionMajorMinorBuild(), Nothing)
         AppInfoSettings.Current.SaveAppSettings()
         LogMessage("Migrated " & ProjectPath & " to version " & TargetVersion.ToString())
     End Sub
@@ -289,8 +289,10 @@ Partial Friend Class ProjectUpgrader
     End Sub
 
     ''' <summary>
-    ''' Maps the name each table's data access class had in older releases (the table name as an
-    ''' identifier, before "Access") to the name of its table class.
+    ''' Maps the names each table's data access classes had in older releases (the table name as
+    ''' an identifier, before "Access" or "SqlAccess") to the names of the classes that replace
+    ''' them: OrdersAccess becomes OrdersTable and OrdersSqlAccess OrdersSqlTable, as
+    ''' GetBackupTargetPath renames their files.
     ''' </summary>
     Private Sub InitializeReplacementTable()
         ReplacementTable = New Hashtable()
@@ -300,7 +302,9 @@ Partial Friend Class ProjectUpgrader
         End If
         For Each table As Schema.TableDefinition2 In tables
             Dim tableName As String = table.GetTableName()
-            ReplacementTable(NameFormatter.convertStringToLegalNetObjectStringBackwardsCompatible(tableName)) = NamingPolicy.GetTableAccessClassName(tableName)
+            Dim oldName As String = NameFormatter.convertStringToLegalNetObjectStringBackwardsCompatible(tableName)
+            ReplacementTable(oldName) = NamingPolicy.GetTableAccessClassName(tableName)
+            ReplacementTable(oldName & "Sql") = NamingPolicy.GetTableSqlAccessClassName(tableName)
         Next
     End Sub
 
