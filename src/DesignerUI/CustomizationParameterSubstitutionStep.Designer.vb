@@ -633,7 +633,7 @@ Namespace DesignerUI
         Friend WithEvents SyntaxDocument1 As Compona.SourceCode.SyntaxDocument
         Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
         Friend WithEvents pnlSubstitution As System.Windows.Forms.Panel
-        Friend WithEvents DatabaseTableFieldGroup1 As DatabaseTableFieldGroup
+        Friend WithEvents DatabaseTableFieldGroup1 As FieldSelectorControl
         Friend WithEvents pnlCode As System.Windows.Forms.Panel
         Friend WithEvents pnlCodeSyntaxBox As System.Windows.Forms.Panel
         Friend WithEvents SyntaxBoxControl1 As Compona.Windows.Forms.SyntaxBoxControl

@@ -18,10 +18,10 @@ Namespace DesignerUI
         ''' rather than through Handles clauses.
         ''' </summary>
         Private Sub CustomizeDBTableGrp()
-            AddHandler DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedIndexChanged, AddressOf On_CmbSvr_SelectedIndexChanged
-            AddHandler DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedIndexChanged, AddressOf On_CmbDB_SelectedIndexChanged
-            AddHandler DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedIndexChanged, AddressOf On_CmbTable_SelectedIndexChanged
-            AddHandler DatabaseTableFieldGroup1.cmbField.SelectedIndexChanged, AddressOf On_CmbField_SelectedIndexChanged
+            AddHandler DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedIndexChanged, AddressOf On_CmbSvr_SelectedIndexChanged
+            AddHandler DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedIndexChanged, AddressOf On_CmbDB_SelectedIndexChanged
+            AddHandler DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedIndexChanged, AddressOf On_CmbTable_SelectedIndexChanged
+            AddHandler DatabaseTableFieldGroup1.FieldSelectorComboBoxField.SelectedIndexChanged, AddressOf On_CmbField_SelectedIndexChanged
         End Sub
 
         ''' <summary>
@@ -29,7 +29,7 @@ Namespace DesignerUI
         ''' variable's binding so that it counts as missing again.
         ''' </summary>
         Private Sub On_CmbDB_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-            Dim selectedDatabase As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedItem, RichListItem)
+            Dim selectedDatabase As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedItem, RichListItem)
             If IsNothing(selectedDatabase) = False Then
                 If StringUtils.InvariantUCase(selectedDatabase.Value).Equals(StringUtils.InvariantUCase("<Please select a database>")) Then
                     RemoveFromSubstitution(GetCurrentKey())
@@ -44,7 +44,7 @@ Namespace DesignerUI
         ''' drops the binding.
         ''' </summary>
         Private Sub On_CmbSvr_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-            Dim selectedServer As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedItem, RichListItem)
+            Dim selectedServer As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedItem, RichListItem)
             If IsNothing(selectedServer) = False Then
                 If StringUtils.InvariantUCase(selectedServer.Value).Equals(StringUtils.InvariantUCase("<Please select a server>")) Then
                     RemoveFromSubstitution(GetCurrentKey())
@@ -61,12 +61,12 @@ Namespace DesignerUI
         Private Sub On_CmbTable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
             Dim cs As CodeSubstitution = GetCurrentSubstitution()
             If cs.TypeParam = "TableName" Then
-                Dim selectedTableInfo As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem, RichListItem)
+                Dim selectedTableInfo As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem, RichListItem)
                 If IsNothing(selectedTableInfo) = False Then
-                    UpdateSubsitutionBindings(DatabaseTableFieldGroup1.tblDBGroup.cmbTable, GetCurrentSubstitution())
+                    UpdateSubsitutionBindings(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable, GetCurrentSubstitution())
                 End If
             Else
-                Dim selectedTableInfo As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem, RichListItem)
+                Dim selectedTableInfo As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem, RichListItem)
                 If IsNothing(selectedTableInfo) = False Then
                     If StringUtils.InvariantUCase(selectedTableInfo.Value).Equals(StringUtils.InvariantUCase("<Please select a table>")) Then
                         RemoveFromSubstitution(GetCurrentKey())
@@ -84,9 +84,9 @@ Namespace DesignerUI
         Private Sub On_CmbField_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
             Dim cs As CodeSubstitution = GetCurrentSubstitution()
             If cs.TypeParam = "FieldName" Then
-                Dim selectedFieldInfo As RichListItem = CType(DatabaseTableFieldGroup1.cmbField.SelectedItem, RichListItem)
+                Dim selectedFieldInfo As RichListItem = CType(DatabaseTableFieldGroup1.FieldSelectorComboBoxField.SelectedItem, RichListItem)
                 If IsNothing(selectedFieldInfo) = False AndAlso Not StringUtils.InvariantUCase(selectedFieldInfo.Value).Equals("<Please select a field>") Then
-                    UpdateSubsitutionBindings(DatabaseTableFieldGroup1.cmbField, GetCurrentSubstitution())
+                    UpdateSubsitutionBindings(DatabaseTableFieldGroup1.FieldSelectorComboBoxField, GetCurrentSubstitution())
                 Else
                     EnableFinishStep(False)
                 End If
@@ -114,7 +114,7 @@ Namespace DesignerUI
 
         Private Sub TableNameSelected(ByVal tableInfo As String)
             Dim isNothingItem As Boolean
-            Dim selectedTableInfo As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem, RichListItem)
+            Dim selectedTableInfo As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem, RichListItem)
 
             ' A Hashtable returns Nothing for a missing key, so this is True when the current
             ' variable is unbound.
@@ -126,29 +126,29 @@ Namespace DesignerUI
                 IsNothing(CType(SubstitutionBindings(GetCurrentKey()), SubstitutionVariableInformation).Connection) Then
                 If IsNothing(selectedTableInfo) = False Then
                     If StringUtils.InvariantUCase(selectedTableInfo.Value).Equals(StringUtils.InvariantUCase("<Please select a table>")) = False Then
-                        UpdateSubsitutionBindings(DatabaseTableFieldGroup1.tblDBGroup.cmbTable, GetCurrentSubstitution())
+                        UpdateSubsitutionBindings(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable, GetCurrentSubstitution())
                     End If
                 End If
             End If
 
             ' Table variables hide the field row and keep server, database and table editable.
-            DatabaseTableFieldGroup1.lblField.Visible = False
-            DatabaseTableFieldGroup1.InfoTipField.Visible = False
-            DatabaseTableFieldGroup1.tblDBGroup.InfoTipServer.InfoText = "Select a server."
-            DatabaseTableFieldGroup1.tblDBGroup.InfoTipDatabase.InfoText = "Select a database."
-            DatabaseTableFieldGroup1.tblDBGroup.InfoTipTable.InfoText = tableInfo
-            DatabaseTableFieldGroup1.cmbField.Visible = False
+            DatabaseTableFieldGroup1.FieldLabelField.Visible = False
+            DatabaseTableFieldGroup1.FieldInfoTipField.Visible = False
+            DatabaseTableFieldGroup1.DatabaseGroupTableField.InfoTipServer.InfoText = "Select a server."
+            DatabaseTableFieldGroup1.DatabaseGroupTableField.InfoTipDatabase.InfoText = "Select a database."
+            DatabaseTableFieldGroup1.DatabaseGroupTableField.InfoTipTable.InfoText = tableInfo
+            DatabaseTableFieldGroup1.FieldSelectorComboBoxField.Visible = False
 
-            DatabaseTableFieldGroup1.tblDBGroup.cmbServers.Enabled = True
-            DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.Enabled = True
-            DatabaseTableFieldGroup1.tblDBGroup.cmbTable.Enabled = True
+            DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.Enabled = True
+            DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.Enabled = True
+            DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.Enabled = True
         End Sub
 
         Private Sub ResetFieldDropDown()
             ' With exactly two entries in the field list, the second one is selected. Otherwise
             ' the selection is set to the field placeholder text.
-            If DatabaseTableFieldGroup1.cmbField.Items.Count = 2 Then
-                DatabaseTableFieldGroup1.cmbField.SelectedIndex = 1
+            If DatabaseTableFieldGroup1.FieldSelectorComboBoxField.Items.Count = 2 Then
+                DatabaseTableFieldGroup1.FieldSelectorComboBoxField.SelectedIndex = 1
             Else
                 DatabaseTableFieldGroup1.SelectField("<Please select a field>")
             End If
@@ -161,14 +161,14 @@ Namespace DesignerUI
                 ResetFieldDropDown()
             End If
 
-            DatabaseTableFieldGroup1.lblField.Visible = True
-            DatabaseTableFieldGroup1.InfoTipField.Visible = True
-            DatabaseTableFieldGroup1.InfoTipField.InfoText = fieldInfo
-            DatabaseTableFieldGroup1.cmbField.Visible = True
+            DatabaseTableFieldGroup1.FieldLabelField.Visible = True
+            DatabaseTableFieldGroup1.FieldInfoTipField.Visible = True
+            DatabaseTableFieldGroup1.FieldInfoTipField.InfoText = fieldInfo
+            DatabaseTableFieldGroup1.FieldSelectorComboBoxField.Visible = True
 
-            DatabaseTableFieldGroup1.tblDBGroup.cmbServers.Enabled = True
-            DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.Enabled = True
-            DatabaseTableFieldGroup1.tblDBGroup.cmbTable.Enabled = True
+            DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.Enabled = True
+            DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.Enabled = True
+            DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.Enabled = True
         End Sub
 
 #End Region
@@ -268,7 +268,7 @@ Namespace DesignerUI
         End Sub
 
         Private Sub PreInitializeCertainComponents()
-            DatabaseTableFieldGroup1 = New DatabaseTableFieldGroup()
+            DatabaseTableFieldGroup1 = New FieldSelectorControl()
             DatabaseTableFieldGroup1.StartPopulatingDBTblFldGrp()
         End Sub
 
@@ -990,14 +990,14 @@ Namespace DesignerUI
                     ElseIf svi.SubstitutionType = "FieldName" Then
                         ' Server, then database, then table, then field are selected in that
                         ' order, because each list is filled from the selection above it.
-                        Me.DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedIndex = Me.DatabaseTableFieldGroup1.tblDBGroup.cmbServers.FindStringExact(svi.ServerName)
-                        Me.DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedIndex = Me.DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.FindStringExact(svi.DatabaseName)
-                        Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedIndex = Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.FindStringExact(svi.TableName)
-                        Me.DatabaseTableFieldGroup1.cmbField.SelectedIndex = Me.DatabaseTableFieldGroup1.cmbField.FindStringExact(svi.SubstitutionValue)
+                        Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedIndex = Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.FindStringExact(svi.ServerName)
+                        Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedIndex = Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.FindStringExact(svi.DatabaseName)
+                        Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedIndex = Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.FindStringExact(svi.TableName)
+                        Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField.SelectedIndex = Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField.FindStringExact(svi.SubstitutionValue)
                     Else
-                        Me.DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedIndex = Me.DatabaseTableFieldGroup1.tblDBGroup.cmbServers.FindStringExact(svi.ServerName)
-                        Me.DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedIndex = Me.DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.FindStringExact(svi.DatabaseName)
-                        Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedIndex = Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.FindStringExact(svi.SubstitutionValue)
+                        Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedIndex = Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.FindStringExact(svi.ServerName)
+                        Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedIndex = Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.FindStringExact(svi.DatabaseName)
+                        Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedIndex = Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.FindStringExact(svi.SubstitutionValue)
                     End If
                 End If
             End If
@@ -1036,9 +1036,9 @@ Namespace DesignerUI
                     If TypeOf cb.SelectedItem Is RichListItem Then
                         selectedValue = CType(cb.SelectedItem, RichListItem).Value
 
-                        Dim selectedServer As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedItem, RichListItem)
-                        Dim selectedDatabase As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedItem, RichListItem)
-                        Dim selectedTable As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem, RichListItem)
+                        Dim selectedServer As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedItem, RichListItem)
+                        Dim selectedDatabase As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedItem, RichListItem)
+                        Dim selectedTable As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem, RichListItem)
                         ' RichListItem entries come from the database group, so all three of its
                         ' combo boxes are read here. A placeholder in any one of server, database
                         ' or table makes the binding invalid, even when the value itself is real.
@@ -1069,9 +1069,9 @@ Namespace DesignerUI
             ' Reselecting the variable restores the combo boxes from these, and TableNameSelected
             ' checks Connection.
             If currentSubstitution.TypeParam = "TableName" OrElse currentSubstitution.TypeParam = "FieldName" Then
-                Dim selectedServer As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedItem, RichListItem)
-                Dim selectedDatabase As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedItem, RichListItem)
-                Dim selectedTable As RichListItem = CType(DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem, RichListItem)
+                Dim selectedServer As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedItem, RichListItem)
+                Dim selectedDatabase As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedItem, RichListItem)
+                Dim selectedTable As RichListItem = CType(DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem, RichListItem)
 
                 svi.DatabaseConnectionName = CType(selectedDatabase.Info, DatabaseConnection).ConnectionName
                 svi.TableName = selectedTable.Value
@@ -1259,7 +1259,7 @@ Namespace DesignerUI
                 Me.cmbTable.Items.Add(New ListItem(PLEASE_SELECT_STRING))
 
                 Dim tables As System.Data.DataTable = Nothing
-                tables = SchemaLookup.GetTables(selectedDatabase)
+                tables = SchemaLookup.GetSchemaTableByName(selectedDatabase)
 
                 ' Populate the appropriate rows
                 For Each row As System.Data.DataRow In tables.Rows

@@ -258,11 +258,11 @@ Partial Public Class CustomizationWizard
 
             'CR 11930 - are they trying to insert into a linked table?
             If _parameterSubsitutionStep.CheckIfTableIsLinked Then
-                If Not _parameterSubsitutionStep.DatabaseTableFieldGroup1.tblDBGroup.IsSelectedTableLinked Then
+                If Not _parameterSubsitutionStep.DatabaseTableFieldGroup1.DatabaseGroupTableField.IsSelectedTableLinked Then
                     'CR 11930 - link the table quietly
                     Dim RichListItem As RichListItem
-                    RichListItem = _parameterSubsitutionStep.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem
-                    Dim newlyLinkedTable As Boolean = _parameterSubsitutionStep.DatabaseTableFieldGroup1.tblDBGroup.LinkSelectedTable(True)
+                    RichListItem = _parameterSubsitutionStep.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem
+                    Dim newlyLinkedTable As Boolean = _parameterSubsitutionStep.DatabaseTableFieldGroup1.DatabaseGroupTableField.LinkSelectedTable(True)
                     ' If linking did not produce a new link, Finish stops and the dialog stays
                     ' open.
                     If Not newlyLinkedTable Then
@@ -276,7 +276,7 @@ Partial Public Class CustomizationWizard
                             .objTreeView.RefreshDatabaseNode(False)
 
                             'refresh all the business and data access layers
-                            Dim databaseNode As DesignerTreeNode = MainForm.Instance.objTreeView.FindNodeByNodePath(DAL_NODE_TEXT)
+                            Dim databaseNode As TypedTreeNode = MainForm.Instance.objTreeView.FindNodeByNodePath(DAL_NODE_TEXT)
                             If Not databaseNode Is Nothing Then
                                 .objTreeView.RefreshNode(databaseNode)
                             End If
@@ -1459,12 +1459,12 @@ Partial Public Class CustomizationWizard
     ''' if no node matches.
     ''' </summary>
     Public Shared Function FindPagePropertiesSourcePageText(ByVal treeNodeText As String, ByVal subNodeText As String) As String
-        Dim dalNode As DesignerTreeNode
-        Dim subNode As DesignerTreeNode
+        Dim dalNode As TypedTreeNode
+        Dim subNode As TypedTreeNode
         Dim sourceFileText As String
 
         dalNode = MainForm.Instance.objTreeView.FindNodeByNodePath(treeNodeText)
-        subNode = CType((dalNode.FindNode(subNodeText, True)), DesignerTreeNode)
+        subNode = CType((dalNode.FindNodeByKey(subNodeText, True)), TypedTreeNode)
         If Not subNode Is Nothing Then
             CustomizationWizardDialog.Instance.TreeNodeToSelect = subNode
             sourceFileText = subNode.Tag.ToString()
@@ -1485,7 +1485,7 @@ Partial Public Class CustomizationWizard
     ''' </summary>
     Private Function FindSyntaxBox(ByVal treeNodeText As String, ByVal className As String) As Compona.Windows.Forms.SyntaxBoxControl
 
-        Dim selectedItem As DesignerTreeNode
+        Dim selectedItem As TypedTreeNode
         selectedItem = CustomizationWizardDialog.Instance.TreeNodeToSelect
         MainForm.Instance.objTreeView.SelectedNode = selectedItem
         Dim sourceCodePage As PagePropertiesSourcePage

@@ -50,7 +50,7 @@ Namespace DesignerUI.CustomConfig
 		Friend WithEvents txtNewvalue As System.Windows.Forms.TextBox
 		Friend WithEvents cmbResourceList As System.Windows.Forms.ComboBox
 		Friend WithEvents lblShowAs As System.Windows.Forms.Label
-		Friend WithEvents DatabaseTableFieldGroup1 As DatabaseTableFieldGroup
+		Friend WithEvents DatabaseTableFieldGroup1 As FieldSelectorControl
         Friend WithEvents grpDescriptionForSvrDBGrp As System.Windows.Forms.GroupBox
         Friend WithEvents txtDescriptionForSvrDBgrp As System.Windows.Forms.TextBox
 
@@ -76,7 +76,7 @@ Namespace DesignerUI.CustomConfig
             Me.pnlTableFieldSelector = New System.Windows.Forms.Panel()
             Me.grpDescriptionForSvrDBGrp = New System.Windows.Forms.GroupBox()
             Me.txtDescriptionForSvrDBgrp = New System.Windows.Forms.TextBox()
-            Me.DatabaseTableFieldGroup1 = New GalvaVik.DesignerUI.CustomConfig.DatabaseTableFieldGroup()
+            Me.DatabaseTableFieldGroup1 = New FieldSelectorControl()
             Me.pnlEnterValue = New System.Windows.Forms.Panel()
             Me.txtValue = New System.Windows.Forms.TextBox()
             Me.pnlEnterResource = New System.Windows.Forms.Panel()

@@ -145,9 +145,9 @@ Namespace DesignerUI.CustomConfig
                         Dim table As String = substitutionInfo.TableName
 
                         If server <> "" Then
-                            If (Me.DatabaseTableFieldGroup1.tblDBGroup.SelectServer(server, True) >= 0) Then
-                                If (Me.DatabaseTableFieldGroup1.tblDBGroup.SelectDatabase(database, True) >= 0) Then
-                                    Me.DatabaseTableFieldGroup1.tblDBGroup.SelectTable(table, False)
+                            If (Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.SelectServer(server, True) >= 0) Then
+                                If (Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.SelectDatabase(database, True) >= 0) Then
+                                    Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.SelectTable(table, False)
                                 End If
                             End If
                         End If
@@ -159,10 +159,10 @@ Namespace DesignerUI.CustomConfig
         End Sub
 
         Private Sub CustomizeDBTableFieldGrp()
-            AddHandler Me.DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedIndexChanged, AddressOf Me.On_CmbSvr_SelectedIndexChanged
-            AddHandler Me.DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedIndexChanged, AddressOf Me.On_CmbDB_SelectedIndexChanged
-            AddHandler Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedIndexChanged, AddressOf Me.On_CmbTable_SelectedIndexChanged
-            AddHandler Me.DatabaseTableFieldGroup1.cmbField.SelectedIndexChanged, AddressOf Me.On_CmbField_SelectedIndexChanged
+            AddHandler Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedIndexChanged, AddressOf Me.On_CmbSvr_SelectedIndexChanged
+            AddHandler Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedIndexChanged, AddressOf Me.On_CmbDB_SelectedIndexChanged
+            AddHandler Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedIndexChanged, AddressOf Me.On_CmbTable_SelectedIndexChanged
+            AddHandler Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField.SelectedIndexChanged, AddressOf Me.On_CmbField_SelectedIndexChanged
         End Sub
 
         Private Sub ResetSubstitutionStepProperties()
@@ -170,7 +170,7 @@ Namespace DesignerUI.CustomConfig
         End Sub
 
         Private Sub On_CmbDB_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-            Dim cmbDBRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedItem, RichListItem)
+            Dim cmbDBRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedItem, RichListItem)
             If (Not IsNothing(cmbDBRichItem)) Then
                 If (InvariantUCase(cmbDBRichItem.Value).Equals(InvariantUCase("<Please select a database>"))) Then
                     RemoveFromSubstitution(GetCurrentKey())
@@ -185,7 +185,7 @@ Namespace DesignerUI.CustomConfig
         ''' variable.
         ''' </summary>
         Private Sub On_CmbSvr_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-            Dim cmbSrvRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedItem, RichListItem)
+            Dim cmbSrvRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedItem, RichListItem)
             If (Not IsNothing(cmbSrvRichItem)) Then
                 If (InvariantUCase(cmbSrvRichItem.Value).Equals(InvariantUCase("<Please select a server>"))) Then
                     RemoveFromSubstitution(GetCurrentKey())
@@ -204,12 +204,12 @@ Namespace DesignerUI.CustomConfig
             Dim substitution As CodeSubstitution = GetCurrentSubstitution()
 
             If (substitution.TypeParam = "TableName") Then
-                Dim cmbTblRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem, RichListItem)
+                Dim cmbTblRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem, RichListItem)
                 If (Not IsNothing(cmbTblRichItem)) Then
-                    UpdateSubsitutionBindings(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable, GetCurrentSubstitution())
+                    UpdateSubsitutionBindings(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable, GetCurrentSubstitution())
                 End If
             Else
-                Dim cmbTblRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem, RichListItem)
+                Dim cmbTblRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem, RichListItem)
                 If (Not IsNothing(cmbTblRichItem)) Then
                     If (InvariantUCase(cmbTblRichItem.Value).Equals(InvariantUCase("<Please select a table>"))) Then
                         RemoveFromSubstitution(GetCurrentKey())
@@ -232,9 +232,9 @@ Namespace DesignerUI.CustomConfig
             ' Only FieldName variables bind from the field list. A placeholder selection is
             ' dropped inside UpdateSubsitutionBindings.
             If (substitution.TypeParam = "FieldName") Then
-                Dim cmbFieldsRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.cmbField.SelectedItem, RichListItem)
+                Dim cmbFieldsRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField.SelectedItem, RichListItem)
                 If (Not IsNothing(cmbFieldsRichItem) AndAlso Not InvariantUCase(cmbFieldsRichItem.Value).Equals("<Please select a field>")) Then
-                    UpdateSubsitutionBindings(Me.DatabaseTableFieldGroup1.cmbField, GetCurrentSubstitution())
+                    UpdateSubsitutionBindings(Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField, GetCurrentSubstitution())
                 End If
             End If
         End Sub
@@ -245,26 +245,26 @@ Namespace DesignerUI.CustomConfig
         ''' so a table preselected by PreSelectSvrDBTbl counts without the user touching the list.
         ''' </summary>
         Private Sub TableNameSelected(ByVal tableInfo As String, ByVal additionalDesc As String)
-            Dim cmbTblRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem, RichListItem)
+            Dim cmbTblRichItem As RichListItem = CType(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem, RichListItem)
             Dim currentTable As Boolean = IsNothing(SubstitutionBindings(GetCurrentKey()))
             If (currentTable = True) Then
                 If (Not IsNothing(cmbTblRichItem) AndAlso Not InvariantUCase(cmbTblRichItem.Value).Equals(InvariantUCase("<Please select a table>"))) Then
-                    UpdateSubsitutionBindings(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable, GetCurrentSubstitution())
+                    UpdateSubsitutionBindings(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable, GetCurrentSubstitution())
                 End If
             ElseIf IsNothing(CType(SubstitutionBindings(GetCurrentKey()), SubstitutionVariableInformation).Connection) Then
                 If (Not IsNothing(cmbTblRichItem) AndAlso Not InvariantUCase(cmbTblRichItem.Value).Equals(InvariantUCase("<Please select a table>"))) Then
-                    UpdateSubsitutionBindings(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable, GetCurrentSubstitution())
+                    UpdateSubsitutionBindings(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable, GetCurrentSubstitution())
                 End If
             End If
             ' Field controls are hidden and the table chain is enabled, because this variable
             ' names a table, not a field.
-            Me.DatabaseTableFieldGroup1.lblField.Visible = False
-            Me.DatabaseTableFieldGroup1.InfoTipField.Visible = False
-            Me.DatabaseTableFieldGroup1.tblDBGroup.InfoTipServer.InfoText = "Select a server."
-            Me.DatabaseTableFieldGroup1.tblDBGroup.InfoTipDatabase.InfoText = "Select a database."
-            Me.DatabaseTableFieldGroup1.tblDBGroup.InfoTipTable.InfoText = tableInfo
-            Me.DatabaseTableFieldGroup1.cmbField.Visible = False
-            Me.DatabaseTableFieldGroup1.tblDBGroup.Enabled = True
+            Me.DatabaseTableFieldGroup1.FieldLabelField.Visible = False
+            Me.DatabaseTableFieldGroup1.FieldInfoTipField.Visible = False
+            Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.InfoTipServer.InfoText = "Select a server."
+            Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.InfoTipDatabase.InfoText = "Select a database."
+            Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.InfoTipTable.InfoText = tableInfo
+            Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField.Visible = False
+            Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.Enabled = True
 
             If Not IsNothing(additionalDesc) AndAlso (additionalDesc <> "") Then
                 Me.grpDescriptionForSvrDBGrp.Visible = True
@@ -277,8 +277,8 @@ Namespace DesignerUI.CustomConfig
         Private Sub ResetFieldDropDown()
             ' Two items mean the placeholder plus one field, so the only field, at index 1, is
             ' selected.
-            If DatabaseTableFieldGroup1.cmbField.Items.Count = 2 Then
-                DatabaseTableFieldGroup1.cmbField.SelectedIndex = 1
+            If DatabaseTableFieldGroup1.FieldSelectorComboBoxField.Items.Count = 2 Then
+                DatabaseTableFieldGroup1.FieldSelectorComboBoxField.SelectedIndex = 1
             Else
                 DatabaseTableFieldGroup1.SelectField("<Please select a field>")
             End If
@@ -293,11 +293,11 @@ Namespace DesignerUI.CustomConfig
             If (IsNothing(SubstitutionBindings(GetCurrentKey()))) Then
                 ResetFieldDropDown()
             End If
-            Me.DatabaseTableFieldGroup1.lblField.Visible = True
-            Me.DatabaseTableFieldGroup1.InfoTipField.Visible = True
-            Me.DatabaseTableFieldGroup1.InfoTipField.InfoText = fieldInfo
-            Me.DatabaseTableFieldGroup1.cmbField.Visible = True
-            Me.DatabaseTableFieldGroup1.tblDBGroup.Enabled = False
+            Me.DatabaseTableFieldGroup1.FieldLabelField.Visible = True
+            Me.DatabaseTableFieldGroup1.FieldInfoTipField.Visible = True
+            Me.DatabaseTableFieldGroup1.FieldInfoTipField.InfoText = fieldInfo
+            Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField.Visible = True
+            Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.Enabled = False
             If Not IsNothing(additionalDesc) AndAlso (additionalDesc <> "") Then
                 Me.grpDescriptionForSvrDBGrp.Visible = True
                 Me.txtDescriptionForSvrDBgrp.Text = additionalDesc
@@ -1165,14 +1165,14 @@ Namespace DesignerUI.CustomConfig
                         ' Server, then database, then table are selected in that order, each only
                         ' when the one before was found. FindStringExact gives -1 for a missing
                         ' name, and SelectedIndex -1 clears the list.
-                        Dim intserverName As Integer = Me.DatabaseTableFieldGroup1.tblDBGroup.cmbServers.FindStringExact(savedVariableValue.ServerName)
-                        Me.DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedIndex = intserverName
+                        Dim intserverName As Integer = Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.FindStringExact(savedVariableValue.ServerName)
+                        Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedIndex = intserverName
                         If intserverName >= 0 Then
-                            Dim intdatabaseName As Integer = Me.DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.FindStringExact(savedVariableValue.DatabaseName)
-                            Me.DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedIndex = intdatabaseName
+                            Dim intdatabaseName As Integer = Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.FindStringExact(savedVariableValue.DatabaseName)
+                            Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedIndex = intdatabaseName
                             If intdatabaseName >= 0 Then
-                                Dim inttableName As Integer = Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.FindStringExact(savedVariableValue.SubstitutionValue)
-                                Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedIndex = inttableName
+                                Dim inttableName As Integer = Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.FindStringExact(savedVariableValue.SubstitutionValue)
+                                Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedIndex = inttableName
                                 If inttableName < 0 Then
                                     foundCurrentvalue = False
                                 End If
@@ -1183,9 +1183,9 @@ Namespace DesignerUI.CustomConfig
                             foundCurrentvalue = False
                         End If
                     ElseIf IsNothing(savedVariableValue) = False AndAlso savedVariableValue.SubstitutionType = "FieldName" Then
-                        Dim intFieldName As Integer = Me.DatabaseTableFieldGroup1.cmbField.FindStringExact(CType(savedVariableValue.SubstitutionValue, String))
+                        Dim intFieldName As Integer = Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField.FindStringExact(CType(savedVariableValue.SubstitutionValue, String))
                         If (intFieldName >= 0) Then
-                            Me.DatabaseTableFieldGroup1.cmbField.SelectedIndex = intFieldName
+                            Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField.SelectedIndex = intFieldName
                         Else
                             foundCurrentvalue = False
                         End If
@@ -1278,10 +1278,10 @@ Namespace DesignerUI.CustomConfig
                         Dim substVariableInfo As SubstitutionVariableInformation = Nothing
 
                         If currentSubstitution.TypeParam = "TableName" OrElse currentSubstitution.TypeParam = "FieldName" Then
-                            Dim currentServer As RichListItem = CType(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbServers.SelectedItem, RichListItem)
-                            Dim currentDatabase As RichListItem = CType(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbDatabase.SelectedItem, RichListItem)
-                            Dim currentTable As RichListItem = CType(Me.DatabaseTableFieldGroup1.tblDBGroup.cmbTable.SelectedItem, RichListItem)
-                            Dim currentField As RichListItem = CType(Me.DatabaseTableFieldGroup1.cmbField.SelectedItem, RichListItem)
+                            Dim currentServer As RichListItem = CType(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbServers.SelectedItem, RichListItem)
+                            Dim currentDatabase As RichListItem = CType(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbDatabase.SelectedItem, RichListItem)
+                            Dim currentTable As RichListItem = CType(Me.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem, RichListItem)
+                            Dim currentField As RichListItem = CType(Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField.SelectedItem, RichListItem)
 
                             ' To check whether Server, Database or Table has been selected or not
                             If (InvariantUCase(currentServer.Value).Equals(InvariantUCase("<Please select a server>")) OrElse InvariantUCase(currentDatabase.Value).Equals(InvariantUCase("<Please select a database>")) OrElse InvariantUCase(currentTable.Value).Equals(InvariantUCase("<Please select a table>"))) Then
@@ -1374,7 +1374,7 @@ Namespace DesignerUI.CustomConfig
             If existingValue = "" Then
                 'Do nothing
             Else
-                BinderUtils.SetSelectedItemValue(Me.DatabaseTableFieldGroup1.cmbField, existingValue, True)
+                BinderUtils.SetSelectedItemValue(Me.DatabaseTableFieldGroup1.FieldSelectorComboBoxField, existingValue, True)
             End If
         End Sub
 
@@ -1566,7 +1566,7 @@ Namespace DesignerUI.CustomConfig
                     Dim tableName As String = CType(Wizard, CustomConfigWizard).InferTableNameFromVariables()
                     Dim baseFileName As String = NamingPolicy.GetTableAccessClassFileName(tableName, DesignerSettings.Current.CodeLanguage)
                     If ApplicationFunctions.IsFrameWork20() Then
-                        CustomConfigWizardDialog.Instance.SafeClassPath = CustomConfigWizard.FindPagePropertiesSourcePageText("Bussiness Layer", baseFileName)
+                        CustomConfigWizardDialog.Instance.SafeClassPath = CustomConfigWizard.FindPagePropertiesSourcePageText("Business Layer", baseFileName)
                     Else
                         CustomConfigWizardDialog.Instance.SafeClassPath = CustomConfigWizard.FindPagePropertiesSourcePageText("Data Access Layer", baseFileName)
                     End If
@@ -1601,7 +1601,7 @@ Namespace DesignerUI.CustomConfig
                         Dim baseFileName As String = NamingPolicy.GetRecordClassFileName(tableName, DesignerSettings.Current.CodeLanguage)
                         ' record classes are a little special - it's not in the same path as others
                         If ApplicationFunctions.IsFrameWork20() Then
-                            CustomConfigWizardDialog.Instance.SafeClassPath = CustomConfigWizard.FindPagePropertiesSourcePageText("Bussiness Layer", baseFileName)
+                            CustomConfigWizardDialog.Instance.SafeClassPath = CustomConfigWizard.FindPagePropertiesSourcePageText("Business Layer", baseFileName)
                         Else
                             CustomConfigWizardDialog.Instance.SafeClassPath = CustomConfigWizard.FindPagePropertiesSourcePageText("Data Access Layer", baseFileName)
                         End If
@@ -1901,7 +1901,7 @@ Namespace DesignerUI.CustomConfig
             End Try
         End Sub
 
-        Public Sub SavePassthrough(ByRef currentBindingControl As TagBinderBase, ByVal attrName As String)
+        Friend Sub SavePassthrough(ByRef currentBindingControl As TagBinderBase, ByVal attrName As String)
             ' Bound Value
 
             If Not currentBindingControl Is Nothing AndAlso currentBindingControl.ComponentDefinition IsNot Nothing AndAlso currentBindingControl.ComponentDefinition.IsCompositorExisting(currentBindingControl.TagName) Then

@@ -76,7 +76,7 @@ Partial Public Class CustomConfigWizardBaseStep
     Protected Sub EnableSubsitutionStep(ByVal enableFlag As Boolean)
         ' Acts on the wizard currently shown by the shared dialog instance, not on this step.
         With CustomConfigWizardDialog.Instance.CurrentWizard
-            CType(.Crumbs(._parameterSubstitutionStep.Name), BreadCrumb).SetEnabled(enableFlag)
+            CType(.BreadCrumbForWizard(.Navigator.Name), BreadCrumb).SetEnabled(enableFlag)
         End With
     End Sub
 
@@ -84,7 +84,7 @@ Partial Public Class CustomConfigWizardBaseStep
         With CustomConfigWizardDialog.Instance.CurrentWizard
             ' The finish button and its breadcrumb always change together.
             .FinishEnabled = enableFlag
-            CType(.Crumbs(._finishStep.Name), BreadCrumb).SetEnabled(enableFlag)
+            CType(.BreadCrumbForWizard(.State.Name), BreadCrumb).SetEnabled(enableFlag)
         End With
     End Sub
 
