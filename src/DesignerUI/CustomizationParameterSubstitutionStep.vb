@@ -1513,7 +1513,7 @@ Namespace DesignerUI
                 Case "DataAccessClass"
                     Dim currentWizard As CustomizationWizard = CType(Me.Wizard, CustomizationWizard)
                     tableName = currentWizard.InferTableNameFromVariables(Nothing)
-                    Dim linkedTableDefinition As XmlTableDefinition = GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinition(tableName)
+                    Dim linkedTableDefinition As Designer.SchemaManagement.XmlTableDefinition = GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinition(tableName)
 
                     If linkedTableDefinition IsNot Nothing Then
                         fileName = NamingPolicy.GetTableAccessClassFileName(tableName, DesignerSettings.Current.CodeLanguage)
@@ -1534,7 +1534,7 @@ Namespace DesignerUI
                 Case "SQLAccessClass"
                     Dim currentWizard As CustomizationWizard = CType(Me.Wizard, CustomizationWizard)
                     tableName = currentWizard.InferTableNameFromVariables(Nothing)
-                    Dim sqlTableDefinition As XmlTableDefinition = GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinition(tableName)
+                    Dim sqlTableDefinition As Designer.SchemaManagement.XmlTableDefinition = GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinition(tableName)
                     If sqlTableDefinition IsNot Nothing Then
                         fileName = NamingPolicy.GetTableSqlAccessClassFileName(tableName, DesignerSettings.Current.CodeLanguage)
                         CustomizationWizardDialog.Instance.SafeClassPath = CustomizationWizard.FindPagePropertiesSourcePageText("Data Access Layer", fileName)

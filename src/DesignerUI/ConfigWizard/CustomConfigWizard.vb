@@ -332,7 +332,7 @@ Partial Friend Class CustomConfigWizard
                                         TableDefinition)
 
                         Else
-                            tableDefinition = DesignerContext.GetDatabaseTableDefinition( _
+                            tableDefinition = ApplicationFunctions.GetBaseClassTableDefinition( _
                                 substtitutionVariableInformation.TableName, _
                                 substtitutionVariableInformation.Connection)
                             connectionToTableDefinitionMap.Add(substtitutionVariableInformation.TableName, _

@@ -1333,7 +1333,7 @@ Namespace DesignerUI.CustomConfig
                     SubstitutionBindings(key) = txt.Text
                     UpdateMainFormCache(key, txt.Text)
                 End If
-            ElseIf TypeOf controlContainingValues Is ResourcePickerDropDownList Then
+            ElseIf TypeOf controlContainingValues Is ResourceListControl Then
                 ' Do Nothing, because onSave of that control pushes the current value in the widget list.
             End If
 
