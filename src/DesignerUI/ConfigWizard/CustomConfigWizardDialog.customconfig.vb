@@ -9,7 +9,7 @@ Partial Friend Class CustomConfigWizardDialog
     Friend SafeClassPathText As String = ""
     ''' <summary>The record or table control the wizard was opened on, "" when none.</summary>
     Friend RecordControlNameText As String = ""
-    ''' <summary>The page file (.aspx/.ascx) whose controls the steps offer; Nothing when none is open.</summary>
+    ''' <summary>The page file whose controls the steps offer; Nothing when none is set.</summary>
     Friend HtmlFilePathText As String
     ''' <summary>The explorer node of the code file FindPagePropertiesSourcePageText found last.</summary>
     Friend TreeNodeToSelectValue As TypedTreeNode
@@ -68,8 +68,12 @@ Partial Friend Class CustomConfigWizardDialog
         End Set
     End Property
 
+    ''' <summary>The page file set here, else the file of the page editor the wizard works on.</summary>
     Friend Property HtmlFilePath() As String
         Get
+            If HtmlFilePathText Is Nothing AndAlso Not CurrentWizard Is Nothing AndAlso Not CurrentWizard.HTMLEditor Is Nothing Then
+                Return CurrentWizard.HTMLEditor.FullFilePath
+            End If
             Return HtmlFilePathText
         End Get
         Set(ByVal value As String)
