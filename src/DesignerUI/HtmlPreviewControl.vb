@@ -538,6 +538,68 @@ Partial Friend Class HtmlPreviewControl
         Me.RefreshPreview()
     End Sub
 
+    ''' <summary>
+    ''' A new preview file in the application directory, named so that CleanupMyTempFiles finds
+    ''' it: "%isd_page_preview%_&lt;PreviewCounter&gt;_&lt;id&gt;.html".
+    ''' </summary>
+    Private Function GetTempPreviewFileName() As String
+        Return Path.Combine(Designer.SharedUtils.GetApplicationDirectory(), PreviewFilePrefix & CStr(PreviewCounter) & "_" & CStr(Me.NextInt) & ".html")
+    End Function
+
+    ''' <summary>
+    ''' Shows url (a file URL or path) in the preview browser, which is created on first use.
+    ''' While a load is still in progress the url is queued; DocumentComplete loads it next.
+    ''' </summary>
+    Friend Sub LoadHTMLFromFile(ByVal url As String)
+        If IsNothing(_webBrowserControl) Then
+            _webBrowserControl = New AxSHDocVw.AxWebBrowser()
+            _webBrowserControl.Dock = DockStyle.Fill
+            _webBrowserControl.ContextMenuStrip = DefaultContextMenu
+            AddHandler _webBrowserControl.DocumentComplete, AddressOf WebBrowser_DocumentComplete
+            ContentsPanelField.Dock = DockStyle.Fill
+            ContentsPanelField.Controls.Add(_webBrowserControl)
+        End If
+        If IsNavigationPending Then
+            _pendingPreviewPath = url
+            Return
+        End If
+        IsNavigationPending = True
+        _webBrowserControl.Navigate(url)
+    End Sub
+
+    ''' <summary>
+    ''' Writes html to a new temp preview file and loads it into the browser.
+    ''' </summary>
+    Friend Sub ShowPreviewHtml(ByVal html As String, Optional ByVal prompt As Boolean = True)
+        Me.EnsurePreviewStarted(html, prompt)
+        Me.WriteAndLoadPreview(html)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the attached editor's page again; without an editor the browser reloads what it shows.
+    ''' </summary>
+    Friend Sub RefreshPreview()
+        If Not IsNothing(PagePreviewerField) Then
+            Me.ShowPreviewHtml(PagePreviewerField.RenderHtml(), False)
+        ElseIf Not IsNothing(_webBrowserControl) AndAlso Not IsNothing(_webBrowserControl.Url) Then
+            _webBrowserControl.Refresh()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The page context menu: the preview's own context menu strip with the toolbar images.
+    ''' </summary>
+    Private Sub CreatePageMenu()
+        If IsNothing(ToolbarImages) Then
+            Me.CreatePagemenuImages()
+        End If
+        PreviewContextMenuField.ImageList = ToolbarImages
+        DefaultContextMenu = PreviewContextMenuField
+        If Not IsNothing(_webBrowserControl) Then
+            _webBrowserControl.ContextMenuStrip = DefaultContextMenu
+        End If
+    End Sub
+
 #End Region
 
 End Class

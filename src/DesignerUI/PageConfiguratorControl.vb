@@ -962,6 +962,13 @@ Partial Friend Class PageConfiguratorControl
                 SelectedIconValue = value
             End Set
         End Property
+
+        ''' <summary>
+        ''' A separate PanelInfo with the same texts and images.
+        ''' </summary>
+        Friend Function Clone() As PanelInfo
+            Return CType(Me.MemberwiseClone(), PanelInfo)
+        End Function
     End Class
 
     ''' <summary>

@@ -281,6 +281,35 @@ Namespace DesignerUI
     End Function
 
     ''' <summary>
+    ''' name when no control of the current page uses it yet (the page's unique-name list holds
+    ''' names upper-cased), else baseName followed by the first free index from index on. The name
+    ''' returned is entered in the list. Without a current page name comes back unchanged.
+    ''' </summary>
+    Private Shared Function MakeSafeName(ByVal name As String, ByVal baseName As String, ByRef index As Integer) As String
+      Dim names As Hashtable = Nothing
+      If CurrentPage IsNot Nothing Then
+        names = CurrentPage.GetUniqueNameList()
+      End If
+      If names Is Nothing Then
+        Return name
+      End If
+      While names.ContainsKey(StringUtils.InvariantUCase(name))
+        index += 1
+        name = baseName & CStr(index)
+      End While
+      names(StringUtils.InvariantUCase(name)) = name
+      Return name
+    End Function
+
+    ''' <summary>
+    ''' The name of a control of the given kind for name, e.g. "Orders" and "TableControl" give
+    ''' "OrdersTableControl".
+    ''' </summary>
+    Private Shared Function GetControlName(ByVal name As String, ByVal controlKind As String) As String
+      Return name & controlKind
+    End Function
+
+    ''' <summary>
     ''' A Nothing panel is ignored. The label is added only when the panel has column headers, but
     ''' the value is always added. Both go at the end; e.g. 3 labels give an array of bound 3,
     ''' length 4, with the new label at index 3.

@@ -87,6 +87,36 @@ Partial Friend Class PageEditorControl
         Next
     End Sub
 
+    ''' <summary>
+    ''' An editor that shows the code-behind editor only when showCodeBehind is set, and
+    ''' synchronizes its view each time it is hidden.
+    ''' </summary>
+    Friend Sub New(ByVal showCodeBehind As Boolean, ByVal showPreview As Boolean)
+        Me.New()
+        IsCodeBehindShown = showCodeBehind
+        IsPreviewShown = showPreview
+        CodeBehindSyntaxEditor.Visible = showCodeBehind
+        AddHandler Me.VisibleChanged, AddressOf HandleVisibilityChange
+    End Sub
+
+    ''' <summary>
+    ''' Writes the code-behind editor's text to CodeBehindFile when it changed since the last
+    ''' synchronization and the page is not read-only; unsaved text stays marked dirty. hiding
+    ''' tells that the control is being hidden (True) or that the page is about to run (False).
+    ''' </summary>
+    Friend Sub SynchronizeView(ByVal hiding As Boolean)
+        Dim text As String = CodeBehindSyntaxEditor.Text
+        If String.CompareOrdinal(text, LastSourceText) <> 0 Then
+            IsSourceDirty = True
+        End If
+        If IsSourceDirty AndAlso Not IsPageReadOnly AndAlso Not IsNothing(CodeBehindFile) AndAlso CodeBehindFile.Trim() <> "" Then
+            System.IO.File.WriteAllText(CodeBehindFile, text)
+            LastModified = System.IO.File.GetLastWriteTime(CodeBehindFile)
+            IsSourceDirty = False
+        End If
+        LastSourceText = text
+    End Sub
+
     Private Sub IgnoreEvent(ByVal sender As Object, ByVal e As EventArgs)
     End Sub
 

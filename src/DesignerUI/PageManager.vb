@@ -518,6 +518,40 @@ Partial Friend Class PageManager
         Return False
     End Function
 
+    ''' <summary>
+    ''' Raised by NotifyChanged when the page content was replaced from its stored version.
+    ''' </summary>
+    Friend Event PageChanged(ByVal isDirty As Boolean, ByVal pageName As String)
+
+    Private Sub SetDirty(ByVal value As Boolean)
+        _isDirty = value
+    End Sub
+
+    Private Sub NotifyChanged(ByVal isDirty As Boolean, ByVal pageName As String)
+        RaiseEvent PageChanged(isDirty, pageName)
+    End Sub
+
+    ''' <summary>
+    ''' Builds the page editor over the page's layout (.html) file; False when it cannot be built.
+    ''' </summary>
+    Private Function CreateEditor() As Boolean
+        Dim layoutPath As String = _htmlFilePath
+        If layoutPath Is Nothing Then
+            layoutPath = GetHtmlFilePath(_xmlFilePath)
+        End If
+        If layoutPath Is Nothing OrElse Not File.Exists(layoutPath) Then
+            Return False
+        End If
+        Try
+            Dim previewControl As HtmlPreviewControl = Nothing
+            _pageState = New HtmlEditor(layoutPath, previewControl, True)
+        Catch ex As Exception
+            _pageState = Nothing
+            Return False
+        End Try
+        Return True
+    End Function
+
     Partial Private Class PageCollection
         ''' <summary>
         ''' Shared: every PageCollection uses this one list, and each New clears it, so creating a
@@ -652,6 +686,117 @@ Partial Friend Class PageManager
             Return False
         End Function
 
+        Private Function IndexOfPage(ByVal pageId As String) As Integer
+            If pageId Is Nothing Then
+                Return -1
+            End If
+            For i As Integer = 0 To _items.Count - 1
+                If String.CompareOrdinal(CType(_items(i), PageEntry).PageName, pageId) = 0 Then
+                    Return i
+                End If
+            Next
+            Return -1
+        End Function
+
+        ''' <summary>
+        ''' index when the entry there belongs to pageId, else -1.
+        ''' </summary>
+        Private Function FindListedIndex(ByVal pageId As String, ByVal index As Integer) As Integer
+            Dim entry As PageEntry = GetEntry(index)
+            If entry IsNot Nothing AndAlso String.CompareOrdinal(entry.PageName, pageId) = 0 Then
+                Return index
+            End If
+            Return -1
+        End Function
+
+        ''' <summary>
+        ''' index when the entry there belongs to pageId and is still open (current), else -1.
+        ''' </summary>
+        Private Function FindOpenIndex(ByVal pageId As String, ByVal index As Integer) As Integer
+            index = FindListedIndex(pageId, index)
+            If index >= 0 AndAlso GetEntry(index).IsCurrentEntry Then
+                Return index
+            End If
+            Return -1
+        End Function
+
+        Friend Function ContainsPage(ByVal pageId As String) As Boolean
+            Return IndexOfPage(pageId) >= 0
+        End Function
+
+        ''' <summary>
+        ''' Puts the stored texts of pageId back into the arguments, in the slots StorePage took
+        ''' them from; the definition is rebuilt from its stored XML. Nothing changes when the page
+        ''' is not stored.
+        ''' </summary>
+        Friend Sub RestorePage(ByRef html As String, ByRef definition As ComponentDefinition, ByRef sourceCode As String, ByRef controlsCode As String, ByRef aspxFile As String, ByRef layout As PageConfiguratorControl.PanelInfo, ByVal pageId As String)
+            Dim entry As PageEntry = FindEntry(pageId)
+            If entry Is Nothing Then
+                Return
+            End If
+            html = entry.HtmlSource
+            sourceCode = entry.Code
+            controlsCode = entry.ControlsSource
+            aspxFile = entry.AspxFileName
+            If entry.Bindings Is Nothing Then
+                definition = Nothing
+            Else
+                definition = New ComponentDefinition()
+                definition.FromStrXml(entry.Bindings)
+            End If
+            If entry.Layout Is Nothing Then
+                layout = Nothing
+            Else
+                layout = entry.Layout.Clone()
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' With closeOnly the entry stays listed and is only marked as no longer open; otherwise it
+        ''' is taken out of the list. An index of -1 is looked up from pageId.
+        ''' </summary>
+        Friend Sub RemoveEntry(ByVal pageId As String, ByVal index As Integer, ByVal closeOnly As Boolean)
+            If index < 0 Then
+                index = IndexOfPage(pageId)
+            End If
+            Dim entry As PageEntry = GetEntry(index)
+            If entry Is Nothing Then
+                Return
+            End If
+            If closeOnly Then
+                MarkCurrent(False, entry)
+            Else
+                _items.RemoveAt(index)
+            End If
+        End Sub
+
+        Friend Sub Remove(ByVal pageId As String)
+            RemoveEntry(pageId, -1, False)
+        End Sub
+
+        Private Sub MoveToFront(ByVal entry As PageEntry)
+            _items.Remove(entry)
+            _items.Insert(0, entry)
+        End Sub
+
+        Private Sub MarkCurrent(ByVal isCurrent As Boolean, ByVal entry As PageEntry)
+            entry.IsCurrentEntry = isCurrent
+        End Sub
+
+        ''' <summary>
+        ''' Drops the oldest entries (at the end of the list) beyond MaxPages, never the one of
+        ''' pageId.
+        ''' </summary>
+        Private Sub TrimEntries(ByVal pageId As String)
+            Dim i As Integer = _items.Count - 1
+            While _items.Count > MaxPages AndAlso i >= 0
+                If String.CompareOrdinal(CType(_items(i), PageEntry).PageName, pageId) <> 0 Then
+                    _items.RemoveAt(i)
+                End If
+                i -= 1
+            End While
+        End Sub
+
         Private Function FindEntry(ByVal pageId As String) As PageEntry
             Dim index As Integer = IndexOfPage(pageId)
             If index >= 0 AndAlso index < _items.Count Then
@@ -738,6 +883,27 @@ Partial Friend Class PageManager
                 IsCurrentPage = isCurrent
                 IncompleteFrame = isIncompleteFrame
             End Sub
+
+            ''' <summary>
+            ''' True when other holds the same texts as this entry (ordinal compare, Nothing equal
+            ''' only to Nothing) and, unless the store comes from a build, the same frame state.
+            ''' </summary>
+            Friend Function Matches(ByVal other As PageEntry, ByVal justBuilt As Boolean) As Boolean
+                If Not SameText(HtmlText, other.HtmlText) OrElse Not SameText(ComponentBindingsText, other.ComponentBindingsText) Then
+                    Return False
+                End If
+                If Not SameText(SourceCodeText, other.SourceCodeText) OrElse Not SameText(ControlsCodeText, other.ControlsCodeText) OrElse Not SameText(AspxFilePath, other.AspxFilePath) Then
+                    Return False
+                End If
+                Return justBuilt OrElse IncompleteFrame = other.IncompleteFrame
+            End Function
+
+            Private Shared Function SameText(ByVal a As String, ByVal b As String) As Boolean
+                If a Is Nothing OrElse b Is Nothing Then
+                    Return a Is Nothing AndAlso b Is Nothing
+                End If
+                Return String.CompareOrdinal(a, b) = 0
+            End Function
 
             Friend ReadOnly Property HasIncompleteFrame() As Boolean
                 Get
