@@ -1970,7 +1970,7 @@ Partial Friend Class CompositorHelper
     ''' cleared here. InsideItemTemplate is written only when True, as the string "True". A blank
     ''' insideControl writes nothing. The compositor must already exist.
     ''' </summary>
-    Private Shared Sub CompositorCreateAttribute(ByVal compositorName As String, ByVal insideControl As String, ByVal insideItemTemplate As Boolean, ByVal component As ComponentDefinition)
+    Friend Shared Sub CompositorCreateAttribute(ByVal compositorName As String, ByVal insideControl As String, ByVal insideItemTemplate As Boolean, ByVal component As ComponentDefinition)
 
         If Not component.GetCompositor(compositorName).IsAttributePresent("InsideControl") Then
             If (Not insideControl Is Nothing) AndAlso (insideControl.Trim() <> "") Then

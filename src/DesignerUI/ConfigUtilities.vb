@@ -142,5 +142,84 @@ Partial Friend Class ConfigUtilities
 
 #End Region
 
+#Region "Design workspace pages"
+
+  ''' <summary>
+  ''' A new work area for a tab of the design workspace, named so EnsureWorkArea recognises it.
+  ''' </summary>
+  Friend Shared Function CreatePageForApplicationWorkArea() As ApplicationWorkAreaControl
+    Dim workArea As New ApplicationWorkAreaControl()
+    workArea.Name = DesignWorkspace.WorkAreaControlName
+    workArea.Dock = DockStyle.Fill
+    Return workArea
+  End Function
+
+  ''' <summary>
+  ''' The control of that name anywhere in the main window, or Nothing.
+  ''' </summary>
+  Friend Shared Function FindPage(ByVal pageName As String) As Control
+    If IsNothing(Main.MainForm.Instance) Then
+      Return Nothing
+    End If
+    Dim found As Control() = Main.MainForm.Instance.Controls.Find(pageName, True)
+    If found.Length = 0 Then
+      Return Nothing
+    End If
+    Return found(0)
+  End Function
+
+  ''' <summary>
+  ''' Puts a new source page on the Source tab of the main window's page properties, in place of
+  ''' what the tab held.
+  ''' </summary>
+  Friend Shared Sub CreatePagePagePropertiesSourcePage()
+    If IsNothing(Main.MainForm.Instance) OrElse IsNothing(Main.MainForm.Instance.objPagePropertiesTabControl) Then
+      Return
+    End If
+    Dim sourceTab As Crownwood.DotNetMagic.Controls.TabPage = Main.MainForm.Instance.objPagePropertiesTabControl.tabpageSource
+    Dim sourcePage As New PagePropertiesSourcePage()
+    sourcePage.Dock = DockStyle.Fill
+    sourceTab.SuspendLayout()
+    sourceTab.Controls.Clear()
+    sourceTab.Controls.Add(sourcePage)
+    sourceTab.ResumeLayout()
+  End Sub
+
+  ''' <summary>
+  ''' Gives the page's code-behind editor its type and member drop-down list, docked above the
+  ''' source, once.
+  ''' </summary>
+  Friend Shared Sub SetUpComboBoxesOnPage(ByVal page As PageEditorControl)
+    If Not IsNothing(page.TypeMemberDropDown) Then
+      Return
+    End If
+    page.TypeMemberDropDown = New ActiproSoftware.SyntaxEditor.Addons.DotNet.Dom.TypeMemberDropDownList()
+    page.TypeMemberDropDown.DropDownStyle = ComboBoxStyle.DropDownList
+    page.TypeMemberDropDown.Dock = DockStyle.Top
+    page.SourcePanel.Controls.Add(page.TypeMemberDropDown)
+  End Sub
+
+  ''' <summary>
+  ''' Reads the application's code into every code telescope of the main window again.
+  ''' </summary>
+  Friend Shared Sub ImportDesignerCodeTelescope()
+    If IsNothing(Main.MainForm.Instance) Then
+      Return
+    End If
+    RefreshCodeTelescopes(Main.MainForm.Instance)
+  End Sub
+
+  Private Shared Sub RefreshCodeTelescopes(ByVal parent As Control)
+    For Each child As Control In parent.Controls
+      If TypeOf child Is CodeTelescopeControl Then
+        CType(child, CodeTelescopeControl).RefreshView()
+      Else
+        RefreshCodeTelescopes(child)
+      End If
+    Next
+  End Sub
+
+#End Region
+
 End Class
 End Namespace

@@ -177,7 +177,7 @@ Partial Public Class PageBuilderBaseWizard
 		End If
 		' A free name creates a new virtual table and raises an Added event. A name already in use
 		' loads and updates the existing definition and raises Changed.
-		If Not NewQueryDialog.IsNameInUse(wizard.QueryName, False, Nothing, Nothing, wizard.DBConnectionList, False, Nothing) Then
+		If Not QueryNameDialog.IsComponentNameTaken(wizard.QueryName, False, Nothing, Nothing, wizard.DBConnectionList, False, Nothing) Then
 			nq = New XmlTableDefinition
 			nq.CreateVirtualTable(wizard.QueryName, "1", wizard.CurrentDBConnection.ConnectionName, GetApplicationName())
 			added = True
@@ -350,7 +350,7 @@ Partial Public Class PageBuilderBaseWizard
 
 		' The query definition is serialized into the table definition before it is saved, so
 		' later clearing of QueryDef loses nothing.
-		nq.SetQueryDefinition(TableDefinitionRoutines.GetXmlStrFromQueryDefinition(wizard.QueryDef))
+		nq.SetQueryDefinition(GalvaVik.Designer.V.QueryDefinitionParser.Serialize(wizard.QueryDef))
 
 		' pass this updated table definition to the global top level
 		wizard.TableDefinition = nq
@@ -360,7 +360,7 @@ Partial Public Class PageBuilderBaseWizard
 
 		' fire the notification event letting all consumers that we
 		' have either modified, changed or deleted the table definition
-		TableProperties.TabUtils.RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.Table, changeType, JoinConnectionTable(PageBuilderWizardDialog.Instance.CurrentDBConnection.ConnectionName, PageBuilderWizardDialog.Instance.QueryName), False)
+		MainForm.Instance.MainEntityChangeHandler.RaiseEntityChangeEvent(Me, New EntityChangeEventArgs(EntityChangeEventArgs.EntityType.Table, changeType, JoinConnectionTable(PageBuilderWizardDialog.Instance.CurrentDBConnection.ConnectionName, PageBuilderWizardDialog.Instance.QueryName), False))
 		wizard.SchemaManager.IsNeedsRefresh = True
 	End Sub
 
@@ -514,6 +514,21 @@ Partial Public Class PageBuilderBaseWizard
 
 #End Region ' Event handlers
 
+	''' <summary>
+	''' Writes the table definition to its file (the application's definition file of the table
+	''' when it was not read from one) and links it into the wizard's schema, so the query is found
+	''' under its name afterwards.
+	''' </summary>
+	Private Sub SaveTableDefinition(ByVal definition As XmlTableDefinition)
+		Dim filePath As String = definition.FilePath
+		If filePath Is Nothing OrElse filePath.Trim() = "" Then
+			filePath = DesignerUtilities.GetDataAccessPath("", NameFormatter.GetTableFileName(definition.TableName))
+		End If
+		Directory.CreateDirectory(Path.GetDirectoryName(filePath))
+		definition.Definition.XmlDocument.Save(filePath)
+		PageBuilderWizardDialog.Instance.SchemaManager.Link(definition)
+	End Sub
+
 #Region "UI update functions"
 
 	''' <summary>
@@ -531,9 +546,9 @@ Partial Public Class PageBuilderBaseWizard
 		newName = name
 		' If the name is used then create a new name by appending the digits to the end
 		' of the proposed name till it works.
-		If (NewQueryDialog.IsNameInUse(newName, False, Nothing, Nothing, PageBuilderWizardDialog.Instance.DBConnectionList, False, Nothing)) Then
+		If (QueryNameDialog.IsComponentNameTaken(newName, False, Nothing, Nothing, PageBuilderWizardDialog.Instance.DBConnectionList, False, Nothing)) Then
 			Dim digit As Integer = 1
-			While (NewQueryDialog.IsNameInUse(newName & digit, False, Nothing, Nothing, PageBuilderWizardDialog.Instance.DBConnectionList, False, Nothing))
+			While (QueryNameDialog.IsComponentNameTaken(newName & digit, False, Nothing, Nothing, PageBuilderWizardDialog.Instance.DBConnectionList, False, Nothing))
 				digit = digit + 1
 			End While
 			Return (newName & digit)

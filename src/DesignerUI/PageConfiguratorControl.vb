@@ -878,6 +878,275 @@ Partial Friend Class PageConfiguratorControl
 
 #End Region
 
+#Region "Page"
+
+    ''' <summary>
+    ''' Opens the page at pagePath: its definition (the .xml beside it) becomes CurrentPage, its
+    ''' panels are listed in the page tree, and the design view is shown. A blank path does nothing.
+    ''' </summary>
+    Private Sub OpenPage(ByVal pagePath As String)
+        If pagePath Is Nothing OrElse pagePath.Trim() = "" Then
+            Return
+        End If
+        SourceFilePath = pagePath
+        CurrentPagePath = pagePath
+        CurrentPageName = Path.GetFileNameWithoutExtension(pagePath)
+        CurrentPage = Nothing
+        If XmlFilePath.EndsWith("xml") AndAlso File.Exists(XmlFilePath) Then
+            Using reader As New StreamReader(XmlFilePath)
+                CurrentPage = CType(New XmlSerializer(GetType(PageDefinition)).Deserialize(reader), PageDefinition)
+            End Using
+        End If
+        IsPageDirty = False
+        PageTree.Nodes.Clear()
+        Dim pageNode As TreeNode = PageTree.Nodes.Add(CurrentPageName)
+        pageNode.Tag = CurrentPage
+        If CurrentPage IsNot Nothing AndAlso CurrentPage.Panels IsNot Nothing Then
+            For Each panel As PanelControl In CurrentPage.Panels
+                pageNode.Nodes.Add(panel.Name).Tag = panel
+            Next
+        End If
+        pageNode.Expand()
+        CurrentPanelIndex = -1
+        ShowDesign()
+    End Sub
+
+    ''' <summary>
+    ''' Closes the current page: no definition, no source path, an empty page tree and control lists.
+    ''' </summary>
+    Private Sub ClearPage()
+        CurrentPage = Nothing
+        SourceFilePath = ""
+        CurrentPagePath = Nothing
+        CurrentPageName = Nothing
+        CurrentPanelIndex = -1
+        PageTree.Nodes.Clear()
+        ControlList = Nothing
+        PendingControls = Nothing
+        RemovedControls = Nothing
+        IsPageDirty = False
+    End Sub
+
+    ''' <summary>
+    ''' Writes CurrentPage to its definition file (or to pagePath when one is given) when it has
+    ''' changes or force is set; notify then tells the listeners that the configuration changed.
+    ''' </summary>
+    Private Sub SavePage(ByVal notify As Boolean, ByVal force As Boolean, ByVal pagePath As String)
+        If CurrentPage Is Nothing OrElse Not (IsPageDirty OrElse force) Then
+            Return
+        End If
+        Dim targetPath As String = pagePath
+        If targetPath Is Nothing OrElse targetPath.Trim() = "" Then
+            targetPath = XmlFilePath
+        End If
+        Using writer As New StreamWriter(targetPath, False, New System.Text.UTF8Encoding(False))
+            Dim serializer As New XmlSerializer(GetType(PageDefinition))
+            serializer.Serialize(writer, CurrentPage)
+        End Using
+        IsPageDirty = False
+        If notify Then
+            RaiseConfigurationChanged()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Makes the tree's selected node the current one: a panel node sets CurrentPanelIndex (the
+    ''' page node clears it) and is expanded.
+    ''' </summary>
+    Private Sub SelectThisTreeNode(ByVal sender As Object)
+        Dim tree As TreeView = TryCast(sender, TreeView)
+        If tree Is Nothing OrElse tree.SelectedNode Is Nothing Then
+            Return
+        End If
+        Dim node As TreeNode = tree.SelectedNode
+        CurrentPanelIndex = -1
+        If TypeOf node.Tag Is PanelControl AndAlso CurrentPage IsNot Nothing AndAlso CurrentPage.Panels IsNot Nothing Then
+            CurrentPanelIndex = Array.IndexOf(CurrentPage.Panels, node.Tag)
+        End If
+        node.Expand()
+    End Sub
+
+    ''' <summary>
+    ''' The panel of the selected page-tree node; Nothing when the page itself or nothing is
+    ''' selected.
+    ''' </summary>
+    Private Function SelectedPanel() As PanelControl
+        If PageTree.SelectedNode Is Nothing Then
+            Return Nothing
+        End If
+        Return TryCast(PageTree.SelectedNode.Tag, PanelControl)
+    End Function
+
+#End Region
+
+#Region "Configure controls"
+
+    ''' <summary>
+    ''' Opens the binding dialog on startTab for the selected panel, or for the whole page when
+    ''' wholePage is set or no panel is selected. applicationWide opens the application's
+    ''' role-based security instead. A page that was changed is read again.
+    ''' </summary>
+    Private Sub DoConfigureControls(ByVal wholePage As Boolean, ByVal startTab As DesignerStartup.StartingTab, ByVal applicationWide As Boolean)
+        If applicationWide Then
+            Dim securityWizard As New RoleBasedSecurityWizard(RoleBasedSecurityWizard.EditMode.EditAppliction, Me.FindForm())
+            securityWizard.ShowDialog(Me)
+            Return
+        End If
+        If SourceFilePath Is Nothing OrElse SourceFilePath.Trim() = "" Then
+            Return
+        End If
+        Dim node As New TypedTreeNode(CurrentPageName, 0, 0, TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeStatusType.Active)
+        node.NodeDesc = HtmlFilePath
+        Dim panel As PanelControl = SelectedPanel()
+        If Not wholePage AndAlso panel IsNot Nothing AndAlso panel.PanelPath IsNot Nothing AndAlso panel.PanelPath.Trim() <> "" Then
+            node.NodeDesc = panel.PanelPath
+        End If
+        Dim wizard As New PanelWizardDialog()
+        Try
+            wizard.PreLoad(node, Nothing, startTab)
+            If wizard.ShowDialog(Me) = DialogResult.OK Then
+                OpenPage(SourceFilePath)
+                RaiseConfigurationChanged()
+            End If
+        Finally
+            wizard.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs the panel wizard for the current page and reads the page again when it finishes with OK.
+    ''' </summary>
+    Private Sub LaunchWizard()
+        Dim wizard As New PanelWizardDialog()
+        Try
+            If wizard.ShowDialog(Me) = DialogResult.OK Then
+                OpenPage(SourceFilePath)
+                RaiseConfigurationChanged()
+            End If
+        Finally
+            wizard.Dispose()
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Goto code menus"
+
+    ''' <summary>
+    ''' Opens the code item the clicked menu item stands for in the code-behind of the page.
+    ''' </summary>
+    Private Sub MenuItemGotoCode_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim item As ToolStripItem = TryCast(sender, ToolStripItem)
+        If item Is Nothing OrElse Not TypeOf item.Tag Is GotoItemInfo Then
+            Return
+        End If
+        ShowWaitCursor()
+        Try
+            TryOpenGotoTarget(PageFilePath, CType(item.Tag, GotoItemInfo))
+        Finally
+            RestoreCursor()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills menu with one entry per class of the page: the page class, then the table or record
+    ''' control class of each panel.
+    ''' </summary>
+    Private Sub PopulateCodeMenuItems(ByVal menu As ToolStripMenuItem)
+        menu.DropDownItems.Clear()
+        If CurrentPage Is Nothing Then
+            Return
+        End If
+        AddGotoCodeItem(menu, CurrentClassName, CurrentPageName, GotoItemType.PageClass, GotoItemAction.Edit)
+        If CurrentPage.Panels Is Nothing Then
+            Return
+        End If
+        AddMenuSeparator(menu)
+        For Each panel As PanelControl In CurrentPage.Panels
+            If panel.PanelType IsNot Nothing AndAlso panel.PanelType.EndsWith("Multiple Records") Then
+                AddGotoCodeItem(menu, panel.Name, panel.Name, GotoItemType.TableControlClass, GotoItemAction.Edit)
+            Else
+                AddGotoCodeItem(menu, panel.Name, panel.Name, GotoItemType.RecordControlClass, GotoItemAction.Edit)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Same entries as the code menu, each marked to open the class documentation (View).
+    ''' </summary>
+    Private Sub PopulateDocsMenuItems(ByVal menu As ToolStripMenuItem)
+        PopulateCodeMenuItems(menu)
+        SetMenuKind(menu, GotoMenuType.GotoDocs, GotoItemAction.View)
+    End Sub
+
+    ''' <summary>
+    ''' Same entries as the code menu, each marked to insert a code customization (CCW).
+    ''' </summary>
+    Private Sub PopulateCcwMenuItems(ByVal menu As ToolStripMenuItem)
+        PopulateCodeMenuItems(menu)
+        SetMenuKind(menu, GotoMenuType.GotoCCW, GotoItemAction.CCW)
+    End Sub
+
+    Private Sub SetMenuKind(ByVal menu As ToolStripMenuItem, ByVal kind As GotoMenuType, ByVal action As GotoItemAction)
+        For Each item As ToolStripItem In menu.DropDownItems
+            Dim info As GotoItemInfo = TryCast(item.Tag, GotoItemInfo)
+            If info IsNot Nothing Then
+                info.MenuType = kind
+                info.ItemAction = action
+                item.Image = MenuImages.Images.Item(CType(action, Integer))
+            End If
+        Next
+    End Sub
+
+#End Region
+
+#Region "Design and live views"
+
+    ''' <summary>
+    ''' Shows the block editor of the page and hides the live preview.
+    ''' </summary>
+    Private Sub ShowDesign()
+        IsLivePreviewActive = False
+        IsPreviewVisible = False
+        PreviewPanel.Visible = False
+        BlockEditPanel.Visible = True
+        EditButton.Checked = True
+        LiveButton.Checked = False
+    End Sub
+
+    ''' <summary>
+    ''' Starts the web server when needed and shows the page running in the preview browser.
+    ''' Stays in the design view when the server cannot be started.
+    ''' </summary>
+    Private Sub ShowLive()
+        If Not StartWebServer() Then
+            Return
+        End If
+        IsLivePreviewActive = True
+        IsPreviewVisible = True
+        BlockEditPanel.Visible = False
+        PreviewPanel.Visible = True
+        EditButton.Checked = False
+        LiveButton.Checked = True
+        UrlTextBox.Text = BuildPreviewUrl(PageFilePath)
+        OnPreviewButtonClick(PreviewButton, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the URL typed in the address box in the preview browser.
+    ''' </summary>
+    Private Sub OnPreviewButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewButton.Click
+        Dim url As String = UrlTextBox.Text.Trim()
+        If url = "" Then
+            Return
+        End If
+        LastPreviewUrl = url
+        IsPreviewLoaded = False
+        PreviewBrowser.AxWebBrowser2.Navigate(url)
+    End Sub
+
+#End Region
+
 #Region "Nested types"
 
     Friend Class GotoItemInfo
@@ -1012,6 +1281,16 @@ Partial Friend Class PageConfiguratorControl
         End Sub
 
         Friend Delegate Sub BrowserLoadedHandler()
+
+        ''' <summary>
+        ''' The page closed its own window: the form hosting this browser is closed too.
+        ''' </summary>
+        Private Sub OnChildWindowDestroyed()
+            Dim host As Form = Me.FindForm()
+            If host IsNot Nothing Then
+                host.Close()
+            End If
+        End Sub
     End Class
 
     ''' <summary>

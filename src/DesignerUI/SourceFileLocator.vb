@@ -197,6 +197,14 @@ Namespace DesignerUI
 			Return SuspendedFlag
 		End Function
 
+		''' <summary>
+		''' Whether page files may be reloaded or saved now: not while the locator is suspended,
+		''' unless ignoreSuspension is set.
+		''' </summary>
+		Friend Shared Function U(ByVal ignoreSuspension As Boolean) As Boolean
+			Return ignoreSuspension OrElse Not SuspendedFlag
+		End Function
+
 		Friend Shared Property Verbose() As Boolean
 			Get
 				Return VerboseFlag

@@ -30,6 +30,12 @@ Partial Friend Class StartPageControl
         Next
     End Sub
 
+    ''' <summary>Brings the page up to date: the edition title and recent-application links are read again.</summary>
+    Friend Sub FlushDirtyBit()
+        InitTitle()
+        InitRecentApps()
+    End Sub
+
     Private Sub btnNewApplication_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Main.MainForm.Instance.StartAppWizard(True, AppWizard.EditMode.NewApplication, AppWizard.ApplicationIntroStepName, False)
     End Sub
