@@ -169,14 +169,17 @@ Partial Friend Class ConfigUtilities
   End Function
 
   ''' <summary>
-  ''' Puts a new source page on the Source tab of the main window's page properties, in place of
-  ''' what the tab held.
+  ''' Puts a source page on the Source tab of the main window's page properties, in place of what
+  ''' the tab held, unless it already shows one.
   ''' </summary>
   Friend Shared Sub CreatePagePagePropertiesSourcePage()
     If IsNothing(Main.MainForm.Instance) OrElse IsNothing(Main.MainForm.Instance.objPagePropertiesTabControl) Then
       Return
     End If
     Dim sourceTab As Crownwood.DotNetMagic.Controls.TabPage = Main.MainForm.Instance.objPagePropertiesTabControl.tabpageSource
+    If sourceTab.Controls.Count > 0 AndAlso TypeOf sourceTab.Controls(0) Is PagePropertiesSourcePage Then
+      Return
+    End If
     Dim sourcePage As New PagePropertiesSourcePage()
     sourcePage.Dock = DockStyle.Fill
     sourceTab.SuspendLayout()
