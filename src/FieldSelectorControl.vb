@@ -55,7 +55,7 @@ Partial Class FieldSelectorControl
             fieldList.Sort()
             Dim field As GalvaVik.Designer.SelectOption
             For Each field In fieldList
-                If Not excludeSystemField AndAlso GalvaVik.Designer.Schema.DesignerOptions.IsDisplayableField(field.Display) Then
+                If Not excludeSystemField AndAlso GalvaVik.Designer.DesignerOptions.IsDisplayableField(field.Display) Then
                     fldControl.Items.Add(New ListItem2(field.Display, field.Display, Nothing))
                 End If
             Next
@@ -67,6 +67,50 @@ Partial Class FieldSelectorControl
         End If
         fldControl.SelectedIndex = newItemIndex
     End Sub
+
+    ''' <summary>
+    ''' The fields of the table chosen in the connection group, one option per column name; reload
+    ''' reads the columns from the database again first.
+    ''' </summary>
+    Private Function AllFields(ByVal reload As Boolean) As ArrayList
+        If reload Then
+            DatabaseGroupTableField.OnCmbTable_SelectedIndexChanged(False)
+        End If
+        Dim options As New ArrayList
+        For Each fieldName As String In DatabaseGroupTableField.Fields
+            options.Add(New GalvaVik.Designer.SelectOption(fieldName, fieldName))
+        Next
+        Return options
+    End Function
+
+    ''' <summary>
+    ''' AllFields, then the columns of the tables tableFields gives for each connection (by
+    ''' connection name: one table name or a list of them), shown as "Table.Column". A table whose
+    ''' columns cannot be read adds nothing.
+    ''' </summary>
+    Private Function allFieldsFromConnectionsAndTables(ByVal reload As Boolean, ByVal dbConnections() As BaseClasses.Configuration.DatabaseConnection, ByVal tableFields As Hashtable) As ArrayList
+        Dim options As ArrayList = AllFields(reload)
+        If dbConnections Is Nothing OrElse tableFields Is Nothing Then Return options
+
+        For Each connection As BaseClasses.Configuration.DatabaseConnection In dbConnections
+            Dim tables As Object = tableFields(connection.ConnectionName)
+            Dim tableNames As New ArrayList
+            If TypeOf tables Is String Then
+                tableNames.Add(tables)
+            ElseIf TypeOf tables Is ICollection Then
+                tableNames.AddRange(CType(tables, ICollection))
+            End If
+
+            For Each tableName As String In tableNames
+                Dim columns As GalvaVik.Designer.ColumnInfo() = GalvaVik.Designer.SchemaLookup.GetColumns(tableName, connection)
+                If columns Is Nothing Then Continue For
+                For Each column As GalvaVik.Designer.ColumnInfo In columns
+                    options.Add(New GalvaVik.Designer.SelectOption(column.ColumnName, tableName & "." & column.ColumnName))
+                Next
+            Next
+        Next
+        Return options
+    End Function
 
     Friend Sub ReloadFields()
         TccfShowCursor()

@@ -1613,6 +1613,27 @@ Namespace Designer
             Return False
         End Function
 
+        ''' <summary>
+        ''' Checks that the table can be read through the connection by building its definition
+        ''' (read again from the database when refresh is set). A failure adds its message to
+        ''' errorMessages, which is created when needed.
+        ''' </summary>
+        Friend Shared Sub ValidateConnectionLink(ByVal tableName As String, ByVal dbConnection As DatabaseConnection, ByVal refresh As Boolean, ByRef errorMessages As ArrayList)
+            Dim message As String = Nothing
+            Try
+                If CreateDatabaseDesigner(tableName, dbConnection, refresh) Is Nothing Then
+                    message = "The table " & tableName & " could not be read through its connection."
+                End If
+            Catch ex As Exception
+                message = ex.Message
+            End Try
+
+            If message IsNot Nothing Then
+                If errorMessages Is Nothing Then errorMessages = New ArrayList
+                errorMessages.Add(message)
+            End If
+        End Sub
+
         Friend Shared Function RegisterConnection(ByVal dbConnection As DatabaseConnection) As Boolean
             If Not IsNothing(dbConnection) Then
                 Dim databaseManager As New DatabaseConnectionManager(SharedUtils.GetApplicationDirectory(), DatabaseConnectionManager.RetrievalType.ByDirectory)

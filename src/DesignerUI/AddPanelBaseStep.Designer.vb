@@ -23,7 +23,7 @@ Partial Class AddPanelBaseStep
     'NOTE: The following procedure is required by the Windows Form Designer 
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
-    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+    <System.Diagnostics.DebuggerStepThrough()> Protected Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(AddPanelBaseStep))
         Me.BulbPicture = New System.Windows.Forms.PictureBox
         Me.SuspendLayout()

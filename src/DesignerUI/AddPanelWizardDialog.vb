@@ -81,6 +81,26 @@ Partial Friend Class AddPanelWizardDialog
         End Get
     End Property
 
+    ''' <summary>
+    ''' Makes this dialog the current one and fills it with the wizard for the tree, definition,
+    ''' panel and position it was opened with.
+    ''' </summary>
+    Private Sub InitializePopupDialog()
+        CurrentDialog = Me
+        WizardControl = New AddPanelWizard(PanelTreeView, ComponentDef, PanelName, InsertPosition)
+        WizardControl.Dock = DockStyle.Fill
+        Me.Controls.Add(WizardControl)
+    End Sub
+
+    ''' <summary>The wizard takes the focus once the dialog shows.</summary>
+    Private Sub AddPanelWizardDialog_Load(ByVal sender As Object, ByVal e As EventArgs)
+        WizardControl.Select()
+    End Sub
+
+    ''' <summary>A closed dialog is no longer the current one.</summary>
+    Private Sub AddPanelWizardDialog_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If CurrentDialog Is Me Then CurrentDialog = Nothing
+    End Sub
 
 End Class
 

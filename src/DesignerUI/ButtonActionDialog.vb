@@ -539,5 +539,73 @@ Namespace DesignerUI
 
         End Sub
 
+        Private Const FootnoteMarker As String = " *"
+
+        ''' <summary>
+        ''' Marks each after-command entry whose slot (SendEmail followed by the entry's index) sends
+        ''' an e-mail, that is has a From value, with a trailing " *"; entries without one lose it.
+        ''' </summary>
+        Private Sub UpdateFootnoteMarkers()
+            For i As Integer = 0 To Me.LstbxActionAfterCommand.Items.Count - 1
+                Dim entry As String = CStr(Me.LstbxActionAfterCommand.Items(i))
+                If entry.EndsWith(FootnoteMarker) Then entry = entry.Substring(0, entry.Length - FootnoteMarker.Length)
+                If Me._owner.GetValueString("SendEmail" & i.ToString() & "From") <> "" Then entry &= FootnoteMarker
+                Me.LstbxActionAfterCommand.Items(i) = entry
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Adds the text of the node, of its children (depth-first) and of its following siblings,
+        ''' in tree order.
+        ''' </summary>
+        Private Sub AddNodesToDisplayList(ByVal displayList As ArrayList, ByVal firstNode As MarkupTreeNode)
+            Dim node As MarkupTreeNode = firstNode
+            While node IsNot Nothing
+                displayList.Add(node.Text)
+                AddNodesToDisplayList(displayList, TryCast(node.FirstNode, MarkupTreeNode))
+                node = TryCast(node.NextNode, MarkupTreeNode)
+            End While
+        End Sub
+
+        ''' <summary>
+        ''' The first top-level node of the tree the owner's node is in, so a search from it covers
+        ''' every component; Nothing when the owner has no node.
+        ''' </summary>
+        Private Function GetRootComponentNode() As MarkupTreeNode
+            If Me._owner Is Nothing OrElse Me._owner.TagNode Is Nothing Then Return Nothing
+            Dim node As TreeNode = Me._owner.TagNode
+            While node.Parent IsNot Nothing
+                node = node.Parent
+            End While
+            If node.TreeView IsNot Nothing AndAlso node.TreeView.Nodes.Count > 0 Then node = node.TreeView.Nodes(0)
+            Return TryCast(node, MarkupTreeNode)
+        End Function
+
+        ''' <summary>
+        ''' The nearest ancestor of the node whose Category is one of the given kinds; Nothing when
+        ''' no ancestor is.
+        ''' </summary>
+        Private Shared Function FindAncestor(ByVal node As MarkupTreeNode, ByVal ParamArray categories As String()) As MarkupTreeNode
+            Dim parent As MarkupTreeNode = TryCast(node.Parent, MarkupTreeNode)
+            While parent IsNot Nothing
+                If Array.IndexOf(categories, parent.Category) >= 0 Then Return parent
+                parent = TryCast(parent.Parent, MarkupTreeNode)
+            End While
+            Return Nothing
+        End Function
+
+        Private Shared Function FindParentRecord(ByVal node As MarkupTreeNode) As MarkupTreeNode
+            Return FindAncestor(node, PageDesignerPanel.RecordKey)
+        End Function
+
+        Private Shared Function FindParentTable(ByVal node As MarkupTreeNode) As MarkupTreeNode
+            Return FindAncestor(node, PageDesignerPanel.TableKey)
+        End Function
+
+        ''' <summary>The nearest record or table control above the node.</summary>
+        Private Shared Function FindParent(ByVal node As MarkupTreeNode) As MarkupTreeNode
+            Return FindAncestor(node, PageDesignerPanel.RecordKey, PageDesignerPanel.TableKey)
+        End Function
+
     End Class
 End Namespace

@@ -6,7 +6,7 @@ Partial Friend Class ButtonStylesPage
         InitializeComponent()
     End Sub
 
-    Friend Overrides Sub Refresh()
+    Public Overrides Sub Refresh()
         ' Runs the panel's OnInitialized before the base refresh, every time.
         ButtonStylesPanel.OnInitialized()
         MyBase.Refresh()

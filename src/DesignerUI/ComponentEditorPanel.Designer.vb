@@ -16,7 +16,7 @@ Partial Friend Class ComponentEditorPanel
     Friend _components2 As System.ComponentModel.IContainer
 
     <System.Diagnostics.DebuggerStepThrough()> _
-    Private Sub InitializeComponent()
+    Protected Sub InitializeComponent()
         _components2 = New System.ComponentModel.Container()
     End Sub
 

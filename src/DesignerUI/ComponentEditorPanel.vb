@@ -18,5 +18,16 @@ Partial Friend Class ComponentEditorPanel
     Friend Overridable Sub OnInitialized()
     End Sub
 
+    ''' <summary>
+    ''' Takes the definition, compositor and tag name from the owning binder; subclasses restore
+    ''' their own state after calling it. Without an owner nothing is taken.
+    ''' </summary>
+    Protected Overridable Sub InitializeBindings()
+        If _owner Is Nothing Then Return
+        _componentDefinition = _owner.ComponentDefinition
+        _componentAttributes = _owner.SelfAttrs
+        _componentName = _owner.TagName
+    End Sub
+
 End Class
 End Namespace

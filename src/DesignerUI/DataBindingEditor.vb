@@ -255,6 +255,94 @@ Namespace DesignerUI
 			Return g.ToString
 		End Function
 
+#Region "Select records and where clauses"
+
+		''' <summary>
+		''' Rebuilds the URL choice: a query-string parameter box (showing the stored URL text when
+		''' the source is a URL) and the button that takes it as the source.
+		''' </summary>
+		Private Sub PopulateSelectRecordsPanel()
+			Me.DisableControl()
+			Try
+				SelectRecordsPanelControl.Controls.Clear()
+
+				Dim urlBox As New TextBox()
+				urlBox.Name = UrlParamControlName
+				urlBox.Location = New Point(OriginX, Gap)
+				urlBox.Width = SettingsWidth
+				If Me.DataSourceKind = UrlValue Then urlBox.Text = Me.UrlText
+				AddHandler urlBox.TextChanged, AddressOf OnUrlTextChanged
+				SelectRecordsPanelControl.Controls.Add(urlBox)
+
+				Dim urlButton As New Button()
+				urlButton.Name = AddButtonControlName
+				urlButton.Text = AddCaption
+				urlButton.Location = New Point(OriginX + SettingsWidth + Gap, Gap)
+				urlButton.Width = WideButtonWidth
+				AddHandler urlButton.Click, AddressOf OnUrlButtonClick
+				SelectRecordsPanelControl.Controls.Add(urlButton)
+			Finally
+				Me.EnableControl()
+			End Try
+		End Sub
+
+		''' <summary>The select-records and add-record parts follow their radio buttons.</summary>
+		Private Sub UpdateSelectRecordsUI()
+			SelectRecordsPanelControl.Enabled = SelectRecordsRadioControl.Checked
+			WhereClausesPanelControl.Enabled = SelectRecordsRadioControl.Checked
+			AddRecordPanelControl.Enabled = AddRecordRadioControl.Checked
+		End Sub
+
+		''' <summary>
+		''' "TableAlias.Field Operator Operand.Value" of the query's clause at that position; ""
+		''' when there is no query or no such clause.
+		''' </summary>
+		Private Function BuildClauseString(ByVal position As Integer) As String
+			If Me.Query Is Nothing OrElse Not Me.Query.whereClauses.ContainsKey(position) Then Return ""
+			Dim clause As IDictionary = Me.Query.GetWhereClause(position)
+			Return CStr(clause("TableAlias")) & "." & CStr(clause("Field")) & " " & CStr(clause("Operator")) & " " & CStr(clause("Operand.Value"))
+		End Function
+
+		''' <summary>
+		''' One row per where clause of the query, in position order: its text and a Remove button
+		''' whose name ends in the clause position.
+		''' </summary>
+		Private Sub PopulateFields()
+			WhereClausesPanelControl.Controls.Clear()
+			Me.ClauseList = New ArrayList
+			If Me.Query Is Nothing Then Return
+
+			Dim row As Integer = 0
+			For Each key As Object In Me.Query.whereClauses.Keys
+				Dim position As Integer = CInt(key)
+				Me.ClauseList.Add(position)
+
+				Dim clauseLabel As New Label()
+				clauseLabel.Text = BuildClauseString(position)
+				clauseLabel.Location = New Point(OriginX, row * RowSpacing)
+				clauseLabel.Width = ListWidth - WideButtonWidth - Gap
+				WhereClausesPanelControl.Controls.Add(clauseLabel)
+
+				Dim removeButton As New Button()
+				removeButton.Name = "btnRemove" & position
+				removeButton.Text = "Remove"
+				removeButton.Location = New Point(OriginX + ListWidth - WideButtonWidth, row * RowSpacing)
+				removeButton.Width = WideButtonWidth
+				AddHandler removeButton.Click, AddressOf OnRemoveClauseClick
+				WhereClausesPanelControl.Controls.Add(removeButton)
+
+				row += 1
+			Next
+		End Sub
+
+		''' <summary>The where label shows only with clauses; then the parts follow the radio buttons.</summary>
+		Private Sub ConfigureUI()
+			WhereLabelControl.Visible = Me.ClauseList IsNot Nothing AndAlso Me.ClauseList.Count > 0
+			Me.UpdateSelectRecordsUI()
+		End Sub
+
+#End Region
+
 #Region "InitializeBindings"
 
 		Private Property TableInfoHashtable() As Hashtable

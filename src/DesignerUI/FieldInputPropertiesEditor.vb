@@ -88,11 +88,11 @@ Namespace DesignerUI
         ''' when it is unchecked. Each run strips the button action properties from the tag.
         ''' </summary>
         Private Sub RemoveButtonProperties() Handles rbtnTMMultiLine.CheckedChanged
-            Me.RemoveTagProperty("CausesValidation")
-            Me.RemoveTagProperty("Consumers")
-            Me.RemoveTagProperty("RedirectURL")
-            Me.RemoveTagProperty("RedirectArgument")
-            Me.RemoveTagProperty("CommandName")
+            Me.DeleteComponent("CausesValidation")
+            Me.DeleteComponent("Consumers")
+            Me.DeleteComponent("RedirectURL")
+            Me.DeleteComponent("RedirectArgument")
+            Me.DeleteComponent("CommandName")
         End Sub
 
         Private Sub pbxDisplayStyleHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbxDisplayStyleHelp.Click
@@ -126,6 +126,25 @@ Namespace DesignerUI
 
         Private Sub pbxListStyleHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbxListStyleHelp.Click
             HelpLauncher.ShowHelpTopic(Me, "ListStyleOptions")
+        End Sub
+
+        ''' <summary>Shows only the option panel of the selected display style.</summary>
+        Private Sub RefreshStyleOptions()
+            pnlLiteralLabelStyleOptions.Visible = rbtnDSLiteral.Checked OrElse rbtnDSLabel.Checked
+            pnlTextBoxStyleOptions.Visible = rbtnDSTextBox.Checked
+            pnlCheckBoxStyleOptions.Visible = rbtnDSCheckBox.Checked
+            pnlListStyleOptions.Visible = rbtnDSDropDownList.Checked OrElse rbtnDSListBox.Checked OrElse rbtnDSRadioButtonList.Checked
+            pnlButtonStyleOptions.Visible = rbtnDSPushButton.Checked OrElse rbtnDSLinkButton.Checked OrElse rbtnDSImageButton.Checked
+            pnlFileDownload.Visible = rbtnDSFileDownLoad.Checked
+        End Sub
+
+        ''' <summary>
+        ''' A display format applies to styles that show the value as text; encoding only to the
+        ''' literal and label styles.
+        ''' </summary>
+        Private Sub RefreshDisplayOptions()
+            gbxDisplayFormat.Enabled = rbtnDSLiteral.Checked OrElse rbtnDSLabel.Checked OrElse rbtnDSTextBox.Checked
+            gbxEncoding.Enabled = rbtnDSLiteral.Checked OrElse rbtnDSLabel.Checked
         End Sub
     End Class
 End Namespace

@@ -81,6 +81,24 @@ Partial Friend Class FieldSelectionPage
     Private Sub OnRemoveSpecificFields(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectedFieldsListBoxField.DoubleClick
         OnRemoveFields(sender, e)
     End Sub
+
+    ''' <summary>Moves the selected available fields to the end of the selected list.</summary>
+    Private Sub OnAddFields(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddFieldsButtonField.Click
+        Dim moved As New ArrayList(FieldsListBoxField.SelectedItems)
+        For Each item As Object In moved
+            FieldsListBoxField.Items.Remove(item)
+            SelectedFieldsListBoxField.Items.Add(item)
+        Next
+    End Sub
+
+    ''' <summary>Moves the selected fields back into the available list at their sorted place.</summary>
+    Private Sub OnRemoveFields(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveFieldsButtonField.Click
+        Dim moved As New ArrayList(SelectedFieldsListBoxField.SelectedItems)
+        For Each item As Object In moved
+            SelectedFieldsListBoxField.Items.Remove(item)
+            FieldsListBoxField.Items.Insert(ItemIndexOf(FieldsListBoxField, CType(item, System.Web.UI.WebControls.ListItem)), item)
+        Next
+    End Sub
 #End Region
 
 End Class

@@ -21,12 +21,12 @@ Namespace DesignerUI
 #Region "SuperClass Methods & Properties"
 
         ''' <summary>
-        ''' Edit mode goes to the base StepChanged through MyBase. The Shadows property named
+        ''' Edit mode goes to the base IsEditMode through MyBase. The Shadows property named
         ''' StepChanged in this class returns a Hashtable and is a different member.
         ''' </summary>
         Friend Sub New(ByVal isEditMode As Boolean)
             Call InitializeComponent()
-            MyBase.StepChanged = isEditMode
+            MyBase.IsEditMode = isEditMode
             ' DirectCast throws InvalidCastException when the host wizard is not an AppWizard.
             Me._wizardHost = DirectCast(Wizard, AppWizard)
         End Sub

@@ -72,6 +72,24 @@ Namespace DesignerUI
 
 #End Region
 
+    ''' <summary>Makes this dialog the current instance and fills it with a new page wizard.</summary>
+    Private Sub InitializeWizard()
+      Instance = Me
+      PageBuilder = New PageCreationWizard()
+      PageBuilder.Dock = DockStyle.Fill
+      Me.Controls.Add(PageBuilder)
+    End Sub
+
+    ''' <summary>The wizard takes the focus once the dialog shows.</summary>
+    Private Sub PageCreationDialog_Load(ByVal sender As Object, ByVal e As EventArgs)
+      PageBuilder.Select()
+    End Sub
+
+    ''' <summary>A closed dialog is no longer the current instance.</summary>
+    Private Sub PageCreationDialog_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+      If Instance Is Me Then Instance = Nothing
+    End Sub
+
   End Class
 
 End Namespace

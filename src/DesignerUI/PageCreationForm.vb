@@ -123,6 +123,23 @@ Namespace DesignerUI
     Private Sub ToggleTreeButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToggleTreeButton.Click
       Me.ToggleTreePanel()
     End Sub
+
+    ''' <summary>Shows or hides the tree together with its splitter.</summary>
+    Private Sub ToggleTreePanel()
+      TreePanel.Visible = Not TreePanel.Visible
+      TreeSplitter.Visible = TreePanel.Visible
+    End Sub
+
+    ''' <summary>
+    ''' The chosen node becomes SelectedNode; a page file (not a folder or group) also names the
+    ''' selected page.
+    ''' </summary>
+    Private Sub PageCreationTree_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs)
+      SelectedNode = e.Node
+      If TypeOf e.Node.Tag Is FileInfo Then
+        SelectedPageName = e.Node.Text
+      End If
+    End Sub
 #End Region
 
   End Class

@@ -219,6 +219,30 @@ Namespace DesignerUI
 
 #End Region
 
+    ''' <summary>
+    ''' Adds the five steps in wizard order, each pointing back at the one before it and the one
+    ''' before pointing on to it.
+    ''' </summary>
+    Private Sub InitializeSteps()
+      IntroductionStep = New PanelWizardStep2()
+      SelectionStep = New PageCreationForm()
+      LocationStep = New PageFolderSettingsControl()
+      OptionsStep = New PropertyPageEditor()
+      FinishStep = New PageFinishStep()
+
+      Dim names() As String = {IntroductionStepName, SelectionStepName, LocationStepName, OptionsStepName, FinishStepName}
+      Dim labels() As String = {"Introduction", "Page", "Location", "Options", "Finish"}
+      Dim wizardSteps() As PageCreationBaseStep = {IntroductionStep, SelectionStep, LocationStep, OptionsStep, FinishStep}
+
+      For i As Integer = 0 To wizardSteps.Length - 1
+        AddStep(names(i), wizardSteps(i), Nothing, Nothing, labels(i), True)
+        If i > 0 Then
+          wizardSteps(i).PreviousStep = names(i - 1)
+          wizardSteps(i - 1).NextStep = names(i)
+        End If
+      Next
+    End Sub
+
 #Region "Control Events"
 
     Private Sub cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpButtonControl.Click

@@ -46,6 +46,20 @@ Partial Friend Class PagePropertiesControl
 
     End Sub
 
+    ''' <summary>
+    ''' A change to the page shown (its file, bindings or layout, matched by path without case) or
+    ''' to everything marks the page modified.
+    ''' </summary>
+    Private Sub HandleEntityChanged(ByVal obj As Object, ByVal e As EntityChangeEventArgs)
+        If _currentPage Is Nothing Then Return
+        Select Case e.Type
+            Case EntityChangeEventArgs.EntityType.All
+                IsModified = True
+            Case EntityChangeEventArgs.EntityType.ASPXFile, EntityChangeEventArgs.EntityType.PageBindings, EntityChangeEventArgs.EntityType.PageLayout
+                If String.Equals(e.Name, CStr(_currentPage.Tag), StringComparison.OrdinalIgnoreCase) Then IsModified = True
+        End Select
+    End Sub
+
     Friend Function ValidatePageChange(ByVal context As TypedTreeNode, ByVal page As Crownwood.DotNetMagic.Controls.TabPage) As Boolean
 
 

@@ -13,6 +13,7 @@ Partial Class PageToolbarControl
     'Required by the Windows Form Designer
     Friend ComponentsHost As System.ComponentModel.IContainer
 
+    Friend WithEvents clickedButton As System.Windows.Forms.Button
     Friend WithEvents MainPanelControl As System.Windows.Forms.Panel
     Friend WithEvents ToolTipProviderControl As System.Windows.Forms.ToolTip
     Friend WithEvents TutorialButtonControl As Genghis.Windows.Forms.ThemedButton

@@ -52,5 +52,48 @@ Partial Friend Class PagingControlPage
 
 #End Region
 
+    Friend Const PaginationTypeAttribute As String = "PaginationType"
+
+    ''' <summary>
+    ''' Lists the pagination types and selects the bound compositor's one; with none, the first
+    ''' type is selected.
+    ''' </summary>
+    Private Sub Initialize()
+        PaginationTypeComboField.Items.Clear()
+        For Each item As System.Web.UI.WebControls.ListItem In New System.Web.UI.WebControls.ListItem() { _
+                CurrentPageOption, FirstItemOption, FirstPageOption, LastItemOption, LastPageOption, _
+                NextPageOption, PageSizeOption, PreviousPageOption, TotalItemsOption, TotalPagesOption}
+            PaginationTypeComboField.Items.Add(item)
+        Next
+
+        Dim current As String = ""
+        If AttributeGroup IsNot Nothing Then current = AttributeGroup.GetAttribute(PaginationTypeAttribute)
+        PaginationTypeComboField.SelectedIndex = 0
+        For i As Integer = 0 To PaginationTypeComboField.Items.Count - 1
+            If CType(PaginationTypeComboField.Items(i), System.Web.UI.WebControls.ListItem).Value = current Then
+                PaginationTypeComboField.SelectedIndex = i
+            End If
+        Next
+        ShowPageSizeOptions()
+    End Sub
+
+    ''' <summary>
+    ''' Stores the chosen type on the bound compositor; the page size instructions and button
+    ''' apply only to the PageSize type.
+    ''' </summary>
+    Private Sub PaginationTypeComboField_SelectedValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Dim selected As System.Web.UI.WebControls.ListItem = TryCast(PaginationTypeComboField.SelectedItem, System.Web.UI.WebControls.ListItem)
+        If selected Is Nothing Then Return
+        If AttributeGroup IsNot Nothing Then AttributeGroup.CreateOrUpdateAttribute(PaginationTypeAttribute, selected.Value)
+        ShowPageSizeOptions()
+    End Sub
+
+    Private Sub ShowPageSizeOptions()
+        Dim selected As System.Web.UI.WebControls.ListItem = TryCast(PaginationTypeComboField.SelectedItem, System.Web.UI.WebControls.ListItem)
+        Dim isPageSize As Boolean = selected IsNot Nothing AndAlso selected.Value = PageSizeOption.Value
+        PageSizeInstructionsLabelField.Visible = isPageSize
+        PaginationButtonComboField.Enabled = isPageSize
+    End Sub
+
 End Class
 End Namespace

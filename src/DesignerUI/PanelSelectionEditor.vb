@@ -169,6 +169,20 @@ Partial Friend Class PanelSelectionEditor
     End Sub
 
     ''' <summary>
+    ''' The step is complete once the right list holds an item, or when the step is switched off;
+    ''' Remove needs a selected item.
+    ''' </summary>
+    Private Sub UpdateStepCompletion()
+        Dim complete As Boolean = RightListBox.Items.Count > 0 OrElse Not EnableStepCheckBox.Checked
+        CanGoNext = complete
+        CanFinish = complete
+        RemoveButton.Enabled = RightListBox.SelectedItems.Count > 0
+        If Wizard IsNot Nothing Then
+            Wizard.NextEnabled = complete
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Compares by reference, not Equals, so an equal but distinct object gives False.
     ''' </summary>
     Private Function ObjectInArray(ByVal ListOfObjects As ArrayList, ByVal Obj As Object) As Boolean

@@ -147,9 +147,9 @@ Namespace DesignerUI
 
             ' This order differs from AllStepNames: ButtonPage comes third here. When several
             ' steps fail, the first failure in this array is the one shown.
-            Dim stepList As PanelWizardStep() = {DatabaseServerPage, TablesPage, ButtonPage, FieldAndPanelPage, QueryPage, SearchPage, FilterPage, OrderByPage, TotalsPage}
+            Dim stepList As BaseStep() = {DatabaseServerPage, TablesPage, ButtonPage, FieldAndPanelPage, QueryPage, SearchPage, FilterPage, OrderByPage, TotalsPage}
 
-            Dim batchStep As PanelWizardStep
+            Dim batchStep As BaseStep
             For Each batchStep In stepList
                 If Not IsNothing(batchStep) AndAlso ActiveStepNames.Contains(batchStep.Name) Then
                     batchStep.OnValidateStep(e)
@@ -223,13 +223,47 @@ Namespace DesignerUI
             Return arr
         End Function
 
+        ''' <summary>
+        ''' Creates every step once, then keeps the steps the dialog's page layout and wizard type
+        ''' call for: their crumbs are enabled and they are chained in that order. A pending jump
+        ''' is applied last.
+        ''' </summary>
+        Private Sub OnLoadSteps(ByVal sender As Object, ByVal e As EventArgs)
+            CreateSteps()
+
+            Dim dialog As PanelWizardDialog = PanelWizardDialog.Instance
+            Dim layoutName As String = ""
+            Dim wizardKind As PanelWizardDialog.WizardType = PanelWizardDialog.WizardType.Table
+            Dim mainPanel As GalvaVik.Designer.PanelControl = Nothing
+            If dialog IsNot Nothing Then
+                If dialog.PageName IsNot Nothing Then layoutName = dialog.PageName
+                wizardKind = dialog.CurrentWizardType
+                mainPanel = dialog.MainPanel
+            End If
+            ActiveStepNames = GetStepNames(layoutName, wizardKind, mainPanel, ActiveStepNames)
+
+            Dim previousName As String = ""
+            For Each stepName As String In AllStepNames
+                Dim isActive As Boolean = ActiveStepNames.Contains(stepName)
+                CType(BreadCrumbs(stepName), BreadCrumb).SetEnabled(isActive)
+                If isActive Then
+                    StepControl(stepName).PreviousStep = previousName
+                    If previousName <> "" Then StepControl(previousName).NextStep = stepName
+                    previousName = stepName
+                End If
+            Next
+
+            If ActiveStepNames.Count > 0 Then JumpToStep(CStr(ActiveStepNames(0)))
+            ApplyPendingJump()
+        End Sub
+
 #Region "Steps"
 
         ''' <summary>
         ''' Returns Nothing for an unknown name, and also for a known step whose page has not been
         ''' created yet.
         ''' </summary>
-        Private ReadOnly Property StepControl(ByVal stepName As String) As PanelWizardStep
+        Private ReadOnly Property StepControl(ByVal stepName As String) As BaseStep
             Get
                 Select Case stepName
                     Case "DatabaseServerStep" : Return DatabaseServerPage

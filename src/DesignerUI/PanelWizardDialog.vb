@@ -800,6 +800,23 @@ Namespace DesignerUI
       AddItems(lTableOrViews)
     End Sub
 
+    ''' <summary>Each name goes through ParseAndApply, in list order.</summary>
+    Friend Sub AddItems(ByVal lTableOrViews As ArrayList)
+      For Each lTableOrView As String In lTableOrViews
+        ParseAndApply(lTableOrView)
+      Next
+    End Sub
+
+    ''' <summary>
+    ''' Adds the table or view, joined with its schema as PanelWizardStep.JoinTwoParts does, to
+    ''' the table list once.
+    ''' </summary>
+    Friend Sub AddTableOrView(ByVal schemaName As String, ByVal tableOrViewName As String)
+      If TableList Is Nothing Then TableList = New ArrayList
+      Dim entry As String = PanelWizardStep.JoinTwoParts(tableOrViewName, schemaName)
+      If Not TableList.Contains(entry) Then TableList.Add(entry)
+    End Sub
+
 #End Region
 
 #Region "Base Form Functions"

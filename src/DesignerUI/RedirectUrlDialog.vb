@@ -121,5 +121,18 @@ Partial Friend Class RedirectUrlDialog
 
 #End Region
 
+    ''' <summary>
+    ''' Edits the selected "name=value" parameter in place; nothing selected, or no list set, does
+    ''' nothing.
+    ''' </summary>
+    Private Sub EditParameterButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EditParameterButton.Click
+        Dim index As Integer = ParameterListBox.SelectedIndex
+        If index < 0 OrElse ParameterList Is Nothing Then Return
+        Dim parameter As String = InputBox("Parameter (name=value):", "Edit Parameter", CStr(ParameterListBox.Items(index)))
+        If parameter.Trim() = "" Then Return
+        ParameterList(index) = parameter
+        ParameterListBox.Items(index) = parameter
+    End Sub
+
 End Class
 End Namespace

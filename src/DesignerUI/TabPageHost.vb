@@ -1,8 +1,10 @@
 Namespace DesignerUI
 ''' <summary>
-''' Holds the tab page, dock style, name and flags for one editor tab.
+''' Holds the tab page, dock style, name and flags for one editor tab; a control, so a form can
+''' place it.
 ''' </summary>
 Friend Class TabPageHost
+    Inherits Control
 
     Friend ActiveTab As Crownwood.DotNetMagic.Controls.TabPage
     Friend IsCollapsed As Boolean = False

@@ -81,7 +81,7 @@ Namespace DesignerUI
             End Set
         End Property
 
-        Private Sub InitializeComponent()
+        Protected Sub InitializeComponent()
             Me.AutoScroll = True
             Me.Name = "TagBinderBase"
             Me.Size = New System.Drawing.Size(600, 464)
@@ -446,6 +446,88 @@ Namespace DesignerUI
         Private Sub TagBinderBase_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
             Me.LoadBinding()
         End Sub 'TagBinderBase_Load
+
+        Private _isBinding As Boolean
+
+        ''' <summary>
+        ''' Binds the page to the compositor a tree node names in a definition; tagName is the kind
+        ''' of tag the page edits (e.g. "FieldValue").
+        ''' </summary>
+        Friend Sub New(ByVal node As MarkupTreeNode, ByVal definition As GalvaVik.Designer.ComponentDefinitions.ComponentDefinition, ByVal tagName As String)
+            Me.New()
+            Binder = node
+            Definition = definition
+            _tagName = tagName
+            AttributeGroup = FindCompositor()
+        End Sub
+
+        ''' <summary>The Type attribute of the bound compositor, "" when nothing is bound.</summary>
+        Friend Function TagType() As String
+            If AttributeGroup Is Nothing Then Return ""
+            Return AttributeGroup.GetAttribute("Type")
+        End Function
+
+        ''' <summary>The Type attribute of the definition the tag belongs to, "" without one.</summary>
+        Friend Function BindType() As String
+            If Definition Is Nothing Then Return ""
+            Return Definition.GetSelfAttribute("Type")
+        End Function
+
+        ''' <summary>The bound compositor's Name, else the tag name.</summary>
+        Friend Function ComputeTagID() As String
+            If AttributeGroup IsNot Nothing AndAlso AttributeGroup.GetAttribute("Name") <> "" Then
+                Return AttributeGroup.GetAttribute("Name")
+            End If
+            If _tagName Is Nothing Then Return ""
+            Return _tagName
+        End Function
+
+        ''' <summary>The compositor the bound node names (the tag name when there is no node).</summary>
+        Private Function FindCompositor() As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup
+            If Definition Is Nothing Then Return Nothing
+            If Binder IsNot Nothing AndAlso Binder.FieldName <> "" Then
+                Return Definition.GetCompositor(Binder.FieldName)
+            End If
+            Return Definition.GetCompositor(_tagName)
+        End Function
+
+        ''' <summary>
+        ''' Binds the page to its compositor when it loads; an already set compositor is kept.
+        ''' </summary>
+        Friend Overridable Sub LoadBinding()
+            _isBinding = True
+            Try
+                If AttributeGroup Is Nothing Then AttributeGroup = FindCompositor()
+            Finally
+                _isBinding = False
+            End Try
+        End Sub
+
+        Private Function ControlBeingRemoved() As Boolean
+            Return Me.Disposing OrElse Me.IsDisposed OrElse Me.Parent Is Nothing
+        End Function
+
+        Private Function IsBeingBoundToTag() As Boolean
+            Return _isBinding
+        End Function
+
+        ''' <summary>
+        ''' On leaving, a compositor that is no longer the definition's (renamed or removed) is
+        ''' replaced by the one the bound node names now.
+        ''' </summary>
+        Private Sub ChooseCompatibleTag()
+            Dim current As GalvaVik.Designer.ComponentDefinitions.ComponentAttributeGroup = FindCompositor()
+            If current IsNot Nothing AndAlso current IsNot AttributeGroup Then AttributeGroup = current
+        End Sub
+
+        ''' <summary>
+        ''' Removes the where clauses of the page's query (set through QDefn); without a query
+        ''' nothing changes.
+        ''' </summary>
+        Friend Sub Delete()
+            If Query Is Nothing Then Return
+            Query.whereClauses.Clear()
+        End Sub
     End Class 'TagBinderBase
 
 

@@ -166,5 +166,61 @@ Partial Friend Class UrlParameterDialog
 
 #End Region
 
+#Region "PARAMETER HANDLERS"
+
+    ''' <summary>Takes the chosen page, when it exists, as the content URL.</summary>
+    Private Sub BrowseButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim newFileName As String = ""
+        If AspxPageDialog.ShowDialog(Me) = DialogResult.OK AndAlso FileValid(AspxPageDialog.FileName, newFileName) Then
+            ContentUrlTextBox.Text = AspxPageDialog.FileName
+        End If
+    End Sub
+
+    ''' <summary>Typed content and a content URL exclude each other.</summary>
+    Private Sub ContentRadio_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+        ContentTextBox.Enabled = ContentRadio.Checked
+        AddExpressionToContentButton.Enabled = ContentRadio.Checked
+        ContentUrlTextBox.Enabled = Not ContentRadio.Checked
+        BrowseButton.Enabled = Not ContentRadio.Checked
+    End Sub
+
+    ''' <summary>Adds a "name=value" parameter to the list and the list box.</summary>
+    Private Sub AddParameterButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim parameter As String = InputBox("Parameter (name=value):", "Add Parameter")
+        If parameter.Trim() = "" Then Return
+        ParameterList.Add(parameter)
+        ParameterListBox.Items.Add(parameter)
+    End Sub
+
+    ''' <summary>Edits the selected parameter in place; nothing selected does nothing.</summary>
+    Private Sub EditParameterButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim index As Integer = ParameterListBox.SelectedIndex
+        If index < 0 Then Return
+        Dim parameter As String = InputBox("Parameter (name=value):", "Edit Parameter", CStr(ParameterListBox.Items(index)))
+        If parameter.Trim() = "" Then Return
+        ParameterList(index) = parameter
+        ParameterListBox.Items(index) = parameter
+    End Sub
+
+    Private Sub DeleteParameterButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim index As Integer = ParameterListBox.SelectedIndex
+        If index < 0 Then Return
+        ParameterList.RemoveAt(index)
+        ParameterListBox.Items.RemoveAt(index)
+    End Sub
+
+    ''' <summary>Inserts an expression such as {FV:Name} at the subject's caret.</summary>
+    Private Sub AddSubjectExpressionButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim expression As String = InputBox("Expression (for example {FV:Name}):", "Add Expression")
+        If expression <> "" Then SubjectTextBox.SelectedText = expression
+    End Sub
+
+    Private Sub AddExpressionToContentButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim expression As String = InputBox("Expression (for example {FV:Name}):", "Add Expression")
+        If expression <> "" Then ContentTextBox.SelectedText = expression
+    End Sub
+
+#End Region
+
 End Class
 End Namespace

@@ -23,7 +23,7 @@ Partial Friend Class FieldPropertiesPanel
     Friend FieldList As System.Collections.ArrayList
     Friend PrimaryKeys As GalvaVik.Designer.Schema.ColumnDefinition()
     Friend VirtualKeys As GalvaVik.Designer.Schema.ColumnDefinition()
-    Friend DbTable As GalvaVik.Designer.Schema.DesignerOptions
+    Friend DbTable As GalvaVik.Designer.DesignerOptions
     Friend DbSchema As GalvaVik.Designer.Schema.TableDefinition2
     Friend PendingChanges As System.Collections.ArrayList
 

@@ -72,7 +72,7 @@ Namespace DesignerUI.FieldEditor
             '
             'TableSettingsPage
             '
-            Me.QueryPageField = New QueryDesignerControl()
+            Me.QueryPageField = New QueryDesignerControl(Me)
             Me.QueryPageField.Name = "QueryPageField"
             Me.QueryPageField.Location = New System.Drawing.Point(8, 212)
             Me.QueryPageField.Size = New System.Drawing.Size(320, 96)

@@ -10,7 +10,7 @@ Namespace DesignerUI.FieldEditor
     Partial Friend Class TableSettingsPage
 
         Friend Schema As ApplicationDataCache
-        Friend TableInfo As DesignerOptions
+        Friend TableInfo As GalvaVik.Designer.DesignerOptions
         Friend IsLoaded As Boolean
         Friend ShouldRefresh As Boolean
         Friend ToolTips As TypedTreeNode
@@ -29,10 +29,10 @@ Namespace DesignerUI.FieldEditor
             evWaitCallBackCompleted.Set()
         End Sub
 
-        Private Sub CheckInTable(ByVal manager As ApplicationDataCache, ByVal info As DesignerOptions)
+        Private Sub CheckInTable(ByVal sender As Object, ByVal eventArgs As EntityChangeEventArgs)
         End Sub
 
-        Private Sub CheckOutTable(ByVal manager As ApplicationDataCache, ByVal info As DesignerOptions)
+        Private Sub CheckOutTable(ByVal manager As ApplicationDataCache, ByVal info As GalvaVik.Designer.DesignerOptions)
             Me.Schema = manager
             Me.TableInfo = info
         End Sub
@@ -48,6 +48,16 @@ Namespace DesignerUI.FieldEditor
             If Me.Visible AndAlso Me.ShouldRefresh Then
                 Me.UpdateTableView()
             End If
+        End Sub
+
+        ''' <summary>
+        ''' Hands the current table to the query page and clears the pending refresh; with no table
+        ''' nothing is shown.
+        ''' </summary>
+        Private Sub UpdateTableView()
+            Me.ShouldRefresh = False
+            If Me.TableInfo Is Nothing Then Return
+            QueryPageField.NotifyTableChanged(Nothing, Me.Schema, Me.TableInfo, Me.TableInfo.TableName)
         End Sub
 
     End Class
