@@ -11,6 +11,14 @@ Namespace DesignerUI
             Private _secondFilterName As String
             Private _fieldName As String
             Private _table As GalvaVik.Designer.ColumnInfo
+
+            Friend Sub New(ByVal caption As String, ByVal controlType As String, ByVal fieldName As String, ByVal table As GalvaVik.Designer.ColumnInfo, ByVal canDrop As Boolean)
+                _caption = caption
+                _controlType = controlType
+                _fieldName = fieldName
+                _table = table
+                _canDrop = canDrop
+            End Sub
         End Class
     End Class
 End Namespace

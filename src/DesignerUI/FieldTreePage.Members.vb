@@ -8,6 +8,15 @@ Namespace DesignerUI
             Private _fieldName As String
             Private _tableName As String
             Private _table As GalvaVik.Designer.ColumnInfo
+
+            Friend Sub New(ByVal columnTitle As String, ByVal sourceName As String, ByVal statisticKind As String, ByVal fieldName As String, ByVal table As GalvaVik.Designer.ColumnInfo, ByVal canDrop As Boolean)
+                _columnTitle = columnTitle
+                _sourceName = sourceName
+                _statisticKind = statisticKind
+                _fieldName = fieldName
+                _table = table
+                _canDrop = canDrop
+            End Sub
         End Class
     End Class
 End Namespace
