@@ -18,5 +18,24 @@ Partial Friend Class ButtonPropertiesPage
 #Region " Windows Form Designer generated code "
     Friend WithEvents ButtonPropertiesPanel As GalvaVik.DesignerUI.ButtonActionDialog
 #End Region
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.ButtonPropertiesPanel = New GalvaVik.DesignerUI.ButtonActionDialog()
+        Me.SuspendLayout()
+        '
+        'ButtonPropertiesPanel
+        '
+        Me.ButtonPropertiesPanel.Name = "ButtonPropertiesPanel"
+        Me.ButtonPropertiesPanel.Location = New System.Drawing.Point(8, 8)
+        Me.ButtonPropertiesPanel.Size = New System.Drawing.Size(320, 96)
+        Me.ButtonPropertiesPanel.TabIndex = 0
+        Me.Controls.Add(Me.ButtonPropertiesPanel)
+        '
+        'ButtonPropertiesPage
+        '
+        Me.Name = "ButtonPropertiesPage"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

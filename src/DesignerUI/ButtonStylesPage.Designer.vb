@@ -18,5 +18,24 @@ Partial Friend Class ButtonStylesPage
 #Region " Windows Form Designer generated code "
     Friend WithEvents ButtonStylesPanel As GalvaVik.DesignerUI.ImageUrlPropertyEditor
 #End Region
+
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.ButtonStylesPanel = New GalvaVik.DesignerUI.ImageUrlPropertyEditor()
+        Me.SuspendLayout()
+        '
+        'ButtonStylesPanel
+        '
+        Me.ButtonStylesPanel.Name = "ButtonStylesPanel"
+        Me.ButtonStylesPanel.Location = New System.Drawing.Point(8, 8)
+        Me.ButtonStylesPanel.Size = New System.Drawing.Size(320, 96)
+        Me.ButtonStylesPanel.TabIndex = 0
+        Me.Controls.Add(Me.ButtonStylesPanel)
+        '
+        'ButtonStylesPage
+        '
+        Me.Name = "ButtonStylesPage"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -101,5 +101,113 @@ Partial Friend Class FieldSelectionPage
     End Sub
 #End Region
 
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.FieldsListBoxField = New System.Windows.Forms.ListBox()
+        Me.SelectedFieldsListBoxField = New System.Windows.Forms.ListBox()
+        Me.SelectedFieldsLabelField = New System.Windows.Forms.Label()
+        Me.AddFieldsButtonField = New Genghis.Windows.Forms.ThemedButton()
+        Me.RemoveFieldsButtonField = New Genghis.Windows.Forms.ThemedButton()
+        Me.MoveUpButtonField = New System.Windows.Forms.Button()
+        Me.MoveDownButtonField = New System.Windows.Forms.Button()
+        Me.TableViewQueryLabelField = New System.Windows.Forms.Label()
+        Me.TableViewQueryComboBoxField = New System.Windows.Forms.ComboBox()
+        Me.AvailableFieldsLabel = New System.Windows.Forms.Label()
+        Me.FieldsInfoTipField = New InfoIconControl()
+        Me.SuspendLayout()
+        '
+        'FieldsListBoxField
+        '
+        Me.FieldsListBoxField.Name = "FieldsListBoxField"
+        Me.FieldsListBoxField.Location = New System.Drawing.Point(8, 8)
+        Me.FieldsListBoxField.Size = New System.Drawing.Size(320, 96)
+        Me.FieldsListBoxField.TabIndex = 0
+        Me.Controls.Add(Me.FieldsListBoxField)
+        '
+        'SelectedFieldsListBoxField
+        '
+        Me.SelectedFieldsListBoxField.Name = "SelectedFieldsListBoxField"
+        Me.SelectedFieldsListBoxField.Location = New System.Drawing.Point(8, 110)
+        Me.SelectedFieldsListBoxField.Size = New System.Drawing.Size(320, 96)
+        Me.SelectedFieldsListBoxField.TabIndex = 1
+        Me.Controls.Add(Me.SelectedFieldsListBoxField)
+        '
+        'SelectedFieldsLabelField
+        '
+        Me.SelectedFieldsLabelField.Name = "SelectedFieldsLabelField"
+        Me.SelectedFieldsLabelField.Location = New System.Drawing.Point(8, 212)
+        Me.SelectedFieldsLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.SelectedFieldsLabelField.TabIndex = 2
+        Me.Controls.Add(Me.SelectedFieldsLabelField)
+        '
+        'AddFieldsButtonField
+        '
+        Me.AddFieldsButtonField.Name = "AddFieldsButtonField"
+        Me.AddFieldsButtonField.Location = New System.Drawing.Point(8, 238)
+        Me.AddFieldsButtonField.Size = New System.Drawing.Size(320, 96)
+        Me.AddFieldsButtonField.TabIndex = 3
+        Me.Controls.Add(Me.AddFieldsButtonField)
+        '
+        'RemoveFieldsButtonField
+        '
+        Me.RemoveFieldsButtonField.Name = "RemoveFieldsButtonField"
+        Me.RemoveFieldsButtonField.Location = New System.Drawing.Point(8, 340)
+        Me.RemoveFieldsButtonField.Size = New System.Drawing.Size(320, 96)
+        Me.RemoveFieldsButtonField.TabIndex = 4
+        Me.Controls.Add(Me.RemoveFieldsButtonField)
+        '
+        'MoveUpButtonField
+        '
+        Me.MoveUpButtonField.Name = "MoveUpButtonField"
+        Me.MoveUpButtonField.Location = New System.Drawing.Point(8, 442)
+        Me.MoveUpButtonField.Size = New System.Drawing.Size(320, 24)
+        Me.MoveUpButtonField.TabIndex = 5
+        Me.Controls.Add(Me.MoveUpButtonField)
+        '
+        'MoveDownButtonField
+        '
+        Me.MoveDownButtonField.Name = "MoveDownButtonField"
+        Me.MoveDownButtonField.Location = New System.Drawing.Point(8, 472)
+        Me.MoveDownButtonField.Size = New System.Drawing.Size(320, 24)
+        Me.MoveDownButtonField.TabIndex = 6
+        Me.Controls.Add(Me.MoveDownButtonField)
+        '
+        'TableViewQueryLabelField
+        '
+        Me.TableViewQueryLabelField.Name = "TableViewQueryLabelField"
+        Me.TableViewQueryLabelField.Location = New System.Drawing.Point(8, 502)
+        Me.TableViewQueryLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.TableViewQueryLabelField.TabIndex = 7
+        Me.Controls.Add(Me.TableViewQueryLabelField)
+        '
+        'TableViewQueryComboBoxField
+        '
+        Me.TableViewQueryComboBoxField.Name = "TableViewQueryComboBoxField"
+        Me.TableViewQueryComboBoxField.Location = New System.Drawing.Point(8, 528)
+        Me.TableViewQueryComboBoxField.Size = New System.Drawing.Size(320, 21)
+        Me.TableViewQueryComboBoxField.TabIndex = 8
+        Me.Controls.Add(Me.TableViewQueryComboBoxField)
+        '
+        'AvailableFieldsLabel
+        '
+        Me.AvailableFieldsLabel.Name = "AvailableFieldsLabel"
+        Me.AvailableFieldsLabel.Location = New System.Drawing.Point(8, 555)
+        Me.AvailableFieldsLabel.Size = New System.Drawing.Size(320, 20)
+        Me.AvailableFieldsLabel.TabIndex = 9
+        Me.Controls.Add(Me.AvailableFieldsLabel)
+        '
+        'FieldsInfoTipField
+        '
+        Me.FieldsInfoTipField.Name = "FieldsInfoTipField"
+        Me.FieldsInfoTipField.Location = New System.Drawing.Point(8, 581)
+        Me.FieldsInfoTipField.Size = New System.Drawing.Size(16, 16)
+        Me.FieldsInfoTipField.TabIndex = 10
+        Me.Controls.Add(Me.FieldsInfoTipField)
+        '
+        'FieldSelectionPage
+        '
+        Me.Name = "FieldSelectionPage"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -122,5 +122,60 @@ Partial Friend Class LayoutFileSelectionPage
 
 #End Region
 
+    'Required by the Windows Form Designer: creates the controls the class uses.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.InstructionsInfoTipField = New InfoIconControl()
+        Me.BrowseButtonField = New System.Windows.Forms.Button()
+        Me.LayoutFileDialogField = New System.Windows.Forms.OpenFileDialog()
+        Me.LayoutFileLabelField = New System.Windows.Forms.Label()
+        Me.LayoutGroupField = New LineEditorControl()
+        Me.LayoutFileNameLabelField = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'InstructionsInfoTipField
+        '
+        Me.InstructionsInfoTipField.Name = "InstructionsInfoTipField"
+        Me.InstructionsInfoTipField.Location = New System.Drawing.Point(8, 8)
+        Me.InstructionsInfoTipField.Size = New System.Drawing.Size(16, 16)
+        Me.InstructionsInfoTipField.TabIndex = 0
+        Me.Controls.Add(Me.InstructionsInfoTipField)
+        '
+        'BrowseButtonField
+        '
+        Me.BrowseButtonField.Name = "BrowseButtonField"
+        Me.BrowseButtonField.Location = New System.Drawing.Point(8, 30)
+        Me.BrowseButtonField.Size = New System.Drawing.Size(320, 24)
+        Me.BrowseButtonField.TabIndex = 1
+        Me.Controls.Add(Me.BrowseButtonField)
+        '
+        'LayoutFileLabelField
+        '
+        Me.LayoutFileLabelField.Name = "LayoutFileLabelField"
+        Me.LayoutFileLabelField.Location = New System.Drawing.Point(8, 60)
+        Me.LayoutFileLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.LayoutFileLabelField.TabIndex = 2
+        Me.Controls.Add(Me.LayoutFileLabelField)
+        '
+        'LayoutGroupField
+        '
+        Me.LayoutGroupField.Name = "LayoutGroupField"
+        Me.LayoutGroupField.Location = New System.Drawing.Point(8, 86)
+        Me.LayoutGroupField.Size = New System.Drawing.Size(320, 14)
+        Me.LayoutGroupField.TabIndex = 3
+        Me.Controls.Add(Me.LayoutGroupField)
+        '
+        'LayoutFileNameLabelField
+        '
+        Me.LayoutFileNameLabelField.Name = "LayoutFileNameLabelField"
+        Me.LayoutFileNameLabelField.Location = New System.Drawing.Point(8, 106)
+        Me.LayoutFileNameLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.LayoutFileNameLabelField.TabIndex = 4
+        Me.Controls.Add(Me.LayoutFileNameLabelField)
+        '
+        'LayoutFileSelectionPage
+        '
+        Me.Name = "LayoutFileSelectionPage"
+        Me.ResumeLayout(False)
+    End Sub
 End Class
 End Namespace

@@ -94,7 +94,68 @@ Namespace DesignerUI
             Return iHeadTagFirstEndTag
         End Function
 
-
-
+        'Required by the Windows Form Designer: creates the controls the class uses.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            Me.PageTitleToolTipControl = New InfoIconControl()
+            Me.PageTitleTextBoxControl = New System.Windows.Forms.TextBox()
+            Me.PageTitleLabelControl = New System.Windows.Forms.Label()
+            Me.CompDefGroupBoxControl = New LineEditorControl()
+            Me.NoPageTitleLabelControl = New System.Windows.Forms.Label()
+            Me.ExplanationLabelControl = New System.Windows.Forms.Label()
+            Me.SuspendLayout()
+            '
+            'PageTitleToolTipControl
+            '
+            Me.PageTitleToolTipControl.Name = "PageTitleToolTipControl"
+            Me.PageTitleToolTipControl.Location = New System.Drawing.Point(8, 8)
+            Me.PageTitleToolTipControl.Size = New System.Drawing.Size(16, 16)
+            Me.PageTitleToolTipControl.TabIndex = 0
+            Me.Controls.Add(Me.PageTitleToolTipControl)
+            '
+            'PageTitleTextBoxControl
+            '
+            Me.PageTitleTextBoxControl.Name = "PageTitleTextBoxControl"
+            Me.PageTitleTextBoxControl.Location = New System.Drawing.Point(8, 30)
+            Me.PageTitleTextBoxControl.Size = New System.Drawing.Size(320, 20)
+            Me.PageTitleTextBoxControl.TabIndex = 1
+            Me.Controls.Add(Me.PageTitleTextBoxControl)
+            '
+            'PageTitleLabelControl
+            '
+            Me.PageTitleLabelControl.Name = "PageTitleLabelControl"
+            Me.PageTitleLabelControl.Location = New System.Drawing.Point(8, 56)
+            Me.PageTitleLabelControl.Size = New System.Drawing.Size(320, 20)
+            Me.PageTitleLabelControl.TabIndex = 2
+            Me.Controls.Add(Me.PageTitleLabelControl)
+            '
+            'CompDefGroupBoxControl
+            '
+            Me.CompDefGroupBoxControl.Name = "CompDefGroupBoxControl"
+            Me.CompDefGroupBoxControl.Location = New System.Drawing.Point(8, 82)
+            Me.CompDefGroupBoxControl.Size = New System.Drawing.Size(320, 14)
+            Me.CompDefGroupBoxControl.TabIndex = 3
+            Me.Controls.Add(Me.CompDefGroupBoxControl)
+            '
+            'NoPageTitleLabelControl
+            '
+            Me.NoPageTitleLabelControl.Name = "NoPageTitleLabelControl"
+            Me.NoPageTitleLabelControl.Location = New System.Drawing.Point(8, 102)
+            Me.NoPageTitleLabelControl.Size = New System.Drawing.Size(320, 20)
+            Me.NoPageTitleLabelControl.TabIndex = 4
+            Me.Controls.Add(Me.NoPageTitleLabelControl)
+            '
+            'ExplanationLabelControl
+            '
+            Me.ExplanationLabelControl.Name = "ExplanationLabelControl"
+            Me.ExplanationLabelControl.Location = New System.Drawing.Point(8, 128)
+            Me.ExplanationLabelControl.Size = New System.Drawing.Size(320, 20)
+            Me.ExplanationLabelControl.TabIndex = 5
+            Me.Controls.Add(Me.ExplanationLabelControl)
+            '
+            'PageTitleForm
+            '
+            Me.Name = "PageTitleForm"
+            Me.ResumeLayout(False)
+        End Sub
     End Class
 End Namespace
