@@ -378,7 +378,7 @@ Partial Public Class ApplicationOptionsDialog
             DesignerApplicationSettings.Current.GenerateLargeListSelector = cbxLargeListSelector.Checked
 
             If raiseEvent_F Then
-                DesignerUI.TableProperties.TabUtils.RaiseEntityChangeEvent(EntityChangeEventArgs.EntityType.SelectorControl, EntityChangeEventArgs.EntityAction.Changed, "", False)
+                DesignerUI.Main.MainForm.Instance.MainEntityChangeHandler.RaiseEntityChangeEvent(Me, New EntityChangeEventArgs(EntityChangeEventArgs.EntityType.SelectorControl, EntityChangeEventArgs.EntityAction.Changed, "", False))
             End If
 
             DesignerApplicationSettings.Current.Searchable = cbxSearchable.Checked

@@ -370,6 +370,7 @@ Namespace DesignerUI
             Else
                 ParseVisualBasic(masked)
             End If
+            ReadBaseTypes(masked)
             _regions.Sort(New PositionComparer)
         End Sub
 

@@ -986,7 +986,7 @@ Namespace DesignerUI
         ''' The selection arguments are not passed on, and the result is always False.
         ''' </summary>
         Friend Overrides Function PopulateTree(ByVal tree As System.Windows.Forms.TreeView, Optional ByVal nodeTextToSelect As String = Nothing, Optional ByVal nodeTypeToSelect As DesignerCatalog.NodeTypes = DesignerCatalog.NodeTypes.Invalid) As Boolean
-            Me.PopulateTree(tree)
+            MyBase.PopulateTree(tree)
             Return False
         End Function
 

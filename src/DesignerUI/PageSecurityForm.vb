@@ -445,7 +445,7 @@ Namespace DesignerUI
             '
             'PageSecurityForm
             '
-            Me.SecuritySettings = New ValueResolverControl()
+            Me.SecuritySettings = New SecuritySettings()
             Me.SecuritySettings.Name = "SecuritySettings"
             Me.SecuritySettings.Location = New System.Drawing.Point(8, 768)
             Me.SecuritySettings.Size = New System.Drawing.Size(320, 96)

@@ -512,9 +512,9 @@ Namespace DesignerUI
 
             tree.Nodes.Add(pageClassesGroupingNode)
 
-            codeFilePath = ApplicationFunctions.GetClassFilePath(Settings.CodeBehindFilepath)
+            codeFilePath = DesignerContext.GetTargetControlsPath(Settings.CodeBehindFilepath)
             ' populate the tree with the non page classes. The code is in the code file
-            ' whose path is returned by the GetClassFilePath function
+            ' whose path is returned by the GetTargetControlsPath function
             If classesNodeSuccess Then
                 ' Non-page classes go under the same "Classes" node as the page classes.
                 If (AddClassToTree(pageClassesGroupingNode, codeFilePath, nodeFound, nodeTextToSelect, nodeTypeToSelect)) Then

@@ -34,7 +34,7 @@ Namespace DesignerUI
                     Case 1
 
                         ' Check if app can have stored procedures
-                        Dim bCanAppHaveStoredProcedures As Boolean = Designer.ApplicationFunctions.CanApplicationHaveStoredProcedures()
+                        Dim bCanAppHaveStoredProcedures As Boolean = Designer.DesignerContext.ShouldGenerateAnyStoredProcedures()
 
                         If (bCanAppHaveStoredProcedures) Then
                             Dim pathToStoredProcedureDir As String = Designer.ApplicationFunctions.GetApplicationDirectory() & "\StoredProcedures"

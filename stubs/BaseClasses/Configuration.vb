@@ -314,6 +314,25 @@ Namespace BaseClasses.Configuration
             BaseApplicationPage
             UserIdentityTableClassName
         End Enum
+
+        Private Shared _current As ApplicationSettings
+
+        ''' <summary>The settings of the running application (its appSettings).</summary>
+        Public Shared ReadOnly Property Current() As ApplicationSettings
+            Get
+                If _current Is Nothing Then _current = New ApplicationSettings()
+                Return _current
+            End Get
+        End Property
+
+        ''' <summary>The sign-in page the application sends anonymous users to (its Login setting); "" without one.</summary>
+        Public ReadOnly Property SignInPageUrl() As String
+            Get
+                Dim value As String = System.Configuration.ConfigurationManager.AppSettings(ConfigurationKey.Login.ToString())
+                If value Is Nothing Then Return ""
+                Return value.Trim()
+            End Get
+        End Property
     End Class
 
 End Namespace
