@@ -73,9 +73,9 @@ Namespace DesignerUI
       End Sub
 
       ''' <summary>
-      ''' Loads the icons the trees share, once: one image for each IconIndices member, read from
-      ''' [designer]\DesignerUI\CodeTelescope\Images\[member name].gif (an empty image when the file
-      ''' is missing, so the indices stay in step), and the table of their indices by name.
+      ''' Loads the icons the trees share, once: one image for each IconIndices member, read from the
+      ''' image file of that name in [designer]\DesignerUI\CodeTelescope\Images (an empty image when
+      ''' there is none, so the indices stay in step), and the table of their indices by name.
       ''' </summary>
       Private Sub Initialize()
          If _iconImageList IsNot Nothing Then Return
@@ -83,9 +83,9 @@ Namespace DesignerUI
          Dim indices As New Hashtable(StringComparer.OrdinalIgnoreCase)
          Dim folder As String = SharedUtils.GetDesignerPath("", "") & ImagesPath
          For Each name As String In [Enum].GetNames(GetType(IconIndices))
-            Dim file As String = folder & name & ".gif"
-            If System.IO.File.Exists(file) Then
-               images.Images.Add(Image.FromFile(file))
+            Dim files As String() = If(Directory.Exists(folder), Directory.GetFiles(folder, name & ".*"), New String() {})
+            If files.Length > 0 Then
+               images.Images.Add(Image.FromFile(files(0)))
             Else
                images.Images.Add(New Bitmap(16, 16))
             End If
@@ -95,7 +95,7 @@ Namespace DesignerUI
          _iconImageList = images
       End Sub
 
-      ''' <summary>The first node under node (itself included) with the text nodeName, ignoring case.</summary>
+      ''' <summary>The first node under node (itself included) with the text, ignoring case, and of the type unless it is Invalid.</summary>
       Private Shared Function FindByText(ByVal node As DesignerCatalog.DesignerTreeNode, ByVal text As String, ByVal type As DesignerCatalog.NodeTypes) As DesignerCatalog.DesignerTreeNode
          If IsNothing(node) Then Return Nothing
          If String.Equals(node.Text, text, StringComparison.OrdinalIgnoreCase) AndAlso (type = DesignerCatalog.NodeTypes.Invalid OrElse node.Type = type) Then
