@@ -1,4 +1,9 @@
+Imports System.IO
+Imports System.Text
 Imports GalvaVik.Designer
+Imports GalvaVik.Designer.ComponentDefinitions
+Imports GalvaVik.DesignerUI
+Imports GalvaVik.DesignerUI.PageBuilder
 
 Public Class PageBuilderGroupTests
 
@@ -6,6 +11,51 @@ Public Class PageBuilderGroupTests
         "<XMLDefinition Generator=""GalvaVik Designer"" Version=""1.3.9"" DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition>" &
         "<Column InternalName=""id"" Priority=""1"" ColumnNum=""0""><columnName>id</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
         "</ColumnDefinition><TableName>Orders</TableName></XMLDefinition>"
+
+    <Fact>
+    Public Sub APreviewWritesThePageHtmlToATempFileAndLoadsItInTheBrowser()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "pagebuilder-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        SessionState.Item("AppDirectory") = folder
+        Try
+            Using preview As New HtmlPreviewControl()
+                preview.SetPreviewContent(New StringBuilder("<p>Orders</p>"), False)
+                Dim files As String() = Directory.GetFiles(folder, HtmlPreviewControl.PreviewFilePrefix & "0_*.html")
+                Assert.Single(files)
+                Assert.Equal("<p>Orders</p>", File.ReadAllText(files(0)))
+                Assert.True(preview.NavigationPending)
+            End Using
+        Finally
+            SessionState.Remove("AppDirectory")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ThePageEditorWritesChangedCodeBehindToItsFileUnlessThePageIsReadOnly()
+        Dim filePath As String = Path.Combine(Path.GetTempPath(), "pagebuilder-" & Guid.NewGuid().ToString("N") & ".aspx.vb")
+        File.WriteAllText(filePath, "old")
+        Using editor As New PageEditorControl(True, False)
+            editor.CodeBehindFile = filePath
+            editor.CodeBehindSyntaxEditor.Text = "Partial Class Orders"
+            editor.SynchronizeView(False)
+            Assert.Equal("Partial Class Orders", File.ReadAllText(filePath))
+            editor.IsPageReadOnly = True
+            editor.CodeBehindSyntaxEditor.Text = "changed"
+            editor.SynchronizeView(True)
+            Assert.Equal("Partial Class Orders", File.ReadAllText(filePath))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub APanelsSortOrderIsKeptInItsComponentDefinitionAndABlankOneRemovesIt()
+        Dim definition As New ComponentDefinition()
+        definition.AddCompositor("OrdersTable", New ComponentAttributeGroup("OrdersTable", "Table"))
+        Dim editor As New CBFEditor(definition, Nothing)
+        editor.UpdateSortOrder("OrdersTable", "OrderDate Desc", "")
+        Assert.Equal("OrderDate Desc", definition.GetCompositorPassthroughAttribute("OrdersTable", "DataReaderSortBy"))
+        editor.UpdateSortOrder("OrdersTable", "", "")
+        Assert.False(definition.GetCompositor("OrdersTable").IsPropertyExists("DataReaderSortBy", False))
+    End Sub
 
     <Fact>
     Public Sub QuickButtonsThatChangeRecordsNeedTheTablesPermission()
