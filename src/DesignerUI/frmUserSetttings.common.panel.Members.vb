@@ -5,18 +5,6 @@ Imports GalvaVik.Designer
 Namespace DesignerUI
 Partial Friend Class LanguageSettingsPage
 
-    Private _isEditMode As Boolean
-
-    ''' <summary>True when the step edits the languages of an existing application.</summary>
-    Friend Property IsEditMode() As Boolean
-        Get
-            Return _isEditMode
-        End Get
-        Set(ByVal value As Boolean)
-            _isEditMode = value
-        End Set
-    End Property
-
     ''' <summary>
     ''' The languages the designer can give an application: one for each language resource
     ''' template (ProjectTemplate.[culture].resx) in the designer's ProjectTemplates\Resources folder.
