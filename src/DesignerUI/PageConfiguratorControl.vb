@@ -893,9 +893,7 @@ Partial Friend Class PageConfiguratorControl
         CurrentPageName = Path.GetFileNameWithoutExtension(pagePath)
         CurrentPage = Nothing
         If XmlFilePath.EndsWith("xml") AndAlso File.Exists(XmlFilePath) Then
-            Using reader As New StreamReader(XmlFilePath)
-                CurrentPage = CType(New XmlSerializer(GetType(PageDefinition)).Deserialize(reader), PageDefinition)
-            End Using
+            CurrentPage = PageDefinition.LoadFromFile(New FileInfo(XmlFilePath))
         End If
         IsPageDirty = False
         PageTree.Nodes.Clear()
@@ -929,7 +927,8 @@ Partial Friend Class PageConfiguratorControl
 
     ''' <summary>
     ''' Writes CurrentPage to its definition file (or to pagePath when one is given) when it has
-    ''' changes or force is set; notify then tells the listeners that the configuration changed.
+    ''' changes or force is set; notify then tells the listeners that the configuration changed. A
+    ''' file that cannot be made writable keeps the page dirty.
     ''' </summary>
     Private Sub SavePage(ByVal notify As Boolean, ByVal force As Boolean, ByVal pagePath As String)
         If CurrentPage Is Nothing OrElse Not (IsPageDirty OrElse force) Then
@@ -939,10 +938,9 @@ Partial Friend Class PageConfiguratorControl
         If targetPath Is Nothing OrElse targetPath.Trim() = "" Then
             targetPath = XmlFilePath
         End If
-        Using writer As New StreamWriter(targetPath, False, New System.Text.UTF8Encoding(False))
-            Dim serializer As New XmlSerializer(GetType(PageDefinition))
-            serializer.Serialize(writer, CurrentPage)
-        End Using
+        If Not PageDefinition.SaveToFile(targetPath, CurrentPage) Then
+            Return
+        End If
         IsPageDirty = False
         If notify Then
             RaiseConfigurationChanged()

@@ -58,6 +58,29 @@ Public Class PageBuilderGroupTests
     End Sub
 
     <Fact>
+    Public Sub APendingSaveWritesThePageDefinitionUnlessTheLocatorIsSuspended()
+        Dim filePath As String = Path.Combine(Path.GetTempPath(), "pagebuilder-" & Guid.NewGuid().ToString("N") & ".xml")
+        Using configurator As New PageConfiguratorControl()
+            configurator.XmlFilePath = filePath
+            configurator.CurrentPage = New PageDefinition()
+            configurator.IsPageDirty = True
+            configurator.IsSavePending = True
+            SourceFileLocator.Suspend()
+            Try
+                configurator.ProcessPendingSave()
+            Finally
+                SourceFileLocator.[Resume]()
+            End Try
+            Assert.False(File.Exists(filePath))
+            Assert.False(configurator.IsSavePending)
+            configurator.IsSavePending = True
+            configurator.ProcessPendingSave()
+            Assert.NotNull(PageDefinition.LoadFromFile(New FileInfo(filePath)))
+            Assert.False(configurator.IsPageDirty)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub QuickButtonsThatChangeRecordsNeedTheTablesPermission()
         Dim table As New Designer.Schema.TableDefinition2(OrdersDefinition)
         table.CanDeleteRecords(DefinitionDocument.DataSources.Database) = False
