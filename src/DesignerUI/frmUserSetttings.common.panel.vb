@@ -163,8 +163,8 @@ Partial Friend Class LanguageSettingsPage
         Return indexCount
     End Function
 
-    Protected Friend Overrides Sub OnValidated(ByVal success As Boolean, ByVal errors As ArrayList)
-        MyBase.OnValidated(success, errors)
+    Protected Friend Overrides Sub OnCompleted(ByVal success As Boolean, ByVal errors As ArrayList)
+        MyBase.OnCompleted(success, errors)
     End Sub
 
     ''' <summary>
