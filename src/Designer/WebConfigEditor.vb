@@ -15,7 +15,7 @@ Partial Friend Class WebConfigEditor
     ''' </summary>
     Friend Sub New()
 
-        Dim configPath As String = SharedUtils.GetApplicationPath("", "Web.Config")
+        Dim configPath As String = SharedUtils.GetApplicationPath("", "Web.config")
 
         ' The path is computed once and never recomputed, so this loop ends only after the user
         ' restores the file at this same path. Each pass shows the error again.

@@ -655,13 +655,13 @@ Partial Friend Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Whether the designer's own database (DesignerDB\Designer.mdb) can be opened. Callers stop
-    ''' quietly when it cannot.
+    ''' Whether the designer's own database (DesignerDB\Designer.mdb), where one is installed, can
+    ''' be opened. Callers stop quietly when it cannot.
     ''' </summary>
     Friend Function CanConnectToDesignerDatabse() As Boolean
         Dim databasePath As String = SharedUtils.GetDesignerPath("DesignerDB", "Designer.mdb")
         If Not File.Exists(databasePath) Then
-            Return False
+            Return True
         End If
         Try
             Using connection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & databasePath)
