@@ -27,6 +27,11 @@ Friend Class ListItem2
             Return ItemTag
         End Get
     End Property
+
+    ' A list shows the item by its text.
+    Public Overrides Function ToString() As String
+        Return DisplayText
+    End Function
 End Class
 
 

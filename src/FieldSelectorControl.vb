@@ -85,15 +85,20 @@ Partial Class FieldSelectorControl
 
     ''' <summary>
     ''' AllFields, then the columns of the tables tableFields gives for each connection (by
-    ''' connection name: one table name or a list of them), shown as "Table.Column". A table whose
-    ''' columns cannot be read adds nothing.
+    ''' connection name: one table name or a list of them; without tableFields, every table of
+    ''' the connection), shown as "Table.Column". A table whose columns cannot be read adds nothing.
     ''' </summary>
     Private Function allFieldsFromConnectionsAndTables(ByVal reload As Boolean, ByVal dbConnections() As BaseClasses.Configuration.DatabaseConnection, ByVal tableFields As Hashtable) As ArrayList
         Dim options As ArrayList = AllFields(reload)
-        If dbConnections Is Nothing OrElse tableFields Is Nothing Then Return options
+        If dbConnections Is Nothing Then Return options
 
         For Each connection As BaseClasses.Configuration.DatabaseConnection In dbConnections
-            Dim tables As Object = tableFields(connection.ConnectionName)
+            Dim tables As Object
+            If tableFields Is Nothing Then
+                tables = GalvaVik.Designer.SchemaLookup.GetTableNames(connection)
+            Else
+                tables = tableFields(connection.ConnectionName)
+            End If
             Dim tableNames As New ArrayList
             If TypeOf tables Is String Then
                 tableNames.Add(tables)

@@ -124,4 +124,22 @@ Public Class JobsDbTests
         Assert.Empty(_messages)
     End Sub
 
+    ' Databases > New > Virtual Primary Key: the key form, opened on the application's
+    ' connections, offers the columns of their tables.
+    <Fact>
+    Public Sub VirtualKeyFormOffersTheColumnsOfTheApplicationsTables()
+        Execute(Nothing, "CREATE DATABASE " & _database)
+        Execute(_database, "CREATE TABLE customers (id INT PRIMARY KEY, name VARCHAR(50))")
+        File.WriteAllText(Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" &
+                          Security.SecurityElement.Escape(TestConnection().ToConfigurationString()) & """ /></appSettings></configuration>")
+
+        Dim connections As ArrayList = New DatabaseConnectionManager().GetConnections()
+        Using keyForm As New CompositeKeyForm(CType(connections.ToArray(GetType(DatabaseConnection)), DatabaseConnection()))
+            Dim box As ComboBox = keyForm.DbftGroup.FieldSelectorComboBoxField
+            Dim fields As String() = box.Items.Cast(Of Object)().Select(Function(item) box.GetItemText(item)).ToArray()
+            Assert.Contains("customers.name", fields)
+            Assert.Contains("customers.id", fields)
+        End Using
+    End Sub
+
 End Class
