@@ -67,8 +67,12 @@ Partial Friend Class CustomizationWizardDialog
     Private Sub SetupWizard()
         Instance = Me
         WizardControl = New CustomizationWizard()
+        ' The wizard is a form of its own, held here as a child window.
+        WizardControl.TopLevel = False
+        WizardControl.FormBorderStyle = FormBorderStyle.None
         WizardControl.Dock = DockStyle.Fill
         Me.Controls.Add(WizardControl)
+        WizardControl.Visible = True
     End Sub
 
     ''' <summary>

@@ -35,13 +35,15 @@ Partial Friend Class StartPageSettingsForm
     Private Sub RefreshCleanup()
         Dim excluded As New Hashtable(StringComparer.OrdinalIgnoreCase)
         For Each pagePath As String In GetPageFilePaths()
-            excluded(Path.GetFileName(pagePath)) = True
+            ' The project shows the application folder as "Presentation Layer (Pages)".
+            excluded(pagePath.Replace("Presentation Layer (Pages)\", "").Replace("\", "/")) = True
         Next
         Dim pages As New ArrayList()
         Dim appDirectory As String = ApplicationFunctions.GetApplicationDirectory()
         For Each file As String In ApplicationFunctions.GetFilesOfPattern(appDirectory, "*.aspx", True)
-            If excluded.ContainsKey(Path.GetFileName(file)) Then Continue For
-            pages.Add(file.Substring(appDirectory.Length).TrimStart("\"c).Replace("\", "/"))
+            Dim page As String = file.Substring(appDirectory.Length).Replace("\", "/").TrimStart("/"c)
+            If excluded.ContainsKey(page) Then Continue For
+            pages.Add(page)
         Next
         pages.Sort(StringComparer.OrdinalIgnoreCase)
 
@@ -62,7 +64,7 @@ Partial Friend Class StartPageSettingsForm
     ''' <summary>A page that is named must exist in the application folder; an empty choice is allowed.</summary>
     Private Sub CheckPage(ByVal cmb As ComboBox)
         Dim page As String = cmb.Text.Trim()
-        If page <> "" AndAlso Not File.Exists(Path.Combine(ApplicationFunctions.GetApplicationDirectory(), page.Replace("/", "\"))) Then
+        If page <> "" AndAlso Not File.Exists(Path.Combine(ApplicationFunctions.GetApplicationDirectory(), page.Replace("/"c, Path.DirectorySeparatorChar))) Then
             _errorProvider.SetError(cmb, "The page " & page & " does not exist in the application.")
         Else
             _errorProvider.SetError(cmb, "")

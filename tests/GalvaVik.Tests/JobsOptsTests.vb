@@ -1,0 +1,149 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports GalvaVik.Designer
+Imports GalvaVik.DesignerUI
+
+''' <summary>
+''' The Tools, Customize and Help jobs (application options, start pages, e-mail server, About),
+''' through the forms their menu handlers open, on a small open application (its folder with a
+''' Web.config, AppInfo.xml and a few pages). The forms are shown modeless. Needs a display.
+''' </summary>
+Public Class JobsOptsTests
+    Implements IDisposable
+
+    Private ReadOnly _app As String = Path.Combine(Path.GetTempPath(), "gvopts_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(_app, "Shared"))
+        Directory.CreateDirectory(Path.Combine(_app, "Orders"))
+        File.WriteAllText(Path.Combine(_app, "Web.Config"), "<configuration><appSettings /></configuration>")
+        File.WriteAllText(Path.Combine(_app, "AppInfo.xml"), "<AppInfo><FrameworkVersion>3.5</FrameworkVersion></AppInfo>")
+        File.WriteAllText(Path.Combine(_app, "Shared", "Default.aspx"), "")
+        File.WriteAllText(Path.Combine(_app, "Shared", "LargeListSelector.aspx"), "")
+        File.WriteAllText(Path.Combine(_app, "Orders", "ShowOrders.aspx"), "")
+        SessionState.Item("AppDirectory") = _app
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SessionState.Remove("AppDirectory")
+        Directory.Delete(_app, True)
+    End Sub
+
+    ' Job 19, Tools > Application Generation Options: OK stores the pages to create per table.
+    <Fact>
+    Public Sub ApplicationOptionsOkStoresThePagesToCreateInTheApplication()
+        Using dialog As New ApplicationOptionsDialog()
+            dialog.Show()
+            dialog.cbxEditTable.Checked = True
+            dialog.cbxViewTable.Checked = False
+            dialog.cbxAddRecord.Checked = False
+            dialog.cbxEditRecord.Checked = False
+            dialog.cbxViewRecord.Checked = True
+            dialog.btnOk.PerformClick()
+            Assert.Equal(DialogResult.OK, dialog.DialogResult)
+        End Using
+        Assert.Equal("ET,VR", AppInfoSettings.GetApplicationSettings(_app).GetOptionString("StdPages", Nothing, ""))
+    End Sub
+
+    Private Class StartPageSettingsWindow
+        Inherits StartPageSettingsForm
+        Friend Sub Activate1()
+            OnActivated(EventArgs.Empty)
+        End Sub
+    End Class
+
+    ' Job 20, Tools > Configure Start Page: the lists offer the application's own pages, and OK
+    ' writes the choices into Web.config; a page that does not exist blocks OK.
+    <Fact>
+    Public Sub StartPagesAreChosenAmongTheApplicationPagesAndWrittenToWebConfig()
+        Using form As New StartPageSettingsWindow()
+            form.Show()
+            form.Activate1()
+            Assert.Equal(New Object() {"Orders/ShowOrders.aspx", "Shared/Default.aspx"}, form._startPageComboBox.Items.Cast(Of Object)().ToArray())
+            Assert.Equal("Shared/Default.aspx", form._startPageComboBox.Text)
+            form._errorPageComboBox.Text = "Shared/Missing.aspx"
+            Assert.False(form._okButton.Enabled)
+            form._errorPageComboBox.Text = ""
+            form._startPageComboBox.Text = "Orders/ShowOrders.aspx"
+            form._okButton.PerformClick()
+            Assert.Equal(DialogResult.OK, form.DialogResult)
+        End Using
+        Assert.Equal("Orders/ShowOrders.aspx", DesignerContext.GetDefaultPage())
+    End Sub
+
+    ' Job 21, Tools > E-mail Server Setup: the SMTP settings go into the mail settings of Web.config
+    ' and come back into the form; credentials only with basic authentication.
+    <Fact>
+    Public Sub EmailServerSettingsAreSavedInWebConfigAndReadBack()
+        Using form As New EmailServerSetupForm()
+            form.Show()
+            form.EmailAddressTextBoxField.Text = "shop@example.com"
+            form.HostTextBoxField.Text = "smtp.example.com"
+            form.PortNumberTextBoxField.Text = "587"
+            form.BasicAuthenticationRadioField.Checked = True
+            form.UserNameTextBoxField.Text = "shop"
+            form.PasswordTextBoxField.Text = "secret"
+            form.OkButtonField.PerformClick()
+            Assert.Equal(DialogResult.OK, form.DialogResult)
+        End Using
+        Dim config As String = File.ReadAllText(Path.Combine(_app, "Web.Config"))
+        Assert.Contains("host=""smtp.example.com""", config)
+        Assert.Contains("userName=""shop""", config)
+        Using form As New EmailServerSetupForm()
+            form.Show()
+            Assert.Equal("shop@example.com", form.EmailAddressTextBoxField.Text)
+            Assert.Equal("587", form.PortNumberTextBoxField.Text)
+            Assert.True(form.UserNameTextBoxField.Enabled)
+            form.DefaultCredentialsRadioField.Checked = True
+            Assert.False(form.UserNameTextBoxField.Enabled)
+        End Using
+    End Sub
+
+    ' Job 42, Help > About: edition and version; no licence, so no product key.
+    <Fact>
+    Public Sub AboutShowsEditionAndVersionAndNoKeyWithoutALicence()
+        Using about As New AboutForm()
+            about.Show()
+            Assert.Equal(If(EditionManager.GetEdition(), ""), about.EditionLabel.Text)
+            Assert.Equal("Version " & SharedUtils.GetVersionMajorMinorBuild(), about.VersionLabel.Text)
+            Assert.Equal("", about.LicenseKeyTextBox.Text)
+            Assert.True(about.LicenseKeyTextBox.ReadOnly)
+        End Using
+    End Sub
+
+    ' Job 22, Tools > Role-Based Security: the wizard opens on its user table step, with its six steps.
+    <Fact>
+    Public Sub SecurityWizardOpensOnTheUserTableStep()
+        Using owner As New Main.MainForm(New String() {}), wizard As New RoleBasedSecurityWizard(RoleBasedSecurityWizard.EditMode.EditAppliction, owner)
+            wizard.Show()
+            Assert.Equal(6, wizard.Steps.Count)
+            Assert.IsType(Of UserTableStep)(wizard.GetCurrentStep())
+        End Using
+    End Sub
+
+    ' Job 34, Customize > Code Customization Wizard: the dialog holds the wizard, which opens on
+    ' its introduction step.
+    <Fact>
+    Public Sub CodeCustomizationWizardOpensOnItsIntroduction()
+        Using owner As New Main.MainForm(New String() {}), dialog As New CustomizationWizardDialog()
+            dialog.Show()
+            Assert.Same(dialog, CustomizationWizardDialog.CurrentDialog)
+            Assert.Equal(4, dialog.Wizard.Steps.Count)
+            Assert.Same(dialog.Wizard.GetStep(CustomizationWizard.IntroductionStepName), dialog.Wizard.GetCurrentStep())
+        End Using
+    End Sub
+
+    ' Job 35, Customize > Code Telescope: with an application open, the main window shows the
+    ' Code Telescope tab.
+    <Fact>
+    Public Sub CodeTelescopeTabIsShownForTheOpenApplication()
+        Using form As New Main.MainForm(New String() {})
+            form.Show()
+            form.objTreeView.OnCodeTelescopeClick(Nothing, EventArgs.Empty)
+            Dim tab As Control = form.objMainTabControl.tabctrlTabs.SelectedTab
+            Assert.Equal("tabpageCodeTelescope", tab.Name)
+            Assert.IsType(Of CodeTelescopeControl)(tab.Controls(0))
+        End Using
+    End Sub
+
+End Class
