@@ -39,10 +39,18 @@ Public Class JobsOptsTests
             dialog.cbxAddRecord.Checked = False
             dialog.cbxEditRecord.Checked = False
             dialog.cbxViewRecord.Checked = True
+            ' Sample search and one-to-many controls take the place of the filter and search boxes.
+            dialog.cbxSampleControls.Checked = False
+            dialog.cbxFilterControl.Checked = True
+            dialog.cbxSampleControls.Checked = True
+            Assert.False(dialog.cbxFilterControl.Checked)
+            Assert.False(dialog.cbxFilterControl.Enabled)
             dialog.btnOk.PerformClick()
             Assert.Equal(DialogResult.OK, dialog.DialogResult)
         End Using
-        Assert.Equal("ET,VR", AppInfoSettings.GetApplicationSettings(_app).GetOptionString("StdPages", Nothing, ""))
+        Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_app)
+        Assert.Equal("ET,VR", settings.GetOptionString("StdPages", Nothing, ""))
+        Assert.False(settings.GetOptionBoolean("Filterable", Nothing, True))
     End Sub
 
     Private Class StartPageSettingsWindow
@@ -122,7 +130,7 @@ Public Class JobsOptsTests
     End Sub
 
     ' Job 34, Customize > Code Customization Wizard: the dialog holds the wizard, which opens on
-    ' its introduction step.
+    ' its introduction step; Cancel closes it.
     <Fact>
     Public Sub CodeCustomizationWizardOpensOnItsIntroduction()
         Using owner As New Main.MainForm(New String() {}), dialog As New CustomizationWizardDialog()
@@ -130,6 +138,10 @@ Public Class JobsOptsTests
             Assert.Same(dialog, CustomizationWizardDialog.CurrentDialog)
             Assert.Equal(4, dialog.Wizard.Steps.Count)
             Assert.Same(dialog.Wizard.GetStep(CustomizationWizard.IntroductionStepName), dialog.Wizard.GetCurrentStep())
+            ' Escape (the wizard's Cancel) closes the dialog and keeps its size for the next time.
+            dialog.CancelButton.PerformClick()
+            Assert.Null(CustomizationWizardDialog.CurrentDialog)
+            Assert.Equal(dialog.Size, owner.CustomizationWizardSize)
         End Using
     End Sub
 
