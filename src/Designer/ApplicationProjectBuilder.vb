@@ -729,8 +729,8 @@ Friend Class ApplicationProjectBuilder
         'Tokenize project (.csproj or .vbproj) files
         Dim path, extension, fileName As String
 
-        path = file.Substring(0, file.LastIndexOf("\"))
-        fileName = file.Substring(file.LastIndexOf("\") + 1)
+        path = System.IO.Path.GetDirectoryName(file)
+        fileName = System.IO.Path.GetFileName(file)
 
         ' The extension is everything after the first dot. "Sales.vbproj" gives "vbproj", but
         ' "My.Sales.vbproj" gives "sales.vbproj" and does not match below.
@@ -793,7 +793,7 @@ Friend Class ApplicationProjectBuilder
         ' Rename file
         If fileName.IndexOf(TemplateToken, StringComparison.InvariantCulture) >= 0 Then
             Dim newFileName As String = fileName.Replace(TemplateToken, appShortName)
-            Dim newFile As String = path & "\" & newFileName
+            Dim newFile As String = System.IO.Path.Combine(path, newFileName)
             If System.IO.File.Exists(newFile) Then
                 ' In automatic mode the existing target is replaced. If it cannot be deleted, this
                 ' file keeps its template name. In manual mode the existing target is kept and

@@ -146,7 +146,7 @@ Namespace Designer
             ' Trim removes backslashes from both ends. The default directory becomes the parent
             ' folder, so "C:\Apps\Shop\" gives AppDirectory "C:\Apps\Shop" and Defaultdirectory
             ' "C:\Apps".
-            DesignerSettings.Current.Defaultdirectory = appDirectory.Substring(0, appDirectory.LastIndexOf("\", StringComparison.InvariantCulture))
+            DesignerSettings.Current.Defaultdirectory = System.IO.Path.GetDirectoryName(appDirectory)
 
             strDisplayName = AppInfoSettings.Current.GetOptionString("Name", Nothing, "")
 
