@@ -1,0 +1,83 @@
+Imports System.Windows.Forms
+Imports GalvaVik.Designer
+Imports GalvaVik.DesignerUI
+Imports GalvaVik.DesignerUI.Main
+
+' The page group's jobs on the main window, as its menus and toolbar call them (MainForm.Jobs.vb).
+' Needs a display (xvfb-run). The no-licence state disables the items; a test enables the one it
+' clicks, as a licensed designer would have it.
+Public Class JobsPageTests
+    Implements IDisposable
+
+    Private ReadOnly _form As MainForm
+    Private ReadOnly _livePreview As Boolean = DesignerSettings.Current.ViewLivePreview
+    Private ReadOnly _appExplorer As Boolean = DesignerSettings.Current.ViewAppExplorer
+
+    Public Sub New()
+        _form = New MainForm(New String() {})
+        _form.Show()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        DesignerSettings.Current.ViewLivePreview = _livePreview
+        DesignerSettings.Current.ViewAppExplorer = _appExplorer
+        _form.Dispose()
+    End Sub
+
+    ' Job 9: with no page editor and the tree not focused, Edit > Select All goes to the edit
+    ' manager, which works on the focused text box.
+    <Fact>
+    Public Sub EditSelectAllSelectsTheTextOfTheFocusedBox()
+        _form.tbxSearchString.Text = "grid panel"
+        _form.ActiveControl = _form.tbxSearchString
+        _form.tbxSearchString.SelectionLength = 0
+
+        EditMenuHandler.Edit_Click(_form.miEdit_SelectAll, EventArgs.Empty)
+
+        Assert.Equal("grid panel", _form.tbxSearchString.SelectedText)
+    End Sub
+
+    ' Job 11: View > Application Explorer unchecked hides the tree's pane and is remembered;
+    ' View > Output hides the output area and clears its check mark.
+    <Fact>
+    Public Sub ViewItemsHideTheirPanes()
+        _form.miView_ApplicationExplorer.Checked = True
+        ContextManager.ShowMainTreeView(True)
+        ContextManager.ShowOutputArea(True)
+
+        _form.miView_ApplicationExplorer.PerformClick()
+        _form.miView_Output.PerformClick()
+
+        Assert.False(_form.objTreeView.Visible)
+        Assert.False(DesignerSettings.Current.ViewAppExplorer)
+        Assert.False(_form.miView_Output.Checked)
+    End Sub
+
+    ' Job 12: Live Preview and Design Mode are an exclusive pair, and the choice is what the next
+    ' main window's View menu starts with.
+    <Fact>
+    Public Sub LivePreviewIsKeptForTheNextWindow()
+        _form.miView_LivePreview.PerformClick()
+        Assert.False(_form.miView_DesignMode.Checked)
+        _form.Dispose()
+
+        Using nextForm As New MainForm(New String() {})
+            Assert.True(nextForm.miView_LivePreview.Checked)
+            Assert.False(nextForm.miView_DesignMode.Checked)
+        End Using
+    End Sub
+
+    ' Job 44: the New button's arrow opens the drop-down with the File > New items.
+    <Fact>
+    Public Sub NewDropDownOffersTheNewItems()
+        _form.tbbNewMenu.Enabled = True
+        _form.tbbNewMenu.PerformClick()
+        Application.DoEvents()
+
+        Assert.True(_form.tbbNewMenu.DropDown.Visible)
+        Assert.Contains(_form.miFile_New_Page2a, _form.tbbNewMenu.DropDownItems.Cast(Of ToolStripItem)())
+        _form.tbbNewMenu.HideDropDown()
+    End Sub
+
+End Class
