@@ -29,6 +29,7 @@ Partial Friend Class AddPanelWizard
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        InitializeSteps()
 
         JumpToStep(ShowTableCaption)
     End Sub
@@ -130,6 +131,28 @@ Partial Friend Class AddPanelWizard
                 Me.JumpToStep(CType(curStep, TSWizards.BaseStep))
                 ' Breaking here so that we do not scroll all the way up the list
                 Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Adds the three steps in wizard order, each pointing on to the next and back to the one
+    ''' before.
+    ''' </summary>
+    Private Sub InitializeSteps()
+        IntroductionStep = New AddPanelIntroductionStep()
+        SelectionStep = New AddPanelSelectionStep()
+        FinishStep = New AddPanelFinishStep()
+
+        Dim names() As String = {IntroductionStepName, SelectionStepName, FinishStepName}
+        Dim labels() As String = {"Introduction", "Panel", "Finish"}
+        Dim wizardSteps() As AddPanelBaseStep = {IntroductionStep, SelectionStep, FinishStep}
+
+        For i As Integer = 0 To wizardSteps.Length - 1
+            AddStep(names(i), wizardSteps(i), Nothing, Nothing, labels(i), True)
+            If i > 0 Then
+                wizardSteps(i).PreviousStep = names(i - 1)
+                wizardSteps(i - 1).NextStep = names(i)
             End If
         Next
     End Sub

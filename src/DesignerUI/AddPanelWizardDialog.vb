@@ -88,8 +88,11 @@ Partial Friend Class AddPanelWizardDialog
     Private Sub InitializePopupDialog()
         CurrentDialog = Me
         WizardControl = New AddPanelWizard(PanelTreeView, ComponentDef, PanelName, InsertPosition)
+        WizardControl.TopLevel = False
+        WizardControl.FormBorderStyle = FormBorderStyle.None
         WizardControl.Dock = DockStyle.Fill
         Me.Controls.Add(WizardControl)
+        WizardControl.Show()
     End Sub
 
     ''' <summary>The wizard takes the focus once the dialog shows.</summary>

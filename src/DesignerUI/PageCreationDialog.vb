@@ -76,8 +76,11 @@ Namespace DesignerUI
     Private Sub InitializeWizard()
       Instance = Me
       PageBuilder = New PageCreationWizard()
+      PageBuilder.TopLevel = False
+      PageBuilder.FormBorderStyle = FormBorderStyle.None
       PageBuilder.Dock = DockStyle.Fill
       Me.Controls.Add(PageBuilder)
+      PageBuilder.Show()
     End Sub
 
     ''' <summary>The wizard takes the focus once the dialog shows.</summary>

@@ -68,6 +68,39 @@ Public Class JobsPageTests
         End Using
     End Sub
 
+    ' Job 13: File > New > Page opens the page creation wizard on its introduction; on its
+    ' location step, choosing a user control gives the page name the .ascx extension.
+    <Fact>
+    Public Sub PageCreationWizardNamesAUserControlAscx()
+        Using dialog As New PageCreationDialog()
+            dialog.Show()
+            Application.DoEvents()
+            Dim wizard As PageCreationWizard = dialog.WizardController
+            Assert.Same(wizard.IntroductionStep, wizard.CurrentStep)
+            Assert.True(wizard.NextEnabled)
+
+            wizard.JumpToStep(PageCreationWizard.LocationStepName)
+            wizard.LocationStep.PageNameBoxField.Text = "Orders.aspx"
+            wizard.LocationStep.AscxRadioButton.Checked = True
+
+            Assert.Equal("Orders.ascx", wizard.LocationStep.PageNameBoxField.Text)
+        End Using
+    End Sub
+
+    ' Job 14: File > New > Panel opens the add panel wizard (ShowWizard, shown modeless here) on
+    ' its introduction, from which Next leads on to the panel selection.
+    <Fact>
+    Public Sub AddPanelWizardOpensOnItsIntroduction()
+        Using dialog As New AddPanelWizardDialog(_form.objTreeView, Nothing, AddPanelWizardDialog.InsertPanelPosition.None, "")
+            dialog.Show()
+            Application.DoEvents()
+            Dim wizard As AddPanelWizard = dialog.Controller
+            Assert.Same(wizard.IntroductionStep, wizard.CurrentStep)
+            Assert.True(wizard.NextEnabled)
+            Assert.Same(wizard.SelectionStep, wizard.GetStep(wizard.IntroductionStep.NextStep))
+        End Using
+    End Sub
+
     ' Job 44: the New button's arrow opens the drop-down with the File > New items.
     <Fact>
     Public Sub NewDropDownOffersTheNewItems()
