@@ -25,17 +25,27 @@ Public Class JobsPageTests
         _form.Dispose()
     End Sub
 
-    ' Job 9: with no page editor and the tree not focused, Edit > Select All goes to the edit
-    ' manager, which works on the focused text box.
+    ' Job 9: with a page open on its Design tab but no page editor, Edit > Select All goes to the
+    ' edit manager, which works on the focused text box.
     <Fact>
-    Public Sub EditSelectAllSelectsTheTextOfTheFocusedBox()
-        _form.tbxSearchString.Text = "grid panel"
-        _form.ActiveControl = _form.tbxSearchString
-        _form.tbxSearchString.SelectionLength = 0
+    Public Sub EditSelectAllWithAPageOpenSelectsTheTextOfTheFocusedBox()
+        Dim pageFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "jobspage_" & Guid.NewGuid().ToString("N") & ".aspx")
+        IO.File.WriteAllText(pageFile, "<html></html>")
+        Dim pageNode As New TypedTreeNode("Orders.aspx", 0, 0, TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeStatusType.Active)
+        pageNode.Tag = pageFile
+        Try
+            WorkAreaManager.SetDesignerTreeNodeSelected(pageNode, True)
+            _form.tbxSearchString.Text = "grid panel"
+            _form.ActiveControl = _form.tbxSearchString
+            _form.tbxSearchString.SelectionLength = 0
 
-        EditMenuHandler.Edit_Click(_form.miEdit_SelectAll, EventArgs.Empty)
+            EditMenuHandler.Edit_Click(_form.miEdit_SelectAll, EventArgs.Empty)
 
-        Assert.Equal("grid panel", _form.tbxSearchString.SelectedText)
+            Assert.Equal("grid panel", _form.tbxSearchString.SelectedText)
+        Finally
+            WorkAreaManager.ClearWorkArea()
+            IO.File.Delete(pageFile)
+        End Try
     End Sub
 
     ' Job 11: View > Application Explorer unchecked hides the tree's pane and is remembered;

@@ -50,6 +50,10 @@ Namespace DesignerUI.Main
             Me.objMainTabControl = New MainTabControl()
             Me.objMainTabControl.Dock = DockStyle.Fill
             Me.objMainPanel.Controls.Add(Me.objMainTabControl)
+            ' The open page's preview on its Design tab; the Edit menu and the editors expect it.
+            Me.objWebBrowserControl = New WebBrowserHostControl()
+            Me.objWebBrowserControl.Dock = DockStyle.Fill
+            Me.objPagePropertiesTabControl.tabpageDesign.Controls.Add(Me.objWebBrowserControl)
         End Sub
 
         ''' <summary>
