@@ -92,11 +92,12 @@ Partial Friend Class AddPanelWizardDialog
         WizardControl.FormBorderStyle = FormBorderStyle.None
         WizardControl.Dock = DockStyle.Fill
         Me.Controls.Add(WizardControl)
-        WizardControl.Show()
     End Sub
 
     ''' <summary>The wizard takes the focus once the dialog shows.</summary>
     Private Sub AddPanelWizardDialog_Load(ByVal sender As Object, ByVal e As EventArgs)
+        ' Shown only now: a form shown before ShowDialog is disabled by it (Mono).
+        WizardControl.Show()
         WizardControl.Select()
     End Sub
 

@@ -80,11 +80,12 @@ Namespace DesignerUI
       PageBuilder.FormBorderStyle = FormBorderStyle.None
       PageBuilder.Dock = DockStyle.Fill
       Me.Controls.Add(PageBuilder)
-      PageBuilder.Show()
     End Sub
 
     ''' <summary>The wizard takes the focus once the dialog shows.</summary>
     Private Sub PageCreationDialog_Load(ByVal sender As Object, ByVal e As EventArgs)
+      ' Shown only now: a form shown before ShowDialog is disabled by it (Mono).
+      PageBuilder.Show()
       PageBuilder.Select()
     End Sub
 
