@@ -57,12 +57,12 @@ Public Class JobsBuildTests
         File.WriteAllText(Path.Combine(_app, "App.cs"), code)
     End Sub
 
-    ' Job 23: Build, as the toolbar button calls it: the application is compiled with its response file.
+    ' Job 23: Build > Build: the application is compiled with its response file.
     <Fact>
     Public Sub BuildCompilesTheApplicationWithItsResponseFileAndReportsSuccess()
         WriteSource("public class App { }")
         Using form As MainForm = ShownMainForm()
-            form.HandleBuildApplication()
+            form.miBuild_Build.PerformClick()
             Assert.Equal(MainForm.buildSuccessMsg, form.objMainStatusBar.Text)
         End Using
         Assert.True(File.Exists(Path.Combine(_app, "Shop.dll")))
@@ -77,6 +77,18 @@ Public Class JobsBuildTests
             Assert.Equal(MainForm.buildFailedMsg, form.objMainStatusBar.Text)
         End Using
         Assert.Contains(_messages, Function(m) m.StartsWith("Build failed: "))
+    End Sub
+
+    ' Job 24: Rebuild All builds with every file regenerated, for this build only.
+    <Fact>
+    Public Sub RebuildAllBuildsAndClearsRegenerateAllAfterwards()
+        WriteSource("public class App { }")
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_RebuildAll.PerformClick()
+            Assert.Equal(MainForm.buildSuccessMsg, form.objMainStatusBar.Text)
+        End Using
+        Assert.False(DesignerApplicationSettings.Current.RegenerateAll)
+        Assert.True(File.Exists(Path.Combine(_app, "Shop.dll")))
     End Sub
 
     ' Job 25: Regenerate Stored Procedures on an application that has none.
