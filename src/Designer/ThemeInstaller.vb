@@ -266,9 +266,9 @@ Friend Class ThemeInstaller
 		Dim styleSheetFiles() As String = Directory.GetFiles(sourceDirectory, "*.css")
 		Dim styleSheetFile As String
 		For Each styleSheetFile In styleSheetFiles
-			' The substring keeps the leading backslash. For example, "...\Blue\site.css" gives
-			' "\site.css", so the file lands directly in the destination root.
-			If MigrationHelpers.CopyFileWithPrompt(styleSheetFile, destinationDirectory & styleSheetFile.Substring(styleSheetFile.LastIndexOf("\")), False, True) = DialogResult.Cancel Then
+			' Only the file name is kept. For example, "...\Blue\site.css" gives "\site.css", so
+			' the file lands directly in the destination root.
+			If MigrationHelpers.CopyFileWithPrompt(styleSheetFile, destinationDirectory & "\" & Path.GetFileName(styleSheetFile), False, True) = DialogResult.Cancel Then
 				Exit Sub
 			End If
 		Next
@@ -279,7 +279,7 @@ Friend Class ThemeInstaller
 		Dim graphicsFile As String
 		For Each graphicsFile In graphicsFiles
 			' Same path split as for the style sheets, but the target folder is Images.
-			If MigrationHelpers.CopyFileWithPrompt(graphicsFile, imagesDirectory & graphicsFile.Substring(graphicsFile.LastIndexOf("\")), False, True) = DialogResult.Cancel Then
+			If MigrationHelpers.CopyFileWithPrompt(graphicsFile, imagesDirectory & "\" & Path.GetFileName(graphicsFile), False, True) = DialogResult.Cancel Then
 				Exit Sub
 			End If
 		Next

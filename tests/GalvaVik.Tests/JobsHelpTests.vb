@@ -1,0 +1,132 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports GalvaVik.Designer
+Imports GalvaVik.DesignerUI
+Imports GalvaVik.DesignerUI.Main
+
+' The Help menu, the toolbar search box, Visual Studio and the Deploy menu as MainForm's handlers
+' call them. No browser or Visual Studio here: the hand-over (WebBrowserUtils.Browse, Process.Start)
+' fails and the program names what it was handing over in its error box, which is read and closed.
+Public Class JobsHelpTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "gvhelp_" & Guid.NewGuid().ToString("N").Substring(0, 10))
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SessionState.Remove("AppDirectory")
+        If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
+    End Sub
+
+    ' The text of the first message box the action shows (closed at once), or Nothing.
+    Private Shared Function ShownMessage(ByVal action As Action) As String
+        Dim text As String = Nothing
+        Using timer As New Timer()
+            timer.Interval = 100
+            AddHandler timer.Tick, Sub()
+                                       Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                       If box Is Nothing Then Return
+                                       If text Is Nothing Then text = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                                       box.Close()
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return text
+    End Function
+
+    ' The link Browse was handed: its error box starts "Error navigating to <link>.  Please try ...".
+    Private Shared Function Browsed(ByVal action As Action) As String
+        Dim text As String = ShownMessage(action)
+        Assert.StartsWith("Error navigating to ", text)
+        Return text.Substring(20, text.IndexOf(".  Please") - 20)
+    End Function
+
+    ' Job 36: Customize > Launch Visual Studio saves, then hands the application's solution file on.
+    <Fact>
+    Public Sub LaunchVisualStudioHandsOnTheApplicationsSolution()
+        Dim app As String = Path.Combine(_folder, "Shop")
+        Directory.CreateDirectory(app)
+        File.WriteAllText(Path.Combine(app, "Shop.sln"), "")
+        SessionState.Item("AppDirectory") = app
+        Using form As New MainForm(New String() {})
+            Assert.StartsWith("Unable to open " & Path.Combine(app, "Shop.sln") & " in Microsoft Visual Studio", _
+                ShownMessage(Sub() form.miCustomize_LaunchVisualStudio.PerformClick()))
+        End Using
+    End Sub
+
+    ' Job 37: a help part with no topic in HelpMap.xml opens the online help of the running version.
+    <Fact>
+    Public Sub HelpPartWithoutMappedTopicOpensTheVersionsOnlineHelp()
+        Using form As New MainForm(New String() {})
+            Assert.Equal("http://www.galvavik.example/Designer/" & SharedUtils.GetVersionMajorMinorBuild() & "/WebHelp/GalvaVik_Designer_Help.htm", _
+                Browsed(Sub() form.miDeploy_DeployToProduction.PerformClick()))
+        End Using
+    End Sub
+
+    ' Job 38: the search box searches the user forum, spaces sent as '+'.
+    <Fact>
+    Public Sub SearchBoxSearchesTheUserForum()
+        Using form As New MainForm(New String() {})
+            form.tbxSearchString.Text = " page style "
+            Assert.StartsWith("http://sjc.galvavik.example/tool/mb?keywords=page+style&", Browsed(Sub() form.SearchOnline()))
+        End Using
+    End Sub
+
+    ' Job 39: a page style in the designer's ApplicationThemes folder goes into the application:
+    ' layouts into Shared, style sheets into the root, images into Images.
+    <Fact>
+    Public Sub ThemeIsInstalledFromTheLocalThemesFolder()
+        Dim themeName As String = "Test" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim theme As String = Path.Combine(SharedUtils.GetCodePath(), "ApplicationThemes", themeName)
+        Directory.CreateDirectory(theme)
+        Try
+            For Each name As String In New String() {"Dialog_Page", "Menu", "Menu_Item", "Other", "Page", "Record", "Table_View", "Footer", _
+                    "Grand_Total_Row", "Page_Total_Row", "Search", "Header_Row", "Record_Row", "Range_Filter", "Date_Range_Filter"}
+                File.WriteAllText(Path.Combine(theme, name & ".xml"), "<" & name & " />")
+            Next
+            File.WriteAllText(Path.Combine(theme, "Page.html"), "<html />")
+            File.WriteAllText(Path.Combine(theme, "Styles.css"), "body {}")
+            File.WriteAllText(Path.Combine(theme, "logo.gif"), "GIF89a")
+            Dim app As String = Path.Combine(_folder, "Shop")
+            Directory.CreateDirectory(app)
+            ThemeInstaller.InstallTheme(themeName, app)
+            Assert.Equal("<html />", File.ReadAllText(Path.Combine(app, "Shared", "Page.html")))
+            Assert.True(File.Exists(Path.Combine(app, "Shared", "Date_Range_Filter.xml")))
+            Assert.True(File.Exists(Path.Combine(app, "Styles.css")))
+            Assert.True(File.Exists(Path.Combine(app, "Images", "logo.gif")))
+        Finally
+            Directory.Delete(theme, True)
+        End Try
+    End Sub
+
+    ' Job 40: Help > Buy opens the buy page.
+    <Fact>
+    Public Sub BuyOpensTheBuyPage()
+        Using form As New MainForm(New String() {})
+            Assert.Equal("http://www.galvavik.example/buy", Browsed(Sub() form.miHelp_Buy.PerformClick()))
+        End Using
+    End Sub
+
+    ' Job 43: Deploy > Edit Assembly Information writes the checked version and the other fields to
+    ' the application's AssemblyInfo file and keeps the deployment folder in its settings.
+    <Fact>
+    Public Sub DeploymentOptionsWriteAssemblyInformationAndFolder()
+        Dim app As String = Path.Combine(_folder, "Shop")
+        Directory.CreateDirectory(app)
+        File.WriteAllText(Path.Combine(app, "AssemblyInfo.vb"), "<Assembly: AssemblyProduct(""Shop"")>" & vbLf & "<Assembly: AssemblyVersion(""1.0.*"")>" & vbLf)
+        SessionState.Item("AppDirectory") = app
+        AppInfoSettings.Current.SetOptionValue("FrameworkVersion", "Framework11", Nothing)
+        Dim target As String = Path.Combine(_folder, "Deploy")
+        Using form As New DeploymentOptionsForm()
+            form.Show()
+            Assert.Equal("1.0.*", form.VersionTextBoxField.Text)
+            form.VersionTextBoxField.Text = " 2. 3.40"
+            form.FolderTextBoxField.Text = target
+            form.OkButtonField.PerformClick()
+            Assert.Equal(DialogResult.OK, form.DialogResult)
+        End Using
+        Assert.Contains("AssemblyVersion(""2.3.40"")", File.ReadAllText(Path.Combine(app, "AssemblyInfo.vb")))
+        Assert.Equal(target, AppInfoSettings.Current.GetOptionString("DefaultDeploymentFolder", Nothing, ""))
+    End Sub
+
+End Class
