@@ -115,7 +115,7 @@ Public Class JobsHelpTests
         Directory.CreateDirectory(app)
         File.WriteAllText(Path.Combine(app, "AssemblyInfo.vb"), "<Assembly: AssemblyProduct(""Shop"")>" & vbLf & "<Assembly: AssemblyVersion(""1.0.*"")>" & vbLf)
         SessionState.Item("AppDirectory") = app
-        AppInfoSettings.Current.SetOptionValue("FrameworkVersion", "Framework11", Nothing)
+        AppInfoSettings.Current.SetOptionValue("FrameworkVersion", "1.1", Nothing)
         Dim target As String = Path.Combine(_folder, "Deploy")
         Using form As New DeploymentOptionsForm()
             form.Show()
@@ -127,6 +127,50 @@ Public Class JobsHelpTests
         End Using
         Assert.Contains("AssemblyVersion(""2.3.40"")", File.ReadAllText(Path.Combine(app, "AssemblyInfo.vb")))
         Assert.Equal(target, AppInfoSettings.Current.GetOptionString("DefaultDeploymentFolder", Nothing, ""))
+    End Sub
+
+    ' Job 43: with "Generate MSI installer" on a 3.5 application, the deployment templates become the
+    ' application's solution, installer and web deployment projects in the deployment folder.
+    <Fact>
+    Public Sub DeploymentOptionsPrepareTheInstallerProjectsFromTheTemplates()
+        Dim templates As String = Path.Combine(SharedUtils.GetCodePath(), "ProjectTemplates", "VS2008", "deployment")
+        Directory.CreateDirectory(templates)
+        File.WriteAllText(Path.Combine(templates, "ProjectTemplate.sln"), "Solution MyProjectName ProjectDeployment")
+        File.WriteAllText(Path.Combine(templates, "ProjectInstaller.vdproj"), "Installer MyProjectName ProjectInstallerProductCode ""ProductVersion"" = ""8:0.9.0""")
+        ' The installer project takes the versions of the BaseClasses and ApplicationInstaller libraries of the install.
+        Dim baseClasses As String = Path.Combine(SharedUtils.GetCodePath(), "BaseClasses", "bin", "VS2008")
+        Dim installerBin As String = Path.Combine(SharedUtils.GetCodePath(), "ApplicationInstaller", "bin")
+        Directory.CreateDirectory(baseClasses)
+        Directory.CreateDirectory(installerBin)
+        File.Copy(GetType(BaseClasses.Utils.StringUtils).Assembly.Location, Path.Combine(baseClasses, "BaseClasses.dll"), True)
+        File.Copy(GetType(BaseClasses.Utils.StringUtils).Assembly.Location, Path.Combine(installerBin, "ApplicationInstaller.dll"), True)
+        File.WriteAllText(Path.Combine(templates, "ProjectDeployment.wdproj"), "Deployment MyProjectName")
+        Dim app As String = Path.Combine(_folder, "Shop")
+        Directory.CreateDirectory(app)
+        File.WriteAllText(Path.Combine(app, "AssemblyInfo.vb"), "<Assembly: AssemblyVersion(""1.0.0"")>" & vbLf)
+        SessionState.Item("AppDirectory") = app
+        SessionState.Item("AppShortName") = "Shop"
+        AppInfoSettings.Current.SetOptionValue("FrameworkVersion", "3.5", Nothing)
+        Dim target As String = Path.Combine(_folder, "Deploy")
+        Try
+            Using form As New DeploymentOptionsForm()
+                form.Show()
+                form.FolderTextBoxField.Text = target
+                form.GenerateMsiInstallerCheckBoxField.Checked = True
+                form.OkButtonField.PerformClick()
+            End Using
+            Assert.Equal("Solution Shop Shop_deploy", File.ReadAllText(Path.Combine(target, "Shop.sln")))
+            Assert.StartsWith("Deployment Shop", File.ReadAllText(Path.Combine(target, "Shop_deploy", "Shop_deploy.wdproj")))
+            Dim installer As String = File.ReadAllText(Path.Combine(target, "Shop_setup", "Shop_setup.vdproj"))
+            Assert.StartsWith("Installer Shop ", installer)
+            Assert.DoesNotContain("ProjectInstallerProductCode", installer)
+            Assert.Contains("""ProductVersion"" = ""8:1.0.0""", installer)
+        Finally
+            SessionState.Remove("AppShortName")
+            For Each folder As String In New String() {"ProjectTemplates", "BaseClasses", "ApplicationInstaller"}
+                Directory.Delete(Path.Combine(SharedUtils.GetCodePath(), folder), True)
+            Next
+        End Try
     End Sub
 
 End Class
