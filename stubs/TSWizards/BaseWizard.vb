@@ -361,10 +361,14 @@ Namespace TSWizards
         End Sub
 
         ' A modal wizard closes by its DialogResult; a modeless top-level one is closed; one placed inside
-        ' another form only keeps the result for its host.
+        ' another form ends that form with the same result.
         Private Sub CloseWith(ByVal result As DialogResult)
             DialogResult = result
             If Not Modal AndAlso TopLevel Then Close()
+            If Not TopLevel AndAlso ParentForm IsNot Nothing Then
+                ParentForm.DialogResult = result
+                If Not ParentForm.Modal Then ParentForm.Close()
+            End If
         End Sub
 
 #End Region

@@ -94,6 +94,10 @@ Public Class JobsPageTests
             wizard.LocationStep.AscxRadioButton.Checked = True
 
             Assert.Equal("Orders.ascx", wizard.LocationStep.PageNameBoxField.Text)
+
+            ' The wizard's Cancel ends the dialog that hosts it.
+            CType(wizard.Controls.Find("cancel", True)(0), Button).PerformClick()
+            Assert.True(dialog.IsDisposed)
         End Using
     End Sub
 
