@@ -101,14 +101,18 @@ Public Class JobsPageTests
         End Using
     End Sub
 
-    ' Job 14: File > New > Panel opens the add panel wizard (ShowWizard, shown modeless here) on
-    ' its introduction, from which Next leads on to the panel selection.
+    ' Job 14: File > New > Panel opens the add panel wizard (ShowWizard, shown modeless here) for
+    ' the selected page's definition, on its introduction, from which Next leads on to the panel
+    ' selection.
     <Fact>
     Public Sub AddPanelWizardOpensOnItsIntroduction()
-        Using dialog As New AddPanelWizardDialog(_form.objTreeView, Nothing, AddPanelWizardDialog.InsertPanelPosition.None, "")
+        Dim pageFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "jobspage_" & Guid.NewGuid().ToString("N") & ".aspx")
+        Dim compDef As ComponentDefinitions.ComponentDefinition = ComponentDefinitionCache.GetComponentDefinition(FileManager.GetCBFFilePath(PageFileOperations.GetLayoutFilePath(pageFile)), False)
+        Using dialog As New AddPanelWizardDialog(_form.objTreeView, compDef, AddPanelWizardDialog.InsertPanelPosition.None, "")
             dialog.Show()
             Application.DoEvents()
             Dim wizard As AddPanelWizard = dialog.Controller
+            Assert.Same(compDef, wizard.ComponentDef)
             Assert.Same(wizard.IntroductionStep, wizard.CurrentStep)
             Assert.True(wizard.NextEnabled)
             Assert.Same(wizard.SelectionStep, wizard.GetStep(wizard.IntroductionStep.NextStep))
