@@ -22,7 +22,7 @@ Public Class JobsBuildTests
     Public Sub New()
         Directory.CreateDirectory(_app)
         File.WriteAllText(Path.Combine(_app, "AppInfo.xml"), "<AppInfo><FrameworkVersion>2.0</FrameworkVersion><CodeLanguage>C#</CodeLanguage></AppInfo>")
-        File.WriteAllText(Path.Combine(_app, "Web.Config"), "<configuration><appSettings /></configuration>")
+        File.WriteAllText(Path.Combine(_app, "Web.config"), "<configuration><appSettings /></configuration>")
         SessionState.Item("AppDirectory") = _app
         SessionState.Item("AppShortName") = "Shop"
         SessionState.Item("AppVirtualDirectory") = "ShopVD"

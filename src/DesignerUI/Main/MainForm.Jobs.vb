@@ -78,8 +78,10 @@ Partial Friend Class MainForm
         If nameDialog.ShowDialog(Me) <> DialogResult.OK Then
             Return
         End If
-        Dim queryWizard As New CustomQueryWizard(False, CustomQueryWizard.DatabaseServerStepName, nameDialog.txtNewQueryName.Text.Trim())
-        queryWizard.ShowDialog(Me)
+        ' The wizard is made inside its open dialog, whose shared state its constructor sets.
+        Dim queryDialog As New PageBuilderWizardDialog(PageBuilderWizardDialog.WizardType.CustomQuery, Nothing)
+        queryDialog.HostWizard(New CustomQueryWizard(False, CustomQueryWizard.DatabaseServerStepName, nameDialog.txtNewQueryName.Text.Trim()))
+        queryDialog.ShowDialog(Me)
     End Sub
 
     Private Sub OnOpenApplicationClick(ByVal sender As Object, ByVal e As EventArgs) Handles miFile_OpenApplication.Click, tbbOpenApplication.Click

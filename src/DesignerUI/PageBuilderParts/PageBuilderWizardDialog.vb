@@ -84,6 +84,15 @@ Namespace DesignerUI
         ''' panel record; a copy of the record's state is kept for RestoreRecordInfo.
         ''' </summary>
         Public Sub New(ByVal wizard As System.Windows.Forms.Form, ByVal type As WizardType, ByVal record As Object)
+            Me.New(type, record)
+            HostWizard(wizard)
+        End Sub
+
+        ''' <summary>
+        ''' The open dialog before its wizard exists: a wizard whose constructor already works on
+        ''' Instance (the custom query wizard) is made after this, then given to HostWizard.
+        ''' </summary>
+        Public Sub New(ByVal type As WizardType, ByVal record As Object)
             MyBase.New()
             _wizardType = type
             _record = record
@@ -93,6 +102,10 @@ Namespace DesignerUI
             Me.MinimizeBox = False
             Me.MaximizeBox = False
             Me.StartPosition = FormStartPosition.CenterParent
+            _instance = Me
+        End Sub
+
+        Public Sub HostWizard(ByVal wizard As System.Windows.Forms.Form)
             Me.ClientSize = wizard.ClientSize
             wizard.TopLevel = False
             wizard.FormBorderStyle = FormBorderStyle.None
@@ -101,7 +114,6 @@ Namespace DesignerUI
             wizard.Show()
             _wizard = wizard
             WatchButtons(wizard)
-            _instance = Me
         End Sub
 
         ''' <summary>
