@@ -611,7 +611,7 @@ Namespace DesignerUI
                 Me.DatabaseTableSelection1.Initialize( _
                 connectionList.ToArray(GetType(BaseClasses.Configuration.DatabaseConnection)), _
                 PageBuilderWizardDialog.Instance.SchemaManager, _
-                DirectCast(selected.ToArray(GetType(DatabaseTable)), GalvaVik.Designer.DatabaseTable()), _
+                DirectCast(selected.ToArray(GetType(TableInfo)), GalvaVik.Designer.TableInfo()), _
                 True, isCustomQuery)
             Catch ex As Exception
                 ' On failure the wizard goes back to DatabaseServerStep.

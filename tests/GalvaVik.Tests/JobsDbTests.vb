@@ -142,4 +142,22 @@ Public Class JobsDbTests
         End Using
     End Sub
 
+    ' File > New > Query, once the name is given: the custom query wizard opens in its dialog,
+    ' which holds the query's name, and its table list loads without an error.
+    <Fact>
+    Public Sub NewQueryOpensTheQueryWizardInItsDialogWithTheName()
+        Using queryDialog As New PageBuilderWizardDialog(PageBuilderWizardDialog.WizardType.CustomQuery, Nothing)
+            Dim wizard As New CustomQueryWizard(False, CustomQueryWizard.DatabaseServerStepName, "TopCustomers")
+            queryDialog.HostWizard(wizard)
+            queryDialog.Show()
+            Application.DoEvents()
+
+            Assert.Same(queryDialog, PageBuilderWizardDialog.Instance)
+            Assert.Equal("TopCustomers", queryDialog.QueryName)
+            Assert.Empty(_messages)
+            queryDialog.Close()
+            Assert.Null(PageBuilderWizardDialog.Instance)
+        End Using
+    End Sub
+
 End Class
