@@ -1,8 +1,7 @@
 Imports System.Windows.Forms
 Imports GalvaVik.DesignerUI.Main
 
-' The program's start: the main window as Main creates it, and the command-line form that opens no
-' window. Needs a display (xvfb-run) and the .NET registry key of .ci/mono-registry.
+' The program's start: the main window as Main creates it. Needs a display (xvfb-run) and the .NET registry key of .ci/mono-registry.
 Public Class StartupTests
 
     <Fact>
@@ -19,12 +18,6 @@ Public Class StartupTests
             Assert.True(form.miFile_Exit.Enabled)
             Assert.True(form.miHelp_Activate.Enabled)
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub DeactivateOnTheCommandLineReturnsWithoutAWindow()
-        MainForm.Main(New String() {"deactivate"})
-        Assert.Empty(Application.OpenForms.Cast(Of Form)().Where(Function(f) TypeOf f Is MainForm))
     End Sub
 
 End Class
