@@ -18,7 +18,8 @@ Namespace DesignerUI
             Wizard.FormBorderStyle = FormBorderStyle.None
             Wizard.Dock = DockStyle.Fill
             Controls.Add(Wizard)
-            Wizard.Show()
+            ' Shown with the dialog: a form shown before ShowDialog is disabled by it (Mono).
+            AddHandler Load, Sub(sender As Object, e As EventArgs) Wizard.Show()
         End Sub
 
         ''' <summary>The step the wizard shows when it is opened again.</summary>

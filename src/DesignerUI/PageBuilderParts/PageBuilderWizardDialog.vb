@@ -111,7 +111,8 @@ Namespace DesignerUI
             wizard.FormBorderStyle = FormBorderStyle.None
             wizard.Dock = DockStyle.Fill
             Me.Controls.Add(wizard)
-            wizard.Show()
+            ' Shown with the dialog: a form shown before ShowDialog is disabled by it (Mono).
+            AddHandler Load, Sub(sender As Object, e As EventArgs) wizard.Show()
             _wizard = wizard
             WatchButtons(wizard)
         End Sub
