@@ -16,7 +16,7 @@ Public Class JobsOptsTests
     Public Sub New()
         Directory.CreateDirectory(Path.Combine(_app, "Shared"))
         Directory.CreateDirectory(Path.Combine(_app, "Orders"))
-        File.WriteAllText(Path.Combine(_app, "Web.Config"), "<configuration><appSettings /></configuration>")
+        File.WriteAllText(Path.Combine(_app, "Web.config"), "<configuration><appSettings /></configuration>")
         File.WriteAllText(Path.Combine(_app, "AppInfo.xml"), "<AppInfo><FrameworkVersion>3.5</FrameworkVersion></AppInfo>")
         File.WriteAllText(Path.Combine(_app, "Shared", "Default.aspx"), "")
         File.WriteAllText(Path.Combine(_app, "Shared", "LargeListSelector.aspx"), "")
@@ -94,7 +94,7 @@ Public Class JobsOptsTests
             form.OkButtonField.PerformClick()
             Assert.Equal(DialogResult.OK, form.DialogResult)
         End Using
-        Dim config As String = File.ReadAllText(Path.Combine(_app, "Web.Config"))
+        Dim config As String = File.ReadAllText(Path.Combine(_app, "Web.config"))
         Assert.Contains("host=""smtp.example.com""", config)
         Assert.Contains("userName=""shop""", config)
         Using form As New EmailServerSetupForm()
