@@ -88,16 +88,11 @@ Partial Friend Class AddPanelWizardDialog
     Private Sub InitializePopupDialog()
         CurrentDialog = Me
         WizardControl = New AddPanelWizard(PanelTreeView, ComponentDef, PanelName, InsertPosition)
-        WizardControl.TopLevel = False
-        WizardControl.FormBorderStyle = FormBorderStyle.None
-        WizardControl.Dock = DockStyle.Fill
-        Me.Controls.Add(WizardControl)
+        WizardHost.Embed(Me, WizardControl)
     End Sub
 
     ''' <summary>The wizard takes the focus once the dialog shows.</summary>
     Private Sub AddPanelWizardDialog_Load(ByVal sender As Object, ByVal e As EventArgs)
-        ' Shown only now: a form shown before ShowDialog is disabled by it (Mono).
-        WizardControl.Show()
         WizardControl.Select()
     End Sub
 

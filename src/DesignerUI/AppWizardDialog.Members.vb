@@ -14,12 +14,7 @@ Namespace DesignerUI
             AppData = selectedDB
             _initialVisibleStep = initialVisibleStep
             Wizard = New AppWizard(mode, initialVisibleStep, createNewConnection)
-            Wizard.TopLevel = False
-            Wizard.FormBorderStyle = FormBorderStyle.None
-            Wizard.Dock = DockStyle.Fill
-            Controls.Add(Wizard)
-            ' Shown with the dialog: a form shown before ShowDialog is disabled by it (Mono).
-            AddHandler Load, Sub(sender As Object, e As EventArgs) Wizard.Show()
+            WizardHost.Embed(Me, Wizard)
         End Sub
 
         ''' <summary>The step the wizard shows when it is opened again.</summary>

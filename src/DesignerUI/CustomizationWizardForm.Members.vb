@@ -68,11 +68,7 @@ Partial Friend Class CustomizationWizardDialog
         Instance = Me
         WizardControl = New CustomizationWizard()
         ' The wizard is a form of its own, held here as a child window.
-        WizardControl.TopLevel = False
-        WizardControl.FormBorderStyle = FormBorderStyle.None
-        WizardControl.Dock = DockStyle.Fill
-        Me.Controls.Add(WizardControl)
-        WizardControl.Visible = True
+        WizardHost.Embed(Me, WizardControl)
     End Sub
 
     ''' <summary>

@@ -9,11 +9,7 @@ Partial Friend Class MigrationWizardDialog
     Private Sub MigrationWizardDialog_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
         If Wizard IsNot Nothing Then Return
         Wizard = New MigrationWizard(Me)
-        Wizard.TopLevel = False
-        Wizard.FormBorderStyle = FormBorderStyle.None
-        Wizard.Dock = DockStyle.Fill
-        Controls.Add(Wizard)
-        Wizard.Show()
+        WizardHost.Embed(Me, Wizard)
     End Sub
 
 End Class

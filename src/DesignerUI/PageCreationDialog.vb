@@ -76,16 +76,11 @@ Namespace DesignerUI
     Private Sub InitializeWizard()
       Instance = Me
       PageBuilder = New PageCreationWizard()
-      PageBuilder.TopLevel = False
-      PageBuilder.FormBorderStyle = FormBorderStyle.None
-      PageBuilder.Dock = DockStyle.Fill
-      Me.Controls.Add(PageBuilder)
+      WizardHost.Embed(Me, PageBuilder)
     End Sub
 
     ''' <summary>The wizard takes the focus once the dialog shows.</summary>
     Private Sub PageCreationDialog_Load(ByVal sender As Object, ByVal e As EventArgs)
-      ' Shown only now: a form shown before ShowDialog is disabled by it (Mono).
-      PageBuilder.Show()
       PageBuilder.Select()
     End Sub
 

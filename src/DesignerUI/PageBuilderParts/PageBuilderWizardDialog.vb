@@ -107,12 +107,7 @@ Namespace DesignerUI
 
         Public Sub HostWizard(ByVal wizard As System.Windows.Forms.Form)
             Me.ClientSize = wizard.ClientSize
-            wizard.TopLevel = False
-            wizard.FormBorderStyle = FormBorderStyle.None
-            wizard.Dock = DockStyle.Fill
-            Me.Controls.Add(wizard)
-            ' Shown with the dialog: a form shown before ShowDialog is disabled by it (Mono).
-            AddHandler Load, Sub(sender As Object, e As EventArgs) wizard.Show()
+            WizardHost.Embed(Me, wizard)
             _wizard = wizard
             WatchButtons(wizard)
         End Sub
