@@ -145,14 +145,14 @@ Partial Friend Class ConnectionSettingsControl
         _fields = New ArrayList
         UpdateIsTableLinkedFlag()
         If table = "" OrElse SelectedConnection() Is Nothing Then Return False
-        Dim columns As Array = GalvaVik.Designer.SchemaLookup.GetColumns(table, SelectedConnection())
+        Dim columns As GalvaVik.Designer.ColumnInfo() = GalvaVik.Designer.SchemaLookup.GetColumns(table, SelectedConnection())
         If columns Is Nothing Then
             If reportError Then
                 GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me, "Table", "The columns of table " & table & " could not be read.")
             End If
             Return False
         End If
-        For Each column As Object In columns
+        For Each column As GalvaVik.Designer.ColumnInfo In columns
             _fields.Add(column.ColumnName)
         Next
         Return True

@@ -345,6 +345,8 @@ Namespace DesignerUI
         SetLayoutPageSelected(False)
         If enableMenus = True Then
           SetOpenApplicationMenus()
+          ' The explorer that SetNoOpenApplication hid comes back as View > Application Explorer says.
+          ShowMainTreeView(True)
         End If
         SetCancelEnabled(False)
         SetTitle()

@@ -176,6 +176,7 @@ Partial Public Class RoleBasedSecurityWizard
 	Protected Overrides Sub OnCancelClicked(ByVal e As EventArgs)
 		Dim schema As SchemaManager = Common.SchemaMgr
 		schema.ClearScannedTables()
+		MyBase.OnCancelClicked(e)
 	End Sub
 
 	Protected Overrides Sub OnHelpClicked(ByVal e As EventArgs)

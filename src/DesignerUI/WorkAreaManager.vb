@@ -53,11 +53,14 @@ Namespace DesignerUI
                 Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Ascx, TypedTreeNode.TreeNodeType.Html, _
                     TypedTreeNode.TreeNodeType.CSharpCodeBehind, TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
                     tabs.SelectedTab = tabs.tabpageDesign
+                    ' A page is designed with the toolbox, shown as View > Toolbox says.
+                    ContextManager.ShowMainToolbox(True, True)
                 Case Else
                     tabs.SelectedTab = tabs.tabpageSource
             End Select
             tabs.Visible = True
             frmMain.objMainTabControl.tabctrlTabs.SelectedTab = frmMain.objMainTabControl.tabpageApplication
+            ContextManager.EnableShowLineNumbers()
         End Sub
 
         ''' <summary>Empties the page tabs and hides them.</summary>

@@ -1,8 +1,8 @@
 ' Stand-in for Compona SyntaxBox's Compona.Windows.Forms.SyntaxBoxControl (with its ActiveView and
 ' BorderStyle enums): a code view over a WinForms RichTextBox showing a SyntaxDocument, written
 ' from the program's callers: document binding, read-only, font, go to line (GotoLine, ScrollIntoView),
-' clipboard editing and undo state,
-' a find dialog (ShowFind), keyboard actions and a line-number gutter. No syntax colouring.
+' clipboard editing, undo and redo,
+' find, find next, replace and go to line dialogs, keyboard actions and a line-number gutter. No syntax colouring.
 Imports Compona.SourceCode
 Imports Compona.Windows.Forms.SyntaxBox
 
@@ -31,6 +31,13 @@ Namespace Compona.Windows.Forms
         Private _showLineNumbers As Boolean = True
         Private _showGutterMargin As Boolean = True
         Private _showingDocument As Boolean
+        Private _lastFind As String
+        ' The undo buffer: the text before each edit, and the edits taken back.
+        Private ReadOnly _undo As New Stack(Of String)()
+        Private ReadOnly _redo As New Stack(Of String)()
+        Private _lastText As String = ""
+        Private _restoring As Boolean
+        Private _lastMatchCase As Boolean
 
         ' Designer-set view settings this stand-in keeps without drawing them.
         Public Property ActiveView As ActiveView = ActiveView.BottomRight
@@ -167,15 +174,42 @@ Namespace Compona.Windows.Forms
 
         Public ReadOnly Property CanUndo() As Boolean
             Get
-                Return Editor.CanUndo
+                Return _undo.Count > 0
             End Get
         End Property
 
         Public ReadOnly Property CanRedo() As Boolean
             Get
-                Return Editor.CanRedo
+                Return _redo.Count > 0
             End Get
         End Property
+
+        ''' <summary>Takes the last edit back: the text as it was before it.</summary>
+        Public Sub Undo()
+            If _undo.Count = 0 Then Return
+            _redo.Push(Editor.Text)
+            RestoreText(_undo.Pop())
+        End Sub
+
+        ''' <summary>Does the last edit taken back by Undo again.</summary>
+        Public Sub Redo()
+            If _redo.Count = 0 Then Return
+            _undo.Push(Editor.Text)
+            RestoreText(_redo.Pop())
+        End Sub
+
+        Private Sub RestoreText(ByVal text As String)
+            Dim caret As Integer = Editor.SelectionStart
+            _restoring = True
+            Try
+                Editor.Text = text
+                Editor.SelectionStart = Math.Min(caret, Editor.TextLength)
+            Finally
+                _restoring = False
+            End Try
+            _lastText = text
+            If _document IsNot Nothing Then _document.SetTextFromEditor(text)
+        End Sub
 
         Public Sub Copy()
             If Editor.SelectionLength = 0 Then Return
@@ -199,13 +233,40 @@ Namespace Compona.Windows.Forms
 
         ''' <summary>Opens the find dialog over this control.</summary>
         Public Sub ShowFind()
-            Dim dialog As New FindDialog(Me)
+            Dim dialog As New FindDialog(Me, False)
             dialog.Show(FindForm())
+        End Sub
+
+        ''' <summary>Opens the find dialog with its replace box over this control.</summary>
+        Public Sub ShowReplace()
+            Dim dialog As New FindDialog(Me, True)
+            dialog.Show(FindForm())
+        End Sub
+
+        ''' <summary>Finds the text last searched for again, after the selection.</summary>
+        Public Overloads Sub FindNext()
+            If Not FindNext(_lastFind, _lastMatchCase) AndAlso Not String.IsNullOrEmpty(_lastFind) Then
+                MessageBox.Show(FindForm(), "'" & _lastFind & "' was not found.", "Find")
+            End If
+        End Sub
+
+        ''' <summary>Asks for a line number and puts the caret on that line.</summary>
+        Public Sub ShowGotoLine()
+            Dim lineCount As Integer = Math.Max(1, Editor.Lines.Length)
+            Dim answer As String = Microsoft.VisualBasic.Interaction.InputBox("Line number (1 - " & lineCount & "):", "Go To Line", CStr(Editor.GetLineFromCharIndex(Editor.SelectionStart) + 1))
+            Dim line As Integer
+            If Integer.TryParse(answer, line) AndAlso line >= 1 Then
+                GotoLine(line - 1)
+                Editor.ScrollToCaret()
+                Editor.Focus()
+            End If
         End Sub
 
         ''' <summary>Selects the next match of text after the selection, wrapping to the top once.
         ''' Returns False when the text does not occur.</summary>
-        Friend Function FindNext(ByVal text As String, ByVal matchCase As Boolean) As Boolean
+        Friend Overloads Function FindNext(ByVal text As String, ByVal matchCase As Boolean) As Boolean
+            _lastFind = text
+            _lastMatchCase = matchCase
             If String.IsNullOrEmpty(text) Then Return False
             Dim options As RichTextBoxFinds = If(matchCase, RichTextBoxFinds.MatchCase, RichTextBoxFinds.None)
             Dim start As Integer = Editor.SelectionStart + Editor.SelectionLength
@@ -239,6 +300,9 @@ Namespace Compona.Windows.Forms
             _showingDocument = True
             Try
                 Editor.Text = If(_document Is Nothing, "", _document.Text)
+                _lastText = Editor.Text
+                _undo.Clear()
+                _redo.Clear()
             Finally
                 _showingDocument = False
             End Try
@@ -252,6 +316,11 @@ Namespace Compona.Windows.Forms
         Private Sub Editor_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Editor.TextChanged
             If Not _showingDocument AndAlso _document IsNot Nothing Then
                 _document.SetTextFromEditor(Editor.Text)
+            End If
+            If Not _showingDocument AndAlso Not _restoring AndAlso Editor.Text <> _lastText Then
+                _undo.Push(_lastText)
+                _redo.Clear()
+                _lastText = Editor.Text
             End If
             _gutter.Invalidate()
         End Sub
@@ -275,27 +344,38 @@ Namespace Compona.Windows.Forms
 
     End Class
 
-    ' The small modeless find box that ShowFind opens.
+    ' The small modeless find box that ShowFind opens; ShowReplace opens it with a replace box.
     Friend Class FindDialog
         Inherits Form
 
         Private ReadOnly _owner As SyntaxBoxControl
         Friend ReadOnly SearchText As New TextBox()
+        Friend ReadOnly ReplaceText As New TextBox()
         Friend ReadOnly MatchCase As New CheckBox()
         Private WithEvents _findNext As New Button()
+        Private WithEvents _replace As New Button()
+        Private WithEvents _replaceAll As New Button()
 
-        Friend Sub New(ByVal owner As SyntaxBoxControl)
+        Friend Sub New(ByVal owner As SyntaxBoxControl, ByVal withReplace As Boolean)
             _owner = owner
-            Text = "Find"
+            Text = If(withReplace, "Replace", "Find")
             FormBorderStyle = FormBorderStyle.FixedToolWindow
-            ClientSize = New Size(320, 64)
+            ClientSize = New Size(320, If(withReplace, 92, 64))
             StartPosition = FormStartPosition.CenterParent
             SearchText.SetBounds(8, 8, 220, 20)
             MatchCase.Text = "Match case"
-            MatchCase.SetBounds(8, 36, 120, 20)
+            MatchCase.SetBounds(8, If(withReplace, 64, 36), 120, 20)
             _findNext.Text = "Find Next"
             _findNext.SetBounds(236, 6, 76, 24)
             Controls.AddRange(New Control() {SearchText, MatchCase, _findNext})
+            If withReplace Then
+                ReplaceText.SetBounds(8, 36, 220, 20)
+                _replace.Text = "Replace"
+                _replace.SetBounds(236, 34, 76, 24)
+                _replaceAll.Text = "Replace All"
+                _replaceAll.SetBounds(236, 62, 76, 24)
+                Controls.AddRange(New Control() {ReplaceText, _replace, _replaceAll})
+            End If
             AcceptButton = _findNext
             SearchText.Text = owner.Editor.SelectedText
         End Sub
@@ -304,6 +384,32 @@ Namespace Compona.Windows.Forms
             If Not _owner.FindNext(SearchText.Text, MatchCase.Checked) Then
                 MessageBox.Show(Me, "'" & SearchText.Text & "' was not found.", Text)
             End If
+        End Sub
+
+        ' Replaces the selection when it is the text searched for, then finds the next one.
+        Private Sub Replace_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _replace.Click
+            Dim comparison As StringComparison = If(MatchCase.Checked, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
+            If String.Equals(_owner.Editor.SelectedText, SearchText.Text, comparison) AndAlso SearchText.Text <> "" Then
+                _owner.Editor.SelectedText = ReplaceText.Text
+            End If
+            FindNext_Click(sender, e)
+        End Sub
+
+        ' Replaces every occurrence from the top down, each once.
+        Private Sub ReplaceAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _replaceAll.Click
+            Dim options As RichTextBoxFinds = If(MatchCase.Checked, RichTextBoxFinds.MatchCase, RichTextBoxFinds.None)
+            Dim count As Integer = 0
+            Dim start As Integer = 0
+            Dim found As Integer = -1
+            Do While SearchText.Text <> "" AndAlso start < _owner.Editor.TextLength
+                found = _owner.Editor.Find(SearchText.Text, start, options)
+                If found < 0 Then Exit Do
+                _owner.Editor.Select(found, SearchText.Text.Length)
+                _owner.Editor.SelectedText = ReplaceText.Text
+                start = found + ReplaceText.Text.Length
+                count += 1
+            Loop
+            MessageBox.Show(Me, count & " occurrence(s) replaced.", Text)
         End Sub
     End Class
 

@@ -119,6 +119,11 @@ Partial Friend Class MainForm
         EditMenuHandler.Edit_Click(sender, e)
     End Sub
 
+    ' Before the Edit menu opens, its items are enabled as the focused view allows.
+    Private Sub OnEditPopup(ByVal sender As Object, ByVal e As EventArgs) Handles miEdit.Popup
+        EditMenuHandler.Edit_Popup(sender, e)
+    End Sub
+
     ' The toolbar buttons act as the Edit items they stand for.
     Private Sub OnUndoButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles tbbUndo.Click
         EditMenuHandler.Edit_Click(miEdit_Undo, e)

@@ -2,7 +2,8 @@ Namespace CSharpUtilities.MenuManagers
 
     ''' <summary>
     ''' Runs the standard items of the main window's Edit menu (Undo, Redo, Cut, Copy, Paste,
-    ''' Delete, Select All) on the text box that has the focus: Edit_Popup enables each item as the
+    ''' Delete, Select All) on the text box that has the focus, and Find, Find Next, Replace and
+    ''' Go To on the code editor that has it: Edit_Popup enables each item as the
     ''' focused box allows it, Menu_Click carries the clicked item out. Items are recognised by
     ''' their text; other items are left alone.
     ''' </summary>
@@ -41,9 +42,17 @@ Namespace CSharpUtilities.MenuManagers
             For Each item As MenuItem In _editMenu.MenuItems
                 Select Case CommandOf(item)
                     Case "UNDO"
-                        item.Enabled = box IsNot Nothing AndAlso box.CanUndo
+                        If CodeViewOf(box) IsNot Nothing Then
+                            item.Enabled = CodeViewOf(box).CanUndo
+                        Else
+                            item.Enabled = box IsNot Nothing AndAlso box.CanUndo
+                        End If
                     Case "REDO"
-                        item.Enabled = rich IsNot Nothing AndAlso rich.CanRedo
+                        If CodeViewOf(box) IsNot Nothing Then
+                            item.Enabled = CodeViewOf(box).CanRedo
+                        Else
+                            item.Enabled = rich IsNot Nothing AndAlso rich.CanRedo
+                        End If
                     Case "CUT", "DELETE"
                         item.Enabled = box IsNot Nothing AndAlso Not box.ReadOnly AndAlso box.SelectionLength > 0
                     Case "COPY"
@@ -52,19 +61,37 @@ Namespace CSharpUtilities.MenuManagers
                         item.Enabled = box IsNot Nothing AndAlso Not box.ReadOnly AndAlso ClipboardHasText()
                     Case "SELECTALL"
                         item.Enabled = box IsNot Nothing AndAlso box.TextLength > 0
+                    Case "FIND", "FINDNEXT", "GOTO"
+                        item.Enabled = CodeViewOf(box) IsNot Nothing
+                    Case "REPLACE"
+                        item.Enabled = CodeViewOf(box) IsNot Nothing AndAlso Not box.ReadOnly
                 End Select
             Next
         End Sub
+
+        ' The code editor whose text view is the box, or Nothing for any other box.
+        Private Shared Function CodeViewOf(ByVal box As TextBoxBase) As Compona.Windows.Forms.SyntaxBoxControl
+            If box Is Nothing Then Return Nothing
+            Return TryCast(box.Parent, Compona.Windows.Forms.SyntaxBoxControl)
+        End Function
 
         Friend Sub Menu_Click(ByVal sender As Object, ByVal e As EventArgs)
             Dim box As TextBoxBase = FocusedTextBox()
             If box Is Nothing Then Return
             Select Case CommandOf(TryCast(sender, MenuItem))
                 Case "UNDO"
-                    box.Undo()
+                    If CodeViewOf(box) IsNot Nothing Then
+                        CodeViewOf(box).Undo()
+                    Else
+                        box.Undo()
+                    End If
                 Case "REDO"
                     Dim rich As RichTextBox = TryCast(box, RichTextBox)
-                    If rich IsNot Nothing Then rich.Redo()
+                    If CodeViewOf(box) IsNot Nothing Then
+                        CodeViewOf(box).Redo()
+                    ElseIf rich IsNot Nothing Then
+                        rich.Redo()
+                    End If
                 Case "CUT"
                     box.Cut()
                 Case "COPY"
@@ -75,6 +102,14 @@ Namespace CSharpUtilities.MenuManagers
                     If Not box.ReadOnly Then box.SelectedText = ""
                 Case "SELECTALL"
                     box.SelectAll()
+                Case "FIND"
+                    If CodeViewOf(box) IsNot Nothing Then CodeViewOf(box).ShowFind()
+                Case "FINDNEXT"
+                    If CodeViewOf(box) IsNot Nothing Then CodeViewOf(box).FindNext()
+                Case "REPLACE"
+                    If CodeViewOf(box) IsNot Nothing AndAlso Not box.ReadOnly Then CodeViewOf(box).ShowReplace()
+                Case "GOTO"
+                    If CodeViewOf(box) IsNot Nothing Then CodeViewOf(box).ShowGotoLine()
             End Select
         End Sub
 

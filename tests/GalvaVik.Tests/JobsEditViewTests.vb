@@ -1,0 +1,82 @@
+Imports System.Windows.Forms
+Imports GalvaVik.Designer
+Imports GalvaVik.DesignerUI
+Imports GalvaVik.DesignerUI.Main
+
+' The Edit and View menus on a code file of the open application, as the main window's handlers
+' call them. Needs a display (xvfb-run).
+Public Class JobsEditViewTests
+    Implements IDisposable
+
+    Private ReadOnly _form As MainForm
+    Private ReadOnly _codeFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "jobsedit_" & Guid.NewGuid().ToString("N") & ".vb")
+    Private ReadOnly _appExplorer As Boolean = DesignerSettings.Current.ViewAppExplorer
+
+    Public Sub New()
+        _form = New MainForm(New String() {})
+        _form.Show()
+        Application.DoEvents()
+        ' As a licensed start with no application open leaves the window.
+        ContextManager.SetNoOpenApplication()
+        IO.File.WriteAllText(_codeFile, "Public Class Customers" & vbCrLf & "End Class" & vbCrLf)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        WorkAreaManager.ClearWorkArea()
+        DesignerSettings.Current.ViewAppExplorer = _appExplorer
+        _form.Dispose()
+        IO.File.Delete(_codeFile)
+    End Sub
+
+    ' Selecting a code file shows it in the code view and lets View > Line Numbers act on it.
+    Private Function ShowCodeFile() As Compona.Windows.Forms.SyntaxBox.EditViewControl
+        Dim node As New TypedTreeNode("Customers.vb", 16, 16, TypedTreeNode.TreeNodeType.VisualBasicClass, TypedTreeNode.TreeNodeStatusType.Active)
+        node.Tag = _codeFile
+        WorkAreaManager.SetDesignerTreeNodeSelected(node, True)
+        Assert.True(_form.miView_LineNumbers.Enabled)
+        Dim view As Compona.Windows.Forms.SyntaxBox.EditViewControl = FindViews(_form.objPagePropertiesTabControl.tabpageSource).OfType(Of Compona.Windows.Forms.SyntaxBox.EditViewControl)().First()
+        _form.ActiveControl = view
+        Return view
+    End Function
+
+    Private Shared Function FindViews(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) (New Control() {c}).Concat(FindViews(c)))
+    End Function
+
+    ' Job: Edit > Undo and Redo on the code view take an edit back and do it again; the menu
+    ' offers them only when there is an edit to act on.
+    <Fact>
+    Public Sub EditUndoAndRedoActOnTheCodeView()
+        Dim view As Compona.Windows.Forms.SyntaxBox.EditViewControl = ShowCodeFile()
+        Dim original As String = view.Text
+        view.SelectionStart = 0
+        view.SelectedText = "' Orders" & vbLf
+
+        EditMenuHandler.Edit_Popup(_form.miEdit, EventArgs.Empty)
+        Assert.True(_form.miEdit_Undo.Enabled)
+        Assert.False(_form.miEdit_Redo.Enabled)
+        Assert.True(_form.miEdit_Find.Enabled)
+
+        EditMenuHandler.Edit_Click(_form.miEdit_Undo, EventArgs.Empty)
+        Assert.Equal(original, view.Text)
+
+        EditMenuHandler.Edit_Popup(_form.miEdit, EventArgs.Empty)
+        Assert.True(_form.miEdit_Redo.Enabled)
+        EditMenuHandler.Edit_Click(_form.miEdit_Redo, EventArgs.Empty)
+        Assert.StartsWith("' Orders", view.Text)
+    End Sub
+
+    ' Job: opening an application shows the Application Explorer again as View checks it, after
+    ' the no-application state hid it.
+    <Fact>
+    Public Sub OpeningAnApplicationShowsTheCheckedExplorer()
+        _form.miView_ApplicationExplorer.Checked = True
+        ContextManager.SetNoOpenApplication()
+        Assert.False(_form.objTreeView.Visible)
+
+        ContextManager.SetOpenApplication(True)
+
+        Assert.True(_form.objTreeView.Visible)
+    End Sub
+
+End Class
