@@ -597,10 +597,10 @@ Namespace DesignerUI
 
         Private Sub RefreshFromApplicationFolder(ByVal node As TypedTreeNode)
             Try
-                ' Tag is overwritten with the base directory before the folders are loaded, so
-                ' whatever the node held before is lost. Errors end in a message box instead of
+                ' Tag is overwritten with the application directory before the folders are loaded,
+                ' so whatever the node held before is lost. Errors end in a message box instead of
                 ' reaching the caller.
-                node.Tag = DesignerContext.GetBaseDirectory()
+                node.Tag = SharedUtils.GetApplicationDirectory()
                 AddFolderNodes(node)
             Catch ex As Exception
                 System.Windows.Forms.MessageBox.Show("Unable to refresh tree. " + ex.Message, "Unable To Refresh Tree", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -55,8 +55,8 @@ Partial Friend Class StartPageSettingsForm
         '_startPageLabel
         '
         Me._startPageLabel.Name = "_startPageLabel"
-        Me._startPageLabel.Location = New System.Drawing.Point(8, 8)
-        Me._startPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._startPageLabel.Location = New System.Drawing.Point(8, 11)
+        Me._startPageLabel.Size = New System.Drawing.Size(120, 20)
         Me._startPageLabel.TabIndex = 0
         Me._startPageLabel.Text = "Start Page"
         Me.Controls.Add(Me._startPageLabel)
@@ -64,8 +64,8 @@ Partial Friend Class StartPageSettingsForm
         '_errorPageLabel
         '
         Me._errorPageLabel.Name = "_errorPageLabel"
-        Me._errorPageLabel.Location = New System.Drawing.Point(8, 34)
-        Me._errorPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._errorPageLabel.Location = New System.Drawing.Point(8, 38)
+        Me._errorPageLabel.Size = New System.Drawing.Size(120, 20)
         Me._errorPageLabel.TabIndex = 1
         Me._errorPageLabel.Text = "Error Page"
         Me.Controls.Add(Me._errorPageLabel)
@@ -73,8 +73,8 @@ Partial Friend Class StartPageSettingsForm
         '_forbiddenPageLabel
         '
         Me._forbiddenPageLabel.Name = "_forbiddenPageLabel"
-        Me._forbiddenPageLabel.Location = New System.Drawing.Point(8, 60)
-        Me._forbiddenPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._forbiddenPageLabel.Location = New System.Drawing.Point(8, 65)
+        Me._forbiddenPageLabel.Size = New System.Drawing.Size(120, 20)
         Me._forbiddenPageLabel.TabIndex = 2
         Me._forbiddenPageLabel.Text = "Forbidden Page"
         Me.Controls.Add(Me._forbiddenPageLabel)
@@ -82,8 +82,8 @@ Partial Friend Class StartPageSettingsForm
         '_signInPageLabel
         '
         Me._signInPageLabel.Name = "_signInPageLabel"
-        Me._signInPageLabel.Location = New System.Drawing.Point(8, 86)
-        Me._signInPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._signInPageLabel.Location = New System.Drawing.Point(8, 92)
+        Me._signInPageLabel.Size = New System.Drawing.Size(120, 20)
         Me._signInPageLabel.TabIndex = 3
         Me._signInPageLabel.Text = "Sign In Page"
         Me.Controls.Add(Me._signInPageLabel)
@@ -91,8 +91,8 @@ Partial Friend Class StartPageSettingsForm
         '_signOutPageLabel
         '
         Me._signOutPageLabel.Name = "_signOutPageLabel"
-        Me._signOutPageLabel.Location = New System.Drawing.Point(8, 112)
-        Me._signOutPageLabel.Size = New System.Drawing.Size(320, 20)
+        Me._signOutPageLabel.Location = New System.Drawing.Point(8, 119)
+        Me._signOutPageLabel.Size = New System.Drawing.Size(120, 20)
         Me._signOutPageLabel.TabIndex = 4
         Me._signOutPageLabel.Text = "Sign Out Page"
         Me.Controls.Add(Me._signOutPageLabel)
@@ -100,16 +100,16 @@ Partial Friend Class StartPageSettingsForm
         '_instructionsLabel
         '
         Me._instructionsLabel.Name = "_instructionsLabel"
-        Me._instructionsLabel.Location = New System.Drawing.Point(8, 138)
-        Me._instructionsLabel.Size = New System.Drawing.Size(320, 20)
+        Me._instructionsLabel.Location = New System.Drawing.Point(8, 143)
+        Me._instructionsLabel.Size = New System.Drawing.Size(450, 32)
         Me._instructionsLabel.TabIndex = 5
-        Me._instructionsLabel.Text = "Instructions"
+        Me._instructionsLabel.Text = "Choose the pages of the application to open first, on an error, on a forbidden page, to sign in and after signing out."
         Me.Controls.Add(Me._instructionsLabel)
         '
         '_startPageComboBox
         '
         Me._startPageComboBox.Name = "_startPageComboBox"
-        Me._startPageComboBox.Location = New System.Drawing.Point(8, 164)
+        Me._startPageComboBox.Location = New System.Drawing.Point(130, 8)
         Me._startPageComboBox.Size = New System.Drawing.Size(320, 21)
         Me._startPageComboBox.TabIndex = 6
         Me.Controls.Add(Me._startPageComboBox)
@@ -117,7 +117,7 @@ Partial Friend Class StartPageSettingsForm
         '_errorPageComboBox
         '
         Me._errorPageComboBox.Name = "_errorPageComboBox"
-        Me._errorPageComboBox.Location = New System.Drawing.Point(8, 191)
+        Me._errorPageComboBox.Location = New System.Drawing.Point(130, 35)
         Me._errorPageComboBox.Size = New System.Drawing.Size(320, 21)
         Me._errorPageComboBox.TabIndex = 7
         Me.Controls.Add(Me._errorPageComboBox)
@@ -125,7 +125,7 @@ Partial Friend Class StartPageSettingsForm
         '_forbiddenPageComboBox
         '
         Me._forbiddenPageComboBox.Name = "_forbiddenPageComboBox"
-        Me._forbiddenPageComboBox.Location = New System.Drawing.Point(8, 218)
+        Me._forbiddenPageComboBox.Location = New System.Drawing.Point(130, 62)
         Me._forbiddenPageComboBox.Size = New System.Drawing.Size(320, 21)
         Me._forbiddenPageComboBox.TabIndex = 8
         Me.Controls.Add(Me._forbiddenPageComboBox)
@@ -133,7 +133,7 @@ Partial Friend Class StartPageSettingsForm
         '_signInPageComboBox
         '
         Me._signInPageComboBox.Name = "_signInPageComboBox"
-        Me._signInPageComboBox.Location = New System.Drawing.Point(8, 245)
+        Me._signInPageComboBox.Location = New System.Drawing.Point(130, 89)
         Me._signInPageComboBox.Size = New System.Drawing.Size(320, 21)
         Me._signInPageComboBox.TabIndex = 9
         Me.Controls.Add(Me._signInPageComboBox)
@@ -141,7 +141,7 @@ Partial Friend Class StartPageSettingsForm
         '_signOutPageComboBox
         '
         Me._signOutPageComboBox.Name = "_signOutPageComboBox"
-        Me._signOutPageComboBox.Location = New System.Drawing.Point(8, 272)
+        Me._signOutPageComboBox.Location = New System.Drawing.Point(130, 116)
         Me._signOutPageComboBox.Size = New System.Drawing.Size(320, 21)
         Me._signOutPageComboBox.TabIndex = 10
         Me.Controls.Add(Me._signOutPageComboBox)
@@ -149,16 +149,16 @@ Partial Friend Class StartPageSettingsForm
         '_okButton
         '
         Me._okButton.Name = "_okButton"
-        Me._okButton.Location = New System.Drawing.Point(8, 299)
+        Me._okButton.Location = New System.Drawing.Point(164, 182)
         Me._okButton.Size = New System.Drawing.Size(90, 24)
         Me._okButton.TabIndex = 11
-        Me._okButton.Text = "Ok"
+        Me._okButton.Text = "OK"
         Me.Controls.Add(Me._okButton)
         '
         '_cancelButton
         '
         Me._cancelButton.Name = "_cancelButton"
-        Me._cancelButton.Location = New System.Drawing.Point(8, 329)
+        Me._cancelButton.Location = New System.Drawing.Point(260, 182)
         Me._cancelButton.Size = New System.Drawing.Size(90, 24)
         Me._cancelButton.TabIndex = 12
         Me._cancelButton.Text = "Cancel"
@@ -167,7 +167,7 @@ Partial Friend Class StartPageSettingsForm
         '_helpButton
         '
         Me._helpButton.Name = "_helpButton"
-        Me._helpButton.Location = New System.Drawing.Point(8, 359)
+        Me._helpButton.Location = New System.Drawing.Point(356, 182)
         Me._helpButton.Size = New System.Drawing.Size(90, 24)
         Me._helpButton.TabIndex = 13
         Me._helpButton.Text = "Help"
@@ -176,7 +176,8 @@ Partial Friend Class StartPageSettingsForm
         'StartPageSettingsForm
         '
         Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 397)
+        Me.ClientSize = New System.Drawing.Size(466, 216)
+        Me.Text = "Configure Start Page"
         Me.Name = "StartPageSettingsForm"
         Me.ResumeLayout(False)
     End Sub

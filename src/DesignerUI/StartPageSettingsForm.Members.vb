@@ -12,6 +12,11 @@ Partial Friend Class StartPageSettingsForm
         AcceptButton = _okButton
         _cancelButton.DialogResult = DialogResult.Cancel
         CancelButton = _cancelButton
+        ' The lists are filled as the dialog opens; Activated then finds them filled.
+        If Not _initialized Then
+            RefreshCleanup()
+            _initialized = True
+        End If
     End Sub
 
     Private Sub StartPageSettingsForm_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)

@@ -53,20 +53,12 @@ Public Class JobsOptsTests
         Assert.False(settings.GetOptionBoolean("Filterable", Nothing, True))
     End Sub
 
-    Private Class StartPageSettingsWindow
-        Inherits StartPageSettingsForm
-        Friend Sub Activate1()
-            OnActivated(EventArgs.Empty)
-        End Sub
-    End Class
-
-    ' Job 20, Tools > Configure Start Page: the lists offer the application's own pages, and OK
-    ' writes the choices into Web.config; a page that does not exist blocks OK.
+    ' Job 20, Tools > Configure Start Page: the lists offer the application's own pages as the
+    ' dialog opens, and OK writes the choices into Web.config; a page that does not exist blocks OK.
     <Fact>
     Public Sub StartPagesAreChosenAmongTheApplicationPagesAndWrittenToWebConfig()
-        Using form As New StartPageSettingsWindow()
+        Using form As New StartPageSettingsForm()
             form.Show()
-            form.Activate1()
             Assert.Equal(New Object() {"Orders/ShowOrders.aspx", "Shared/Default.aspx"}, form._startPageComboBox.Items.Cast(Of Object)().ToArray())
             Assert.Equal("Shared/Default.aspx", form._startPageComboBox.Text)
             form._errorPageComboBox.Text = "Shared/Missing.aspx"

@@ -85,7 +85,7 @@ Namespace DesignerUI
             Dim folder As New DirectoryInfo(CStr(node.Tag))
             If Not folder.Exists Then Return
             For Each subFolder As DirectoryInfo In folder.GetDirectories()
-                If (subFolder.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) <> 0 Then Continue For
+                If (subFolder.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) <> 0 OrElse Not ShowsFolder(subFolder) Then Continue For
                 Dim folderNode As TypedTreeNode = node.CreateChildNode(subFolder.Name, 5, 5, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active, True)
                 folderNode.Tag = subFolder.FullName
                 SetCheckState(folderNode, GetCheckState(folderNode))
@@ -137,6 +137,11 @@ Namespace DesignerUI
                     If File.Exists(layout) Then Return layout
             End Select
             Return Nothing
+        End Function
+
+        ''' <summary>Whether a folder is loaded into the tree; every visible one is.</summary>
+        Friend Overridable Function ShowsFolder(ByVal folder As DirectoryInfo) As Boolean
+            Return True
         End Function
 
         ''' <summary>Called when a node is added to the tree by a change the tree must save.</summary>

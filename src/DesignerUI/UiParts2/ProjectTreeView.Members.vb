@@ -59,22 +59,86 @@ Namespace DesignerUI
         End Function
 
         ''' <summary>
-        ''' Loads the tree again from the application folder: an empty tree gets the application's
-        ''' root first. The selected node stays selected when it is still there.
+        ''' Loads the tree again from the application: an empty tree gets its layers first (the
+        ''' pages of the application folder, the business and data access code, the databases with
+        ''' their tables). The selected node stays selected when it is still there.
         ''' </summary>
         Friend Sub RefreshTree()
             If RefreshSuspended OrElse Not ApplicationFolderHelper.IsApplicationLoaded() Then Return
             Dim selected As TypedTreeNode = FindSelectedNode()
             If Nodes.Count = 0 Then
-                Dim root As TypedTreeNode = AddNode(Nothing, DesignerContext.GetApplicationShortName(), TreeImage.myapp_gif, TreeImage.myapp_gif, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active)
-                RefreshFromApplicationFolder(root)
-                PagesNodeField = root
-                root.Expand()
+                PagesNodeField = AddNode(Nothing, PresentationLayerName, TreeImage.folder_aspx_gif, TreeImage.folder_aspx_gif, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active)
+                RefreshFromApplicationFolder(PagesNodeField)
+                BusinessNodeField = AddCodeLayerNode(BusinessLayerName, DesignerUtilities.GetBusinessLayerPath("", ""))
+                DataAccessNodeField = AddCodeLayerNode(DataAccessLayerName, DesignerUtilities.GetDataAccessPath("", ""))
+                DatabaseNodeField = AddNode(Nothing, HtmlControls.DatabasesCaption, TreeImage.database_gif, TreeImage.database_gif, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active)
+                PagesNodeField.Expand()
             Else
                 RefreshNodeTree(Nothing)
             End If
+            LoadDatabaseNodes()
             If Not selected Is Nothing AndAlso Not selected.TreeView Is Nothing Then SelectTreeNode(selected, False)
         End Sub
+
+        ''' <summary>A top node for a layer's code folder, with its code files.</summary>
+        Private Function AddCodeLayerNode(ByVal name As String, ByVal folderPath As String) As TypedTreeNode
+            Dim node As TypedTreeNode = AddNode(Nothing, name, TreeImage.folder_vb_gif, TreeImage.folder_vb_gif, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active)
+            node.Tag = folderPath.TrimEnd("\"c)
+            AddFolderNodes(node)
+            Return node
+        End Function
+
+        ''' <summary>
+        ''' One node per database connection of the application, and under it its tables, views
+        ''' and custom queries (grouped as GetGroupLabel names them): those the application has a
+        ''' definition file of in its data access folder, and those linked since.
+        ''' </summary>
+        Private Sub LoadDatabaseNodes()
+            DatabaseNodeField.Nodes.Clear()
+            Dim definitions As New ArrayList(SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinitions())
+            Dim dataAccessFolder As String = DesignerUtilities.GetDataAccessPath("", "").TrimEnd("\"c)
+            If System.IO.Directory.Exists(dataAccessFolder) Then
+                For Each file As String In System.IO.Directory.GetFiles(dataAccessFolder, "*.xml")
+                    Try
+                        Dim definition As New SchemaManagement.XmlTableDefinition(file)
+                        If definition.TableName <> "" Then definitions.Add(definition)
+                    Catch ex As Exception
+                        ' Not a table definition.
+                    End Try
+                Next
+            End If
+            For Each connection As BaseClasses.Configuration.DatabaseConnection In DesignerUtilities2.CreateDataAccess().GetConnections()
+                Dim label As String = GetDatabaseLabel(connection)
+                If label Is Nothing Then label = connection.ConnectionName
+                Dim connectionNode As TypedTreeNode = AddNode(DatabaseNodeField, label, TreeImage.database_gif, TreeImage.database_gif, TypedTreeNode.TreeNodeType.DatabaseConnection, TypedTreeNode.TreeNodeStatusType.Active, True)
+                connectionNode.Tag = connection.ConnectionName
+                For Each definition As SchemaManagement.XmlTableDefinition In definitions
+                    If String.Compare(definition.ConnectionName, connection.ConnectionName, True) <> 0 Then Continue For
+                    Dim group As String = GetGroupLabel(definition.Type.ToString())
+                    If group Is Nothing Then group = "Tables"
+                    Dim groupNode As TypedTreeNode = AddNode(connectionNode, group, TreeImage.folder_gif, TreeImage.folder_gif, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active, True)
+                    Dim nodeType As TypedTreeNode.TreeNodeType = TypedTreeNode.TreeNodeType.DatabaseTable
+                    Dim image As TreeImage = TreeImage.table_normal_gif
+                    If group = "Views" Then
+                        nodeType = TypedTreeNode.TreeNodeType.DatabaseView
+                        image = TreeImage.view_normal_gif
+                    ElseIf group = "Custom Queries" Then
+                        nodeType = TypedTreeNode.TreeNodeType.DatabaseQuery
+                        image = TreeImage.queries_gif
+                    End If
+                    AddNode(groupNode, definition.TableName, image, image, nodeType, TypedTreeNode.TreeNodeStatusType.Active, True).Tag = definition.TableName
+                Next
+            Next
+            DatabaseNodeField.Expand()
+        End Sub
+
+        ''' <summary>
+        ''' The pages' tree leaves out the folders the application keeps for itself (bin, the code
+        ''' layers in App_Code, ...); the code layers show under their own nodes.
+        ''' </summary>
+        Friend Overrides Function ShowsFolder(ByVal folder As System.IO.DirectoryInfo) As Boolean
+            Return Not DesignerContext.IsReservedFolder(folder.Name) AndAlso String.Compare(folder.Name, "App_Code", True) <> 0
+        End Function
 
         ''' <summary>
         ''' Refreshes the tree when asked, then selects the node of the file at filePath (when one
