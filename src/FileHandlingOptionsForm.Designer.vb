@@ -47,62 +47,71 @@ Partial Class FileHandlingOptionsForm
         'btnHelp
         '
         Me.btnHelp.Name = "btnHelp"
-        Me.btnHelp.Location = New System.Drawing.Point(8, 8)
-        Me.btnHelp.Size = New System.Drawing.Size(90, 24)
-        Me.btnHelp.TabIndex = 0
+        Me.btnHelp.Location = New System.Drawing.Point(313, 120)
+        Me.btnHelp.Size = New System.Drawing.Size(75, 24)
+        Me.btnHelp.TabIndex = 3
         Me.btnHelp.Text = "Help"
         Me.Controls.Add(Me.btnHelp)
         '
         'rbnAlert
         '
         Me.rbnAlert.Name = "rbnAlert"
-        Me.rbnAlert.Location = New System.Drawing.Point(8, 38)
-        Me.rbnAlert.Size = New System.Drawing.Size(320, 20)
-        Me.rbnAlert.TabIndex = 1
-        Me.rbnAlert.Text = "Rbn Alert"
-        Me.Controls.Add(Me.rbnAlert)
+        Me.rbnAlert.Location = New System.Drawing.Point(12, 24)
+        Me.rbnAlert.Size = New System.Drawing.Size(354, 24)
+        Me.rbnAlert.TabIndex = 0
+        Me.rbnAlert.Text = "Alert me before overwriting a read-only file"
+        Me.gbxFileHandling.Controls.Add(Me.rbnAlert)
         '
         'rbnOverwrite
         '
         Me.rbnOverwrite.Name = "rbnOverwrite"
-        Me.rbnOverwrite.Location = New System.Drawing.Point(8, 64)
-        Me.rbnOverwrite.Size = New System.Drawing.Size(320, 20)
-        Me.rbnOverwrite.TabIndex = 2
-        Me.rbnOverwrite.Text = "Rbn Overwrite"
-        Me.Controls.Add(Me.rbnOverwrite)
+        Me.rbnOverwrite.Location = New System.Drawing.Point(12, 54)
+        Me.rbnOverwrite.Size = New System.Drawing.Size(354, 24)
+        Me.rbnOverwrite.TabIndex = 1
+        Me.rbnOverwrite.Text = "Overwrite read-only (checked-in) files without asking"
+        Me.gbxFileHandling.Controls.Add(Me.rbnOverwrite)
         '
         'gbxFileHandling
         '
         Me.gbxFileHandling.Name = "gbxFileHandling"
-        Me.gbxFileHandling.Location = New System.Drawing.Point(8, 90)
-        Me.gbxFileHandling.Size = New System.Drawing.Size(320, 96)
-        Me.gbxFileHandling.TabIndex = 3
-        Me.gbxFileHandling.Text = "Gbx File Handling"
+        Me.gbxFileHandling.Location = New System.Drawing.Point(12, 12)
+        Me.gbxFileHandling.Size = New System.Drawing.Size(376, 94)
+        Me.gbxFileHandling.TabIndex = 0
+        Me.gbxFileHandling.Text = "When a file to generate is read-only"
         Me.Controls.Add(Me.gbxFileHandling)
         '
         'btnOK
         '
         Me.btnOK.Name = "btnOK"
-        Me.btnOK.Location = New System.Drawing.Point(8, 192)
-        Me.btnOK.Size = New System.Drawing.Size(90, 24)
-        Me.btnOK.TabIndex = 4
+        Me.btnOK.Location = New System.Drawing.Point(151, 120)
+        Me.btnOK.Size = New System.Drawing.Size(75, 24)
+        Me.btnOK.TabIndex = 1
+        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Text = "OK"
         Me.Controls.Add(Me.btnOK)
         '
         'bntCancel
         '
         Me.bntCancel.Name = "bntCancel"
-        Me.bntCancel.Location = New System.Drawing.Point(8, 222)
-        Me.bntCancel.Size = New System.Drawing.Size(90, 24)
-        Me.bntCancel.TabIndex = 5
-        Me.bntCancel.Text = "Bnt Cancel"
+        Me.bntCancel.Location = New System.Drawing.Point(232, 120)
+        Me.bntCancel.Size = New System.Drawing.Size(75, 24)
+        Me.bntCancel.TabIndex = 2
+        Me.bntCancel.Text = "Cancel"
+        Me.bntCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Controls.Add(Me.bntCancel)
         '
         'FileHandlingOptionsForm
         '
-        Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 260)
+        Me.AcceptButton = Me.btnOK
+        Me.CancelButton = Me.bntCancel
+        Me.ClientSize = New System.Drawing.Size(400, 156)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "FileHandlingOptionsForm"
+        Me.Text = "Source Control"
         Me.ResumeLayout(False)
     End Sub
 End Class

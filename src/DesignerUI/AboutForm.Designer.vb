@@ -53,34 +53,34 @@ Namespace DesignerUI
             'LogoPictureBox
             '
             Me.LogoPictureBox.Name = "LogoPictureBox"
-            Me.LogoPictureBox.Location = New System.Drawing.Point(8, 8)
-            Me.LogoPictureBox.Size = New System.Drawing.Size(16, 16)
+            Me.LogoPictureBox.Location = New System.Drawing.Point(12, 12)
+            Me.LogoPictureBox.Size = New System.Drawing.Size(32, 32)
             Me.LogoPictureBox.TabIndex = 0
             Me.Controls.Add(Me.LogoPictureBox)
             '
             'OkButton
             '
             Me.OkButton.Name = "OkButton"
-            Me.OkButton.Location = New System.Drawing.Point(8, 30)
-            Me.OkButton.Size = New System.Drawing.Size(90, 24)
+            Me.OkButton.Location = New System.Drawing.Point(333, 274)
+            Me.OkButton.Size = New System.Drawing.Size(75, 24)
             Me.OkButton.TabIndex = 1
-            Me.OkButton.Text = "Ok"
+            Me.OkButton.Text = "OK"
             Me.Controls.Add(Me.OkButton)
             '
             'EditionLabel
             '
             Me.EditionLabel.Name = "EditionLabel"
-            Me.EditionLabel.Location = New System.Drawing.Point(8, 60)
-            Me.EditionLabel.Size = New System.Drawing.Size(320, 20)
+            Me.EditionLabel.Location = New System.Drawing.Point(56, 32)
+            Me.EditionLabel.Size = New System.Drawing.Size(352, 20)
             Me.EditionLabel.TabIndex = 2
-            Me.EditionLabel.Text = "Edition"
+            Me.EditionLabel.Text = ""
             Me.Controls.Add(Me.EditionLabel)
             '
             'VersionLabel
             '
             Me.VersionLabel.Name = "VersionLabel"
-            Me.VersionLabel.Location = New System.Drawing.Point(8, 86)
-            Me.VersionLabel.Size = New System.Drawing.Size(320, 20)
+            Me.VersionLabel.Location = New System.Drawing.Point(56, 52)
+            Me.VersionLabel.Size = New System.Drawing.Size(352, 20)
             Me.VersionLabel.TabIndex = 3
             Me.VersionLabel.Text = "Version"
             Me.Controls.Add(Me.VersionLabel)
@@ -88,106 +88,111 @@ Namespace DesignerUI
             'CopyrightLabel
             '
             Me.CopyrightLabel.Name = "CopyrightLabel"
-            Me.CopyrightLabel.Location = New System.Drawing.Point(8, 112)
-            Me.CopyrightLabel.Size = New System.Drawing.Size(320, 20)
+            Me.CopyrightLabel.Location = New System.Drawing.Point(12, 84)
+            Me.CopyrightLabel.Size = New System.Drawing.Size(396, 20)
             Me.CopyrightLabel.TabIndex = 4
-            Me.CopyrightLabel.Text = "Copyright"
+            Me.CopyrightLabel.Text = "Copyright © GalvaVik."
             Me.Controls.Add(Me.CopyrightLabel)
             '
             'GalvaVikLabel
             '
             Me.GalvaVikLabel.Name = "GalvaVikLabel"
-            Me.GalvaVikLabel.Location = New System.Drawing.Point(8, 138)
-            Me.GalvaVikLabel.Size = New System.Drawing.Size(320, 20)
+            Me.GalvaVikLabel.Location = New System.Drawing.Point(56, 12)
+            Me.GalvaVikLabel.Size = New System.Drawing.Size(352, 20)
             Me.GalvaVikLabel.TabIndex = 5
-            Me.GalvaVikLabel.Text = "Galva Vik"
+            Me.GalvaVikLabel.Text = "GalvaVik Designer"
             Me.Controls.Add(Me.GalvaVikLabel)
             '
             'SupportLink
             '
             Me.SupportLink.Name = "SupportLink"
-            Me.SupportLink.Location = New System.Drawing.Point(8, 164)
-            Me.SupportLink.Size = New System.Drawing.Size(320, 20)
+            Me.SupportLink.Location = New System.Drawing.Point(90, 180)
+            Me.SupportLink.Size = New System.Drawing.Size(318, 20)
             Me.SupportLink.TabIndex = 6
-            Me.SupportLink.Text = "Support"
+            Me.SupportLink.Text = "www.galvavik.example/support"
             Me.Controls.Add(Me.SupportLink)
             '
             'SalesLabel
             '
             Me.SalesLabel.Name = "SalesLabel"
-            Me.SalesLabel.Location = New System.Drawing.Point(8, 190)
-            Me.SalesLabel.Size = New System.Drawing.Size(320, 20)
+            Me.SalesLabel.Location = New System.Drawing.Point(12, 156)
+            Me.SalesLabel.Size = New System.Drawing.Size(78, 20)
             Me.SalesLabel.TabIndex = 7
-            Me.SalesLabel.Text = "Sales"
+            Me.SalesLabel.Text = "Sales:"
             Me.Controls.Add(Me.SalesLabel)
             '
             'SupportLabel
             '
             Me.SupportLabel.Name = "SupportLabel"
-            Me.SupportLabel.Location = New System.Drawing.Point(8, 216)
-            Me.SupportLabel.Size = New System.Drawing.Size(320, 20)
+            Me.SupportLabel.Location = New System.Drawing.Point(12, 180)
+            Me.SupportLabel.Size = New System.Drawing.Size(78, 20)
             Me.SupportLabel.TabIndex = 8
-            Me.SupportLabel.Text = "Support"
+            Me.SupportLabel.Text = "Support:"
             Me.Controls.Add(Me.SupportLabel)
             '
             'AllRightsReservedLabel
             '
             Me.AllRightsReservedLabel.Name = "AllRightsReservedLabel"
-            Me.AllRightsReservedLabel.Location = New System.Drawing.Point(8, 242)
-            Me.AllRightsReservedLabel.Size = New System.Drawing.Size(320, 20)
+            Me.AllRightsReservedLabel.Location = New System.Drawing.Point(12, 104)
+            Me.AllRightsReservedLabel.Size = New System.Drawing.Size(396, 20)
             Me.AllRightsReservedLabel.TabIndex = 9
-            Me.AllRightsReservedLabel.Text = "All Rights Reserved"
+            Me.AllRightsReservedLabel.Text = "All rights reserved."
             Me.Controls.Add(Me.AllRightsReservedLabel)
             '
             'SalesEmailLabel
             '
             Me.SalesEmailLabel.Name = "SalesEmailLabel"
-            Me.SalesEmailLabel.Location = New System.Drawing.Point(8, 268)
-            Me.SalesEmailLabel.Size = New System.Drawing.Size(320, 20)
+            Me.SalesEmailLabel.Location = New System.Drawing.Point(90, 156)
+            Me.SalesEmailLabel.Size = New System.Drawing.Size(318, 20)
             Me.SalesEmailLabel.TabIndex = 10
-            Me.SalesEmailLabel.Text = "Sales Email"
+            Me.SalesEmailLabel.Text = "sales@galvavik.example"
             Me.Controls.Add(Me.SalesEmailLabel)
             '
             'LicenseKeyLabel
             '
             Me.LicenseKeyLabel.Name = "LicenseKeyLabel"
-            Me.LicenseKeyLabel.Location = New System.Drawing.Point(8, 294)
-            Me.LicenseKeyLabel.Size = New System.Drawing.Size(320, 20)
+            Me.LicenseKeyLabel.Location = New System.Drawing.Point(12, 208)
+            Me.LicenseKeyLabel.Size = New System.Drawing.Size(78, 20)
             Me.LicenseKeyLabel.TabIndex = 11
-            Me.LicenseKeyLabel.Text = "License Key"
+            Me.LicenseKeyLabel.Text = "Product key:"
             Me.Controls.Add(Me.LicenseKeyLabel)
             '
             'GalvaVikUrlLink
             '
             Me.GalvaVikUrlLink.Name = "GalvaVikUrlLink"
-            Me.GalvaVikUrlLink.Location = New System.Drawing.Point(8, 320)
-            Me.GalvaVikUrlLink.Size = New System.Drawing.Size(320, 20)
+            Me.GalvaVikUrlLink.Location = New System.Drawing.Point(12, 128)
+            Me.GalvaVikUrlLink.Size = New System.Drawing.Size(396, 20)
             Me.GalvaVikUrlLink.TabIndex = 12
-            Me.GalvaVikUrlLink.Text = "Galva Vik Url"
+            Me.GalvaVikUrlLink.Text = "www.galvavik.example"
             Me.Controls.Add(Me.GalvaVikUrlLink)
             '
             'LicenseKeyTextBox
             '
             Me.LicenseKeyTextBox.Name = "LicenseKeyTextBox"
-            Me.LicenseKeyTextBox.Location = New System.Drawing.Point(8, 346)
-            Me.LicenseKeyTextBox.Size = New System.Drawing.Size(320, 20)
+            Me.LicenseKeyTextBox.Location = New System.Drawing.Point(90, 206)
+            Me.LicenseKeyTextBox.Size = New System.Drawing.Size(318, 20)
             Me.LicenseKeyTextBox.TabIndex = 13
             Me.Controls.Add(Me.LicenseKeyTextBox)
             '
             'MsStatementLabel
             '
             Me.MsStatementLabel.Name = "MsStatementLabel"
-            Me.MsStatementLabel.Location = New System.Drawing.Point(8, 372)
-            Me.MsStatementLabel.Size = New System.Drawing.Size(320, 20)
+            Me.MsStatementLabel.Location = New System.Drawing.Point(12, 236)
+            Me.MsStatementLabel.Size = New System.Drawing.Size(396, 30)
             Me.MsStatementLabel.TabIndex = 14
-            Me.MsStatementLabel.Text = "Ms Statement"
+            Me.MsStatementLabel.Text = "Microsoft, Windows, Visual Studio and ASP.NET are trademarks or registered trademarks of Microsoft Corporation."
             Me.Controls.Add(Me.MsStatementLabel)
             '
             'AboutForm
             '
-            Me.AutoScroll = True
-            Me.ClientSize = New System.Drawing.Size(480, 406)
+            Me.ClientSize = New System.Drawing.Size(420, 310)
+            Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+            Me.MaximizeBox = False
+            Me.MinimizeBox = False
+            Me.ShowInTaskbar = False
+            Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
             Me.Name = "AboutForm"
+            Me.Text = "About GalvaVik Designer"
             Me.ResumeLayout(False)
         End Sub
     End Class

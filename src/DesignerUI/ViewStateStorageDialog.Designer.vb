@@ -57,106 +57,107 @@ Partial Friend Class ViewStateStorageDialog
         'TuningPanelField
         '
         Me.TuningPanelField.Name = "TuningPanelField"
-        Me.TuningPanelField.Location = New System.Drawing.Point(8, 8)
-        Me.TuningPanelField.Size = New System.Drawing.Size(320, 96)
+        Me.TuningPanelField.Location = New System.Drawing.Point(12, 60)
+        Me.TuningPanelField.Size = New System.Drawing.Size(436, 290)
+        Me.TuningPanelField.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.TuningPanelField.TabIndex = 0
         Me.Controls.Add(Me.TuningPanelField)
         '
         'DatabaseLabelField
         '
         Me.DatabaseLabelField.Name = "DatabaseLabelField"
-        Me.DatabaseLabelField.Location = New System.Drawing.Point(8, 110)
-        Me.DatabaseLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.DatabaseLabelField.Location = New System.Drawing.Point(28, 250)
+        Me.DatabaseLabelField.Size = New System.Drawing.Size(400, 30)
         Me.DatabaseLabelField.TabIndex = 1
-        Me.DatabaseLabelField.Text = "Database"
-        Me.Controls.Add(Me.DatabaseLabelField)
+        Me.DatabaseLabelField.Text = "In a database, through SQL Server session state; its connection string is added to Web.config by hand."
+        Me.TuningPanelField.Controls.Add(Me.DatabaseLabelField)
         '
         'DatabaseButtonField
         '
         Me.DatabaseButtonField.Name = "DatabaseButtonField"
-        Me.DatabaseButtonField.Location = New System.Drawing.Point(8, 136)
-        Me.DatabaseButtonField.Size = New System.Drawing.Size(320, 20)
+        Me.DatabaseButtonField.Location = New System.Drawing.Point(10, 230)
+        Me.DatabaseButtonField.Size = New System.Drawing.Size(400, 20)
         Me.DatabaseButtonField.TabIndex = 2
         Me.DatabaseButtonField.Text = "Database"
-        Me.Controls.Add(Me.DatabaseButtonField)
+        Me.TuningPanelField.Controls.Add(Me.DatabaseButtonField)
         '
         'FileLabelField
         '
         Me.FileLabelField.Name = "FileLabelField"
-        Me.FileLabelField.Location = New System.Drawing.Point(8, 162)
-        Me.FileLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.FileLabelField.Location = New System.Drawing.Point(28, 194)
+        Me.FileLabelField.Size = New System.Drawing.Size(400, 30)
         Me.FileLabelField.TabIndex = 3
-        Me.FileLabelField.Text = "File"
-        Me.Controls.Add(Me.FileLabelField)
+        Me.FileLabelField.Text = "In files on the web server's disk."
+        Me.TuningPanelField.Controls.Add(Me.FileLabelField)
         '
         'FileButtonField
         '
         Me.FileButtonField.Name = "FileButtonField"
-        Me.FileButtonField.Location = New System.Drawing.Point(8, 188)
-        Me.FileButtonField.Size = New System.Drawing.Size(320, 20)
+        Me.FileButtonField.Location = New System.Drawing.Point(10, 174)
+        Me.FileButtonField.Size = New System.Drawing.Size(400, 20)
         Me.FileButtonField.TabIndex = 4
         Me.FileButtonField.Text = "File"
-        Me.Controls.Add(Me.FileButtonField)
+        Me.TuningPanelField.Controls.Add(Me.FileButtonField)
         '
         'SessionLabelField
         '
         Me.SessionLabelField.Name = "SessionLabelField"
-        Me.SessionLabelField.Location = New System.Drawing.Point(8, 214)
-        Me.SessionLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.SessionLabelField.Location = New System.Drawing.Point(28, 82)
+        Me.SessionLabelField.Size = New System.Drawing.Size(400, 30)
         Me.SessionLabelField.TabIndex = 5
-        Me.SessionLabelField.Text = "Session"
-        Me.Controls.Add(Me.SessionLabelField)
+        Me.SessionLabelField.Text = "In the user's session on the web server."
+        Me.TuningPanelField.Controls.Add(Me.SessionLabelField)
         '
         'SessionButtonField
         '
         Me.SessionButtonField.Name = "SessionButtonField"
-        Me.SessionButtonField.Location = New System.Drawing.Point(8, 240)
-        Me.SessionButtonField.Size = New System.Drawing.Size(320, 20)
+        Me.SessionButtonField.Location = New System.Drawing.Point(10, 62)
+        Me.SessionButtonField.Size = New System.Drawing.Size(400, 20)
         Me.SessionButtonField.TabIndex = 6
         Me.SessionButtonField.Text = "Session"
-        Me.Controls.Add(Me.SessionButtonField)
+        Me.TuningPanelField.Controls.Add(Me.SessionButtonField)
         '
         'PageLabelField
         '
         Me.PageLabelField.Name = "PageLabelField"
-        Me.PageLabelField.Location = New System.Drawing.Point(8, 266)
-        Me.PageLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.PageLabelField.Location = New System.Drawing.Point(28, 26)
+        Me.PageLabelField.Size = New System.Drawing.Size(400, 30)
         Me.PageLabelField.TabIndex = 7
-        Me.PageLabelField.Text = "Page"
-        Me.Controls.Add(Me.PageLabelField)
+        Me.PageLabelField.Text = "In a hidden field of each page, sent to the browser and back with every request, as ASP.NET does by default."
+        Me.TuningPanelField.Controls.Add(Me.PageLabelField)
         '
         'PageButton
         '
         Me.PageButton.Name = "PageButton"
-        Me.PageButton.Location = New System.Drawing.Point(8, 292)
-        Me.PageButton.Size = New System.Drawing.Size(320, 20)
+        Me.PageButton.Location = New System.Drawing.Point(10, 6)
+        Me.PageButton.Size = New System.Drawing.Size(400, 20)
         Me.PageButton.TabIndex = 8
-        Me.PageButton.Text = "Page"
-        Me.Controls.Add(Me.PageButton)
+        Me.PageButton.Text = "Page (default)"
+        Me.TuningPanelField.Controls.Add(Me.PageButton)
         '
         'ViewLabelField
         '
         Me.ViewLabelField.Name = "ViewLabelField"
-        Me.ViewLabelField.Location = New System.Drawing.Point(8, 318)
-        Me.ViewLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.ViewLabelField.Location = New System.Drawing.Point(12, 10)
+        Me.ViewLabelField.Size = New System.Drawing.Size(436, 44)
         Me.ViewLabelField.TabIndex = 9
-        Me.ViewLabelField.Text = "View"
+        Me.ViewLabelField.Text = "Choose where the application keeps the view state of its pages. Kept on the web server, it no longer travels to the browser and back, so pages are smaller and post back faster."
         Me.Controls.Add(Me.ViewLabelField)
         '
         'OkButtonField
         '
         Me.OkButtonField.Name = "OkButtonField"
-        Me.OkButtonField.Location = New System.Drawing.Point(8, 344)
-        Me.OkButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.OkButtonField.Location = New System.Drawing.Point(211, 360)
+        Me.OkButtonField.Size = New System.Drawing.Size(75, 24)
         Me.OkButtonField.TabIndex = 10
-        Me.OkButtonField.Text = "Ok"
+        Me.OkButtonField.Text = "OK"
         Me.Controls.Add(Me.OkButtonField)
         '
         'CancelButtonField
         '
         Me.CancelButtonField.Name = "CancelButtonField"
-        Me.CancelButtonField.Location = New System.Drawing.Point(8, 374)
-        Me.CancelButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.CancelButtonField.Location = New System.Drawing.Point(292, 360)
+        Me.CancelButtonField.Size = New System.Drawing.Size(75, 24)
         Me.CancelButtonField.TabIndex = 11
         Me.CancelButtonField.Text = "Cancel"
         Me.Controls.Add(Me.CancelButtonField)
@@ -164,8 +165,8 @@ Partial Friend Class ViewStateStorageDialog
         'HelpButtonField
         '
         Me.HelpButtonField.Name = "HelpButtonField"
-        Me.HelpButtonField.Location = New System.Drawing.Point(8, 404)
-        Me.HelpButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.HelpButtonField.Location = New System.Drawing.Point(373, 360)
+        Me.HelpButtonField.Size = New System.Drawing.Size(75, 24)
         Me.HelpButtonField.TabIndex = 12
         Me.HelpButtonField.Text = "Help"
         Me.Controls.Add(Me.HelpButtonField)
@@ -173,34 +174,42 @@ Partial Friend Class ViewStateStorageDialog
         'CacheButtonField
         '
         Me.CacheButtonField.Name = "CacheButtonField"
-        Me.CacheButtonField.Location = New System.Drawing.Point(8, 434)
-        Me.CacheButtonField.Size = New System.Drawing.Size(320, 20)
+        Me.CacheButtonField.Location = New System.Drawing.Point(10, 118)
+        Me.CacheButtonField.Size = New System.Drawing.Size(400, 20)
         Me.CacheButtonField.TabIndex = 13
         Me.CacheButtonField.Text = "Cache"
-        Me.Controls.Add(Me.CacheButtonField)
+        Me.TuningPanelField.Controls.Add(Me.CacheButtonField)
         '
         'CacheLabel
         '
         Me.CacheLabel.Name = "CacheLabel"
-        Me.CacheLabel.Location = New System.Drawing.Point(8, 460)
-        Me.CacheLabel.Size = New System.Drawing.Size(320, 20)
+        Me.CacheLabel.Location = New System.Drawing.Point(28, 138)
+        Me.CacheLabel.Size = New System.Drawing.Size(400, 30)
         Me.CacheLabel.TabIndex = 14
-        Me.CacheLabel.Text = "Cache"
-        Me.Controls.Add(Me.CacheLabel)
+        Me.CacheLabel.Text = "In the ASP.NET cache of the web server."
+        Me.TuningPanelField.Controls.Add(Me.CacheLabel)
         '
         'EnterpriseOnlyNoticeField
         '
         Me.EnterpriseOnlyNoticeField.Name = "EnterpriseOnlyNoticeField"
-        Me.EnterpriseOnlyNoticeField.Location = New System.Drawing.Point(8, 486)
-        Me.EnterpriseOnlyNoticeField.Size = New System.Drawing.Size(320, 20)
+        Me.EnterpriseOnlyNoticeField.Location = New System.Drawing.Point(12, 356)
+        Me.EnterpriseOnlyNoticeField.Size = New System.Drawing.Size(190, 24)
+        Me.EnterpriseOnlyNoticeField.Visible = False
         Me.EnterpriseOnlyNoticeField.TabIndex = 15
         Me.Controls.Add(Me.EnterpriseOnlyNoticeField)
         '
         'ViewStateStorageDialog
         '
-        Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 520)
+        Me.AcceptButton = Me.OkButtonField
+        Me.CancelButton = Me.CancelButtonField
+        Me.ClientSize = New System.Drawing.Size(460, 396)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "ViewStateStorageDialog"
+        Me.Text = "Performance Tuning"
         Me.ResumeLayout(False)
     End Sub
 End Class

@@ -31,9 +31,40 @@ Partial Friend Class ViewStateStorageDialog
     End Set
   End Property
 
+  ''' <summary>
+  ''' The appSettings key of the application's Web.config that holds where the pages keep their
+  ''' view state: Page (the ASP.NET default), Session, Cache, File or Database.
+  ''' </summary>
+  Friend Const StorageSettingName As String = "ViewStateStorage"
+
+  Private Function StorageButtons() As RadioButton()
+    Return New RadioButton() {PageButton, SessionButtonField, CacheButtonField, FileButtonField, DatabaseButtonField}
+  End Function
+
+  Private Shared Function StorageName(ByVal button As RadioButton) As String
+    Return button.Text.Split(" "c)(0)
+  End Function
+
+  ''' <summary>Selects the storage the application's Web.config names; Page when it names none.</summary>
+  Private Sub ViewStateStorageDialog_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Dim storage As String = "Page"
+    If DesignerContext IsNot Nothing AndAlso DesignerContext.GetSetting(StorageSettingName) IsNot Nothing Then
+      storage = DesignerContext.GetSetting(StorageSettingName).Value
+    End If
+    PageButton.Checked = True
+    For Each button As RadioButton In StorageButtons()
+      If String.Equals(StorageName(button), storage, StringComparison.OrdinalIgnoreCase) Then button.Checked = True
+    Next
+  End Sub
+
 #Region "Shared User Interface Event Handlers"
 
   Private Sub OkButton_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles OkButtonField.Click
+    If DesignerContext IsNot Nothing Then
+      For Each button As RadioButton In StorageButtons()
+        If button.Checked Then DesignerContext.SetSettingByName(StorageSettingName, StorageName(button))
+      Next
+    End If
     ' this sets the DialogResult to OK, so we don't have to explicitly 
     ' call VanillaDialog.Show() in our Menu Item event handlers. 
     ' Note that we still have to check the return value.

@@ -44,44 +44,45 @@ Partial Class ActivationDialog
         'lblErrorMessage
         '
         Me.lblErrorMessage.Name = "lblErrorMessage"
-        Me.lblErrorMessage.Location = New System.Drawing.Point(8, 8)
-        Me.lblErrorMessage.Size = New System.Drawing.Size(320, 20)
+        Me.lblErrorMessage.Location = New System.Drawing.Point(12, 10)
+        Me.lblErrorMessage.Size = New System.Drawing.Size(436, 44)
+        Me.lblErrorMessage.ForeColor = System.Drawing.Color.DarkRed
         Me.lblErrorMessage.TabIndex = 0
-        Me.lblErrorMessage.Text = "Error Message"
+        Me.lblErrorMessage.Text = ""
         Me.Controls.Add(Me.lblErrorMessage)
         '
         'InstructionsLabel
         '
         Me.InstructionsLabel.Name = "InstructionsLabel"
-        Me.InstructionsLabel.Location = New System.Drawing.Point(8, 34)
-        Me.InstructionsLabel.Size = New System.Drawing.Size(320, 20)
+        Me.InstructionsLabel.Location = New System.Drawing.Point(12, 58)
+        Me.InstructionsLabel.Size = New System.Drawing.Size(436, 20)
         Me.InstructionsLabel.TabIndex = 1
-        Me.InstructionsLabel.Text = "Instructions"
+        Me.InstructionsLabel.Text = "Choose how to activate your license:"
         Me.Controls.Add(Me.InstructionsLabel)
         '
         'lblOption1
         '
         Me.lblOption1.Name = "lblOption1"
-        Me.lblOption1.Location = New System.Drawing.Point(8, 60)
+        Me.lblOption1.Location = New System.Drawing.Point(12, 86)
         Me.lblOption1.Size = New System.Drawing.Size(320, 20)
         Me.lblOption1.TabIndex = 2
-        Me.lblOption1.Text = "Option1"
+        Me.lblOption1.Text = "Option 1: Online"
         Me.Controls.Add(Me.lblOption1)
         '
         'lblOption1Instructions
         '
         Me.lblOption1Instructions.Name = "lblOption1Instructions"
-        Me.lblOption1Instructions.Location = New System.Drawing.Point(8, 86)
-        Me.lblOption1Instructions.Size = New System.Drawing.Size(320, 20)
+        Me.lblOption1Instructions.Location = New System.Drawing.Point(28, 106)
+        Me.lblOption1Instructions.Size = New System.Drawing.Size(312, 34)
         Me.lblOption1Instructions.TabIndex = 3
-        Me.lblOption1Instructions.Text = "Option1 Instructions"
+        Me.lblOption1Instructions.Text = "Send the request to the activation server over the internet."
         Me.Controls.Add(Me.lblOption1Instructions)
         '
         'btnOnline
         '
         Me.btnOnline.Name = "btnOnline"
-        Me.btnOnline.Location = New System.Drawing.Point(8, 112)
-        Me.btnOnline.Size = New System.Drawing.Size(90, 24)
+        Me.btnOnline.Location = New System.Drawing.Point(348, 104)
+        Me.btnOnline.Size = New System.Drawing.Size(100, 24)
         Me.btnOnline.TabIndex = 4
         Me.btnOnline.Text = "Online"
         Me.Controls.Add(Me.btnOnline)
@@ -89,8 +90,8 @@ Partial Class ActivationDialog
         'btnOffline
         '
         Me.btnOffline.Name = "btnOffline"
-        Me.btnOffline.Location = New System.Drawing.Point(8, 142)
-        Me.btnOffline.Size = New System.Drawing.Size(90, 24)
+        Me.btnOffline.Location = New System.Drawing.Point(348, 168)
+        Me.btnOffline.Size = New System.Drawing.Size(100, 24)
         Me.btnOffline.TabIndex = 5
         Me.btnOffline.Text = "Offline"
         Me.Controls.Add(Me.btnOffline)
@@ -98,17 +99,17 @@ Partial Class ActivationDialog
         'Option2Label
         '
         Me.Option2Label.Name = "Option2Label"
-        Me.Option2Label.Location = New System.Drawing.Point(8, 172)
+        Me.Option2Label.Location = New System.Drawing.Point(12, 150)
         Me.Option2Label.Size = New System.Drawing.Size(320, 20)
         Me.Option2Label.TabIndex = 6
-        Me.Option2Label.Text = "Option2"
+        Me.Option2Label.Text = "Option 2: Offline"
         Me.Controls.Add(Me.Option2Label)
         '
         'btnCancel
         '
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Location = New System.Drawing.Point(8, 198)
-        Me.btnCancel.Size = New System.Drawing.Size(90, 24)
+        Me.btnCancel.Location = New System.Drawing.Point(292, 220)
+        Me.btnCancel.Size = New System.Drawing.Size(75, 24)
         Me.btnCancel.TabIndex = 7
         Me.btnCancel.Text = "Cancel"
         Me.Controls.Add(Me.btnCancel)
@@ -116,26 +117,31 @@ Partial Class ActivationDialog
         'Option2InstructionsLabel
         '
         Me.Option2InstructionsLabel.Name = "Option2InstructionsLabel"
-        Me.Option2InstructionsLabel.Location = New System.Drawing.Point(8, 228)
-        Me.Option2InstructionsLabel.Size = New System.Drawing.Size(320, 20)
+        Me.Option2InstructionsLabel.Location = New System.Drawing.Point(28, 170)
+        Me.Option2InstructionsLabel.Size = New System.Drawing.Size(312, 34)
         Me.Option2InstructionsLabel.TabIndex = 8
-        Me.Option2InstructionsLabel.Text = "Option2 Instructions"
+        Me.Option2InstructionsLabel.Text = "Complete the request from a computer that can reach the activation server."
         Me.Controls.Add(Me.Option2InstructionsLabel)
         '
         'HelpButton
         '
         Me.HelpButton.Name = "HelpButton"
-        Me.HelpButton.Location = New System.Drawing.Point(8, 254)
-        Me.HelpButton.Size = New System.Drawing.Size(90, 24)
+        Me.HelpButton.Location = New System.Drawing.Point(373, 220)
+        Me.HelpButton.Size = New System.Drawing.Size(75, 24)
         Me.HelpButton.TabIndex = 9
         Me.HelpButton.Text = "Help"
         Me.Controls.Add(Me.HelpButton)
         '
         'ActivationDialog
         '
-        Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 292)
+        Me.ClientSize = New System.Drawing.Size(460, 256)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "ActivationDialog"
+        Me.Text = "Activate GalvaVik Designer"
         Me.ResumeLayout(False)
     End Sub
 End Class

@@ -403,7 +403,10 @@ Partial Friend Class MainForm
 
     Private Sub OnRunTuningDialogClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_RunTuningDialog.Click
         Dim tuningDialog As New ViewStateStorageDialog()
-        tuningDialog.ShowDialog(Me)
+        tuningDialog.DesignerContext = New WebConfigEditor()
+        If tuningDialog.ShowDialog(Me) = DialogResult.OK Then
+            tuningDialog.DesignerContext.Save()
+        End If
     End Sub
 
     Private Sub OnRunDebugDialogClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_RunDebugDialog.Click
@@ -421,6 +424,7 @@ Partial Friend Class MainForm
 
     Private Sub OnDeploymentOptionsClick(ByVal sender As Object, ByVal e As EventArgs) Handles miDeploy_EditAssemblyInfo.Click, miDeploy_GenerateDeploymentInstaller.Click
         Dim deploymentForm As New DeploymentOptionsForm()
+        deploymentForm.GenerateMsiInstallerCheckBoxField.Checked = sender Is miDeploy_GenerateDeploymentInstaller
         deploymentForm.ShowDialog(Me)
     End Sub
 
