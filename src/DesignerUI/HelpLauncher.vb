@@ -339,15 +339,14 @@ Namespace DesignerUI
 
 
         ''' <summary>
-        ''' Spaces become '+' as in a form-encoded query; for example "page style" is searched as
-        ''' "page+style". Other characters are passed through unchanged. A Nothing argument throws
-        ''' NullReferenceException before the browser opens.
+        ''' The words are escaped as in a form-encoded query: spaces become '+' and other reserved
+        ''' characters %XX; for example "C# & VB" is searched as "C%23+%26+VB".
         ''' </summary>
         Friend Shared Sub SearchUserForum(ByVal m_versionDesc As String)
             Dim Cursor As Cursor = System.Windows.Forms.Cursor.Current
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
-            Dim url As String = "http://sjc.galvavik.example/tool/mb?keywords=" & m_versionDesc.Replace(" ", "+") & "&searchin=message&replies=atleast&numreplies=0&Search=Search&username=galvavik&action=doSearch"
+            Dim url As String = "http://sjc.galvavik.example/tool/mb?keywords=" & System.Web.HttpUtility.UrlEncode(m_versionDesc) & "&searchin=message&replies=atleast&numreplies=0&Search=Search&username=galvavik&action=doSearch"
             WebBrowserUtils.Browse(url)
 
             GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:UserForum", False)

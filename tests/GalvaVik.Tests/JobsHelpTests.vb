@@ -54,21 +54,38 @@ Public Class JobsHelpTests
         End Using
     End Sub
 
-    ' Job 37: a help part with no topic in HelpMap.xml opens the online help of the running version.
+    ' Job 37: each help part, Deploy's and Build's help items and the Customize tutorial open their own
+    ' page of the version's online help, as the shipped HelpMap.xml maps them.
     <Fact>
-    Public Sub HelpPartWithoutMappedTopicOpensTheVersionsOnlineHelp()
+    Public Sub HelpItemsOpenTheirOwnPagesOfTheOnlineHelp()
         Using form As New MainForm(New String() {})
-            Assert.Equal("http://www.galvavik.example/Designer/" & SharedUtils.GetVersionMajorMinorBuild() & "/WebHelp/GalvaVik_Designer_Help.htm", _
-                Browsed(Sub() form.miDeploy_DeployToProduction.PerformClick()))
+            Dim items As New List(Of MenuItem) From {form.miHelp_Part_1, form.miHelp_Part_2, form.miHelp_Part_3, form.miHelp_Part_4, _
+                form.miHelp_Part_5, form.miHelp_Part_6, form.miHelp_Part_7, form.miHelp_Part_8, form.miHelp_Part_9, form.miHelp_Part_10, _
+                form.miDeploy_DeployToProduction, form.miDeploy_Troubleshooting, form.miBuild_RunDebugDialog, form.miCustomize_Tutorial}
+            Dim pages As List(Of String) = items.Select(Function(item) Browsed(Sub() item.PerformClick())).ToList()
+            Dim webHelp As String = "http://www.galvavik.example/Designer/" & SharedUtils.GetVersionMajorMinorBuild() & "/WebHelp/"
+            Assert.All(pages, Sub(page) Assert.Matches("^" & Text.RegularExpressions.Regex.Escape(webHelp) & "\w+\.htm$", page))
+            Assert.Equal(pages.Count, pages.Distinct().Count())
+            ' A dialog's Help button finds its topic.
+            Assert.Null(ShownMessage(Sub() HelpLauncher.ShowHelpTopic(form, "NewPage")))
         End Using
     End Sub
 
-    ' Job 38: the search box searches the user forum, spaces sent as '+'.
+    ' Job 37: Help > Printable Manual is in the Help menu and opens the developer's guide.
+    <Fact>
+    Public Sub PrintableManualIsInTheHelpMenu()
+        Using form As New MainForm(New String() {})
+            Assert.Contains(form.miHelp_PrintableManual, form.miHelp.MenuItems.Cast(Of MenuItem)())
+            Assert.EndsWith(".pdf", Browsed(Sub() form.miHelp_PrintableManual.PerformClick()))
+        End Using
+    End Sub
+
+    ' Job 38: the search box searches the user forum, its words escaped for the address.
     <Fact>
     Public Sub SearchBoxSearchesTheUserForum()
         Using form As New MainForm(New String() {})
-            form.tbxSearchString.Text = " page style "
-            Assert.StartsWith("http://sjc.galvavik.example/tool/mb?keywords=page+style&", Browsed(Sub() form.SearchOnline()))
+            form.tbxSearchString.Text = " C# & VB "
+            Assert.StartsWith("http://sjc.galvavik.example/tool/mb?keywords=C%23+%26+VB&", Browsed(Sub() form.SearchOnline()))
         End Using
     End Sub
 

@@ -50,6 +50,8 @@ Partial Friend Class MainForm
     Private Sub InitializeHelpMenu()
         Me.miHelp_SearchKnowledgeBase = New Genghis.Windows.Forms.CoolMenuItem("Search &Knowledge Base...")
         Me.miHelp_SearchKnowledgeBase.Image = imageSearchKnowledgeBase
+        Me.miHelp_PrintableManual = New Genghis.Windows.Forms.CoolMenuItem("&Printable Manual...")
+        Me.miHelp_PrintableManual.Image = imagePdf
 
         Me.miHelp_Part_1 = New Genghis.Windows.Forms.CoolMenuItem("Getting &Started...")
         Me.miHelp_Part_1.Image = imageHelpContents
@@ -114,6 +116,7 @@ Partial Friend Class MainForm
         { _
             Me.miHelp_Contents, _
             Me.miHelp_SearchKnowledgeBase, _
+            Me.miHelp_PrintableManual, _
             Me.miHelp_Download_OptionalThemes, _
             New Genghis.Windows.Forms.CoolMenuItem("-"), _
             Me.miHelp_Support_TrainingVideos, _
