@@ -79,4 +79,22 @@ Public Class JobsEditViewTests
         Assert.True(_form.objTreeView.Visible)
     End Sub
 
+    ' Job: View > Safe Source Files Only leaves a generated base class out of the explorer, where
+    ' View > All Source Files shows it.
+    <Fact>
+    Public Sub SafeSourceFilesOnlyHidesTheGeneratedBaseClass()
+        Dim baseFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(_codeFile), "Base" & IO.Path.GetFileName(_codeFile))
+        IO.File.WriteAllText(baseFile, "Public Class BaseCustomers" & vbCrLf & "End Class" & vbCrLf)
+        Try
+            _form.miView_SafeCodeFilesOnly.PerformClick()
+            Assert.False(_form.objTreeView.ShowsFile(New IO.FileInfo(baseFile)))
+            Assert.True(_form.objTreeView.ShowsFile(New IO.FileInfo(_codeFile)))
+
+            _form.miView_AllCodeFiles.PerformClick()
+            Assert.True(_form.objTreeView.ShowsFile(New IO.FileInfo(baseFile)))
+        Finally
+            IO.File.Delete(baseFile)
+        End Try
+    End Sub
+
 End Class

@@ -165,10 +165,12 @@ Partial Friend Class MainForm
         ContextManager.ShowLineNumbers(miView_LineNumbers.Checked)
     End Sub
 
-    ' Safe Source Files Only and All Source Files are a pair: exactly one is checked.
+    ' Safe Source Files Only and All Source Files are a pair: exactly one is checked, and the
+    ' explorer shows the files the checked one names.
     Private Sub OnViewSourceFilesClick(ByVal sender As Object, ByVal e As EventArgs) Handles miView_SafeCodeFilesOnly.Click, miView_AllCodeFiles.Click
         miView_SafeCodeFilesOnly.Checked = sender Is miView_SafeCodeFilesOnly
         miView_AllCodeFiles.Checked = sender Is miView_AllCodeFiles
+        HandleRefreshTree()
     End Sub
 
     ' Design Mode is always the inverse of Live Preview; only Live Preview has a setting.

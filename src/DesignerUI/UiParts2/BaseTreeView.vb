@@ -92,7 +92,7 @@ Namespace DesignerUI
                 AddFolderNodes(folderNode)
             Next
             For Each file As FileInfo In folder.GetFiles()
-                If (file.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) <> 0 Then Continue For
+                If (file.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) <> 0 OrElse Not ShowsFile(file) Then Continue For
                 Dim image As Integer
                 Dim nodeType As TypedTreeNode.TreeNodeType = FileNodeType(file.Name, image)
                 Dim fileNode As TypedTreeNode = node.CreateChildNode(file.Name, image, image, nodeType, TypedTreeNode.TreeNodeStatusType.Active, True)
@@ -141,6 +141,11 @@ Namespace DesignerUI
 
         ''' <summary>Whether a folder is loaded into the tree; every visible one is.</summary>
         Friend Overridable Function ShowsFolder(ByVal folder As DirectoryInfo) As Boolean
+            Return True
+        End Function
+
+        ''' <summary>Whether a file is loaded into the tree; every visible one is.</summary>
+        Friend Overridable Function ShowsFile(ByVal file As FileInfo) As Boolean
             Return True
         End Function
 

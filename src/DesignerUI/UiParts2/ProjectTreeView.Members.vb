@@ -133,6 +133,16 @@ Namespace DesignerUI
         End Sub
 
         ''' <summary>
+        ''' With View > Safe Source Files Only, a generated base class beside the class the user
+        ''' may change (BaseCustomersRecord.vb beside CustomersRecord.vb) is left out.
+        ''' </summary>
+        Friend Overrides Function ShowsFile(ByVal file As System.IO.FileInfo) As Boolean
+            If Main.MainForm.Instance Is Nothing OrElse Main.MainForm.Instance.miView_AllCodeFiles.Checked Then Return True
+            Return Not (file.Name.StartsWith(NamingPolicy.BasePrefix) AndAlso _
+                System.IO.File.Exists(System.IO.Path.Combine(file.DirectoryName, file.Name.Substring(NamingPolicy.BasePrefix.Length))))
+        End Function
+
+        ''' <summary>
         ''' The pages' tree leaves out the folders the application keeps for itself (bin, the code
         ''' layers in App_Code, ...); the code layers show under their own nodes.
         ''' </summary>
