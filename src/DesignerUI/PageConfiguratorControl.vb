@@ -986,8 +986,7 @@ Partial Friend Class PageConfiguratorControl
     ''' </summary>
     Private Sub DoConfigureControls(ByVal wholePage As Boolean, ByVal startTab As DesignerStartup.StartingTab, ByVal applicationWide As Boolean)
         If applicationWide Then
-            Dim securityWizard As New RoleBasedSecurityWizard(RoleBasedSecurityWizard.EditMode.EditAppliction, Me.FindForm())
-            securityWizard.ShowDialog(Me)
+            Main.MainForm.ShowSecurityWizard(Me)
             Return
         End If
         If SourceFilePath Is Nothing OrElse SourceFilePath.Trim() = "" Then

@@ -967,7 +967,7 @@ Namespace DesignerUI
 
         End Sub
 
-        Friend WizardField As RoleSecurityWizard = Nothing
+        Friend WizardField As RoleBasedSecurityWizard = Nothing
         Friend Shared InstanceField As WizardForm
 
         ''' <summary>
@@ -976,7 +976,7 @@ Namespace DesignerUI
         Friend Const WmSysCommand As Integer = &H112
         Friend Const ScClose As Integer = &HF060
 
-        Friend ReadOnly Property Wizard() As RoleSecurityWizard
+        Friend ReadOnly Property Wizard() As RoleBasedSecurityWizard
             Get
                 Return WizardField
             End Get

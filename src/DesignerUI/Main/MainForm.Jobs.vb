@@ -224,8 +224,20 @@ Partial Friend Class MainForm
     End Sub
 
     Private Sub OnRoleBasedSecurityClick(ByVal sender As Object, ByVal e As EventArgs) Handles miTools_RoleBasedSecurity.Click
-        Dim securityWizard As New RoleBasedSecurityWizard(RoleBasedSecurityWizard.EditMode.EditAppliction, Me)
-        securityWizard.ShowDialog(Me)
+        ShowSecurityWizard(Me)
+    End Sub
+
+    ''' <summary>
+    ''' The Application Security Wizard: the role-based security wizard inside its dialog, which its
+    ''' Finish and Cancel end.
+    ''' </summary>
+    Friend Shared Sub ShowSecurityWizard(ByVal owner As IWin32Window)
+        Using dialog As New WizardForm()
+            Dim securityWizard As New RoleBasedSecurityWizard(RoleBasedSecurityWizard.EditMode.EditAppliction, dialog)
+            dialog.WizardField = securityWizard
+            WizardHost.Embed(dialog, securityWizard)
+            dialog.ShowDialog(owner)
+        End Using
     End Sub
 
     ' Synchronize Database Schema (Scan Only)
