@@ -190,6 +190,7 @@ Namespace Designer
             ' passed.
             ThemeSettings.ReInitialize(AppInfoSettings.Current.GetOptionString("Theme", Nothing, ""))
             Schema.ApplicationCache.Reset()
+            SchemaManagement.Common.LoadLinkedTables()
 
             ' Make sure that the next time Designer is run, it will be
             ' pointing to the last opened application.

@@ -47,6 +47,7 @@ Namespace DesignerUI
             settings.SetOptionValue("VirtualDirectory", infoStep.VirtualDirectoryName, Nothing)
             settings.SetOptionValue("CodeLanguage", infoStep.AppCodeLang.ToString(), Nothing)
             settings.SetOptionValue("FrameworkVersion", infoStep.FrameworkVersion.ToString(), Nothing)
+            settings.SetOptionValue("GenerateStoredProcedures", infoStep.GenerateStoredProcedures.ToString(), Nothing)
         End Sub
     End Class
 End Namespace

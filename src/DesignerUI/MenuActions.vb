@@ -50,12 +50,17 @@ Namespace DesignerUI
         End Sub
 
         ''' <summary>
-        ''' Takes the database's version of each table the last scan found changed: its definition
-        ''' file is rewritten and the new definition is linked in place of the old one.
+        ''' Takes the database's version of each table the last scan found changed (with tableName,
+        ''' of that table only): its definition file is rewritten and the new definition is linked
+        ''' in place of the old one.
         ''' </summary>
-        Friend Shared Sub AcceptChanges()
+        Friend Shared Sub AcceptChanges(Optional ByVal tableName As String = Nothing)
             Dim schema As SchemaManager = Common.SchemaMgr
+            Dim anyAccepted As Boolean = False
             For Each linked As XmlTableDefinition In _changedTables.ToArray()
+                If Not IsNothing(tableName) AndAlso Not String.Equals(linked.TableName, tableName, StringComparison.OrdinalIgnoreCase) Then
+                    Continue For
+                End If
                 Dim scanned As TableSchemaManager = schema.GetCachedTableSchemaManager(linked.Connection.DatabaseServer, linked.Connection.DatabaseName, linked.TableName)
                 If scanned Is Nothing Then
                     Continue For
@@ -69,7 +74,11 @@ Namespace DesignerUI
                 schema.Link(accepted)
                 _changedTables.Remove(linked)
                 Post(MessageHub.MessageLevel.Success, "The changes to table " & linked.TableName & " were accepted.")
+                anyAccepted = True
             Next
+            If Not anyAccepted Then
+                Post(MessageHub.MessageLevel.Information, "No database schema changes to accept were found. Scan for changes first.")
+            End If
         End Sub
 
         ''' <summary>
@@ -92,6 +101,28 @@ Namespace DesignerUI
                 End If
             Next
             Return True
+        End Function
+
+        ''' <summary>
+        ''' The table of the node selected in the Application Explorer: the table its definition
+        ''' file holds, or the table a database node names. Nothing when no table is selected.
+        ''' </summary>
+        Friend Shared Function GetSelectedTableName() As String
+            Dim node As TypedTreeNode = Main.MainForm.Instance.objTreeView.FindSelectedNode()
+            If IsNothing(node) OrElse IsNothing(node.Tag) Then
+                Return Nothing
+            End If
+            Dim tag As String = CStr(node.Tag)
+            If File.Exists(tag) Then
+                If Not tag.EndsWith(".xml", StringComparison.OrdinalIgnoreCase) Then
+                    Return Nothing
+                End If
+                Return New XmlTableDefinition(tag).TableName
+            End If
+            If node.NodeType = TypedTreeNode.TreeNodeType.DatabaseTable Then
+                Return tag
+            End If
+            Return Nothing
         End Function
 
         Private Shared Sub Post(ByVal level As MessageHub.MessageLevel, ByVal message As String)

@@ -31,41 +31,48 @@ Partial Class NewQueryNameDialog
         '
         Me.lblPrompt.Name = "lblPrompt"
         Me.lblPrompt.Location = New System.Drawing.Point(8, 8)
-        Me.lblPrompt.Size = New System.Drawing.Size(320, 20)
+        Me.lblPrompt.Size = New System.Drawing.Size(464, 20)
         Me.lblPrompt.TabIndex = 0
-        Me.lblPrompt.Text = "Prompt"
+        Me.lblPrompt.Text = "Name of the custom query:"
         Me.Controls.Add(Me.lblPrompt)
         '
         'btnOK
         '
         Me.btnOK.Name = "btnOK"
-        Me.btnOK.Location = New System.Drawing.Point(8, 34)
+        Me.btnOK.Location = New System.Drawing.Point(286, 64)
         Me.btnOK.Size = New System.Drawing.Size(90, 24)
-        Me.btnOK.TabIndex = 1
+        Me.btnOK.TabIndex = 2
         Me.btnOK.Text = "OK"
         Me.Controls.Add(Me.btnOK)
         '
         'btnCancel
         '
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Location = New System.Drawing.Point(8, 64)
+        Me.btnCancel.Location = New System.Drawing.Point(382, 64)
         Me.btnCancel.Size = New System.Drawing.Size(90, 24)
-        Me.btnCancel.TabIndex = 2
+        Me.btnCancel.TabIndex = 3
         Me.btnCancel.Text = "Cancel"
         Me.Controls.Add(Me.btnCancel)
         '
         'txtNewQueryName
         '
         Me.txtNewQueryName.Name = "txtNewQueryName"
-        Me.txtNewQueryName.Location = New System.Drawing.Point(8, 94)
-        Me.txtNewQueryName.Size = New System.Drawing.Size(320, 20)
-        Me.txtNewQueryName.TabIndex = 3
+        Me.txtNewQueryName.Location = New System.Drawing.Point(8, 32)
+        Me.txtNewQueryName.Size = New System.Drawing.Size(464, 20)
+        Me.txtNewQueryName.TabIndex = 0
         Me.Controls.Add(Me.txtNewQueryName)
         '
         'NewQueryNameDialog
         '
-        Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 128)
+        Me.AcceptButton = Me.btnOK
+        Me.CancelButton = Me.btnCancel
+        Me.ClientSize = New System.Drawing.Size(480, 98)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "New Custom Query"
         Me.Name = "NewQueryNameDialog"
         Me.ResumeLayout(False)
     End Sub

@@ -281,7 +281,7 @@ Partial Public Class PageBuilderBaseWizard
 		wizard.EnsureAllTablesAreLinked(Nothing)
 
 		' Add all the WhereClause references to the Query Def
-		Dim filter As Hashtable
+		Dim filter As IDictionary
 		Dim tempFieldName As String
 		Dim tempColumnName As String
 		Dim tempTableAlias As String
@@ -532,18 +532,21 @@ Partial Public Class PageBuilderBaseWizard
 #Region "UI update functions"
 
 	''' <summary>
-	''' Uses the page file name without its extension as the query name. If that is taken, digits
-	''' are appended until a name is free. For example, "Orders.aspx" gives "Orders", then
+	''' Uses the page file name without its extension (without a page, "qry") as the query name.
+	''' If that is taken, digits are appended until a name is free. For example, "Orders.aspx" gives "Orders", then
 	''' "Orders1", "Orders2".
 	''' </summary>
 	Public Function CreateQueryName() As String
 		' Default the queryname to the panel name.
 		Dim newName As String = "qry"
 		Dim name As String = newName
-		Dim fileInfo As FileInfo = New FileInfo(PageBuilderWizardDialog.Instance.Record.ParentPage.FullFilePath)
-		name = fileInfo.Name
-		name = name.Substring(0, name.IndexOf(fileInfo.Extension))
-		newName = name
+		' A custom query of its own (File > New > Custom Query) has no page: it keeps "qry".
+		If Not IsNothing(PageBuilderWizardDialog.Instance.Record) Then
+			Dim fileInfo As FileInfo = New FileInfo(PageBuilderWizardDialog.Instance.Record.ParentPage.FullFilePath)
+			name = fileInfo.Name
+			name = name.Substring(0, name.IndexOf(fileInfo.Extension))
+			newName = name
+		End If
 		' If the name is used then create a new name by appending the digits to the end
 		' of the proposed name till it works.
 		If (QueryNameDialog.IsComponentNameTaken(newName, False, Nothing, Nothing, PageBuilderWizardDialog.Instance.DBConnectionList, False, Nothing)) Then

@@ -231,12 +231,16 @@ Namespace DesignerUI
 				IsLoading = True
 				Dim wizard As PageBuilderWizardDialog = PageBuilderWizardDialog.Instance
 				QueryName = wizard.QueryName
-				QueryNameLabel.Text = QueryName
+				QueryNameLabel.Text = "Query name: " & If(QueryName = "", "(generated when the query is saved)", QueryName)
 				Dim tables As New ArrayList
 				For Each aliasName As String In wizard.DBTables.Keys
 					tables.Add(aliasName)
 				Next
 				SelectRecordsTableNameControl.Text = String.Join(", ", CType(tables.ToArray(GetType(String)), String()))
+				' A new query over several tables starts with the joins its foreign keys give.
+				If wizard.QueryDef Is Nothing AndAlso wizard.MultipleTablesUsed() Then
+					AddFKClauses()
+				End If
 				DisplayCriteria()
 			Finally
 				IsLoading = False
@@ -255,10 +259,7 @@ Namespace DesignerUI
 				wizard.QueryDef = New ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition()
 			End If
 			For Each child As Global.GalvaVik.Designer.DatabaseTable In wizard.DBTables.Values
-				Dim childDef As SchemaManagement.XmlTableDefinition = Nothing
-				If wizard.SchemaManager IsNot Nothing Then
-					childDef = wizard.SchemaManager.GetCurrentlyLinkedTableDefinition(child.TableName)
-				End If
+				Dim childDef As SchemaManagement.XmlTableDefinition = PageBuilderBaseWizardStep.GetLinkedOrUnlinkedTableDef(child.TableName, wizard.CurrentDBConnection)
 				If childDef Is Nothing Then
 					Continue For
 				End If
@@ -280,6 +281,41 @@ Namespace DesignerUI
 			FKClausesAdded = True
 			DisplayCriteria()
 			OnClauseAdded(EventArgs.Empty)
+		End Sub
+
+		''' <summary>
+		''' Add WHERE Clause: the clause editor adds a clause over the query's tables to the wizard's
+		''' query (made when it has none), then the clauses are shown again.
+		''' </summary>
+		Private Sub AddClauseButtonControl_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AddClauseButtonControl.Click
+			Dim wizard As PageBuilderWizardDialog = PageBuilderWizardDialog.Instance
+			If wizard.QueryDef Is Nothing Then
+				wizard.QueryDef = New ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition()
+			End If
+			For Each aliasName As String In wizard.DBTables.Keys
+				If Not wizard.QueryDef.TableAliasExists(aliasName) Then
+					wizard.QueryDef.AddTableAlias(aliasName, CType(wizard.DBTables(aliasName), Global.GalvaVik.Designer.DatabaseTable).TableName)
+				End If
+			Next
+			Using editor As New Dialogs.QueryWhereClauseEditor(wizard.QueryDef, Nothing, Nothing, wizard.CurrentDBConnection.ConnectionName, QueryName, Dialogs.QueryWhereClauseEditor.AddMode, 0, "Add WHERE Clause")
+				If editor.ShowDialog(Me) = DialogResult.OK Then
+					DisplayCriteria()
+					OnClauseAdded(EventArgs.Empty)
+				End If
+			End Using
+		End Sub
+
+		''' <summary>Rename: the query takes the name the user gives (an empty one is not taken).</summary>
+		Private Sub RenameQueryButtonControl_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RenameQueryButtonControl.Click
+			Using nameDialog As New NewQueryNameDialog()
+				nameDialog.Text = "Rename Custom Query"
+				nameDialog.lblPrompt.Text = "New name of the custom query:"
+				nameDialog.txtNewQueryName.Text = QueryName
+				If nameDialog.ShowDialog(Me) = DialogResult.OK AndAlso nameDialog.txtNewQueryName.Text.Trim() <> "" Then
+					PageBuilderWizardDialog.Instance.QueryName = nameDialog.txtNewQueryName.Text.Trim()
+					Initialize()
+				End If
+			End Using
 		End Sub
 
 		''' <summary>Adds the clause at the next position unless the query already has it.</summary>

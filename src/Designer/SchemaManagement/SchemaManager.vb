@@ -203,6 +203,19 @@ Namespace Designer.SchemaManagement
             End Get
         End Property
 
+        ''' <summary>
+        ''' Starts the open application's schema manager: every table of its definition files is
+        ''' linked, on the connection its definition names.
+        ''' </summary>
+        Friend Shared Sub LoadLinkedTables()
+            _schemaMgr = New SchemaManager()
+            Dim connections As New DatabaseConnectionManager()
+            For Each definition As XmlTableDefinition In ApplicationFunctions.GetLinkedTables(True)
+                definition.Connection = connections.GetConnection(definition.ConnectionName)
+                _schemaMgr.Link(definition)
+            Next
+        End Sub
+
     End Class
 
     ''' <summary>A table the application wizard is to link (or update) in the application.</summary>

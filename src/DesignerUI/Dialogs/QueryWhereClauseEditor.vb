@@ -381,11 +381,16 @@ Partial Friend Class QueryWhereClauseEditor
         If table Is Nothing Then
             Return
         End If
-        Dim definition As GalvaVik.Designer.Schema.TableDefinition2 = DesignerContext.ResolveDesignerApplication(table.Value, ConnectionName)
-        If definition Is Nothing OrElse definition.ColumnDefinitions Is Nothing Then
+        ' The application's definition of the table, else the table as its database has it.
+        Dim connection As BaseClasses.Configuration.DatabaseConnection = New DatabaseConnectionManager().GetConnection(ConnectionName)
+        If connection Is Nothing AndAlso PageBuilderWizardDialog.Instance IsNot Nothing Then
+            connection = PageBuilderWizardDialog.Instance.CurrentDBConnection
+        End If
+        Dim definition As GalvaVik.Designer.SchemaManagement.XmlTableDefinition = PageBuilderBaseWizardStep.GetLinkedOrUnlinkedTableDef(CStr(table.Value), connection)
+        If definition Is Nothing Then
             Return
         End If
-        For Each column As GalvaVik.Designer.Schema.ColumnDefinition In definition.ColumnDefinitions
+        For Each column As GalvaVik.Designer.SchemaManagement.ColumnDefinition In definition.GetColumns()
             fieldComboBox.Items.Add(column.DisplayName)
         Next
         fieldComboBox.SelectedIndex = fieldComboBox.FindStringExact(selectedField)

@@ -78,241 +78,254 @@ Partial Class QueryWhereClauseEditor
         Me.rbtnLoggedInUser = New System.Windows.Forms.RadioButton()
         Me.SuspendLayout()
         '
-        'cmbField
+        'lblTableViewQueryLabel
         '
-        Me.cmbField.Name = "cmbField"
-        Me.cmbField.Location = New System.Drawing.Point(8, 8)
-        Me.cmbField.Size = New System.Drawing.Size(320, 21)
-        Me.cmbField.TabIndex = 0
-        Me.Controls.Add(Me.cmbField)
+        Me.lblTableViewQueryLabel.Name = "lblTableViewQueryLabel"
+        Me.lblTableViewQueryLabel.Location = New System.Drawing.Point(8, 12)
+        Me.lblTableViewQueryLabel.Size = New System.Drawing.Size(100, 20)
+        Me.lblTableViewQueryLabel.TabIndex = 0
+        Me.lblTableViewQueryLabel.Text = "&Table:"
+        Me.Controls.Add(Me.lblTableViewQueryLabel)
         '
         'cmbTableViewQuery
         '
         Me.cmbTableViewQuery.Name = "cmbTableViewQuery"
-        Me.cmbTableViewQuery.Location = New System.Drawing.Point(8, 35)
-        Me.cmbTableViewQuery.Size = New System.Drawing.Size(320, 21)
+        Me.cmbTableViewQuery.Location = New System.Drawing.Point(110, 8)
+        Me.cmbTableViewQuery.Size = New System.Drawing.Size(230, 21)
         Me.cmbTableViewQuery.TabIndex = 1
+        Me.cmbTableViewQuery.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.Controls.Add(Me.cmbTableViewQuery)
         '
         'lblFieldLabel
         '
         Me.lblFieldLabel.Name = "lblFieldLabel"
-        Me.lblFieldLabel.Location = New System.Drawing.Point(8, 62)
-        Me.lblFieldLabel.Size = New System.Drawing.Size(320, 20)
+        Me.lblFieldLabel.Location = New System.Drawing.Point(8, 40)
+        Me.lblFieldLabel.Size = New System.Drawing.Size(100, 20)
         Me.lblFieldLabel.TabIndex = 2
-        Me.lblFieldLabel.Text = "Field"
+        Me.lblFieldLabel.Text = "&Field:"
         Me.Controls.Add(Me.lblFieldLabel)
         '
-        'lblTableViewQueryLabel
+        'cmbField
         '
-        Me.lblTableViewQueryLabel.Name = "lblTableViewQueryLabel"
-        Me.lblTableViewQueryLabel.Location = New System.Drawing.Point(8, 88)
-        Me.lblTableViewQueryLabel.Size = New System.Drawing.Size(320, 20)
-        Me.lblTableViewQueryLabel.TabIndex = 3
-        Me.lblTableViewQueryLabel.Text = "Table View Query"
-        Me.Controls.Add(Me.lblTableViewQueryLabel)
+        Me.cmbField.Name = "cmbField"
+        Me.cmbField.Location = New System.Drawing.Point(110, 36)
+        Me.cmbField.Size = New System.Drawing.Size(230, 21)
+        Me.cmbField.TabIndex = 3
+        Me.cmbField.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.Controls.Add(Me.cmbField)
         '
         'lblOperator
         '
         Me.lblOperator.Name = "lblOperator"
-        Me.lblOperator.Location = New System.Drawing.Point(8, 114)
-        Me.lblOperator.Size = New System.Drawing.Size(320, 20)
+        Me.lblOperator.Location = New System.Drawing.Point(8, 68)
+        Me.lblOperator.Size = New System.Drawing.Size(100, 20)
         Me.lblOperator.TabIndex = 4
-        Me.lblOperator.Text = "Operator"
+        Me.lblOperator.Text = "&Operator:"
         Me.Controls.Add(Me.lblOperator)
         '
         'cmbOperator
         '
         Me.cmbOperator.Name = "cmbOperator"
-        Me.cmbOperator.Location = New System.Drawing.Point(8, 140)
-        Me.cmbOperator.Size = New System.Drawing.Size(320, 21)
+        Me.cmbOperator.Location = New System.Drawing.Point(110, 64)
+        Me.cmbOperator.Size = New System.Drawing.Size(230, 21)
         Me.cmbOperator.TabIndex = 5
+        Me.cmbOperator.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.Controls.Add(Me.cmbOperator)
         '
         'Panel1
         '
         Me.Panel1.Name = "Panel1"
-        Me.Panel1.Location = New System.Drawing.Point(8, 167)
-        Me.Panel1.Size = New System.Drawing.Size(320, 96)
+        Me.Panel1.Location = New System.Drawing.Point(8, 96)
+        Me.Panel1.Size = New System.Drawing.Size(504, 178)
         Me.Panel1.TabIndex = 6
+        Me.Panel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Controls.Add(Me.Panel1)
-        '
-        'rbtnTableField
-        '
-        Me.rbtnTableField.Name = "rbtnTableField"
-        Me.rbtnTableField.Location = New System.Drawing.Point(8, 269)
-        Me.rbtnTableField.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnTableField.TabIndex = 7
-        Me.rbtnTableField.Text = "Table"
-        Me.Controls.Add(Me.rbtnTableField)
-        '
-        'cmbTableFieldField
-        '
-        Me.cmbTableFieldField.Name = "cmbTableFieldField"
-        Me.cmbTableFieldField.Location = New System.Drawing.Point(8, 295)
-        Me.cmbTableFieldField.Size = New System.Drawing.Size(320, 21)
-        Me.cmbTableFieldField.TabIndex = 8
-        Me.Controls.Add(Me.cmbTableFieldField)
-        '
-        'cmbTableFieldTable
-        '
-        Me.cmbTableFieldTable.Name = "cmbTableFieldTable"
-        Me.cmbTableFieldTable.Location = New System.Drawing.Point(8, 322)
-        Me.cmbTableFieldTable.Size = New System.Drawing.Size(320, 21)
-        Me.cmbTableFieldTable.TabIndex = 9
-        Me.Controls.Add(Me.cmbTableFieldTable)
-        '
-        'lblTableFieldField
-        '
-        Me.lblTableFieldField.Name = "lblTableFieldField"
-        Me.lblTableFieldField.Location = New System.Drawing.Point(8, 349)
-        Me.lblTableFieldField.Size = New System.Drawing.Size(320, 20)
-        Me.lblTableFieldField.TabIndex = 10
-        Me.lblTableFieldField.Text = "Table Field"
-        Me.Controls.Add(Me.lblTableFieldField)
         '
         'rbtnConstant
         '
         Me.rbtnConstant.Name = "rbtnConstant"
-        Me.rbtnConstant.Location = New System.Drawing.Point(8, 375)
-        Me.rbtnConstant.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnConstant.TabIndex = 11
-        Me.rbtnConstant.Text = "Constant"
-        Me.Controls.Add(Me.rbtnConstant)
-        '
-        'rbtnURLQueryString
-        '
-        Me.rbtnURLQueryString.Name = "rbtnURLQueryString"
-        Me.rbtnURLQueryString.Location = New System.Drawing.Point(8, 401)
-        Me.rbtnURLQueryString.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnURLQueryString.TabIndex = 12
-        Me.rbtnURLQueryString.Text = "URLQuery String"
-        Me.Controls.Add(Me.rbtnURLQueryString)
-        '
-        'txtURLQueryString
-        '
-        Me.txtURLQueryString.Name = "txtURLQueryString"
-        Me.txtURLQueryString.Location = New System.Drawing.Point(8, 427)
-        Me.txtURLQueryString.Size = New System.Drawing.Size(320, 20)
-        Me.txtURLQueryString.TabIndex = 13
-        Me.Controls.Add(Me.txtURLQueryString)
+        Me.rbtnConstant.Location = New System.Drawing.Point(8, 6)
+        Me.rbtnConstant.Size = New System.Drawing.Size(150, 22)
+        Me.rbtnConstant.TabIndex = 0
+        Me.rbtnConstant.Text = "&Value:"
+        Me.Panel1.Controls.Add(Me.rbtnConstant)
         '
         'txtConstant
         '
         Me.txtConstant.Name = "txtConstant"
-        Me.txtConstant.Location = New System.Drawing.Point(8, 453)
-        Me.txtConstant.Size = New System.Drawing.Size(320, 20)
-        Me.txtConstant.TabIndex = 14
-        Me.Controls.Add(Me.txtConstant)
+        Me.txtConstant.Location = New System.Drawing.Point(160, 6)
+        Me.txtConstant.Size = New System.Drawing.Size(300, 20)
+        Me.txtConstant.TabIndex = 1
+        Me.Panel1.Controls.Add(Me.txtConstant)
+        '
+        'rbtnTableField
+        '
+        Me.rbtnTableField.Name = "rbtnTableField"
+        Me.rbtnTableField.Location = New System.Drawing.Point(8, 34)
+        Me.rbtnTableField.Size = New System.Drawing.Size(150, 22)
+        Me.rbtnTableField.TabIndex = 2
+        Me.rbtnTableField.Text = "Field of &table:"
+        Me.Panel1.Controls.Add(Me.rbtnTableField)
+        '
+        'cmbTableFieldTable
+        '
+        Me.cmbTableFieldTable.Name = "cmbTableFieldTable"
+        Me.cmbTableFieldTable.Location = New System.Drawing.Point(160, 34)
+        Me.cmbTableFieldTable.Size = New System.Drawing.Size(130, 21)
+        Me.cmbTableFieldTable.TabIndex = 3
+        Me.cmbTableFieldTable.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.Panel1.Controls.Add(Me.cmbTableFieldTable)
+        '
+        'lblTableFieldField
+        '
+        Me.lblTableFieldField.Name = "lblTableFieldField"
+        Me.lblTableFieldField.Location = New System.Drawing.Point(296, 38)
+        Me.lblTableFieldField.Size = New System.Drawing.Size(40, 20)
+        Me.lblTableFieldField.TabIndex = 4
+        Me.lblTableFieldField.Text = "field:"
+        Me.Panel1.Controls.Add(Me.lblTableFieldField)
+        '
+        'cmbTableFieldField
+        '
+        Me.cmbTableFieldField.Name = "cmbTableFieldField"
+        Me.cmbTableFieldField.Location = New System.Drawing.Point(336, 34)
+        Me.cmbTableFieldField.Size = New System.Drawing.Size(124, 21)
+        Me.cmbTableFieldField.TabIndex = 5
+        Me.cmbTableFieldField.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.Panel1.Controls.Add(Me.cmbTableFieldField)
+        '
+        'rbtnURLQueryString
+        '
+        Me.rbtnURLQueryString.Name = "rbtnURLQueryString"
+        Me.rbtnURLQueryString.Location = New System.Drawing.Point(8, 62)
+        Me.rbtnURLQueryString.Size = New System.Drawing.Size(150, 22)
+        Me.rbtnURLQueryString.TabIndex = 6
+        Me.rbtnURLQueryString.Text = "&URL parameter:"
+        Me.Panel1.Controls.Add(Me.rbtnURLQueryString)
+        '
+        'txtURLQueryString
+        '
+        Me.txtURLQueryString.Name = "txtURLQueryString"
+        Me.txtURLQueryString.Location = New System.Drawing.Point(160, 62)
+        Me.txtURLQueryString.Size = New System.Drawing.Size(300, 20)
+        Me.txtURLQueryString.TabIndex = 7
+        Me.Panel1.Controls.Add(Me.txtURLQueryString)
+        '
+        'pbxURLQueryStringHelp
+        '
+        Me.pbxURLQueryStringHelp.Name = "pbxURLQueryStringHelp"
+        Me.pbxURLQueryStringHelp.Location = New System.Drawing.Point(466, 64)
+        Me.pbxURLQueryStringHelp.Size = New System.Drawing.Size(16, 16)
+        Me.pbxURLQueryStringHelp.TabIndex = 8
+        Me.Panel1.Controls.Add(Me.pbxURLQueryStringHelp)
         '
         'BuiltInFunctionRadioButton
         '
         Me.BuiltInFunctionRadioButton.Name = "BuiltInFunctionRadioButton"
-        Me.BuiltInFunctionRadioButton.Location = New System.Drawing.Point(8, 479)
-        Me.BuiltInFunctionRadioButton.Size = New System.Drawing.Size(320, 20)
-        Me.BuiltInFunctionRadioButton.TabIndex = 15
-        Me.BuiltInFunctionRadioButton.Text = "Built In Function Radio"
-        Me.Controls.Add(Me.BuiltInFunctionRadioButton)
+        Me.BuiltInFunctionRadioButton.Location = New System.Drawing.Point(8, 90)
+        Me.BuiltInFunctionRadioButton.Size = New System.Drawing.Size(150, 22)
+        Me.BuiltInFunctionRadioButton.TabIndex = 9
+        Me.BuiltInFunctionRadioButton.Text = "&Built-in function:"
+        Me.Panel1.Controls.Add(Me.BuiltInFunctionRadioButton)
         '
         'BuiltInFunctionComboBox
         '
         Me.BuiltInFunctionComboBox.Name = "BuiltInFunctionComboBox"
-        Me.BuiltInFunctionComboBox.Location = New System.Drawing.Point(8, 505)
-        Me.BuiltInFunctionComboBox.Size = New System.Drawing.Size(320, 21)
-        Me.BuiltInFunctionComboBox.TabIndex = 16
-        Me.Controls.Add(Me.BuiltInFunctionComboBox)
+        Me.BuiltInFunctionComboBox.Location = New System.Drawing.Point(160, 90)
+        Me.BuiltInFunctionComboBox.Size = New System.Drawing.Size(300, 21)
+        Me.BuiltInFunctionComboBox.TabIndex = 10
+        Me.Panel1.Controls.Add(Me.BuiltInFunctionComboBox)
+        '
+        'BuiltInFunctionHelpPicture
+        '
+        Me.BuiltInFunctionHelpPicture.Name = "BuiltInFunctionHelpPicture"
+        Me.BuiltInFunctionHelpPicture.Location = New System.Drawing.Point(466, 92)
+        Me.BuiltInFunctionHelpPicture.Size = New System.Drawing.Size(16, 16)
+        Me.BuiltInFunctionHelpPicture.TabIndex = 11
+        Me.Panel1.Controls.Add(Me.BuiltInFunctionHelpPicture)
         '
         'CustomFunctionRadioButton
         '
         Me.CustomFunctionRadioButton.Name = "CustomFunctionRadioButton"
-        Me.CustomFunctionRadioButton.Location = New System.Drawing.Point(8, 532)
-        Me.CustomFunctionRadioButton.Size = New System.Drawing.Size(320, 20)
-        Me.CustomFunctionRadioButton.TabIndex = 17
-        Me.CustomFunctionRadioButton.Text = "Custom Function Radio"
-        Me.Controls.Add(Me.CustomFunctionRadioButton)
-        '
-        'CustomFunctionTextBox
-        '
-        Me.CustomFunctionTextBox.Name = "CustomFunctionTextBox"
-        Me.CustomFunctionTextBox.Location = New System.Drawing.Point(8, 558)
-        Me.CustomFunctionTextBox.Size = New System.Drawing.Size(320, 20)
-        Me.CustomFunctionTextBox.TabIndex = 18
-        Me.Controls.Add(Me.CustomFunctionTextBox)
+        Me.CustomFunctionRadioButton.Location = New System.Drawing.Point(8, 118)
+        Me.CustomFunctionRadioButton.Size = New System.Drawing.Size(150, 22)
+        Me.CustomFunctionRadioButton.TabIndex = 12
+        Me.CustomFunctionRadioButton.Text = "&Custom function:"
+        Me.Panel1.Controls.Add(Me.CustomFunctionRadioButton)
         '
         'lblCustomTagPrefix
         '
         Me.lblCustomTagPrefix.Name = "lblCustomTagPrefix"
-        Me.lblCustomTagPrefix.Location = New System.Drawing.Point(8, 584)
-        Me.lblCustomTagPrefix.Size = New System.Drawing.Size(320, 20)
-        Me.lblCustomTagPrefix.TabIndex = 19
-        Me.lblCustomTagPrefix.Text = "Custom Tag Prefix"
-        Me.Controls.Add(Me.lblCustomTagPrefix)
+        Me.lblCustomTagPrefix.Location = New System.Drawing.Point(160, 122)
+        Me.lblCustomTagPrefix.Size = New System.Drawing.Size(14, 20)
+        Me.lblCustomTagPrefix.TabIndex = 13
+        Me.lblCustomTagPrefix.Text = "="
+        Me.Panel1.Controls.Add(Me.lblCustomTagPrefix)
+        '
+        'CustomFunctionTextBox
+        '
+        Me.CustomFunctionTextBox.Name = "CustomFunctionTextBox"
+        Me.CustomFunctionTextBox.Location = New System.Drawing.Point(176, 118)
+        Me.CustomFunctionTextBox.Size = New System.Drawing.Size(260, 20)
+        Me.CustomFunctionTextBox.TabIndex = 14
+        Me.Panel1.Controls.Add(Me.CustomFunctionTextBox)
         '
         'lblCustomFunctionSuffix
         '
         Me.lblCustomFunctionSuffix.Name = "lblCustomFunctionSuffix"
-        Me.lblCustomFunctionSuffix.Location = New System.Drawing.Point(8, 610)
-        Me.lblCustomFunctionSuffix.Size = New System.Drawing.Size(320, 20)
-        Me.lblCustomFunctionSuffix.TabIndex = 20
-        Me.lblCustomFunctionSuffix.Text = "Custom Function Suffix"
-        Me.Controls.Add(Me.lblCustomFunctionSuffix)
+        Me.lblCustomFunctionSuffix.Location = New System.Drawing.Point(440, 122)
+        Me.lblCustomFunctionSuffix.Size = New System.Drawing.Size(24, 20)
+        Me.lblCustomFunctionSuffix.TabIndex = 15
+        Me.lblCustomFunctionSuffix.Text = "()"
+        Me.Panel1.Controls.Add(Me.lblCustomFunctionSuffix)
+        '
+        'rbtnLoggedInUser
+        '
+        Me.rbtnLoggedInUser.Name = "rbtnLoggedInUser"
+        Me.rbtnLoggedInUser.Location = New System.Drawing.Point(8, 146)
+        Me.rbtnLoggedInUser.Size = New System.Drawing.Size(300, 22)
+        Me.rbtnLoggedInUser.TabIndex = 16
+        Me.rbtnLoggedInUser.Text = "The &logged-in user's ID"
+        Me.Panel1.Controls.Add(Me.rbtnLoggedInUser)
         '
         'btnOK
         '
         Me.btnOK.Name = "btnOK"
-        Me.btnOK.Location = New System.Drawing.Point(8, 636)
-        Me.btnOK.Size = New System.Drawing.Size(90, 24)
-        Me.btnOK.TabIndex = 21
+        Me.btnOK.Location = New System.Drawing.Point(260, 284)
+        Me.btnOK.Size = New System.Drawing.Size(80, 24)
+        Me.btnOK.TabIndex = 7
         Me.btnOK.Text = "OK"
         Me.Controls.Add(Me.btnOK)
         '
         'btnCancel
         '
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Location = New System.Drawing.Point(8, 666)
-        Me.btnCancel.Size = New System.Drawing.Size(90, 24)
-        Me.btnCancel.TabIndex = 22
+        Me.btnCancel.Location = New System.Drawing.Point(346, 284)
+        Me.btnCancel.Size = New System.Drawing.Size(80, 24)
+        Me.btnCancel.TabIndex = 8
         Me.btnCancel.Text = "Cancel"
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Controls.Add(Me.btnCancel)
         '
         'btnHelp
         '
         Me.btnHelp.Name = "btnHelp"
-        Me.btnHelp.Location = New System.Drawing.Point(8, 696)
-        Me.btnHelp.Size = New System.Drawing.Size(90, 24)
-        Me.btnHelp.TabIndex = 23
-        Me.btnHelp.Text = "Help"
+        Me.btnHelp.Location = New System.Drawing.Point(432, 284)
+        Me.btnHelp.Size = New System.Drawing.Size(80, 24)
+        Me.btnHelp.TabIndex = 9
+        Me.btnHelp.Text = "&Help"
         Me.Controls.Add(Me.btnHelp)
-        '
-        'pbxURLQueryStringHelp
-        '
-        Me.pbxURLQueryStringHelp.Name = "pbxURLQueryStringHelp"
-        Me.pbxURLQueryStringHelp.Location = New System.Drawing.Point(8, 726)
-        Me.pbxURLQueryStringHelp.Size = New System.Drawing.Size(16, 16)
-        Me.pbxURLQueryStringHelp.TabIndex = 24
-        Me.Controls.Add(Me.pbxURLQueryStringHelp)
-        '
-        'BuiltInFunctionHelpPicture
-        '
-        Me.BuiltInFunctionHelpPicture.Name = "BuiltInFunctionHelpPicture"
-        Me.BuiltInFunctionHelpPicture.Location = New System.Drawing.Point(8, 748)
-        Me.BuiltInFunctionHelpPicture.Size = New System.Drawing.Size(16, 16)
-        Me.BuiltInFunctionHelpPicture.TabIndex = 25
-        Me.Controls.Add(Me.BuiltInFunctionHelpPicture)
-        '
-        'rbtnLoggedInUser
-        '
-        Me.rbtnLoggedInUser.Name = "rbtnLoggedInUser"
-        Me.rbtnLoggedInUser.Location = New System.Drawing.Point(8, 770)
-        Me.rbtnLoggedInUser.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnLoggedInUser.TabIndex = 26
-        Me.rbtnLoggedInUser.Text = "Logged In User"
-        Me.Controls.Add(Me.rbtnLoggedInUser)
         '
         'QueryWhereClauseEditor
         '
-        Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 640)
+        Me.AcceptButton = Me.btnOK
+        Me.CancelButton = Me.btnCancel
+        Me.ClientSize = New System.Drawing.Size(520, 316)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "QueryWhereClauseEditor"
         Me.ResumeLayout(False)
     End Sub

@@ -224,17 +224,25 @@ Partial Friend Class MainForm
     ' Synchronize Database Schema (Scan Only)
     Private Sub OnSearchAllSchemaClick(ByVal sender As Object, ByVal e As EventArgs) Handles miTools_Relink_SearchAllSchema.Click
         MenuActions.ScanForChanges()
+        ContextManager.ShowOutputArea(True)
     End Sub
 
     ' Synchronize Database Schema: scan, then accept the changes found.
     Private Sub OnRefreshAllSchemaClick(ByVal sender As Object, ByVal e As EventArgs) Handles miTools_Relink_RefreshAllSchema.Click
         MenuActions.ScanForChanges()
         MenuActions.AcceptChanges()
+        ContextManager.ShowOutputArea(True)
     End Sub
 
     ' Accept Changes for Selected Table
     Private Sub OnRefreshSelectedSchemaClick(ByVal sender As Object, ByVal e As EventArgs) Handles miTools_Relink_RefreshSelectedSchema.Click
-        MenuActions.AcceptChanges()
+        Dim tableName As String = MenuActions.GetSelectedTableName()
+        If IsNothing(tableName) Then
+            MessageBox.Show("Select a table in the Application Explorer first.", "Accept Changes for Selected Table", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return
+        End If
+        MenuActions.AcceptChanges(tableName)
+        ContextManager.ShowOutputArea(True)
     End Sub
 
     Private Sub OnVirtualPrimaryKeyClick(ByVal sender As Object, ByVal e As EventArgs) Handles miDatabase_New_VirtualPrimaryKey.Click, miDatabase_New_VirtualForeignKey.Click
@@ -322,6 +330,19 @@ Partial Friend Class MainForm
         RegenerationManager.Start(done, Nothing, Nothing)
         BuildMenuHandler.CancelableThread = RegenerationManager.WorkerThread
         ContextManager.SetCancelEnabled(True)
+        ThreadPool.RegisterWaitForSingleObject(done, AddressOf OnStoredProceduresRegenerated, Nothing, Timeout.Infinite, True)
+    End Sub
+
+    ''' <summary>
+    ''' The regeneration has ended (or was cancelled): Cancel is hidden again and its result goes to
+    ''' the status bar.
+    ''' </summary>
+    Private Sub OnStoredProceduresRegenerated(ByVal state As Object, ByVal timedOut As Boolean)
+        BeginInvoke(New MethodInvoker(Sub()
+                                          BuildMenuHandler.CancelableThread = Nothing
+                                          ContextManager.SetCancelEnabled(False)
+                                          objMainStatusBar.Text = RegenerationManager.StatusMessage
+                                      End Sub))
     End Sub
 
     ''' <summary>

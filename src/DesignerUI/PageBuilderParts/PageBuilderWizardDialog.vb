@@ -102,6 +102,7 @@ Namespace DesignerUI
             Me.MinimizeBox = False
             Me.MaximizeBox = False
             Me.StartPosition = FormStartPosition.CenterParent
+            SchemaManager = Common.SchemaMgr
             _instance = Me
         End Sub
 
@@ -197,7 +198,7 @@ Namespace DesignerUI
         ''' <summary>
         ''' Links into the application every table of the panel, and the named extra tables (aliases of
         ''' the panel or plain table names, e.g. child tables), that is not linked yet: each is read from
-        ''' the current connection and linked.
+        ''' the current connection, written to its definition file and linked.
         ''' </summary>
         Public Sub EnsureAllTablesAreLinked(ByVal extraTables As ArrayList)
             Dim names As New ArrayList
@@ -213,6 +214,11 @@ Namespace DesignerUI
             For Each name As String In names
                 If IsNothing(SchemaManager.GetCurrentlyLinkedTableDefinition(name)) Then
                     Dim definition As XmlTableDefinition = SchemaManagement.SchemaManager.GetTableSchema(name, CurrentDBConnection.ConnectionName, CurrentDBConnection)
+                    ' Linked into the application: its definition file is written, and read back.
+                    If Not IsNothing(definition) AndAlso ApplicationFunctions.SaveSourceXML(definition.Definition) Then
+                        definition = ApplicationFunctions.GetTableData(name, False)
+                        definition.Connection = CurrentDBConnection
+                    End If
                     If Not IsNothing(definition) Then SchemaManager.Link(definition)
                 End If
             Next
