@@ -114,7 +114,9 @@ Namespace DesignerUI
             Me.FirstStepName = "Step0"
             Me.Logo = CType(resources.GetObject("$this.Logo"), System.Drawing.Image)
             Me.Name = "AppWizard"
-            Me.Size = New System.Drawing.Size(776, 360)
+            Me.ClientSize = New System.Drawing.Size(1003, 566)
+            Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+            Me.Text = "Application Wizard"
             Me.bottomPanel.ResumeLayout(False)
             Me.ResumeLayout(False)
 

@@ -40,15 +40,13 @@ Namespace DesignerUI
 
 
             'Fix location of buttons so they do not overlay
-            finish.Location = New Point(help.Location.X - 8 - finish.Size.Width, finish.Location.Y)
-            ' Buttons are laid out right to left with an 8 pixel gap: finish left of help, next
-            ' left of finish, back left of next. For example, with help at X 680 and a 75 pixel
-            ' finish button, finish lands at 597.
+            cancel.Location = New Point(help.Location.X - 8 - cancel.Size.Width, finish.Location.Y)
+            finish.Location = New Point(cancel.Location.X - 8 - finish.Size.Width, finish.Location.Y)
+            ' Buttons are laid out right to left with an 8 pixel gap: cancel left of help, finish
+            ' left of cancel, next left of finish, back left of next. Escape is Cancel.
             [next].Location = New Point(finish.Location.X - 8 - [next].Size.Width, [next].Location.Y)
             back.Location = New Point([next].Location.X - 8 - back.Size.Width, back.Location.Y)
-            ' Cancel is placed beyond the panel's width and height, so it is out of view but still
-            ' reachable through CancelButton and CancelClicked.
-            cancel.Location = New Point(Me.Size.Width + 10, Me.Size.Height + 10)
+            CType(Me, Form).CancelButton = cancel
 
             video.Visible = False
 
@@ -262,8 +260,8 @@ Namespace DesignerUI
         End Sub
 
         ''' <summary>
-        ''' Does not call the base handler. It returns the tree to the start page or the generated
-        ''' application, and always raises FinishProcessingStarted.
+        ''' Returns the tree to the start page or the generated application, raises
+        ''' FinishProcessingStarted, then closes the wizard as the base handler does.
         ''' </summary>
         Protected Overrides Sub OnCancelClicked(ByVal e As System.EventArgs)
             'Go to the previous page in the select tab
@@ -281,6 +279,7 @@ Namespace DesignerUI
                 ContextManager.SetStartPageTabSelected()
             End If
             RaiseFinishProcessingStarted()
+            MyBase.OnCancelClicked(e)
         End Sub
 
         'Custom property for DefaultConnection (to use DatabaseServerStep GetFirstConnection method) 

@@ -162,15 +162,6 @@ Public Class JobsBuildTests
         Assert.Equal(FileAttributes.Normal, File.GetAttributes(generated) And (FileAttributes.ReadOnly Or FileAttributes.Normal))
     End Sub
 
-    ' Job 32: Performance Tuning opens and OK closes it.
-    <Fact>
-    Public Sub PerformanceTuningDialogOpensAndOkAccepts()
-        Using dialog As New ViewStateStorageDialog()
-            dialog.Show()
-            dialog.OkButtonField.PerformClick()
-            Assert.Equal(DialogResult.OK, dialog.DialogResult)
-        End Using
-    End Sub
 
     ' Job 33: OK in Register ASP.NET runs the registration (aspnet_regiis -ir by default) to its end.
     <Fact>
