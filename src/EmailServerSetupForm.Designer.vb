@@ -66,156 +66,156 @@ Partial Class EmailServerSetupForm
         'OkButtonField
         '
         Me.OkButtonField.Name = "OkButtonField"
-        Me.OkButtonField.Location = New System.Drawing.Point(8, 8)
-        Me.OkButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.OkButtonField.Location = New System.Drawing.Point(171, 282)
+        Me.OkButtonField.Size = New System.Drawing.Size(75, 24)
         Me.OkButtonField.TabIndex = 0
-        Me.OkButtonField.Text = "Ok"
+        Me.OkButtonField.Text = "OK"
         Me.Controls.Add(Me.OkButtonField)
         '
         'HostLabelField
         '
         Me.HostLabelField.Name = "HostLabelField"
-        Me.HostLabelField.Location = New System.Drawing.Point(8, 38)
-        Me.HostLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.HostLabelField.Location = New System.Drawing.Point(12, 25)
+        Me.HostLabelField.Size = New System.Drawing.Size(96, 20)
         Me.HostLabelField.TabIndex = 1
-        Me.HostLabelField.Text = "Host"
-        Me.Controls.Add(Me.HostLabelField)
+        Me.HostLabelField.Text = "Host:"
+        Me.ServerGroupField.Controls.Add(Me.HostLabelField)
         '
         'HostTextBoxField
         '
         Me.HostTextBoxField.Name = "HostTextBoxField"
-        Me.HostTextBoxField.Location = New System.Drawing.Point(8, 64)
-        Me.HostTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.HostTextBoxField.Location = New System.Drawing.Point(110, 22)
+        Me.HostTextBoxField.Size = New System.Drawing.Size(274, 20)
         Me.HostTextBoxField.TabIndex = 2
-        Me.Controls.Add(Me.HostTextBoxField)
+        Me.ServerGroupField.Controls.Add(Me.HostTextBoxField)
         '
         'PortNumberLabelField
         '
         Me.PortNumberLabelField.Name = "PortNumberLabelField"
-        Me.PortNumberLabelField.Location = New System.Drawing.Point(8, 90)
-        Me.PortNumberLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.PortNumberLabelField.Location = New System.Drawing.Point(12, 53)
+        Me.PortNumberLabelField.Size = New System.Drawing.Size(96, 20)
         Me.PortNumberLabelField.TabIndex = 3
-        Me.PortNumberLabelField.Text = "Port Number"
-        Me.Controls.Add(Me.PortNumberLabelField)
+        Me.PortNumberLabelField.Text = "Port:"
+        Me.ServerGroupField.Controls.Add(Me.PortNumberLabelField)
         '
         'PortNumberTextBoxField
         '
         Me.PortNumberTextBoxField.Name = "PortNumberTextBoxField"
-        Me.PortNumberTextBoxField.Location = New System.Drawing.Point(8, 116)
-        Me.PortNumberTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.PortNumberTextBoxField.Location = New System.Drawing.Point(110, 50)
+        Me.PortNumberTextBoxField.Size = New System.Drawing.Size(60, 20)
         Me.PortNumberTextBoxField.TabIndex = 4
-        Me.Controls.Add(Me.PortNumberTextBoxField)
+        Me.ServerGroupField.Controls.Add(Me.PortNumberTextBoxField)
         '
         'SslCheckBoxField
         '
         Me.SslCheckBoxField.Name = "SslCheckBoxField"
-        Me.SslCheckBoxField.Location = New System.Drawing.Point(8, 142)
-        Me.SslCheckBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.SslCheckBoxField.Location = New System.Drawing.Point(190, 50)
+        Me.SslCheckBoxField.Size = New System.Drawing.Size(190, 22)
         Me.SslCheckBoxField.TabIndex = 5
-        Me.SslCheckBoxField.Text = "Ssl"
-        Me.Controls.Add(Me.SslCheckBoxField)
+        Me.SslCheckBoxField.Text = "Use SSL"
+        Me.ServerGroupField.Controls.Add(Me.SslCheckBoxField)
         '
         'UserNameLabelField
         '
         Me.UserNameLabelField.Name = "UserNameLabelField"
-        Me.UserNameLabelField.Location = New System.Drawing.Point(8, 168)
-        Me.UserNameLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.UserNameLabelField.Location = New System.Drawing.Point(28, 75)
+        Me.UserNameLabelField.Size = New System.Drawing.Size(90, 20)
         Me.UserNameLabelField.TabIndex = 6
-        Me.UserNameLabelField.Text = "User Name"
-        Me.Controls.Add(Me.UserNameLabelField)
+        Me.UserNameLabelField.Text = "User name:"
+        Me.LoginGroupField.Controls.Add(Me.UserNameLabelField)
         '
         'UserNameTextBoxField
         '
         Me.UserNameTextBoxField.Name = "UserNameTextBoxField"
-        Me.UserNameTextBoxField.Location = New System.Drawing.Point(8, 194)
-        Me.UserNameTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.UserNameTextBoxField.Location = New System.Drawing.Point(120, 72)
+        Me.UserNameTextBoxField.Size = New System.Drawing.Size(200, 20)
         Me.UserNameTextBoxField.TabIndex = 7
-        Me.Controls.Add(Me.UserNameTextBoxField)
+        Me.LoginGroupField.Controls.Add(Me.UserNameTextBoxField)
         '
         'PasswordLabelField
         '
         Me.PasswordLabelField.Name = "PasswordLabelField"
-        Me.PasswordLabelField.Location = New System.Drawing.Point(8, 220)
-        Me.PasswordLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.PasswordLabelField.Location = New System.Drawing.Point(28, 101)
+        Me.PasswordLabelField.Size = New System.Drawing.Size(90, 20)
         Me.PasswordLabelField.TabIndex = 8
-        Me.PasswordLabelField.Text = "Password"
-        Me.Controls.Add(Me.PasswordLabelField)
+        Me.PasswordLabelField.Text = "Password:"
+        Me.LoginGroupField.Controls.Add(Me.PasswordLabelField)
         '
         'PasswordTextBoxField
         '
         Me.PasswordTextBoxField.Name = "PasswordTextBoxField"
-        Me.PasswordTextBoxField.Location = New System.Drawing.Point(8, 246)
-        Me.PasswordTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.PasswordTextBoxField.Location = New System.Drawing.Point(120, 98)
+        Me.PasswordTextBoxField.Size = New System.Drawing.Size(200, 20)
         Me.PasswordTextBoxField.TabIndex = 9
-        Me.Controls.Add(Me.PasswordTextBoxField)
+        Me.LoginGroupField.Controls.Add(Me.PasswordTextBoxField)
         '
         'TestButtonField
         '
         Me.TestButtonField.Name = "TestButtonField"
-        Me.TestButtonField.Location = New System.Drawing.Point(8, 272)
-        Me.TestButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.TestButtonField.Location = New System.Drawing.Point(12, 282)
+        Me.TestButtonField.Size = New System.Drawing.Size(120, 24)
         Me.TestButtonField.TabIndex = 10
-        Me.TestButtonField.Text = "Test"
+        Me.TestButtonField.Text = "Send Test E-mail"
         Me.Controls.Add(Me.TestButtonField)
         '
         'EmailAddressLabelField
         '
         Me.EmailAddressLabelField.Name = "EmailAddressLabelField"
-        Me.EmailAddressLabelField.Location = New System.Drawing.Point(8, 302)
-        Me.EmailAddressLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.EmailAddressLabelField.Location = New System.Drawing.Point(12, 15)
+        Me.EmailAddressLabelField.Size = New System.Drawing.Size(126, 20)
         Me.EmailAddressLabelField.TabIndex = 11
-        Me.EmailAddressLabelField.Text = "Email Address"
+        Me.EmailAddressLabelField.Text = "Sender e-mail address:"
         Me.Controls.Add(Me.EmailAddressLabelField)
         '
         'EmailAddressTextBoxField
         '
         Me.EmailAddressTextBoxField.Name = "EmailAddressTextBoxField"
-        Me.EmailAddressTextBoxField.Location = New System.Drawing.Point(8, 328)
-        Me.EmailAddressTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.EmailAddressTextBoxField.Location = New System.Drawing.Point(140, 12)
+        Me.EmailAddressTextBoxField.Size = New System.Drawing.Size(268, 20)
         Me.EmailAddressTextBoxField.TabIndex = 12
         Me.Controls.Add(Me.EmailAddressTextBoxField)
         '
         'DefaultCredentialsRadioField
         '
         Me.DefaultCredentialsRadioField.Name = "DefaultCredentialsRadioField"
-        Me.DefaultCredentialsRadioField.Location = New System.Drawing.Point(8, 354)
-        Me.DefaultCredentialsRadioField.Size = New System.Drawing.Size(320, 20)
+        Me.DefaultCredentialsRadioField.Location = New System.Drawing.Point(12, 20)
+        Me.DefaultCredentialsRadioField.Size = New System.Drawing.Size(370, 22)
         Me.DefaultCredentialsRadioField.TabIndex = 13
-        Me.DefaultCredentialsRadioField.Text = "Default Credentials"
-        Me.Controls.Add(Me.DefaultCredentialsRadioField)
+        Me.DefaultCredentialsRadioField.Text = "Use the default network credentials"
+        Me.LoginGroupField.Controls.Add(Me.DefaultCredentialsRadioField)
         '
         'BasicAuthenticationRadioField
         '
         Me.BasicAuthenticationRadioField.Name = "BasicAuthenticationRadioField"
-        Me.BasicAuthenticationRadioField.Location = New System.Drawing.Point(8, 380)
-        Me.BasicAuthenticationRadioField.Size = New System.Drawing.Size(320, 20)
+        Me.BasicAuthenticationRadioField.Location = New System.Drawing.Point(12, 44)
+        Me.BasicAuthenticationRadioField.Size = New System.Drawing.Size(370, 22)
         Me.BasicAuthenticationRadioField.TabIndex = 14
-        Me.BasicAuthenticationRadioField.Text = "Basic Authentication"
-        Me.Controls.Add(Me.BasicAuthenticationRadioField)
+        Me.BasicAuthenticationRadioField.Text = "Basic authentication (user name and password):"
+        Me.LoginGroupField.Controls.Add(Me.BasicAuthenticationRadioField)
         '
         'ServerGroupField
         '
         Me.ServerGroupField.Name = "ServerGroupField"
-        Me.ServerGroupField.Location = New System.Drawing.Point(8, 406)
-        Me.ServerGroupField.Size = New System.Drawing.Size(320, 96)
+        Me.ServerGroupField.Location = New System.Drawing.Point(12, 44)
+        Me.ServerGroupField.Size = New System.Drawing.Size(396, 84)
         Me.ServerGroupField.TabIndex = 15
-        Me.ServerGroupField.Text = "Server Group"
+        Me.ServerGroupField.Text = "SMTP Server"
         Me.Controls.Add(Me.ServerGroupField)
         '
         'LoginGroupField
         '
         Me.LoginGroupField.Name = "LoginGroupField"
-        Me.LoginGroupField.Location = New System.Drawing.Point(8, 508)
-        Me.LoginGroupField.Size = New System.Drawing.Size(320, 96)
+        Me.LoginGroupField.Location = New System.Drawing.Point(12, 136)
+        Me.LoginGroupField.Size = New System.Drawing.Size(396, 132)
         Me.LoginGroupField.TabIndex = 16
-        Me.LoginGroupField.Text = "Login Group"
+        Me.LoginGroupField.Text = "Login"
         Me.Controls.Add(Me.LoginGroupField)
         '
         'CancelButtonField
         '
         Me.CancelButtonField.Name = "CancelButtonField"
-        Me.CancelButtonField.Location = New System.Drawing.Point(8, 610)
-        Me.CancelButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.CancelButtonField.Location = New System.Drawing.Point(252, 282)
+        Me.CancelButtonField.Size = New System.Drawing.Size(75, 24)
         Me.CancelButtonField.TabIndex = 17
         Me.CancelButtonField.Text = "Cancel"
         Me.Controls.Add(Me.CancelButtonField)
@@ -223,17 +223,22 @@ Partial Class EmailServerSetupForm
         'HelpButtonField
         '
         Me.HelpButtonField.Name = "HelpButtonField"
-        Me.HelpButtonField.Location = New System.Drawing.Point(8, 640)
-        Me.HelpButtonField.Size = New System.Drawing.Size(90, 24)
+        Me.HelpButtonField.Location = New System.Drawing.Point(333, 282)
+        Me.HelpButtonField.Size = New System.Drawing.Size(75, 24)
         Me.HelpButtonField.TabIndex = 18
         Me.HelpButtonField.Text = "Help"
         Me.Controls.Add(Me.HelpButtonField)
         '
         'EmailServerSetupForm
         '
-        Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 640)
+        Me.ClientSize = New System.Drawing.Size(420, 318)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "EmailServerSetupForm"
+        Me.Text = "E-mail Server Setup"
         Me.ResumeLayout(False)
     End Sub
 End Class

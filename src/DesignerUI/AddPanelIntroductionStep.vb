@@ -23,9 +23,7 @@ Partial Friend Class AddPanelIntroductionStep
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         MyBase.OnLoad(e)
 
-        ' The introduction step shows no step description panel, so it is removed once the step
-        ' has loaded.
-        Me.Controls.Remove(Me.pnlStepDescription)
+        WizardHost.ShowIntroduction(Me.pnlStepDescription, "The Add Panel Wizard adds a panel to the page: choose the panel and where it goes, then click Finish." & vbCrLf & vbCrLf & "Click Next to begin.")
     End Sub
 
     Public Overrides Sub OnShowStep(ByVal e As TSWizards.ShowStepEventArgs)

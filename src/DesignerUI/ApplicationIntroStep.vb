@@ -32,6 +32,13 @@ Partial Public Class ApplicationIntroStep
 
     Private Sub InitializeUI()
         Me.SuspendLayout()
+        WizardHost.ShowIntroduction(pnlStepDescription, "The Application Wizard creates a database web application in a few steps:" & vbCrLf & vbCrLf & _
+            "Application Information: the name of the application, its folder and its code language." & vbCrLf & _
+            "Page Style: the look of its pages." & vbCrLf & _
+            "Database Server: the connection to the database the application works on." & vbCrLf & _
+            "Tables: the tables and views its pages show." & vbCrLf & _
+            "Finish: the application is generated, and built and run when you choose so." & vbCrLf & vbCrLf & _
+            "Click Next to begin.")
 
 
         Me.ResumeLayout(False)

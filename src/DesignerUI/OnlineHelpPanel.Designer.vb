@@ -58,7 +58,7 @@ Partial Friend Class OnlineHelpPanel
         Me.ViewOnlineLinkField.Location = New System.Drawing.Point(8, 234)
         Me.ViewOnlineLinkField.Size = New System.Drawing.Size(320, 20)
         Me.ViewOnlineLinkField.TabIndex = 3
-        Me.ViewOnlineLinkField.Text = "View Online"
+        Me.ViewOnlineLinkField.Text = "View more code customization examples online"
         Me.Controls.Add(Me.ViewOnlineLinkField)
         '
         'OnlineHelpPanel

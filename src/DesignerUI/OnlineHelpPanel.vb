@@ -12,12 +12,10 @@ Partial Friend Class OnlineHelpPanel
 #Region "Form Control"
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-        ' Base load runs first; the step description panel is then removed because it does not
-        ' apply to this smart task.
         MyBase.OnLoad(e)
 
-        ' remove not applicable controls/tabpages for the smart task
-        Me.Controls.Remove(pnlStepDescription)
+        WizardHost.ShowIntroduction(pnlStepDescription, "The Code Customization Wizard adds a code customization to your application: select the customization, fill in its settings and click Finish." & vbCrLf & vbCrLf & "Click Next to begin.")
+        ViewOnlineLinkField.BringToFront()
 
     End Sub
 

@@ -14,9 +14,7 @@ Partial Friend Class PanelWizardStep2
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         MyBase.OnLoad(e)
-        ' Removed after MyBase.OnLoad so that base load runs with the panel present. Remove
-        ' detaches the panel without disposing it.
-        Me.Controls.Remove(pnlStepDescription)
+        WizardHost.ShowIntroduction(pnlStepDescription, "The Page Creation Wizard adds new pages to your application: choose the page to create, where it goes in the application and its options, then click Finish." & vbCrLf & vbCrLf & "Click Next to begin.")
     End Sub
 
     Public Overrides Sub OnShowStep(ByVal e As TSWizards.ShowStepEventArgs)

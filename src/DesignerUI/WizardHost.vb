@@ -22,6 +22,23 @@ Namespace DesignerUI
             End If
         End Sub
 
+        ''' <summary>
+        ''' The Introduction step of a wizard says what the wizard does in its description strip,
+        ''' which fills the step (the pictures these steps were drawn around do not ship).
+        ''' </summary>
+        Friend Shared Sub ShowIntroduction(ByVal descriptionPanel As Panel, ByVal text As String)
+            descriptionPanel.Dock = DockStyle.Fill
+            descriptionPanel.BackColor = SystemColors.Window
+            descriptionPanel.Padding = New Padding(16)
+            For Each label As Control In descriptionPanel.Controls
+                label.Dock = DockStyle.Fill
+                label.Text = text
+                CType(label, Label).TextAlign = ContentAlignment.TopLeft
+            Next
+            descriptionPanel.Visible = True
+            descriptionPanel.BringToFront()
+        End Sub
+
     End Class
 
 End Namespace

@@ -31,7 +31,6 @@ Public Class JobsAppTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         SessionState.Remove("AppDirectory")
-        Directory.Delete(Path.Combine(SharedUtils.GetCodePath(), "ProjectTemplates"), True)
         If Directory.Exists(_root) Then
             Directory.Delete(_root, True)
         End If

@@ -37,16 +37,17 @@ Partial Class ProductionUrlDialog
         'ButtonPanel
         '
         Me.ButtonPanel.Name = "ButtonPanel"
-        Me.ButtonPanel.Location = New System.Drawing.Point(8, 8)
-        Me.ButtonPanel.Size = New System.Drawing.Size(320, 96)
+        Me.ButtonPanel.Location = New System.Drawing.Point(0, 0)
+        Me.ButtonPanel.Size = New System.Drawing.Size(0, 0)
+        Me.ButtonPanel.Visible = False
         Me.ButtonPanel.TabIndex = 0
         Me.Controls.Add(Me.ButtonPanel)
         '
         'btnCancel
         '
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Location = New System.Drawing.Point(8, 110)
-        Me.btnCancel.Size = New System.Drawing.Size(90, 24)
+        Me.btnCancel.Location = New System.Drawing.Point(373, 92)
+        Me.btnCancel.Size = New System.Drawing.Size(75, 24)
         Me.btnCancel.TabIndex = 1
         Me.btnCancel.Text = "Cancel"
         Me.Controls.Add(Me.btnCancel)
@@ -54,52 +55,57 @@ Partial Class ProductionUrlDialog
         'OkButton
         '
         Me.OkButton.Name = "OkButton"
-        Me.OkButton.Location = New System.Drawing.Point(8, 140)
-        Me.OkButton.Size = New System.Drawing.Size(90, 24)
+        Me.OkButton.Location = New System.Drawing.Point(292, 92)
+        Me.OkButton.Size = New System.Drawing.Size(75, 24)
         Me.OkButton.TabIndex = 2
-        Me.OkButton.Text = "Ok"
+        Me.OkButton.Text = "OK"
         Me.Controls.Add(Me.OkButton)
         '
         'lblInstructions
         '
         Me.lblInstructions.Name = "lblInstructions"
-        Me.lblInstructions.Location = New System.Drawing.Point(8, 170)
-        Me.lblInstructions.Size = New System.Drawing.Size(320, 20)
+        Me.lblInstructions.Location = New System.Drawing.Point(12, 12)
+        Me.lblInstructions.Size = New System.Drawing.Size(436, 32)
         Me.lblInstructions.TabIndex = 3
-        Me.lblInstructions.Text = "Instructions"
+        Me.lblInstructions.Text = "Enter the name of the production server the application is deployed to. Its Troubleshooting Wizard opens at this address:"
         Me.Controls.Add(Me.lblInstructions)
         '
         'UrlLHS
         '
         Me.UrlLHS.Name = "UrlLHS"
-        Me.UrlLHS.Location = New System.Drawing.Point(8, 196)
-        Me.UrlLHS.Size = New System.Drawing.Size(320, 20)
+        Me.UrlLHS.Location = New System.Drawing.Point(12, 57)
+        Me.UrlLHS.Size = New System.Drawing.Size(44, 20)
         Me.UrlLHS.TabIndex = 4
-        Me.UrlLHS.Text = "Url LHS"
+        Me.UrlLHS.Text = "http://"
         Me.Controls.Add(Me.UrlLHS)
         '
         'UrlRhsLabel
         '
         Me.UrlRhsLabel.Name = "UrlRhsLabel"
-        Me.UrlRhsLabel.Location = New System.Drawing.Point(8, 222)
-        Me.UrlRhsLabel.Size = New System.Drawing.Size(320, 20)
+        Me.UrlRhsLabel.Location = New System.Drawing.Point(220, 57)
+        Me.UrlRhsLabel.Size = New System.Drawing.Size(228, 20)
         Me.UrlRhsLabel.TabIndex = 5
-        Me.UrlRhsLabel.Text = "Url Rhs"
+        Me.UrlRhsLabel.Text = "/Troubleshooting/default.html"
         Me.Controls.Add(Me.UrlRhsLabel)
         '
         'ProductionServerName
         '
         Me.ProductionServerName.Name = "ProductionServerName"
-        Me.ProductionServerName.Location = New System.Drawing.Point(8, 248)
-        Me.ProductionServerName.Size = New System.Drawing.Size(320, 20)
+        Me.ProductionServerName.Location = New System.Drawing.Point(56, 55)
+        Me.ProductionServerName.Size = New System.Drawing.Size(160, 20)
         Me.ProductionServerName.TabIndex = 6
         Me.Controls.Add(Me.ProductionServerName)
         '
         'ProductionUrlDialog
         '
-        Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 282)
+        Me.ClientSize = New System.Drawing.Size(460, 128)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "ProductionUrlDialog"
+        Me.Text = "Troubleshooting Wizard (production)"
         Me.ResumeLayout(False)
     End Sub
 End Class
