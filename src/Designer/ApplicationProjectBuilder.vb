@@ -693,16 +693,19 @@ Friend Class ApplicationProjectBuilder
             Case ".pdb" : Return
         End Select
 
+        ' Compared with the separators of this system, whichever the folder was typed with.
+        Dim filePath As String = SharedUtils.JoinPath(file)
+        Dim appPath As String = SharedUtils.JoinPath(appDir)
         ' Only files in these places are processed: the App_Code subtree (checked by parent
         ' folder), the Header and Footer, Language, Shared, Styles and Troubleshooting folders, or
         ' directly in appDir. Every other file is neither tokenized nor renamed.
-        If Not System.IO.Directory.GetParent(file).FullName.StartsWith(SharedUtils.GetCombinedPath(appDir, AppCodeFolder, ""), StringComparison.InvariantCultureIgnoreCase) Then
-            If Not file.StartsWith(SharedUtils.GetCombinedPath(appDir, HeaderAndFooterFolder, ""), StringComparison.InvariantCultureIgnoreCase) Then
-                If Not file.StartsWith(SharedUtils.GetCombinedPath(appDir, LanguageFolder, ""), StringComparison.InvariantCultureIgnoreCase) Then
-                    If Not file.StartsWith(SharedUtils.GetCombinedPath(appDir, SharedFolder, ""), StringComparison.InvariantCultureIgnoreCase) Then
-                        If Not file.StartsWith(SharedUtils.GetCombinedPath(appDir, StylesFolder, ""), StringComparison.InvariantCultureIgnoreCase) Then
-                            If Not file.StartsWith(SharedUtils.GetCombinedPath(appDir, TroubleshootingFolder, ""), StringComparison.InvariantCultureIgnoreCase) Then
-                                If Not System.IO.Directory.GetParent(file).FullName.Equals(appDir, StringComparison.InvariantCultureIgnoreCase) Then
+        If Not System.IO.Path.GetDirectoryName(filePath).StartsWith(SharedUtils.JoinPath(appPath, AppCodeFolder), StringComparison.InvariantCultureIgnoreCase) Then
+            If Not filePath.StartsWith(SharedUtils.JoinPath(appPath, HeaderAndFooterFolder), StringComparison.InvariantCultureIgnoreCase) Then
+                If Not filePath.StartsWith(SharedUtils.JoinPath(appPath, LanguageFolder), StringComparison.InvariantCultureIgnoreCase) Then
+                    If Not filePath.StartsWith(SharedUtils.JoinPath(appPath, SharedFolder), StringComparison.InvariantCultureIgnoreCase) Then
+                        If Not filePath.StartsWith(SharedUtils.JoinPath(appPath, StylesFolder), StringComparison.InvariantCultureIgnoreCase) Then
+                            If Not filePath.StartsWith(SharedUtils.JoinPath(appPath, TroubleshootingFolder), StringComparison.InvariantCultureIgnoreCase) Then
+                                If Not System.IO.Path.GetDirectoryName(filePath).Equals(appPath, StringComparison.InvariantCultureIgnoreCase) Then
                                     'Root Level of Project
                                     Return
                                 End If

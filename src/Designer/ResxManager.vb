@@ -23,7 +23,7 @@ Namespace Designer
         End Property
 
         Friend Shared Function GetResourceFilePath(ByVal cultureName As String) As String
-            Return SharedUtils.GetDesignerPath(ResourceFolder, ResourcePrefix & cultureName & ".resx")
+            Return SharedUtils.GetCombinedPath(ResourceFolder, "", ResourcePrefix & cultureName & ".resx")
         End Function
 
         ''' <summary>The ResourceObj of every translation file in the resource folder.</summary>
@@ -31,7 +31,7 @@ Namespace Designer
             Get
                 If _resourceLibrary Is Nothing Then
                     Dim library As New ArrayList()
-                    Dim folder As String = SharedUtils.GetDesignerPath(ResourceFolder, "")
+                    Dim folder As String = SharedUtils.GetCombinedPath(ResourceFolder, "", "")
                     If Directory.Exists(folder) Then
                         For Each fileName As String In Directory.GetFiles(folder, ResourcePrefix & "*.resx")
                             Dim name As String = Path.GetFileNameWithoutExtension(fileName).Substring(ResourcePrefix.Length)

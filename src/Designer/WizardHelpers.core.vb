@@ -96,7 +96,9 @@ Partial Friend Class WizardHelpers
             MessageHub.PostMessage(MessageHub.MessageLevel.Information, "Created the project of " & appShortName & ".", MessageHub.MessagePriority.Trace, True)
         End If
         CopyThemeFiles(appDir, appTheme, False, True, Not isEditMode, False, Nothing, isRightToLeftLanguage, False)
-        UpdateThemeButtons()
+        ' The theme buttons are those of the open application; a new one is not open yet and has
+        ' its Shared files from CopyThemeFiles.
+        If isEditMode Then UpdateThemeButtons()
     End Sub
 
     ''' <summary>

@@ -1,11 +1,14 @@
 Imports System.IO
+Imports System.Threading
 Imports GalvaVik.Designer
 
 Namespace DesignerUI
     ''' <summary>
-    ''' Worker of the Application Information step. For a new application it creates the
-    ''' application folder from the project template of the chosen code language and framework
-    ''' and writes its AppInfo.xml; for an open one it writes the changed information to its
+    ''' Worker of the Application Information step: runs the wizard's apply delegate
+    ''' (WizardHelpers.ApplyDelegate) with the step's values. For a new application it creates the
+    ''' application folder from the project template of the chosen code language and framework,
+    ''' with the chosen page style (the installed default until the Page Style step is passed),
+    ''' and writes its AppInfo.xml; for the open one it writes the changed information to its
     ''' AppInfo.xml. The outcome goes back to the step's ProcessingDone.
     ''' </summary>
     Public Class AppInfoThread
@@ -20,33 +23,23 @@ Namespace DesignerUI
             Dim errors As New ArrayList()
             Dim infoStep As ApplicationInfoStep = CType(_WizardStep, ApplicationInfoStep)
             Try
-                Dim appDirectory As String = _AppWizard.DirectoryName
-                Dim settings As AppInfoSettings
-                If _AppWizard.Mode = AppWizard.EditMode.NewApplication Then
-                    settings = AppInfoSettings.GetApplicationSettings(appDirectory)
-                    SetOptions(settings, infoStep, appDirectory)
-                    Dim format As ApplicationProjectBuilder.ProjectFileFormatValue = ApplicationProjectBuilder.MapFrameworkToFormat(infoStep.FrameworkVersion)
-                    ApplicationProjectBuilder.CreateProject(infoStep.AppName, infoStep.AppNameSpace, infoStep.AppCodeLang, format, appDirectory, _
-                        DesignerUtilities.GetProjectTemplatePath(infoStep.AppCodeLang, format))
-                Else
+                Dim isEditMode As Boolean = (_AppWizard.Mode = AppWizard.EditMode.EditAppliction)
+                Dim settings As AppInfoSettings = Nothing
+                Dim theme As String = _AppWizard.SelectedTheme
+                If isEditMode Then
                     settings = AppInfoSettings.Current
-                    SetOptions(settings, infoStep, appDirectory)
+                    If theme Is Nothing OrElse theme = "" Then theme = settings.GetOptionString("Theme", Nothing, "")
                 End If
-                settings.SaveAppSettings()
+                If theme Is Nothing OrElse theme = "" Then theme = SharedUtils.GetDefaultThemeName()
+                Dim done As New AutoResetEvent(False)
+                WizardHelpers.ApplyDelegate.Invoke(isEditMode, infoStep.AppName, infoStep.AppNameSpace, _AppWizard.DirectoryName, infoStep.VirtualDirectoryName, infoStep.AppCodeLang, theme, _
+                    infoStep.Formatting, infoStep.Messages, CBool(infoStep.IsRightToLeftLanguage), infoStep.FrameworkVersion, infoStep.Compiler, infoStep.GenerateStoredProcedures, _
+                    infoStep.MultiLingual, infoStep.SelectedLanguages, done, settings)
             Catch ex As Exception
                 _Status = False
                 errors.Add("There was an error creating the application. The error was " & ex.Message)
             End Try
             ReportProcessingDone(errors)
-        End Sub
-
-        Private Sub SetOptions(ByVal settings As AppInfoSettings, ByVal infoStep As ApplicationInfoStep, ByVal appDirectory As String)
-            settings.SetOptionValue("Name", infoStep.AppName, Nothing)
-            settings.SetOptionValue("Namespace", infoStep.AppNameSpace, Nothing)
-            settings.SetOptionValue("Directory", appDirectory, Nothing)
-            settings.SetOptionValue("VirtualDirectory", infoStep.VirtualDirectoryName, Nothing)
-            settings.SetOptionValue("CodeLanguage", infoStep.AppCodeLang.ToString(), Nothing)
-            settings.SetOptionValue("FrameworkVersion", infoStep.FrameworkVersion.ToString(), Nothing)
         End Sub
     End Class
 End Namespace

@@ -607,8 +607,8 @@ Partial Public Class ApplicationInfoStep
 
     Public ReadOnly Property MultiLingual() As Boolean
         Get
-            ' More than one selected language counts as multilingual. Exactly one does not.
-            If SelectedLanguages.Count > 1 Then Return True
+            ' More than one selected language counts as multilingual. Exactly one, or none chosen, does not.
+            If SelectedLanguages IsNot Nothing AndAlso SelectedLanguages.Count > 1 Then Return True
             Return False
         End Get
     End Property
@@ -716,7 +716,9 @@ Partial Public Class ApplicationInfoStep
                 error1 = AppWizardUtils.ValidateDirectory(txtAppDirectory.Text, False)
                 If error1 <> "" Then
                     errorList.Add(error1)
-                ElseIf Directory.Exists(txtAppDirectory.Text) AndAlso Directory.GetDirectories(txtAppDirectory.Text).Length > 0 Then
+                    ' Only the folder of a valid name is offered for overwriting: with an empty name
+                    ' the folder is its parent (e.g. the default folder itself).
+                ElseIf errorList.Count = 0 AndAlso Directory.Exists(txtAppDirectory.Text) AndAlso Directory.GetDirectories(txtAppDirectory.Text).Length > 0 Then
                     error1 = DirectoryName + " already exists.  Do you wish to overwrite the contents of this folder?"
 
                     ' A folder that already holds a designer application is always rejected here,

@@ -1,10 +1,13 @@
+Imports System.IO
 Imports GalvaVik.Designer
 Imports GalvaVik.Designer.SchemaManagement
 
 Namespace DesignerUI
     ''' <summary>
     ''' Worker of the Tables step: reads each chosen table from its database and links its
-    ''' definition into the application's schema, then hands the outcome to the step's
+    ''' definition into the application's schema and writes it where the application keeps its
+    ''' tables (the table definition file in its data access folder), then generates the data
+    ''' access and business classes of those tables and hands the outcome to the step's
     ''' ProcessingDone.
     ''' </summary>
     Public Class TableSelectionThread
@@ -21,18 +24,29 @@ Namespace DesignerUI
         Protected Overrides Sub Process()
             Dim errors As New ArrayList()
             Dim schemaMgr As SchemaManager = _AppWizard.SchemaMgr
+            Dim tableNames As New List(Of String)
             For Each table As TableToManage In _tablesToProcess
                 Try
                     Dim scanned As TableSchemaManager = schemaMgr.ScanTable(table.TableName, table.Connection)
                     If scanned Is Nothing Then
                         errors.Add("The table " & table.TableName & " was not found in " & table.Connection.DatabaseName & ".")
                     Else
-                        schemaMgr.Link(scanned.TableDefintionAccordingToSchema)
+                        Dim definition As XmlTableDefinition = scanned.TableDefintionAccordingToSchema
+                        schemaMgr.Link(definition)
+                        Dim filePath As String = DesignerUtilities.GetDataAccessPath("", NameFormatter.GetTableFileName(definition.TableName))
+                        Directory.CreateDirectory(Path.GetDirectoryName(filePath))
+                        definition.Definition.XmlDocument.Save(filePath)
+                        tableNames.Add(definition.TableName)
                     End If
                 Catch ex As Exception
                     errors.Add("Unable to read the table " & table.TableName & ": " & ex.Message)
                 End Try
             Next
+            Try
+                DataAccessGenerator.GenerateAll(tableNames.ToArray(), DateTime.MaxValue, True, Nothing)
+            Catch ex As Exception
+                errors.Add("Unable to generate the data access classes: " & ex.Message)
+            End Try
             _Status = (errors.Count = 0)
             ReportProcessingDone(errors)
         End Sub

@@ -9,29 +9,18 @@ Imports GalvaVik.DesignerUI.Main
 ''' <summary>
 ''' The application jobs of the File and Tools menus (new application, Application Wizard on the
 ''' open application, open, close, save, exit), through the code their handlers call. The
-''' application is created from a small project template laid out in the designer's
-''' ProjectTemplates folder. Needs a display (xvfb-run).
+''' application is created from the project template and page style the designer ships
+''' (src/Install). Needs a display (xvfb-run).
 ''' </summary>
 Public Class JobsAppTests
     Implements IDisposable
 
     Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "gvapp_" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _template As String = DesignerUtilities.GetProjectTemplatePath(System.Management.CodeLanguage.VB, ApplicationProjectBuilder.ProjectFileFormatValue.VS2005)
-    Private ReadOnly _appDir As String = Path.Combine(_root, "Shop")
-
-    Public Sub New()
-        ' The VS2005 VB project template: what the wizard copies into a new application.
-        Directory.CreateDirectory(Path.Combine(_template, "Bin"))
-        Directory.CreateDirectory(Path.Combine(_template, "App_Code", "Data Access Layer"))
-        File.WriteAllText(Path.Combine(_template, "Bin", "readme.txt"), "")
-        File.WriteAllText(Path.Combine(_template, "App_Code", "Data Access Layer", "readme.txt"), "")
-        File.WriteAllText(Path.Combine(_template, "Web.config"), "<configuration><appSettings><add key=""Name"" value=""ProjectTemplate"" /></appSettings></configuration>")
-        File.WriteAllText(Path.Combine(_template, "AssemblyInfo.vb"), "<Assembly: AssemblyProduct("""")>" & vbCrLf)
-    End Sub
+    ' The folder as the wizard makes it: the default folder, a backslash and the name.
+    Private ReadOnly _appDir As String = _root & "\Shop"
 
     Public Sub Dispose() Implements IDisposable.Dispose
         SessionState.Remove("AppDirectory")
-        Directory.Delete(Path.Combine(SharedUtils.GetCodePath(), "ProjectTemplates"), True)
         If Directory.Exists(_root) Then
             Directory.Delete(_root, True)
         End If
@@ -40,8 +29,8 @@ Public Class JobsAppTests
     ' What the wizard's apply delegate does for a new application named Shop.
     Private Sub CreateShop(ByVal isEditMode As Boolean, ByVal culture As String)
         Dim done As New AutoResetEvent(False)
-        WizardHelpers.ExecuteAndSignal(isEditMode, "Shop", "Shop", _appDir, "Shop", System.Management.CodeLanguage.VB, "Kilimanjaro", culture, culture, False,
-                                       DesignerSettings.WhichFrameworkVersion.Framework20, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done)
+        WizardHelpers.ApplyDelegate.Invoke(isEditMode, "Shop", "Shop", _appDir, "Shop", System.Management.CodeLanguage.VB, "Kilimanjaro", culture, culture, False,
+                                           DesignerSettings.WhichFrameworkVersion.V3_5, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done, Nothing)
         Assert.True(done.WaitOne(0))
     End Sub
 
@@ -49,12 +38,56 @@ Public Class JobsAppTests
     Public Sub NewApplicationIsCreatedFromTheProjectTemplateAndCanBeOpened()
         CreateShop(False, "en-US")
 
-        Assert.Contains("value=""Shop""", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
-        Assert.Contains("Shop", File.ReadAllText(Path.Combine(_appDir, "AssemblyInfo.vb")))
+        Dim webConfig As String = File.ReadAllText(Path.Combine(_appDir, "Web.config"))
+        Assert.Contains("value=""Shop""", webConfig)
+        Assert.DoesNotContain("Project", webConfig)
+        Assert.Contains("<Assembly: AssemblyProduct(""Shop"")>", File.ReadAllText(Path.Combine(_appDir, "AssemblyInfo.vb")))
         Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_appDir)
         Assert.Equal("Shop", settings.GetOptionString("Name", Nothing, ""))
         Assert.Equal("Kilimanjaro", settings.GetOptionString("Theme", Nothing, ""))
+        Assert.Equal("en-US", settings.GetOptionString("UICulture", Nothing, ""))
+        ' The page style's files.
+        Assert.True(File.Exists(Path.Combine(_appDir, "Images", "logo.gif")))
+        Assert.True(File.Exists(Path.Combine(_appDir, "Header and Footer", "Header.html")))
+        Assert.True(File.Exists(Path.Combine(_appDir, "Shared", "Pagination.html")))
         ApplicationImporter.ValidateFolder(_appDir)
+    End Sub
+
+    ' Waits (at most 30 s) until done is True, the window's messages handled meanwhile; the
+    ' message boxes shown meanwhile are noted in messages and closed.
+    Private Shared Sub WaitUntil(ByVal done As Func(Of Boolean), ByVal messages As List(Of String))
+        Dim waitUntil As DateTime = DateTime.Now.AddSeconds(30)
+        Do Until done() OrElse DateTime.Now > waitUntil
+            For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToArray()
+                messages.Add(box.Controls.Cast(Of Control)().Aggregate(box.Text, Function(text, c) text & " " & c.Text))
+                box.Close()
+            Next
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ' File > New > Application: the wizard with its defaults, the name and folder typed at its
+    ' Application Information step; Next creates the application there and opens it.
+    <Fact>
+    Public Sub NewApplicationWizardCreatesAndOpensTheApplication()
+        Dim messages As New List(Of String)
+        Using form As New MainForm(New String() {})
+            form.Show()
+            Using wizard As New AppWizard(AppWizard.EditMode.NewApplication, AppWizard.ApplicationIntroStepName, False)
+                wizard.Show()
+                wizard.ClickNext()
+                Dim infoStep As ApplicationInfoStep = CType(wizard.GetStep(AppWizard.ApplicationInfoStepName), ApplicationInfoStep)
+                infoStep.txtAppName.Text = "Shop"
+                infoStep.txtAppDirectory.Text = _appDir
+                wizard.ClickNext()
+                WaitUntil(Function() SharedUtils.GetApplicationDirectory() <> "" OrElse messages.Count > 0, messages)
+            End Using
+        End Using
+        Assert.Empty(messages)
+        Assert.Equal(_appDir, SharedUtils.GetApplicationDirectory())
+        Assert.Equal("Kilimanjaro", AppInfoSettings.Current.GetOptionString("Theme", Nothing, ""))
+        Assert.Equal("en-US", AppInfoSettings.Current.GetOptionString("UICulture", Nothing, ""))
     End Sub
 
     ' The main window as Main shows it, with the application opened as File > Open Application

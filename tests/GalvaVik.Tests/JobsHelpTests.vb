@@ -167,7 +167,8 @@ Public Class JobsHelpTests
             Assert.Contains("""ProductVersion"" = ""8:1.0.0""", installer)
         Finally
             SessionState.Remove("AppShortName")
-            For Each folder As String In New String() {"ProjectTemplates", "BaseClasses", "ApplicationInstaller"}
+            ' The shipped project templates stay; only the deployment templates written above go.
+            For Each folder As String In New String() {Path.Combine("ProjectTemplates", "VS2008", "deployment"), "BaseClasses", "ApplicationInstaller"}
                 Directory.Delete(Path.Combine(SharedUtils.GetCodePath(), folder), True)
             Next
         End Try

@@ -269,10 +269,15 @@ Namespace Designer
             End Set
         End Property
 
-        ''' <summary>The folder new applications are created in.</summary>
+        ''' <summary>
+        ''' The folder new applications are created in; until one is set, the user's documents
+        ''' folder.
+        ''' </summary>
         Friend Property Defaultdirectory() As String
             Get
-                Return GetValue("Defaultdirectory", "")
+                Dim folder As String = GetValue("Defaultdirectory", "")
+                If folder = "" Then folder = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+                Return folder
             End Get
             Set(ByVal value As String)
                 SetValue("Defaultdirectory", value)
