@@ -102,6 +102,7 @@ Partial Class DatabaseTableSelection
         Me.btnRemove.Name = "btnRemove"
         Me.btnRemove.Size = New System.Drawing.Size(24, 23)
         Me.btnRemove.TabIndex = 15
+        Me.btnRemove.Text = "<"
         '
         'btnAdd
         '
@@ -110,6 +111,7 @@ Partial Class DatabaseTableSelection
         Me.btnAdd.Name = "btnAdd"
         Me.btnAdd.Size = New System.Drawing.Size(24, 23)
         Me.btnAdd.TabIndex = 14
+        Me.btnAdd.Text = ">"
         '
         'lblAvilableTables
         '

@@ -114,8 +114,7 @@ Partial Public Class DatabaseTableSelection
         Me.SchemaMgr = schemaMgr
         Me.ExpandCustomQuery = expandCustomQry
 
-        ' The label names the server only when there is a single connection. Server types not
-        ' listed here keep the designer's text.
+        ' The label names the server only when there is a single connection.
         If connections.Length = 1 Then
             If connections(0).TypeOfServer = BaseClasses.Configuration.DatabaseConnection.ServerType.SqlServer Then
                 lblDatabases.Text = "&Databases in " & connections(0).DatabaseServerDisplayName & ":"
@@ -126,6 +125,8 @@ Partial Public Class DatabaseTableSelection
             ElseIf connections(0).TypeOfServer = BaseClasses.Configuration.DatabaseConnection.ServerType.Oracle Then
                 lblDatabases.Text = "Schemas in " & connections(0).DatabaseServerDisplayName & ":"
                 cbxShowSystemDbs.Text = "Show system schemas"
+            Else
+                lblDatabases.Text = "&Databases on " & connections(0).DatabaseServerDisplayName & ":"
             End If
         Else
             lblDatabases.Text = "Database Servers:"
@@ -152,10 +153,10 @@ Partial Public Class DatabaseTableSelection
             Dim dbName As String = SessionState.Item(SelectedDatabaseKey)
             treeServers.Nodes.Clear()
 
-            ' Try to get the previous selection // default to the first one
+            ' Try to get the previous selection // default to the database of the first connection
             If dbName = "" Then
                 For Each entry In Connections
-                    If StringUtils.InvariantUCase(entry.DatabaseServerDisplayName) = StringUtils.InvariantUCase(serverName) Then
+                    If serverName = "" OrElse StringUtils.InvariantUCase(entry.DatabaseServerDisplayName) = StringUtils.InvariantUCase(serverName) Then
                         dbName = entry.DatabaseName
                         Exit For
                     End If

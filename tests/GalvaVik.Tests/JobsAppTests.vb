@@ -2,7 +2,10 @@ Imports System.IO
 Imports System.Threading
 Imports Timer = System.Threading.Timer
 Imports System.Windows.Forms
+Imports MySql.Data.MySqlClient
+Imports BaseClasses.Configuration
 Imports GalvaVik.Designer
+Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.DesignerUI
 Imports GalvaVik.DesignerUI.Main
 
@@ -19,7 +22,19 @@ Public Class JobsAppTests
     ' The folder as the wizard makes it: the default folder, a backslash and the name.
     Private ReadOnly _appDir As String = _root & "\Shop"
 
+    Private ReadOnly _database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+
+    Private Shared Sub Execute(ByVal sql As String)
+        Using connection As New MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik")
+            connection.Open()
+            Using command As New MySqlCommand(sql, connection)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        Execute("DROP DATABASE IF EXISTS " & _database)
         SessionState.Remove("AppDirectory")
         If Directory.Exists(_root) Then
             Directory.Delete(_root, True)
@@ -142,6 +157,49 @@ Public Class JobsAppTests
             form.miFile_Save.PerformClick()
             Assert.Equal(ContextManager.SaveState.Disabled, ContextManager.SaveContext)
         End Using
+    End Sub
+
+    ' The Tables step on the open application (Tools > Application Wizard, or the new application
+    ' once its connection is added): the step's worker reads each chosen table of the
+    ' connection's database and writes its table definition file and its data access and
+    ' business classes into the application, where the explorer and the build read them.
+    <Fact>
+    Public Sub TablesStepWritesTheDefinitionAndClassesOfEachChosenTable()
+        Execute("CREATE DATABASE " & _database)
+        Execute("CREATE TABLE " & _database & ".Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50))")
+        Execute("CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, FOREIGN KEY (CustomerID) REFERENCES " & _database & ".Customers (CustomerID))")
+        Dim messages As New List(Of String)
+        Using form As MainForm = ShowMainWindowWithShopOpen()
+            ' The application's connection, kept as the Database Server step keeps it.
+            Dim connection As New DatabaseConnection()
+            connection.TypeOfServer = DatabaseConnection.ServerType.MySqlServer
+            connection.ConnectionName = "DatabaseShop1"
+            connection.DatabaseServer = "127.0.0.1"
+            connection.DatabaseName = _database
+            connection.UserName = "galvavik"
+            connection.Password = "galvavik"
+            Dim connections As New DatabaseConnectionManager()
+            connections.CheckConnection(connection)
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+                wizard.Show()
+                Dim tables As New ArrayList()
+                For Each table As String In New String() {"Customers", "Orders"}
+                    tables.Add(New TableToManage(table, connections.GetConnection("DatabaseShop1"), False))
+                Next
+                Dim worker As New TableSelectionThread(wizard, CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep), tables)
+                worker.Start()
+                WaitUntil(Function() Not worker.WorkThread.IsAlive, messages)
+                Application.DoEvents()
+            End Using
+        End Using
+        Assert.Empty(messages)
+        Dim dataAccess As String = Path.Combine(_appDir, "App_Code", "Data Access Layer")
+        For Each table As String In New String() {"Customers", "Orders"}
+            Assert.Contains("<XMLDefinition", File.ReadAllText(Path.Combine(dataAccess, NamingPolicy.GetTbfFileName(table))))
+            Assert.True(File.Exists(Path.Combine(dataAccess, NamingPolicy.GetTableSqlAccessClassFileName(table, System.Management.CodeLanguage.VB))))
+            Assert.True(File.Exists(Path.Combine(_appDir, "App_Code", "Business Layer", NamingPolicy.GetRecordClassFileName(table, System.Management.CodeLanguage.VB))))
+        Next
+        Assert.Equal(2, DesignerContext.GetApplicationTables(False).Count)
     End Sub
 
     <Fact>
