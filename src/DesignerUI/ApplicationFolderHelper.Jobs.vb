@@ -58,6 +58,8 @@ Partial Friend Class ApplicationFolderHelper
             ContextManager.SetOpenApplication(enableMenus)
             ContextManager.SetTitle()
             frmMain.HandleRefreshTree()
+            ' The explorer that closing (SetNoOpenApplication) hid, when View > Application Explorer is on.
+            ContextManager.ShowMainTreeView(True)
             If openApplicationTab Then
                 ContextManager.SetApplicationTabSelected()
             End If
@@ -67,6 +69,8 @@ Partial Friend Class ApplicationFolderHelper
                 message &= "  " & openApplicationEx.Message
             End If
             MessageBox.Show(message, "Open Application", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ' The folder that failed is no longer the session's application, as after Close.
+            DesignerContext.ResetSessionState()
             ContextManager.SetNoOpenApplication()
         End If
     End Sub

@@ -13,9 +13,11 @@ Namespace DesignerUI
 			Dim success As Boolean = True
 			Try
 				' Invoke runs the build on the UI thread and waits for it. An exception there
-				' comes back here, so RegenerateAll is cleared only after a successful build.
-				Main.MainForm.Instance.Invoke(Main.MainForm.Instance.BuildApplication, New Object() {Nothing, Nothing, Nothing})
-				DesignerApplicationSettings.Current.RegenerateAll = False
+				' comes back here, as does a failed build, so RegenerateAll is cleared only after
+				' a successful build.
+				Dim form As Main.MainForm = Main.MainForm.Instance
+				success = CBool(form.Invoke(New Func(Of Boolean)(Function() form.HandleBuildApplication())))
+				If success Then DesignerApplicationSettings.Current.RegenerateAll = False
 			Catch ex As Exception
 				success = False
 			Finally

@@ -140,6 +140,34 @@ Public Class JobsAppTests
         End Using
     End Sub
 
+    ' File > Open Application on a folder that holds no application is refused; one whose page
+    ' style is not installed fails to open and leaves no application open.
+    <Fact>
+    Public Sub OpenApplicationRefusesAFolderThatIsNoApplication()
+        Dim messages As New List(Of String)
+        Using form As New MainForm(New String() {})
+            form.Show()
+            Directory.CreateDirectory(_root)
+            Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 3000, 2000)
+                ApplicationFolderHelper.OpenApplication(_root, True)
+            End Using
+            Assert.False(ApplicationFunctions.IsApplicationOpen)
+
+            CreateShop(False, "en-US")
+            Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_appDir)
+            settings.SetOptionValue("Theme", "NoSuchStyle", Nothing)
+            settings.SaveAppSettings()
+            Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 3000, 2000)
+                ApplicationFolderHelper.OpenApplication(_appDir, True)
+                WaitUntil(Function() Not ContextManager.IsUILocked, messages)
+            End Using
+            Assert.Equal("", SharedUtils.GetApplicationDirectory())
+            Assert.False(form.Text.StartsWith("Shop"))
+            Assert.False(form.miBuild_Build.Enabled)
+            Assert.False(form.miFile_CloseApplication.Enabled)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CloseApplicationLeavesNoApplicationOpen()
         Using form As MainForm = ShowMainWindowWithShopOpen()

@@ -96,23 +96,26 @@ Partial Friend Class MainForm
 
     ''' <summary>
     ''' done, owner and buildDlg are ByRef to match BuildApplicationDelegate, and Optional for direct callers.
+    ''' Returns False when the build failed (the Application Wizard's FinishThread reports it).
     ''' </summary>
-    Friend Sub HandleBuildApplication(Optional ByRef done As Threading.AutoResetEvent = Nothing, _
+    Friend Function HandleBuildApplication(Optional ByRef done As Threading.AutoResetEvent = Nothing, _
                                       Optional ByRef owner As Form = Nothing, _
-                                      Optional ByRef buildDlg As Designer.BuildProgressForm = Nothing)
+                                      Optional ByRef buildDlg As Designer.BuildProgressForm = Nothing) As Boolean
 
         ' With a build dialog, done is passed on to OpenOrCreateProject. Without one, done is set here after
         ' OpenOrCreateProject returns, so a waiter is released in both cases.
+        Dim built As Boolean
         If Not IsNothing(buildDlg) Then
-            RegenerationManager.OpenOrCreateProject(False, False, False, True, Nothing, Designer.DesignerSettings.Current.UsePreCompilation, owner, buildDlg, done, False, True)
+            built = RegenerationManager.OpenOrCreateProject(False, False, False, True, Nothing, Designer.DesignerSettings.Current.UsePreCompilation, owner, buildDlg, done, False, True)
         Else
-            RegenerationManager.OpenOrCreateProject(False, False, False, True, Nothing, Designer.DesignerSettings.Current.UsePreCompilation, owner, Nothing, Nothing, False, True)
+            built = RegenerationManager.OpenOrCreateProject(False, False, False, True, Nothing, Designer.DesignerSettings.Current.UsePreCompilation, owner, Nothing, Nothing, False, True)
             If Not IsNothing(done) Then
                 done.Set()
             End If
         End If
+        Return built
 
-    End Sub
+    End Function
 
     Public ReadOnly Property ProcessBuildApplicationOnAppwizProp() As BuildWaitHandler
         Get
