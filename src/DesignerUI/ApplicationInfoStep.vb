@@ -358,7 +358,8 @@ Partial Public Class ApplicationInfoStep
             ' Index 0 is the fallback when neither the session culture nor the current culture is
             ' in the list. This requires the list to be non-empty.
             cbFormatting.SelectedIndex = 0
-            Dim index As Integer = FindValue(cbFormatting, SessionState.Item("DesignerCulture"))
+            ' The open application's own cultures in edit mode, else the designer's.
+            Dim index As Integer = FindValue(cbFormatting, If(IsEditMode, AppInfoSettings.Current.GetOptionString("Culture", Nothing, ""), CStr(SessionState.Item("DesignerCulture"))))
             If index > -1 Then
                 cbFormatting.SelectedIndex = index
             Else : index = FindValue(cbFormatting, CultureInfo.CurrentCulture.Name)
@@ -366,7 +367,7 @@ Partial Public Class ApplicationInfoStep
             End If
 
             cbMessages.SelectedIndex = 0
-            index = FindValue(cbMessages, SessionState.Item("DesignerUICulture"))
+            index = FindValue(cbMessages, If(IsEditMode, AppInfoSettings.Current.GetOptionString("UICulture", Nothing, ""), CStr(SessionState.Item("DesignerUICulture"))))
             If index > -1 Then
                 cbMessages.SelectedIndex = index
             Else

@@ -107,8 +107,8 @@ Public Class JobsAppTests
 
     ' The main window as Main shows it, with the application opened as File > Open Application
     ' opens a folder chosen in the folder dialog.
-    Private Function ShowMainWindowWithShopOpen() As MainForm
-        CreateShop(False, "en-US")
+    Private Function ShowMainWindowWithShopOpen(Optional ByVal culture As String = "en-US") As MainForm
+        CreateShop(False, culture)
         Dim form As New MainForm(New String() {})
         form.Show()
         ' A failed open reports in a message box: it is closed after 20 s so the test ends.
@@ -238,19 +238,33 @@ Public Class JobsAppTests
         End Using
     End Sub
 
-    ' Tools > Application Wizard on the open application: the wizard works on its folder, and its
-    ' apply step rewrites the settings of the application without creating it again.
+    ' Tools > Application Wizard on the open application: the wizard opens at its Application
+    ' Information with the application's own values, and Next saves the changed ones to the
+    ' application without creating it again.
     <Fact>
-    Public Sub ApplicationWizardOnTheOpenApplicationUpdatesItsSettings()
-        Using form As MainForm = ShowMainWindowWithShopOpen()
+    Public Sub ApplicationWizardOnTheOpenApplicationEditsItsSettings()
+        Dim messages As New List(Of String)
+        Using form As MainForm = ShowMainWindowWithShopOpen("de-DE")
             File.WriteAllText(Path.Combine(_appDir, "Web.config"), "<configuration />")
-            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.ApplicationIntroStepName, False)
-                Assert.Equal(_appDir, wizard.DirectoryName)
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.ApplicationInfoStepName, False)
+                wizard.Show()
+                wizard.ViewStep(AppWizard.ApplicationInfoStepName, False)
+                Dim infoStep As ApplicationInfoStep = CType(wizard.GetStep(AppWizard.ApplicationInfoStepName), ApplicationInfoStep)
+                Assert.Same(infoStep, wizard.GetCurrentStep())
+                Assert.Equal("de-DE", infoStep.Formatting)
+                Assert.Equal("de-DE", infoStep.Messages)
+                For i As Integer = 0 To infoStep.cbMessages.Items.Count - 1
+                    If CType(infoStep.cbMessages.Items(i), System.Web.UI.WebControls.ListItem).Value = "fr-FR" Then infoStep.cbMessages.SelectedIndex = i
+                Next
+                wizard.ClickNext()
+                WaitUntil(Function() AppInfoSettings.GetApplicationSettings(_appDir).GetOptionString("UICulture", Nothing, "") = "fr-FR" OrElse messages.Count > 0, messages)
             End Using
-            CreateShop(True, "de-DE")
-            Assert.Equal("de-DE", AppInfoSettings.GetApplicationSettings(_appDir).GetOptionString("Culture", Nothing, ""))
-            Assert.Equal("<configuration />", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
         End Using
+        Assert.Empty(messages)
+        Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_appDir)
+        Assert.Equal("fr-FR", settings.GetOptionString("UICulture", Nothing, ""))
+        Assert.Equal("de-DE", settings.GetOptionString("Culture", Nothing, ""))
+        Assert.Equal("<configuration />", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
     End Sub
 
 End Class

@@ -198,7 +198,9 @@ Partial Friend Class MainForm
     End Sub
 
     Private Sub OnApplicationWizardClick(ByVal sender As Object, ByVal e As EventArgs) Handles miTools_ApplicationWizard.Click
-        StartAppWizard(False, AppWizard.EditMode.EditAppliction, AppWizard.ApplicationIntroStepName, False)
+        ' On the open application the wizard starts at its Application Information, with the
+        ' application's own values.
+        StartAppWizard(False, AppWizard.EditMode.EditAppliction, AppWizard.ApplicationInfoStepName, False)
     End Sub
 
     Private Sub OnApplicationOptionsClick(ByVal sender As Object, ByVal e As EventArgs) Handles miTools_ApplicationOptions.Click
