@@ -2,34 +2,39 @@ Imports System.IO
 Imports System.Threading
 Imports Timer = System.Threading.Timer
 Imports System.Windows.Forms
+Imports MySql.Data.MySqlClient
+Imports BaseClasses.Configuration
 Imports GalvaVik.Designer
+Imports GalvaVik.Designer.SchemaManagement
 Imports GalvaVik.DesignerUI
 Imports GalvaVik.DesignerUI.Main
 
 ''' <summary>
 ''' The application jobs of the File and Tools menus (new application, Application Wizard on the
 ''' open application, open, close, save, exit), through the code their handlers call. The
-''' application is created from a small project template laid out in the designer's
-''' ProjectTemplates folder. Needs a display (xvfb-run).
+''' application is created from the project template and page style the designer ships
+''' (src/Install). Needs a display (xvfb-run).
 ''' </summary>
 Public Class JobsAppTests
     Implements IDisposable
 
     Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "gvapp_" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _template As String = DesignerUtilities.GetProjectTemplatePath(System.Management.CodeLanguage.VB, ApplicationProjectBuilder.ProjectFileFormatValue.VS2005)
-    Private ReadOnly _appDir As String = Path.Combine(_root, "Shop")
+    ' The folder as the wizard makes it: the default folder, a backslash and the name.
+    Private ReadOnly _appDir As String = _root & "\Shop"
 
-    Public Sub New()
-        ' The VS2005 VB project template: what the wizard copies into a new application.
-        Directory.CreateDirectory(Path.Combine(_template, "Bin"))
-        Directory.CreateDirectory(Path.Combine(_template, "App_Code", "Data Access Layer"))
-        File.WriteAllText(Path.Combine(_template, "Bin", "readme.txt"), "")
-        File.WriteAllText(Path.Combine(_template, "App_Code", "Data Access Layer", "readme.txt"), "")
-        File.WriteAllText(Path.Combine(_template, "Web.config"), "<configuration><appSettings><add key=""Name"" value=""ProjectTemplate"" /></appSettings></configuration>")
-        File.WriteAllText(Path.Combine(_template, "AssemblyInfo.vb"), "<Assembly: AssemblyProduct("""")>" & vbCrLf)
+    Private ReadOnly _database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+
+    Private Shared Sub Execute(ByVal sql As String)
+        Using connection As New MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik")
+            connection.Open()
+            Using command As New MySqlCommand(sql, connection)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Execute("DROP DATABASE IF EXISTS " & _database)
         SessionState.Remove("AppDirectory")
         If Directory.Exists(_root) Then
             Directory.Delete(_root, True)
@@ -39,8 +44,8 @@ Public Class JobsAppTests
     ' What the wizard's apply delegate does for a new application named Shop.
     Private Sub CreateShop(ByVal isEditMode As Boolean, ByVal culture As String)
         Dim done As New AutoResetEvent(False)
-        WizardHelpers.ExecuteAndSignal(isEditMode, "Shop", "Shop", _appDir, "Shop", System.Management.CodeLanguage.VB, "Kilimanjaro", culture, culture, False,
-                                       DesignerSettings.WhichFrameworkVersion.Framework20, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done)
+        WizardHelpers.ApplyDelegate.Invoke(isEditMode, "Shop", "Shop", _appDir, "Shop", System.Management.CodeLanguage.VB, "Kilimanjaro", culture, culture, False,
+                                           DesignerSettings.WhichFrameworkVersion.V3_5, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done, Nothing)
         Assert.True(done.WaitOne(0))
     End Sub
 
@@ -48,18 +53,62 @@ Public Class JobsAppTests
     Public Sub NewApplicationIsCreatedFromTheProjectTemplateAndCanBeOpened()
         CreateShop(False, "en-US")
 
-        Assert.Contains("value=""Shop""", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
-        Assert.Contains("Shop", File.ReadAllText(Path.Combine(_appDir, "AssemblyInfo.vb")))
+        Dim webConfig As String = File.ReadAllText(Path.Combine(_appDir, "Web.config"))
+        Assert.Contains("value=""Shop""", webConfig)
+        Assert.DoesNotContain("Project", webConfig)
+        Assert.Contains("<Assembly: AssemblyProduct(""Shop"")>", File.ReadAllText(Path.Combine(_appDir, "AssemblyInfo.vb")))
         Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_appDir)
         Assert.Equal("Shop", settings.GetOptionString("Name", Nothing, ""))
         Assert.Equal("Kilimanjaro", settings.GetOptionString("Theme", Nothing, ""))
+        Assert.Equal("en-US", settings.GetOptionString("UICulture", Nothing, ""))
+        ' The page style's files.
+        Assert.True(File.Exists(Path.Combine(_appDir, "Images", "logo.gif")))
+        Assert.True(File.Exists(Path.Combine(_appDir, "Header and Footer", "Header.html")))
+        Assert.True(File.Exists(Path.Combine(_appDir, "Shared", "Pagination.html")))
         ApplicationImporter.ValidateFolder(_appDir)
+    End Sub
+
+    ' Waits (at most 30 s) until done is True, the window's messages handled meanwhile; the
+    ' message boxes shown meanwhile are noted in messages and closed.
+    Private Shared Sub WaitUntil(ByVal done As Func(Of Boolean), ByVal messages As List(Of String))
+        Dim waitUntil As DateTime = DateTime.Now.AddSeconds(30)
+        Do Until done() OrElse DateTime.Now > waitUntil
+            For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToArray()
+                messages.Add(box.Controls.Cast(Of Control)().Aggregate(box.Text, Function(text, c) text & " " & c.Text))
+                box.Close()
+            Next
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ' File > New > Application: the wizard with its defaults, the name and folder typed at its
+    ' Application Information step; Next creates the application there and opens it.
+    <Fact>
+    Public Sub NewApplicationWizardCreatesAndOpensTheApplication()
+        Dim messages As New List(Of String)
+        Using form As New MainForm(New String() {})
+            form.Show()
+            Using wizard As New AppWizard(AppWizard.EditMode.NewApplication, AppWizard.ApplicationIntroStepName, False)
+                wizard.Show()
+                wizard.ClickNext()
+                Dim infoStep As ApplicationInfoStep = CType(wizard.GetStep(AppWizard.ApplicationInfoStepName), ApplicationInfoStep)
+                infoStep.txtAppName.Text = "Shop"
+                infoStep.txtAppDirectory.Text = _appDir
+                wizard.ClickNext()
+                WaitUntil(Function() SharedUtils.GetApplicationDirectory() <> "" OrElse messages.Count > 0, messages)
+            End Using
+        End Using
+        Assert.Empty(messages)
+        Assert.Equal(_appDir, SharedUtils.GetApplicationDirectory())
+        Assert.Equal("Kilimanjaro", AppInfoSettings.Current.GetOptionString("Theme", Nothing, ""))
+        Assert.Equal("en-US", AppInfoSettings.Current.GetOptionString("UICulture", Nothing, ""))
     End Sub
 
     ' The main window as Main shows it, with the application opened as File > Open Application
     ' opens a folder chosen in the folder dialog.
-    Private Function ShowMainWindowWithShopOpen() As MainForm
-        CreateShop(False, "en-US")
+    Private Function ShowMainWindowWithShopOpen(Optional ByVal culture As String = "en-US") As MainForm
+        CreateShop(False, culture)
         Dim form As New MainForm(New String() {})
         form.Show()
         ' A failed open reports in a message box: it is closed after 20 s so the test ends.
@@ -91,6 +140,34 @@ Public Class JobsAppTests
         End Using
     End Sub
 
+    ' File > Open Application on a folder that holds no application is refused; one whose page
+    ' style is not installed fails to open and leaves no application open.
+    <Fact>
+    Public Sub OpenApplicationRefusesAFolderThatIsNoApplication()
+        Dim messages As New List(Of String)
+        Using form As New MainForm(New String() {})
+            form.Show()
+            Directory.CreateDirectory(_root)
+            Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 3000, 2000)
+                ApplicationFolderHelper.OpenApplication(_root, True)
+            End Using
+            Assert.False(ApplicationFunctions.IsApplicationOpen)
+
+            CreateShop(False, "en-US")
+            Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_appDir)
+            settings.SetOptionValue("Theme", "NoSuchStyle", Nothing)
+            settings.SaveAppSettings()
+            Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 3000, 2000)
+                ApplicationFolderHelper.OpenApplication(_appDir, True)
+                WaitUntil(Function() Not ContextManager.IsUILocked, messages)
+            End Using
+            Assert.Equal("", SharedUtils.GetApplicationDirectory())
+            Assert.False(form.Text.StartsWith("Shop"))
+            Assert.False(form.miBuild_Build.Enabled)
+            Assert.False(form.miFile_CloseApplication.Enabled)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CloseApplicationLeavesNoApplicationOpen()
         Using form As MainForm = ShowMainWindowWithShopOpen()
@@ -110,6 +187,49 @@ Public Class JobsAppTests
         End Using
     End Sub
 
+    ' The Tables step on the open application (Tools > Application Wizard, or the new application
+    ' once its connection is added): the step's worker reads each chosen table of the
+    ' connection's database and writes its table definition file and its data access and
+    ' business classes into the application, where the explorer and the build read them.
+    <Fact>
+    Public Sub TablesStepWritesTheDefinitionAndClassesOfEachChosenTable()
+        Execute("CREATE DATABASE " & _database)
+        Execute("CREATE TABLE " & _database & ".Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50))")
+        Execute("CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, FOREIGN KEY (CustomerID) REFERENCES " & _database & ".Customers (CustomerID))")
+        Dim messages As New List(Of String)
+        Using form As MainForm = ShowMainWindowWithShopOpen()
+            ' The application's connection, kept as the Database Server step keeps it.
+            Dim connection As New DatabaseConnection()
+            connection.TypeOfServer = DatabaseConnection.ServerType.MySqlServer
+            connection.ConnectionName = "DatabaseShop1"
+            connection.DatabaseServer = "127.0.0.1"
+            connection.DatabaseName = _database
+            connection.UserName = "galvavik"
+            connection.Password = "galvavik"
+            Dim connections As New DatabaseConnectionManager()
+            connections.CheckConnection(connection)
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+                wizard.Show()
+                Dim tables As New ArrayList()
+                For Each table As String In New String() {"Customers", "Orders"}
+                    tables.Add(New TableToManage(table, connections.GetConnection("DatabaseShop1"), False))
+                Next
+                Dim worker As New TableSelectionThread(wizard, CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep), tables)
+                worker.Start()
+                WaitUntil(Function() Not worker.WorkThread.IsAlive, messages)
+                Application.DoEvents()
+            End Using
+        End Using
+        Assert.Empty(messages)
+        Dim dataAccess As String = Path.Combine(_appDir, "App_Code", "Data Access Layer")
+        For Each table As String In New String() {"Customers", "Orders"}
+            Assert.Contains("<XMLDefinition", File.ReadAllText(Path.Combine(dataAccess, NamingPolicy.GetTbfFileName(table))))
+            Assert.True(File.Exists(Path.Combine(dataAccess, NamingPolicy.GetTableSqlAccessClassFileName(table, System.Management.CodeLanguage.VB))))
+            Assert.True(File.Exists(Path.Combine(_appDir, "App_Code", "Business Layer", NamingPolicy.GetRecordClassFileName(table, System.Management.CodeLanguage.VB))))
+        Next
+        Assert.Equal(2, DesignerContext.GetApplicationTables(False).Count)
+    End Sub
+
     <Fact>
     Public Sub ExitClosesTheMainWindow()
         Using form As MainForm = ShowMainWindowWithShopOpen()
@@ -118,19 +238,33 @@ Public Class JobsAppTests
         End Using
     End Sub
 
-    ' Tools > Application Wizard on the open application: the wizard works on its folder, and its
-    ' apply step rewrites the settings of the application without creating it again.
+    ' Tools > Application Wizard on the open application: the wizard opens at its Application
+    ' Information with the application's own values, and Next saves the changed ones to the
+    ' application without creating it again.
     <Fact>
-    Public Sub ApplicationWizardOnTheOpenApplicationUpdatesItsSettings()
-        Using form As MainForm = ShowMainWindowWithShopOpen()
+    Public Sub ApplicationWizardOnTheOpenApplicationEditsItsSettings()
+        Dim messages As New List(Of String)
+        Using form As MainForm = ShowMainWindowWithShopOpen("de-DE")
             File.WriteAllText(Path.Combine(_appDir, "Web.config"), "<configuration />")
-            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.ApplicationIntroStepName, False)
-                Assert.Equal(_appDir, wizard.DirectoryName)
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.ApplicationInfoStepName, False)
+                wizard.Show()
+                wizard.ViewStep(AppWizard.ApplicationInfoStepName, False)
+                Dim infoStep As ApplicationInfoStep = CType(wizard.GetStep(AppWizard.ApplicationInfoStepName), ApplicationInfoStep)
+                Assert.Same(infoStep, wizard.GetCurrentStep())
+                Assert.Equal("de-DE", infoStep.Formatting)
+                Assert.Equal("de-DE", infoStep.Messages)
+                For i As Integer = 0 To infoStep.cbMessages.Items.Count - 1
+                    If CType(infoStep.cbMessages.Items(i), System.Web.UI.WebControls.ListItem).Value = "fr-FR" Then infoStep.cbMessages.SelectedIndex = i
+                Next
+                wizard.ClickNext()
+                WaitUntil(Function() AppInfoSettings.GetApplicationSettings(_appDir).GetOptionString("UICulture", Nothing, "") = "fr-FR" OrElse messages.Count > 0, messages)
             End Using
-            CreateShop(True, "de-DE")
-            Assert.Equal("de-DE", AppInfoSettings.GetApplicationSettings(_appDir).GetOptionString("Culture", Nothing, ""))
-            Assert.Equal("<configuration />", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
         End Using
+        Assert.Empty(messages)
+        Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_appDir)
+        Assert.Equal("fr-FR", settings.GetOptionString("UICulture", Nothing, ""))
+        Assert.Equal("de-DE", settings.GetOptionString("Culture", Nothing, ""))
+        Assert.Equal("<configuration />", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
     End Sub
 
 End Class
