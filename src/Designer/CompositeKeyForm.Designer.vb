@@ -38,145 +38,189 @@ Namespace Designer
         'Required by the Windows Form Designer: creates the controls the class uses.
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
             Me._components = New System.ComponentModel.Container()
-            Me.OkButton = New System.Windows.Forms.Button()
             Me.PromptLabel = New System.Windows.Forms.Label()
+            Me.DbftGroup = New FieldSelectorControl()
             Me.MainPanel = New System.Windows.Forms.Panel()
-            Me.Field4Label = New System.Windows.Forms.Label()
-            Me.Field3Label = New System.Windows.Forms.Label()
             Me.Field2Label = New System.Windows.Forms.Label()
-            Me.InfoTipField4 = New GalvaVik.DesignerUI.InfoIconControl()
-            Me.InfoTipField3 = New GalvaVik.DesignerUI.InfoIconControl()
+            Me.CompositeKeyField2Combo = New DropDownTooltipComboBox()
             Me.InfoTipField2 = New GalvaVik.DesignerUI.InfoIconControl()
+            Me.Field3Label = New System.Windows.Forms.Label()
+            Me.CompositeKeyField3Combo = New DropDownTooltipComboBox()
+            Me.InfoTipField3 = New GalvaVik.DesignerUI.InfoIconControl()
+            Me.Field4Label = New System.Windows.Forms.Label()
+            Me.CompositeKeyField4Combo = New DropDownTooltipComboBox()
+            Me.InfoTipField4 = New GalvaVik.DesignerUI.InfoIconControl()
             Me.HintLabel = New System.Windows.Forms.Label()
             Me.ShowHelpButton = New System.Windows.Forms.Button()
+            Me.OkButton = New System.Windows.Forms.Button()
+            Me.CancelButton = New System.Windows.Forms.Button()
+            Me.MainPanel.SuspendLayout()
             Me.SuspendLayout()
-            '
-            'OkButton
-            '
-            Me.OkButton.Name = "OkButton"
-            Me.OkButton.Location = New System.Drawing.Point(8, 8)
-            Me.OkButton.Size = New System.Drawing.Size(90, 24)
-            Me.OkButton.TabIndex = 0
-            Me.OkButton.Text = "Ok"
-            Me.Controls.Add(Me.OkButton)
             '
             'PromptLabel
             '
             Me.PromptLabel.Name = "PromptLabel"
-            Me.PromptLabel.Location = New System.Drawing.Point(8, 38)
-            Me.PromptLabel.Size = New System.Drawing.Size(320, 20)
-            Me.PromptLabel.TabIndex = 1
-            Me.PromptLabel.Text = "Prompt"
-            Me.Controls.Add(Me.PromptLabel)
+            Me.PromptLabel.Location = New System.Drawing.Point(12, 10)
+            Me.PromptLabel.Size = New System.Drawing.Size(456, 34)
+            Me.PromptLabel.TabIndex = 0
+            Me.PromptLabel.Text = "Select the fields that together identify each record of a table. The key is kept in the application's definition of the table."
             '
-            'MainPanel
+            'DbftGroup: the first field of the key, chosen from every table's fields
+            '
+            Me.DbftGroup.Name = "DbftGroup"
+            Me.DbftGroup.Location = New System.Drawing.Point(12, 50)
+            Me.DbftGroup.Size = New System.Drawing.Size(456, 26)
+            Me.DbftGroup.AutoScroll = False
+            Me.DbftGroup.TabIndex = 1
+            Me.DbftGroup.FieldLabelField.Location = New System.Drawing.Point(0, 4)
+            Me.DbftGroup.FieldLabelField.Size = New System.Drawing.Size(90, 20)
+            Me.DbftGroup.FieldLabelField.Text = "Field &1:"
+            Me.DbftGroup.FieldSelectorComboBoxField.Location = New System.Drawing.Point(96, 0)
+            Me.DbftGroup.FieldSelectorComboBoxField.Size = New System.Drawing.Size(330, 21)
+            Me.DbftGroup.FieldSelectorComboBoxField.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+            Me.DbftGroup.FieldInfoTipField.Location = New System.Drawing.Point(432, 2)
+            Me.DbftGroup.DatabaseGroupTableField.Visible = False
+            '
+            'MainPanel: the further fields of the key
             '
             Me.MainPanel.Name = "MainPanel"
-            Me.MainPanel.Location = New System.Drawing.Point(8, 64)
-            Me.MainPanel.Size = New System.Drawing.Size(320, 96)
+            Me.MainPanel.Location = New System.Drawing.Point(12, 80)
+            Me.MainPanel.Size = New System.Drawing.Size(456, 84)
             Me.MainPanel.TabIndex = 2
-            Me.Controls.Add(Me.MainPanel)
-            '
-            'Field4Label
-            '
-            Me.Field4Label.Name = "Field4Label"
-            Me.Field4Label.Location = New System.Drawing.Point(8, 166)
-            Me.Field4Label.Size = New System.Drawing.Size(320, 20)
-            Me.Field4Label.TabIndex = 3
-            Me.Field4Label.Text = "Field4"
-            Me.Controls.Add(Me.Field4Label)
-            '
-            'Field3Label
-            '
-            Me.Field3Label.Name = "Field3Label"
-            Me.Field3Label.Location = New System.Drawing.Point(8, 192)
-            Me.Field3Label.Size = New System.Drawing.Size(320, 20)
-            Me.Field3Label.TabIndex = 4
-            Me.Field3Label.Text = "Field3"
-            Me.Controls.Add(Me.Field3Label)
+            Me.MainPanel.Controls.Add(Me.Field2Label)
+            Me.MainPanel.Controls.Add(Me.CompositeKeyField2Combo)
+            Me.MainPanel.Controls.Add(Me.InfoTipField2)
+            Me.MainPanel.Controls.Add(Me.Field3Label)
+            Me.MainPanel.Controls.Add(Me.CompositeKeyField3Combo)
+            Me.MainPanel.Controls.Add(Me.InfoTipField3)
+            Me.MainPanel.Controls.Add(Me.Field4Label)
+            Me.MainPanel.Controls.Add(Me.CompositeKeyField4Combo)
+            Me.MainPanel.Controls.Add(Me.InfoTipField4)
             '
             'Field2Label
             '
             Me.Field2Label.Name = "Field2Label"
-            Me.Field2Label.Location = New System.Drawing.Point(8, 218)
-            Me.Field2Label.Size = New System.Drawing.Size(320, 20)
-            Me.Field2Label.TabIndex = 5
-            Me.Field2Label.Text = "Field2"
-            Me.Controls.Add(Me.Field2Label)
+            Me.Field2Label.Location = New System.Drawing.Point(0, 4)
+            Me.Field2Label.Size = New System.Drawing.Size(90, 20)
+            Me.Field2Label.TabIndex = 0
+            Me.Field2Label.Text = "Field &2:"
             '
-            'InfoTipField4
+            'CompositeKeyField2Combo
             '
-            Me.InfoTipField4.Name = "InfoTipField4"
-            Me.InfoTipField4.Location = New System.Drawing.Point(8, 244)
-            Me.InfoTipField4.Size = New System.Drawing.Size(16, 16)
-            Me.InfoTipField4.TabIndex = 6
-            Me.Controls.Add(Me.InfoTipField4)
-            '
-            'InfoTipField3
-            '
-            Me.InfoTipField3.Name = "InfoTipField3"
-            Me.InfoTipField3.Location = New System.Drawing.Point(8, 266)
-            Me.InfoTipField3.Size = New System.Drawing.Size(16, 16)
-            Me.InfoTipField3.TabIndex = 7
-            Me.Controls.Add(Me.InfoTipField3)
+            Me.CompositeKeyField2Combo.Name = "CompositeKeyField2Combo"
+            Me.CompositeKeyField2Combo.Location = New System.Drawing.Point(96, 0)
+            Me.CompositeKeyField2Combo.Size = New System.Drawing.Size(330, 21)
+            Me.CompositeKeyField2Combo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+            Me.CompositeKeyField2Combo.Enabled = False
+            Me.CompositeKeyField2Combo.TabIndex = 1
             '
             'InfoTipField2
             '
             Me.InfoTipField2.Name = "InfoTipField2"
-            Me.InfoTipField2.Location = New System.Drawing.Point(8, 288)
+            Me.InfoTipField2.Location = New System.Drawing.Point(432, 2)
             Me.InfoTipField2.Size = New System.Drawing.Size(16, 16)
-            Me.InfoTipField2.TabIndex = 8
-            Me.Controls.Add(Me.InfoTipField2)
+            Me.InfoTipField2.TabIndex = 2
+            '
+            'Field3Label
+            '
+            Me.Field3Label.Name = "Field3Label"
+            Me.Field3Label.Location = New System.Drawing.Point(0, 34)
+            Me.Field3Label.Size = New System.Drawing.Size(90, 20)
+            Me.Field3Label.TabIndex = 3
+            Me.Field3Label.Text = "Field &3:"
+            '
+            'CompositeKeyField3Combo
+            '
+            Me.CompositeKeyField3Combo.Name = "CompositeKeyField3Combo"
+            Me.CompositeKeyField3Combo.Location = New System.Drawing.Point(96, 30)
+            Me.CompositeKeyField3Combo.Size = New System.Drawing.Size(330, 21)
+            Me.CompositeKeyField3Combo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+            Me.CompositeKeyField3Combo.Enabled = False
+            Me.CompositeKeyField3Combo.TabIndex = 4
+            '
+            'InfoTipField3
+            '
+            Me.InfoTipField3.Name = "InfoTipField3"
+            Me.InfoTipField3.Location = New System.Drawing.Point(432, 32)
+            Me.InfoTipField3.Size = New System.Drawing.Size(16, 16)
+            Me.InfoTipField3.TabIndex = 5
+            '
+            'Field4Label
+            '
+            Me.Field4Label.Name = "Field4Label"
+            Me.Field4Label.Location = New System.Drawing.Point(0, 64)
+            Me.Field4Label.Size = New System.Drawing.Size(90, 20)
+            Me.Field4Label.TabIndex = 6
+            Me.Field4Label.Text = "Field &4:"
+            '
+            'CompositeKeyField4Combo
+            '
+            Me.CompositeKeyField4Combo.Name = "CompositeKeyField4Combo"
+            Me.CompositeKeyField4Combo.Location = New System.Drawing.Point(96, 60)
+            Me.CompositeKeyField4Combo.Size = New System.Drawing.Size(330, 21)
+            Me.CompositeKeyField4Combo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+            Me.CompositeKeyField4Combo.Enabled = False
+            Me.CompositeKeyField4Combo.TabIndex = 7
+            '
+            'InfoTipField4
+            '
+            Me.InfoTipField4.Name = "InfoTipField4"
+            Me.InfoTipField4.Location = New System.Drawing.Point(432, 62)
+            Me.InfoTipField4.Size = New System.Drawing.Size(16, 16)
+            Me.InfoTipField4.TabIndex = 8
             '
             'HintLabel
             '
             Me.HintLabel.Name = "HintLabel"
-            Me.HintLabel.Location = New System.Drawing.Point(8, 310)
-            Me.HintLabel.Size = New System.Drawing.Size(320, 20)
-            Me.HintLabel.TabIndex = 9
-            Me.HintLabel.Text = "Hint"
-            Me.Controls.Add(Me.HintLabel)
+            Me.HintLabel.Location = New System.Drawing.Point(12, 172)
+            Me.HintLabel.Size = New System.Drawing.Size(456, 34)
+            Me.HintLabel.TabIndex = 3
+            Me.HintLabel.Text = "Fields 2 to 4 are needed only for a key of several fields. All fields of a key belong to the same table."
             '
             'ShowHelpButton
             '
             Me.ShowHelpButton.Name = "ShowHelpButton"
-            Me.ShowHelpButton.Location = New System.Drawing.Point(8, 336)
-            Me.ShowHelpButton.Size = New System.Drawing.Size(90, 24)
-            Me.ShowHelpButton.TabIndex = 10
-            Me.ShowHelpButton.Text = "Show Help"
-            Me.Controls.Add(Me.ShowHelpButton)
+            Me.ShowHelpButton.Location = New System.Drawing.Point(12, 214)
+            Me.ShowHelpButton.Size = New System.Drawing.Size(80, 24)
+            Me.ShowHelpButton.TabIndex = 6
+            Me.ShowHelpButton.Text = "&Help"
+            '
+            'OkButton
+            '
+            Me.OkButton.Name = "OkButton"
+            Me.OkButton.Location = New System.Drawing.Point(302, 214)
+            Me.OkButton.Size = New System.Drawing.Size(80, 24)
+            Me.OkButton.TabIndex = 4
+            Me.OkButton.Text = "OK"
+            '
+            'CancelButton
+            '
+            Me.CancelButton.Name = "CancelButton"
+            Me.CancelButton.Location = New System.Drawing.Point(388, 214)
+            Me.CancelButton.Size = New System.Drawing.Size(80, 24)
+            Me.CancelButton.TabIndex = 5
+            Me.CancelButton.Text = "Cancel"
             '
             'CompositeKeyForm
             '
-            Me.DbftGroup = New FieldSelectorControl()
-            Me.DbftGroup.Name = "DbftGroup"
-            Me.DbftGroup.Location = New System.Drawing.Point(8, 366)
-            Me.DbftGroup.Size = New System.Drawing.Size(320, 96)
+            Me.AcceptButton = Me.OkButton
+            MyBase.CancelButton = Me.CancelButton
+            Me.ClientSize = New System.Drawing.Size(480, 250)
+            Me.Controls.Add(Me.PromptLabel)
             Me.Controls.Add(Me.DbftGroup)
-            Me.CancelButton = New System.Windows.Forms.Button()
-            Me.CancelButton.Name = "CancelButton"
-            Me.CancelButton.Location = New System.Drawing.Point(8, 468)
-            Me.CancelButton.Size = New System.Drawing.Size(90, 24)
-            Me.CancelButton.Text = "Cancel"
+            Me.Controls.Add(Me.MainPanel)
+            Me.Controls.Add(Me.HintLabel)
+            Me.Controls.Add(Me.OkButton)
             Me.Controls.Add(Me.CancelButton)
-            Me.CompositeKeyField4Combo = New DropDownTooltipComboBox()
-            Me.CompositeKeyField4Combo.Name = "CompositeKeyField4Combo"
-            Me.CompositeKeyField4Combo.Location = New System.Drawing.Point(8, 498)
-            Me.CompositeKeyField4Combo.Size = New System.Drawing.Size(320, 96)
-            Me.Controls.Add(Me.CompositeKeyField4Combo)
-            Me.CompositeKeyField3Combo = New DropDownTooltipComboBox()
-            Me.CompositeKeyField3Combo.Name = "CompositeKeyField3Combo"
-            Me.CompositeKeyField3Combo.Location = New System.Drawing.Point(8, 600)
-            Me.CompositeKeyField3Combo.Size = New System.Drawing.Size(320, 96)
-            Me.Controls.Add(Me.CompositeKeyField3Combo)
-            Me.CompositeKeyField2Combo = New DropDownTooltipComboBox()
-            Me.CompositeKeyField2Combo.Name = "CompositeKeyField2Combo"
-            Me.CompositeKeyField2Combo.Location = New System.Drawing.Point(8, 702)
-            Me.CompositeKeyField2Combo.Size = New System.Drawing.Size(320, 96)
-            Me.Controls.Add(Me.CompositeKeyField2Combo)
-            Me.AutoScroll = True
-            Me.ClientSize = New System.Drawing.Size(480, 374)
+            Me.Controls.Add(Me.ShowHelpButton)
+            Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+            Me.MaximizeBox = False
+            Me.MinimizeBox = False
+            Me.ShowInTaskbar = False
+            Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
             Me.Name = "CompositeKeyForm"
+            Me.Text = "Virtual Primary Key"
+            Me.MainPanel.ResumeLayout(False)
             Me.ResumeLayout(False)
         End Sub
     End Class

@@ -248,7 +248,10 @@ Partial Friend Class MainForm
     Private Sub OnVirtualPrimaryKeyClick(ByVal sender As Object, ByVal e As EventArgs) Handles miDatabase_New_VirtualPrimaryKey.Click, miDatabase_New_VirtualForeignKey.Click
         ' The form works on the application's own database connections.
         Dim connections As ArrayList = New DatabaseConnectionManager().GetConnections()
-        Dim keyForm As New CompositeKeyForm(CType(connections.ToArray(GetType(BaseClasses.Configuration.DatabaseConnection)), BaseClasses.Configuration.DatabaseConnection()))
+        Dim keyForm As New CompositeKeyForm(CType(connections.ToArray(GetType(BaseClasses.Configuration.DatabaseConnection)), BaseClasses.Configuration.DatabaseConnection()), Nothing)
+        If sender Is miDatabase_New_VirtualForeignKey Then
+            keyForm.SetForeignKeyMode()
+        End If
         keyForm.ShowDialog(Me)
     End Sub
 
