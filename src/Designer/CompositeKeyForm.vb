@@ -155,9 +155,7 @@ Namespace Designer
                 Next
             End If
             If Not ApplicationFunctions.SaveSourceXML(definition.Definition) Then Return "The definition of table " & tableName & " could not be written."
-            Dim saved As SchemaManagement.XmlTableDefinition = ApplicationFunctions.GetTableData(tableName, False)
-            saved.Connection = New DatabaseConnectionManager().GetConnection(saved.ConnectionName)
-            SchemaManagement.Common.SchemaMgr.Link(saved)
+            SchemaManagement.Common.SchemaMgr.Link(ApplicationFunctions.GetTableData(tableName, False))
             MessageHub.PostMessage(MessageHub.MessageLevel.Success, Text & " of table " & tableName & " written: " & String.Join(", ", CType(fields.ToArray(GetType(String)), String())) & ".", MessageHub.MessagePriority.Normal, False)
             Return ""
         End Function

@@ -29,8 +29,10 @@ Public Class JobsDbTests
         ' The open application: a folder with its Web.config.
         Directory.CreateDirectory(_app)
         File.WriteAllText(Path.Combine(_app, "Web.config"), "<configuration><appSettings /></configuration>")
-        File.WriteAllText(Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><FrameworkVersion>2.0</FrameworkVersion></AppInfo>")
-        SessionState.Item("AppDirectory") = _app
+        File.WriteAllText(Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
+        Directory.CreateDirectory(Path.Combine(_app, "Bin"))
+        Directory.CreateDirectory(DataAccessFolder)
+        Assert.True(DesignerContext.OpenApplicationDirectory(_app, Nothing))
         _form.Show()
         Application.DoEvents()
     End Sub
@@ -88,6 +90,22 @@ Public Class JobsDbTests
         connection.Password = "galvavik"
         Return connection
     End Function
+
+    Private ReadOnly Property DataAccessFolder() As String
+        Get
+            Return Path.Combine(_app, "App_Code", "Data Access Layer")
+        End Get
+    End Property
+
+    ' The shop's database (customers, and orders with a foreign key to them) as the application's
+    ' connection DatabaseShop.
+    Private Sub CreateShopDatabase()
+        Execute(Nothing, "CREATE DATABASE " & _database)
+        Execute(_database, "CREATE TABLE customers (id INT PRIMARY KEY, name VARCHAR(50))")
+        Execute(_database, "CREATE TABLE orders (order_id INT PRIMARY KEY, customer_id INT, amount DECIMAL(10,2), FOREIGN KEY (customer_id) REFERENCES customers(id))")
+        File.WriteAllText(Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" &
+                          Security.SecurityElement.Escape(TestConnection().ToConfigurationString()) & """ /></appSettings></configuration>")
+    End Sub
 
     ' View > Refresh: a connection that failed stays failed until the refresh, then it is
     ' opened again; the designer is unlocked afterwards.
@@ -158,6 +176,109 @@ Public Class JobsDbTests
             queryDialog.Close()
             Assert.Null(PageBuilderWizardDialog.Instance)
         End Using
+    End Sub
+
+    ' File > New > Custom Query: a query over two related tables, joined by their foreign key and
+    ' with a WHERE clause the user adds, is saved in the application with its tables.
+    <Fact>
+    Public Sub NewCustomQueryIsSavedWithItsJoinAndItsWhereClause()
+        CreateShopDatabase()
+        WhenShown(Of NewQueryNameDialog)(Sub(nameDialog)
+                                             nameDialog.txtNewQueryName.Text = "CustomerOrders"
+                                             nameDialog.btnOK.PerformClick()
+                                         End Sub)
+        WhenShown(Of PageBuilderWizardDialog)(Sub(queryDialog)
+                                                  ' What the server, tables and fields steps keep of the user's choice.
+                                                  queryDialog.CurrentDBConnection = New DatabaseConnectionManager().GetConnection("DatabaseShop")
+                                                  For Each table As String In New String() {"customers", "orders"}
+                                                      queryDialog.AddTableName(table, New TableInfo(Server, _database, table, table, Definition.TABLETYPES.GENERIC))
+                                                  Next
+                                                  queryDialog.EnsureAllTablesAreLinked(Nothing)
+                                                  queryDialog.InsertColumnDef("customers", "name", "customers", -1)
+                                                  queryDialog.InsertColumnDef("orders", "amount", "orders", -1)
+                                                  Dim wizard As CustomQueryWizard = queryDialog.Controls.OfType(Of CustomQueryWizard)().First()
+                                                  wizard.JumpToStep(CustomQueryWizard.TablesStepName)
+                                                  wizard.JumpToStep(wizard._queryStep)
+                                                  WhenShown(Of Dialogs.QueryWhereClauseEditor)(Sub(editor)
+                                                                                                  editor.cmbTableViewQuery.SelectedIndex = editor.cmbTableViewQuery.FindStringExact("orders")
+                                                                                                  editor.cmbField.SelectedIndex = editor.cmbField.FindStringExact("amount")
+                                                                                                  editor.cmbOperator.SelectedIndex = editor.cmbOperator.FindStringExact("is greater than")
+                                                                                                  editor.txtConstant.Text = "5"
+                                                                                                  editor.btnOK.PerformClick()
+                                                                                              End Sub)
+                                                  wizard._queryStep.PageBuilderQueryPanel1.AddClauseButtonControl.PerformClick()
+                                                  CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                              End Sub)
+
+        _form.miFile_New_Query.PerformClick()
+
+        Dim query As String = File.ReadAllText(Path.Combine(DataAccessFolder, "CustomerOrders.xml"))
+        Assert.Contains("<Value>[customers].[id]</Value>", query)
+        Assert.Contains("<Field>[orders].[amount]</Field>", query)
+        Assert.True(File.Exists(Path.Combine(DataAccessFolder, "orders.xml")))
+        Assert.Empty(_messages)
+    End Sub
+
+    ' Databases > New > Virtual Primary Key: the fields chosen become the key of their table's
+    ' definition.
+    <Fact>
+    Public Sub VirtualPrimaryKeyIsWrittenIntoTheTablesDefinition()
+        CreateShopDatabase()
+        WhenShown(Of CompositeKeyForm)(Sub(keyForm)
+                                           Dim field1 As ComboBox = keyForm.DbftGroup.FieldSelectorComboBoxField
+                                           field1.SelectedIndex = field1.FindStringExact("orders.order_id")
+                                           keyForm.CompositeKeyField2Combo.SelectedIndex = keyForm.CompositeKeyField2Combo.FindStringExact("orders.customer_id")
+                                           keyForm.OkButton.PerformClick()
+                                       End Sub)
+
+        _form.miDatabase_New_VirtualPrimaryKey.PerformClick()
+
+        Dim orders As New SchemaManagement.XmlTableDefinition(Path.Combine(DataAccessFolder, "orders.xml"))
+        Assert.True(orders.GetColumnByAnyName("customer_id").PrimaryKey)
+        Assert.True(orders.GetColumnByAnyName("customer_id")(DefinitionDocument.DataSources.User))
+        Assert.False(orders.GetColumnByAnyName("amount").PrimaryKey)
+        Assert.Empty(_messages)
+    End Sub
+
+    ' Databases > Synchronize Database Schema: a column added in the database is found in a linked
+    ' table of the application opened, and written into its definition.
+    <Fact>
+    Public Sub SynchronizeFindsAnAddedColumnAndWritesItIntoTheDefinition()
+        CreateShopDatabase()
+        Assert.True(ApplicationFunctions.SaveSourceXML(ApplicationFunctions.GetTableDefinitionForNonLinkedTable("customers", New DatabaseConnectionManager().GetConnection("DatabaseShop")).Definition))
+        Assert.True(DesignerContext.OpenApplicationDirectory(_app, Nothing))
+        Execute(_database, "ALTER TABLE customers ADD COLUMN email VARCHAR(80)")
+        Dim reports As New List(Of String)
+        Dim onMessage As SectionHandler = Sub(sender, e) reports.Add(e.Message)
+        AddHandler MessageHub.Instance.StatusMessage, onMessage
+        Try
+            _form.miTools_Relink_SearchAllSchema.PerformClick()
+            Assert.Contains("Table customers has changed in database " & _database & ".", reports)
+            Assert.Null(New SchemaManagement.XmlTableDefinition(Path.Combine(DataAccessFolder, "customers.xml")).GetColumnByAnyName("email"))
+
+            _form.miTools_Relink_RefreshAllSchema.PerformClick()
+            Assert.NotNull(New SchemaManagement.XmlTableDefinition(Path.Combine(DataAccessFolder, "customers.xml")).GetColumnByAnyName("email"))
+        Finally
+            RemoveHandler MessageHub.Instance.StatusMessage, onMessage
+        End Try
+    End Sub
+
+    ' Build > Regenerate and Reload Stored Procedures on a MySQL application: the status bar says it
+    ' uses none, and Cancel is withdrawn.
+    <Fact>
+    Public Sub StoredProceduresOnMySqlReportThatNoneAreUsedAndEndTheCancelState()
+        CreateShopDatabase()
+        AppInfoSettings.Current.SetOptionValue("GenerateStoredProcedures", "True", Nothing)
+
+        _form.miBuild_RegenerateStoredProcedures.PerformClick()
+
+        Dim waitUntil As DateTime = DateTime.Now.AddSeconds(20)
+        Do While _form.objMainStatusBar.Text = "" AndAlso DateTime.Now < waitUntil
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Assert.Equal("This application does not use stored procedures.", _form.objMainStatusBar.Text)
+        Assert.False(_form.miBuild_Cancel.Visible)
     End Sub
 
 End Class

@@ -30,11 +30,16 @@ Namespace Designer
             Return DesignerUtilities.GetDataAccessPath("", NameFormatter.GetTableFileName(tableName))
         End Function
 
-        ''' <summary>The application's definition of the table, read from its file; Nothing when there is none.</summary>
+        ''' <summary>
+        ''' The application's definition of the table, read from its file, on the connection it
+        ''' names; Nothing when there is none.
+        ''' </summary>
         Friend Shared Function GetTableData(ByVal tableName As String, ByVal useCache As Boolean) As SchemaManagement.XmlTableDefinition
             Dim filePath As String = GetTableDefinitionFile(tableName)
             If Not File.Exists(filePath) Then Return Nothing
-            Return New SchemaManagement.XmlTableDefinition(filePath)
+            Dim definition As New SchemaManagement.XmlTableDefinition(filePath)
+            definition.Connection = New DatabaseConnectionManager().GetConnection(definition.ConnectionName)
+            Return definition
         End Function
 
         ''' <summary>
