@@ -80,6 +80,7 @@ Partial Friend Class MainForm
         End If
         ' The wizard is made inside its open dialog, whose shared state its constructor sets.
         Dim queryDialog As New PageBuilderWizardDialog(PageBuilderWizardDialog.WizardType.CustomQuery, Nothing)
+        queryDialog.Text = "Custom Query Wizard"
         queryDialog.HostWizard(New CustomQueryWizard(False, CustomQueryWizard.DatabaseServerStepName, nameDialog.txtNewQueryName.Text.Trim()))
         queryDialog.ShowDialog(Me)
     End Sub
