@@ -66,6 +66,7 @@ Namespace DesignerUI
                     Continue For
                 End If
                 Dim accepted As XmlTableDefinition = scanned.TableDefintionAccordingToSchema
+                KeepVirtualKeys(linked, accepted)
                 If Not IsNothing(linked.FilePath) Then
                     File.WriteAllText(linked.FilePath, accepted.f.DefinitionElement.OuterXml)
                     accepted = New XmlTableDefinition(linked.FilePath)
@@ -82,8 +83,31 @@ Namespace DesignerUI
         End Sub
 
         ''' <summary>
+        ''' The keys set in the designer (virtual primary and foreign keys) stay with the columns
+        ''' the database still has.
+        ''' </summary>
+        Private Shared Sub KeepVirtualKeys(ByVal linked As XmlTableDefinition, ByVal accepted As XmlTableDefinition)
+            For Each column As ColumnDefinition In linked.GetColumns()
+                Dim target As ColumnDefinition = accepted.GetColumnByAnyName(column.DisplayName)
+                If IsNothing(target) Then
+                    Continue For
+                End If
+                If column(DefinitionDocument.DataSources.User) Then
+                    target(DefinitionDocument.DataSources.User) = True
+                    target.PrimaryKey = column.PrimaryKey
+                End If
+                For Each key As ForeignKey In column.GetForeignKeys(True, ForeignKey.ForeignKeyType.Implicit)
+                    If key.IsVirtual Then
+                        Dim keyColumn As ForeignKeyColumn = CType(key.Columns(0), ForeignKeyColumn)
+                        target.SetForeignKey(key.Name, key.ParentTable, key.ParentOwner, key.KeyType, keyColumn.ParentColumn, keyColumn.ParentColumn)
+                    End If
+                Next
+            Next
+        End Sub
+
+        ''' <summary>
         ''' The same columns in the same order, each with the same name, type, length and primary
-        ''' key flag. Names are compared without regard to case.
+        ''' key flag (unless the user set the key in the designer). Names are compared without regard to case.
         ''' </summary>
         Private Shared Function SameColumns(ByVal linked As XmlTableDefinition, ByVal scanned As XmlTableDefinition) As Boolean
             Dim linkedColumns() As ColumnDefinition = linked.GetColumns()
@@ -95,7 +119,7 @@ Namespace DesignerUI
                 Dim a As ColumnDefinition = linkedColumns(i)
                 Dim b As ColumnDefinition = scannedColumns(i)
                 If Not String.Equals(a.DisplayName, b.DisplayName, StringComparison.OrdinalIgnoreCase) OrElse _
-                   a.Type <> b.Type OrElse a.PrimaryKey <> b.PrimaryKey OrElse _
+                   a.Type <> b.Type OrElse (a.PrimaryKey <> b.PrimaryKey AndAlso Not a(DefinitionDocument.DataSources.User)) OrElse _
                    Definition.ReadColumnTag(a.Element, Definition.columnTags.LENGTH_SET) <> Definition.ReadColumnTag(b.Element, Definition.columnTags.LENGTH_SET) Then
                     Return False
                 End If
