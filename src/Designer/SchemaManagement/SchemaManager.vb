@@ -210,10 +210,14 @@ Namespace Designer.SchemaManagement
         Friend Shared Sub LoadLinkedTables()
             _schemaMgr = New SchemaManager()
             Dim connections As New DatabaseConnectionManager()
-            For Each definition As XmlTableDefinition In ApplicationFunctions.GetLinkedTables(True)
-                definition.Connection = connections.GetConnection(definition.ConnectionName)
-                _schemaMgr.Link(definition)
-            Next
+            Try
+                For Each definition As XmlTableDefinition In ApplicationFunctions.GetLinkedTables(True)
+                    definition.Connection = connections.GetConnection(definition.ConnectionName)
+                    _schemaMgr.Link(definition)
+                Next
+            Catch ex As Exception
+                MessageHub.PostMessage(MessageHub.MessageLevel.Warning, "The table definitions of the application could not be read. " & ex.Message, MessageHub.MessagePriority.High, False)
+            End Try
         End Sub
 
     End Class

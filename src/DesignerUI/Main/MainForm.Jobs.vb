@@ -342,6 +342,9 @@ Partial Friend Class MainForm
     ''' the status bar.
     ''' </summary>
     Private Sub OnStoredProceduresRegenerated(ByVal state As Object, ByVal timedOut As Boolean)
+        If IsDisposed OrElse Not IsHandleCreated Then
+            Return
+        End If
         BeginInvoke(New MethodInvoker(Sub()
                                           BuildMenuHandler.CancelableThread = Nothing
                                           ContextManager.SetCancelEnabled(False)
