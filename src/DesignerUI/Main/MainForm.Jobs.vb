@@ -80,6 +80,7 @@ Partial Friend Class MainForm
         End If
         ' The wizard is made inside its open dialog, whose shared state its constructor sets.
         Dim queryDialog As New PageBuilderWizardDialog(PageBuilderWizardDialog.WizardType.CustomQuery, Nothing)
+        queryDialog.Text = "Custom Query Wizard"
         queryDialog.HostWizard(New CustomQueryWizard(False, CustomQueryWizard.DatabaseServerStepName, nameDialog.txtNewQueryName.Text.Trim()))
         queryDialog.ShowDialog(Me)
     End Sub
@@ -269,7 +270,10 @@ Partial Friend Class MainForm
     Private Sub OnVirtualPrimaryKeyClick(ByVal sender As Object, ByVal e As EventArgs) Handles miDatabase_New_VirtualPrimaryKey.Click, miDatabase_New_VirtualForeignKey.Click
         ' The form works on the application's own database connections.
         Dim connections As ArrayList = New DatabaseConnectionManager().GetConnections()
-        Dim keyForm As New CompositeKeyForm(CType(connections.ToArray(GetType(BaseClasses.Configuration.DatabaseConnection)), BaseClasses.Configuration.DatabaseConnection()))
+        Dim keyForm As New CompositeKeyForm(CType(connections.ToArray(GetType(BaseClasses.Configuration.DatabaseConnection)), BaseClasses.Configuration.DatabaseConnection()), Nothing)
+        If sender Is miDatabase_New_VirtualForeignKey Then
+            keyForm.SetForeignKeyMode()
+        End If
         keyForm.ShowDialog(Me)
     End Sub
 
@@ -359,6 +363,9 @@ Partial Friend Class MainForm
     ''' the status bar.
     ''' </summary>
     Private Sub OnStoredProceduresRegenerated(ByVal state As Object, ByVal timedOut As Boolean)
+        If IsDisposed OrElse Not IsHandleCreated Then
+            Return
+        End If
         BeginInvoke(New MethodInvoker(Sub()
                                           BuildMenuHandler.CancelableThread = Nothing
                                           ContextManager.SetCancelEnabled(False)
