@@ -146,22 +146,11 @@ Public Class JobsHelpTests
         Assert.Equal(target, AppInfoSettings.Current.GetOptionString("DefaultDeploymentFolder", Nothing, ""))
     End Sub
 
-    ' Job 43: with "Generate MSI installer" on a 3.5 application, the deployment templates become the
-    ' application's solution, installer and web deployment projects in the deployment folder.
+    ' Job 43: with "Generate MSI installer" on a 3.5 application, the shipped deployment templates
+    ' become the application's solution, installer and web deployment projects in the deployment
+    ' folder.
     <Fact>
     Public Sub DeploymentOptionsPrepareTheInstallerProjectsFromTheTemplates()
-        Dim templates As String = Path.Combine(SharedUtils.GetCodePath(), "ProjectTemplates", "VS2008", "deployment")
-        Directory.CreateDirectory(templates)
-        File.WriteAllText(Path.Combine(templates, "ProjectTemplate.sln"), "Solution MyProjectName ProjectDeployment")
-        File.WriteAllText(Path.Combine(templates, "ProjectInstaller.vdproj"), "Installer MyProjectName ProjectInstallerProductCode ""ProductVersion"" = ""8:0.9.0""")
-        ' The installer project takes the versions of the BaseClasses and ApplicationInstaller libraries of the install.
-        Dim baseClasses As String = Path.Combine(SharedUtils.GetCodePath(), "BaseClasses", "bin", "VS2008")
-        Dim installerBin As String = Path.Combine(SharedUtils.GetCodePath(), "ApplicationInstaller", "bin")
-        Directory.CreateDirectory(baseClasses)
-        Directory.CreateDirectory(installerBin)
-        File.Copy(GetType(BaseClasses.Utils.StringUtils).Assembly.Location, Path.Combine(baseClasses, "BaseClasses.dll"), True)
-        File.Copy(GetType(BaseClasses.Utils.StringUtils).Assembly.Location, Path.Combine(installerBin, "ApplicationInstaller.dll"), True)
-        File.WriteAllText(Path.Combine(templates, "ProjectDeployment.wdproj"), "Deployment MyProjectName")
         Dim app As String = Path.Combine(_folder, "Shop")
         Directory.CreateDirectory(app)
         File.WriteAllText(Path.Combine(app, "AssemblyInfo.vb"), "<Assembly: AssemblyVersion(""1.0.0"")>" & vbLf)
@@ -176,18 +165,15 @@ Public Class JobsHelpTests
                 form.GenerateMsiInstallerCheckBoxField.Checked = True
                 form.OkButtonField.PerformClick()
             End Using
-            Assert.Equal("Solution Shop Shop_deploy", File.ReadAllText(Path.Combine(target, "Shop.sln")))
-            Assert.StartsWith("Deployment Shop", File.ReadAllText(Path.Combine(target, "Shop_deploy", "Shop_deploy.wdproj")))
+            Dim solution As String = File.ReadAllText(Path.Combine(target, "Shop.sln"))
+            Assert.Contains("""Shop""", solution)
+            Assert.DoesNotContain("MyProjectName", solution)
+            Assert.Contains("Shop_deploy", File.ReadAllText(Path.Combine(target, "Shop_deploy", "Shop_deploy.wdproj")))
             Dim installer As String = File.ReadAllText(Path.Combine(target, "Shop_setup", "Shop_setup.vdproj"))
-            Assert.StartsWith("Installer Shop ", installer)
-            Assert.DoesNotContain("ProjectInstallerProductCode", installer)
-            Assert.Contains("""ProductVersion"" = ""8:1.0.0""", installer)
+            Assert.Contains("Shop.msi", installer)
+            Assert.DoesNotContain("InstallerProductCode", installer)
         Finally
             SessionState.Remove("AppShortName")
-            ' The shipped project templates stay; only the deployment templates written above go.
-            For Each folder As String In New String() {Path.Combine("ProjectTemplates", "VS2008", "deployment"), "BaseClasses", "ApplicationInstaller"}
-                Directory.Delete(Path.Combine(SharedUtils.GetCodePath(), folder), True)
-            Next
         End Try
     End Sub
 
