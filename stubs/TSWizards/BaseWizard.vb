@@ -309,12 +309,7 @@ Namespace TSWizards
             OnNextClicked(e)
         End Sub
 
-        ' A wizard inside a dialog hands the result of its Finish button to the dialog before its
-        ' own handler runs, so the handler can still keep the dialog open (DialogResult None).
         Private Sub finish_Click(ByVal sender As Object, ByVal e As EventArgs) Handles finish.Click
-            If Not TopLevel AndAlso ParentForm IsNot Nothing AndAlso finish.DialogResult <> DialogResult.None Then
-                ParentForm.DialogResult = finish.DialogResult
-            End If
             OnFinishClicked(e)
         End Sub
 

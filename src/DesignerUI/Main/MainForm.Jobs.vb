@@ -231,14 +231,24 @@ Partial Friend Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The Application Security Wizard: the role-based security wizard inside its dialog, which its
-    ''' Finish and Cancel end.
+    ''' The Application Security Wizard: the role-based security wizard inside its dialog. The
+    ''' wizard marks a Finish that failed by setting its parent's result to None (finishState
+    ''' here); any other Finish ends the dialog with OK, and Cancel ends it.
     ''' </summary>
     Friend Shared Sub ShowSecurityWizard(ByVal owner As IWin32Window)
-        Using dialog As New WizardForm()
-            Dim securityWizard As New RoleBasedSecurityWizard(RoleBasedSecurityWizard.EditMode.EditAppliction, dialog)
+        Using dialog As New WizardForm(), finishState As New Form()
+            finishState.DialogResult = DialogResult.OK
+            Dim securityWizard As New RoleBasedSecurityWizard(RoleBasedSecurityWizard.EditMode.EditAppliction, finishState)
             dialog.WizardField = securityWizard
             WizardHost.Embed(dialog, securityWizard)
+            AddHandler securityWizard.Controls.Find("finish", True)(0).Click, _
+                Sub(sender As Object, e As EventArgs)
+                    If finishState.DialogResult = DialogResult.OK Then
+                        dialog.DialogResult = DialogResult.OK
+                    Else
+                        finishState.DialogResult = DialogResult.OK
+                    End If
+                End Sub
             dialog.ShowDialog(owner)
         End Using
     End Sub
