@@ -365,6 +365,7 @@ Partial Public Class ApplicationInfoStep
             Else : index = FindValue(cbFormatting, CultureInfo.CurrentCulture.Name)
                 If index > -1 Then cbFormatting.SelectedIndex = index
             End If
+            Dim formattingFound As Boolean = (index > -1)
 
             cbMessages.SelectedIndex = 0
             index = FindValue(cbMessages, If(IsEditMode, AppInfoSettings.Current.GetOptionString("UICulture", Nothing, ""), CStr(SessionState.Item("DesignerUICulture"))))
@@ -373,6 +374,12 @@ Partial Public Class ApplicationInfoStep
             Else
                 index = FindValue(cbMessages, CultureInfo.CurrentCulture.Name)
                 If index > -1 Then cbMessages.SelectedIndex = index
+            End If
+            ' Found by neither look-up (the invariant culture of a C locale), the formatting
+            ' culture follows the language of the messages.
+            If Not formattingFound Then
+                index = FindValue(cbFormatting, CType(cbMessages.Items(cbMessages.SelectedIndex), System.Web.UI.WebControls.ListItem).Value)
+                If index > -1 Then cbFormatting.SelectedIndex = index
             End If
 
             If cbMessages.SelectedIndex >= 0 Then

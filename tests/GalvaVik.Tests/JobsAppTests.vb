@@ -102,7 +102,11 @@ Public Class JobsAppTests
         Assert.Empty(messages)
         Assert.Equal(_appDir, SharedUtils.GetApplicationDirectory())
         Assert.Equal("Kilimanjaro", AppInfoSettings.Current.GetOptionString("Theme", Nothing, ""))
-        Assert.Equal("en-US", AppInfoSettings.Current.GetOptionString("UICulture", Nothing, ""))
+        ' The default language is a language, and the formatting follows it.
+        Dim language As String = AppInfoSettings.Current.GetOptionString("UICulture", Nothing, "")
+        Assert.Equal(language, New Globalization.CultureInfo(language).Name)
+        Assert.NotEqual("", language)
+        Assert.Equal(language, AppInfoSettings.Current.GetOptionString("Culture", Nothing, ""))
     End Sub
 
     ' The main window as Main shows it, with the application opened as File > Open Application
