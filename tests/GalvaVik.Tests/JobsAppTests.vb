@@ -214,6 +214,11 @@ Public Class JobsAppTests
             connections.CheckConnection(connection)
             Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
                 wizard.Show()
+                ' The step's list of databases opens on the connection's database of its server.
+                Dim selection As DatabaseTableSelection = CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep).userDatabaseTableSelection
+                selection.Initialize(New DatabaseConnection() {connections.GetConnection("DatabaseShop1")}, wizard.SchemaMgr, New TableInfo() {}, False, False)
+                Assert.Equal("&Databases on 127.0.0.1:", selection.lblDatabases.Text)
+                Assert.Equal(_database, selection.treeServers.SelectedNode.Text)
                 Dim tables As New ArrayList()
                 For Each table As String In New String() {"Customers", "Orders"}
                     tables.Add(New TableToManage(table, connections.GetConnection("DatabaseShop1"), False))
