@@ -147,6 +147,9 @@ Namespace Designer
             ' folder, so "C:\Apps\Shop\" gives AppDirectory "C:\Apps\Shop" and Defaultdirectory
             ' "C:\Apps".
             DesignerSettings.Current.Defaultdirectory = System.IO.Path.GetDirectoryName(appDirectory)
+            ' The settings are read afresh from the folder's AppInfo.xml, also when the same
+            ' folder was open before.
+            AppInfoSettings.GetApplicationSettings()
 
             strDisplayName = AppInfoSettings.Current.GetOptionString("Name", Nothing, "")
 
