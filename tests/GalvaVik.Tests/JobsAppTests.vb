@@ -239,6 +239,29 @@ Public Class JobsAppTests
         Assert.Equal(2, DesignerContext.GetApplicationTables(False).Count)
     End Sub
 
+    ' Finish > Build and Run: a build that fails (here: no application is open) is reported as
+    ' failed, so no browser is started and the full regeneration asked for stays asked for.
+    <Fact>
+    Public Sub BuildAndRunReportsAFailedBuild()
+        Dim messages As New List(Of String)
+        Try
+            Using form As New MainForm(New String() {})
+                form.Show()
+                Using wizard As New AppWizard(AppWizard.EditMode.NewApplication, AppWizard.ApplicationIntroStepName, False)
+                    wizard.Show()
+                    DesignerApplicationSettings.Current.RegenerateAll = True
+                    Dim worker As New FinishThread(wizard, CType(wizard.GetStep(AppWizard.FinishStepName), FinishStep))
+                    worker.Start()
+                    WaitUntil(Function() Not worker.WorkThread.IsAlive, messages)
+                    Application.DoEvents()
+                End Using
+            End Using
+            Assert.True(DesignerApplicationSettings.Current.RegenerateAll)
+        Finally
+            DesignerApplicationSettings.Current.RegenerateAll = False
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ExitClosesTheMainWindow()
         Using form As MainForm = ShowMainWindowWithShopOpen()
