@@ -102,7 +102,11 @@ Public Class JobsAppTests
         Assert.Empty(messages)
         Assert.Equal(_appDir, SharedUtils.GetApplicationDirectory())
         Assert.Equal("Kilimanjaro", AppInfoSettings.Current.GetOptionString("Theme", Nothing, ""))
-        Assert.Equal("en-US", AppInfoSettings.Current.GetOptionString("UICulture", Nothing, ""))
+        ' The default language is a language, and the formatting follows it.
+        Dim language As String = AppInfoSettings.Current.GetOptionString("UICulture", Nothing, "")
+        Assert.Equal(language, New Globalization.CultureInfo(language).Name)
+        Assert.NotEqual("", language)
+        Assert.Equal(language, AppInfoSettings.Current.GetOptionString("Culture", Nothing, ""))
     End Sub
 
     ' The main window as Main shows it, with the application opened as File > Open Application
@@ -210,6 +214,11 @@ Public Class JobsAppTests
             connections.CheckConnection(connection)
             Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
                 wizard.Show()
+                ' The step's list of databases opens on the connection's database of its server.
+                Dim selection As DatabaseTableSelection = CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep).userDatabaseTableSelection
+                selection.Initialize(New DatabaseConnection() {connections.GetConnection("DatabaseShop1")}, wizard.SchemaMgr, New TableInfo() {}, False, False)
+                Assert.Equal("&Databases on 127.0.0.1:", selection.lblDatabases.Text)
+                Assert.Equal(_database, selection.treeServers.SelectedNode.Text)
                 Dim tables As New ArrayList()
                 For Each table As String In New String() {"Customers", "Orders"}
                     tables.Add(New TableToManage(table, connections.GetConnection("DatabaseShop1"), False))
@@ -228,6 +237,29 @@ Public Class JobsAppTests
             Assert.True(File.Exists(Path.Combine(_appDir, "App_Code", "Business Layer", NamingPolicy.GetRecordClassFileName(table, System.Management.CodeLanguage.VB))))
         Next
         Assert.Equal(2, DesignerContext.GetApplicationTables(False).Count)
+    End Sub
+
+    ' Finish > Build and Run: a build that fails (here: no application is open) is reported as
+    ' failed, so no browser is started and the full regeneration asked for stays asked for.
+    <Fact>
+    Public Sub BuildAndRunReportsAFailedBuild()
+        Dim messages As New List(Of String)
+        Try
+            Using form As New MainForm(New String() {})
+                form.Show()
+                Using wizard As New AppWizard(AppWizard.EditMode.NewApplication, AppWizard.ApplicationIntroStepName, False)
+                    wizard.Show()
+                    DesignerApplicationSettings.Current.RegenerateAll = True
+                    Dim worker As New FinishThread(wizard, CType(wizard.GetStep(AppWizard.FinishStepName), FinishStep))
+                    worker.Start()
+                    WaitUntil(Function() Not worker.WorkThread.IsAlive, messages)
+                    Application.DoEvents()
+                End Using
+            End Using
+            Assert.True(DesignerApplicationSettings.Current.RegenerateAll)
+        Finally
+            DesignerApplicationSettings.Current.RegenerateAll = False
+        End Try
     End Sub
 
     <Fact>
