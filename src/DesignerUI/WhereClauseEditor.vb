@@ -292,15 +292,31 @@ Namespace DesignerUI
 			If wizard.QueryDef Is Nothing Then
 				wizard.QueryDef = New ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition()
 			End If
+			AddTableAliases(wizard)
+			Using editor As New Dialogs.QueryWhereClauseEditor(wizard.QueryDef, Nothing, Nothing, wizard.CurrentDBConnection.ConnectionName, QueryName, Dialogs.QueryWhereClauseEditor.AddMode, 0, "Add WHERE Clause")
+				If editor.ShowDialog(Me) = DialogResult.OK Then
+					DisplayCriteria()
+					OnClauseAdded(EventArgs.Empty)
+				End If
+			End Using
+		End Sub
+
+		''' <summary>The clause editor offers the query's tables by the aliases its query knows.</summary>
+		Private Shared Sub AddTableAliases(ByVal wizard As PageBuilderWizardDialog)
 			For Each aliasName As String In wizard.DBTables.Keys
 				If Not wizard.QueryDef.TableAliasExists(aliasName) Then
 					wizard.QueryDef.AddTableAlias(aliasName, CType(wizard.DBTables(aliasName), Global.GalvaVik.Designer.DatabaseTable).TableName)
 				End If
 			Next
-			Using editor As New Dialogs.QueryWhereClauseEditor(wizard.QueryDef, Nothing, Nothing, wizard.CurrentDBConnection.ConnectionName, QueryName, Dialogs.QueryWhereClauseEditor.AddMode, 0, "Add WHERE Clause")
+		End Sub
+
+		''' <summary>A double-click on a clause opens it in the clause editor.</summary>
+		Private Sub ClauseLine_DoubleClick(ByVal sender As Object, ByVal e As EventArgs)
+			Dim wizard As PageBuilderWizardDialog = PageBuilderWizardDialog.Instance
+			AddTableAliases(wizard)
+			Using editor As New Dialogs.QueryWhereClauseEditor(wizard.QueryDef, Nothing, Nothing, wizard.CurrentDBConnection.ConnectionName, QueryName, Dialogs.QueryWhereClauseEditor.EditMode, CInt(CType(sender, Control).Tag), "Edit WHERE Clause")
 				If editor.ShowDialog(Me) = DialogResult.OK Then
 					DisplayCriteria()
-					OnClauseAdded(EventArgs.Empty)
 				End If
 			End Using
 		End Sub
@@ -368,6 +384,9 @@ Namespace DesignerUI
 					line.AutoSize = True
 					line.Text = text.Trim()
 					line.Location = New Point(IndentOffset, Margin + ClauseCount * RowSpacing)
+					line.Tag = entry.Key
+					ToolTipControl.SetToolTip(line, "Double-click to edit this clause.")
+					AddHandler line.DoubleClick, AddressOf ClauseLine_DoubleClick
 					WhereClausesPanelControl.Controls.Add(line)
 					ClauseCount += 1
 				Next
