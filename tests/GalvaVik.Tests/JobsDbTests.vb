@@ -240,6 +240,27 @@ Public Class JobsDbTests
         Assert.Empty(_messages)
     End Sub
 
+    ' Databases > New > Virtual Foreign Key: the field refers to the parent table's field in its
+    ' table's definition.
+    <Fact>
+    Public Sub VirtualForeignKeyIsWrittenIntoTheChildTablesDefinition()
+        CreateShopDatabase()
+        WhenShown(Of CompositeKeyForm)(Sub(keyForm)
+                                           Dim field1 As ComboBox = keyForm.DbftGroup.FieldSelectorComboBoxField
+                                           field1.SelectedIndex = field1.FindStringExact("orders.amount")
+                                           keyForm.CompositeKeyField2Combo.SelectedIndex = keyForm.CompositeKeyField2Combo.FindStringExact("customers.id")
+                                           keyForm.OkButton.PerformClick()
+                                       End Sub)
+
+        _form.miDatabase_New_VirtualForeignKey.PerformClick()
+
+        Dim orders As New SchemaManagement.XmlTableDefinition(Path.Combine(DataAccessFolder, "orders.xml"))
+        Dim key As SchemaManagement.ForeignKey = CType(orders.GetColumnByAnyName("amount").GetForeignKeys(True, SchemaManagement.ForeignKey.ForeignKeyType.Implicit)(0), SchemaManagement.ForeignKey)
+        Assert.Equal("customers", key.ParentTable)
+        Assert.Equal("id", CType(key.Columns(0), SchemaManagement.ForeignKeyColumn).ParentColumn)
+        Assert.Empty(_messages)
+    End Sub
+
     ' Databases > Synchronize Database Schema: a column added in the database is found in a linked
     ' table of the application opened, and written into its definition.
     <Fact>
