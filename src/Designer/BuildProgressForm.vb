@@ -14,6 +14,8 @@ Partial Friend Class BuildProgressForm
         InitializeComponent()
         AddHandler ErrorsOrWarningsButton.Click, AddressOf ErrorsOrWarningsButton_Click
         AddHandler AutoCloseCheckBox.CheckedChanged, AddressOf AutoCloseCheckBox_CheckedChanged
+        AddHandler CloseButton.Click, AddressOf CloseButton_Click
+        IncrementDelegate = AddressOf CountGenerated
     End Sub
 
     Friend BuildSucceeded As Boolean
@@ -90,7 +92,56 @@ Partial Friend Class BuildProgressForm
     End Property
 
     Friend Sub HandleBuildStep(ByVal e As StatusMessageEventArgs, ByVal increment As Increment)
+        If IsDisposed Then Return
         UpdateProgressBar(e)
+    End Sub
+
+    ''' <summary>Counts one generated file (or installed stored procedure) of its kind.</summary>
+    Private Sub CountGenerated(ByVal increment As Increment)
+        If IsDisposed Then Return
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New IncrementHandler(AddressOf CountGenerated), increment)
+            Return
+        End If
+        Dim counter As Label = Nothing
+        Select Case increment
+            Case BuildProgressForm.Increment.CodeFile : counter = CodeFileCountLabel
+            Case BuildProgressForm.Increment.ASPX : counter = AspxCountLabel
+            Case BuildProgressForm.Increment.HTMLLayout : counter = HtmlLayoutCountLabel
+            Case BuildProgressForm.Increment.StoreProcedure : counter = StoreProcedureCountLabel
+        End Select
+        If counter IsNot Nothing Then counter.Text = CStr(CInt(counter.Text) + 1)
+    End Sub
+
+    ''' <summary>
+    ''' The build has ended: the result is shown, Cancel gives way to Close, and a successful
+    ''' build closes the dialog when Auto Close is ticked. May be called from the build thread.
+    ''' </summary>
+    Friend Sub BuildFinished(ByVal success As Boolean)
+        If IsDisposed Then Return
+        If Me.InvokeRequired Then
+            Try
+                Me.BeginInvoke(New Action(Of Boolean)(AddressOf BuildFinished), success)
+            Catch ex As InvalidOperationException
+                ' closed meanwhile
+            End Try
+            Return
+        End If
+        IsBuildFinished = True
+        BuildSucceeded = success
+        If success Then
+            ProgressMessageLabel.Text = "The application was built successfully."
+        Else
+            ProgressMessageLabel.Text = "The application could not be built."
+            If WarningMessages IsNot Nothing Then ErrorMessageLabel.Text = CStr(WarningMessages(WarningMessages.Count - 1))
+        End If
+        cancelButton.Enabled = False
+        CloseButton.Enabled = True
+        If success AndAlso AutoCloseCheckBox.Checked Then Me.Close()
+    End Sub
+
+    Private Sub CloseButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Me.Close()
     End Sub
 
     Private Sub cancelButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cancelButton.Click
@@ -124,9 +175,14 @@ Partial Friend Class BuildProgressForm
     ''' </summary>
     Private Sub UpdateProgressBar(ByVal e As StatusMessageEventArgs)
         If Me.InvokeRequired Then
-            Me.Invoke(New Action(Of StatusMessageEventArgs)(AddressOf UpdateProgressBar), e)
+            Try
+                Me.BeginInvoke(New Action(Of StatusMessageEventArgs)(AddressOf UpdateProgressBar), e)
+            Catch ex As InvalidOperationException
+                ' closed meanwhile
+            End Try
             Return
         End If
+
         ProgressMessageLabel.Text = e.Message
         Select Case e.Level
             Case MessageHub.MessageLevel.InternalError
@@ -137,6 +193,8 @@ Partial Friend Class BuildProgressForm
                 WarningMessages.Add(e.Message)
                 HasBuildWarnings = True
         End Select
+        ErrorsOrWarningsButton.Enabled = ErrorMessages IsNot Nothing OrElse WarningMessages IsNot Nothing
+
     End Sub
 
     ''' <summary>Lists the errors, then the warnings, the build has reported so far.</summary>

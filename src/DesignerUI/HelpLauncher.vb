@@ -296,20 +296,24 @@ Namespace DesignerUI
 
             Dim er As DesignerSettings.WhichFrameworkVersion = DesignerSettings.WhichFrameworkVersion.Framework11
             Dim errOccurred As Integer
+            Dim failed As Boolean = False
 
             Try
                 Dim isRegIisLocation As Boolean = DesignerMode.Y()
 
                 If (UninstallIisRegistration = True) Then
                     DesignerMode.RegisterASPNET(DesignerMode.AspNetRegIISOption.Uninstall, Nothing, True, errOccurred, False)
+                    failed = failed OrElse errOccurred <> 0
                 End If
 
                 If (RegisterIisOnly = True) Then
                     DesignerMode.RegisterASPNET(DesignerMode.AspNetRegIISOption.InstallRegisterOnly, Nothing, True, errOccurred, False)
+                    failed = failed OrElse errOccurred <> 0
                 End If
 
                 If (InstallClientScripts = True) Then
                     DesignerMode.RegisterASPNET(DesignerMode.AspNetRegIISOption.InstallClientScripts, Nothing, True, errOccurred, False)
+                    failed = failed OrElse errOccurred <> 0
                 End If
 
                 ' Script maps are installed only when Y returned True and a register or
@@ -320,12 +324,16 @@ Namespace DesignerUI
                         ' then recursively checks all children of the metabase path and installs the script maps
                         ' wherever there is an existing script map, but doesn't add anything anew beneath the IIS root. For each script map installed beneath the root path, the script map is checked for validity, and if the script map points to an earlier version of ASP.NET or contains a reference to aspx.dll, it is updated to reference aspnet_isapi.dll of the current version of ASP.NET.
                         DesignerMode.RegisterASPNET(DesignerMode.AspNetRegIISOption.InstallScriptmaps, "W3SVC/1/ROOT", True, errOccurred, False)
+                        failed = failed OrElse errOccurred <> 0
                     End If
                 End If
 
-                ' Reached only if no step threw. Any exception skips this message and is not
-                ' passed on to the caller.
-                MessageHub.PostMessage(MessageHub.MessageLevel.Success, "Finished.", MessageHub.MessagePriority.High, False)
+                ' Reached only if no step threw; "Finished." only when every step succeeded.
+                If failed Then
+                    MessageHub.PostMessage(MessageHub.MessageLevel.Warning, "ASP.NET was not registered with IIS: aspnet_regiis did not complete.", MessageHub.MessagePriority.High, False)
+                Else
+                    MessageHub.PostMessage(MessageHub.MessageLevel.Success, "Finished.", MessageHub.MessagePriority.High, False)
+                End If
 
             Catch ex As Exception
                 ' Do nothing

@@ -19,10 +19,54 @@ Partial Friend Class RegenerationManager
     ''' </summary>
     Friend Shared Sub ReopenProject(ByVal run As Boolean, ByVal startPage As String)
         If Designer.DesignerSettings.Current.GenerateOnRun Then
-            OpenOrCreateProject(run, False, False, True, startPage, Designer.DesignerSettings.Current.UsePreCompilation, Main.MainForm.Instance, Nothing, Nothing, False, True)
+            StartBuild(run, False, startPage)
         ElseIf run Then
             Browse(startPage)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The build of the Build and Run menus: it runs on a thread of its own, as the Application
+    ''' Wizard's build does, registered as the one Build > Cancel ends. The build dialog shows
+    ''' its steps when View > Always Show Generating Application Dialog is checked, and the
+    ''' Output pane its messages. regenerateAll and run as in OpenOrCreateProject; the
+    ''' application's RegenerateAll setting is cleared when the build has ended.
+    ''' </summary>
+    Friend Shared Function StartBuild(ByVal run As Boolean, ByVal regenerateAll As Boolean, ByVal startPage As String) As Thread
+        Dim mainWindow As Main.MainForm = Main.MainForm.Instance
+        Dim buildDlg As Designer.BuildProgressForm = Nothing
+        mainWindow.statusManager.AutoShowMessageWindow = True
+        mainWindow.objOutputArea.Clear()
+        If Designer.DesignerSettings.Current.ViewBuildDialog Then
+            buildDlg = New Designer.BuildProgressForm()
+            buildDlg.Show(mainWindow)
+        End If
+        Dim worker As New Thread(Sub() RunBuild(run, regenerateAll, startPage, mainWindow, buildDlg))
+        worker.Name = "Build" & CStr(Designer.DesignerUtilities.NextCallNumber(False))
+        worker.IsBackground = True
+        BuildMenuHandler.CancelableThread = worker
+        worker.Start()
+        Return worker
+    End Function
+
+    Private Shared Sub RunBuild(ByVal run As Boolean, ByVal regenerateAll As Boolean, ByVal startPage As String, ByVal mainWindow As Main.MainForm, ByVal buildDlg As Designer.BuildProgressForm)
+        Dim success As Boolean = False
+        Try
+            success = OpenOrCreateProject(run, regenerateAll, False, True, startPage, Designer.DesignerSettings.Current.UsePreCompilation, mainWindow, buildDlg, Nothing, False, True)
+        Catch ex As ThreadAbortException
+            ' Build > Cancel: OpenOrCreateProject has reported it.
+            Thread.ResetAbort()
+        Finally
+            If regenerateAll Then
+                Designer.DesignerApplicationSettings.Current.RegenerateAll = False
+            End If
+            If BuildMenuHandler.CancelableThread Is Thread.CurrentThread Then
+                BuildMenuHandler.CancelableThread = Nothing
+            End If
+            If Not IsNothing(buildDlg) Then
+                buildDlg.BuildFinished(success)
+            End If
+        End Try
     End Sub
 
     ''' <summary>
@@ -45,6 +89,9 @@ Partial Friend Class RegenerationManager
         If raiseBuildEvents Then
             CallOnMainForm(New Main.BuildStartCallback(AddressOf Main.MainForm.Instance.RaiseBuildStartEventHandle), Nothing)
         End If
+        If Not IsNothing(buildDlg) Then
+            _buildDialog = buildDlg
+        End If
         Try
             Dim appDir As String = Designer.SharedUtils.GetApplicationDirectory()
             If appDir Is Nothing OrElse appDir = "" OrElse Not Directory.Exists(appDir) Then
@@ -59,9 +106,9 @@ Partial Friend Class RegenerationManager
                 Dim section As New Designer.SectionHandler(AddressOf OnBuildStep)
                 Dim increment As Designer.BuildProgressForm.IncrementHandler = Nothing
                 If Not IsNothing(buildDlg) Then
-                    _buildDialog = buildDlg
                     increment = buildDlg.IncrementCallback
                 End If
+
                 Designer.CodeFileGenerator.CountOutOfDateFiles(GetTableNames(), regenerateIfOlder, True, section, increment)
             End If
             If Cancelled Then
@@ -74,6 +121,9 @@ Partial Friend Class RegenerationManager
             Post(Designer.MessageHub.MessageLevel.Success, "Build completed successfully.")
         Catch ex As Exception
             failure = ex.Message
+            If Cancelled OrElse TypeOf ex Is ThreadAbortException Then
+                failure = "The build was cancelled."
+            End If
             Post(Designer.MessageHub.MessageLevel.Warning, "Build failed: " & failure)
         Finally
             _buildDialog = Nothing
@@ -113,8 +163,13 @@ Partial Friend Class RegenerationManager
         End If
     End Sub
 
+    ''' <summary>The message goes to the Output pane, and to the build dialog while one shows.</summary>
     Private Shared Sub Post(ByVal level As Designer.MessageHub.MessageLevel, ByVal message As String)
         Designer.MessageHub.PostMessage(level, message, Designer.MessageHub.MessagePriority.High, False)
+        Dim buildDlg As Designer.BuildProgressForm = _buildDialog
+        If Not IsNothing(buildDlg) Then
+            buildDlg.HandleBuildStep(New Designer.StatusMessageEventArgs(message, level, Designer.MessageHub.MessagePriority.High), Designer.BuildProgressForm.Increment.None)
+        End If
     End Sub
 
     Private Shared Sub CallOnMainForm(ByVal method As [Delegate], ByVal args As Object())
@@ -146,15 +201,26 @@ Partial Friend Class RegenerationManager
         Dim arguments As String
         If File.Exists(Path.Combine(appDir, ResponseFileName)) Then
             Dim isCSharp As Boolean = Designer.DesignerContext.GetCodeLanguage() = System.Management.CodeLanguage.CSharp
+            arguments = "@" & ResponseFileName
             If isCSharp Then
                 program = FindProgram(New String() {"csc.exe", "csc", "mcs"})
             Else
                 program = FindProgram(New String() {"vbc.exe", "vbc", "vbnc"})
+                If program Is Nothing Then
+                    ' No vbc for Mono: Roslyn's vbc of the .NET SDK, run by dotnet, against the
+                    ' assemblies of the framework the designer runs on.
+                    Dim roslyn As String = FindSdkCompiler("vbc.dll")
+                    If Not roslyn Is Nothing Then
+                        program = FindProgram(New String() {"dotnet.exe", "dotnet"})
+                        arguments = """" & roslyn & """ -nologo -sdkpath:""" & System.Runtime.InteropServices.RuntimeEnvironment.GetRuntimeDirectory().TrimEnd(Path.DirectorySeparatorChar) & """ " & arguments
+                    End If
+                End If
             End If
             If program Is Nothing Then
-                Throw New ApplicationException("No " & IIf(isCSharp, "C# (csc)", "Visual Basic (vbc)").ToString() & " compiler was found in the .NET Framework folder or on the PATH.")
+                Throw New ApplicationException("No " & IIf(isCSharp, "C# (csc)", "Visual Basic (vbc)").ToString() & " compiler was found in the .NET Framework folder, the .NET SDK or on the PATH.")
             End If
-            arguments = "@" & ResponseFileName
+            ' The response file may write its assembly to Temp, the folder of compilation results.
+            Directory.CreateDirectory(Path.Combine(appDir, Designer.ApplicationProjectBuilder.TempFolder))
         Else
             Dim solutions() As String = Directory.GetFiles(appDir, "*.sln")
             If solutions.Length = 0 Then
@@ -175,10 +241,12 @@ Partial Friend Class RegenerationManager
         info.RedirectStandardOutput = True
         info.RedirectStandardError = True
         Using compiler As Process = Process.Start(info)
+            _compiler = compiler
             Dim errorReader As System.Threading.Tasks.Task(Of String) = compiler.StandardError.ReadToEndAsync()
             Dim outputText As String = compiler.StandardOutput.ReadToEnd()
             Dim errorText As String = errorReader.Result
             compiler.WaitForExit()
+            _compiler = Nothing
             For Each line As String In (outputText & vbLf & errorText).Split(ControlChars.Lf)
                 If line.Trim() <> "" Then
                     Post(Designer.MessageHub.MessageLevel.Information, line.TrimEnd())
@@ -192,6 +260,47 @@ Partial Friend Class RegenerationManager
             End If
         End Using
     End Sub
+
+    ''' <summary>The compiler process of the running build; Cancel ends it.</summary>
+    Private Shared _compiler As Process
+
+    ''' <summary>Ends the compiler of the running build, if it runs.</summary>
+    Private Shared Sub EndCompiler()
+        Dim compiler As Process = _compiler
+        Try
+            If Not compiler Is Nothing AndAlso Not compiler.HasExited Then compiler.Kill()
+        Catch ex As InvalidOperationException
+            ' it has just ended
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A compiler of the newest .NET SDK that dotnet lists (its Roslyn\bincore folder), or
+    ''' Nothing when there is no SDK.
+    ''' </summary>
+    Private Shared Function FindSdkCompiler(ByVal name As String) As String
+        Dim dotnet As String = FindProgram(New String() {"dotnet.exe", "dotnet"})
+        If dotnet Is Nothing Then Return Nothing
+        Dim found As String = Nothing
+        Dim info As New ProcessStartInfo(dotnet, "--list-sdks")
+        info.UseShellExecute = False
+        info.CreateNoWindow = True
+        info.RedirectStandardOutput = True
+        Using lister As Process = Process.Start(info)
+            ' Each line is "<version> [<sdk folder>]", the newest last.
+            For Each line As String In lister.StandardOutput.ReadToEnd().Split(ControlChars.Lf)
+                line = line.Trim()
+                Dim open As Integer = line.IndexOf("["c)
+                If open > 0 AndAlso line.EndsWith("]") Then
+                    Dim sdk As String = Path.Combine(line.Substring(open + 1, line.Length - open - 2), line.Substring(0, open).Trim())
+                    Dim compiler As String = Path.Combine(Path.Combine(Path.Combine(sdk, "Roslyn"), "bincore"), name)
+                    If File.Exists(compiler) Then found = compiler
+                End If
+            Next
+            lister.WaitForExit()
+        End Using
+        Return found
+    End Function
 
     ''' <summary>
     ''' The first of the names found in the running framework's folder or on the PATH, or Nothing.
@@ -213,8 +322,23 @@ Partial Friend Class RegenerationManager
         Return Nothing
     End Function
 
-    Private Shared Sub Browse(ByVal startPage As String)
+    ''' <summary>
+    ''' Opens startPage, or the application's start page, in the browser. With Run Using
+    ''' Development Web Server the server is started on the application's folder first, as the
+    ''' troubleshooting wizard starts it; when it does not keep running the page is not opened.
+    ''' </summary>
+    Friend Shared Sub Browse(ByVal startPage As String)
+        If Not Designer.DesignerSettings.Current.RunUsingIIS Then
+            If Not Designer.DesignerMode.IsLayoutLoaded() AndAlso Not Designer.DesignerMode.IsLayoutLoading() Then
+                Designer.DesignerMode.LoadLayout(True)
+            End If
+            If Not Designer.DesignerMode.IsLayoutLoaded() Then
+                Post(Designer.MessageHub.MessageLevel.Warning, "The application was not opened: the development web server is not running.")
+                Return
+            End If
+        End If
         Dim url As String = startPage
+
         If url Is Nothing OrElse url = "" Then
             url = Designer.DesignerContext.BuildApplicationUrl()
         End If

@@ -60,12 +60,14 @@ Partial Friend Class RegenerationManager
     End Property
 
     ''' <summary>
-    ''' Stops the running build before its compile step, and the stored procedure regeneration
-    ''' (the Cancel button of the build dialog).
+    ''' Stops the running build (its compiler is ended) and the stored procedure regeneration
+    ''' (the Cancel button of the build dialog, Build > Cancel).
     ''' </summary>
     Friend Shared Sub Cancel()
         Cancelled = True
+        EndCompiler()
     End Sub
+
 
 #End Region
 

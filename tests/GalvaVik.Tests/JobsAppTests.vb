@@ -31,7 +31,11 @@ Public Class JobsAppTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         SessionState.Remove("AppDirectory")
-        Directory.Delete(Path.Combine(SharedUtils.GetCodePath(), "ProjectTemplates"), True)
+        ' What the fixture wrote; the template's shipped files stay.
+        File.Delete(Path.Combine(_template, "Bin", "readme.txt"))
+        Directory.Delete(Path.Combine(_template, "App_Code"), True)
+        File.Delete(Path.Combine(_template, "Web.config"))
+        File.Delete(Path.Combine(_template, "AssemblyInfo.vb"))
         If Directory.Exists(_root) Then
             Directory.Delete(_root, True)
         End If

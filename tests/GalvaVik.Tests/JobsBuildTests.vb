@@ -6,23 +6,30 @@ Imports GalvaVik.DesignerUI
 Imports GalvaVik.DesignerUI.Main
 
 ''' <summary>
-''' The Build menu's jobs on a small open C# application (.NET 2.0) in a folder of its own: build,
-''' stored procedures, cancel, the URLs Run and the troubleshooting wizard open, the option
+''' The Build menu's jobs on a small Visual Basic application (.NET 2.0) made from the shipped
+''' project template by the designer's own creation code: build (compiled with this machine's
+''' compiler), cancel, run on the development web server, stored procedures, the URLs, the option
 ''' toggles, read-only files and the ASP.NET registration dialog. No browser, IIS or aspnet_regiis
 ''' is here: the tests stop where the designer hands over to them.
 ''' </summary>
 Public Class JobsBuildTests
     Implements IDisposable
 
-    Private ReadOnly _app As String = Path.Combine(Path.GetTempPath(), "gvbuild_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _app As String = Path.Combine(Path.GetTempPath(), "gvbuild_" & Guid.NewGuid().ToString("N"), "Shop")
     Private ReadOnly _messages As New List(Of String)
     Private ReadOnly _runUsingIIS As Boolean = DesignerSettings.Current.RunUsingIIS
     Private ReadOnly _generateOnRun As Boolean = DesignerSettings.Current.GenerateOnRun
+    Private ReadOnly _viewBuildDialog As Boolean = DesignerSettings.Current.ViewBuildDialog
 
     Public Sub New()
-        Directory.CreateDirectory(_app)
-        File.WriteAllText(Path.Combine(_app, "AppInfo.xml"), "<AppInfo><FrameworkVersion>2.0</FrameworkVersion><CodeLanguage>C#</CodeLanguage></AppInfo>")
-        File.WriteAllText(Path.Combine(_app, "Web.config"), "<configuration><appSettings /></configuration>")
+        Dim done As New AutoResetEvent(False)
+        WizardHelpers.ExecuteAndSignal(False, "Shop", "Shop", _app, "ShopVD", System.Management.CodeLanguage.VB, "Kilimanjaro", "en-US", "en-US", False,
+                                       DesignerSettings.WhichFrameworkVersion.Framework20, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done)
+        ' The project template's Web.config comes with the new-application work; until then the
+        ' application gets the plainest one.
+        If Not File.Exists(Path.Combine(_app, "Web.config")) Then
+            File.WriteAllText(Path.Combine(_app, "Web.config"), "<configuration><appSettings /></configuration>")
+        End If
         SessionState.Item("AppDirectory") = _app
         SessionState.Item("AppShortName") = "Shop"
         SessionState.Item("AppVirtualDirectory") = "ShopVD"
@@ -33,10 +40,11 @@ Public Class JobsBuildTests
         RemoveHandler MessageHub.Instance.StatusMessage, AddressOf OnStatusMessage
         DesignerSettings.Current.RunUsingIIS = _runUsingIIS
         DesignerSettings.Current.GenerateOnRun = _generateOnRun
+        DesignerSettings.Current.ViewBuildDialog = _viewBuildDialog
         SessionState.Remove("AppDirectory")
         SessionState.Remove("AppShortName")
         SessionState.Remove("AppVirtualDirectory")
-        Directory.Delete(_app, True)
+        Directory.Delete(Path.GetDirectoryName(_app), True)
     End Sub
 
     Private Sub OnStatusMessage(ByVal sender As Object, ByVal e As StatusMessageEventArgs)
@@ -52,43 +60,127 @@ Public Class JobsBuildTests
         Return form
     End Function
 
-    Private Sub WriteSource(ByVal code As String)
-        File.WriteAllText(Path.Combine(_app, "CompileApplication.rsp"), "-target:library -out:Shop.dll App.cs")
-        File.WriteAllText(Path.Combine(_app, "App.cs"), code)
+    ' Lets the window work until the build started from its menu has ended.
+    Private Shared Sub WaitForBuild()
+        Dim waitUntil As DateTime = DateTime.Now.AddSeconds(120)
+        Do
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop While (BuildMenuHandler.CancelableThread IsNot Nothing OrElse DesignerCache.BuildInProgress) AndAlso DateTime.Now < waitUntil
+        Application.DoEvents()
     End Sub
 
-    ' Job 23: Build > Build: the application is compiled with its response file.
+    Private Sub WriteCode(ByVal code As String)
+        Directory.CreateDirectory(Path.Combine(_app, "App_Code"))
+        File.WriteAllText(Path.Combine(_app, "App_Code", "Customer.vb"), code)
+    End Sub
+
+    ' Job 23: Build > Build compiles the application with its shipped response file on a thread of
+    ' its own, the build dialog showing, and its lines reach the Output pane.
     <Fact>
-    Public Sub BuildCompilesTheApplicationWithItsResponseFileAndReportsSuccess()
-        WriteSource("public class App { }")
+    Public Sub BuildCompilesTheApplicationWithThisMachinesCompilerAndShowsItsLines()
+        DesignerSettings.Current.ViewBuildDialog = True
+        WriteCode("Namespace Shop" & vbLf & "Public Class Customer" & vbLf & "End Class" & vbLf & "End Namespace")
         Using form As MainForm = ShownMainForm()
             form.miBuild_Build.PerformClick()
-            Assert.Equal(MainForm.buildSuccessMsg, form.objMainStatusBar.Text)
+            Assert.True(form.miBuild_Cancel.Visible)
+            Dim buildDialog As BuildProgressForm = Application.OpenForms.OfType(Of BuildProgressForm)().Single()
+            Assert.Equal("Generating Application", buildDialog.Text)
+            WaitForBuild()
+            Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
+            Assert.Contains("Compiling: ", form.objOutputArea.Text)
+            Assert.Contains("Build completed successfully.", form.objOutputArea.Text)
+            Assert.True(buildDialog.IsBuildFinished)
+            buildDialog.Close()
         End Using
-        Assert.True(File.Exists(Path.Combine(_app, "Shop.dll")))
-        Assert.False(DesignerCache.BuildInProgress)
+        Assert.True(File.Exists(Path.Combine(_app, "Temp", "Shop.dll")))
     End Sub
 
     <Fact>
-    Public Sub ACompileErrorFailsTheBuildAndTheStatusBarSaysSo()
-        WriteSource("public class App {")
+    Public Sub ACompileErrorFailsTheBuildAndTheOutputPaneTellsWhy()
+        DesignerSettings.Current.ViewBuildDialog = False
+        WriteCode("Public Class Customer")
         Using form As MainForm = ShownMainForm()
-            form.HandleBuildApplication()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
             Assert.Equal(MainForm.buildFailedMsg, form.objMainStatusBar.Text)
+            Assert.Contains("Customer.vb", form.objOutputArea.Text)
+            Assert.Contains("Build failed: ", form.objOutputArea.Text)
         End Using
-        Assert.Contains(_messages, Function(m) m.StartsWith("Build failed: "))
+    End Sub
+
+    ' Job 26: Build > Cancel ends a running build, its compiler included.
+    <Fact>
+    Public Sub CancelEndsTheRunningBuild()
+        DesignerSettings.Current.ViewBuildDialog = False
+        WriteCode("Public Class Customer" & vbLf & "End Class")
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_Build.PerformClick()
+            Dim waitUntil As DateTime = DateTime.Now.AddSeconds(60)
+            Do While Not form.objOutputArea.Text.Contains("Compiling: ") AndAlso DateTime.Now < waitUntil
+                Application.DoEvents()
+                Thread.Sleep(10)
+            Loop
+            form.miBuild_Cancel.PerformClick()
+            WaitForBuild()
+            Assert.Equal(MainForm.buildFailedMsg, form.objMainStatusBar.Text)
+            Assert.Contains("Build failed: The build was cancelled.", form.objOutputArea.Text)
+            Assert.False(form.miBuild_Cancel.Visible)
+        End Using
+        Assert.False(File.Exists(Path.Combine(_app, "Temp", "Shop.dll")))
+    End Sub
+
+    ' Job 27: Run starts the development web server on the application's folder and opens its
+    ' start page, which answers on the port.
+    <Fact>
+    Public Sub RunStartsTheDevelopmentServerAndTheStartPageAnswers()
+        DesignerSettings.Current.RunUsingIIS = False
+        DesignerSettings.Current.GenerateOnRun = False
+        Using form As MainForm = ShownMainForm()
+            ' No browser here: its error box is closed.
+            Using closer As New System.Threading.Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 2000, 1000)
+                form.miBuild_RunApplication.PerformClick()
+            End Using
+            Try
+                Assert.Equal("http://localhost:8080/Shared/Default.aspx", DesignerContext.BuildApplicationUrl())
+                Using client As New System.Net.WebClient()
+                    Assert.Contains("This is the start page of the", client.DownloadString("http://127.0.0.1:8080/Shared/Default.aspx"))
+                End Using
+            Finally
+                Dim server As Process = CType(GetType(DesignerMode).GetField("_webServer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Process)
+                server.Kill()
+                server.WaitForExit()
+            End Try
+        End Using
+    End Sub
+
+    ' Closes the open message box (or other dialog) and returns its title.
+    Private Shared Function CloseMessageBox() As String
+        For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not TypeOf f Is MainForm).ToArray()
+            dialog.Close()
+            Return dialog.Text
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Sub CloseDialogs()
+        For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not TypeOf f Is MainForm).ToArray()
+            dialog.Close()
+        Next
     End Sub
 
     ' Job 24: Rebuild All builds with every file regenerated, for this build only.
     <Fact>
     Public Sub RebuildAllBuildsAndClearsRegenerateAllAfterwards()
-        WriteSource("public class App { }")
+        DesignerSettings.Current.ViewBuildDialog = False
+        WriteCode("Public Class Customer" & vbLf & "End Class")
         Using form As MainForm = ShownMainForm()
             form.miBuild_RebuildAll.PerformClick()
-            Assert.Equal(MainForm.buildSuccessMsg, form.objMainStatusBar.Text)
+            WaitForBuild()
+            Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
         End Using
         Assert.False(DesignerApplicationSettings.Current.RegenerateAll)
-        Assert.True(File.Exists(Path.Combine(_app, "Shop.dll")))
+        Assert.True(File.Exists(Path.Combine(_app, "Temp", "Shop.dll")))
     End Sub
 
     ' Job 25: Regenerate Stored Procedures on an application that has none.
@@ -102,48 +194,31 @@ Public Class JobsBuildTests
         Assert.Equal("This application does not use stored procedures.", RegenerationManager.StatusMessage)
     End Sub
 
-    ' Job 26: Build > Cancel stops the thread registered as cancelable and withdraws itself.
-    <Fact>
-    Public Sub CancelStopsTheCancelableThreadAndHidesCancel()
-        Dim worker As New Thread(Sub() Thread.Sleep(Timeout.Infinite))
-        worker.IsBackground = True
-        worker.Start()
-        Using form As MainForm = ShownMainForm()
-            BuildMenuHandler.CancelableThread = worker
-            ContextManager.SetCancelEnabled(True)
-            form.miBuild_Cancel.PerformClick()
-            Assert.True(worker.Join(10000))
-            Assert.Null(BuildMenuHandler.CancelableThread)
-            Assert.False(form.miBuild_Cancel.Visible)
-        End Using
-    End Sub
-
-    ' Job 27: the URL Run opens, on the development web server (not IIS's default site).
-    <Fact>
-    Public Sub RunOpensTheDefaultPageOnTheDevelopmentServer()
-        DesignerSettings.Current.RunUsingIIS = False
-        Assert.Equal("http://localhost:8080/Shared/Default.aspx", DesignerContext.BuildApplicationUrl())
-    End Sub
-
-    ' Job 30: the page the local troubleshooting wizard opens, as RunTroubleShootingWizard names it.
+    ' Job 30: the page the local troubleshooting wizard opens, as RunTroubleShootingWizard names it;
+    ' the application has it from the project template.
     <Fact>
     Public Sub TroubleshootingWizardPageIsServedFromTheApplicationsFolder()
+        Assert.True(File.Exists(Path.Combine(_app, "Troubleshooting", "default.html")))
         DesignerSettings.Current.RunUsingIIS = True
         Dim url As String = DesignerContext.BuildPageUrl(SharedUtils.GetApplicationDirectory() & "\Troubleshooting\default.html", False)
         Assert.Equal("http://" & Environment.MachineName & "/ShopVD/Troubleshooting/default.html", url)
     End Sub
 
-    ' Job 28: the Build menu's toggles write the designer settings.
+    ' Job 28: the Build menu's toggles write the designer settings; IIS, not installed here, is refused.
     <Fact>
-    Public Sub BuildBeforeRunningAndTheServerChoiceAreStoredInTheSettings()
+    Public Sub BuildBeforeRunningIsStoredAndIISWhereThereIsNoneIsRefused()
         DesignerSettings.Current.GenerateOnRun = True
+        DesignerSettings.Current.RunUsingIIS = False
         Using form As MainForm = ShownMainForm()
             form.miBuild_BuildBeforeRunning.PerformClick()
             Assert.False(DesignerSettings.Current.GenerateOnRun)
             Assert.Equal("Run application", form.tbbRun.ToolTipText)
-            form.miBuild_RunUsingIIS.PerformClick()
-            Assert.True(DesignerSettings.Current.RunUsingIIS)
-            ' No IIS here: the item stays unchecked and pre-compilation (IIS only) unavailable.
+            Dim refusal As String = Nothing
+            Using closer As New System.Threading.Timer(Sub(state) form.BeginInvoke(New MethodInvoker(Sub() refusal = If(CloseMessageBox(), refusal))), Nothing, 1000, 500)
+                form.miBuild_RunUsingIIS.PerformClick()
+            End Using
+            Assert.Equal("Run Using Microsoft IIS", refusal)
+            Assert.False(DesignerSettings.Current.RunUsingIIS)
             Assert.False(form.miBuild_RunUsingIIS.Checked)
             Assert.False(form.miBuild_UsePreCompilation.Enabled)
         End Using
@@ -172,9 +247,10 @@ Public Class JobsBuildTests
         End Using
     End Sub
 
-    ' Job 33: OK in Register ASP.NET runs the registration (aspnet_regiis -ir by default) to its end.
+    ' Job 33: OK in Register ASP.NET runs the registration (aspnet_regiis -ir by default); without
+    ' aspnet_regiis it says so instead of "Finished.".
     <Fact>
-    Public Sub AspNetRegistrationRunsToItsEndWhenTheDialogIsAccepted()
+    Public Sub AspNetRegistrationReportsAMissingAspnetRegiis()
         Using dialog As New IisRegistrationDialog()
             dialog.Show()
             Application.DoEvents()
@@ -182,7 +258,8 @@ Public Class JobsBuildTests
             dialog.btnOk.PerformClick()
             dialog.Close()
         End Using
-        Assert.Contains("Finished.", _messages)
+        Assert.DoesNotContain("Finished.", _messages)
+        Assert.Contains(_messages, Function(m) m.StartsWith("aspnet_regiis.exe could not be run from "))
     End Sub
 
 End Class

@@ -61,9 +61,20 @@ Namespace Designer
         End Function
 
         ''' <summary>
-        ''' Starts the development web server on the open application's folder (WebDev.WebServer
-        ''' of the .NET Framework, or xsp4 under Mono). With waitForStart it returns only once the
-        ''' server listens.
+        ''' WebDev.WebServer.exe of the .NET Framework, or else the one installed beside the
+        ''' designer (Mono has none of its own); Nothing when neither is there.
+        ''' </summary>
+        Friend Shared Function DevelopmentServerPath() As String
+            For Each folder As String In New String() {ASPNETDirectory(), SharedUtils.GetCodePath()}
+                If File.Exists(Path.Combine(folder, "WebDev.WebServer.exe")) Then Return Path.Combine(folder, "WebDev.WebServer.exe")
+            Next
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' Starts the development web server on the open application's folder (WebDev.WebServer,
+        ''' or xsp4 under Mono). With waitForStart it returns only once the server listens, and
+        ''' says so when the server has ended at once.
         ''' </summary>
         Friend Shared Sub LoadLayout(ByVal waitForStart As Boolean)
             If IsLayoutLoaded() Then Return
@@ -72,16 +83,24 @@ Namespace Designer
             _webServerStarting = True
             Try
                 Dim info As ProcessStartInfo
-                Dim webDev As String = Path.Combine(ASPNETDirectory(), "WebDev.WebServer.exe")
-                If File.Exists(webDev) Then
+                Dim webDev As String = DevelopmentServerPath()
+                If webDev IsNot Nothing Then
                     info = New ProcessStartInfo(webDev, String.Format("/port:{0} /path:""{1}"" /vpath:/", DevelopmentServerPort, appDirectory))
+                    ' Under Mono the ASP.NET domain the server creates finds the server's assembly here.
+                    info.EnvironmentVariables("MONO_PATH") = Path.GetDirectoryName(webDev)
                 Else
+
                     info = New ProcessStartInfo("xsp4", String.Format("--port {0} --root ""{1}"" --nonstop", DevelopmentServerPort, appDirectory))
                 End If
                 info.UseShellExecute = False
                 info.CreateNoWindow = True
                 _webServer = Process.Start(info)
-                If waitForStart Then WaitForPort(Integer.Parse(DevelopmentServerPort), 20)
+                If waitForStart Then
+                    WaitForPort(Integer.Parse(DevelopmentServerPort), 20)
+                    If _webServer.HasExited Then
+                        MessageHub.PostMessage(MessageHub.MessageLevel.Warning, "The development web server (" & info.FileName & ") ended as soon as it was started, with exit code " & _webServer.ExitCode & ".", MessageHub.MessagePriority.High, False)
+                    End If
+                End If
             Catch ex As System.ComponentModel.Win32Exception
                 _webServer = Nothing
                 MessageHub.PostMessage(MessageHub.MessageLevel.Warning, "The development web server could not be started: " & ex.Message, MessageHub.MessagePriority.High, False)
@@ -199,7 +218,9 @@ Namespace Designer
                 End Using
             Catch ex As System.ComponentModel.Win32Exception
                 returnCode = -1
+                MessageHub.PostMessage(MessageHub.MessageLevel.Warning, "aspnet_regiis.exe could not be run from " & ASPNETDirectory() & ": " & ex.Message, MessageHub.MessagePriority.High, False)
             End Try
+
         End Sub
 
         ''' <summary>

@@ -297,11 +297,15 @@ Partial Friend Class MainForm
 
 #Region "Build menu"
 
+    ''' <summary>
+    ''' The build runs on its own thread (RegenerationManager.StartBuild), so the window stays
+    ''' usable and Build > Cancel can end it.
+    ''' </summary>
     Private Sub OnBuildClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_Build.Click, tbbBuild.Click
         If Not FileMenuHandler.Save() Then
             Return
         End If
-        HandleBuildApplication()
+        RegenerationManager.StartBuild(False, False, Nothing)
     End Sub
 
     ''' <summary>
@@ -312,9 +316,7 @@ Partial Friend Class MainForm
         If Not FileMenuHandler.Save() Then
             Return
         End If
-        DesignerApplicationSettings.Current.RegenerateAll = True
-        HandleBuildApplication()
-        DesignerApplicationSettings.Current.RegenerateAll = False
+        RegenerationManager.StartBuild(False, True, Nothing)
     End Sub
 
     Private Sub OnRegenerateStoredProceduresClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_RegenerateStoredProcedures.Click
@@ -325,10 +327,12 @@ Partial Friend Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Stops the thread registered as cancelable (the Application Wizard's build, the stored
-    ''' procedure regeneration) and hides Cancel again.
+    ''' Stops the running build (its compiler is ended) and the thread registered as cancelable
+    ''' (the menu's or the Application Wizard's build, the stored procedure regeneration), and
+    ''' hides Cancel again.
     ''' </summary>
     Private Sub OnCancelClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_Cancel.Click
+        RegenerationManager.Cancel()
         Dim worker As Thread = BuildMenuHandler.CancelableThread
         BuildMenuHandler.CancelableThread = Nothing
         If Not IsNothing(worker) AndAlso worker.IsAlive Then
@@ -362,8 +366,20 @@ Partial Friend Class MainForm
         WebBrowserUtils.RunTroubleShootingWizard()
     End Sub
 
+    ''' <summary>
+    ''' A server that is not usable here (AR.I: IIS, AR.P: the development web server) is refused
+    ''' with a message, and the choice stays as it was.
+    ''' </summary>
     Private Sub OnRunUsingServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_RunUsingIIS.Click, miBuild_RunUsingDWS.Click
+        If sender Is miBuild_RunUsingIIS AndAlso Not AR.I() Then
+            MessageBox.Show(Me, "Microsoft Internet Information Server (IIS) is not installed on this computer. The application is run on the ASP.NET Development Server.", "Run Using Microsoft IIS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return
+        ElseIf sender Is miBuild_RunUsingDWS AndAlso Not AR.P() Then
+            MessageBox.Show(Me, "No ASP.NET Development Server (WebDev.WebServer, or xsp4 under Mono) was found on this computer.", "Run Using ASP.NET Development Server", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return
+        End If
         DesignerSettings.Current.RunUsingIIS = sender Is miBuild_RunUsingIIS
+
         ' Same rule as when the menu is built: an item is checked only if its server is usable.
         miBuild_RunUsingIIS.Checked = DesignerSettings.Current.RunUsingIIS AndAlso AR.I()
         miBuild_RunUsingDWS.Checked = Not DesignerSettings.Current.RunUsingIIS AndAlso AR.P()
@@ -410,8 +426,11 @@ Partial Friend Class MainForm
         ShowHelpPart("TracingAndEventLogging")
     End Sub
 
+    ''' <summary>The registration's result (or why it failed) shows in the Output pane.</summary>
     Private Sub OnAspNetRegClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_AspNetReg.Click
+        statusManager.AutoShowMessageWindow = True
         Dim registrationDialog As New IisRegistrationDialog()
+
         registrationDialog.ShowDialog(Me)
     End Sub
 

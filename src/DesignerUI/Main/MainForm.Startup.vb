@@ -69,6 +69,33 @@ Namespace DesignerUI.Main
             Me.objOutputAreaContent = Me.objOutputAreaDockingManager.AddContent(New Crownwood.DotNetMagic.Docking.Content(Me.objOutputArea, "Output"), DockStyle.Bottom, 150)
             Me.objOutputAreaDockingManager.HideAllContents()
             Me.miView_Output.Checked = False
+            Me._addStatusMessage = New AddStatusMessage(AddressOf AppendStatusMessage)
+            AddHandler MessageHub.Instance.StatusMessage, AddressOf OnStatusMessage
+            AddHandler Me.Disposed, Sub(sender, e) RemoveHandler MessageHub.Instance.StatusMessage, AddressOf OnStatusMessage
+        End Sub
+
+        ''' <summary>
+        ''' Every status message (the build's steps and compiler lines among them) goes to the
+        ''' Output pane, from whichever thread posts it. A worker's message is queued to the UI
+        ''' thread (BeginInvoke): the UI thread may be waiting for that worker.
+        ''' </summary>
+        Private Sub OnStatusMessage(ByVal sender As Object, ByVal e As StatusMessageEventArgs)
+            If e.Priority = MessageHub.MessagePriority.Trace OrElse IsDisposed Then Return
+            If Not InvokeRequired Then
+                AppendStatusMessage(e.Message)
+                Return
+            End If
+            Try
+                BeginInvoke(_addStatusMessage, e.Message)
+            Catch ex As InvalidOperationException
+                ' the window is closing
+            End Try
+        End Sub
+
+        ''' <summary>Adds a line to the Output pane, and shows the pane when the build asked for it.</summary>
+        Private Sub AppendStatusMessage(ByVal message As String)
+            objOutputArea.AppendText(message & Environment.NewLine)
+            If statusManager.AutoShowMessageWindow AndAlso Not miView_Output.Checked Then ContextManager.ShowOutputArea(True)
         End Sub
 
         ''' <summary>

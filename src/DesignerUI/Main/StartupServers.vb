@@ -27,11 +27,13 @@ Namespace DesignerUI.Main
 
         ''' <summary>
         ''' True when the development web server that DesignerMode.LoadLayout starts is there:
-        ''' WebDev.WebServer.exe in the framework folder, or else xsp4 on the PATH.
+        ''' WebDev.WebServer.exe in the framework folder or beside the designer, or else xsp4 on
+        ''' the PATH.
         ''' </summary>
         Friend Shared Function P() As Boolean
             Try
-                If File.Exists(Path.Combine(Designer.DesignerMode.ASPNETDirectory(), "WebDev.WebServer.exe")) Then Return True
+                If Designer.DesignerMode.DevelopmentServerPath() IsNot Nothing Then Return True
+
                 Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
                 If searchPath Is Nothing Then Return False
                 For Each folder As String In searchPath.Split(Path.PathSeparator)
