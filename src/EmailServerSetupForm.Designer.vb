@@ -164,7 +164,7 @@ Partial Class EmailServerSetupForm
         Me.EmailAddressLabelField.Location = New System.Drawing.Point(12, 15)
         Me.EmailAddressLabelField.Size = New System.Drawing.Size(126, 20)
         Me.EmailAddressLabelField.TabIndex = 11
-        Me.EmailAddressLabelField.Text = "Sender e-mail address:"
+        Me.EmailAddressLabelField.Text = "Sender address:"
         Me.Controls.Add(Me.EmailAddressLabelField)
         '
         'EmailAddressTextBoxField

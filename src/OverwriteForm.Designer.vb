@@ -49,59 +49,65 @@ Partial Class OverwriteForm
         'ToDoLabel
         '
         Me.ToDoLabel.Name = "ToDoLabel"
-        Me.ToDoLabel.Location = New System.Drawing.Point(8, 8)
-        Me.ToDoLabel.Size = New System.Drawing.Size(320, 20)
+        Me.ToDoLabel.Location = New System.Drawing.Point(12, 12)
+        Me.ToDoLabel.Size = New System.Drawing.Size(436, 34)
         Me.ToDoLabel.TabIndex = 0
-        Me.ToDoLabel.Text = "To Do"
+        Me.ToDoLabel.Text = ""
         Me.Controls.Add(Me.ToDoLabel)
         '
         'FilesTextBox
         '
         Me.FilesTextBox.Name = "FilesTextBox"
-        Me.FilesTextBox.Location = New System.Drawing.Point(8, 34)
-        Me.FilesTextBox.Size = New System.Drawing.Size(320, 20)
+        Me.FilesTextBox.Location = New System.Drawing.Point(12, 50)
+        Me.FilesTextBox.Size = New System.Drawing.Size(436, 120)
+        Me.FilesTextBox.WordWrap = False
+        Me.FilesTextBox.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.FilesTextBox.ReadOnly = True
+        Me.FilesTextBox.Multiline = True
         Me.FilesTextBox.TabIndex = 1
         Me.Controls.Add(Me.FilesTextBox)
         '
         'ButtonPanel
         '
         Me.ButtonPanel.Name = "ButtonPanel"
-        Me.ButtonPanel.Location = New System.Drawing.Point(8, 60)
-        Me.ButtonPanel.Size = New System.Drawing.Size(320, 96)
+        Me.ButtonPanel.Location = New System.Drawing.Point(0, 0)
+        Me.ButtonPanel.Size = New System.Drawing.Size(0, 0)
+        Me.ButtonPanel.Visible = False
         Me.ButtonPanel.TabIndex = 2
         Me.Controls.Add(Me.ButtonPanel)
         '
         'TextPanel
         '
         Me.TextPanel.Name = "TextPanel"
-        Me.TextPanel.Location = New System.Drawing.Point(8, 162)
-        Me.TextPanel.Size = New System.Drawing.Size(320, 96)
+        Me.TextPanel.Location = New System.Drawing.Point(0, 0)
+        Me.TextPanel.Size = New System.Drawing.Size(0, 0)
+        Me.TextPanel.Visible = False
         Me.TextPanel.TabIndex = 3
         Me.Controls.Add(Me.TextPanel)
         '
         'WarningLabel
         '
         Me.WarningLabel.Name = "WarningLabel"
-        Me.WarningLabel.Location = New System.Drawing.Point(8, 264)
-        Me.WarningLabel.Size = New System.Drawing.Size(320, 20)
+        Me.WarningLabel.Location = New System.Drawing.Point(12, 178)
+        Me.WarningLabel.Size = New System.Drawing.Size(436, 34)
         Me.WarningLabel.TabIndex = 4
-        Me.WarningLabel.Text = "Warning"
+        Me.WarningLabel.Text = ""
         Me.Controls.Add(Me.WarningLabel)
         '
         'OverwriteYesButton
         '
         Me.OverwriteYesButton.Name = "OverwriteYesButton"
-        Me.OverwriteYesButton.Location = New System.Drawing.Point(8, 290)
-        Me.OverwriteYesButton.Size = New System.Drawing.Size(90, 24)
+        Me.OverwriteYesButton.Location = New System.Drawing.Point(211, 222)
+        Me.OverwriteYesButton.Size = New System.Drawing.Size(75, 24)
         Me.OverwriteYesButton.TabIndex = 5
-        Me.OverwriteYesButton.Text = "Overwrite Yes"
+        Me.OverwriteYesButton.Text = "Overwrite"
         Me.Controls.Add(Me.OverwriteYesButton)
         '
         'NoButton
         '
         Me.NoButton.Name = "NoButton"
-        Me.NoButton.Location = New System.Drawing.Point(8, 320)
-        Me.NoButton.Size = New System.Drawing.Size(90, 24)
+        Me.NoButton.Location = New System.Drawing.Point(292, 222)
+        Me.NoButton.Size = New System.Drawing.Size(75, 24)
         Me.NoButton.TabIndex = 6
         Me.NoButton.Text = "No"
         Me.Controls.Add(Me.NoButton)
@@ -109,21 +115,22 @@ Partial Class OverwriteForm
         'CancelButton
         '
         Me.CancelButton.Name = "CancelButton"
-        Me.CancelButton.Location = New System.Drawing.Point(8, 350)
-        Me.CancelButton.Size = New System.Drawing.Size(90, 24)
+        Me.CancelButton.Location = New System.Drawing.Point(373, 222)
+        Me.CancelButton.Size = New System.Drawing.Size(75, 24)
         Me.CancelButton.TabIndex = 7
         Me.CancelButton.Text = "Cancel"
         Me.Controls.Add(Me.CancelButton)
         '
         'OverwriteForm
         '
-        Me.CancelButton = New System.Windows.Forms.Button()
-        Me.CancelButton.Name = "CancelButton"
-        Me.CancelButton.Text = "Cancel"
-        Me.Controls.Add(Me.CancelButton)
-        Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 388)
+        Me.ClientSize = New System.Drawing.Size(460, 258)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "OverwriteForm"
+        Me.Text = "Overwrite Read-Only Files?"
         Me.ResumeLayout(False)
     End Sub
 End Class
