@@ -15,6 +15,8 @@ Namespace DesignerUI
             _initialVisibleStep = initialVisibleStep
             Wizard = New AppWizard(mode, initialVisibleStep, createNewConnection)
             WizardHost.Embed(Me, Wizard)
+            ' Escape is the wizard's Cancel.
+            CancelButton = Wizard.CancelButton
         End Sub
 
         ''' <summary>The step the wizard shows when it is opened again.</summary>
