@@ -61,6 +61,23 @@ Public Class JobsDialogsTests
         End Using
     End Sub
 
+    ' File > New > Application: the wizard is titled, shows all of its Introduction step with its
+    ' text, and its Cancel lies inside the window and closes it.
+    <Fact>
+    Public Sub NewApplicationWizardShowsItsIntroductionAndCancelInsideTheWindow()
+        ClickAndAnswer(Of AppWizard)(Function(f) f.miFile_New_Application,
+            Sub(wizard)
+                Assert.Equal("Application Wizard", wizard.Text)
+                Dim introduction As TSWizards.BaseStep = wizard.GetCurrentStep()
+                Assert.StartsWith("The Application Wizard creates", introduction.StepDescription)
+                Dim cancel As Button = wizard.CancelButton
+                Dim bounds As System.Drawing.Rectangle = wizard.RectangleToClient(cancel.RectangleToScreen(cancel.ClientRectangle))
+                Assert.True(wizard.ClientRectangle.Contains(bounds))
+                cancel.PerformClick()
+                Assert.Equal(DialogResult.Cancel, wizard.DialogResult)
+            End Sub)
+    End Sub
+
     ' Build > Source Control: Overwrite and OK store OverrideReadOnly; Cancel changes nothing.
     <Fact>
     Public Sub SourceControlOkStoresOverwriteReadOnly()
