@@ -51,76 +51,79 @@ Partial Class SeeAlsoControl
         '
         Me.SeeAlsoTextBoxField.Name = "SeeAlsoTextBoxField"
         Me.SeeAlsoTextBoxField.Location = New System.Drawing.Point(8, 8)
-        Me.SeeAlsoTextBoxField.Size = New System.Drawing.Size(320, 20)
+        Me.SeeAlsoTextBoxField.Size = New System.Drawing.Size(240, 20)
         Me.SeeAlsoTextBoxField.TabIndex = 0
+        Me.SeeAlsoTextBoxField.ReadOnly = True
+        Me.SeeAlsoTextBoxField.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.SeeAlsoTextBoxField.Text = "Related topics:"
         Me.Controls.Add(Me.SeeAlsoTextBoxField)
         '
         'MovingAppsLink
         '
         Me.MovingAppsLink.Name = "MovingAppsLink"
         Me.MovingAppsLink.Location = New System.Drawing.Point(8, 34)
-        Me.MovingAppsLink.Size = New System.Drawing.Size(320, 20)
+        Me.MovingAppsLink.Size = New System.Drawing.Size(240, 20)
         Me.MovingAppsLink.TabIndex = 1
-        Me.MovingAppsLink.Text = "Moving Apps"
+        Me.MovingAppsLink.Text = "Moving an application"
         Me.Controls.Add(Me.MovingAppsLink)
         '
         'NoSeeAppLink
         '
         Me.NoSeeAppLink.Name = "NoSeeAppLink"
         Me.NoSeeAppLink.Location = New System.Drawing.Point(8, 60)
-        Me.NoSeeAppLink.Size = New System.Drawing.Size(320, 20)
+        Me.NoSeeAppLink.Size = New System.Drawing.Size(240, 20)
         Me.NoSeeAppLink.TabIndex = 2
-        Me.NoSeeAppLink.Text = "No See App"
+        Me.NoSeeAppLink.Text = "Why can't I see my application?"
         Me.Controls.Add(Me.NoSeeAppLink)
         '
         'AdvancedPageLayoutLink
         '
         Me.AdvancedPageLayoutLink.Name = "AdvancedPageLayoutLink"
         Me.AdvancedPageLayoutLink.Location = New System.Drawing.Point(8, 86)
-        Me.AdvancedPageLayoutLink.Size = New System.Drawing.Size(320, 20)
+        Me.AdvancedPageLayoutLink.Size = New System.Drawing.Size(240, 20)
         Me.AdvancedPageLayoutLink.TabIndex = 3
-        Me.AdvancedPageLayoutLink.Text = "Advanced Page Layout"
+        Me.AdvancedPageLayoutLink.Text = "Advanced page layout"
         Me.Controls.Add(Me.AdvancedPageLayoutLink)
         '
         'ViewSourceCodeLink
         '
         Me.ViewSourceCodeLink.Name = "ViewSourceCodeLink"
         Me.ViewSourceCodeLink.Location = New System.Drawing.Point(8, 112)
-        Me.ViewSourceCodeLink.Size = New System.Drawing.Size(320, 20)
+        Me.ViewSourceCodeLink.Size = New System.Drawing.Size(240, 20)
         Me.ViewSourceCodeLink.TabIndex = 4
-        Me.ViewSourceCodeLink.Text = "View Source Code"
+        Me.ViewSourceCodeLink.Text = "Viewing the generated source code"
         Me.Controls.Add(Me.ViewSourceCodeLink)
         '
         'GenDocLinkField
         '
         Me.GenDocLinkField.Name = "GenDocLinkField"
         Me.GenDocLinkField.Location = New System.Drawing.Point(8, 138)
-        Me.GenDocLinkField.Size = New System.Drawing.Size(320, 20)
+        Me.GenDocLinkField.Size = New System.Drawing.Size(240, 20)
         Me.GenDocLinkField.TabIndex = 5
-        Me.GenDocLinkField.Text = "Gen Doc"
+        Me.GenDocLinkField.Text = "Generating code documentation"
         Me.Controls.Add(Me.GenDocLinkField)
         '
         'AddSecurityLinkField
         '
         Me.AddSecurityLinkField.Name = "AddSecurityLinkField"
         Me.AddSecurityLinkField.Location = New System.Drawing.Point(8, 164)
-        Me.AddSecurityLinkField.Size = New System.Drawing.Size(320, 20)
+        Me.AddSecurityLinkField.Size = New System.Drawing.Size(240, 20)
         Me.AddSecurityLinkField.TabIndex = 6
-        Me.AddSecurityLinkField.Text = "Add Security"
+        Me.AddSecurityLinkField.Text = "Adding security to an application"
         Me.Controls.Add(Me.AddSecurityLinkField)
         '
         'UserCollapsiblePanelField
         '
         Me.UserCollapsiblePanelField.Name = "UserCollapsiblePanelField"
         Me.UserCollapsiblePanelField.Location = New System.Drawing.Point(8, 190)
-        Me.UserCollapsiblePanelField.Size = New System.Drawing.Size(320, 96)
+        Me.UserCollapsiblePanelField.Size = New System.Drawing.Size(240, 96)
         Me.UserCollapsiblePanelField.TabIndex = 7
         Me.Controls.Add(Me.UserCollapsiblePanelField)
         '
         'SeeAlsoControl
         '
         Me.AutoScroll = True
-        Me.Size = New System.Drawing.Size(480, 300)
+        Me.Size = New System.Drawing.Size(256, 300)
         Me.Name = "SeeAlsoControl"
         Me.ResumeLayout(False)
     End Sub
