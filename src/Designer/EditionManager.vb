@@ -432,9 +432,9 @@ Namespace Designer
         ''' <param name="feature">a feature</param>
         ''' <returns>true or false</returns>
         Friend Shared Function IsFeatureAvailable(ByVal feature As Features) As Boolean
-            ' Returns False when no table exists. Otherwise the result is True only for features
-            ' absent from EnabledFeatures.
-            If EnabledFeatures Is Nothing Then
+            ' Returns False without a licence or when no table exists. Otherwise the result is
+            ' True only for features absent from EnabledFeatures.
+            If EnabledFeatures Is Nothing OrElse License Is Nothing Then
                 Return False
             Else
                 Dim listed As Boolean = EnabledFeatures.Contains(feature)
@@ -682,8 +682,8 @@ Namespace Designer
 
         ''' <summary>
         ''' These tables start empty rather than Nothing. Until RefreshEdition runs, IsWithinLimit
-        ''' and IsFeatureAvailable take their normal paths. All limits then read the initial values
-        ''' below, and every feature reports available.
+        ''' takes its normal path and all limits read the initial values below; without a licence
+        ''' IsFeatureAvailable reports no feature available.
         ''' </summary>
         Friend Shared EnabledFeatures As New Hashtable
         Friend Shared EnabledThemeNames As New Hashtable

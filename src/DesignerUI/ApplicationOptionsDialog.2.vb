@@ -50,6 +50,11 @@ Partial Public Class ApplicationOptionsDialog
         cbxSortable.Checked = DesignerApplicationSettings.Current.Sortable
         cbxCategorization.Checked = DesignerApplicationSettings.Current.Categorizable
 
+        ' The pop-up sizes are shown in every edition (disabled without Ajax), as OK compares them
+        ' with the stored ones.
+        tbxMaxFieldLength.Text = AppInfoSettings.GetApplicationSettings.FieldMaxLength
+        tbxPopupThreshold.Text = AppInfoSettings.GetApplicationSettings.PopupThreshold
+        tbxImagePercentSize.Text = AppInfoSettings.GetApplicationSettings.ImagePercentSize
         If LicenseManager.IsFeatureEnabled(LicenseManager.Features.Ajax) Then
             cbxLargeTextPopup.Checked = AppInfoSettings.GetApplicationSettings.EnablePopupForStringFields
             cbxImagePopup.Checked = AppInfoSettings.GetApplicationSettings.EnablePopupForImageFields
@@ -62,9 +67,6 @@ Partial Public Class ApplicationOptionsDialog
 
             End If
 
-            tbxMaxFieldLength.Text = AppInfoSettings.GetApplicationSettings.FieldMaxLength
-            tbxPopupThreshold.Text = AppInfoSettings.GetApplicationSettings.PopupThreshold
-            tbxImagePercentSize.Text = AppInfoSettings.GetApplicationSettings.ImagePercentSize
         End If
 
         If LicenseManager.IsFeatureEnabled(LicenseManager.Features.IncrementDecrementButton) Then

@@ -30,10 +30,28 @@ Partial Friend Class StartPageControl
         Next
     End Sub
 
+    ''' <summary>
+    ''' The page's browser fills its panel and opens the offline start page of Help; the vendor's
+    ''' page is shown only by the registration of a licensed trial (RegisterIsxEditorTrial).
+    ''' </summary>
+    Private Sub InitBrowser()
+        _browser = New System.Windows.Forms.WebBrowser()
+        _browser.Dock = DockStyle.Fill
+        AddHandler _browser.DocumentCompleted, AddressOf HandleDocumentCompleted
+        _browserPanel.Controls.Add(_browser)
+        _browser.Navigate(getRegistrationOfflineUrl())
+    End Sub
+
     ''' <summary>Brings the page up to date: the edition title and recent-application links are read again.</summary>
     Friend Sub FlushDirtyBit()
         InitTitle()
         InitRecentApps()
+        ' New Application and the recent links are File > New > Application and File > Open
+        ' Application, and work only when those do (not in the no-licence state).
+        _newApplicationButton.Enabled = Main.MainForm.Instance.miFile_New_Application.Enabled
+        For Each link As LinkLabel In New LinkLabel() {_recentApp1Link, _recentApp2Link, _recentApp3Link, _recentApp4Link, _recentApp5Link}
+            link.Enabled = Main.MainForm.Instance.miFile_OpenApplication.Enabled
+        Next
     End Sub
 
     Private Sub btnNewApplication_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -44,6 +44,7 @@ Partial Friend Class StartPageControl
         ' not only written to the event log.
         InitTitle()
         InitRecentApps()
+        InitBrowser()
 
         ' These controls are wired here instead of with Handles clauses, so adding a Handles
         ' clause for any of them would make its handler run twice.
@@ -96,7 +97,7 @@ Partial Friend Class StartPageControl
 
     '3rd party registration - for the Public build only
     Private Function getRegistrationOfflineUrl() As String
-        Return "file:///" + SharedUtils.GetDesignerPath("Help", "StartPageOffline.html")
+        Return New Uri(SharedUtils.GetDesignerPath("Help", "StartPageOffline.html")).AbsoluteUri
     End Function
 
     'this is called from worker thread, so needs to be shared and static

@@ -669,6 +669,8 @@ Partial Friend Class MainForm
                 locationY = Convert.ToInt16(locationYText)
             End If
             Me.Location = New Point(locationX, locationY)
+            ' A stored place is kept; centring applies only to the first start.
+            StartPosition = FormStartPosition.Manual
         End If
 
         ' Width and height are used only as a pair. If either is empty, both fall back to 1024 x
@@ -679,6 +681,7 @@ Partial Friend Class MainForm
         Else
             Me.Size = New System.Drawing.Size(1024, 768)
         End If
+        MainWindowSize = Me.Size
 
     End Sub
 

@@ -7,7 +7,7 @@ Namespace DesignerUI.Main
 
     ''' <summary>
     ''' The start of the main window: the panes its constructor builds, the background work it
-    ''' starts, and the one-time work of its first activation (proxy keys in Designer.config, the
+    ''' starts, and the one-time work once it is shown (proxy keys in Designer.config, the
     ''' splash screen, the licence check, the last application).
     ''' </summary>
     Partial Friend Class MainForm
@@ -219,13 +219,34 @@ Namespace DesignerUI.Main
 #Region " Activation "
 
         ''' <summary>
-        ''' The first activation does the one-time work of the start: the proxy keys of
-        ''' Designer.config, the splash screen, the licence check, and the last application.
-        ''' Without a valid licence the window stays in its no-licence state, where only File >
-        ''' Exit and Help > Activate work.
+        ''' Loading scales the window to a font other than the one it was laid out for
+        ''' (AutoScaleBaseSize, as under Mono); the size the constructor chose is set again, so the
+        ''' window opens as large as it was closed, or at 1024 x 768.
         ''' </summary>
+        Private Sub MainForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+            Me.Size = MainWindowSize
+        End Sub
+
         Private Sub MainForm_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
             _isActivated = True
+            InitialActivation()
+        End Sub
+
+        ''' <summary>
+        ''' The window is shown: the start's one-time work runs now, whether or not an activation
+        ''' comes (without a window manager none comes before the first click).
+        ''' </summary>
+        Private Sub MainForm_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+            InitialActivation()
+        End Sub
+
+        ''' <summary>
+        ''' The one-time work of the start, run by whichever comes first, the window being shown
+        ''' or activated: the proxy keys of Designer.config, the splash screen, the licence check,
+        ''' and the last application. Without a valid licence the window stays in its no-licence
+        ''' state, where only File > Exit and Help > Activate work.
+        ''' </summary>
+        Private Sub InitialActivation()
             If _initialActivation Then Return
             _initialActivation = True
 
@@ -248,6 +269,14 @@ Namespace DesignerUI.Main
 
         Private Sub MainForm_Deactivate(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Deactivate
             _isActivated = False
+        End Sub
+
+        ''' <summary>
+        ''' The close box ends the program as File > Exit does: the open page is saved first, and
+        ''' a failed save keeps the window open.
+        ''' </summary>
+        Private Sub MainForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+            If Not FileMenuHandler.Save() Then e.Cancel = True
         End Sub
 
 #End Region

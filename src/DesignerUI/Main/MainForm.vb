@@ -134,7 +134,16 @@ Namespace DesignerUI.Main
 		Private Sub HandleSplitterClick(ByVal sender As Object, ByVal e As EventArgs)
 		End Sub
 
-		Private Sub HandleFormClosed(ByVal sender As Object, ByVal e As EventArgs)
+		''' <summary>
+		''' The window's place and size (of its normal state) are kept in Designer.config, where
+		''' the constructor reads them at the next start.
+		''' </summary>
+		Private Sub HandleFormClosed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.FormClosed
+			Dim place As Rectangle = If(WindowState = FormWindowState.Normal, Bounds, RestoreBounds)
+			Designer.DesignerSettings.Current.WindowLocationX = place.X.ToString()
+			Designer.DesignerSettings.Current.WindowLocationY = place.Y.ToString()
+			Designer.DesignerSettings.Current.WindowWidth = place.Width.ToString()
+			Designer.DesignerSettings.Current.WindowHeight = place.Height.ToString()
 		End Sub
 
 		Friend Property PropertiesPaneSize As Size

@@ -601,10 +601,11 @@ Friend Class StartupChecks
 
     ''' <summary>
     ''' Looks only at assemblies already loaded into the current AppDomain, matched by a substring
-    ''' of their file path.
+    ''' of their file path. The licensing library is loaded first, as the start has not used it yet.
     ''' </summary>
     Private Shared Function GetXheoVersion() As String
 
+        Dim licensing As System.Reflection.Assembly = GetType(Xheo.Licensing.ExtendedLicense).Assembly
         Dim currentDomain As System.AppDomain = System.Threading.Thread.GetDomain()
         Dim assemblies As System.Reflection.Assembly() = currentDomain.GetAssemblies
         Dim asm As System.Reflection.Assembly

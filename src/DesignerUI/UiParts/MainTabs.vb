@@ -9,10 +9,14 @@ Namespace DesignerUI.Main
         Friend ReadOnly tabctrlTabs As New Crownwood.DotNetMagic.Controls.TabControl()
         Friend ReadOnly tabpageStartPage As New Crownwood.DotNetMagic.Controls.TabPage()
         Friend ReadOnly tabpageApplication As New Crownwood.DotNetMagic.Controls.TabPage()
+        ''' <summary>What the Start tab shows: recent applications, New Application, links.</summary>
+        Friend ReadOnly startPage As New StartPageControl()
 
         Friend Sub New()
             tabpageStartPage.Title = "Start"
             tabpageStartPage.Name = "tabpageStartPage"
+            startPage.Dock = DockStyle.Fill
+            tabpageStartPage.Controls.Add(startPage)
             tabpageApplication.Title = "Application"
             tabpageApplication.Name = "tabpageApplication"
             tabctrlTabs.Dock = DockStyle.Fill
@@ -32,6 +36,7 @@ Namespace DesignerUI.Main
         ''' Has the start page reload what it shows (licence, recent applications).
         ''' </summary>
         Friend Sub UpdateStartPage()
+            startPage.FlushDirtyBit()
             For Each content As Control In tabpageStartPage.Controls
                 content.Refresh()
             Next
