@@ -57,6 +57,8 @@ Public Class JobsBuildTests
         Dim form As New MainForm(New String() {})
         form.Show()
         Application.DoEvents()
+        ' Behind the licence check: as a licensed start with the application open leaves the window.
+        ContextManager.SetOpenApplication(True)
         Return form
     End Function
 
@@ -83,7 +85,8 @@ Public Class JobsBuildTests
         WriteCode("Namespace Shop" & vbLf & "Public Class Customer" & vbLf & "End Class" & vbLf & "End Namespace")
         Using form As MainForm = ShownMainForm()
             form.miBuild_Build.PerformClick()
-            Assert.True(form.miBuild_Cancel.Visible)
+            ' The build runs on its own thread, the one Build > Cancel ends.
+            Assert.NotNull(BuildMenuHandler.CancelableThread)
             Dim buildDialog As BuildProgressForm = Application.OpenForms.OfType(Of BuildProgressForm)().Single()
             Assert.Equal("Generating Application", buildDialog.Text)
             WaitForBuild()

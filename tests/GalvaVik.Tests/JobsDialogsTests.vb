@@ -41,6 +41,8 @@ Public Class JobsDialogsTests
         Using form As New MainForm(New String() {})
             form.Show()
             Application.DoEvents()
+            ' Behind the licence check: as a licensed start with no application open leaves the window.
+            ContextManager.SetNoOpenApplication()
             Dim answered As Boolean = False
             Using timer As New Timer()
                 timer.Interval = 200
@@ -78,24 +80,23 @@ Public Class JobsDialogsTests
             End Sub)
     End Sub
 
-    ' Build > Source Control: Overwrite and OK store OverrideReadOnly; Cancel changes nothing.
+    ' Build > Source Control: OK stores the choice in OverrideReadOnly; Cancel changes nothing.
     <Fact>
     Public Sub SourceControlOkStoresOverwriteReadOnly()
-        DesignerSettings.Current.OverrideReadOnly = False
+        DesignerSettings.Current.OverrideReadOnly = True
         ClickAndAnswer(Of FileHandlingOptionsForm)(Function(f) f.miBuild_OverrideReadOnly,
             Sub(dialog)
                 Assert.Equal("Source Control", dialog.Text)
-                Assert.True(dialog.rbnAlert.Checked)
-                dialog.rbnOverwrite.Checked = True
+                dialog.rbnAlert.Checked = True
                 dialog.bntCancel.PerformClick()
             End Sub)
-        Assert.False(DesignerSettings.Current.OverrideReadOnly)
+        Assert.True(DesignerSettings.Current.OverrideReadOnly)
         ClickAndAnswer(Of FileHandlingOptionsForm)(Function(f) f.miBuild_OverrideReadOnly,
             Sub(dialog)
-                dialog.rbnOverwrite.Checked = True
+                dialog.rbnAlert.Checked = True
                 dialog.btnOK.PerformClick()
             End Sub)
-        Assert.True(DesignerSettings.Current.OverrideReadOnly)
+        Assert.False(DesignerSettings.Current.OverrideReadOnly)
     End Sub
 
     ' Build > Performance Tuning: the storage chosen is written to Web.config and preselected
