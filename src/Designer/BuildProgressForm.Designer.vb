@@ -231,7 +231,7 @@ Partial Friend Class BuildProgressForm
         Me.AutoCloseCheckBox.Location = New System.Drawing.Point(12, 300)
         Me.AutoCloseCheckBox.Size = New System.Drawing.Size(240, 24)
         Me.AutoCloseCheckBox.TabIndex = 15
-        Me.AutoCloseCheckBox.Text = "Close this dialog when the build succeeds"
+        Me.AutoCloseCheckBox.Text = "Close when the build succeeds"
         Me.Controls.Add(Me.AutoCloseCheckBox)
         '
         'cancelButton

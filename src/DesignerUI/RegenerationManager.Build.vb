@@ -343,8 +343,10 @@ Partial Friend Class RegenerationManager
             url = Designer.DesignerContext.BuildApplicationUrl()
         End If
         If Not url Is Nothing AndAlso url <> "" Then
-            WebBrowserUtils.Browse(url)
+            ' The browser (or the box that says none opened) belongs to the window's thread.
+            CallOnMainForm(New Action(Of String)(AddressOf WebBrowserUtils.Browse), New Object() {url})
         End If
+
     End Sub
 
     ''' <summary>

@@ -143,7 +143,9 @@ Namespace BaseClasses.Utils
 
     Public Class FileUtils
 
-        Private Shared ReadOnly IdeFileExtensions As String() = {".sln", ".suo", ".vbproj", ".csproj", ".user"}
+        ' The IDE's own per-user files; a project template's solution and project files are copied
+        ' (ApplicationProjectBuilder.CreateProject renames them after the copy).
+        Private Shared ReadOnly IdeFileExtensions As String() = {".suo", ".user"}
 
         Public Shared Sub SetFileReadOnly(ByVal path As String, ByVal isReadOnly As Boolean)
             If Not File.Exists(path) Then Return

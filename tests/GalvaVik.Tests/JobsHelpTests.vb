@@ -167,7 +167,8 @@ Public Class JobsHelpTests
             Assert.Contains("""ProductVersion"" = ""8:1.0.0""", installer)
         Finally
             SessionState.Remove("AppShortName")
-            For Each folder As String In New String() {"ProjectTemplates", "BaseClasses", "ApplicationInstaller"}
+            ' What the test wrote; the shipped project templates stay.
+            For Each folder As String In New String() {Path.Combine("ProjectTemplates", "VS2008"), "BaseClasses", "ApplicationInstaller"}
                 Directory.Delete(Path.Combine(SharedUtils.GetCodePath(), folder), True)
             Next
         End Try

@@ -28,6 +28,8 @@ Namespace Designer
 
         Private Shared _webServer As Process
         Private Shared _webServerStarting As Boolean
+        Private Shared _endsWithDesigner As Boolean
+
 
 #Region "Server"
 
@@ -95,8 +97,14 @@ Namespace Designer
                 info.UseShellExecute = False
                 info.CreateNoWindow = True
                 _webServer = Process.Start(info)
+                If Not _endsWithDesigner Then
+                    AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf EndLayout
+                    _endsWithDesigner = True
+                End If
                 If waitForStart Then
-                    WaitForPort(Integer.Parse(DevelopmentServerPort), 20)
+                    ' A server that cannot start (its port taken, say) ends within the first second.
+                    If Not _webServer.WaitForExit(1000) Then WaitForPort(Integer.Parse(DevelopmentServerPort), 20)
+
                     If _webServer.HasExited Then
                         MessageHub.PostMessage(MessageHub.MessageLevel.Warning, "The development web server (" & info.FileName & ") ended as soon as it was started, with exit code " & _webServer.ExitCode & ".", MessageHub.MessagePriority.High, False)
                     End If
@@ -106,6 +114,15 @@ Namespace Designer
                 MessageHub.PostMessage(MessageHub.MessageLevel.Warning, "The development web server could not be started: " & ex.Message, MessageHub.MessagePriority.High, False)
             Finally
                 _webServerStarting = False
+            End Try
+        End Sub
+
+        ''' <summary>The development web server the designer started ends with the designer.</summary>
+        Private Shared Sub EndLayout(ByVal sender As Object, ByVal e As EventArgs)
+            Try
+                If IsLayoutLoaded() Then _webServer.Kill()
+            Catch ex As InvalidOperationException
+                ' already ended
             End Try
         End Sub
 
