@@ -108,7 +108,6 @@ Partial Friend Class RegenerationManager
                 If Not IsNothing(buildDlg) Then
                     increment = buildDlg.IncrementCallback
                 End If
-
                 Designer.CodeFileGenerator.CountOutOfDateFiles(GetTableNames(), regenerateIfOlder, True, section, increment)
             End If
             If Cancelled Then
