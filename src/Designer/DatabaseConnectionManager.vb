@@ -132,6 +132,21 @@ Namespace Designer
     End Function
 
     ''' <summary>
+    ''' Adds the connection to the application's configuration and saves it. A connection still
+    ''' named NewConnectionLabel (or not named) is first given a new name (GetNewConnectionName).
+    ''' </summary>
+    Friend Function AddConnection(ByVal connection As DatabaseConnection) As Boolean
+      If connection Is Nothing Then
+        Return False
+      End If
+      If String.IsNullOrEmpty(connection.ConnectionName) OrElse connection.ConnectionName = NewConnectionLabel Then
+        connection.ConnectionName = GetNewConnectionName(connection)
+      End If
+      Settings.SetSettingByName(connection.ConnectionName, connection.ToConfigurationString())
+      Return Settings.Save(False)
+    End Function
+
+    ''' <summary>
     ''' Returns False, and leaves the file untouched, when no entry has that name.
     ''' </summary>
     Friend Function RemoveConnection(ByVal connectionName As String) As Boolean

@@ -794,13 +794,15 @@ Namespace DesignerUI
         End Sub
 
         Public Sub RefreshObjects()
-            ' Each flag is cleared only after its work. If that work throws, the flag stays set
-            ' and the next call retries.
+            ' ShouldReinitialize is cleared before its work, because rebuilding the managers shows
+            ' steps (ApplicationInfoStep.DirectoryName), which call back here. The other flags are
+            ' cleared only after their work; if that work throws, they stay set and the next call
+            ' retries.
             If ShouldReinitialize Then
+                ShouldReinitialize = False
                 Dim predefinedPageManager As PredefinedPageManger = PredefinedMgr(True)
                 Dim manager As SchemaManager
                 manager = SchemaMgr(True)
-                ShouldReinitialize = False
             End If
             If ShouldRefreshSchemaMgr Then
                 SchemaMgr.IsNeedsRefresh = True

@@ -57,181 +57,179 @@ Namespace DesignerUI
 	        Me._mySqlTip = New InfoIconControl()
 	        Me.SuspendLayout()
 	        '
-	        '_multDbButton
-	        '
-	        Me._multDbButton.Name = "_multDbButton"
-	        Me._multDbButton.Location = New System.Drawing.Point(8, 8)
-	        Me._multDbButton.Size = New System.Drawing.Size(90, 24)
-	        Me._multDbButton.TabIndex = 0
-	        Me._multDbButton.Text = "Mult Db"
-	        Me.Controls.Add(Me._multDbButton)
-	        '
-	        '_serversPanel
+	        '_serversPanel: the servers of the application, on the left
 	        '
 	        Me._serversPanel.Name = "_serversPanel"
-	        Me._serversPanel.Location = New System.Drawing.Point(8, 38)
-	        Me._serversPanel.Size = New System.Drawing.Size(320, 96)
-	        Me._serversPanel.TabIndex = 1
+	        Me._serversPanel.Location = New System.Drawing.Point(0, 0)
+	        Me._serversPanel.Size = New System.Drawing.Size(276, 340)
+	        Me._serversPanel.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left
+	        Me._serversPanel.TabIndex = 0
+	        Me._serversPanel.Controls.Add(Me._serversGroup)
 	        Me.Controls.Add(Me._serversPanel)
 	        '
 	        '_serversGroup
 	        '
 	        Me._serversGroup.Name = "_serversGroup"
-	        Me._serversGroup.Location = New System.Drawing.Point(8, 140)
-	        Me._serversGroup.Size = New System.Drawing.Size(320, 96)
-	        Me._serversGroup.TabIndex = 2
-	        Me._serversGroup.Text = "Servers Group"
-	        Me.Controls.Add(Me._serversGroup)
-	        '
-	        '_addButton
-	        '
-	        Me._addButton.Name = "_addButton"
-	        Me._addButton.Location = New System.Drawing.Point(8, 242)
-	        Me._addButton.Size = New System.Drawing.Size(90, 24)
-	        Me._addButton.TabIndex = 3
-	        Me._addButton.Text = "Add"
-	        Me.Controls.Add(Me._addButton)
-	        '
-	        '_removeButton
-	        '
-	        Me._removeButton.Name = "_removeButton"
-	        Me._removeButton.Location = New System.Drawing.Point(8, 272)
-	        Me._removeButton.Size = New System.Drawing.Size(90, 24)
-	        Me._removeButton.TabIndex = 4
-	        Me._removeButton.Text = "Remove"
-	        Me.Controls.Add(Me._removeButton)
+	        Me._serversGroup.Dock = System.Windows.Forms.DockStyle.Fill
+	        Me._serversGroup.TabIndex = 0
+	        Me._serversGroup.Text = "Database Servers"
+	        Me._serversGroup.Controls.Add(Me._connectedServersList)
+	        Me._serversGroup.Controls.Add(Me._addButton)
+	        Me._serversGroup.Controls.Add(Me._removeButton)
+	        Me._serversGroup.Controls.Add(Me._multDbButton)
 	        '
 	        '_connectedServersList
 	        '
 	        Me._connectedServersList.Name = "_connectedServersList"
-	        Me._connectedServersList.Location = New System.Drawing.Point(8, 302)
-	        Me._connectedServersList.Size = New System.Drawing.Size(320, 96)
-	        Me._connectedServersList.TabIndex = 5
-	        Me.Controls.Add(Me._connectedServersList)
+	        Me._connectedServersList.Location = New System.Drawing.Point(10, 20)
+	        Me._connectedServersList.Size = New System.Drawing.Size(256, 276)
+	        Me._connectedServersList.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
+	        Me._connectedServersList.IntegralHeight = False
+	        Me._connectedServersList.TabIndex = 0
+	        '
+	        '_addButton
+	        '
+	        Me._addButton.Name = "_addButton"
+	        Me._addButton.Location = New System.Drawing.Point(10, 306)
+	        Me._addButton.Size = New System.Drawing.Size(70, 24)
+	        Me._addButton.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left
+	        Me._addButton.TabIndex = 1
+	        Me._addButton.Text = "&Add"
+	        '
+	        '_removeButton
+	        '
+	        Me._removeButton.Name = "_removeButton"
+	        Me._removeButton.Location = New System.Drawing.Point(86, 306)
+	        Me._removeButton.Size = New System.Drawing.Size(70, 24)
+	        Me._removeButton.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left
+	        Me._removeButton.TabIndex = 2
+	        Me._removeButton.Text = "&Remove"
+	        '
+	        '_multDbButton: another database on the selected server
+	        '
+	        Me._multDbButton.Name = "_multDbButton"
+	        Me._multDbButton.Location = New System.Drawing.Point(162, 306)
+	        Me._multDbButton.Size = New System.Drawing.Size(104, 24)
+	        Me._multDbButton.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left
+	        Me._multDbButton.TabIndex = 3
+	        Me._multDbButton.Text = "Add &Database"
+	        '
+	        '_serverTypeGroup
+	        '
+	        Me._serverTypeGroup.Name = "_serverTypeGroup"
+	        Me._serverTypeGroup.Location = New System.Drawing.Point(284, 0)
+	        Me._serverTypeGroup.Size = New System.Drawing.Size(444, 72)
+	        Me._serverTypeGroup.TabIndex = 1
+	        Me._serverTypeGroup.Text = "Database Server Type"
+	        Me._serverTypeGroup.Controls.Add(Me._accessRadio)
+	        Me._serverTypeGroup.Controls.Add(Me._accessTip)
+	        Me._serverTypeGroup.Controls.Add(Me._sqlServerRadio)
+	        Me._serverTypeGroup.Controls.Add(Me._sqlServerTip)
+	        Me._serverTypeGroup.Controls.Add(Me._mySqlRadio)
+	        Me._serverTypeGroup.Controls.Add(Me._mySqlTip)
+	        Me._serverTypeGroup.Controls.Add(Me._oracleRadio)
+	        Me._serverTypeGroup.Controls.Add(Me._oracleTip)
+	        '
+	        '_accessRadio
+	        '
+	        Me._accessRadio.Name = "_accessRadio"
+	        Me._accessRadio.Location = New System.Drawing.Point(12, 20)
+	        Me._accessRadio.Size = New System.Drawing.Size(180, 20)
+	        Me._accessRadio.TabIndex = 0
+	        Me._accessRadio.Text = "Microsoft Access"
+	        Me._accessTip.Name = "_accessTip"
+	        Me._accessTip.Location = New System.Drawing.Point(194, 22)
+	        Me._accessTip.Size = New System.Drawing.Size(16, 16)
+	        Me._accessTip.TabStop = False
+	        '
+	        '_sqlServerRadio
+	        '
+	        Me._sqlServerRadio.Name = "_sqlServerRadio"
+	        Me._sqlServerRadio.Location = New System.Drawing.Point(12, 44)
+	        Me._sqlServerRadio.Size = New System.Drawing.Size(180, 20)
+	        Me._sqlServerRadio.TabIndex = 1
+	        Me._sqlServerRadio.Text = "Microsoft SQL Server"
+	        Me._sqlServerTip.Name = "_sqlServerTip"
+	        Me._sqlServerTip.Location = New System.Drawing.Point(194, 46)
+	        Me._sqlServerTip.Size = New System.Drawing.Size(16, 16)
+	        Me._sqlServerTip.TabStop = False
+	        '
+	        '_mySqlRadio
+	        '
+	        Me._mySqlRadio.Name = "_mySqlRadio"
+	        Me._mySqlRadio.Location = New System.Drawing.Point(232, 20)
+	        Me._mySqlRadio.Size = New System.Drawing.Size(180, 20)
+	        Me._mySqlRadio.TabIndex = 2
+	        Me._mySqlRadio.Text = "MySQL"
+	        Me._mySqlTip.Name = "_mySqlTip"
+	        Me._mySqlTip.Location = New System.Drawing.Point(414, 22)
+	        Me._mySqlTip.Size = New System.Drawing.Size(16, 16)
+	        Me._mySqlTip.TabStop = False
+	        '
+	        '_oracleRadio
+	        '
+	        Me._oracleRadio.Name = "_oracleRadio"
+	        Me._oracleRadio.Location = New System.Drawing.Point(232, 44)
+	        Me._oracleRadio.Size = New System.Drawing.Size(180, 20)
+	        Me._oracleRadio.TabIndex = 3
+	        Me._oracleRadio.Text = "Oracle"
+	        Me._oracleTip.Name = "_oracleTip"
+	        Me._oracleTip.Location = New System.Drawing.Point(414, 46)
+	        Me._oracleTip.Size = New System.Drawing.Size(16, 16)
+	        Me._oracleTip.TabStop = False
+	        '
+	        '_connectionInfoPanel: holds ConnectionInfoControl
+	        '
+	        Me._connectionInfoPanel.Name = "_connectionInfoPanel"
+	        Me._connectionInfoPanel.Location = New System.Drawing.Point(284, 80)
+	        Me._connectionInfoPanel.Size = New System.Drawing.Size(444, 130)
+	        Me._connectionInfoPanel.TabIndex = 2
+	        Me.Controls.Add(Me._serverTypeGroup)
+	        Me.Controls.Add(Me._connectionInfoPanel)
 	        '
 	        '_helpLinksPanel
 	        '
 	        Me._helpLinksPanel.Name = "_helpLinksPanel"
-	        Me._helpLinksPanel.Location = New System.Drawing.Point(8, 404)
-	        Me._helpLinksPanel.Size = New System.Drawing.Size(320, 96)
-	        Me._helpLinksPanel.TabIndex = 6
+	        Me._helpLinksPanel.Location = New System.Drawing.Point(284, 216)
+	        Me._helpLinksPanel.Size = New System.Drawing.Size(444, 124)
+	        Me._helpLinksPanel.TabIndex = 3
+	        Me._helpLinksPanel.Controls.Add(Me._helpTextBox)
+	        Me._helpLinksPanel.Controls.Add(Me._systemRequirementsLink)
+	        Me._helpLinksPanel.Controls.Add(Me._productionServerLink)
 	        Me.Controls.Add(Me._helpLinksPanel)
 	        '
 	        '_helpTextBox
 	        '
 	        Me._helpTextBox.Name = "_helpTextBox"
-	        Me._helpTextBox.Location = New System.Drawing.Point(8, 506)
-	        Me._helpTextBox.Size = New System.Drawing.Size(320, 20)
-	        Me._helpTextBox.TabIndex = 7
-	        Me.Controls.Add(Me._helpTextBox)
+	        Me._helpTextBox.Location = New System.Drawing.Point(8, 0)
+	        Me._helpTextBox.Size = New System.Drawing.Size(430, 64)
+	        Me._helpTextBox.Multiline = True
+	        Me._helpTextBox.ReadOnly = True
+	        Me._helpTextBox.BorderStyle = System.Windows.Forms.BorderStyle.None
+	        Me._helpTextBox.TabStop = False
+	        Me._helpTextBox.Text = "Click Add to add a database server, choose its type and enter its connection information. " & _
+	            "Add Database adds another database of the selected server. The connection is tested when you click Next or Finish."
 	        '
 	        '_systemRequirementsLink
 	        '
 	        Me._systemRequirementsLink.Name = "_systemRequirementsLink"
-	        Me._systemRequirementsLink.Location = New System.Drawing.Point(8, 532)
-	        Me._systemRequirementsLink.Size = New System.Drawing.Size(320, 20)
-	        Me._systemRequirementsLink.TabIndex = 8
+	        Me._systemRequirementsLink.Location = New System.Drawing.Point(8, 72)
+	        Me._systemRequirementsLink.Size = New System.Drawing.Size(300, 18)
+	        Me._systemRequirementsLink.TabIndex = 0
 	        Me._systemRequirementsLink.Text = "System Requirements"
-	        Me.Controls.Add(Me._systemRequirementsLink)
 	        '
 	        '_productionServerLink
 	        '
 	        Me._productionServerLink.Name = "_productionServerLink"
-	        Me._productionServerLink.Location = New System.Drawing.Point(8, 558)
-	        Me._productionServerLink.Size = New System.Drawing.Size(320, 20)
-	        Me._productionServerLink.TabIndex = 9
+	        Me._productionServerLink.Location = New System.Drawing.Point(8, 96)
+	        Me._productionServerLink.Size = New System.Drawing.Size(300, 18)
+	        Me._productionServerLink.TabIndex = 1
 	        Me._productionServerLink.Text = "Production Server"
-	        Me.Controls.Add(Me._productionServerLink)
-	        '
-	        '_serverTypeGroup
-	        '
-	        Me._serverTypeGroup.Name = "_serverTypeGroup"
-	        Me._serverTypeGroup.Location = New System.Drawing.Point(8, 584)
-	        Me._serverTypeGroup.Size = New System.Drawing.Size(320, 96)
-	        Me._serverTypeGroup.TabIndex = 10
-	        Me._serverTypeGroup.Text = "Server Type Group"
-	        Me.Controls.Add(Me._serverTypeGroup)
-	        '
-	        '_oracleRadio
-	        '
-	        Me._oracleRadio.Name = "_oracleRadio"
-	        Me._oracleRadio.Location = New System.Drawing.Point(8, 686)
-	        Me._oracleRadio.Size = New System.Drawing.Size(320, 20)
-	        Me._oracleRadio.TabIndex = 11
-	        Me._oracleRadio.Text = "Oracle"
-	        Me.Controls.Add(Me._oracleRadio)
-	        '
-	        '_accessRadio
-	        '
-	        Me._accessRadio.Name = "_accessRadio"
-	        Me._accessRadio.Location = New System.Drawing.Point(8, 712)
-	        Me._accessRadio.Size = New System.Drawing.Size(320, 20)
-	        Me._accessRadio.TabIndex = 12
-	        Me._accessRadio.Text = "Access"
-	        Me.Controls.Add(Me._accessRadio)
-	        '
-	        '_sqlServerRadio
-	        '
-	        Me._sqlServerRadio.Name = "_sqlServerRadio"
-	        Me._sqlServerRadio.Location = New System.Drawing.Point(8, 738)
-	        Me._sqlServerRadio.Size = New System.Drawing.Size(320, 20)
-	        Me._sqlServerRadio.TabIndex = 13
-	        Me._sqlServerRadio.Text = "Sql Server"
-	        Me.Controls.Add(Me._sqlServerRadio)
-	        '
-	        '_connectionInfoPanel
-	        '
-	        Me._connectionInfoPanel.Name = "_connectionInfoPanel"
-	        Me._connectionInfoPanel.Location = New System.Drawing.Point(8, 764)
-	        Me._connectionInfoPanel.Size = New System.Drawing.Size(320, 96)
-	        Me._connectionInfoPanel.TabIndex = 14
-	        Me.Controls.Add(Me._connectionInfoPanel)
-	        '
-	        '_mySqlRadio
-	        '
-	        Me._mySqlRadio.Name = "_mySqlRadio"
-	        Me._mySqlRadio.Location = New System.Drawing.Point(8, 866)
-	        Me._mySqlRadio.Size = New System.Drawing.Size(320, 20)
-	        Me._mySqlRadio.TabIndex = 15
-	        Me._mySqlRadio.Text = "My Sql"
-	        Me.Controls.Add(Me._mySqlRadio)
-	        '
-	        '_accessTip
-	        '
-	        Me._accessTip.Name = "_accessTip"
-	        Me._accessTip.Location = New System.Drawing.Point(8, 892)
-	        Me._accessTip.Size = New System.Drawing.Size(16, 16)
-	        Me._accessTip.TabIndex = 16
-	        Me.Controls.Add(Me._accessTip)
-	        '
-	        '_sqlServerTip
-	        '
-	        Me._sqlServerTip.Name = "_sqlServerTip"
-	        Me._sqlServerTip.Location = New System.Drawing.Point(8, 914)
-	        Me._sqlServerTip.Size = New System.Drawing.Size(16, 16)
-	        Me._sqlServerTip.TabIndex = 17
-	        Me.Controls.Add(Me._sqlServerTip)
-	        '
-	        '_oracleTip
-	        '
-	        Me._oracleTip.Name = "_oracleTip"
-	        Me._oracleTip.Location = New System.Drawing.Point(8, 936)
-	        Me._oracleTip.Size = New System.Drawing.Size(16, 16)
-	        Me._oracleTip.TabIndex = 18
-	        Me.Controls.Add(Me._oracleTip)
-	        '
-	        '_mySqlTip
-	        '
-	        Me._mySqlTip.Name = "_mySqlTip"
-	        Me._mySqlTip.Location = New System.Drawing.Point(8, 958)
-	        Me._mySqlTip.Size = New System.Drawing.Size(16, 16)
-	        Me._mySqlTip.TabIndex = 19
-	        Me.Controls.Add(Me._mySqlTip)
 	        '
 	        'DatabaseServerSelection
 	        '
 	        Me.AutoScroll = True
-	        Me.Size = New System.Drawing.Size(480, 640)
+	        Me.Size = New System.Drawing.Size(736, 344)
 	        Me.Name = "DatabaseServerSelection"
 	        Me.ResumeLayout(False)
 	    End Sub

@@ -27,11 +27,18 @@ Namespace DesignerUI
 			Set(ByVal Value As Control)
 				If _connectionInfoControl IsNot Nothing Then
 					_connectionInfoPanel.Controls.Remove(_connectionInfoControl)
+					If TypeOf _connectionInfoControl Is DatabaseConnectionInfo Then
+						RemoveHandler CType(_connectionInfoControl, DatabaseConnectionInfo).Changed, AddressOf ConnectionInfo_Changed
+					End If
 				End If
 				_connectionInfoControl = Value
 				If Value IsNot Nothing Then
 					Value.Dock = DockStyle.Fill
 					_connectionInfoPanel.Controls.Add(Value)
+					If TypeOf Value Is DatabaseConnectionInfo Then
+						AddHandler CType(Value, DatabaseConnectionInfo).Changed, AddressOf ConnectionInfo_Changed
+						CType(Value, DatabaseConnectionInfo).ShowConnection(Me.CurrentConnection)
+					End If
 				End If
 			End Set
 		End Property
@@ -101,6 +108,111 @@ Namespace DesignerUI
 
 		Private Sub InitializeControls()
 			_connectedServersList.DisplayMember = "DatabaseServerDisplayName"
+			_connectedServersList.FormattingEnabled = True
+			_accessTip.InfoText = "A Microsoft Access database file (.mdb), read through the Jet 4.0 or ACE 12.0 OLE DB provider."
+			_sqlServerTip.InfoText = "A Microsoft SQL Server database, read through its OLE DB provider."
+			_mySqlTip.InfoText = "A MySQL (or MariaDB) database, read through MySql.Data."
+			_oracleTip.InfoText = "An Oracle database, read through System.Data.OracleClient."
+			ShowCurrentConnection()
+		End Sub
+
+		' Connections added or edited in the list since it was filled; Next or Finish tests and
+		' writes them (ValidateSelection).
+		Private ReadOnly _changedConnections As New ArrayList
+		Private _shownDatabaseName As String
+
+		''' <summary>
+		''' Shows the selected connection in the connection information and checks its type of
+		''' server; with none selected the fields and types are disabled.
+		''' </summary>
+		Private Sub ShowCurrentConnection()
+			Dim connection As DatabaseConnection = Me.CurrentConnection
+			BeginLoad()
+			Try
+				If TypeOf _connectionInfoControl Is DatabaseConnectionInfo Then
+					CType(_connectionInfoControl, DatabaseConnectionInfo).ShowConnection(connection)
+				End If
+				_serverTypeGroup.Enabled = (connection IsNot Nothing)
+				_multDbButton.Enabled = (connection IsNot Nothing)
+				If connection Is Nothing Then
+					_shownDatabaseName = Nothing
+					Return
+				End If
+				_shownDatabaseName = connection.DatabaseName
+				Select Case connection.TypeOfServer
+					Case DatabaseConnection.ServerType.MicrosoftAccess : _accessRadio.Checked = True
+					Case DatabaseConnection.ServerType.MySqlServer : _mySqlRadio.Checked = True
+					Case DatabaseConnection.ServerType.OracleServer : _oracleRadio.Checked = True
+					Case Else : _sqlServerRadio.Checked = True
+				End Select
+			Finally
+				EndLoad()
+			End Try
+		End Sub
+
+		''' <summary>
+		''' The user changed the selected connection's information: it is tested and written on
+		''' Next or Finish. Changing the database of a connection the application has already
+		''' raises ChangingDatabaseInConnection.
+		''' </summary>
+		Private Sub ConnectionInfo_Changed(ByVal sender As Object, ByVal e As EventArgs)
+			Dim connection As DatabaseConnection = Me.CurrentConnection
+			If connection Is Nothing Then Return
+			If Not _changedConnections.Contains(connection) Then _changedConnections.Add(connection)
+			' The list shows the server as typed.
+			RedisplaySelectedConnection()
+			If connection.ConnectionName <> DatabaseConnectionManager.NewConnectionLabel AndAlso _
+					String.Compare(connection.DatabaseName, _shownDatabaseName, True) <> 0 Then
+				_shownDatabaseName = connection.DatabaseName
+				RaiseEvent ChangingDatabaseInConnection(Me, EventArgs.Empty)
+			End If
+			OnConnectionChanged()
+		End Sub
+
+		Private Sub RedisplaySelectedConnection()
+			BeginLoad()
+			Try
+				_connectedServersList.Items(_connectedServersList.SelectedIndex) = _connectedServersList.SelectedItem
+			Finally
+				EndLoad()
+			End Try
+		End Sub
+
+		Private Sub ServerType_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _accessRadio.CheckedChanged, _sqlServerRadio.CheckedChanged, _mySqlRadio.CheckedChanged, _oracleRadio.CheckedChanged
+			Dim connection As DatabaseConnection = Me.CurrentConnection
+			If IsLoading() OrElse connection Is Nothing OrElse Not CType(sender, RadioButton).Checked Then Return
+			connection.TypeOfServer = SelectedServerType()
+			ShowCurrentConnection()
+			ConnectionInfo_Changed(sender, e)
+		End Sub
+
+		Private Function SelectedServerType() As DatabaseConnection.ServerType
+			If _accessRadio.Checked Then Return DatabaseConnection.ServerType.MicrosoftAccess
+			If _mySqlRadio.Checked Then Return DatabaseConnection.ServerType.MySqlServer
+			If _oracleRadio.Checked Then Return DatabaseConnection.ServerType.OracleServer
+			Return DatabaseConnection.ServerType.MicrosoftSqlServer
+		End Function
+
+		Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _addButton.Click
+			MenuHandler(True)
+		End Sub
+
+		''' <summary>
+		''' Another database of the selected server: a new connection with its server, type and
+		''' account, whose database the user enters.
+		''' </summary>
+		Private Sub btnMultDb_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _multDbButton.Click
+			Dim current As DatabaseConnection = Me.CurrentConnection
+			If current Is Nothing OrElse Not CheckMultipleDatabasesAvailable() Then Return
+			Dim connection As New DatabaseConnection(current)
+			connection.ConnectionName = DatabaseConnectionManager.NewConnectionLabel
+			connection.DatabaseName = ""
+			LoadConnection(connection)
+		End Sub
+
+		' A connection without a server yet is listed as a new server.
+		Private Sub lstConnectedServers_Format(ByVal sender As Object, ByVal e As ListControlConvertEventArgs) Handles _connectedServersList.Format
+			If String.IsNullOrEmpty(TryCast(e.Value, String)) Then e.Value = DatabaseConnectionManager.NewServerLabel
 		End Sub
 
 		''' <summary>
@@ -113,6 +225,7 @@ Namespace DesignerUI
 			BeginLoad()
 			Try
 				_connectedServersList.Items.Clear()
+				_changedConnections.Clear()
 				Me.ServerList = DesignerUtilities2.CreateDataAccess().GetConnections()
 				For Each connection As DatabaseConnection In Me.ServerList
 					_connectedServersList.Items.Add(connection)
@@ -120,6 +233,7 @@ Namespace DesignerUI
 				If _connectedServersList.Items.Count > 0 Then _connectedServersList.SelectedIndex = 0
 				Me.CurrentListIndex = _connectedServersList.SelectedIndex
 				_removeButton.Enabled = (_connectedServersList.Items.Count > 0)
+				ShowCurrentConnection()
 			Finally
 				EndLoad()
 				RaiseEvent EndProcessing(Me, EventArgs.Empty)
@@ -132,10 +246,18 @@ Namespace DesignerUI
 		Friend Sub LoadConnection(ByVal connection As DatabaseConnection)
 			If connection Is Nothing Then Return
 			Dim index As Integer = IndexOfConnection(connection.ConnectionName)
-			If index < 0 Then index = _connectedServersList.Items.Add(connection)
+			If index < 0 Then
+				If connection.ConnectionName = DatabaseConnectionManager.NewConnectionLabel Then
+					' A new connection gets the type of server checked now.
+					connection.TypeOfServer = SelectedServerType()
+					_changedConnections.Add(connection)
+				End If
+				index = _connectedServersList.Items.Add(connection)
+			End If
 			_connectedServersList.SelectedIndex = index
 			Me.CurrentListIndex = index
 			_removeButton.Enabled = True
+			ShowCurrentConnection()
 			OnConnectionChanged()
 		End Sub
 
@@ -175,11 +297,13 @@ Namespace DesignerUI
 			Dim index As Integer = _connectedServersList.SelectedIndex
 			_connectedServersList.Items.RemoveAt(index)
 			Me.ServerList.Remove(connection)
+			_changedConnections.Remove(connection)
 			If _connectedServersList.Items.Count > 0 Then
 				_connectedServersList.SelectedIndex = Math.Min(index, _connectedServersList.Items.Count - 1)
 			End If
 			Me.CurrentListIndex = _connectedServersList.SelectedIndex
 			_removeButton.Enabled = (_connectedServersList.Items.Count > 0)
+			ShowCurrentConnection()
 			OnConnectionChanged()
 		End Sub
 
@@ -207,18 +331,42 @@ Namespace DesignerUI
 		End Function
 
 		''' <summary>
-		''' False, after raising ConnectionValidationFailed, when no server is selected.
+		''' False, after telling the user what is missing and raising ConnectionValidationFailed,
+		''' when no server is selected or the selected connection names none.
 		''' </summary>
 		Friend Function ValidateCurrentServer() As Boolean
 			If String.IsNullOrEmpty(Me.CurrentServer) Then
+				Dim message As String
+				If Me.CurrentConnection Is Nothing Then
+					message = "Click Add to add the database server of your application."
+				ElseIf Me.CurrentConnection.TypeOfServer = DatabaseConnection.ServerType.MicrosoftAccess Then
+					message = "Please enter the Microsoft Access database file of the connection."
+				Else
+					message = "Please enter the name of the database server of the connection."
+				End If
+				DesignerUtilities2.ShowMessage(Me, "Application Wizard", message)
 				RaiseEvent ConnectionValidationFailed(Me, EventArgs.Empty)
 				Return False
 			End If
 			Return True
 		End Function
 
+		''' <summary>
+		''' Checks the selected server, then tests each connection added or changed in the list and
+		''' writes it to the application; the first that fails is selected and False returned.
+		''' </summary>
 		Friend Function ValidateSelection() As Boolean
 			If Not ValidateCurrentServer() Then Return False
+			For Each connection As DatabaseConnection In _changedConnections.ToArray()
+				_connectedServersList.SelectedItem = connection
+				Dim isNew As Boolean = (connection.ConnectionName = DatabaseConnectionManager.NewConnectionLabel)
+				If Not ValidateCurrentServer() OrElse Not ValidateConnection(connection) Then Return False
+				_changedConnections.Remove(connection)
+				RedisplaySelectedConnection()
+				Dim action As EntityChangeEventArgs.EntityAction = EntityChangeEventArgs.EntityAction.Changed
+				If isNew Then action = EntityChangeEventArgs.EntityAction.Added
+				RaiseEvent ConnectionChanged(Me, New EntityChangeEventArgs(EntityChangeEventArgs.EntityType.DBConnection, action, connection.ConnectionName, False))
+			Next
 			Me.ConnectionInformationChanged = False
 			Return True
 		End Function
@@ -240,6 +388,7 @@ Namespace DesignerUI
 
 		Private Sub lstConnectedServers_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _connectedServersList.SelectedIndexChanged
 			If IsLoading() Then Return
+			ShowCurrentConnection()
 			Me.CurrentListIndex = _connectedServersList.SelectedIndex
 			OnConnectionChanged()
 		End Sub

@@ -148,9 +148,23 @@ Namespace DesignerUI
 #End Region
 
 
+		''' <summary>
+		''' Tests the connection against its server; a connection that opens is written to the
+		''' application (added, or updated when it has an entry already), one that does not gives
+		''' the user the server's message and raises ConnectionValidationFailed.
+		''' </summary>
 		Friend Function ValidateConnection(ByVal connection As DatabaseConnection) As Boolean
 			Dim manager As DatabaseConnectionManager = DesignerUtilities2.CreateDataAccess()
-			Dim isValid As Boolean
+			Dim message As String = ""
+			Dim isValid As Boolean = SchemaLookup.VerifyConnection(connection, message, True)
+			If Not isValid Then
+				DesignerUtilities2.ShowMessage(Me, "Application Wizard", message)
+				RaiseEvent ConnectionValidationFailed(Me, EventArgs.Empty)
+			ElseIf manager.GetConnection(connection.ConnectionName) Is Nothing Then
+				isValid = manager.AddConnection(connection)
+			Else
+				isValid = manager.UpdateConnection(connection)
+			End If
 			Return isValid
 		End Function
 

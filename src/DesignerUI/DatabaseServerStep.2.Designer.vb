@@ -79,7 +79,7 @@ Namespace DesignerUI
             Me.userDatabaseServerSelection1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                         Or System.Windows.Forms.AnchorStyles.Left) _
                         Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-            Me.userDatabaseServerSelection1.ConnectionInfoControl = Nothing
+            Me.userDatabaseServerSelection1.ConnectionInfoControl = New GalvaVik.DesignerUI.DatabaseConnectionInfo
             Me.userDatabaseServerSelection1.ConnectionInformationChanged = False
             Me.userDatabaseServerSelection1.CurrentListIndex = -2
             Me.userDatabaseServerSelection1.Location = New System.Drawing.Point(0, 24)

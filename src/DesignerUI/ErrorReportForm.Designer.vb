@@ -55,36 +55,36 @@ Partial Class ErrorReportForm
         'HeaderLabelControl
         '
         Me.HeaderLabelControl.Name = "HeaderLabelControl"
-        Me.HeaderLabelControl.Location = New System.Drawing.Point(8, 8)
-        Me.HeaderLabelControl.Size = New System.Drawing.Size(320, 20)
+        Me.HeaderLabelControl.Location = New System.Drawing.Point(12, 12)
+        Me.HeaderLabelControl.Size = New System.Drawing.Size(456, 20)
         Me.HeaderLabelControl.TabIndex = 0
-        Me.HeaderLabelControl.Text = "Header Label"
+        Me.HeaderLabelControl.Text = "GalvaVik Designer has encountered an error."
         Me.Controls.Add(Me.HeaderLabelControl)
         '
         'ErrorMessageLabelControl
         '
         Me.ErrorMessageLabelControl.Name = "ErrorMessageLabelControl"
-        Me.ErrorMessageLabelControl.Location = New System.Drawing.Point(8, 34)
-        Me.ErrorMessageLabelControl.Size = New System.Drawing.Size(320, 20)
+        Me.ErrorMessageLabelControl.Location = New System.Drawing.Point(12, 40)
+        Me.ErrorMessageLabelControl.Size = New System.Drawing.Size(456, 60)
         Me.ErrorMessageLabelControl.TabIndex = 1
-        Me.ErrorMessageLabelControl.Text = "Error Message Label"
+        Me.ErrorMessageLabelControl.Text = ""
         Me.Controls.Add(Me.ErrorMessageLabelControl)
         '
         'StackTraceTextBoxControl
         '
         Me.StackTraceTextBoxControl.Name = "StackTraceTextBoxControl"
-        Me.StackTraceTextBoxControl.Location = New System.Drawing.Point(8, 60)
-        Me.StackTraceTextBoxControl.Size = New System.Drawing.Size(320, 20)
+        Me.StackTraceTextBoxControl.Location = New System.Drawing.Point(12, 236)
+        Me.StackTraceTextBoxControl.Size = New System.Drawing.Size(456, 270)
         Me.StackTraceTextBoxControl.TabIndex = 2
         Me.Controls.Add(Me.StackTraceTextBoxControl)
         '
         'StackTraceButtonControl
         '
         Me.StackTraceButtonControl.Name = "StackTraceButtonControl"
-        Me.StackTraceButtonControl.Location = New System.Drawing.Point(8, 86)
-        Me.StackTraceButtonControl.Size = New System.Drawing.Size(90, 24)
+        Me.StackTraceButtonControl.Location = New System.Drawing.Point(12, 196)
+        Me.StackTraceButtonControl.Size = New System.Drawing.Size(100, 24)
         Me.StackTraceButtonControl.TabIndex = 3
-        Me.StackTraceButtonControl.Text = "Stack Trace Button"
+        Me.StackTraceButtonControl.Text = "Show Details"
         Me.Controls.Add(Me.StackTraceButtonControl)
         '
         'ExplanationLabelControl
@@ -93,16 +93,18 @@ Partial Class ErrorReportForm
         Me.ExplanationLabelControl.Location = New System.Drawing.Point(8, 116)
         Me.ExplanationLabelControl.Size = New System.Drawing.Size(320, 20)
         Me.ExplanationLabelControl.TabIndex = 4
-        Me.ExplanationLabelControl.Text = "Explanation Label"
+        Me.ExplanationLabelControl.Text = ""
+        Me.ExplanationLabelControl.Visible = False
         Me.Controls.Add(Me.ExplanationLabelControl)
         '
         'SendButtonControl
         '
         Me.SendButtonControl.Name = "SendButtonControl"
-        Me.SendButtonControl.Location = New System.Drawing.Point(8, 142)
-        Me.SendButtonControl.Size = New System.Drawing.Size(90, 24)
+        Me.SendButtonControl.Location = New System.Drawing.Point(368, 196)
+        Me.SendButtonControl.Size = New System.Drawing.Size(100, 24)
         Me.SendButtonControl.TabIndex = 5
-        Me.SendButtonControl.Text = "Send Button"
+        Me.SendButtonControl.Text = "OK"
+        Me.SendButtonControl.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Controls.Add(Me.SendButtonControl)
         '
         'PleaseSendLabel
@@ -111,7 +113,8 @@ Partial Class ErrorReportForm
         Me.PleaseSendLabel.Location = New System.Drawing.Point(8, 172)
         Me.PleaseSendLabel.Size = New System.Drawing.Size(320, 20)
         Me.PleaseSendLabel.TabIndex = 6
-        Me.PleaseSendLabel.Text = "Please Send"
+        Me.PleaseSendLabel.Text = ""
+        Me.PleaseSendLabel.Visible = False
         Me.Controls.Add(Me.PleaseSendLabel)
         '
         'SymptomDescriptionTextBoxControl
@@ -120,6 +123,7 @@ Partial Class ErrorReportForm
         Me.SymptomDescriptionTextBoxControl.Location = New System.Drawing.Point(8, 198)
         Me.SymptomDescriptionTextBoxControl.Size = New System.Drawing.Size(320, 20)
         Me.SymptomDescriptionTextBoxControl.TabIndex = 7
+        Me.SymptomDescriptionTextBoxControl.Visible = False
         Me.Controls.Add(Me.SymptomDescriptionTextBoxControl)
         '
         'SymptomLabel
@@ -128,7 +132,8 @@ Partial Class ErrorReportForm
         Me.SymptomLabel.Location = New System.Drawing.Point(8, 224)
         Me.SymptomLabel.Size = New System.Drawing.Size(320, 20)
         Me.SymptomLabel.TabIndex = 8
-        Me.SymptomLabel.Text = "Symptom"
+        Me.SymptomLabel.Text = ""
+        Me.SymptomLabel.Visible = False
         Me.Controls.Add(Me.SymptomLabel)
         '
         'ReportItCheckBoxControl
@@ -137,31 +142,39 @@ Partial Class ErrorReportForm
         Me.ReportItCheckBoxControl.Location = New System.Drawing.Point(8, 250)
         Me.ReportItCheckBoxControl.Size = New System.Drawing.Size(320, 20)
         Me.ReportItCheckBoxControl.TabIndex = 9
-        Me.ReportItCheckBoxControl.Text = "Report It Check Box"
+        Me.ReportItCheckBoxControl.Text = ""
+        Me.ReportItCheckBoxControl.Visible = False
         Me.Controls.Add(Me.ReportItCheckBoxControl)
         '
         'DoNotShowAnyErrorsCheckBox
         '
         Me.DoNotShowAnyErrorsCheckBox.Name = "DoNotShowAnyErrorsCheckBox"
-        Me.DoNotShowAnyErrorsCheckBox.Location = New System.Drawing.Point(8, 276)
-        Me.DoNotShowAnyErrorsCheckBox.Size = New System.Drawing.Size(320, 20)
+        Me.DoNotShowAnyErrorsCheckBox.Location = New System.Drawing.Point(12, 132)
+        Me.DoNotShowAnyErrorsCheckBox.Size = New System.Drawing.Size(456, 20)
         Me.DoNotShowAnyErrorsCheckBox.TabIndex = 10
-        Me.DoNotShowAnyErrorsCheckBox.Text = "Do Not Show Any Errors"
+        Me.DoNotShowAnyErrorsCheckBox.Text = "Do not show any errors again"
         Me.Controls.Add(Me.DoNotShowAnyErrorsCheckBox)
         '
         'DoNotShowThisErrorsCheckBox
         '
         Me.DoNotShowThisErrorsCheckBox.Name = "DoNotShowThisErrorsCheckBox"
-        Me.DoNotShowThisErrorsCheckBox.Location = New System.Drawing.Point(8, 302)
-        Me.DoNotShowThisErrorsCheckBox.Size = New System.Drawing.Size(320, 20)
+        Me.DoNotShowThisErrorsCheckBox.Location = New System.Drawing.Point(12, 108)
+        Me.DoNotShowThisErrorsCheckBox.Size = New System.Drawing.Size(456, 20)
         Me.DoNotShowThisErrorsCheckBox.TabIndex = 11
-        Me.DoNotShowThisErrorsCheckBox.Text = "Do Not Show This Errors"
+        Me.DoNotShowThisErrorsCheckBox.Text = "Do not show this error again"
         Me.Controls.Add(Me.DoNotShowThisErrorsCheckBox)
         '
         'ErrorReportForm
         '
-        Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(480, 336)
+        ' The report goes nowhere in this build, so its send controls stay hidden and the send
+        ' button closes the box as its OK button.
+        Me.AcceptButton = Me.SendButtonControl
+        Me.CancelButton = Me.SendButtonControl
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.ClientSize = New System.Drawing.Size(480, 254)
         Me.Name = "ErrorReportForm"
         Me.ResumeLayout(False)
     End Sub

@@ -57,7 +57,7 @@ Namespace DesignerUI
             Me.DatabaseServerSelection1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                         Or System.Windows.Forms.AnchorStyles.Left) _
                         Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-            Me.DatabaseServerSelection1.ConnectionInfoControl = Nothing
+            Me.DatabaseServerSelection1.ConnectionInfoControl = New GalvaVik.DesignerUI.DatabaseConnectionInfo
             Me.DatabaseServerSelection1.ConnectionInformationChanged = False
             Me.DatabaseServerSelection1.CurrentListIndex = CType(-2, Short)
             Me.DatabaseServerSelection1.Location = New System.Drawing.Point(6, 16)

@@ -112,10 +112,10 @@ Public Class JobsDbTests
     Public Sub NewDatabaseConnectionOpensTheWizardAtTheServerStepWithANewConnection()
         Dim stepName As String = Nothing
         Dim connectionName As String = Nothing
-        WhenShown(Of AppWizard)(Sub(wizard)
-                                    stepName = wizard.GetCurrentStep().Name
-                                    connectionName = CType(wizard.GetStep(AppWizard.DatabaseServerStepName), DatabaseServerStep).userDatabaseServerSelection1.CurrentConnection.ConnectionName
-                                End Sub)
+        WhenShown(Of AppWizardDialog)(Sub(dialog)
+                                          stepName = dialog.WizardRef.GetCurrentStep().Name
+                                          connectionName = CType(dialog.WizardRef.GetStep(AppWizard.DatabaseServerStepName), DatabaseServerStep).userDatabaseServerSelection1.CurrentConnection.ConnectionName
+                                      End Sub)
 
         ProjectMenuHandler.NewDatabaseConnection()
 

@@ -603,16 +603,19 @@ Partial Friend Class MainForm
         End If
         _wizardInitialStep = initialStep
         _wizardCreateNewConnection = createNewConnection
-        Dim wizard As New AppWizard(mode, initialStep, createNewConnection)
-        If mode = AppWizard.EditMode.EditAppliction Then
-            AddHandler wizard.Shown, AddressOf OnAppWizardShown
-        End If
-        _currentAppWizard = wizard
-        Try
-            wizard.ShowDialog(Me)
-        Finally
-            _currentAppWizard = Nothing
-        End Try
+        ' The wizard works inside its dialog, and both are disposed once it is closed, so the
+        ' steps of a closed wizard no longer listen to entity changes (View > Refresh).
+        Using dialog As New AppWizardDialog(mode, initialStep, createNewConnection, Nothing)
+            If mode = AppWizard.EditMode.EditAppliction Then
+                AddHandler dialog.Shown, AddressOf OnAppWizardShown
+            End If
+            _currentAppWizard = dialog.WizardRef
+            Try
+                dialog.ShowDialog(Me)
+            Finally
+                _currentAppWizard = Nothing
+            End Try
+        End Using
     End Sub
 
     ''' <summary>
@@ -621,7 +624,7 @@ Partial Friend Class MainForm
     ''' </summary>
     Friend Sub ClearAppWizard()
         If Not IsNothing(_currentAppWizard) Then
-            _currentAppWizard.Close()
+            _currentAppWizard.ParentForm.Close()
             _currentAppWizard = Nothing
         End If
     End Sub
@@ -727,7 +730,7 @@ Partial Friend Class MainForm
     Private _wizardCreateNewConnection As Boolean
 
     Private Sub OnAppWizardShown(ByVal sender As Object, ByVal e As EventArgs)
-        CType(sender, AppWizard).ViewStep(_wizardInitialStep, _wizardCreateNewConnection)
+        _currentAppWizard.ViewStep(_wizardInitialStep, _wizardCreateNewConnection)
     End Sub
 
 #End Region
