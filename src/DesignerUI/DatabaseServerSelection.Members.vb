@@ -290,7 +290,7 @@ Namespace DesignerUI
 		Friend Sub RemoveSelectedConnection(ByVal confirm As Boolean)
 			Dim connection As DatabaseConnection = Me.CurrentConnection
 			If connection Is Nothing Then Return
-			If confirm AndAlso MessageBox.Show(Me, "Remove the connection to " & connection.DatabaseServerDisplayName & "?", "Application Wizard", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then
+			If confirm AndAlso MessageBox.Show(Me, "Remove the connection to " & _connectedServersList.GetItemText(connection) & "?", "Application Wizard", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then
 				Return
 			End If
 			DesignerUtilities2.CreateDataAccess().RemoveConnection(connection.ConnectionName)
