@@ -536,7 +536,8 @@ Partial Public Class CustomizationSelectionStep
         ' Base Page rather than applying it in the context of a current user page,
         ' we must first make sure there exists at least one user page they can relate
         ' this customization to.
-        If CustomizationWizardDialog.Instance.CurrentNodeAtInvocation.LayoutFile Is Nothing OrElse _
+        If CustomizationWizardDialog.Instance.CurrentNodeAtInvocation Is Nothing OrElse _
+           CustomizationWizardDialog.Instance.CurrentNodeAtInvocation.LayoutFile Is Nothing OrElse _
            CustomizationWizardDialog.Instance.CurrentNodeAtInvocation.LayoutFile = "" Then
 
             ' first check if this customization is independent of a current page

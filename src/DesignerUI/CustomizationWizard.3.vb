@@ -204,6 +204,15 @@ Partial Public Class CustomizationWizard
             _finishStep = New FinishStep2
             AddStep(FinishStepName, _finishStep, finishStepImage, finishStepDisabledImage, "Finish", False)
         End If
+
+        ' Next and Back follow the order the steps were added in; Finish is offered on the last.
+        _introductionStep.NextStep = CustomizationSelectionStepName
+        _customizationSelectionStep.PreviousStep = IntroductionStepName
+        _customizationSelectionStep.NextStep = ParameterSubstitutionStepName
+        _parameterSubsitutionStep.PreviousStep = CustomizationSelectionStepName
+        _parameterSubsitutionStep.NextStep = FinishStepName
+        _finishStep.PreviousStep = ParameterSubstitutionStepName
+        _finishStep.IsFinish = True
     End Sub
 
     ''' <summary>
@@ -1464,7 +1473,8 @@ Partial Public Class CustomizationWizard
         Dim sourceFileText As String
 
         dalNode = MainForm.Instance.objTreeView.FindNodeByNodePath(treeNodeText)
-        subNode = CType((dalNode.FindNodeByKey(subNodeText, True)), TypedTreeNode)
+        ' An application whose explorer tree has no such node has no such file either.
+        subNode = If(dalNode Is Nothing, Nothing, CType((dalNode.FindNodeByKey(subNodeText, True)), TypedTreeNode))
         If Not subNode Is Nothing Then
             CustomizationWizardDialog.Instance.TreeNodeToSelect = subNode
             sourceFileText = subNode.Tag.ToString()

@@ -176,7 +176,7 @@ Namespace DesignerUI
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
             Dim versionStr As String = SharedUtils.GetVersionMajorMinorBuild()
-            Dim url As String = "http://www.galvavik.example/Designer/" & versionStr & "/pdf/Iron%20Speed%20Designer%20Application%20Developers%20Guide.pdf"
+            Dim url As String = "http://www.galvavik.example/Designer/" & versionStr & "/pdf/GalvaVik%20Designer%20Application%20Developers%20Guide.pdf"
             WebBrowserUtils.Browse(url)
 
             GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:ADG", False)
@@ -189,7 +189,7 @@ Namespace DesignerUI
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
             Dim versionStr As String = SharedUtils.GetVersionMajorMinorBuild()
-            Dim url As String = "http://www.galvavik.example/Designer/" & versionStr & "/pdf/Iron%20Speed%20Designer%20Installation%20Guide.pdf"
+            Dim url As String = "http://www.galvavik.example/Designer/" & versionStr & "/pdf/GalvaVik%20Designer%20Installation%20Guide.pdf"
             WebBrowserUtils.Browse(url)
 
             GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:InstallationGuide", False)

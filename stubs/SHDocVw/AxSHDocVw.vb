@@ -26,6 +26,19 @@ Namespace AxSHDocVw
             RaiseEvent DocumentComplete(Me, New DWebBrowserEvents2_DocumentCompleteEvent(Me, url))
         End Sub
 
+        ''' <summary>
+        ''' The ActiveX control is enabled or disabled as any control (the WinForms WebBrowser
+        ''' refuses its own Enabled).
+        ''' </summary>
+        Public Shadows Property Enabled() As Boolean
+            Get
+                Return CType(Me, Control).Enabled
+            End Get
+            Set(ByVal value As Boolean)
+                CType(Me, Control).Enabled = value
+            End Set
+        End Property
+
     End Class
 
 End Namespace

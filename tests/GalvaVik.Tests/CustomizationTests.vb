@@ -1,4 +1,8 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports GalvaVik.Designer
 Imports GalvaVik.DesignerUI
+Imports GalvaVik.DesignerUI.Main
 
 Public Class CustomizationTests
 
@@ -12,6 +16,46 @@ Public Class CustomizationTests
             ' Below the description and file name labels.
             Assert.True(editor.Top >= finishStep.lblFileName.Bottom)
         End Using
+    End Sub
+
+    ' Job 34: Customize > Code Customization Wizard pages Next to Finish and back, and Finish adds the
+    ' shipped "Show a Message Box" customization to the open application's base page.
+    <Fact>
+    Public Sub WizardPagesToFinishAndAddsTheCustomizationToTheApplicationsCode()
+        Dim app As String = Path.Combine(Path.GetTempPath(), "gvcust_" & Guid.NewGuid().ToString("N").Substring(0, 10))
+        ' The open application: its Web.config and its base page, as a new 2.0 application has them.
+        Dim basePage As String = Path.Combine(app, "App_Code", "Shared", "BaseApplicationPage.vb")
+        Directory.CreateDirectory(Path.GetDirectoryName(basePage))
+        File.WriteAllText(basePage, "Public Class BaseApplicationPage" & vbCrLf & "    Inherits System.Web.UI.Page" & vbCrLf & vbCrLf & "End Class" & vbCrLf)
+        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings /></configuration>")
+        SessionState.Item("AppDirectory") = app
+        AppInfoSettings.Current.SetOptionValue("FrameworkVersion", "2.0", Nothing)
+        Try
+            Using form As New MainForm(New String() {}), dialog As New CustomizationWizardDialog()
+                dialog.Show()
+                Dim wizard As CustomizationWizard = dialog.Wizard
+                Dim press As Action(Of String) = Sub(name) CType(wizard.Controls.Find(name, True)(0), Button).PerformClick()
+                Assert.Same(wizard._introductionStep, wizard.CurrentStep)
+                press("next")
+                Assert.Same(wizard._customizationSelectionStep, wizard.CurrentStep)
+                Assert.Equal("Show a Message Box", Path.GetFileNameWithoutExtension(dialog.Customization.FilePath))
+                press("next")
+                Assert.Same(wizard._parameterSubsitutionStep, wizard.CurrentStep)
+                press("back")
+                Assert.Same(wizard._customizationSelectionStep, wizard.CurrentStep)
+                press("next")
+                press("next")
+                Assert.Same(wizard._finishStep, wizard.CurrentStep)
+                Assert.Contains("Public Sub ShowPageMessage", wizard._finishStep.custFinishStepSyntaxEditor.Text)
+                press("finish")
+                Assert.False(dialog.Visible)
+            End Using
+            Dim code As String = File.ReadAllText(basePage)
+            Assert.Matches("(?s)Public Class BaseApplicationPage.*#Region ""Show a Message Box"".*Public Sub ShowPageMessage.*#End Region.*End Class", code)
+        Finally
+            SessionState.Remove("AppDirectory")
+            Directory.Delete(app, True)
+        End Try
     End Sub
 
 End Class
