@@ -111,6 +111,84 @@ Partial Friend Class CodeTelescopeControl
     End Sub
 
     ''' <summary>
+    ''' The tab opens with its buttons and panes named and the open application's code in the tree.
+    ''' </summary>
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        MyBase.OnLoad(e)
+        Me._advancedBtn.Text = "&Advanced..."
+        Me._insertBtn.Text = "&Insert"
+        Me._expandBtn.Text = "E&xpand All"
+        Me._helpBtn.Text = "&Help"
+        Me._treeLabel.Text = "Application Classes"
+        Me._browserLabel.Text = "Documentation"
+        Me.LoadApplicationCode()
+    End Sub
+
+    ''' <summary>
+    ''' Fills the tree with each layer as its hierarchy file (PresentationLayerHierarchy.xml,
+    ''' DataAccessLayerHierarchy.xml) names it, and under it the classes of the open application's
+    ''' code files of that layer, each with its members. A node's payload is its documentation.
+    ''' </summary>
+    Friend Sub LoadApplicationCode()
+        Me._navTree.Nodes.Clear()
+        Dim appPath As String = GalvaVik.Designer.SharedUtils.GetApplicationDirectory()
+        If String.IsNullOrEmpty(appPath) OrElse Not Directory.Exists(appPath) Then Return
+        Dim builder As New CodeTelescopeTreeBuilder(New PageSettings())
+        Dim codeFolder As String = Path.Combine(appPath, "App_Code")
+        For Each layer As Boolean In New Boolean() {True, False}
+            Dim layerNode As DesignerCatalog.DesignerTreeNode = builder.GetWidgetsTree(Me._navTree, If(layer, "Page", "Table"), layer)
+            If Information.IsNothing(layerNode) Then Continue For
+            For Each codeFile As String In Directory.GetFiles(appPath, "*.*", SearchOption.AllDirectories)
+                Dim extension As String = Path.GetExtension(codeFile).ToLowerInvariant()
+                If extension <> ".vb" AndAlso extension <> ".cs" Then Continue For
+                If codeFile.StartsWith(codeFolder, StringComparison.OrdinalIgnoreCase) = layer Then Continue For
+                Me.AddClassNodes(layerNode, codeFile)
+            Next
+        Next
+    End Sub
+
+    Private Sub AddClassNodes(ByVal layerNode As TreeNode, ByVal codeFile As String)
+        Dim parser As CodeParser = CodeManager.GetParsedFile(codeFile, True)
+        If Information.IsNothing(parser) Then Return
+        Dim code As String = parser.Contents
+        For Each classInfo As CodeParser.ClassInfo In parser.Classes("")
+            Dim classNode As New DesignerCatalog.DesignerTreeNode(classInfo.Name, DesignerCatalog.NodeTypes.Invalid, codeFile, _
+                CodeTelescopeControl.GetDocumentation(code, classInfo.OuterStart))
+            layerNode.Nodes.Add(classNode)
+            For Each method As CodeParser.MethodInfo In classInfo.Methods
+                classNode.Nodes.Add(New DesignerCatalog.DesignerTreeNode(method.Name, DesignerCatalog.NodeTypes.Invalid, codeFile, _
+                    CodeTelescopeControl.GetDocumentation(code, method.OuterStart)))
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The documentation comment (''' or ///) on the lines just above the declaration at that
+    ''' position, without its markers and tags; "" when there is none.
+    ''' </summary>
+    Friend Shared Function GetDocumentation(ByVal code As String, ByVal position As Integer) As String
+        Dim lines As String() = code.Substring(0, Math.Max(0, Math.Min(position, code.Length))).Replace(vbCr, "").Split(ControlChars.Lf)
+        Dim doc As New List(Of String)
+        For index As Integer = lines.Length - 2 To 0 Step -1
+            Dim line As String = lines(index).Trim()
+            If Not (line.StartsWith("'''") OrElse line.StartsWith("///")) Then Exit For
+            doc.Insert(0, System.Text.RegularExpressions.Regex.Replace(line.Substring(3), "<[^>]*>", "").Trim())
+        Next
+        Return String.Join(" ", doc.Where(Function(text) text <> "")).Trim()
+    End Function
+
+    ''' <summary>The selected class or member shows its documentation.</summary>
+    Private Sub OnNavTreeAfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles _navTree.AfterSelect
+        Dim node As DesignerCatalog.DesignerTreeNode = TryCast(e.Node, DesignerCatalog.DesignerTreeNode)
+        If Information.IsNothing(node) OrElse Information.IsNothing(node.Value) Then Return
+        Dim text As String = CStr(node.DataValue)
+        If String.IsNullOrEmpty(text) Then text = "No documentation is written for " & node.Text & "."
+        Me._browser.DocumentText = "<html><body><h3>" & System.Net.WebUtility.HtmlEncode(node.Text) & "</h3><p>" & _
+            System.Net.WebUtility.HtmlEncode(text) & "</p><p>" & System.Net.WebUtility.HtmlEncode(node.Value) & "</p></body></html>"
+        Me._treeTips.SetToolTip(Me._navTree, text)
+    End Sub
+
+    ''' <summary>
     ''' Loads a code telescope file into the code document. False when it is not one.
     ''' </summary>
     Private Function LoadCodeFile(ByVal filePath As String) As Boolean

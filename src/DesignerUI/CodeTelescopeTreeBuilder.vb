@@ -812,7 +812,7 @@ Namespace DesignerUI
         ''' Exceptions are swallowed, so a partly built chain can stay in the view and its last node
         ''' is returned. With no entries, the result is Nothing.
         ''' </summary>
-        Private Function GetWidgetsTree(ByVal widgetsTreeView As System.Windows.Forms.TreeView, ByVal control As String, ByVal bIsPageUIHier As Boolean) As DesignerCatalog.DesignerTreeNode
+        Friend Function GetWidgetsTree(ByVal widgetsTreeView As System.Windows.Forms.TreeView, ByVal control As String, ByVal bIsPageUIHier As Boolean) As DesignerCatalog.DesignerTreeNode
             Dim hierarchyTree As DesignerCatalog.DesignerTreeNode
             Dim hierConfigFilePath As String = ""
             If (bIsPageUIHier) Then

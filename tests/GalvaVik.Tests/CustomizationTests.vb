@@ -58,4 +58,35 @@ Public Class CustomizationTests
         End Try
     End Sub
 
+    ' Job 35: Customize > Your Application's Code Documentation opens a tab whose tree holds the open
+    ' application's classes and members under the layers of the shipped hierarchy files; a member
+    ' shows its documentation.
+    <Fact>
+    Public Sub CodeDocumentationListsTheApplicationsClassesAndMembers()
+        Dim app As String = Path.Combine(Path.GetTempPath(), "gvtele_" & Guid.NewGuid().ToString("N").Substring(0, 10))
+        Directory.CreateDirectory(Path.Combine(app, "App_Code", "Business Layer"))
+        File.WriteAllText(Path.Combine(app, "App_Code", "Business Layer", "OrdersRecord.vb"), "Public Class OrdersRecord" & vbCrLf & _
+            "    ''' <summary>Ships the order.</summary>" & vbCrLf & "    Public Sub Ship()" & vbCrLf & "    End Sub" & vbCrLf & "End Class" & vbCrLf)
+        SessionState.Item("AppDirectory") = app
+        Try
+            Using form As New MainForm(New String() {})
+                form.Show()
+                form.miCustomize_CodeTelescope.PerformClick()
+                Dim telescope As CodeTelescopeControl = FindControls(Of CodeTelescopeControl)(form).Single()
+                Dim layer As TreeNode = telescope._navTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Data Access Layer")
+                Dim record As TreeNode = layer.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "OrdersRecord")
+                Assert.Equal("Ship", record.Nodes(0).Text)
+                Assert.Equal("Ships the order.", CType(record.Nodes(0), DesignerCatalog.DesignerTreeNode).DataValue)
+                Assert.Equal("&Insert", telescope._insertBtn.Text)
+            End Using
+        Finally
+            SessionState.Remove("AppDirectory")
+            Directory.Delete(app, True)
+        End Try
+    End Sub
+
+    Private Shared Function FindControls(Of T As Control)(ByVal parent As Control) As IEnumerable(Of T)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) If(TypeOf c Is T, New T() {CType(c, T)}, FindControls(Of T)(c)))
+    End Function
+
 End Class
