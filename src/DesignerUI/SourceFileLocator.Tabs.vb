@@ -24,7 +24,8 @@ Namespace DesignerUI
                     mainTabs.tabctrlTabs.SelectedTab = mainTabs.tabpageApplication
                     pageTabs.SelectedTab = pageTabs.tabpageCodeCustomizations
                 Case PrimaryTabs.CodeTelescope
-                    If IsNothing(_codeTelescopeTab) Then
+                    ' A tab made for another main window (one that has closed) is made again.
+                    If IsNothing(_codeTelescopeTab) OrElse Not mainTabs.tabctrlTabs.Controls.Contains(_codeTelescopeTab) Then
                         _codeTelescopeTab = New Crownwood.DotNetMagic.Controls.TabPage()
                         _codeTelescopeTab.Title = "Code Telescope"
                         _codeTelescopeTab.Name = "tabpageCodeTelescope"
@@ -32,6 +33,9 @@ Namespace DesignerUI
                         telescope.Dock = DockStyle.Fill
                         _codeTelescopeTab.Controls.Add(telescope)
                         mainTabs.tabctrlTabs.Controls.Add(_codeTelescopeTab)
+                    Else
+                        ' The tree shows the application open now.
+                        CType(_codeTelescopeTab.Controls(0), CodeTelescopeControl).LoadApplicationCode()
                     End If
                     mainTabs.tabctrlTabs.SelectedTab = _codeTelescopeTab
             End Select
