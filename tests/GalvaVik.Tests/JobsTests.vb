@@ -78,6 +78,18 @@ Public Class JobsTests
     End Sub
 
     <Fact>
+    Public Sub AScanAfterATableDefinitionWasSavedElsewhereCanBeAccepted()
+        ' Saving a custom query marks the scanned tables of the designer's schema manager for a refresh.
+        Common.SchemaMgr.IsNeedsRefresh = True
+        Execute(_database, "ALTER TABLE customers ADD COLUMN email VARCHAR(80)")
+
+        MenuActions.ScanForChanges()
+        MenuActions.AcceptChanges()
+
+        Assert.NotNull(New XmlTableDefinition(_definitionFile).GetColumnByAnyName("email"))
+    End Sub
+
+    <Fact>
     Public Sub ScanOnlyReportsAChangeAndLeavesTheDefinitionAsItIs()
         Execute(_database, "ALTER TABLE customers MODIFY name VARCHAR(120) NOT NULL")
 

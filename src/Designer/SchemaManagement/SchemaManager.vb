@@ -82,8 +82,10 @@ Namespace Designer.SchemaManagement
             Return CType(_scanned(TableKey(server, database, tableName)), TableSchemaManager)
         End Function
 
+        ''' <summary>Forgets the scanned tables; a table scanned after this is read fresh, so a pending refresh is done.</summary>
         Friend Sub ClearScannedTables()
             _scanned.Clear()
+            _isNeedsRefresh = False
         End Sub
 
         ''' <summary>
