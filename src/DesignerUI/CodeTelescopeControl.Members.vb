@@ -121,7 +121,54 @@ Partial Friend Class CodeTelescopeControl
         Me._helpBtn.Text = "&Help"
         Me._treeLabel.Text = "Application Classes"
         Me._browserLabel.Text = "Documentation"
+        Me.ArrangePanes()
         Me.LoadApplicationCode()
+    End Sub
+
+    ''' <summary>
+    ''' Places the panes in their holders: on the left the tree under its label with the buttons
+    ''' below it, then the splitter, and on the right the documentation under its label.
+    ''' </summary>
+    Private Sub ArrangePanes()
+        Me.SuspendLayout()
+        For Each unused As Control In New Control() {Me._previewBox, Me._codeTelescopePanel, Me._zoomTrack, Me._mainHolder, Me._middleHolder}
+            unused.Visible = False
+        Next
+        Me._treeLabelHolder.Controls.Add(Me._treeLabel)
+        Me._treeLabel.Dock = DockStyle.Fill
+        Me._treeLabelHolder.Dock = DockStyle.Top
+        Me._treeLabelHolder.Height = 22
+        Dim x As Integer = 4
+        For Each button As Button In New Button() {Me._insertBtn, Me._expandBtn, Me._advancedBtn, Me._helpBtn}
+            Me._bottomHolder.Controls.Add(button)
+            button.Location = New System.Drawing.Point(x, 5)
+            x += button.Width + 4
+        Next
+        ' Insert and Advanced have no job in this tree of classes and members.
+        Me._insertBtn.Enabled = False
+        Me._advancedBtn.Enabled = False
+        Me._bottomHolder.Dock = DockStyle.Bottom
+        Me._bottomHolder.Height = 34
+        Me._navTree.Dock = DockStyle.Fill
+        Me._treeHolder.Controls.AddRange(New Control() {Me._navTree, Me._bottomHolder, Me._treeLabelHolder})
+        Me._treeHolder.Dock = DockStyle.Left
+        Me._treeHolder.Width = Math.Max(x + 4, 380)
+        Me._treeSplitter.Dock = DockStyle.Left
+        Me._browserLabelHolder.Controls.Add(Me._browserLabel)
+        Me._browserLabel.Dock = DockStyle.Fill
+        Me._browserLabelHolder.Dock = DockStyle.Top
+        Me._browserLabelHolder.Height = 40
+        Me._browserLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me._browserHolder.Controls.Add(Me._browser)
+        Me._browser.Dock = DockStyle.Fill
+        Me._browserHolder.Dock = DockStyle.Fill
+        Me._rightHolder.Controls.AddRange(New Control() {Me._browserHolder, Me._browserLabelHolder})
+        Me._rightHolder.Dock = DockStyle.Fill
+        Me._treeHolder.BringToFront()
+        Me._treeSplitter.BringToFront()
+        Me._rightHolder.BringToFront()
+        Me.AutoScroll = False
+        Me.ResumeLayout()
     End Sub
 
     ''' <summary>
@@ -177,6 +224,14 @@ Partial Friend Class CodeTelescopeControl
         Return String.Join(" ", doc.Where(Function(text) text <> "")).Trim()
     End Function
 
+    Private Sub OnExpandClick(ByVal sender As Object, ByVal e As EventArgs) Handles _expandBtn.Click
+        Me._navTree.ExpandAll()
+    End Sub
+
+    Private Sub OnHelpClick(ByVal sender As Object, ByVal e As EventArgs) Handles _helpBtn.Click
+        HelpLauncher.ShowHelpTopic(Me, "CodeTelescope")
+    End Sub
+
     ''' <summary>The selected class or member shows its documentation.</summary>
     Private Sub OnNavTreeAfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles _navTree.AfterSelect
         Dim node As DesignerCatalog.DesignerTreeNode = TryCast(e.Node, DesignerCatalog.DesignerTreeNode)
@@ -186,6 +241,7 @@ Partial Friend Class CodeTelescopeControl
         Me._browser.DocumentText = "<html><body><h3>" & System.Net.WebUtility.HtmlEncode(node.Text) & "</h3><p>" & _
             System.Net.WebUtility.HtmlEncode(text) & "</p><p>" & System.Net.WebUtility.HtmlEncode(node.Value) & "</p></body></html>"
         Me._treeTips.SetToolTip(Me._navTree, text)
+        Me._browserLabel.Text = "Documentation of " & node.Text & ": " & text
     End Sub
 
     ''' <summary>

@@ -16,7 +16,11 @@ Partial Friend Class FinishStep2
         Me.custFinishStepSyntaxEditor.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
         Me.custFinishStepSyntaxEditor.ReadOnly = True
         Me.Controls.Add(Me.custFinishStepSyntaxEditor)
-        ' The description and file name take the step's width.
+        ' The description and file name take the step's width, below its description strip.
+        Me.lblFinishDescription.Top = Me.pnlStepDescription.Bottom + 4
+        Me.lblFileName.Top = Me.lblFinishDescription.Bottom + 4
+        Me.custFinishStepSyntaxEditor.Top = Me.lblFileName.Bottom + 4
+        Me.custFinishStepSyntaxEditor.Height = Math.Max(Me.Height - Me.custFinishStepSyntaxEditor.Top - 8, 40)
         Me.lblFinishDescription.Width = Me.Width - 16
         Me.lblFinishDescription.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         Me.lblFileName.Width = Me.Width - 16

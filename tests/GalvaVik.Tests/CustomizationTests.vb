@@ -76,7 +76,8 @@ Public Class CustomizationTests
                 Dim layer As TreeNode = telescope._navTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Data Access Layer")
                 Dim record As TreeNode = layer.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "OrdersRecord")
                 Assert.Equal("Ship", record.Nodes(0).Text)
-                Assert.Equal("Ships the order.", CType(record.Nodes(0), DesignerCatalog.DesignerTreeNode).DataValue)
+                telescope._navTree.SelectedNode = record.Nodes(0)
+                Assert.EndsWith("Ship: Ships the order.", telescope._browserLabel.Text)
                 Assert.Equal("&Insert", telescope._insertBtn.Text)
             End Using
         Finally
