@@ -608,7 +608,9 @@ Namespace DesignerUI
             If (System.IO.File.Exists(helpFileStr) = True) Then
                 Help.ShowHelp(owner, helpFileStr, HelpNavigator.Topic, topicId)
             Else
-                Help.ShowHelp(owner, helpFileUrl, HelpNavigator.Topic, topicId)
+                ' The web help opens at the topic's page, url#topic, as Help.ShowHelp hands it on
+                ' (Mono's Help.ShowHelp does nothing).
+                WebBrowserUtils.Browse(helpFileUrl & "#" & topicId)
             End If
 
             GalvaVik.Designer.Logging.TracingUtils.LogTracingMessage("Help:" & topic, False)

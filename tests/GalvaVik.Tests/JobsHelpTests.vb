@@ -66,8 +66,8 @@ Public Class JobsHelpTests
             Dim webHelp As String = "http://www.galvavik.example/Designer/" & SharedUtils.GetVersionMajorMinorBuild() & "/WebHelp/"
             Assert.All(pages, Sub(page) Assert.Matches("^" & Text.RegularExpressions.Regex.Escape(webHelp) & "\w+\.htm$", page))
             Assert.Equal(pages.Count, pages.Distinct().Count())
-            ' A dialog's Help button finds its topic.
-            Assert.Null(ShownMessage(Sub() HelpLauncher.ShowHelpTopic(form, "NewPage")))
+            ' A dialog's Help button opens its topic in the online help.
+            Assert.Equal(webHelp & "GalvaVik_Designer_Help.htm#Creating_a_New_Page.htm", Browsed(Sub() HelpLauncher.ShowHelpTopic(form, "NewPage")))
         End Using
     End Sub
 
