@@ -154,6 +154,7 @@ Partial Friend Class CodeTelescopeControl
         Me._treeHolder.Dock = DockStyle.Left
         Me._treeHolder.Width = Math.Max(x + 4, 380)
         Me._treeSplitter.Dock = DockStyle.Left
+        Me._treeSplitter.Width = 4
         Me._browserLabelHolder.Controls.Add(Me._browserLabel)
         Me._browserLabel.Dock = DockStyle.Fill
         Me._browserLabelHolder.Dock = DockStyle.Top
