@@ -37,7 +37,7 @@ Partial Friend Class ConnectionSettingsControl
         'InfoTipDatabase
         '
         Me.InfoTipDatabase.Name = "InfoTipDatabase"
-        Me.InfoTipDatabase.Location = New System.Drawing.Point(8, 8)
+        Me.InfoTipDatabase.Location = New System.Drawing.Point(4, 32)
         Me.InfoTipDatabase.Size = New System.Drawing.Size(16, 16)
         Me.InfoTipDatabase.TabIndex = 0
         Me.Controls.Add(Me.InfoTipDatabase)
@@ -45,8 +45,8 @@ Partial Friend Class ConnectionSettingsControl
         'lblDatabase
         '
         Me.lblDatabase.Name = "lblDatabase"
-        Me.lblDatabase.Location = New System.Drawing.Point(8, 30)
-        Me.lblDatabase.Size = New System.Drawing.Size(320, 20)
+        Me.lblDatabase.Location = New System.Drawing.Point(24, 31)
+        Me.lblDatabase.Size = New System.Drawing.Size(76, 20)
         Me.lblDatabase.TabIndex = 1
         Me.lblDatabase.Text = "Database"
         Me.Controls.Add(Me.lblDatabase)
@@ -54,7 +54,7 @@ Partial Friend Class ConnectionSettingsControl
         'InfoTipTable
         '
         Me.InfoTipTable.Name = "InfoTipTable"
-        Me.InfoTipTable.Location = New System.Drawing.Point(8, 56)
+        Me.InfoTipTable.Location = New System.Drawing.Point(4, 59)
         Me.InfoTipTable.Size = New System.Drawing.Size(16, 16)
         Me.InfoTipTable.TabIndex = 2
         Me.Controls.Add(Me.InfoTipTable)
@@ -62,8 +62,8 @@ Partial Friend Class ConnectionSettingsControl
         'lblTable
         '
         Me.lblTable.Name = "lblTable"
-        Me.lblTable.Location = New System.Drawing.Point(8, 78)
-        Me.lblTable.Size = New System.Drawing.Size(320, 20)
+        Me.lblTable.Location = New System.Drawing.Point(24, 58)
+        Me.lblTable.Size = New System.Drawing.Size(76, 20)
         Me.lblTable.TabIndex = 3
         Me.lblTable.Text = "Table"
         Me.Controls.Add(Me.lblTable)
@@ -71,8 +71,8 @@ Partial Friend Class ConnectionSettingsControl
         'btnMore
         '
         Me.btnMore.Name = "btnMore"
-        Me.btnMore.Location = New System.Drawing.Point(8, 104)
-        Me.btnMore.Size = New System.Drawing.Size(90, 24)
+        Me.btnMore.Location = New System.Drawing.Point(326, 55)
+        Me.btnMore.Size = New System.Drawing.Size(60, 23)
         Me.btnMore.TabIndex = 4
         Me.btnMore.Text = "More"
         Me.Controls.Add(Me.btnMore)
@@ -80,7 +80,7 @@ Partial Friend Class ConnectionSettingsControl
         'InfoTipServer
         '
         Me.InfoTipServer.Name = "InfoTipServer"
-        Me.InfoTipServer.Location = New System.Drawing.Point(8, 134)
+        Me.InfoTipServer.Location = New System.Drawing.Point(4, 5)
         Me.InfoTipServer.Size = New System.Drawing.Size(16, 16)
         Me.InfoTipServer.TabIndex = 5
         Me.Controls.Add(Me.InfoTipServer)
@@ -88,31 +88,31 @@ Partial Friend Class ConnectionSettingsControl
         'lblServers
         '
         Me.lblServers.Name = "lblServers"
-        Me.lblServers.Location = New System.Drawing.Point(8, 156)
-        Me.lblServers.Size = New System.Drawing.Size(320, 20)
+        Me.lblServers.Location = New System.Drawing.Point(24, 4)
+        Me.lblServers.Size = New System.Drawing.Size(76, 20)
         Me.lblServers.TabIndex = 6
-        Me.lblServers.Text = "Servers"
+        Me.lblServers.Text = "Server"
         Me.Controls.Add(Me.lblServers)
         '
         'ConnectionSettingsControl
         '
         Me.cmbDatabase = New GalvaVik.Designer.DropDownTooltipComboBox()
         Me.cmbDatabase.Name = "cmbDatabase"
-        Me.cmbDatabase.Location = New System.Drawing.Point(8, 182)
-        Me.cmbDatabase.Size = New System.Drawing.Size(320, 96)
+        Me.cmbDatabase.Location = New System.Drawing.Point(100, 29)
+        Me.cmbDatabase.Size = New System.Drawing.Size(220, 21)
         Me.Controls.Add(Me.cmbDatabase)
         Me.cmbTable = New GalvaVik.Designer.DropDownTooltipComboBox()
         Me.cmbTable.Name = "cmbTable"
-        Me.cmbTable.Location = New System.Drawing.Point(8, 284)
-        Me.cmbTable.Size = New System.Drawing.Size(320, 96)
+        Me.cmbTable.Location = New System.Drawing.Point(100, 56)
+        Me.cmbTable.Size = New System.Drawing.Size(220, 21)
         Me.Controls.Add(Me.cmbTable)
         Me.cmbServers = New GalvaVik.Designer.DropDownTooltipComboBox()
         Me.cmbServers.Name = "cmbServers"
-        Me.cmbServers.Location = New System.Drawing.Point(8, 386)
-        Me.cmbServers.Size = New System.Drawing.Size(320, 96)
+        Me.cmbServers.Location = New System.Drawing.Point(100, 2)
+        Me.cmbServers.Size = New System.Drawing.Size(220, 21)
         Me.Controls.Add(Me.cmbServers)
         Me.AutoScroll = True
-        Me.Size = New System.Drawing.Size(480, 190)
+        Me.Size = New System.Drawing.Size(400, 84)
         Me.Name = "ConnectionSettingsControl"
         Me.ResumeLayout(False)
     End Sub

@@ -152,7 +152,7 @@ Partial Friend Class ConnectionSettingsControl
             End If
             Return False
         End If
-        For Each column As Object In columns
+        For Each column As GalvaVik.Designer.ColumnInfo In columns
             _fields.Add(column.ColumnName)
         Next
         Return True

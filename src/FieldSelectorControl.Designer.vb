@@ -30,8 +30,8 @@ Partial Class FieldSelectorControl
         'FieldLabelField
         '
         Me.FieldLabelField.Name = "FieldLabelField"
-        Me.FieldLabelField.Location = New System.Drawing.Point(8, 8)
-        Me.FieldLabelField.Size = New System.Drawing.Size(320, 20)
+        Me.FieldLabelField.Location = New System.Drawing.Point(24, 88)
+        Me.FieldLabelField.Size = New System.Drawing.Size(76, 20)
         Me.FieldLabelField.TabIndex = 0
         Me.FieldLabelField.Text = "Field"
         Me.Controls.Add(Me.FieldLabelField)
@@ -39,7 +39,7 @@ Partial Class FieldSelectorControl
         'FieldInfoTipField
         '
         Me.FieldInfoTipField.Name = "FieldInfoTipField"
-        Me.FieldInfoTipField.Location = New System.Drawing.Point(8, 34)
+        Me.FieldInfoTipField.Location = New System.Drawing.Point(4, 89)
         Me.FieldInfoTipField.Size = New System.Drawing.Size(16, 16)
         Me.FieldInfoTipField.TabIndex = 1
         Me.Controls.Add(Me.FieldInfoTipField)
@@ -48,16 +48,16 @@ Partial Class FieldSelectorControl
         '
         Me.FieldSelectorComboBoxField = New GalvaVik.Designer.DropDownTooltipComboBox()
         Me.FieldSelectorComboBoxField.Name = "FieldSelectorComboBoxField"
-        Me.FieldSelectorComboBoxField.Location = New System.Drawing.Point(8, 56)
-        Me.FieldSelectorComboBoxField.Size = New System.Drawing.Size(320, 96)
+        Me.FieldSelectorComboBoxField.Location = New System.Drawing.Point(100, 86)
+        Me.FieldSelectorComboBoxField.Size = New System.Drawing.Size(220, 21)
         Me.Controls.Add(Me.FieldSelectorComboBoxField)
         Me.DatabaseGroupTableField = New ConnectionSettingsControl()
         Me.DatabaseGroupTableField.Name = "DatabaseGroupTableField"
-        Me.DatabaseGroupTableField.Location = New System.Drawing.Point(8, 158)
-        Me.DatabaseGroupTableField.Size = New System.Drawing.Size(320, 96)
+        Me.DatabaseGroupTableField.Location = New System.Drawing.Point(0, 0)
+        Me.DatabaseGroupTableField.Size = New System.Drawing.Size(400, 84)
         Me.Controls.Add(Me.DatabaseGroupTableField)
         Me.AutoScroll = True
-        Me.Size = New System.Drawing.Size(480, 120)
+        Me.Size = New System.Drawing.Size(400, 112)
         Me.Name = "FieldSelectorControl"
         Me.ResumeLayout(False)
     End Sub

@@ -1,3 +1,4 @@
+Imports GalvaVik.Designer
 Imports TSWizards
 
 Namespace DesignerUI
@@ -68,6 +69,18 @@ Namespace DesignerUI
       ' The cast calls Form.ShowDialog; without it the call would bind to this Shared ShowDialog
       ' and recurse.
       DirectCast(wizardDialog, Form).ShowDialog()
+      ' A page written shows in the Application Explorer, selected; the panel wizard opens on it
+      ' when the Finish step's box is ticked.
+      Dim layoutPath As String = wizardDialog.PageBuilder.CreatedLayoutPath
+      If wizardDialog.DialogResult <> DialogResult.OK OrElse layoutPath = "" Then Return
+      Dim tree As ProjectTreeView = Main.MainForm.Instance.objTreeView
+      tree.RefreshTree()
+      Dim pageNode As TypedTreeNode = tree.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\" & layoutPath.Substring(SharedUtils.GetApplicationDirectory().Length).Trim("\"c, "/"c).Replace("/"c, "\"c))
+      If Not IsNothing(pageNode) Then tree.SelectTreeNode(pageNode, True)
+      If wizardDialog.PageBuilder.FinishStep.LaunchPanelCheckBox.Checked Then
+        Dim compDef As ComponentDefinitions.ComponentDefinition = ComponentDefinitionCache.GetComponentDefinition(FileManager.GetCBFFilePath(layoutPath), False)
+        AddPanelWizardDialog.ShowWizard(tree, compDef, AddPanelWizardDialog.InsertPanelPosition.None, "")
+      End If
     End Sub
 
 #End Region

@@ -86,18 +86,20 @@ Namespace DesignerUI
           'ToggleTreeButton
           '
           Me.ToggleTreeButton.Name = "ToggleTreeButton"
-          Me.ToggleTreeButton.Location = New System.Drawing.Point(8, 265)
-          Me.ToggleTreeButton.Size = New System.Drawing.Size(90, 24)
+          Me.ToggleTreeButton.Location = New System.Drawing.Point(8, 334)
+          Me.ToggleTreeButton.Size = New System.Drawing.Size(110, 24)
           Me.ToggleTreeButton.TabIndex = 5
-          Me.ToggleTreeButton.Text = "Toggle Tree"
+          Me.ToggleTreeButton.Text = "Show/Hide Tree"
+          Me.ToggleTreeButton.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left
           Me.Controls.Add(Me.ToggleTreeButton)
           '
           'TreePanel
           '
           Me.TreePanel.Name = "TreePanel"
-          Me.TreePanel.Location = New System.Drawing.Point(8, 295)
-          Me.TreePanel.Size = New System.Drawing.Size(320, 96)
+          Me.TreePanel.Location = New System.Drawing.Point(8, 48)
+          Me.TreePanel.Size = New System.Drawing.Size(560, 280)
           Me.TreePanel.TabIndex = 6
+          Me.TreePanel.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
           Me.Controls.Add(Me.TreePanel)
           '
           'PageCreationTree
@@ -106,7 +108,9 @@ Namespace DesignerUI
           Me.PageCreationTree.Location = New System.Drawing.Point(8, 397)
           Me.PageCreationTree.Size = New System.Drawing.Size(320, 96)
           Me.PageCreationTree.TabIndex = 7
-          Me.Controls.Add(Me.PageCreationTree)
+          Me.PageCreationTree.Dock = System.Windows.Forms.DockStyle.Fill
+          Me.PageCreationTree.HideSelection = False
+          Me.TreePanel.Controls.Add(Me.PageCreationTree)
           '
           'FreeEditionImage
           '
@@ -118,8 +122,15 @@ Namespace DesignerUI
           '
           'PageCreationForm
           '
-          Me.AutoScroll = True
-          Me.Size = New System.Drawing.Size(480, 529)
+          ' The template and edition placeholders hold nothing of their own: the tree fills the step.
+          Me.TemplatesSelection.Visible = False
+          Me.MainPanel.Visible = False
+          Me.TreeSplitter.Visible = False
+          Me.ProEditionImage.Visible = False
+          Me.EnterpriseEditionImage.Visible = False
+          Me.FreeEditionImage.Visible = False
+          Me.StepDescription = "Select the kind of page to create."
+          Me.Size = New System.Drawing.Size(576, 366)
           Me.Name = "PageCreationForm"
           Me.ResumeLayout(False)
       End Sub

@@ -13,6 +13,7 @@ Namespace DesignerUI
       ' PageCreationTree exists only after InitializeComponent, so the handler must be attached
       ' after it.
       AddHandler PageCreationTree.AfterSelect, AddressOf PageCreationTree_AfterSelect
+      LoadPageDefinitions()
     End Sub
 #End Region
 
@@ -128,6 +129,26 @@ Namespace DesignerUI
     Private Sub ToggleTreePanel()
       TreePanel.Visible = Not TreePanel.Visible
       TreeSplitter.Visible = TreePanel.Visible
+    End Sub
+
+    ''' <summary>The kinds of page the designer ships (PageDefinitions.xml), under their groups.</summary>
+    Private Sub LoadPageDefinitions()
+      Dim dom As New XmlDocument()
+      dom.Load(GalvaVik.Designer.SharedUtils.GetDesignerPath("", "PageDefinitions.xml"))
+      Dim root As New TreeNode(PageDefinitionsLabel)
+      root.ImageIndex = FolderImageIndex
+      PageCreationTree.Nodes.Add(root)
+      DeployAllFrom60GetNodes(dom.DocumentElement, root)
+      PageCreationTree.ExpandAll()
+    End Sub
+
+    ''' <summary>The wizard goes on only with a kind of page chosen.</summary>
+    Public Overrides Sub OnValidateStep(ByVal e As CancelEventArgs)
+      MyBase.OnValidateStep(e)
+      If IsNothing(SelectedNode) OrElse Not TypeOf SelectedNode.Tag Is FileInfo Then
+        GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me, "New Page", "Please select the kind of page to create.")
+        e.Cancel = True
+      End If
     End Sub
 
     ''' <summary>

@@ -38,7 +38,7 @@ Partial Class PageFinishStep
         Me.LaunchPanelCheckBox.AutoSize = True
         Me.LaunchPanelCheckBox.Checked = True
         Me.LaunchPanelCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.LaunchPanelCheckBox.Location = New System.Drawing.Point(24, 34)
+        Me.LaunchPanelCheckBox.Location = New System.Drawing.Point(24, 52)
         Me.LaunchPanelCheckBox.Name = "chkbxLaunch"
         Me.LaunchPanelCheckBox.Size = New System.Drawing.Size(249, 17)
         Me.LaunchPanelCheckBox.TabIndex = 28

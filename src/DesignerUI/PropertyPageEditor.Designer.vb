@@ -18,16 +18,19 @@ Partial Class PropertyPageEditor
         '
         Me.PropertySheetField = New GalvaVik.Designer.PropertyGridControl()
         Me.PropertySheetField.Name = "PropertySheetField"
-        Me.PropertySheetField.Location = New System.Drawing.Point(8, 6)
-        Me.PropertySheetField.Size = New System.Drawing.Size(320, 96)
+        Me.PropertySheetField.Location = New System.Drawing.Point(8, 48)
+        Me.PropertySheetField.Size = New System.Drawing.Size(560, 180)
         Me.Controls.Add(Me.PropertySheetField)
         Me.FieldGroupField = New GalvaVik.FieldSelectorControl()
         Me.FieldGroupField.Name = "FieldGroupField"
-        Me.FieldGroupField.Location = New System.Drawing.Point(8, 108)
-        Me.FieldGroupField.Size = New System.Drawing.Size(320, 96)
+        Me.FieldGroupField.Location = New System.Drawing.Point(0, 234)
+        Me.FieldGroupField.Size = New System.Drawing.Size(400, 112)
+        ' The table is chosen on the Location step; this selector stays out of sight.
+        Me.FieldGroupField.Visible = False
         Me.Controls.Add(Me.FieldGroupField)
         Me.AutoScroll = True
-        Me.Size = New System.Drawing.Size(480, 120)
+        Me.StepDescription = "Set the options of the page."
+        Me.Size = New System.Drawing.Size(576, 350)
         Me.Name = "PropertyPageEditor"
         Me.ResumeLayout(False)
     End Sub

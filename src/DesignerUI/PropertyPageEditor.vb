@@ -19,6 +19,26 @@ Partial Class PropertyPageEditor
 
     End Sub
 
+    ''' <summary>
+    ''' The grid shows the options of the kind of page chosen, as its page definition file holds
+    ''' them; a definition without options shows none.
+    ''' </summary>
+    Public Overrides Sub OnShowStep(ByVal e As TSWizards.ShowStepEventArgs)
+        MyBase.OnShowStep(e)
+        Dim pageWizard As PageCreationWizard = TryCast(Wizard, PageCreationWizard)
+        If pageWizard Is Nothing OrElse IsNothing(pageWizard.SelectionStep.SelectedNode) Then Return
+        Dim definitionFile As System.IO.FileInfo = TryCast(pageWizard.SelectionStep.SelectedNode.Tag, System.IO.FileInfo)
+        pageWizard.CurrentProperties = New PropertyTable()
+        If Not definitionFile Is Nothing AndAlso definitionFile.Exists Then
+            Try
+                pageWizard.CurrentProperties = ConvertToYesNoTable(New PropertyTableHolder(definitionFile).Table)
+            Catch ex As System.Xml.XmlException
+                ' A definition that is a template, not a list of options.
+            End Try
+        End If
+        PropertySheetField.SelectedObject = pageWizard.CurrentProperties
+    End Sub
+
     Public Shared Function ConvertToYesNoTable(ByVal oRetTab As PropertyTable) As PropertyTable
         Dim oDisabledTable As New PropertyTable
         Dim oPS As PropertySpec

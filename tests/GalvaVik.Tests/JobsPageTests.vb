@@ -12,6 +12,7 @@ Public Class JobsPageTests
     Private ReadOnly _form As MainForm
     Private ReadOnly _livePreview As Boolean = DesignerSettings.Current.ViewLivePreview
     Private ReadOnly _appExplorer As Boolean = DesignerSettings.Current.ViewAppExplorer
+    Private _app As String
 
     Public Sub New()
         _form = New MainForm(New String() {})
@@ -23,6 +24,11 @@ Public Class JobsPageTests
         DesignerSettings.Current.ViewLivePreview = _livePreview
         DesignerSettings.Current.ViewAppExplorer = _appExplorer
         _form.Dispose()
+        If _app IsNot Nothing Then
+            SessionState.Remove("AppDirectory")
+            SessionState.Remove("AppShortName")
+            IO.Directory.Delete(_app, True)
+        End If
     End Sub
 
     ' Job 9: with a page open on its Design tab but no page editor, Edit > Select All goes to the
@@ -117,6 +123,89 @@ Public Class JobsPageTests
             Assert.True(wizard.NextEnabled)
             Assert.Same(wizard.SelectionStep, wizard.GetStep(wizard.IntroductionStep.NextStep))
         End Using
+    End Sub
+
+    ' The open application the jobs below work on, as File > Open Application leaves it (its
+    ' folder and name in the session, the explorer loaded): its folder holds a page, the data
+    ' access code, the folders it keeps for itself and a database connection in its Web.config.
+    Private Sub OpenApplication()
+        _app = IO.Path.Combine(IO.Path.GetTempPath(), "gvpage_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(_app, "Shared"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(_app, "Bin"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(_app, "App_Code", "Data Access Layer"))
+        IO.File.WriteAllText(IO.Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""ServerType=MySqlServer;Data Source=127.0.0.1;Initial Catalog=shop"" /></appSettings></configuration>")
+        IO.File.WriteAllText(IO.Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><FrameworkVersion>2.0</FrameworkVersion></AppInfo>")
+        IO.File.WriteAllText(IO.Path.Combine(_app, "Shared", "Default.aspx"), "")
+        IO.File.WriteAllText(IO.Path.Combine(_app, "App_Code", "Data Access Layer", "OrdersTable.vb"), "")
+        SessionState.Item("AppDirectory") = _app
+        SessionState.Item("AppShortName") = "Shop"
+        _form.HandleRefreshTree()
+    End Sub
+
+    ' Job 3: the Application Explorer of an opened application shows its pages (without the
+    ' folders it keeps for itself), its code layers and its database connections.
+    <Fact>
+    Public Sub ExplorerShowsThePagesCodeAndDatabasesOfTheApplication()
+        OpenApplication()
+        Dim tree As ProjectTreeView = _form.objTreeView
+        Assert.NotNull(tree.FindNodeByNodePath("Presentation Layer (Pages)\Shared\Default.aspx"))
+        Assert.Null(tree.FindNodeByNodePath("Presentation Layer (Pages)\Bin"))
+        Assert.Null(tree.FindNodeByNodePath("Presentation Layer (Pages)\App_Code"))
+        Assert.NotNull(tree.FindNodeByNodePath("Data Access Layer\OrdersTable.vb"))
+        Assert.NotNull(tree.FindNodeByNodePath("Databases\shop on 127.0.0.1"))
+    End Sub
+
+    ' Job 13, File > New > Page on an open application: the Page step lists the shipped page
+    ' kinds under their groups; on the Location step, Next without a page name gets the wizard's
+    ' message and stays. With no application open the item opens nothing.
+    <Fact>
+    Public Sub NewPageListsThePageKindsAndAsksForAName()
+        _form.miFile_New_Page.PerformClick()
+        Assert.Null(PageCreationDialog.CurrentInstance)
+
+        OpenApplication()
+        Dim kinds As New List(Of String)
+        Dim messages As New List(Of String)
+        Dim stepAfterNext As Object = Nothing
+        Dim boxCloser As New Timer()
+        boxCloser.Interval = 300
+        AddHandler boxCloser.Tick, Sub()
+                                       For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                           If open.GetType().Name = "MessageBoxForm" Then
+                                               messages.Add(open.Text)
+                                               open.Close()
+                                           End If
+                                       Next
+                                   End Sub
+        Dim closer As New Timer()
+        closer.Interval = 300
+        AddHandler closer.Tick, Sub()
+                                    Dim dialog As PageCreationDialog = PageCreationDialog.CurrentInstance
+                                    If dialog Is Nothing OrElse Not dialog.Visible OrElse kinds.Count > 0 Then Return
+                                    Dim wizard As PageCreationWizard = dialog.WizardController
+                                    For Each group As TreeNode In wizard.SelectionStep.PageCreationTree.Nodes(0).Nodes
+                                        For Each kind As TreeNode In group.Nodes
+                                            kinds.Add(group.Text & "\" & kind.Text)
+                                        Next
+                                    Next
+                                    wizard.JumpToStep(PageCreationWizard.LocationStepName)
+                                    CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                    stepAfterNext = wizard.CurrentStep
+                                    dialog.Close()
+                                End Sub
+        boxCloser.Start()
+        closer.Start()
+        Try
+            _form.miFile_New_Page.PerformClick()
+        Finally
+            closer.Dispose()
+            boxCloser.Dispose()
+        End Try
+
+        Assert.Contains("Data Display\ShowTable", kinds)
+        Assert.Contains("Data Entry\AddRecord", kinds)
+        Assert.Equal(New String() {"New Page"}, messages.ToArray())
+        Assert.IsType(Of PageFolderSettingsControl)(stepAfterNext)
     End Sub
 
     ' Job 44: the New button's arrow opens the drop-down with the File > New items.

@@ -53,6 +53,10 @@ Partial Friend Class MainForm
     End Sub
 
     Private Sub OnNewPageClick(ByVal sender As Object, ByVal e As EventArgs) Handles miFile_New_Page.Click, miFile_New_Page2a.Click
+        ' A page goes into the open application: with none open the item is off, and so is its shortcut.
+        If Not ApplicationFolderHelper.IsApplicationLoaded() Then
+            Return
+        End If
         PageCreationDialog.ShowDialog()
     End Sub
 

@@ -94,7 +94,10 @@ Namespace DesignerUI
         ''' definition file of in its data access folder, and those linked since.
         ''' </summary>
         Private Sub LoadDatabaseNodes()
-            DatabaseNodeField.Nodes.Clear()
+            ' Nodes found again are kept; the others go at the end.
+            For Each child As TreeNode In DatabaseNodeField.Nodes
+                RegisterAllNodesForDeletionRecursively(child)
+            Next
             Dim definitions As New ArrayList(SchemaManagement.Common.SchemaMgr.GetCurrentlyLinkedTableDefinitions())
             Dim dataAccessFolder As String = DesignerUtilities.GetDataAccessPath("", "").TrimEnd("\"c)
             If System.IO.Directory.Exists(dataAccessFolder) Then
@@ -129,6 +132,7 @@ Namespace DesignerUI
                     AddNode(groupNode, definition.TableName, image, image, nodeType, TypedTreeNode.TreeNodeStatusType.Active, True).Tag = definition.TableName
                 Next
             Next
+            RemoveUnregisteredCheckedInNodesRecursively()
             DatabaseNodeField.Expand()
         End Sub
 
