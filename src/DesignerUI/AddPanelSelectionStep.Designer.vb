@@ -34,6 +34,8 @@ Partial Class AddPanelSelectionStep
         MyBase.New()
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        AddHandler PanelCreationTreeControl.AfterSelect, AddressOf PanelCreationTreeControl_AfterSelect
+        LoadPanelDefinitions()
     End Sub
 
     'Required by the Windows Form Designer: creates the controls the class uses.
@@ -94,17 +96,17 @@ Partial Class AddPanelSelectionStep
         'ToggleTreeControl
         '
         Me.ToggleTreeControl.Name = "ToggleTreeControl"
-        Me.ToggleTreeControl.Location = New System.Drawing.Point(8, 265)
-        Me.ToggleTreeControl.Size = New System.Drawing.Size(90, 24)
+        Me.ToggleTreeControl.Location = New System.Drawing.Point(8, 334)
+        Me.ToggleTreeControl.Size = New System.Drawing.Size(110, 24)
         Me.ToggleTreeControl.TabIndex = 5
-        Me.ToggleTreeControl.Text = "Toggle Tree"
+        Me.ToggleTreeControl.Text = "Show/Hide Tree"
         Me.Controls.Add(Me.ToggleTreeControl)
         '
         'TreePanelControl
         '
         Me.TreePanelControl.Name = "TreePanelControl"
-        Me.TreePanelControl.Location = New System.Drawing.Point(8, 295)
-        Me.TreePanelControl.Size = New System.Drawing.Size(320, 96)
+        Me.TreePanelControl.Location = New System.Drawing.Point(8, 48)
+        Me.TreePanelControl.Size = New System.Drawing.Size(560, 280)
         Me.TreePanelControl.TabIndex = 6
         Me.Controls.Add(Me.TreePanelControl)
         '
@@ -114,7 +116,9 @@ Partial Class AddPanelSelectionStep
         Me.PanelCreationTreeControl.Location = New System.Drawing.Point(8, 397)
         Me.PanelCreationTreeControl.Size = New System.Drawing.Size(320, 96)
         Me.PanelCreationTreeControl.TabIndex = 7
-        Me.Controls.Add(Me.PanelCreationTreeControl)
+        Me.PanelCreationTreeControl.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PanelCreationTreeControl.HideSelection = False
+        Me.TreePanelControl.Controls.Add(Me.PanelCreationTreeControl)
         '
         'FreeEditionImageControl
         '
@@ -126,8 +130,15 @@ Partial Class AddPanelSelectionStep
         '
         'AddPanelSelectionStep
         '
-        Me.AutoScroll = True
-        Me.Size = New System.Drawing.Size(480, 529)
+        ' The template and edition placeholders hold nothing of their own: the tree fills the step.
+        Me.TemplatesSelectionControl.Visible = False
+        Me.MainPanelControl.Visible = False
+        Me.SplitterControl.Visible = False
+        Me.ProEditionImageControl.Visible = False
+        Me.EnterpriseEditionImageControl.Visible = False
+        Me.FreeEditionImageControl.Visible = False
+        Me.StepDescription = "Select the kind of panel to add to the page."
+        Me.Size = New System.Drawing.Size(576, 366)
         Me.Name = "AddPanelSelectionStep"
         Me.ResumeLayout(False)
     End Sub

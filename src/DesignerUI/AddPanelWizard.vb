@@ -31,7 +31,7 @@ Partial Friend Class AddPanelWizard
         InitializeComponent()
         InitializeSteps()
 
-        JumpToStep(ShowTableCaption)
+        JumpToStep(IntroductionStepName)
     End Sub
 
 #End Region

@@ -122,7 +122,31 @@ Public Class JobsPageTests
             Assert.Same(wizard.IntroductionStep, wizard.CurrentStep)
             Assert.True(wizard.NextEnabled)
             Assert.Same(wizard.SelectionStep, wizard.GetStep(wizard.IntroductionStep.NextStep))
+            Assert.Equal("ShowTable", wizard.SelectionStep.PanelCreationTreeControl.Nodes(0).Nodes(0).Nodes(0).Text)
         End Using
+    End Sub
+
+    ' Job 14 with no page selected in the Application Explorer: File > New > Panel says so.
+    <Fact>
+    Public Sub NewPanelWithoutAPageSaysSo()
+        Dim titles As New List(Of String)
+        Dim closer As New Timer()
+        closer.Interval = 300
+        AddHandler closer.Tick, Sub()
+                                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                        If open.GetType().Name = "MessageBoxForm" Then
+                                            titles.Add(open.Text)
+                                            open.Close()
+                                        End If
+                                    Next
+                                End Sub
+        closer.Start()
+        Try
+            _form.miFile_New_Panel.PerformClick()
+        Finally
+            closer.Dispose()
+        End Try
+        Assert.Equal(New String() {"Add Panel"}, titles.ToArray())
     End Sub
 
     ' The open application the jobs below work on, as File > Open Application leaves it (its

@@ -66,6 +66,7 @@ Partial Friend Class MainForm
     Private Sub OnNewPanelClick(ByVal sender As Object, ByVal e As EventArgs) Handles miFile_New_Panel.Click, miFile_New_Panel2a.Click
         Dim pageNode As TypedTreeNode = SelectedPageNode()
         If IsNothing(pageNode) Then
+            DesignerUtilities2.ShowMessage(Me, "Add Panel", "Please select a page in the Application Explorer to add a panel to.")
             Return
         End If
         Dim compDef As ComponentDefinitions.ComponentDefinition = ComponentDefinitionCache.GetComponentDefinition(FileManager.GetCBFFilePath(PageFileOperations.GetLayoutFilePath(CStr(pageNode.Tag))), False)
