@@ -103,9 +103,13 @@ Namespace Designer
             Dim tables As New ArrayList()
             Dim folder As String = DesignerUtilities.GetDataAccessPath("", "")
             If Not Directory.Exists(folder) Then Return tables
+            Dim connections As New DatabaseConnectionManager()
             For Each filePath As String In Directory.GetFiles(folder, "*.xml")
                 If File.ReadAllText(filePath).IndexOf("<XMLDefinition", StringComparison.Ordinal) < 0 Then Continue For
-                tables.Add(New SchemaManagement.XmlTableDefinition(filePath))
+                ' Each definition comes with the connection it names, as the schema manager links it.
+                Dim definition As New SchemaManagement.XmlTableDefinition(filePath)
+                definition.Connection = connections.GetConnection(definition.ConnectionName)
+                tables.Add(definition)
             Next
             Return tables
         End Function
