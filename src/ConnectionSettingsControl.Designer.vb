@@ -111,7 +111,7 @@ Partial Friend Class ConnectionSettingsControl
         Me.cmbServers.Location = New System.Drawing.Point(100, 2)
         Me.cmbServers.Size = New System.Drawing.Size(220, 21)
         Me.Controls.Add(Me.cmbServers)
-        Me.AutoScroll = True
+        Me.AutoScroll = False
         Me.Size = New System.Drawing.Size(400, 84)
         Me.Name = "ConnectionSettingsControl"
         Me.ResumeLayout(False)

@@ -29,12 +29,12 @@ Namespace TSWizards
             SuspendLayout()
             pnlStepDescription.SuspendLayout()
             lblStepDescription.Location = New Point(8, 0)
-            lblStepDescription.Size = New Size(560, 40)
+            lblStepDescription.Size = New Size(560, 24)
             lblStepDescription.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
             lblStepDescription.TextAlign = ContentAlignment.MiddleLeft
             pnlStepDescription.Controls.Add(lblStepDescription)
             pnlStepDescription.Dock = DockStyle.Top
-            pnlStepDescription.Size = New Size(576, 40)
+            pnlStepDescription.Size = New Size(576, 24)
             Controls.Add(pnlStepDescription)
             Size = New Size(576, 360)
             pnlStepDescription.ResumeLayout(False)
