@@ -202,6 +202,8 @@ Namespace Designer
                 Dim strRoot As String = DesignerSettings.Current.LastOpenApplication
                 If IsNothing(strRoot) OrElse Not (strRoot = appDirectory) Then
                     DesignerSettings.Current.LastOpenApplication = appDirectory
+                    ' The recent-application list held for the Start page is read again from it.
+                    DesignerCache._applicationList = Nothing
                 End If
             Catch ex As Exception
                 DesignerUtilities.LogCaughtException(ex, "Error while updating last opened application setting", "OpenApplicationByDirectory", EventLogEntryType.Warning)
