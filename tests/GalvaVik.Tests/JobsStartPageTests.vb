@@ -7,7 +7,7 @@ Imports GalvaVik.DesignerUI.Main
 ''' <summary>The Start tab's jobs, with the main window open as the program starts it.</summary>
 Public Class JobsStartPageTests
 
-    ' The recent link shows the application opened last and leads back to its folder.
+    ' Back on the Start tab, the recent link shows the application opened last and leads to its folder.
     <Fact>
     Public Sub RecentLinkNamesTheApplicationJustOpened()
         Dim app As String = Path.Combine(Path.GetTempPath(), "gvsp_" & Guid.NewGuid().ToString("N").Substring(0, 10))
@@ -20,7 +20,8 @@ Public Class JobsStartPageTests
                 form.Show()
                 Application.DoEvents()
                 Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
-                form.objMainTabControl.UpdateStartPage()
+                form.objMainTabControl.tabctrlTabs.SelectedTab = form.objMainTabControl.tabpageApplication
+                form.objMainTabControl.tabctrlTabs.SelectedTab = form.objMainTabControl.tabpageStartPage
                 Dim page As DesignerUI.StartPageControl = form.objMainTabControl.startPage
                 Assert.Equal(Path.GetFileName(app), page._recentApp1Link.Text)
                 Assert.Equal(app, CStr(page.LinkTargets(page._recentApp1Link.Text)))

@@ -23,6 +23,15 @@ Namespace DesignerUI.Main
             tabctrlTabs.Controls.Add(tabpageStartPage)
             tabctrlTabs.Controls.Add(tabpageApplication)
             Me.Controls.Add(tabctrlTabs)
+            AddHandler tabctrlTabs.SelectionChanged, AddressOf OnSelectionChanged
+        End Sub
+
+        ''' <summary>
+        ''' The Start tab, when brought to the front, shows the recent applications and licence as
+        ''' they are now (an application opened since is the recent one).
+        ''' </summary>
+        Private Sub OnSelectionChanged(ByVal sender As Crownwood.DotNetMagic.Controls.TabControl, ByVal oldPage As Crownwood.DotNetMagic.Controls.TabPage, ByVal newPage As Crownwood.DotNetMagic.Controls.TabPage)
+            If newPage Is tabpageStartPage Then UpdateStartPage()
         End Sub
 
         ''' <summary>
