@@ -95,7 +95,11 @@ Public Class JobsAppTests
                 Dim infoStep As ApplicationInfoStep = CType(wizard.GetStep(AppWizard.ApplicationInfoStepName), ApplicationInfoStep)
                 infoStep.txtAppName.Text = "Shop"
                 infoStep.txtAppDirectory.Text = _appDir
-                wizard.ClickNext()
+                ' The default framework is 2.0, which this machine has not (Mono): its warning is
+                ' answered Yes, as a user here does.
+                Using answer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf AnswerFramework20Warning)), Nothing, 3000, 1000)
+                    wizard.ClickNext()
+                End Using
                 WaitUntil(Function() SharedUtils.GetApplicationDirectory() <> "" OrElse messages.Count > 0, messages)
             End Using
         End Using
@@ -107,6 +111,12 @@ Public Class JobsAppTests
         Assert.Equal(language, New Globalization.CultureInfo(language).Name)
         Assert.NotEqual("", language)
         Assert.Equal(language, AppInfoSettings.Current.GetOptionString("Culture", Nothing, ""))
+    End Sub
+
+    Private Shared Sub AnswerFramework20Warning()
+        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = ".NET Framework 2.0 Not Installed").ToArray()
+            box.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Yes").PerformClick()
+        Next
     End Sub
 
     ' The main window as Main shows it, with the application opened as File > Open Application

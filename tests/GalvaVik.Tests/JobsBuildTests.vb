@@ -99,6 +99,30 @@ Public Class JobsBuildTests
         Assert.True(File.Exists(Path.Combine(_app, "Temp", "Shop.dll")))
     End Sub
 
+    ' A new application on the wizard's default framework (Designer.config) comes from a project
+    ' template with its build files, and the data access classes of a table build.
+    <Fact>
+    Public Sub TheTableClassesOfANewApplicationOnTheDefaultFrameworkBuild()
+        Dim format As ApplicationProjectBuilder.ProjectFileFormatValue = ApplicationProjectBuilder.MapFrameworkToFormat(
+            DesignerSettings.GetFrameworkFromString(DesignerSettings.GetFrameworkString(DesignerSettings.WhichFrameworkVersion.CurrentDesignerWindowsVersion)))
+        Assert.True(File.Exists(Path.Combine(DesignerUtilities.GetProjectTemplatePath(System.Management.CodeLanguage.VB, format), "CompileApplication.rsp")))
+        Dim tbf As String = Path.Combine(_app, "Customers.tbf")
+        File.WriteAllText(tbf, "<XMLDefinition Generator=""GalvaVik Designer"" Version=""1.3.9"" DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition>" &
+            "<Column InternalName=""0"" Priority=""1"" ColumnNum=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
+            "</ColumnDefinition><TableName>Customers</TableName><ConnectionName>Shop</ConnectionName></XMLDefinition>")
+        SessionState.Item("AppNamespace") = "Shop"
+        Dim templates As String = Path.Combine(SharedUtils.GetCodePath(), "Designer", "CodeGenerator", "Templates", format.ToString(), "DataAccess")
+        Call New DataAccessBuilder(DataAccessBuilder.CreateCacheEntry("Customers", tbf), Nothing, templates,
+                                   Path.Combine(_app, "App_Code", "Data Access Layer"), Path.Combine(_app, "App_Code", "Business Layer")).Build()
+        SessionState.Remove("AppNamespace")
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+            Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ACompileErrorFailsTheBuildAndTheOutputPaneTellsWhy()
         DesignerSettings.Current.ViewBuildDialog = False

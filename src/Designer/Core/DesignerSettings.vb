@@ -176,7 +176,7 @@ Namespace Designer
         Friend Shared Function GetFrameworkString(ByVal version As WhichFrameworkVersion) As String
             Select Case version
                 Case WhichFrameworkVersion.CurrentDesignerWindowsVersion
-                    Return GetFrameworkString(GetFrameworkFromString(Current.GetValue(ConfigurationKey.FrameworkVersion.ToString(), "3.5")))
+                    Return GetFrameworkString(GetFrameworkFromString(Current.GetValue(ConfigurationKey.FrameworkVersion.ToString(), "2.0")))
                 Case WhichFrameworkVersion.V1_0
                     Return "1.0"
                 Case WhichFrameworkVersion.V1_1
