@@ -26,6 +26,7 @@ Public Module Program
             Return 1
         End If
         physicalPath = Path.GetFullPath(physicalPath).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then physicalPath = WithCompiledAppCode(physicalPath)
 
         Dim listener As New HttpListener()
         listener.Prefixes.Add("http://localhost:" & port & "/")
@@ -37,6 +38,43 @@ Public Module Program
             Dim context As HttpListenerContext = listener.GetContext()
             ThreadPool.QueueUserWorkItem(Sub(state) Serve(host, context, virtualPath, physicalPath))
         Loop
+    End Function
+
+    ''' <summary>
+    ''' Mono's ASP.NET compiles App_Code's .vb files with vbnc, which Mono on this machine does not
+    ''' have. Where the application's build has compiled them (the /out: assembly of its
+    ''' CompileApplication.rsp), the folder is served through a new folder of links to its files
+    ''' that has that assembly in bin (with the files of the folder's Bin) and no App_Code.
+    ''' </summary>
+    Private Function WithCompiledAppCode(ByVal folder As String) As String
+        ' The links are made by the system, which reads no Windows separators.
+        folder = folder.Replace("\"c, Path.DirectorySeparatorChar)
+        Dim appCode As String = Path.Combine(folder, "App_Code")
+        Dim rsp As String = Path.Combine(folder, "CompileApplication.rsp")
+        If Not Directory.Exists(appCode) OrElse Directory.GetFiles(appCode, "*.vb", SearchOption.AllDirectories).Length = 0 OrElse Not File.Exists(rsp) Then Return folder
+        Dim compiled As String = Nothing
+        For Each line As String In File.ReadAllLines(rsp)
+            If line.Trim().StartsWith("/out:", StringComparison.OrdinalIgnoreCase) Then compiled = Path.Combine(folder, line.Trim().Substring(5).Trim(""""c).Replace("\"c, "/"c))
+        Next
+        If compiled Is Nothing OrElse Not File.Exists(compiled) Then Return folder
+        Dim served As String = Path.Combine(Path.GetTempPath(), "WebDev.WebServer." & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(served, "bin"))
+        For Each entry As String In Directory.GetFileSystemEntries(folder)
+            Dim name As String = Path.GetFileName(entry)
+            If name.Equals("bin", StringComparison.OrdinalIgnoreCase) Then
+                For Each file As String In Directory.GetFiles(entry)
+                    symlink(file, Path.Combine(served, "bin", Path.GetFileName(file)))
+                Next
+            ElseIf Not name.Equals("App_Code", StringComparison.OrdinalIgnoreCase) Then
+                symlink(entry, Path.Combine(served, name))
+            End If
+        Next
+        File.Copy(compiled, Path.Combine(served, "bin", Path.GetFileName(compiled)), True)
+        Return served & Path.DirectorySeparatorChar
+    End Function
+
+    <System.Runtime.InteropServices.DllImport("libc")>
+    Private Function symlink(ByVal target As String, ByVal linkPath As String) As Integer
     End Function
 
     Private Sub Serve(ByVal host As RequestHost, ByVal context As HttpListenerContext, ByVal virtualPath As String, ByVal physicalPath As String)
