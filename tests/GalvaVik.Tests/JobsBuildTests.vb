@@ -162,11 +162,13 @@ Public Class JobsBuildTests
     <Fact>
     Public Sub RunStartsTheDevelopmentServerAndTheStartPageAnswers()
         DesignerSettings.Current.RunUsingIIS = False
-        DesignerSettings.Current.GenerateOnRun = False
+        ' Run builds the application first (its App_Code classes are served from the build).
+        DesignerSettings.Current.GenerateOnRun = True
         Using form As MainForm = ShownMainForm()
             ' No browser here: its error box is closed.
             Using closer As New System.Threading.Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 2000, 1000)
                 form.miBuild_RunApplication.PerformClick()
+                WaitForBuild()
             End Using
             Try
                 Assert.Equal("http://localhost:8080/Shared/Default.aspx", DesignerContext.BuildApplicationUrl())
