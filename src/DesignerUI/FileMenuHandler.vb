@@ -28,6 +28,7 @@ Namespace DesignerUI
             End If
             Dim frmMain As Main.MainForm = Main.MainForm.Instance
             Try
+                WorkAreaManager.SaveSourceFile()
                 If Not IsNothing(frmMain.CurrentPageBuilderPanel) AndAlso frmMain.CurrentPageBuilderPanel.ItemIsDirty Then
                     frmMain.CurrentPageBuilderPanel.SaveSyntaxBoxContents()
                 End If

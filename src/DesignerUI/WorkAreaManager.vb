@@ -10,6 +10,8 @@ Namespace DesignerUI
 
         ' The node whose file the work area shows.
         Private Shared _currentNode As TypedTreeNode
+        ' The text of that file in the code view.
+        Private Shared _sourceDocument As Compona.SourceCode.SyntaxDocument
 
         Private Sub New()
         End Sub
@@ -42,6 +44,9 @@ Namespace DesignerUI
             sourcePage.Dock = DockStyle.Fill
             Dim document As New Compona.SourceCode.SyntaxDocument()
             document.Text = File.ReadAllText(CStr(treeNode.Tag))
+            ' An edit in the code view is saved by File > Save (SaveSourceFile).
+            _sourceDocument = document
+            AddHandler document.ModifiedChanged, AddressOf OnSourceModifiedChanged
             sourcePage.tbxSourceCode.Document = document
             sourcePage.tbxSourceCode.ShowLineNumbers = Designer.DesignerSettings.Current.ShowLineNumbers
             tabs.tabpageSource.Controls.Add(sourcePage)
@@ -63,9 +68,23 @@ Namespace DesignerUI
             ContextManager.EnableShowLineNumbers()
         End Sub
 
+        Private Shared Sub OnSourceModifiedChanged(ByVal sender As Object, ByVal e As EventArgs)
+            If _sourceDocument IsNot Nothing AndAlso _sourceDocument.Modified Then
+                ContextManager.SaveContext = ContextManager.SaveState.FileEditInProgress
+            End If
+        End Sub
+
+        ''' <summary>Writes the code view's edited text to the file it shows.</summary>
+        Friend Shared Sub SaveSourceFile()
+            If _sourceDocument Is Nothing OrElse _currentNode Is Nothing OrElse Not _sourceDocument.Modified Then Return
+            File.WriteAllText(CStr(_currentNode.Tag), _sourceDocument.Text)
+            _sourceDocument.Modified = False
+        End Sub
+
         ''' <summary>Empties the page tabs and hides them.</summary>
         Friend Shared Sub ClearWorkArea()
             _currentNode = Nothing
+            _sourceDocument = Nothing
             Dim tabs As Main.PagePropertiesTabControl = PagePropPage
             If IsNothing(tabs) Then
                 Return

@@ -1,6 +1,6 @@
 ' Stand-in for Compona SyntaxBox's Compona.SourceCode.SyntaxDocument: the text model behind a
 ' SyntaxBoxControl, written from the program's callers (Text, Lines, SyntaxFile and the
-' designer-set MaxUndoBufferSize, Modified, UndoStep). No syntax colouring.
+' designer-set MaxUndoBufferSize, Modified with ModifiedChanged, UndoStep). No syntax colouring.
 Imports System.ComponentModel
 
 Namespace Compona.SourceCode
@@ -16,6 +16,8 @@ Namespace Compona.SourceCode
 
         ''' <summary>Raised after Text or Lines changes; the control shows the new text.</summary>
         Public Event Change As EventHandler
+        ''' <summary>Raised when Modified changes: the first edit in a control, or Modified set.</summary>
+        Public Event ModifiedChanged As EventHandler
 
         Public Sub New()
             MyBase.New()
@@ -73,7 +75,9 @@ Namespace Compona.SourceCode
                 Return _modified
             End Get
             Set(ByVal value As Boolean)
+                If _modified = value Then Return
                 _modified = value
+                RaiseEvent ModifiedChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -89,7 +93,7 @@ Namespace Compona.SourceCode
         ' Called by the control when the user edits the text: keeps the lines without raising Change.
         Friend Sub SetTextFromEditor(ByVal value As String)
             _lines = value.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Split(ControlChars.Lf)
-            _modified = True
+            Modified = True
         End Sub
 
     End Class

@@ -97,4 +97,18 @@ Public Class JobsEditViewTests
         End Try
     End Sub
 
+    ' Job: an edit in the code view enables File > Save, which writes it to the file.
+    <Fact>
+    Public Sub SaveWritesTheEditOfTheCodeView()
+        Dim view As Compona.Windows.Forms.SyntaxBox.EditViewControl = ShowCodeFile()
+        view.SelectionStart = 0
+        view.SelectedText = "' Orders" & vbLf
+        Assert.True(_form.miFile_Save.Enabled)
+
+        _form.miFile_Save.PerformClick()
+
+        Assert.StartsWith("' Orders", IO.File.ReadAllText(_codeFile))
+        Assert.False(_form.miFile_Save.Enabled)
+    End Sub
+
 End Class
