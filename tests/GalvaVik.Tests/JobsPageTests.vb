@@ -232,6 +232,30 @@ Public Class JobsPageTests
         Assert.IsType(Of PageFolderSettingsControl)(stepAfterNext)
     End Sub
 
+    ' Job 13, what File > New > Page's Finish (and the Application Wizard's table pages) build:
+    ' the page of a kind for a table, from the shipped page definition inside the page layout of
+    ' the application's page style, written as the page's layout and component definition.
+    <Fact>
+    Public Sub NewPageIsWrittenFromTheShippedDefinitionAndPageStyle()
+        OpenApplication()
+        IO.File.WriteAllText(IO.Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Theme>Kilimanjaro</Theme></AppInfo>")
+        Designer.AppInfoSettings.GetApplicationSettings()
+
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Orders", "Orders", "ShowTable")
+        page.DestinationLayoutPageName = "OrdersTable"
+        Dim orders As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition><Column InternalName=""0""><columnName>Amount</columnName><columnType>Number</columnType></Column></ColumnDefinition><TableName>Orders</TableName></XMLDefinition>")
+        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(orders, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
+        Dim builder As New PreDefinedPageBuilder(page, False, Nothing)
+        builder.Process()
+
+        Dim html As String = IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrdersTable.html"))
+        Assert.Contains("<title>OrdersTable</title>", html)
+        Assert.Contains("<GEN:CONTROL NAME=""PageHeader"" />", html)
+        Assert.Contains("<GEN:CONTROL NAME=""Pagination"" />", html)
+        Assert.Contains("<GEN:FIELDVALUE NAME=""Amount"" />", html)
+        Assert.True(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrdersTable.xml")))
+    End Sub
+
     ' Job 44: the New button's arrow opens the drop-down with the File > New items.
     <Fact>
     Public Sub NewDropDownOffersTheNewItems()

@@ -241,7 +241,8 @@ Namespace Designer
 
         ''' <summary>
         ''' The page of one kind for a table: kind "EditRecord", table "Orders" give EditOrdersRecord
-        ''' in the folder Orders, built on the panel template of type "Edit One Record".
+        ''' in the folder Orders, built on the panel template of type "Edit One Record" (Page Definitions\EditRecord.xml)
+        ''' inside the page layout of the application's page style (Page.html).
         ''' </summary>
         Friend Shared Function CreatePage(ByVal applicationDirectory As String, ByVal folder As String, ByVal tableName As String, ByVal kind As String) As PreDefinedPageProperties
             Dim split As Integer = 1
@@ -256,6 +257,7 @@ Namespace Designer
             page.DestinationDirectory = folder
             page.DestinationLayoutPageName = prefix & folder & suffix
             page.PagePanelProps.PanelTemplateObj.PanelType = "Page"
+            page.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.ApplicationPageFileName
 
             Dim template As PanelTemplate = page.PanelProps.PanelTemplateObj
             template.PanelType = prefix & " " & If(String.Compare(suffix, "Table", True) = 0, "Multiple Records", "One Record")
