@@ -60,6 +60,11 @@ Namespace DesignerUI
             End Select
             tabs.Visible = True
             frmMain.objMainTabControl.tabctrlTabs.SelectedTab = frmMain.objMainTabControl.tabpageApplication
+            If tabs.SelectedTab Is tabs.tabpageDesign Then
+                ' The page editor shows the page in the Design tab's preview (it becomes its Editor).
+                Dim preview As WebBrowserControl = frmMain.objWebBrowserControl
+                Dim editor As New PageBuilder.HTMLEditor(CStr(treeNode.Tag), preview, True)
+            End If
             ContextManager.EnableShowLineNumbers()
         End Sub
 
@@ -75,6 +80,7 @@ Namespace DesignerUI
                 content.Dispose()
             Next
             tabs.Visible = False
+            Main.MainForm.Instance.objWebBrowserControl.Editor = Nothing
         End Sub
 
     End Class

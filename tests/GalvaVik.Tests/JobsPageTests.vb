@@ -256,6 +256,25 @@ Public Class JobsPageTests
         Assert.True(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrdersTable.xml")))
     End Sub
 
+    ' Job 18 (Tools > Page Properties): selecting a page in the Application Explorer opens it in
+    ' the page editor on the Design tab, the editor the Properties item hands the page to.
+    <Fact>
+    Public Sub SelectingAPageOpensItInThePageEditor()
+        OpenApplication()
+        Dim pageFile As String = IO.Path.Combine(_app, "Orders.html")
+        IO.File.WriteAllText(pageFile, "<html><body><GEN:CONTROL NAME=""PageHeader"" /></body></html>")
+        Dim pageNode As New TypedTreeNode("Orders.html", 0, 0, TypedTreeNode.TreeNodeType.Html, TypedTreeNode.TreeNodeStatusType.Active)
+        pageNode.Tag = pageFile
+        Try
+            WorkAreaManager.SetDesignerTreeNodeSelected(pageNode, True)
+
+            Assert.IsType(Of DesignerUI.PageBuilder.HTMLEditor)(_form.objWebBrowserControl.Editor)
+            Assert.Same(WorkAreaManager.PagePropPage.tabpageDesign, WorkAreaManager.PagePropPage.SelectedTab)
+        Finally
+            WorkAreaManager.ClearWorkArea()
+        End Try
+    End Sub
+
     ' Job 44: the New button's arrow opens the drop-down with the File > New items.
     <Fact>
     Public Sub NewDropDownOffersTheNewItems()

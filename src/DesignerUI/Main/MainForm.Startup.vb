@@ -54,6 +54,8 @@ Namespace DesignerUI.Main
             Me.objWebBrowserControl = New WebBrowserHostControl()
             Me.objWebBrowserControl.Dock = DockStyle.Fill
             Me.objPagePropertiesTabControl.tabpageDesign.Controls.Add(Me.objWebBrowserControl)
+            ' The page editor's source panel, whose undo and redo the page editor asks for too.
+            Me.CurrentPageBuilderPanel = New PageBuilderPanel()
         End Sub
 
         ''' <summary>

@@ -64,7 +64,7 @@ Namespace DesignerUI.Main
         Private _isRefreshing As Boolean
 
         Friend Sub New()
-            tabpageDesign.Title = "Design"
+            tabpageDesign.Title = "De&sign"
             tabpageDesign.Name = "tabpageDesign"
             tabpageSource.Title = "Source"
             tabpageSource.Name = "tabpageSource"
