@@ -1209,7 +1209,7 @@ Partial Friend Class WizardHelpers
         Return CType(node.SelectSingleNode(xpath, nsManager), XmlElement)
     End Function
 
-    Private Shared Function GenerateTablePages(ByVal tables As Schema.TableDefinition2(), ByVal dataCache As Schema.ApplicationDataCache, ByVal fileChecksums As Checksums) As Boolean
+    Friend Shared Function GenerateTablePages(ByVal tables As Schema.TableDefinition2(), ByVal dataCache As Schema.ApplicationDataCache, ByVal fileChecksums As Checksums) As Boolean
         Dim success As Boolean = True
         Try
             ' Errors are posted and logged rather than thrown, so the caller sees only False.

@@ -112,6 +112,7 @@ Partial Friend Class WizardHelpers
             Dim folder As String = Checksums.GetTableDirectoryName(table)
             For Each kind As String In PreDefinedPageScanner.GetPageKinds()
                 Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(appDirectory, folder, table.GetTableName(), kind)
+                page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(CType(table, SchemaManagement.XmlTableDefinition), page.PanelProps.PanelTemplateObj, Nothing, True, Not kind.StartsWith("Show", StringComparison.OrdinalIgnoreCase), Nothing)
                 Dim builder As New PreDefinedPageBuilder(page, overwrite, Nothing)
                 builder.Process()
                 If onGenerated IsNot Nothing Then

@@ -7,7 +7,7 @@ Namespace DesignerUI
     ''' Worker of the Tables step: reads each chosen table from its database and links its
     ''' definition into the application's schema and writes it where the application keeps its
     ''' tables (the table definition file in its data access folder), then generates the data
-    ''' access and business classes of those tables and hands the outcome to the step's
+    ''' access and business classes and the pages of those tables and hands the outcome to the step's
     ''' ProcessingDone.
     ''' </summary>
     Public Class TableSelectionThread
@@ -47,6 +47,14 @@ Namespace DesignerUI
             Catch ex As Exception
                 errors.Add("Unable to generate the data access classes: " & ex.Message)
             End Try
+            ' The pages of each table, one of each kind the page definitions list.
+            Dim linked As New ArrayList()
+            For Each definition As XmlTableDefinition In schemaMgr.GetCurrentlyLinkedTableDefinitions()
+                If tableNames.Contains(definition.TableName) Then linked.Add(New Schema.TableDefinition2(definition))
+            Next
+            If Not WizardHelpers.GenerateTablePages(CType(linked.ToArray(GetType(Schema.TableDefinition2)), Schema.TableDefinition2()), Nothing, Nothing) Then
+                errors.Add("Unable to generate the pages of the tables.")
+            End If
             _Status = (errors.Count = 0)
             ReportProcessingDone(errors)
         End Sub
