@@ -125,6 +125,9 @@ Partial Public Class PagesSecurityStep
         ' All row loops use pageCount. It is set only here, which is valid because the grid is
         ' loaded once and rows are never added.
         pageCount = table.Rows.Count
+        ' Without pages (an application not built yet) the grid takes no focus: Mono's DataGrid
+        ' ends the edit of a first row that does not exist when it loses the focus, and throws.
+        dgPages.Enabled = (pageCount > 0)
 
         Dim myTableStyle As DataGridTableStyle = New DataGridTableStyle
         ' The style applies only to a bound table named "Pages". The resize and show-folders
