@@ -136,7 +136,7 @@ Partial Friend Class HtmlEditor
     ''' Declares the ISD page globals with their starting values; CURSOR_LOCATION is literal text in
     ''' this block.
     ''' </summary>
-    Friend ClientScriptBlock As String = "<script language=""JavaScript"">" & vbCrLf & _
+    Friend Shared ReadOnly ClientScriptBlock As String = "<script language=""JavaScript"">" & vbCrLf & _
         "<!--" & vbCrLf & _
         "var ISDEditingAllowed = false;" & vbCrLf & _
         "var ISDRightToLeft = false;" & vbCrLf & _

@@ -53,7 +53,7 @@ Partial Public Class HTMLEditor
   'always obeyed.
   'Manually set this value to True to test RTL behavior.  Always leave False for live code.
 
-  Private standardPreviewJavaScriptVariables As String
+  Private standardPreviewJavaScriptVariables As String = Editing.HtmlEditor.ClientScriptBlock
 
 #End Region
 

@@ -619,6 +619,14 @@ Namespace DesignerUI.PageBuilder
             Return changed
         End Function
 
+        ''' <summary>
+        ''' Tools > Properties: the properties (bindings) dialog of the page, on the control
+        ''' selected in it. True when the page's bindings changed.
+        ''' </summary>
+        Public Function OpenProperties() As Boolean
+            Return Bind(True, BindingWizard.StartingTab.Styles, BindingWizard.BindingMode.DefaultMode, False)
+        End Function
+
         ' The node of the binding wizard's tree that stands for the named tag.
         Private Shared Function FindBinderNode(ByVal nodes As TreeNodeCollection, ByVal name As String) As TreeNode
             If name = "" Then
