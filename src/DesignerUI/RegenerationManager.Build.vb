@@ -109,6 +109,11 @@ Partial Friend Class RegenerationManager
                     increment = buildDlg.IncrementCallback
                 End If
                 Designer.CodeFileGenerator.CountOutOfDateFiles(GetTableNames(), regenerateIfOlder, True, section, increment)
+                ' The pages: each layout of the application's folders with its definition beside it.
+                Dim pageGenerator As New Designer.CodeGenerator.XslCodeGenerator()
+                pageGenerator.LanguageValue = Designer.DesignerContext.GetCodeLanguage()
+                If pageGenerator.LanguageValue = System.Management.CodeLanguage.VB Then Designer.CodeGenerator.XslCodeGenerator.LoadVisualBasicTransform() Else Designer.CodeGenerator.XslCodeGenerator.LoadPageTransform()
+                Designer.ComponentTreeScanner.ScanRoot(pageGenerator, regenerateIfOlder, section, increment)
             End If
             If Cancelled Then
                 Throw New ApplicationException("The build was cancelled.")

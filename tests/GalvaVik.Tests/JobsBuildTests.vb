@@ -99,6 +99,31 @@ Public Class JobsBuildTests
         Assert.True(File.Exists(Path.Combine(_app, "Temp", "Shop.dll")))
     End Sub
 
+    ' Build writes each page of the application (its layout and definition, as File > New > Page
+    ' writes them) as the .aspx and code-behind the application serves.
+    <Fact>
+    Public Sub BuildWritesEachPageAsItsAspxAndCodeBehind()
+        AppInfoSettings.GetApplicationSettings()
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Customers", "Customers", "ShowTable")
+        page.DestinationLayoutPageName = "ShowCustomersTable"
+        Dim customers As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition><Column InternalName=""0""><columnName>Name</columnName><columnType>String</columnType></Column></ColumnDefinition><TableName>Customers</TableName></XMLDefinition>")
+        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(customers, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
+        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+        SessionState.Item("AppNamespace") = "Shop"
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+            Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
+        End Using
+        SessionState.Remove("AppNamespace")
+        Dim aspx As String = File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx"))
+        Assert.Contains("CodeFile=""ShowCustomersTable.aspx.vb""", aspx)
+        Assert.Contains("Inherits=""Shop.ShowCustomersTable""", aspx)
+        Assert.Contains("<asp:Literal ID=""Name"" runat=""server"">", aspx)
+        Assert.Contains("Partial Public Class ShowCustomersTable", File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx.vb")))
+    End Sub
+
     ' A new application on the wizard's default framework (Designer.config) comes from a project
     ' template with its build files, and the data access classes of a table build.
     <Fact>

@@ -377,6 +377,7 @@ Namespace Designer.CodeGenerator
     End Sub
 
     Protected Overrides Sub RenderControl()
+      RenderPanelContents()
     End Sub
 
     Protected Overrides Sub AddAllDirectives()

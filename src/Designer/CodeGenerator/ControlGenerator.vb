@@ -517,7 +517,16 @@ Namespace Designer.CodeGenerator
         ''' <summary>Writes the control's markup file.</summary>
         Protected Sub GenerateMarkupFile(ByVal files As IList, ByVal generator As XslCodeGenerator, ByVal messageDelegate As MessageHandler, ByVal incrementDelegate As GenerationUtilities.ProgressIncrementHandler)
             Using text As New StringWriter
-                Render(New BaseClasses.Web.AspxTextWriter(text))
+                Dim markup As New BaseClasses.Web.AspxTextWriter(text)
+                ' A page or user control begins with its directive, naming its code-behind class.
+                Dim root As ComponentCodeGenerator = TryCast(Me, ComponentCodeGenerator)
+                If root IsNot Nothing Then
+                    Dim directive As New System.Text.StringBuilder(If(root.GetComponentFileType() = GeneratedFileHelper.GeneratedFileType.Page, root.DesignerFiles(), root.GetControlDirective()))
+                    directive.Replace("${CodeLanguage}", If(generator.LanguageValue = System.Management.CodeLanguage.VB, "VB", "C#")).Replace("${CodeBehindFile}", Path.GetFileName(GetCodeFileName(generator, "")))
+                    directive.Replace("${CultureName}", AppInfoSettings.Current.GetOptionString("Culture", Nothing, "en-US")).Replace("${AppNameSpace}", XslCodeGenerator.ApplicationNamespace).Replace("${SafeClassName}", generator.PageClassNameValue)
+                    markup.AddDirective(directive.ToString())
+                End If
+                Render(markup)
                 WriteGeneratedFile(GetComponentFileName(), text.ToString(), files, messageDelegate)
             End Using
             If incrementDelegate IsNot Nothing Then incrementDelegate.Invoke(1)

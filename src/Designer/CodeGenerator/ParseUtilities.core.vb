@@ -18,6 +18,12 @@ Namespace Designer.CodeGenerator
                     messages.Add("The layout " & layoutPath & " of " & cdfPath & " does not exist.")
                     Return messages
                 End If
+                ' The definition and layout the generated files are named after (InstanceDefinition).
+                InstanceDefinition.CdfPath = cdfPath
+                InstanceDefinition.LayoutPath = layoutPath
+                ' The code-behind class: the page's name in the application's namespace.
+                generator.PageClassNameValue = GeneratedFileHelper.NormalizeName(definition.GetSelfAttribute("Name"))
+                XslCodeGenerator.ApplicationNamespace = DesignerContext.GetAppNamespace()
                 Dim layoutElement As System.Xml.XmlElement = ComponentLoader.LoadLayoutXml(layoutPath, False)
                 Dim component As ComponentCodeGenerator = CType(ComponentLoader.CreateComponent(layoutElement, definition, False), ComponentCodeGenerator)
                 Dim onMessage As MessageHandler = Sub(sender As Object, e As StatusMessageEventArgs) messages.Add(New Object() {e.Level, e.Message})

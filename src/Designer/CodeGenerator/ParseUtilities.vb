@@ -233,7 +233,7 @@ Namespace Designer.CodeGenerator
         Private Shared Function CreateCompositeBlockPage(ByVal type As String, ByVal cdf As ComponentDefinition) As ComponentCodeGenerator
             Dim id As String = type
             Select Case id
-                Case ComponentType.BlockPage.ToString
+                Case ComponentType.BlockPage.ToString, ComponentType.Page.ToString
                     Return New ScriptManagerPageGenerator
                 Case ComponentType.Record.ToString
                     Return New ComponentCodeGenerator
