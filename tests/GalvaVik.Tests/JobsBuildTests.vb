@@ -110,11 +110,14 @@ Public Class JobsBuildTests
         page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(customers, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
         Call New PreDefinedPageBuilder(page, False, Nothing).Process()
         SessionState.Item("AppNamespace") = "Shop"
-        DesignerSettings.Current.ViewBuildDialog = False
+        DesignerSettings.Current.ViewBuildDialog = True
         Using form As MainForm = ShownMainForm()
             form.miBuild_Build.PerformClick()
             WaitForBuild()
             Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
+            Dim buildDialog As BuildProgressForm = Application.OpenForms.OfType(Of BuildProgressForm)().Single()
+            Assert.Equal("1", buildDialog.AspxCountLabel.Text)
+            buildDialog.Close()
         End Using
         SessionState.Remove("AppNamespace")
         Dim aspx As String = File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx"))

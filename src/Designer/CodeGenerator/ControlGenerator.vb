@@ -529,19 +529,18 @@ Namespace Designer.CodeGenerator
                 Render(markup)
                 WriteGeneratedFile(GetComponentFileName(), text.ToString(), files, messageDelegate)
             End Using
+            ' One page generated: its code-behind files are not counted apart.
             If incrementDelegate IsNot Nothing Then incrementDelegate.Invoke(1)
         End Sub
 
         ''' <summary>Writes the code-behind class made by the code template from the definition.</summary>
         Protected Sub GenerateCodeBehindFile(ByVal files As IList, ByVal generator As XslCodeGenerator, ByVal messageDelegate As MessageHandler, ByVal incrementDelegate As GenerationUtilities.ProgressIncrementHandler)
             WriteGeneratedFile(GetCodeFileName(generator, ""), generator.CodeFunctions(m_Definition), files, messageDelegate)
-            If incrementDelegate IsNot Nothing Then incrementDelegate.Invoke(1)
         End Sub
 
         ''' <summary>Writes the declarations of the controls (the "safe" class) beside the code-behind.</summary>
         Protected Sub GenerateSafeClassFile(ByVal files As IList, ByVal generator As XslCodeGenerator, ByVal messageDelegate As MessageHandler, ByVal incrementDelegate As GenerationUtilities.ProgressIncrementHandler)
             WriteGeneratedFile(GetCodeFileName(generator, ".Controls"), generator.RenderPageControlsSafe(m_Definition), files, messageDelegate)
-            If incrementDelegate IsNot Nothing Then incrementDelegate.Invoke(1)
         End Sub
 
         ''' <summary>Reports the files the page depends on: the user controls its USE tags name.</summary>
