@@ -112,12 +112,15 @@ Public Class JobsBuildTests
         SessionState.Item("AppNamespace") = "Shop"
         DesignerSettings.Current.ViewBuildDialog = True
         Using form As MainForm = ShownMainForm()
-            form.miBuild_Build.PerformClick()
-            WaitForBuild()
-            Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
-            Dim buildDialog As BuildProgressForm = Application.OpenForms.OfType(Of BuildProgressForm)().Single()
-            Assert.Equal("1", buildDialog.AspxCountLabel.Text)
-            buildDialog.Close()
+            ' Built again, the page is counted once still: its .aspx is no layout.
+            For build As Integer = 1 To 2
+                form.miBuild_Build.PerformClick()
+                WaitForBuild()
+                Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
+                Dim buildDialog As BuildProgressForm = Application.OpenForms.OfType(Of BuildProgressForm)().Single()
+                Assert.Equal("1", buildDialog.AspxCountLabel.Text)
+                buildDialog.Close()
+            Next
         End Using
         SessionState.Remove("AppNamespace")
         Dim aspx As String = File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx"))
