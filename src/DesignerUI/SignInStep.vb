@@ -117,7 +117,7 @@ Partial Public Class SignInStep
             pageName = GalvaVik.Designer.ApplicationFunctions.GetSignInPage()
         Catch
         End Try
-        If Not pageName Is Nothing Then
+        If pageName <> "" Then
             RoleBasedSecurityWizardUtils.InferPageProperties(pageName, _currentSignInTargetFolder, _currentSignInFileName)
             Me._currentSignInTemplate = GalvaVik.Designer.ApplicationFunctions.GetSignInTemplate()
             If Not Me._currentSignInTemplate Is Nothing Then
@@ -185,8 +185,8 @@ Partial Public Class SignInStep
         End If
         'If theres no current page reset the target folder to the application folder
         If Me.SignInTargetFolder = "" Then
-            ' For example, application folder "C:\Apps\MyApp" gives "C:\Apps\MyApp\Security".
-            Me.tbxPageFolder.Text = GalvaVik.Designer.ApplicationFunctions.GetApplicationDirectory() + "\" + "Security"
+            ' For example, application folder "C:\Apps\MyApp" gives "C:\Apps\MyApp\Security", made if missing.
+            Me.tbxPageFolder.Text = GalvaVik.Designer.ApplicationFunctions.GetSecurityDirectory(True)
         End If
 
         Me.ResumeLayout()

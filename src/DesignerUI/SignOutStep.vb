@@ -132,7 +132,7 @@ Namespace DesignerUI
 			Catch
 			End Try
 
-			If currentSignOutPage IsNot Nothing Then
+			If currentSignOutPage <> "" Then
 				RoleBasedSecurityWizardUtils.InferPageProperties(currentSignOutPage, _currentSignOutTargetFolder, _currentSignOutFileName)
 				_currentSignOutTemplate = ApplicationFunctions.GetSignOutTemplate()
 				If Not (_currentSignOutTemplate Is Nothing) Then
@@ -198,9 +198,9 @@ Namespace DesignerUI
 			End If
 
 			' Runs after the existing page data is loaded, so the default "<application
-			' directory>\Security" applies only when no folder is known.
+			' directory>\Security" (made if missing) applies only when no folder is known.
 			If Me.SignOutTargetFolder = "" Then
-				Me.tbxPageFolder.Text = ApplicationFunctions.GetApplicationDirectory & "\" & "Security"
+				Me.tbxPageFolder.Text = ApplicationFunctions.GetSecurityDirectory(True)
 			End If
 			Me.ResumeLayout()
 		End Sub
