@@ -93,6 +93,7 @@ Partial Class RBSFinishStep
         Me.Controls.Add(Me.lblInstructions)
         Me.Name = "RBSFinishStep"
         Me.PreviousStep = "Step4"
+        Me.IsFinish = True
         Me.StepDescription = "Click Finish to update your Role-Based Security settings."
         Me.StepTitle = "Finish"
         Me.pnlStepDescription.ResumeLayout(False)

@@ -265,9 +265,9 @@ Partial Public Class RoleBasedSecurityWizard
             ' 1) Get the directory path "PAGES/SECURITY" by excluding the file name from the page path (which is the so named "page id").
             ' 2) Get the file name "SIGNIN" and then append the ".html" extension to form "SIGNIN.HTML".
             ' Then:
-            Dim signInPageId As String = Designer.ApplicationFunctions.GetApplicationDirectory() & "\" &
-                IO.Path.GetDirectoryName(Designer.ApplicationFunctions.GetSignInPage()) & "\" &
-                IO.Path.GetFileNameWithoutExtension(Designer.ApplicationFunctions.GetSignInPage()) & ".html"
+            ' An unset page ("") gives the application folder itself, which is no file.
+            Dim signInPageId As String = IO.Path.Combine(Designer.ApplicationFunctions.GetApplicationDirectory(),
+                IO.Path.ChangeExtension(Designer.ApplicationFunctions.GetSignInPage(), ".html"))
             If (Not (signInPageId) Is Nothing) Then
                 If (signInPageId.Trim <> "") Then
                     isSignInLayoutPresent = IO.File.Exists(signInPageId)
@@ -278,9 +278,9 @@ Partial Public Class RoleBasedSecurityWizard
             ' 1) Get the directory path "PAGES/SECURITY" by excluding the file name from the page path (which is the so named "page id").
             ' 2) Get the file name "SIGNOUT" and then append the ".html" extension to form "SIGNOUT.HTML".
             ' Then:
-            Dim signOutPageId As String = Designer.ApplicationFunctions.GetApplicationDirectory() & "\" &
-                IO.Path.GetDirectoryName(Designer.ApplicationFunctions.GetSignedOutPage()) & "\" &
-                IO.Path.GetFileNameWithoutExtension(Designer.ApplicationFunctions.GetSignedOutPage()) & ".html"
+            ' An unset page ("") gives the application folder itself, which is no file.
+            Dim signOutPageId As String = IO.Path.Combine(Designer.ApplicationFunctions.GetApplicationDirectory(),
+                IO.Path.ChangeExtension(Designer.ApplicationFunctions.GetSignedOutPage(), ".html"))
             If (Not (signOutPageId) Is Nothing) Then
                 If (signOutPageId.Trim <> "") Then
                     isSignOutLayoutPresent = IO.File.Exists(signOutPageId)
@@ -371,7 +371,7 @@ Partial Public Class RoleBasedSecurityWizard
         prevPageProp.ApplicationSourceDirectory = ApplicationFunctions.GetApplicationDirectory()
         prevPageProp.DestinationLayoutPageName = _step4.SignInFileName
 
-        prevPageProp.PagePanelProps.PanelTemplateObj = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme)
+        prevPageProp.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme).FilePath
         prevPageProp.MenuName = _step4.SignInMenuText
         prevPageProp.PanelProps.PanelTemplateObj.FilePath = _step4.SignInTemplate
         prevPageProp.PanelProps.PanelTemplateObj.PanelType = "Sign In"
@@ -410,7 +410,7 @@ Partial Public Class RoleBasedSecurityWizard
         prevPageProp.ApplicationSourceDirectory = ApplicationFunctions.GetApplicationDirectory()
         prevPageProp.DestinationLayoutPageName = _step5.SignOutFileName
 
-        prevPageProp.PagePanelProps.PanelTemplateObj = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme)
+        prevPageProp.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme).FilePath
         prevPageProp.MenuName = _step5.SignOutMenuText
         prevPageProp.PanelProps.PanelTemplateObj.FilePath = _step5.SignOutTemplate
         prevPageProp.PanelProps.PanelTemplateObj.PanelType = "Sign Out"
@@ -620,7 +620,7 @@ Partial Public Class RoleBasedSecurityWizard
 			Designer.DesignerApplicationSettings.Current.RolesTable = ""
         End If
         Dim tableName As String = _step2.tblDBGroup.CurrentTable
-		If (Not (InvariantUCase(tableName).Equals(InvariantUCase("<Please select a table>"))) AndAlso tableName <> "") Then
+		If (tableName <> "" AndAlso Not (InvariantUCase(tableName).Equals(InvariantUCase("<Please select a table>")))) Then
 			Designer.DesignerApplicationSettings.Current.RolesTable = tableName
 		ElseIf Me._step2.CurrentTable <> "" Then
 			Designer.DesignerApplicationSettings.Current.RolesTable = Me._step2.CurrentTable
