@@ -112,7 +112,7 @@ Namespace DesignerUI
             Next
         End Sub
 
-        ''' <summary>Fills the combo with the field names of the list.</summary>
+        ''' <summary>Fills the combo with the field names of the list, as ListItems, which the steps read back.</summary>
         Friend Shared Sub PopulateFieldList(ByVal fieldList As ArrayList, ByVal combo As ComboBox, ByVal clearList As Boolean, ByVal sortList As Boolean)
             If clearList Then combo.Items.Clear()
             Dim names As New ArrayList()
@@ -123,7 +123,8 @@ Namespace DesignerUI
             End If
             If sortList Then names.Sort(StringComparer.OrdinalIgnoreCase)
             For Each name As String In names
-                If Not combo.Items.Contains(name) Then combo.Items.Add(name)
+                Dim item As New System.Web.UI.WebControls.ListItem(name, name)
+                If Not combo.Items.Contains(item) Then combo.Items.Add(item)
             Next
         End Sub
 

@@ -55,7 +55,8 @@ Public Class SecurityWizardTests
         End Try
     End Sub
 
-    ' The user table step guesses the user name, password and user ID fields of a new table.
+    ' The user table step guesses the user name, password and user ID fields of a new table and
+    ' reads each back as the ListItem it stores.
     <Fact>
     Public Sub UserTableFieldsAreGuessedFromTheirNames()
         Dim fields As New ArrayList(New String() {"Pwd", "EMail", "ID", "UserID", "Created"})
@@ -66,9 +67,9 @@ Public Class SecurityWizardTests
             RoleBasedSecurityWizardUtils.FindLikelyUserNameField(userName)
             RoleBasedSecurityWizardUtils.FindLikelyPasswordField(password)
             RoleBasedSecurityWizardUtils.FindLikelyUserIDField(userId)
-            Assert.Equal("EMail", userName.SelectedItem)
-            Assert.Equal("Pwd", password.SelectedItem)
-            Assert.Equal("UserID", userId.SelectedItem)
+            Assert.Equal("EMail", CType(userName.SelectedItem, System.Web.UI.WebControls.ListItem).Value)
+            Assert.Equal("Pwd", CType(password.SelectedItem, System.Web.UI.WebControls.ListItem).Value)
+            Assert.Equal("UserID", CType(userId.SelectedItem, System.Web.UI.WebControls.ListItem).Value)
         End Using
     End Sub
 
