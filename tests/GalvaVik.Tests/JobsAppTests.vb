@@ -126,7 +126,7 @@ Public Class JobsAppTests
         Dim form As New MainForm(New String() {})
         form.Show()
         ' A failed open reports in a message box: it is closed after 20 s so the test ends.
-        Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 20000, 2000)
+        Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 20000, 2000)
             ApplicationFolderHelper.OpenApplication(_appDir, True)
             Dim waitUntil As DateTime = DateTime.Now.AddSeconds(30)
             Do While ContextManager.IsUILocked AndAlso DateTime.Now < waitUntil
@@ -136,12 +136,6 @@ Public Class JobsAppTests
         End Using
         Return form
     End Function
-
-    Private Shared Sub CloseDialogs()
-        For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not TypeOf f Is MainForm).ToArray()
-            dialog.Close()
-        Next
-    End Sub
 
     <Fact>
     Public Sub OpenApplicationMakesTheFolderTheOpenApplication()
@@ -162,7 +156,7 @@ Public Class JobsAppTests
         Using form As New MainForm(New String() {})
             form.Show()
             Directory.CreateDirectory(_root)
-            Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 3000, 2000)
+            Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 3000, 2000)
                 ApplicationFolderHelper.OpenApplication(_root, True)
             End Using
             Assert.False(ApplicationFunctions.IsApplicationOpen)
@@ -171,7 +165,7 @@ Public Class JobsAppTests
             Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_appDir)
             settings.SetOptionValue("Theme", "NoSuchStyle", Nothing)
             settings.SaveAppSettings()
-            Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 3000, 2000)
+            Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 3000, 2000)
                 ApplicationFolderHelper.OpenApplication(_appDir, True)
                 WaitUntil(Function() Not ContextManager.IsUILocked, messages)
             End Using

@@ -197,7 +197,7 @@ Public Class JobsBuildTests
         DesignerSettings.Current.GenerateOnRun = True
         Using form As MainForm = ShownMainForm()
             ' No browser here: its error box is closed.
-            Using closer As New System.Threading.Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf CloseDialogs)), Nothing, 2000, 1000)
+            Using closer As New System.Threading.Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 2000, 1000)
                 form.miBuild_RunApplication.PerformClick()
                 WaitForBuild()
             End Using
@@ -222,12 +222,6 @@ Public Class JobsBuildTests
         Next
         Return Nothing
     End Function
-
-    Private Shared Sub CloseDialogs()
-        For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not TypeOf f Is MainForm).ToArray()
-            dialog.Close()
-        Next
-    End Sub
 
     ' Job 24: Rebuild All builds with every file regenerated, for this build only.
     <Fact>

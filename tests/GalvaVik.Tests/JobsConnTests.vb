@@ -52,12 +52,7 @@ Public Class JobsConnTests
     End Sub
 
     Private Sub CloseMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
-        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If open.GetType().Name = "MessageBoxForm" Then
-                _messages.Add(open.Text)
-                open.Close()
-            End If
-        Next
+        TestWindows.CloseMessageBoxes(_messages)
     End Sub
 
     ' Runs the menu handler; once the wizard's dialog is shown, enters a MySQL connection with

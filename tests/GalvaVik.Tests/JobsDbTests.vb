@@ -55,12 +55,7 @@ Public Class JobsDbTests
     End Sub
 
     Private Sub CloseMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
-        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If open.GetType().Name = "MessageBoxForm" Then
-                _messages.Add(open.Text)
-                open.Close()
-            End If
-        Next
+        TestWindows.CloseMessageBoxes(_messages)
     End Sub
 
     ' Runs check on the first open form of type T once it is shown, then closes that form.
