@@ -215,13 +215,13 @@ Namespace Designer.ComponentDefinitions
             Return m_EventBindings
         End Function
 
-        ''' <summary>True when this group produces an event for one of its bindings.</summary>
+        ''' <summary>
+        ''' True for a component bound on the page (a compositor with a name): any may raise the
+        ''' events of a binding, which the generated code hooks up by casting it to
+        ''' BaseClasses.IEventProducer (ImlCodeBehindWriter.GenerateEventHookup).
+        ''' </summary>
         Public Function IsEventProducer() As Boolean
-            For Each pair As ProducerConsumerPair In m_EventBindings
-                If pair.Producer.StartsWith(GetAttribute("Name") & "-", StringComparison.OrdinalIgnoreCase) OrElse _
-                   String.Equals(pair.Producer, GetAttribute("Name"), StringComparison.OrdinalIgnoreCase) Then Return True
-            Next
-            Return False
+            Return GetAttribute("Name") <> ""
         End Function
 
         Public Function IsEventConsumer() As Boolean

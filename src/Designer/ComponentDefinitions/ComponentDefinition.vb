@@ -214,12 +214,12 @@ Namespace Designer.ComponentDefinitions
             m_Groups(newName) = group
         End Sub
 
-        ''' <summary>Compositors that match every criterion: a NameValuePair (attribute and value) or a plain Type name.</summary>
+        ''' <summary>Compositors that match every criterion: a NameValuePair (attribute and value) or a plain Type name; no criteria (Nothing) selects all.</summary>
         Public Function SelectCompositors(ByVal criteria As ArrayList) As IList
             Dim result As New ArrayList
             For Each group As ComponentAttributeGroup In m_Groups.Values
                 Dim matches As Boolean = True
-                For Each criterion As Object In criteria
+                For Each criterion As Object In If(criteria, New ArrayList)
                     Dim name As String = "Type", value As String
                     If TypeOf criterion Is NameValuePair Then
                         name = CType(criterion, NameValuePair).Name

@@ -577,11 +577,12 @@ Namespace DesignerUI.PageBuilder
 #Region " Binding "
 
         ''' <summary>
-        ''' Opens the binding wizard on the page, with the tag of the selected item chosen in its
-        ''' tree (and opened when expandSelectedBinderTreeNode is set). Changes the wizard makes to
-        ''' the page's bindings become one undoable edit and the page is drawn again. The wizard
-        ''' has one tab and one mode, so defaultStart, startTab and bindMode choose nothing more.
-        ''' True when the bindings changed.
+        ''' Opens the binding wizard on the page (its layout as edited and a copy of its bindings),
+        ''' with the tag of the selected item chosen in its tree (and opened when
+        ''' expandSelectedBinderTreeNode is set). Bindings changed and accepted with OK (which writes
+        ''' them to the page's component definition file) become one undoable edit and the page is
+        ''' drawn again; Cancel changes nothing. The wizard has one tab and one mode, so
+        ''' defaultStart, startTab and bindMode choose nothing more. True when the bindings changed.
         ''' </summary>
         Public Function Bind(ByVal defaultStart As Boolean, ByVal startTab As BindingWizard.StartingTab, ByVal bindMode As BindingWizard.BindingMode, ByVal expandSelectedBinderTreeNode As Boolean) As Boolean
             If Not _isEditable OrElse _fullFilePath = "" Then
@@ -589,7 +590,7 @@ Namespace DesignerUI.PageBuilder
             End If
 
             Dim changed As Boolean = False
-            Dim wizard As New BindingWizard(_fullFilePath)
+            Dim wizard As New BindingWizard(_fullFilePath, Me.ComponentBinding, Me.LayoutHTML())
             Try
                 Dim selected As BaseItem = MostRecentlySelectedItem
                 If Not IsNothing(selected) AndAlso selected.IsHTML Then
@@ -602,8 +603,7 @@ Namespace DesignerUI.PageBuilder
 
                 BeginEdit()
                 Try
-                    wizard.ShowDialog()
-                    changed = wizard.CbfIsDirty
+                    changed = wizard.ShowDialog() = DialogResult.OK AndAlso wizard.CbfIsDirty
                     If changed Then
                         _componentBinding = wizard.ComponentBinding
                         ForceSlowRender()

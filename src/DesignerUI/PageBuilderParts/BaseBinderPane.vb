@@ -13,9 +13,11 @@ Namespace DesignerUI
         Friend WithEvents formBinder As BindingWizard
         Private _bindingsBeforeSave As String
 
+        ''' <summary>A pane starts hidden: the binder shows it once the dialog opens, and showing loads its bindings.</summary>
         Public Sub New()
             MyBase.New()
             formBinder = BindingWizard.Instance
+            Me.Visible = False
         End Sub
 
         Friend ReadOnly Property Binder() As BindingWizard

@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
+Imports GalvaVik.Designer
 Imports GalvaVik.Designer.ComponentDefinitions
 Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 
@@ -35,17 +37,137 @@ Namespace DesignerUI
         Private _componentBinding As ComponentDefinition
 
         Friend WithEvents treeBinderMain As System.Windows.Forms.TreeView
+        Friend WithEvents cmdOK As System.Windows.Forms.Button
+        Friend WithEvents cmdCancel As System.Windows.Forms.Button
+        Private ReadOnly _panes As New ArrayList
         Private ReadOnly _fullLayoutPath As String
+        Private _filling As Boolean
 
-        Public Sub New(ByVal fullLayoutPath As String)
+        ''' <summary>
+        ''' The properties dialog of a layout: its tree lists the page and the GEN tags of the layout
+        ''' (layoutHtml, else the layout file), the panes beside it show the bindings (a copy of
+        ''' binding, else the layout's component definition file), and OK writes them.
+        ''' </summary>
+        Public Sub New(ByVal fullLayoutPath As String, Optional ByVal binding As ComponentDefinition = Nothing, Optional ByVal layoutHtml As String = Nothing)
             MyBase.New()
             _fullLayoutPath = fullLayoutPath
+            If Not IsNothing(binding) Then _componentBinding = binding.Clone()
+            _instance = Me
+
+            Dim pageName As String = ComponentBinding.GetSelfAttribute("Name")
+            If pageName = "" Then pageName = Path.GetFileNameWithoutExtension(fullLayoutPath)
+            Me.Text = "Page Properties - " & pageName
+            Me.StartPosition = FormStartPosition.CenterParent
+            Me.ShowInTaskbar = False
+            Me.MinimizeBox = False
+            Me.ClientSize = New System.Drawing.Size(880, 470)
+
+            Dim treePanel As New Panel With {.Dock = DockStyle.Left, .Width = 260}
             Me.treeBinderMain = New System.Windows.Forms.TreeView
             Me.treeBinderMain.Dock = DockStyle.Fill
             Me.treeBinderMain.HideSelection = False
-            Me.Controls.Add(Me.treeBinderMain)
-            Me.Text = "Bind " & Path.GetFileName(fullLayoutPath)
-            _instance = Me
+            Me.treeBinderMain.CheckBoxes = True
+            treePanel.Controls.Add(Me.treeBinderMain)
+            treePanel.Controls.Add(New Label With {.Dock = DockStyle.Top, .Height = 36, .Text = "Components of the page (check a component to bind it):"})
+
+            Dim buttonPanel As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 40, .FlowDirection = FlowDirection.RightToLeft, .Padding = New Padding(6)}
+            Me.cmdOK = New Button With {.Text = "OK", .Size = New System.Drawing.Size(88, 26)}
+            Me.cmdCancel = New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Size = New System.Drawing.Size(88, 26)}
+            buttonPanel.Controls.Add(Me.cmdCancel)
+            buttonPanel.Controls.Add(Me.cmdOK)
+            Me.CancelButton = Me.cmdCancel
+
+            ' The panes read the open binder (Instance) when they are made.
+            Dim events As New EventBinder With {.Dock = DockStyle.Fill}
+            _panes.Add(events)
+
+            Me.Controls.Add(events)
+            Me.Controls.Add(New Splitter With {.Dock = DockStyle.Left})
+            Me.Controls.Add(treePanel)
+            Me.Controls.Add(buttonPanel)
+
+            If IsNothing(layoutHtml) AndAlso File.Exists(fullLayoutPath) Then layoutHtml = File.ReadAllText(fullLayoutPath)
+            FillTree(pageName, layoutHtml)
+        End Sub
+
+        ' The page is the root; each GEN tag with a NAME is a node under the tag that holds it,
+        ' checked when the bindings have a compositor of its name.
+        Private Sub FillTree(ByVal pageName As String, ByVal layoutHtml As String)
+            _filling = True
+            Dim root As New BinderTreeNode(pageName, "PAGE")
+            root.Checked = True
+            treeBinderMain.Nodes.Add(root)
+            Dim open As New Stack
+            open.Push(root)
+            For Each tag As Match In Regex.Matches(If(layoutHtml, ""), "<(/?)GEN:(\w+)([^>]*)>", RegexOptions.IgnoreCase)
+                Dim tagType As String = tag.Groups(2).Value.ToUpperInvariant()
+                If tag.Groups(1).Value = "/" Then
+                    ' An end tag closes its start tag and what was left open inside it.
+                    For Each node As BinderTreeNode In open.ToArray()
+                        If node.TagType = tagType AndAlso Not node Is root Then
+                            Do Until open.Pop() Is node
+                            Loop
+                            Exit For
+                        End If
+                    Next
+                    Continue For
+                End If
+                Dim name As Match = Regex.Match(tag.Groups(3).Value, "NAME\s*=\s*[""']?([^""'\s/>]+)", RegexOptions.IgnoreCase)
+                If Not name.Success Then Continue For
+                Dim child As New BinderTreeNode(name.Groups(1).Value, tagType)
+                child.Checked = ComponentBinding.IsCompositorExisting(child.Text)
+                CType(open.Peek(), TreeNode).Nodes.Add(child)
+                If Not tag.Groups(3).Value.TrimEnd().EndsWith("/") Then open.Push(child)
+            Next
+            root.ExpandAll()
+            treeBinderMain.SelectedNode = root
+            _filling = False
+        End Sub
+
+        ''' <summary>
+        ''' Checking a tag binds it (the bindings get a compositor of its name), unchecking unbinds it;
+        ''' the page itself stays bound.
+        ''' </summary>
+        Private Sub treeBinderMain_AfterCheck(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles treeBinderMain.AfterCheck
+            If _filling Then Return
+            If IsNothing(e.Node.Parent) Then
+                If Not e.Node.Checked Then e.Node.Checked = True
+                Return
+            End If
+            Dim args As New BinderTreeNodeArgs(e.Node)
+            If e.Node.Checked Then
+                If ComponentBinding.IsCompositorExisting(e.Node.Text) Then Return
+                ComponentBinding.AddCompositor(e.Node.Text, New ComponentAttributeGroup(e.Node.Text, Nothing))
+                CbfIsDirty = True
+                RaiseEvent NodeBound(Me, args)
+            Else
+                If Not ComponentBinding.IsCompositorExisting(e.Node.Text) Then Return
+                ComponentBinding.RemoveCompositor(e.Node.Text)
+                CbfIsDirty = True
+                RaiseEvent NodeUnBound(Me, args)
+            End If
+        End Sub
+
+        ''' <summary>Choosing another component shows the panes again: they save, then load for it.</summary>
+        Private Sub treeBinderMain_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles treeBinderMain.AfterSelect
+            If _filling OrElse Not Me.Visible Then Return
+            For Each pane As BaseBinderPane In _panes
+                pane.Visible = False
+                pane.Visible = True
+            Next
+        End Sub
+
+        ''' <summary>OK: the panes save what they show, and changed bindings are written to the layout's component definition file.</summary>
+        Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdOK.Click
+            For Each pane As BaseBinderPane In _panes
+                pane.SaveBindings()
+            Next
+            If CbfIsDirty Then
+                Dim cbfPath As String = FileManager.GetCBFFilePath(_fullLayoutPath)
+                ComponentBinding.PrintToFile(cbfPath)
+                CacheUtils.RemoveComponentDefinition(cbfPath)
+            End If
+            Me.DialogResult = DialogResult.OK
         End Sub
 
         ''' <summary>The dialog now open, or Nothing once it is closed.</summary>
@@ -73,6 +195,14 @@ Namespace DesignerUI
         ''' <summary>Tells the panes that the component's bindings changed.</summary>
         Public Sub OnComponentPassthroughAttributesChanged(ByVal sender As Object, ByVal e As BinderTreeNodeArgs)
             RaiseEvent EventsChanged(sender, e)
+        End Sub
+
+        ''' <summary>The panes are shown (and so load their bindings) as the dialog opens.</summary>
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+            MyBase.OnLoad(e)
+            For Each pane As BaseBinderPane In _panes
+                pane.Visible = True
+            Next
         End Sub
 
         Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)

@@ -14,9 +14,18 @@ Namespace DesignerUI.DataGrid
             MyBase.New()
             _comboBox.DropDownStyle = ComboBoxStyle.DropDownList
             _comboBox.Visible = False
+            ' The list lies on no form until a cell is edited: a binding context of its own lets it
+            ' take its table (and the table it is given again) at once.
+            _comboBox.BindingContext = New BindingContext()
             _comboBox.DataSource = table
             _comboBox.DisplayMember = table.Columns(displayColumn).ColumnName
             _comboBox.ValueMember = table.Columns(valueColumn).ColumnName
+            AddHandler _comboBox.SelectionChangeCommitted, AddressOf ComboBox_SelectionChangeCommitted
+        End Sub
+
+        ' A choice in the list is an edit of the cell, as typing is: on the grid's new row it adds the row.
+        Private Sub ComboBox_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs)
+            If _editing Then ColumnStartedEditing(_comboBox)
         End Sub
 
         Public ReadOnly Property ComboBox() As System.Windows.Forms.ComboBox
@@ -48,8 +57,15 @@ Namespace DesignerUI.DataGrid
         Protected Overrides Function Commit(ByVal dataSource As CurrencyManager, ByVal rowNum As Integer) As Boolean
             If _editing Then
                 _editing = False
-                If Not IsNothing(_comboBox.SelectedValue) Then Me.TextBox.Text = CStr(_comboBox.SelectedValue)
                 _comboBox.Visible = False
+                ' The value goes to the row itself: the text box only takes typed text as an edit.
+                If Not IsNothing(_comboBox.SelectedValue) Then
+                    Me.TextBox.Text = CStr(_comboBox.SelectedValue)
+                    ' A choice on the grid's new-row line makes the row.
+                    If rowNum >= dataSource.Count Then dataSource.AddNew()
+                    SetColumnValueAtRow(dataSource, rowNum, _comboBox.SelectedValue)
+                    Return True
+                End If
             End If
             Return MyBase.Commit(dataSource, rowNum)
         End Function
