@@ -7,8 +7,9 @@ Imports GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes
 Namespace DesignerUI
 
     ''' <summary>
-    ''' The dialog that binds the components of one layout file: its tree lists the layout's tags
-    ''' (BinderTreeNode), and the open dialog is reachable as BindingWizard.Instance while it is shown.
+    ''' The dialog that binds the components of one layout file (Tools > Page Properties): its tree
+    ''' lists the layout's tags (BinderTreeNode), the binder panes beside it show the bindings, OK
+    ''' writes them and Cancel drops them; the open dialog is reachable as BindingWizard.Instance.
     ''' </summary>
     Public Class BindingWizard
         Inherits System.Windows.Forms.Form
