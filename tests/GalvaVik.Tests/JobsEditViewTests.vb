@@ -66,6 +66,22 @@ Public Class JobsEditViewTests
         Assert.StartsWith("' Orders", view.Text)
     End Sub
 
+    ' Fault mended: a shortcut key (here Del) runs its Edit item on the code view though the item
+    ' was left disabled by the last time the menu opened; the toolbar's Redo follows an Undo.
+    <Fact>
+    Public Sub EditShortcutAndToolbarFollowTheCodeView()
+        Dim view As Compona.Windows.Forms.SyntaxBox.EditViewControl = ShowCodeFile()
+        _form.miEdit_Delete.Enabled = False
+        view.Select(0, "Public ".Length)
+        Dim key As Message = Message.Create(view.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)
+        view.PreProcessMessage(key)
+        Assert.StartsWith("Class Customers", view.Text)
+
+        _form.tbbUndo.PerformClick()
+        Assert.StartsWith("Public Class", view.Text)
+        Assert.True(_form.tbbRedo.Enabled)
+    End Sub
+
     ' Job: opening an application shows the Application Explorer again as View checks it, after
     ' the no-application state hid it.
     <Fact>

@@ -123,7 +123,22 @@ Partial Friend Class MainForm
 
     Private Sub OnEditClick(ByVal sender As Object, ByVal e As EventArgs) Handles miEdit_Undo.Click, miEdit_Redo.Click, miEdit_Cut.Click, miEdit_Copy.Click, miEdit_Paste.Click, miEdit_Delete.Click, miEdit_SelectAll.Click, miEdit_Find.Click, miEdit_FindNext.Click, miEdit_Replace.Click, miEdit_GoTo.Click
         EditMenuHandler.Edit_Click(sender, e)
+        ' The toolbar's Undo and Redo follow an edit of a text view at once, as the menu's do.
+        If Not objTreeView.ContainsFocus Then
+            EditMenuHandler.Edit_Popup(miEdit, e)
+            EnableOrDisableUndoButton(miEdit_Undo.Enabled)
+            EnableOrDisableRedoButton(miEdit_Redo.Enabled)
+        End If
     End Sub
+
+    ' An Edit item's shortcut finds the item enabled as the focused view allows, as when the Edit
+    ' menu pops up before its item is clicked (Mono clicks a shortcut's item without that Popup).
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        For Each item As MenuItem In miEdit.MenuItems
+            If item.Shortcut <> Shortcut.None AndAlso CType(item.Shortcut, Keys) = keyData Then EditMenuHandler.Edit_Popup(miEdit, EventArgs.Empty)
+        Next
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
 
     ' Before the Edit menu opens, its items are enabled as the focused view allows.
     Private Sub OnEditPopup(ByVal sender As Object, ByVal e As EventArgs) Handles miEdit.Popup
@@ -132,11 +147,11 @@ Partial Friend Class MainForm
 
     ' The toolbar buttons act as the Edit items they stand for.
     Private Sub OnUndoButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles tbbUndo.Click
-        EditMenuHandler.Edit_Click(miEdit_Undo, e)
+        OnEditClick(miEdit_Undo, e)
     End Sub
 
     Private Sub OnRedoButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles tbbRedo.Click
-        EditMenuHandler.Edit_Click(miEdit_Redo, e)
+        OnEditClick(miEdit_Redo, e)
     End Sub
 
 #End Region
