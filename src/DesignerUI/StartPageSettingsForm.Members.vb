@@ -50,6 +50,12 @@ Partial Friend Class StartPageSettingsForm
             If excluded.ContainsKey(page) Then Continue For
             pages.Add(page)
         Next
+        ' A page not built yet is listed by its layout with the page definition beside it.
+        For Each layout As String In ApplicationFunctions.GetFilesOfPattern(appDirectory, "*.html", True)
+            Dim page As String = Path.ChangeExtension(layout, ".aspx").Substring(appDirectory.Length).Replace("\", "/").TrimStart("/"c)
+            If pages.Contains(page) OrElse excluded.ContainsKey(page) OrElse Not File.Exists(Path.ChangeExtension(layout, ".xml")) Then Continue For
+            If ComponentDefinitionCache.GetComponentDefinition(Path.ChangeExtension(layout, ".xml"), False).GetSelfAttribute("Type") = "Page" Then pages.Add(page)
+        Next
         pages.Sort(StringComparer.OrdinalIgnoreCase)
 
         FillPageList(_startPageComboBox, pages, DesignerContext.GetDefaultPage())
@@ -66,10 +72,11 @@ Partial Friend Class StartPageSettingsForm
         SetSelectedIndex(cmb, If(current, ""))
     End Sub
 
-    ''' <summary>A page that is named must exist in the application folder; an empty choice is allowed.</summary>
+    ''' <summary>A page that is named must exist in the application folder, built or as its layout; an empty choice is allowed.</summary>
     Private Sub CheckPage(ByVal cmb As ComboBox)
         Dim page As String = cmb.Text.Trim()
-        If page <> "" AndAlso Not File.Exists(Path.Combine(ApplicationFunctions.GetApplicationDirectory(), page.Replace("/"c, Path.DirectorySeparatorChar))) Then
+        Dim pagePath As String = Path.Combine(ApplicationFunctions.GetApplicationDirectory(), page.Replace("/"c, Path.DirectorySeparatorChar))
+        If page <> "" AndAlso Not File.Exists(pagePath) AndAlso Not File.Exists(Path.ChangeExtension(pagePath, ".html")) Then
             _errorProvider.SetError(cmb, "The page " & page & " does not exist in the application.")
         Else
             _errorProvider.SetError(cmb, "")

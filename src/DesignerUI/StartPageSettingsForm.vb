@@ -59,12 +59,12 @@ Partial Friend Class StartPageSettingsForm
 #End Region
 
     Private Sub SetSelectedIndex(ByVal cmb As ComboBox, ByVal key As String)
-        ' FindStringExact ignores case. With no match the first item is chosen; -1 applies only to
-        ' an empty list.
+        ' FindStringExact ignores case. A page named but not found gives the first item; no page
+        ' named (or an empty list) gives none, so OK leaves that page unset.
         Dim index As Integer = cmb.FindStringExact(key)
         If index >= 0 Then
             cmb.SelectedIndex = index
-        ElseIf cmb.Items.Count >= 1 Then
+        ElseIf cmb.Items.Count >= 1 AndAlso key <> "" Then
             cmb.SelectedIndex = 0
         Else
             cmb.SelectedIndex = -1

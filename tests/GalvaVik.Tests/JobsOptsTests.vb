@@ -71,6 +71,22 @@ Public Class JobsOptsTests
         Assert.Equal("Orders/ShowOrders.aspx", DesignerContext.GetDefaultPage())
     End Sub
 
+    ' Faults mended: a page File > New > Page made and no build has generated yet (its layout and
+    ' page definition) is offered and may be chosen; a page the application does not name yet
+    ' (here the sign-in page) is left unset, not set to the first page of the list.
+    <Fact>
+    Public Sub APageNotBuiltYetIsOfferedAndAnUnnamedPageStaysUnset()
+        File.WriteAllText(Path.Combine(_app, "Orders", "EditOrders.html"), "<html><body></body></html>")
+        File.WriteAllText(Path.Combine(_app, "Orders", "EditOrders.xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""EditOrders"" Layout=""Orders\EditOrders.html"" Type=""Page"" /></ComponentDefinition>")
+        Using form As New StartPageSettingsForm()
+            form.Show()
+            Assert.Contains("Orders/EditOrders.aspx", form._startPageComboBox.Items.Cast(Of String)())
+            Assert.Equal("", form._signInPageComboBox.Text)
+            form._startPageComboBox.Text = "Orders/EditOrders.aspx"
+            Assert.True(form._okButton.Enabled)
+        End Using
+    End Sub
+
     ' Job 21, Tools > E-mail Server Setup: the SMTP settings go into the mail settings of Web.config
     ' and come back into the form; credentials only with basic authentication.
     <Fact>
