@@ -82,6 +82,25 @@ Public Class JobsEditViewTests
         Assert.True(_form.tbbRedo.Enabled)
     End Sub
 
+    ' Fault mended: selecting another file in the Application Explorer saves the edit of the code
+    ' view first instead of dropping it.
+    <Fact>
+    Public Sub AnEditIsSavedWhenTheExplorerShowsAnotherFile()
+        Dim codeNode As New TypedTreeNode("Customers.vb", 16, 16, TypedTreeNode.TreeNodeType.VisualBasicClass, TypedTreeNode.TreeNodeStatusType.Active)
+        codeNode.Tag = _codeFile
+        Dim otherNode As New TypedTreeNode("Web.config", 20, 20, TypedTreeNode.TreeNodeType.Config, TypedTreeNode.TreeNodeStatusType.Active)
+        otherNode.Tag = _codeFile & ".config"
+        _form.objTreeView.Nodes.AddRange(New TreeNode() {codeNode, otherNode})
+        _form.objTreeView.SelectedNode = codeNode
+        Dim view As Compona.Windows.Forms.SyntaxBox.EditViewControl = FindViews(_form.objPagePropertiesTabControl.tabpageSource).OfType(Of Compona.Windows.Forms.SyntaxBox.EditViewControl)().First()
+        view.SelectionStart = 0
+        view.SelectedText = "' Orders" & vbLf
+
+        _form.objTreeView.SelectedNode = otherNode
+
+        Assert.StartsWith("' Orders", IO.File.ReadAllText(_codeFile))
+    End Sub
+
     ' Job: opening an application shows the Application Explorer again as View checks it, after
     ' the no-application state hid it.
     <Fact>

@@ -25,6 +25,12 @@ Namespace DesignerUI
             IsDirty = True
         End Sub
 
+        ''' <summary>The edits of the file shown are saved before another node is shown; a failed save keeps the selection.</summary>
+        Protected Overrides Sub OnBeforeSelect(ByVal e As TreeViewCancelEventArgs)
+            If Not FileMenuHandler.Save() Then e.Cancel = True
+            MyBase.OnBeforeSelect(e)
+        End Sub
+
         ''' <summary>A newly selected node is remembered and sets the menus of the main window.</summary>
         Protected Overrides Sub OnAfterSelect(ByVal e As TreeViewEventArgs)
             MyBase.OnAfterSelect(e)
