@@ -380,6 +380,12 @@ Namespace Compona.Windows.Forms
             SearchText.Text = owner.Editor.SelectedText
         End Sub
 
+        ' Closed, the box hands the keyboard back to the code it searched.
+        Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+            MyBase.OnFormClosed(e)
+            _owner.Editor.Focus()
+        End Sub
+
         Private Sub FindNext_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _findNext.Click
             If Not _owner.FindNext(SearchText.Text, MatchCase.Checked) Then
                 MessageBox.Show(Me, "'" & SearchText.Text & "' was not found.", Text)
