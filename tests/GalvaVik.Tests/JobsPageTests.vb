@@ -149,6 +149,41 @@ Public Class JobsPageTests
         Assert.Equal(New String() {"Add Panel"}, titles.ToArray())
     End Sub
 
+    ' Job 14, File > New > Panel on a page of the open application: Finish adds the chosen kind of
+    ' panel (the markup of its shipped definition) to the page's layout and a compositor for it to
+    ' the page's definition.
+    <Fact>
+    Public Sub NewPanelFinishAddsThePanelToThePageFiles()
+        OpenApplication()
+        IO.Directory.CreateDirectory(IO.Path.Combine(_app, "Orders"))
+        Dim layout As String = IO.Path.Combine(_app, "Orders", "OrdersPage.html")
+        IO.File.WriteAllText(layout, "<html><body><table class=""page""></table></body></html>")
+        IO.File.WriteAllText(IO.Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""OrdersPage"" Layout=""Orders\OrdersPage.html"" Type=""Page"" /></ComponentDefinition>")
+        _form.HandleRefreshTree()
+        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Orders\OrdersPage.html")
+        Dim closer As New Timer()
+        closer.Interval = 300
+        AddHandler closer.Tick, Sub()
+                                    Dim dialog As AddPanelWizardDialog = AddPanelWizardDialog.Instance
+                                    If dialog Is Nothing OrElse Not dialog.Visible Then Return
+                                    Dim wizard As AddPanelWizard = dialog.Controller
+                                    Dim kinds As TreeView = wizard.SelectionStep.PanelCreationTreeControl
+                                    kinds.SelectedNode = kinds.Nodes(0).Nodes(0).Nodes(1)
+                                    For Each button As String In New String() {"next", "next", "finish"}
+                                        CType(wizard.Controls.Find(button, True)(0), Button).PerformClick()
+                                    Next
+                                    If dialog.Visible Then dialog.Close()
+                                End Sub
+        closer.Start()
+        Try
+            _form.miFile_New_Panel.PerformClick()
+        Finally
+            closer.Dispose()
+        End Try
+        Assert.Contains("<GEN:CONTROL NAME=""RecordFields"" />", IO.File.ReadAllText(layout))
+        Assert.Contains("Name=""ShowRecordPanel1""", IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+    End Sub
+
     ' The open application the jobs below work on, as File > Open Application leaves it (its
     ' folder and name in the session, the explorer loaded): its folder holds a page, the data
     ' access code, the folders it keeps for itself and a database connection in its Web.config.
@@ -253,6 +288,8 @@ Public Class JobsPageTests
         Assert.Contains("<GEN:CONTROL NAME=""PageHeader"" />", html)
         Assert.Contains("<GEN:CONTROL NAME=""Pagination"" />", html)
         Assert.Contains("<GEN:FIELDVALUE NAME=""Amount"" />", html)
+        ' The fields' table stands in the panel's cell, not in an empty table of its own.
+        Assert.DoesNotContain("<table><table", html)
         Assert.True(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrdersTable.xml")))
     End Sub
 
