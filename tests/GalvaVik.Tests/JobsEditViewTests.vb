@@ -101,6 +101,20 @@ Public Class JobsEditViewTests
         Assert.StartsWith("' Orders", IO.File.ReadAllText(_codeFile))
     End Sub
 
+    ' Job: View > Line Numbers shows or hides the numbers beside the code view, as remembered.
+    <Fact>
+    Public Sub LineNumbersShowOrHideTheNumbersOfTheCodeView()
+        Dim remembered As Boolean = DesignerSettings.Current.ShowLineNumbers
+        ShowCodeFile()
+        Dim code As Compona.Windows.Forms.SyntaxBoxControl = FindViews(_form.objPagePropertiesTabControl.tabpageSource).OfType(Of Compona.Windows.Forms.SyntaxBoxControl)().First()
+        Dim shown As Boolean = code.ShowLineNumbers
+        _form.miView_LineNumbers.Checked = shown
+        _form.miView_LineNumbers.PerformClick()
+        Assert.Equal(Not shown, code.ShowLineNumbers)
+        Assert.Equal(Not shown, DesignerSettings.Current.ShowLineNumbers)
+        DesignerSettings.Current.ShowLineNumbers = remembered
+    End Sub
+
     ' Job: opening an application shows the Application Explorer again as View checks it, after
     ' the no-application state hid it.
     <Fact>

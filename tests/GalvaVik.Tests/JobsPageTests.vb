@@ -70,6 +70,35 @@ Public Class JobsPageTests
         Assert.False(_form.miView_Output.Checked)
     End Sub
 
+    ' Job 11: View > Toolbox hides the toolbox beside a page and shows it again, as remembered.
+    <Fact>
+    Public Sub ViewToolboxHidesAndShowsTheToolbox()
+        Dim remembered As Boolean = DesignerSettings.Current.ViewToolbox
+        _form.miView_Toolbox.Checked = True
+        ContextManager.ShowMainToolbox(True, True)
+        Assert.True(_form.objToolboxContent.Control.Visible)
+
+        _form.miView_Toolbox.PerformClick()
+        Assert.False(_form.objToolboxContent.Control.Visible)
+        _form.miView_Toolbox.PerformClick()
+        Assert.True(_form.objToolboxContent.Control.Visible)
+        DesignerSettings.Current.ViewToolbox = remembered
+    End Sub
+
+    ' Job 11: View > Refresh shows a file put into the application's folder outside the designer.
+    <Fact>
+    Public Sub ViewRefreshShowsAFileAddedOutsideTheDesigner()
+        OpenApplication()
+        Dim nodePath As String = ProjectTreeView.PresentationLayerName & "\Shared\Help.html"
+        IO.File.WriteAllText(IO.Path.Combine(_app, "Shared", "Help.html"), "<html></html>")
+        Assert.Null(_form.objTreeView.FindNodeByNodePath(nodePath))
+        _form.miView_Refresh.Enabled = True
+
+        _form.miView_Refresh.PerformClick()
+
+        Assert.NotNull(_form.objTreeView.FindNodeByNodePath(nodePath))
+    End Sub
+
     ' Job 12: Live Preview and Design Mode are an exclusive pair, and the choice is what the next
     ' main window's View menu starts with.
     <Fact>
