@@ -66,6 +66,55 @@ Public Class JobsEditViewTests
         Assert.StartsWith("' Orders", view.Text)
     End Sub
 
+    ' Fault mended: a shortcut key (here Del) runs its Edit item on the code view though the item
+    ' was left disabled by the last time the menu opened; the toolbar's Redo follows an Undo.
+    <Fact>
+    Public Sub EditShortcutAndToolbarFollowTheCodeView()
+        Dim view As Compona.Windows.Forms.SyntaxBox.EditViewControl = ShowCodeFile()
+        _form.miEdit_Delete.Enabled = False
+        view.Select(0, "Public ".Length)
+        Dim key As Message = Message.Create(view.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)
+        view.PreProcessMessage(key)
+        Assert.StartsWith("Class Customers", view.Text)
+
+        _form.tbbUndo.PerformClick()
+        Assert.StartsWith("Public Class", view.Text)
+        Assert.True(_form.tbbRedo.Enabled)
+    End Sub
+
+    ' Fault mended: selecting another file in the Application Explorer saves the edit of the code
+    ' view first instead of dropping it.
+    <Fact>
+    Public Sub AnEditIsSavedWhenTheExplorerShowsAnotherFile()
+        Dim codeNode As New TypedTreeNode("Customers.vb", 16, 16, TypedTreeNode.TreeNodeType.VisualBasicClass, TypedTreeNode.TreeNodeStatusType.Active)
+        codeNode.Tag = _codeFile
+        Dim otherNode As New TypedTreeNode("Web.config", 20, 20, TypedTreeNode.TreeNodeType.Config, TypedTreeNode.TreeNodeStatusType.Active)
+        otherNode.Tag = _codeFile & ".config"
+        _form.objTreeView.Nodes.AddRange(New TreeNode() {codeNode, otherNode})
+        _form.objTreeView.SelectedNode = codeNode
+        Dim view As Compona.Windows.Forms.SyntaxBox.EditViewControl = FindViews(_form.objPagePropertiesTabControl.tabpageSource).OfType(Of Compona.Windows.Forms.SyntaxBox.EditViewControl)().First()
+        view.SelectionStart = 0
+        view.SelectedText = "' Orders" & vbLf
+
+        _form.objTreeView.SelectedNode = otherNode
+
+        Assert.StartsWith("' Orders", IO.File.ReadAllText(_codeFile))
+    End Sub
+
+    ' Job: View > Line Numbers shows or hides the numbers beside the code view, as remembered.
+    <Fact>
+    Public Sub LineNumbersShowOrHideTheNumbersOfTheCodeView()
+        Dim remembered As Boolean = DesignerSettings.Current.ShowLineNumbers
+        ShowCodeFile()
+        Dim code As Compona.Windows.Forms.SyntaxBoxControl = FindViews(_form.objPagePropertiesTabControl.tabpageSource).OfType(Of Compona.Windows.Forms.SyntaxBoxControl)().First()
+        Dim shown As Boolean = code.ShowLineNumbers
+        _form.miView_LineNumbers.Checked = shown
+        _form.miView_LineNumbers.PerformClick()
+        Assert.Equal(Not shown, code.ShowLineNumbers)
+        Assert.Equal(Not shown, DesignerSettings.Current.ShowLineNumbers)
+        DesignerSettings.Current.ShowLineNumbers = remembered
+    End Sub
+
     ' Job: opening an application shows the Application Explorer again as View checks it, after
     ' the no-application state hid it.
     <Fact>
