@@ -23,7 +23,7 @@ Partial Friend Class AddPanelIntroductionStep
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         MyBase.OnLoad(e)
 
-        WizardHost.ShowIntroduction(Me.pnlStepDescription, "The Add Panel Wizard adds a panel to the page: choose the kind of panel, then click Finish to add it at the end of the page." & vbCrLf & vbCrLf & "Click Next to begin.")
+        WizardHost.ShowIntroduction(Me.pnlStepDescription, "The Add Panel Wizard adds a panel to the page: choose the kind of panel, then click Finish to add it at the end of the page's content." & vbCrLf & vbCrLf & "Click Next to begin.")
     End Sub
 
     Public Overrides Sub OnShowStep(ByVal e As TSWizards.ShowStepEventArgs)

@@ -26,8 +26,7 @@ Namespace DesignerUI
     ''' <summary>
     ''' Adds the panel of the definition chosen to the page: its markup (the definition's template)
     ''' goes into the page's layout, at the end of its content, and the page's component
-    ''' definition gets a compositor for it, named after its kind (ShowTablePanel1, ...). The page
-    ''' shows anew in the work area.
+    ''' definition gets a compositor for it, named after its kind (ShowTablePanel1, ...).
     ''' </summary>
     Private Sub AddPanel()
       Dim definitionFile As FileInfo = CType(SelectionStep.SelectedPageNode.Tag, FileInfo)
@@ -51,9 +50,6 @@ Namespace DesignerUI
 
       File.WriteAllText(layoutPath, PanelBuilder.MergePanels(File.ReadAllText(layoutPath), panelHtml))
       ComponentDef.PrintToFile(ComponentDef.GetCdfPath())
-
-      Dim pageNode As TypedTreeNode = TryCast(PanelTreeView.SelectedNode, TypedTreeNode)
-      If Not IsNothing(pageNode) Then ContextManager.SetDesignerTreeNodeSelected(pageNode, True)
     End Sub
 
   End Class

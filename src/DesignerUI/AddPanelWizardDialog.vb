@@ -63,6 +63,10 @@ Partial Friend Class AddPanelWizardDialog
     Friend Shared Sub ShowWizard(ByVal curTreeView As ProjectTreeView, ByVal compDef As ComponentDefinition, ByVal panelPosition As AddPanelWizardDialog.InsertPanelPosition, ByVal pnlName As String)
         Dim wizardDlg As New AddPanelWizardDialog(curTreeView, compDef, panelPosition, pnlName)
         wizardDlg.ShowDialog()
+        ' A panel added shows in the page anew once the wizard has closed: while it is open the main
+        ' window is disabled, and the page editor would leave its commands (Properties) off.
+        Dim pageNode As TypedTreeNode = TryCast(curTreeView.SelectedNode, TypedTreeNode)
+        If wizardDlg.DialogResult = System.Windows.Forms.DialogResult.OK AndAlso Not IsNothing(pageNode) Then ContextManager.SetDesignerTreeNodeSelected(pageNode, True)
     End Sub
 
 #End Region

@@ -183,13 +183,48 @@ Public Class JobsPageTests
     ' the page's definition.
     <Fact>
     Public Sub NewPanelFinishAddsThePanelToThePageFiles()
+        Dim layout As String = AddShowRecordPanelByMenu(Nothing)
+        Assert.Contains("<GEN:CONTROL NAME=""RecordFields"" />", IO.File.ReadAllText(layout))
+        Assert.Contains("Name=""ShowRecordPanel1""", IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+    End Sub
+
+    ' Job 14: the page shows anew with Properties on, as when the user selects it.
+    <Fact>
+    Public Sub NewPanelLeavesThePagePropertiesOn()
+        AddShowRecordPanelByMenu(Nothing)
+        Assert.True(_form.tbbPageProperties.Enabled)
+        Assert.True(_form.miTools_PageProperties.Enabled)
+    End Sub
+
+    ' Job 14 on a page built as File > New > Page builds it (shipped definition and page style):
+    ' the panel goes at the end of the page's content, above its footer.
+    <Fact>
+    Public Sub NewPanelGoesIntoThePageContent()
         OpenApplication()
-        IO.Directory.CreateDirectory(IO.Path.Combine(_app, "Orders"))
-        Dim layout As String = IO.Path.Combine(_app, "Orders", "OrdersPage.html")
-        IO.File.WriteAllText(layout, "<html><body><table class=""page""></table></body></html>")
-        IO.File.WriteAllText(IO.Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""OrdersPage"" Layout=""Orders\OrdersPage.html"" Type=""Page"" /></ComponentDefinition>")
+        IO.File.WriteAllText(IO.Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
+        Designer.AppInfoSettings.GetApplicationSettings()
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Orders", "Orders", "ShowTable")
+        Dim orders As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition><Column InternalName=""0""><columnName>Amount</columnName><columnType>Number</columnType></Column></ColumnDefinition><TableName>Orders</TableName></XMLDefinition>")
+        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(orders, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
+        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+
+        Dim html As String = IO.File.ReadAllText(AddShowRecordPanelByMenu(IO.Path.Combine(_app, "Orders", "ShowOrdersTable.html")))
+        Assert.InRange(html.IndexOf("RecordFields"), html.IndexOf("Pagination"), html.LastIndexOf("</td></tr>", html.IndexOf("PageFooter")))
+    End Sub
+
+    ' File > New > Panel on the page of the layout (Nothing: a page OrdersPage of the open
+    ' application), selected in the Application Explorer: a Show Record panel chosen and Finish.
+    ' Returns the layout.
+    Private Function AddShowRecordPanelByMenu(ByVal layout As String) As String
+        If layout Is Nothing Then
+            OpenApplication()
+            IO.Directory.CreateDirectory(IO.Path.Combine(_app, "Orders"))
+            layout = IO.Path.Combine(_app, "Orders", "OrdersPage.html")
+            IO.File.WriteAllText(layout, "<html><body><table class=""page""></table></body></html>")
+            IO.File.WriteAllText(IO.Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""OrdersPage"" Layout=""Orders\OrdersPage.html"" Type=""Page"" /></ComponentDefinition>")
+        End If
         _form.HandleRefreshTree()
-        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Orders\OrdersPage.html")
+        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & layout.Substring(_app.Length).Replace("/"c, "\"c))
         Dim closer As New Timer()
         closer.Interval = 300
         AddHandler closer.Tick, Sub()
@@ -209,9 +244,8 @@ Public Class JobsPageTests
         Finally
             closer.Dispose()
         End Try
-        Assert.Contains("<GEN:CONTROL NAME=""RecordFields"" />", IO.File.ReadAllText(layout))
-        Assert.Contains("Name=""ShowRecordPanel1""", IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
-    End Sub
+        Return layout
+    End Function
 
     ' The open application the jobs below work on, as File > Open Application leaves it (its
     ' folder and name in the session, the explorer loaded): its folder holds a page, the data

@@ -71,13 +71,20 @@ Namespace Designer
         End Function
 
         ''' <summary>
-        ''' The page markup with the panel in its PageContent placeholder; a page without one gets
-        ''' the panel before its closing body tag, or at its end.
+        ''' The page markup with the panel in its PageContent placeholder. A built page, whose
+        ''' placeholder its first panel took, gets the panel at the end of its content: in the cell
+        ''' before its PageFooter. A page without either gets the panel before its closing body
+        ''' tag, or at its end.
         ''' </summary>
         Friend Shared Function MergePanels(ByVal pageHTML As String, ByVal panelHTML As String) As String
             Dim placeholder As New Regex(String.Format(ControlTagPattern, "PageContent"), RegexOptions.IgnoreCase)
             If placeholder.IsMatch(pageHTML) Then
                 Return placeholder.Replace(pageHTML, panelHTML.Replace("$", "$$"), 1)
+            End If
+            Dim footer As Match = New Regex(String.Format(ControlTagPattern, "PageFooter"), RegexOptions.IgnoreCase).Match(pageHTML)
+            Dim contentEnd As Integer = If(footer.Success, pageHTML.LastIndexOf("</td>", footer.Index, StringComparison.OrdinalIgnoreCase), -1)
+            If contentEnd >= 0 Then
+                Return pageHTML.Insert(contentEnd, panelHTML)
             End If
             Dim bodyEnd As Integer = pageHTML.IndexOf("</body>", StringComparison.OrdinalIgnoreCase)
             If bodyEnd >= 0 Then
