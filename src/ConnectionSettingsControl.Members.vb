@@ -113,13 +113,13 @@ Partial Friend Class ConnectionSettingsControl
     End Sub
 
     ''' <summary>
-    ''' Records the selected database and, when loadTables is set, fills the table list with
-    ''' the tables read through its connection.
+    ''' Records the selected database and fills the table list with the tables read through its
+    ''' connection; with reportError the user is told when they cannot be read.
     ''' </summary>
-    Friend Sub On_CmbDatabase_SelectedIndexChanged(ByVal loadTables As Boolean)
+    Friend Sub On_CmbDatabase_SelectedIndexChanged(ByVal reportError As Boolean)
         SetCurrentDatabase(SelectedText(cmbDatabase))
         cmbTable.Items.Clear()
-        If loadTables AndAlso SelectedConnection() IsNot Nothing Then
+        If SelectedConnection() IsNot Nothing Then
             CursorBegin()
             Try
                 Dim tables As ArrayList = GalvaVik.Designer.SchemaLookup.GetTableNames(SelectedConnection())
@@ -127,6 +127,8 @@ Partial Friend Class ConnectionSettingsControl
                     For Each table As Object In tables
                         cmbTable.Items.Add(New RichListItem(table.ToString(), table.ToString(), SelectedConnection()))
                     Next
+                ElseIf reportError Then
+                    GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me, "Database", "The tables of database " & SelectedText(cmbDatabase) & " could not be read.")
                 End If
             Finally
                 CursorEnd()

@@ -283,10 +283,10 @@ Namespace Designer
                 End If
 
                 ' Set default description
-                If Me.PreDefinedPageProps.PagePanelProps.PanelTemplateObj.PanelType = "Sign In" Then
+                If Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign In" Then
                     description = "Sign In page."
                     text = "Sign In"
-                ElseIf Me.PreDefinedPageProps.PagePanelProps.PanelTemplateObj.PanelType = "Sign Out" Then
+                ElseIf Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign Out" Then
                     description = "Sign out confirmation page."
                     text = "Sign Out"
                 ElseIf Me.PreDefinedPageProps.PagePanelProps.PanelTemplateObj.PanelType = "Page" Then

@@ -7,7 +7,8 @@ Partial Friend Class TableProperties
 
         ''' <summary>
         ''' True when the table's definition can be read through the connection, so it can be
-        ''' linked into the application; else False, with the reason in errorMessage.
+        ''' linked into the application; else False, with the reason in errorMessage. The table
+        ''' read is kept as a scanned table of the schema manager, where the wizards take it from.
         ''' </summary>
         Friend Shared Function IsTableLinkable(ByVal tableName As String, ByVal connection As BaseClasses.Configuration.DatabaseConnection, ByRef errorMessage As String) As Boolean
             errorMessage = ""
@@ -16,7 +17,7 @@ Partial Friend Class TableProperties
                 Return False
             End If
             Try
-                If SchemaManagement.SchemaManager.GetTableSchema(tableName, connection.ConnectionName, connection) Is Nothing Then
+                If SchemaManagement.Common.SchemaMgr.ScanTable(tableName, connection) Is Nothing Then
                     errorMessage = "the definition of table " & tableName & " could not be read"
                     Return False
                 End If

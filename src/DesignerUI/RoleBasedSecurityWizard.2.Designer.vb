@@ -68,7 +68,7 @@ Partial Class RoleBasedSecurityWizard
 		' RoleBasedSecurityWizard
 		' 
 		Me.DockPadding.Top = 2
-		Me.FirstStepName = "Step1"
+		Me.FirstStepName = "Step0"
 		Me.Logo = (CType(resources.GetObject("$this.Logo"), System.Drawing.Image))
 		Me.Name = "RoleBasedSecurityWizard"
 		Me.bottomPanel.ResumeLayout(False)

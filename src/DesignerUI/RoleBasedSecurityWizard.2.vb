@@ -23,6 +23,7 @@ Partial Public Class RoleBasedSecurityWizard
 
 	Private _mode As EditMode
 
+	Private _step0 As SecurityModeStep
 	Private _step1 As UserTableStep
 	Private _step2 As RolesTableStep
 	Private _step3 As PagesSecurityStep
@@ -77,6 +78,7 @@ Partial Public Class RoleBasedSecurityWizard
 		' Finish closes the dialog with OK unless a handler resets the parent's DialogResult.
 		Me.Finish.DialogResult = DialogResult.OK
 
+		Me._step0 = New SecurityModeStep
 		Me._step1 = New UserTableStep
 		Me._step2 = New RolesTableStep
 		Me._step3 = New PagesSecurityStep
@@ -90,6 +92,8 @@ Partial Public Class RoleBasedSecurityWizard
 		' Add our ShowStep event handlers
 		AddHandler _step2.ShowStep, AddressOf OnShowRolesTableStep
 		AddHandler _step3.ShowStep, AddressOf OnShowPageStep
+		' The security type chosen on the first step decides the steps that follow it.
+		AddHandler _step0.ValidateStep, AddressOf OnValidateSecurityModeStep
 
 		' The access key is added only while the caption is still the default "Finish".
 		If Me.finish.Text = "Finish" Then
@@ -161,6 +165,7 @@ Partial Public Class RoleBasedSecurityWizard
 		Else
 			enabled = False
 		End If
+		AddStep("Step0", _step0, imageSecurityStep, imageSecurityStepDisabled, "Security", enabled)
 		AddStep("Step1", _step1, imageUserStep, imageUserStepDisabled, "User", enabled)
 		AddStep("Step2", _step2, imageRoleStep, imageRoleStepDisabled, "Roles", enabled)
 		AddStep("Step3", _step3, imageSecurityStep, imageSecurityStepDisabled, "Pages", enabled)
@@ -168,7 +173,46 @@ Partial Public Class RoleBasedSecurityWizard
 		AddStep("Step5", _step5, imageSignOutStep, imageSignOutStepDisabled, "Sign Out", enabled)
 		AddStep("Step6", _step6, imageFinishStep, imageFinishStepDisabled, "Finish", enabled)
 
+		_step0.UpdateUserStoreType()
+		RouteSteps()
+		For Each choice As Control In _step0.gbxAuthentication.Controls
+			If TypeOf choice Is RadioButton Then AddHandler CType(choice, RadioButton).CheckedChanged, AddressOf OnSecurityTypeChanged
+		Next
+
 	End Sub
+
+	''' <summary>
+	''' A database table of users leads through User, Roles, Pages, Sign In and Sign Out; another
+	''' sign-in source through Pages only, as its users are not in a table; None straight to
+	''' Finish. The breadcrumbs of the steps left out are disabled.
+	''' </summary>
+	Private Sub RouteSteps()
+		Dim security As String = _step0.GetSelectedSecurity()
+		Dim tableSteps As Boolean = IsUserTableSecurity()
+		Dim pageSteps As Boolean = (security <> "None")
+		_step0.NextStep = If(tableSteps, "Step1", If(pageSteps, "Step3", "Step6"))
+		_step1.PreviousStep = "Step0"
+		_step3.PreviousStep = If(tableSteps, "Step2", "Step0")
+		_step3.NextStep = If(tableSteps, "Step4", "Step6")
+		_step6.PreviousStep = If(tableSteps, "Step4", If(pageSteps, "Step3", "Step0"))
+		For Each stepName As String In New String() {"Step1", "Step2", "Step3", "Step4", "Step5"}
+			Dim crumb As TSWizards.BreadCrumb = CType(Me.BreadCrumbs(stepName), TSWizards.BreadCrumb)
+			If crumb IsNot Nothing AndAlso Mode = EditMode.EditAppliction Then crumb.SetEnabled(If(stepName = "Step3", pageSteps, tableSteps))
+		Next
+	End Sub
+
+	Private Sub OnSecurityTypeChanged(ByVal sender As Object, ByVal e As EventArgs)
+		If CType(sender, RadioButton).Checked Then RouteSteps()
+	End Sub
+
+	Private Sub OnValidateSecurityModeStep(ByVal sender As Object, ByVal e As CancelEventArgs)
+		RouteSteps()
+	End Sub
+
+	''' <summary>The users sign in from a table of the application's database (the User step's table).</summary>
+	Private Function IsUserTableSecurity() As Boolean
+		Return _step0.GetSelectedSecurity() = "ProprietorySecurity"
+	End Function
 
 	''' <summary>
 	''' Tables scanned while the wizard was open are dropped on cancel.
@@ -184,7 +228,9 @@ Partial Public Class RoleBasedSecurityWizard
 		' A step not in this wizard shows no help.
 		Dim step1 As TSWizards.BaseStep = GetCurrentStep()
 
-		If (step1 Is _step1) Then
+		If (step1 Is _step0) Then
+			HelpLauncher.ShowHelpTopic(Me, "RBSStep0")
+		ElseIf (step1 Is _step1) Then
 			HelpLauncher.ShowHelpTopic(Me, "RBSStep1")
 		ElseIf (step1 Is _step2) Then
 			HelpLauncher.ShowHelpTopic(Me, "RBSStep2")
@@ -247,9 +293,11 @@ Partial Public Class RoleBasedSecurityWizard
                 Common.SchemaMgr.ClearScannedTables()
             End If
 
-            _step1.LinkTableIfNecessary()
+            ' Only a database table of users has user and roles tables to link and mark.
+            Dim userTableSecurity As Boolean = IsUserTableSecurity()
+            If userTableSecurity Then _step1.LinkTableIfNecessary()
 
-            If (IsRolesTableSelected()) Then
+            If userTableSecurity AndAlso (IsRolesTableSelected()) Then
                 ' The flag is refreshed first because linking the user table just above may
                 ' already have linked this same table.
                 _step2.tblDBGroup.UpdateIsTableLinkedFlag()
@@ -288,7 +336,7 @@ Partial Public Class RoleBasedSecurityWizard
             End If
 
             'Only UserName information has been changed from when the Menu step is originally visited
-            If (_step1.tblDBGroup.CurrentTable <> "") Then
+            If userTableSecurity AndAlso (_step1.tblDBGroup.CurrentTable <> "") Then
                 ' Menus are offered for rebuild only when a user table is chosen and either no
                 ' user table existed before or the sign-in or sign-out settings changed.
                 If ((Not isUserTablePresent) OrElse (_step4.DataChanged() OrElse _step5.DataChanged())) Then
@@ -297,7 +345,7 @@ Partial Public Class RoleBasedSecurityWizard
             End If
 
             'Does not matter whether UserName information has been changed from when the Menu step is originally visited
-            If (_step1.tblDBGroup.CurrentTable <> "") Then
+            If userTableSecurity AndAlso (_step1.tblDBGroup.CurrentTable <> "") Then
                 ' A page is regenerated when no user table existed before, its layout file is
                 ' missing, or its step's settings changed.
                 If (((Not (isUserTablePresent)) Or (Not (isSignInLayoutPresent)) Or _step4.DataChanged())) Then
@@ -308,14 +356,18 @@ Partial Public Class RoleBasedSecurityWizard
                 End If
             End If
 
-            UpdateTableDefinitions()
-            UpdateUserIdentityTableConfigSetting()
+            If userTableSecurity Then
+                UpdateTableDefinitions()
+                UpdateUserIdentityTableConfigSetting()
+            End If
             ' Role settings are written only if the roles step was shown at least once; otherwise
             ' the saved roles table is left as it was.
-            If (_step2.NumberOfTimesRolesStepVisited > 0) Then
+            If userTableSecurity AndAlso (_step2.NumberOfTimesRolesStepVisited > 0) Then
                 UpdateRolesTableConfigSetting()
             End If
             UpdatePagePermissions()
+            ' The chosen user store and role store go into Web.config.
+            _step0.SaveSettings(args)
             SessionState.Item("COMPONENT_TABLE") = Nothing
 
             'Refresh UI
@@ -371,7 +423,7 @@ Partial Public Class RoleBasedSecurityWizard
         prevPageProp.ApplicationSourceDirectory = ApplicationFunctions.GetApplicationDirectory()
         prevPageProp.DestinationLayoutPageName = _step4.SignInFileName
 
-        prevPageProp.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme).FilePath
+        prevPageProp.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.GetBlankApplicationPageTemplate(DesignerApplicationSettings.Current.Theme).FilePath
         prevPageProp.MenuName = _step4.SignInMenuText
         prevPageProp.PanelProps.PanelTemplateObj.FilePath = _step4.SignInTemplate
         prevPageProp.PanelProps.PanelTemplateObj.PanelType = "Sign In"
@@ -410,7 +462,7 @@ Partial Public Class RoleBasedSecurityWizard
         prevPageProp.ApplicationSourceDirectory = ApplicationFunctions.GetApplicationDirectory()
         prevPageProp.DestinationLayoutPageName = _step5.SignOutFileName
 
-        prevPageProp.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.GetBlankPageTemplate(DesignerApplicationSettings.Current.Theme).FilePath
+        prevPageProp.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.GetBlankApplicationPageTemplate(DesignerApplicationSettings.Current.Theme).FilePath
         prevPageProp.MenuName = _step5.SignOutMenuText
         prevPageProp.PanelProps.PanelTemplateObj.FilePath = _step5.SignOutTemplate
         prevPageProp.PanelProps.PanelTemplateObj.PanelType = "Sign Out"

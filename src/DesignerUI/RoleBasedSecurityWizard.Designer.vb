@@ -148,25 +148,6 @@ Partial Friend Class SecurityModeStep
     'Required by the Windows Form Designer: creates the controls the class uses.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.ComponentsContainer = New System.ComponentModel.Container()
-        Me.tbxQty = New System.Windows.Forms.TextBox()
-        Me.lblToThesePages = New System.Windows.Forms.Label()
-        Me.Label2 = New System.Windows.Forms.Label()
-        Me.lblSearchText = New System.Windows.Forms.Label()
-        Me.tbxPattern = New System.Windows.Forms.TextBox()
-        Me.csInfoTipPagesSecurity = New InfoIconControl()
-        Me.gbxRoleControls = New System.Windows.Forms.GroupBox()
-        Me.gbxPages = New System.Windows.Forms.GroupBox()
-        Me.pnlMainBody = New System.Windows.Forms.Panel()
-        Me.pnlPages = New System.Windows.Forms.Panel()
-        Me.pnlSecurity = New System.Windows.Forms.Panel()
-        Me.chkSelectAll = New System.Windows.Forms.CheckBox()
-        Me.lblSelectPages = New System.Windows.Forms.Label()
-        Me.lblPermissions = New System.Windows.Forms.Label()
-        Me.cbxShowFolders = New System.Windows.Forms.CheckBox()
-        Me.btnReset = New System.Windows.Forms.Button()
-        Me.btnSet = New System.Windows.Forms.Button()
-        Me.pnlButtons = New System.Windows.Forms.Panel()
-        Me.btnOK = New System.Windows.Forms.Button()
         Me.lblInstructions = New System.Windows.Forms.Label()
         Me.imgFreeEditionDB = New InfoIconControl()
         Me.imgProEditionDB = New InfoIconControl()
@@ -176,381 +157,165 @@ Partial Friend Class SecurityModeStep
         Me.imgFreeEditionAD = New InfoIconControl()
         Me.cbxTestMode = New System.Windows.Forms.CheckBox()
         Me.noneTip = New InfoIconControl()
+        Me.gbxAuthentication = New System.Windows.Forms.GroupBox()
         Me.rbtnRoleBasedSecurity = New System.Windows.Forms.RadioButton()
         Me.rbtnActiveDirectorySecurity = New System.Windows.Forms.RadioButton()
         Me.rbtnWindowsSecurity = New System.Windows.Forms.RadioButton()
         Me.rbtnASPMemSecurity = New System.Windows.Forms.RadioButton()
         Me.rbtnNoneSecurity = New System.Windows.Forms.RadioButton()
-        Me.gbxAuthentication = New System.Windows.Forms.GroupBox()
+        Me.gbxRoles = New System.Windows.Forms.GroupBox()
         Me.rbtnProprietoryRoles = New System.Windows.Forms.RadioButton()
         Me.rbtnAzMan = New System.Windows.Forms.RadioButton()
         Me.rbtnWindowsRoles = New System.Windows.Forms.RadioButton()
         Me.rbtnASPMemRoles = New System.Windows.Forms.RadioButton()
         Me.rbtnNoneRoles = New System.Windows.Forms.RadioButton()
-        Me.gbxRoles = New System.Windows.Forms.GroupBox()
+        Me.pnlStepDescription.SuspendLayout()
+        Me.gbxAuthentication.SuspendLayout()
+        Me.gbxRoles.SuspendLayout()
         Me.SuspendLayout()
         '
-        'tbxQty
+        'lblStepDescription
         '
-        Me.tbxQty.Name = "tbxQty"
-        Me.tbxQty.Location = New System.Drawing.Point(8, 8)
-        Me.tbxQty.Size = New System.Drawing.Size(320, 20)
-        Me.tbxQty.TabIndex = 0
-        Me.Controls.Add(Me.tbxQty)
-        '
-        'lblToThesePages
-        '
-        Me.lblToThesePages.Name = "lblToThesePages"
-        Me.lblToThesePages.Location = New System.Drawing.Point(8, 34)
-        Me.lblToThesePages.Size = New System.Drawing.Size(320, 20)
-        Me.lblToThesePages.TabIndex = 1
-        Me.lblToThesePages.Text = "To These Pages"
-        Me.Controls.Add(Me.lblToThesePages)
-        '
-        'Label2
-        '
-        Me.Label2.Name = "Label2"
-        Me.Label2.Location = New System.Drawing.Point(8, 60)
-        Me.Label2.Size = New System.Drawing.Size(320, 20)
-        Me.Label2.TabIndex = 2
-        Me.Label2.Text = "Label2"
-        Me.Controls.Add(Me.Label2)
-        '
-        'lblSearchText
-        '
-        Me.lblSearchText.Name = "lblSearchText"
-        Me.lblSearchText.Location = New System.Drawing.Point(8, 86)
-        Me.lblSearchText.Size = New System.Drawing.Size(320, 20)
-        Me.lblSearchText.TabIndex = 3
-        Me.lblSearchText.Text = "Search Text"
-        Me.Controls.Add(Me.lblSearchText)
-        '
-        'tbxPattern
-        '
-        Me.tbxPattern.Name = "tbxPattern"
-        Me.tbxPattern.Location = New System.Drawing.Point(8, 112)
-        Me.tbxPattern.Size = New System.Drawing.Size(320, 20)
-        Me.tbxPattern.TabIndex = 4
-        Me.Controls.Add(Me.tbxPattern)
-        '
-        'csInfoTipPagesSecurity
-        '
-        Me.csInfoTipPagesSecurity.Name = "csInfoTipPagesSecurity"
-        Me.csInfoTipPagesSecurity.Location = New System.Drawing.Point(8, 138)
-        Me.csInfoTipPagesSecurity.Size = New System.Drawing.Size(16, 16)
-        Me.csInfoTipPagesSecurity.TabIndex = 5
-        Me.Controls.Add(Me.csInfoTipPagesSecurity)
-        '
-        'gbxRoleControls
-        '
-        Me.gbxRoleControls.Name = "gbxRoleControls"
-        Me.gbxRoleControls.Location = New System.Drawing.Point(8, 160)
-        Me.gbxRoleControls.Size = New System.Drawing.Size(320, 96)
-        Me.gbxRoleControls.TabIndex = 6
-        Me.gbxRoleControls.Text = "Gbx Role Controls"
-        Me.Controls.Add(Me.gbxRoleControls)
-        '
-        'gbxPages
-        '
-        Me.gbxPages.Name = "gbxPages"
-        Me.gbxPages.Location = New System.Drawing.Point(8, 262)
-        Me.gbxPages.Size = New System.Drawing.Size(320, 96)
-        Me.gbxPages.TabIndex = 7
-        Me.gbxPages.Text = "Gbx Pages"
-        Me.Controls.Add(Me.gbxPages)
-        '
-        'pnlMainBody
-        '
-        Me.pnlMainBody.Name = "pnlMainBody"
-        Me.pnlMainBody.Location = New System.Drawing.Point(8, 364)
-        Me.pnlMainBody.Size = New System.Drawing.Size(320, 96)
-        Me.pnlMainBody.TabIndex = 8
-        Me.Controls.Add(Me.pnlMainBody)
-        '
-        'pnlPages
-        '
-        Me.pnlPages.Name = "pnlPages"
-        Me.pnlPages.Location = New System.Drawing.Point(8, 466)
-        Me.pnlPages.Size = New System.Drawing.Size(320, 96)
-        Me.pnlPages.TabIndex = 9
-        Me.Controls.Add(Me.pnlPages)
-        '
-        'pnlSecurity
-        '
-        Me.pnlSecurity.Name = "pnlSecurity"
-        Me.pnlSecurity.Location = New System.Drawing.Point(8, 568)
-        Me.pnlSecurity.Size = New System.Drawing.Size(320, 96)
-        Me.pnlSecurity.TabIndex = 10
-        Me.Controls.Add(Me.pnlSecurity)
-        '
-        'chkSelectAll
-        '
-        Me.chkSelectAll.Name = "chkSelectAll"
-        Me.chkSelectAll.Location = New System.Drawing.Point(8, 670)
-        Me.chkSelectAll.Size = New System.Drawing.Size(320, 20)
-        Me.chkSelectAll.TabIndex = 11
-        Me.chkSelectAll.Text = "Select All"
-        Me.Controls.Add(Me.chkSelectAll)
-        '
-        'lblSelectPages
-        '
-        Me.lblSelectPages.Name = "lblSelectPages"
-        Me.lblSelectPages.Location = New System.Drawing.Point(8, 696)
-        Me.lblSelectPages.Size = New System.Drawing.Size(320, 20)
-        Me.lblSelectPages.TabIndex = 12
-        Me.lblSelectPages.Text = "Select Pages"
-        Me.Controls.Add(Me.lblSelectPages)
-        '
-        'lblPermissions
-        '
-        Me.lblPermissions.Name = "lblPermissions"
-        Me.lblPermissions.Location = New System.Drawing.Point(8, 722)
-        Me.lblPermissions.Size = New System.Drawing.Size(320, 20)
-        Me.lblPermissions.TabIndex = 13
-        Me.lblPermissions.Text = "Permissions"
-        Me.Controls.Add(Me.lblPermissions)
-        '
-        'cbxShowFolders
-        '
-        Me.cbxShowFolders.Name = "cbxShowFolders"
-        Me.cbxShowFolders.Location = New System.Drawing.Point(8, 748)
-        Me.cbxShowFolders.Size = New System.Drawing.Size(320, 20)
-        Me.cbxShowFolders.TabIndex = 14
-        Me.cbxShowFolders.Text = "Show Folders"
-        Me.Controls.Add(Me.cbxShowFolders)
-        '
-        'btnReset
-        '
-        Me.btnReset.Name = "btnReset"
-        Me.btnReset.Location = New System.Drawing.Point(8, 774)
-        Me.btnReset.Size = New System.Drawing.Size(90, 24)
-        Me.btnReset.TabIndex = 15
-        Me.btnReset.Text = "Reset"
-        Me.Controls.Add(Me.btnReset)
-        '
-        'btnSet
-        '
-        Me.btnSet.Name = "btnSet"
-        Me.btnSet.Location = New System.Drawing.Point(8, 804)
-        Me.btnSet.Size = New System.Drawing.Size(90, 24)
-        Me.btnSet.TabIndex = 16
-        Me.btnSet.Text = "Set"
-        Me.Controls.Add(Me.btnSet)
-        '
-        'pnlButtons
-        '
-        Me.pnlButtons.Name = "pnlButtons"
-        Me.pnlButtons.Location = New System.Drawing.Point(8, 834)
-        Me.pnlButtons.Size = New System.Drawing.Size(320, 96)
-        Me.pnlButtons.TabIndex = 17
-        Me.Controls.Add(Me.pnlButtons)
-        '
-        'btnOK
-        '
-        Me.btnOK.Name = "btnOK"
-        Me.btnOK.Location = New System.Drawing.Point(8, 936)
-        Me.btnOK.Size = New System.Drawing.Size(90, 24)
-        Me.btnOK.TabIndex = 18
-        Me.btnOK.Text = "OK"
-        Me.Controls.Add(Me.btnOK)
+        Me.lblStepDescription.Text = "Select how users sign in to your application and where their roles are kept."
         '
         'lblInstructions
         '
+        Me.lblInstructions.Location = New System.Drawing.Point(0, 32)
         Me.lblInstructions.Name = "lblInstructions"
-        Me.lblInstructions.Location = New System.Drawing.Point(8, 966)
-        Me.lblInstructions.Size = New System.Drawing.Size(320, 20)
-        Me.lblInstructions.TabIndex = 19
-        Me.lblInstructions.Text = "Instructions"
-        Me.Controls.Add(Me.lblInstructions)
-        '
-        'imgFreeEditionDB
-        '
-        Me.imgFreeEditionDB.Name = "imgFreeEditionDB"
-        Me.imgFreeEditionDB.Location = New System.Drawing.Point(8, 992)
-        Me.imgFreeEditionDB.Size = New System.Drawing.Size(16, 16)
-        Me.imgFreeEditionDB.TabIndex = 20
-        Me.Controls.Add(Me.imgFreeEditionDB)
-        '
-        'imgProEditionDB
-        '
-        Me.imgProEditionDB.Name = "imgProEditionDB"
-        Me.imgProEditionDB.Location = New System.Drawing.Point(8, 1014)
-        Me.imgProEditionDB.Size = New System.Drawing.Size(16, 16)
-        Me.imgProEditionDB.TabIndex = 21
-        Me.Controls.Add(Me.imgProEditionDB)
-        '
-        'imgEnterpriseEditionDB
-        '
-        Me.imgEnterpriseEditionDB.Name = "imgEnterpriseEditionDB"
-        Me.imgEnterpriseEditionDB.Location = New System.Drawing.Point(8, 1036)
-        Me.imgEnterpriseEditionDB.Size = New System.Drawing.Size(16, 16)
-        Me.imgEnterpriseEditionDB.TabIndex = 22
-        Me.Controls.Add(Me.imgEnterpriseEditionDB)
-        '
-        'imgEnterpriseEditionAD
-        '
-        Me.imgEnterpriseEditionAD.Name = "imgEnterpriseEditionAD"
-        Me.imgEnterpriseEditionAD.Location = New System.Drawing.Point(8, 1058)
-        Me.imgEnterpriseEditionAD.Size = New System.Drawing.Size(16, 16)
-        Me.imgEnterpriseEditionAD.TabIndex = 23
-        Me.Controls.Add(Me.imgEnterpriseEditionAD)
-        '
-        'imgProEditionAD
-        '
-        Me.imgProEditionAD.Name = "imgProEditionAD"
-        Me.imgProEditionAD.Location = New System.Drawing.Point(8, 1080)
-        Me.imgProEditionAD.Size = New System.Drawing.Size(16, 16)
-        Me.imgProEditionAD.TabIndex = 24
-        Me.Controls.Add(Me.imgProEditionAD)
-        '
-        'imgFreeEditionAD
-        '
-        Me.imgFreeEditionAD.Name = "imgFreeEditionAD"
-        Me.imgFreeEditionAD.Location = New System.Drawing.Point(8, 1102)
-        Me.imgFreeEditionAD.Size = New System.Drawing.Size(16, 16)
-        Me.imgFreeEditionAD.TabIndex = 25
-        Me.Controls.Add(Me.imgFreeEditionAD)
-        '
-        'cbxTestMode
-        '
-        Me.cbxTestMode.Name = "cbxTestMode"
-        Me.cbxTestMode.Location = New System.Drawing.Point(8, 1124)
-        Me.cbxTestMode.Size = New System.Drawing.Size(320, 20)
-        Me.cbxTestMode.TabIndex = 26
-        Me.cbxTestMode.Text = "Test Mode"
-        Me.Controls.Add(Me.cbxTestMode)
-        '
-        'noneTip
-        '
-        Me.noneTip.Name = "noneTip"
-        Me.noneTip.Location = New System.Drawing.Point(8, 1150)
-        Me.noneTip.Size = New System.Drawing.Size(16, 16)
-        Me.noneTip.TabIndex = 27
-        Me.Controls.Add(Me.noneTip)
-        '
-        'rbtnRoleBasedSecurity
-        '
-        Me.rbtnRoleBasedSecurity.Name = "rbtnRoleBasedSecurity"
-        Me.rbtnRoleBasedSecurity.Location = New System.Drawing.Point(8, 1172)
-        Me.rbtnRoleBasedSecurity.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnRoleBasedSecurity.TabIndex = 28
-        Me.rbtnRoleBasedSecurity.Text = "Role Based Security"
-        Me.Controls.Add(Me.rbtnRoleBasedSecurity)
-        '
-        'rbtnActiveDirectorySecurity
-        '
-        Me.rbtnActiveDirectorySecurity.Name = "rbtnActiveDirectorySecurity"
-        Me.rbtnActiveDirectorySecurity.Location = New System.Drawing.Point(8, 1198)
-        Me.rbtnActiveDirectorySecurity.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnActiveDirectorySecurity.TabIndex = 29
-        Me.rbtnActiveDirectorySecurity.Text = "Active Directory Security"
-        Me.Controls.Add(Me.rbtnActiveDirectorySecurity)
-        '
-        'rbtnWindowsSecurity
-        '
-        Me.rbtnWindowsSecurity.Name = "rbtnWindowsSecurity"
-        Me.rbtnWindowsSecurity.Location = New System.Drawing.Point(8, 1224)
-        Me.rbtnWindowsSecurity.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnWindowsSecurity.TabIndex = 30
-        Me.rbtnWindowsSecurity.Text = "Windows Security"
-        Me.Controls.Add(Me.rbtnWindowsSecurity)
-        '
-        'rbtnASPMemSecurity
-        '
-        Me.rbtnASPMemSecurity.Name = "rbtnASPMemSecurity"
-        Me.rbtnASPMemSecurity.Location = New System.Drawing.Point(8, 1250)
-        Me.rbtnASPMemSecurity.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnASPMemSecurity.TabIndex = 31
-        Me.rbtnASPMemSecurity.Text = "ASPMem Security"
-        Me.Controls.Add(Me.rbtnASPMemSecurity)
-        '
-        'rbtnNoneSecurity
-        '
-        Me.rbtnNoneSecurity.Name = "rbtnNoneSecurity"
-        Me.rbtnNoneSecurity.Location = New System.Drawing.Point(8, 1276)
-        Me.rbtnNoneSecurity.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnNoneSecurity.TabIndex = 32
-        Me.rbtnNoneSecurity.Text = "None Security"
-        Me.Controls.Add(Me.rbtnNoneSecurity)
+        Me.lblInstructions.Size = New System.Drawing.Size(432, 32)
+        Me.lblInstructions.TabIndex = 0
+        Me.lblInstructions.Text = "A database table of users leads on to the User and Roles steps; None turns sign-i" & _
+            "n off for the application."
         '
         'gbxAuthentication
         '
+        Me.gbxAuthentication.Controls.Add(Me.rbtnRoleBasedSecurity)
+        Me.gbxAuthentication.Controls.Add(Me.rbtnActiveDirectorySecurity)
+        Me.gbxAuthentication.Controls.Add(Me.rbtnWindowsSecurity)
+        Me.gbxAuthentication.Controls.Add(Me.rbtnASPMemSecurity)
+        Me.gbxAuthentication.Controls.Add(Me.rbtnNoneSecurity)
+        Me.gbxAuthentication.Controls.Add(Me.noneTip)
+        Me.gbxAuthentication.Location = New System.Drawing.Point(0, 72)
         Me.gbxAuthentication.Name = "gbxAuthentication"
-        Me.gbxAuthentication.Location = New System.Drawing.Point(8, 1302)
-        Me.gbxAuthentication.Size = New System.Drawing.Size(320, 96)
-        Me.gbxAuthentication.TabIndex = 33
-        Me.gbxAuthentication.Text = "Gbx Authentication"
-        Me.Controls.Add(Me.gbxAuthentication)
+        Me.gbxAuthentication.Size = New System.Drawing.Size(432, 150)
+        Me.gbxAuthentication.TabIndex = 1
+        Me.gbxAuthentication.TabStop = False
+        Me.gbxAuthentication.Text = "Users sign in with"
         '
-        'rbtnProprietoryRoles
+        'rbtnRoleBasedSecurity
         '
-        Me.rbtnProprietoryRoles.Name = "rbtnProprietoryRoles"
-        Me.rbtnProprietoryRoles.Location = New System.Drawing.Point(8, 1404)
-        Me.rbtnProprietoryRoles.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnProprietoryRoles.TabIndex = 34
-        Me.rbtnProprietoryRoles.Text = "Proprietory Roles"
-        Me.Controls.Add(Me.rbtnProprietoryRoles)
+        Me.rbtnRoleBasedSecurity.Location = New System.Drawing.Point(16, 20)
+        Me.rbtnRoleBasedSecurity.Name = "rbtnRoleBasedSecurity"
+        Me.rbtnRoleBasedSecurity.Size = New System.Drawing.Size(400, 24)
+        Me.rbtnRoleBasedSecurity.TabIndex = 0
+        Me.rbtnRoleBasedSecurity.Text = "A &database table of users (user name and password)"
         '
-        'rbtnAzMan
+        'rbtnActiveDirectorySecurity
         '
-        Me.rbtnAzMan.Name = "rbtnAzMan"
-        Me.rbtnAzMan.Location = New System.Drawing.Point(8, 1430)
-        Me.rbtnAzMan.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnAzMan.TabIndex = 35
-        Me.rbtnAzMan.Text = "Az Man"
-        Me.Controls.Add(Me.rbtnAzMan)
+        Me.rbtnActiveDirectorySecurity.Location = New System.Drawing.Point(16, 44)
+        Me.rbtnActiveDirectorySecurity.Name = "rbtnActiveDirectorySecurity"
+        Me.rbtnActiveDirectorySecurity.Size = New System.Drawing.Size(400, 24)
+        Me.rbtnActiveDirectorySecurity.TabIndex = 1
+        Me.rbtnActiveDirectorySecurity.Text = "&Active Directory"
         '
-        'rbtnWindowsRoles
+        'rbtnWindowsSecurity
         '
-        Me.rbtnWindowsRoles.Name = "rbtnWindowsRoles"
-        Me.rbtnWindowsRoles.Location = New System.Drawing.Point(8, 1456)
-        Me.rbtnWindowsRoles.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnWindowsRoles.TabIndex = 36
-        Me.rbtnWindowsRoles.Text = "Windows Roles"
-        Me.Controls.Add(Me.rbtnWindowsRoles)
+        Me.rbtnWindowsSecurity.Location = New System.Drawing.Point(16, 68)
+        Me.rbtnWindowsSecurity.Name = "rbtnWindowsSecurity"
+        Me.rbtnWindowsSecurity.Size = New System.Drawing.Size(400, 24)
+        Me.rbtnWindowsSecurity.TabIndex = 2
+        Me.rbtnWindowsSecurity.Text = "&Windows authentication"
         '
-        'rbtnASPMemRoles
+        'rbtnASPMemSecurity
         '
-        Me.rbtnASPMemRoles.Name = "rbtnASPMemRoles"
-        Me.rbtnASPMemRoles.Location = New System.Drawing.Point(8, 1482)
-        Me.rbtnASPMemRoles.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnASPMemRoles.TabIndex = 37
-        Me.rbtnASPMemRoles.Text = "ASPMem Roles"
-        Me.Controls.Add(Me.rbtnASPMemRoles)
+        Me.rbtnASPMemSecurity.Location = New System.Drawing.Point(16, 92)
+        Me.rbtnASPMemSecurity.Name = "rbtnASPMemSecurity"
+        Me.rbtnASPMemSecurity.Size = New System.Drawing.Size(400, 24)
+        Me.rbtnASPMemSecurity.TabIndex = 3
+        Me.rbtnASPMemSecurity.Text = "ASP.NET &membership"
         '
-        'rbtnNoneRoles
+        'rbtnNoneSecurity
         '
-        Me.rbtnNoneRoles.Name = "rbtnNoneRoles"
-        Me.rbtnNoneRoles.Location = New System.Drawing.Point(8, 1508)
-        Me.rbtnNoneRoles.Size = New System.Drawing.Size(320, 20)
-        Me.rbtnNoneRoles.TabIndex = 38
-        Me.rbtnNoneRoles.Text = "None Roles"
-        Me.Controls.Add(Me.rbtnNoneRoles)
+        Me.rbtnNoneSecurity.Location = New System.Drawing.Point(16, 116)
+        Me.rbtnNoneSecurity.Name = "rbtnNoneSecurity"
+        Me.rbtnNoneSecurity.Size = New System.Drawing.Size(120, 24)
+        Me.rbtnNoneSecurity.TabIndex = 4
+        Me.rbtnNoneSecurity.Text = "&None"
+        '
+        'noneTip
+        '
+        Me.noneTip.InfoText = "No sign-in: every page is open to everyone."
+        Me.noneTip.Location = New System.Drawing.Point(140, 120)
+        Me.noneTip.Name = "noneTip"
+        Me.noneTip.Size = New System.Drawing.Size(16, 16)
+        Me.noneTip.TabIndex = 5
         '
         'gbxRoles
         '
+        Me.gbxRoles.Controls.Add(Me.rbtnProprietoryRoles)
+        Me.gbxRoles.Controls.Add(Me.rbtnAzMan)
+        Me.gbxRoles.Controls.Add(Me.rbtnWindowsRoles)
+        Me.gbxRoles.Controls.Add(Me.rbtnASPMemRoles)
+        Me.gbxRoles.Controls.Add(Me.rbtnNoneRoles)
+        Me.gbxRoles.Location = New System.Drawing.Point(0, 230)
         Me.gbxRoles.Name = "gbxRoles"
-        Me.gbxRoles.Location = New System.Drawing.Point(8, 1534)
-        Me.gbxRoles.Size = New System.Drawing.Size(320, 96)
-        Me.gbxRoles.TabIndex = 39
-        Me.gbxRoles.Text = "Gbx Roles"
-        Me.Controls.Add(Me.gbxRoles)
+        Me.gbxRoles.Size = New System.Drawing.Size(432, 150)
+        Me.gbxRoles.TabIndex = 2
+        Me.gbxRoles.TabStop = False
+        Me.gbxRoles.Text = "User roles come from"
+        '
+        'rbtnProprietoryRoles
+        '
+        Me.rbtnProprietoryRoles.Location = New System.Drawing.Point(16, 20)
+        Me.rbtnProprietoryRoles.Name = "rbtnProprietoryRoles"
+        Me.rbtnProprietoryRoles.Size = New System.Drawing.Size(400, 24)
+        Me.rbtnProprietoryRoles.TabIndex = 0
+        Me.rbtnProprietoryRoles.Text = "A database &table of roles"
+        '
+        'rbtnAzMan
+        '
+        Me.rbtnAzMan.Location = New System.Drawing.Point(16, 44)
+        Me.rbtnAzMan.Name = "rbtnAzMan"
+        Me.rbtnAzMan.Size = New System.Drawing.Size(400, 24)
+        Me.rbtnAzMan.TabIndex = 1
+        Me.rbtnAzMan.Text = "Authorization Manager (A&zMan)"
+        '
+        'rbtnWindowsRoles
+        '
+        Me.rbtnWindowsRoles.Location = New System.Drawing.Point(16, 68)
+        Me.rbtnWindowsRoles.Name = "rbtnWindowsRoles"
+        Me.rbtnWindowsRoles.Size = New System.Drawing.Size(400, 24)
+        Me.rbtnWindowsRoles.TabIndex = 2
+        Me.rbtnWindowsRoles.Text = "Windows users and &groups"
+        '
+        'rbtnASPMemRoles
+        '
+        Me.rbtnASPMemRoles.Location = New System.Drawing.Point(16, 92)
+        Me.rbtnASPMemRoles.Name = "rbtnASPMemRoles"
+        Me.rbtnASPMemRoles.Size = New System.Drawing.Size(400, 24)
+        Me.rbtnASPMemRoles.TabIndex = 3
+        Me.rbtnASPMemRoles.Text = "ASP.NET &roles"
+        '
+        'rbtnNoneRoles
+        '
+        Me.rbtnNoneRoles.Location = New System.Drawing.Point(16, 116)
+        Me.rbtnNoneRoles.Name = "rbtnNoneRoles"
+        Me.rbtnNoneRoles.Size = New System.Drawing.Size(400, 24)
+        Me.rbtnNoneRoles.TabIndex = 4
+        Me.rbtnNoneRoles.Text = "N&o roles"
         '
         'SecurityModeStep
         '
-        Me.SecuritySettings1 = New SecuritySettings()
-        Me.SecuritySettings1.Name = "SecuritySettings1"
-        Me.SecuritySettings1.Location = New System.Drawing.Point(8, 1636)
-        Me.SecuritySettings1.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.SecuritySettings1)
-        Me.dgPages = New GalvaVik.DesignerUI.U.PagesGridControl()
-        Me.dgPages.Name = "dgPages"
-        Me.dgPages.Location = New System.Drawing.Point(8, 1738)
-        Me.dgPages.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.dgPages)
-        Me.AutoScroll = True
-        Me.Size = New System.Drawing.Size(480, 640)
+        Me.Controls.Add(Me.lblInstructions)
+        Me.Controls.Add(Me.gbxAuthentication)
+        Me.Controls.Add(Me.gbxRoles)
         Me.Name = "SecurityModeStep"
+        Me.NextStep = "Step1"
+        Me.StepDescription = "Select how users sign in to your application and where their roles are kept."
+        Me.StepTitle = "Security"
+        Me.pnlStepDescription.ResumeLayout(False)
+        Me.gbxAuthentication.ResumeLayout(False)
+        Me.gbxRoles.ResumeLayout(False)
         Me.ResumeLayout(False)
     End Sub
 End Class

@@ -258,11 +258,11 @@ Partial Friend Class SecurityModeStep
     End Sub
 
     ''' <summary>
-    ''' The AppInfo options the step keeps the chosen user store and role store in, named as the
-    ''' application settings keys ProprietorySecurity and ProprietoryRoles.
+    ''' The Web.config application settings the step keeps the chosen user store and role store
+    ''' in, where the page and control permission panels read them.
     ''' </summary>
-    Friend Const UserSourceOption As String = "ProprietorySecurity"
-    Friend Const RoleSourceOption As String = "ProprietoryRoles"
+    Friend Const UserSourceOption As BaseClasses.Configuration.ApplicationSettings.ConfigurationKey = BaseClasses.Configuration.ApplicationSettings.ConfigurationKey.ProprietorySecurity
+    Friend Const RoleSourceOption As BaseClasses.Configuration.ApplicationSettings.ConfigurationKey = BaseClasses.Configuration.ApplicationSettings.ConfigurationKey.ProprietoryRoles
 
     Private Sub rbtnRoleBasedSecurity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         OnSelectionChanged(sender)
@@ -298,7 +298,7 @@ Partial Friend Class SecurityModeStep
     End Sub
 
     ''' <summary>The user store of the checked security button; Nothing when none is checked.</summary>
-    Private Function GetSelectedSecurity() As String
+    Friend Function GetSelectedSecurity() As String
         If rbtnRoleBasedSecurity.Checked Then Return "ProprietorySecurity"
         If rbtnActiveDirectorySecurity.Checked Then Return "ActiveDirectory"
         If rbtnWindowsSecurity.Checked Then Return "Windows"
@@ -321,33 +321,41 @@ Partial Friend Class SecurityModeStep
     End Function
 
     ''' <summary>
-    ''' Writes the checked user store and role store into the application's settings. A group
+    ''' Writes the checked user store and role store into the application's Web.config. A group
     ''' with nothing checked keeps its stored value, or the default when none is stored.
     ''' </summary>
     Friend Sub ApplySecuritySelections()
-        Dim settings As GalvaVik.Designer.AppInfoSettings = GalvaVik.Designer.AppInfoSettings.Current
+        Dim settings As New GalvaVik.Designer.WebConfigEditor()
         Dim security As String = GetSelectedSecurity()
-        If security Is Nothing Then security = settings.GetOptionString(UserSourceOption, Nothing, DefaultSecurity)
+        If security Is Nothing Then security = GetStoredValue(settings, UserSourceOption, DefaultSecurity)
         Dim roles As String = GetSelectedRoles()
-        If roles Is Nothing Then roles = settings.GetOptionString(RoleSourceOption, Nothing, DefaultRoles)
-        settings.SetOptionValue(UserSourceOption, security, Nothing)
-        settings.SetOptionValue(RoleSourceOption, roles, Nothing)
+        If roles Is Nothing Then roles = GetStoredValue(settings, RoleSourceOption, DefaultRoles)
+        settings.SetSetting(UserSourceOption, security)
+        settings.SetSetting(RoleSourceOption, roles)
+        settings.Save(False)
         HasChanges = False
     End Sub
 
+    ''' <summary>The stored value of the setting, or defaultValue when Web.config has none.</summary>
+    Private Shared Function GetStoredValue(ByVal settings As GalvaVik.Designer.WebConfigEditor, ByVal key As BaseClasses.Configuration.ApplicationSettings.ConfigurationKey, ByVal defaultValue As String) As String
+        Dim item As GalvaVik.Designer.AppSettingsItem = settings.GetSetting(key)
+        If item Is Nothing Then Return defaultValue
+        Return item.Value
+    End Function
+
     ''' <summary>Checks the buttons of the stored user store and role store.</summary>
     Friend Sub UpdateUserStoreType()
-        Dim settings As GalvaVik.Designer.AppInfoSettings = GalvaVik.Designer.AppInfoSettings.Current
+        Dim settings As New GalvaVik.Designer.WebConfigEditor()
         Dim wasLoading As Boolean = IsLoading
         IsLoading = True
-        Select Case settings.GetOptionString(UserSourceOption, Nothing, DefaultSecurity)
+        Select Case GetStoredValue(settings, UserSourceOption, DefaultSecurity)
             Case "ProprietorySecurity" : rbtnRoleBasedSecurity.Checked = True
             Case "ActiveDirectory" : rbtnActiveDirectorySecurity.Checked = True
             Case "Windows" : rbtnWindowsSecurity.Checked = True
             Case "ASPMembership" : rbtnASPMemSecurity.Checked = True
             Case Else : rbtnNoneSecurity.Checked = True
         End Select
-        Select Case settings.GetOptionString(RoleSourceOption, Nothing, DefaultRoles)
+        Select Case GetStoredValue(settings, RoleSourceOption, DefaultRoles)
             Case "ProprietoryRoles" : rbtnProprietoryRoles.Checked = True
             Case "AzMan" : rbtnAzMan.Checked = True
             Case "WindowsUsersGroups" : rbtnWindowsRoles.Checked = True

@@ -111,14 +111,29 @@ Public Class JobsOptsTests
         End Using
     End Sub
 
-    ' Job 22, Tools > Role-Based Security: the wizard opens on its user table step, with its six steps.
+    ' Job 22, Tools > Role-Based Security: the wizard opens on its security type step; with None
+    ' chosen, Next leads straight to Finish, which writes the choice into Web.config and no user
+    ' table.
     <Fact>
-    Public Sub SecurityWizardOpensOnTheUserTableStep()
-        Using owner As New Main.MainForm(New String() {}), wizard As New RoleBasedSecurityWizard(RoleBasedSecurityWizard.EditMode.EditAppliction, owner)
+    Public Sub SecurityWizardStartsWithTheSecurityTypeAndNoneGoesToFinish()
+        Dim messages As New List(Of String)
+        Using owner As New Main.MainForm(New String() {}), finishState As New Form(), watchdog As New Timer(),
+              wizard As New RoleBasedSecurityWizard(RoleBasedSecurityWizard.EditMode.EditAppliction, finishState)
+            watchdog.Interval = 1000
+            AddHandler watchdog.Tick, Sub() TestWindows.CloseMessageBoxes(messages)
+            watchdog.Start()
             wizard.Show()
-            Assert.Equal(6, wizard.Steps.Count)
-            Assert.IsType(Of UserTableStep)(wizard.GetCurrentStep())
+            Assert.Equal(7, wizard.Steps.Count)
+            Dim securityStep As SecurityModeStep = Assert.IsType(Of SecurityModeStep)(wizard.GetCurrentStep())
+            securityStep.rbtnNoneSecurity.Checked = True
+            CType(wizard.WizardNextButton, Button).PerformClick()
+            Assert.IsType(Of RBSFinishStep)(wizard.GetCurrentStep())
+            CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
         End Using
+        Assert.Empty(messages)
+        Dim settings As String = File.ReadAllText(Path.Combine(_app, "Web.config"))
+        Assert.Contains("key=""ProprietorySecurity"" value=""None""", settings)
+        Assert.DoesNotContain("UserIdentityTableClassName", settings)
     End Sub
 
     ' Job 34, Customize > Code Customization Wizard: the dialog holds the wizard, which opens on

@@ -11,6 +11,105 @@ Public Class SecurityWizardTests
         Return folder
     End Function
 
+    ' Tools > Role-Based Security (MainForm.ShowSecurityWizard) on an application with a MariaDB
+    ' connection: the wizard starts at the security type; a database table of users leads
+    ' through User, Roles, Pages, Sign In and Sign Out, and Finish writes the security settings
+    ' into Web.config and the Sign In and Sign Out pages from the theme's templates.
+    <Fact>
+    Public Sub SecurityWizardWalkedToFinishWritesWebConfigAndSignInPages()
+        Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim app As String = TempFolder()
+        Dim messages As New List(Of String)
+        Dim connection As New BaseClasses.Configuration.DatabaseConnection()
+        connection.TypeOfServer = BaseClasses.Configuration.DatabaseConnection.ServerType.MySqlServer
+        connection.ConnectionName = "DatabaseShop"
+        connection.DatabaseServer = "127.0.0.1"
+        connection.DatabaseName = database
+        connection.UserName = "galvavik"
+        connection.Password = "galvavik"
+        ExecuteSql(Nothing, "CREATE DATABASE " & database)
+        ExecuteSql(database, "CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50), Email VARCHAR(100))")
+        ExecuteSql(database, "CREATE TABLE UserRoles (UserID INT, RoleID INT, PRIMARY KEY (UserID, RoleID), FOREIGN KEY (UserID) REFERENCES Users(UserID))")
+        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" &
+                          Security.SecurityElement.Escape(connection.ToConfigurationString()) & """ /></appSettings></configuration>")
+        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Namespace>Shop</Namespace><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
+        Directory.CreateDirectory(Path.Combine(app, "App_Code", "Data Access Layer"))
+        Dim stepNames As New List(Of String)
+        Dim failure As String = Nothing
+        Using form As New Main.MainForm(New String() {}), walker As New Timer(), watchdog As New Timer()
+            Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
+            form.Show()
+            form.objTreeView.RefreshRoot("")
+            ' A message box the designer shows is noted and closed, so the test waits on none.
+            watchdog.Interval = 1000
+            AddHandler watchdog.Tick, Sub() TestWindows.CloseMessageBoxes(messages)
+            watchdog.Start()
+            walker.Interval = 500
+            AddHandler walker.Tick, Sub()
+                                        Dim dialog As WizardForm = WizardForm.CurrentForm
+                                        If dialog Is Nothing OrElse Not dialog.Visible Then Return
+                                        walker.Stop()
+                                        Try
+                                            Dim wizard As RoleBasedSecurityWizard = dialog.Wizard
+                                            Dim securityStep As SecurityModeStep = CType(wizard.GetCurrentStep(), SecurityModeStep)
+                                            securityStep.rbtnRoleBasedSecurity.Checked = True
+                                            securityStep.rbtnProprietoryRoles.Checked = True
+                                            Dim nextButton As Button = CType(wizard.WizardNextButton, Button)
+                                            Do
+                                                stepNames.Add(wizard.GetCurrentStep().Name)
+                                                Dim tableStep As UserTableStep = TryCast(wizard.GetCurrentStep(), UserTableStep)
+                                                If tableStep IsNot Nothing Then
+                                                    tableStep.tblDBGroup.cmbServers.SelectedIndex = 0
+                                                    tableStep.tblDBGroup.cmbDatabase.SelectedIndex = 0
+                                                    tableStep.tblDBGroup.cmbTable.SelectedIndex = tableStep.tblDBGroup.cmbTable.FindStringExact("Users")
+                                                End If
+                                                Dim rolesStep As RolesTableStep = TryCast(wizard.GetCurrentStep(), RolesTableStep)
+                                                If rolesStep IsNot Nothing Then
+                                                    rolesStep.tblDBGroup.cmbTable.SelectedIndex = rolesStep.tblDBGroup.cmbTable.FindStringExact("UserRoles")
+                                                End If
+                                                If Not nextButton.Enabled Then Exit Do
+                                                nextButton.PerformClick()
+                                            Loop Until stepNames.Count > 8
+                                            CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                            ' A Finish that failed leaves the dialog open; the asserts below tell why.
+                                            If dialog.Visible Then dialog.Close()
+                                        Catch ex As Exception
+                                            failure = ex.ToString()
+                                            dialog.Close()
+                                        End Try
+                                    End Sub
+            walker.Start()
+            Main.MainForm.ShowSecurityWizard(form)
+        End Using
+        Try
+            Assert.True(failure Is Nothing, failure)
+            Assert.Empty(messages)
+            Assert.Equal(New String() {"Step0", "Step1", "Step2", "Step3", "Step4", "Step5", "Step6"}, stepNames.ToArray())
+            Dim settings As String = File.ReadAllText(Path.Combine(app, "Web.config"))
+            Assert.Contains("key=""ProprietorySecurity"" value=""ProprietorySecurity""", settings)
+            Assert.Contains("key=""ProprietoryRoles"" value=""ProprietoryRoles""", settings)
+            Assert.Contains("key=""UserIdentityTableClassName"" value=""Shop.UsersTable,Shop""", settings)
+            Dim signIn As String = File.ReadAllText(Path.Combine(app, "Security", "SignIn.html"))
+            Assert.Contains("<GEN:CONTROL NAME=""PageHeader"" />", signIn)
+            Assert.Contains("<GEN:TEXTBOX NAME=""Password"" />", signIn)
+            Assert.Contains("<GEN:PUSHBUTTON NAME=""OKButton"" />", File.ReadAllText(Path.Combine(app, "Security", "SignOut.html")))
+            Assert.Equal("UserRoles", DesignerApplicationSettings.Current.RolesTable)
+        Finally
+            SessionState.Remove("AppDirectory")
+            ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & database)
+            Directory.Delete(app, True)
+        End Try
+    End Sub
+
+    Private Shared Sub ExecuteSql(ByVal database As String, ByVal sql As String)
+        Using connection As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik" & If(database Is Nothing, "", ";Database=" & database))
+            connection.Open()
+            Using command As New MySql.Data.MySqlClient.MySqlCommand(sql, connection)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
     ' The "Grant access to" panel of the page security step gives the code the wizard writes into
     ' each selected page's LoginRequired attribute, and reads it back from a page layout.
     <Fact>
