@@ -279,11 +279,11 @@ Partial Public Class PagesSecurityStep
 
         For Each pageName In pageFiles.Keys
             folderName = pageFiles(pageName)
-            ' The layout file is the page path lower-cased with ".aspx" swapped for ".html", e.g.
-            ' "C:\App\Orders\Show.aspx" becomes "c:\app\orders\show.html". Pages without that file
+            ' The layout file is the page path with ".html" for its extension, e.g.
+            ' "C:\App\Orders\Show.aspx" becomes "C:\App\Orders\Show.html". Pages without that file
             ' and the sign-in or sign-out pages get no row, so pageCount can be smaller than the
             ' number of pages found.
-            filename = folderName.ToLower.Replace(".aspx", ".html")
+            filename = Path.ChangeExtension(folderName, ".html")
             permissions = ""
             If (File.Exists(filename) AndAlso (Not IsSignInOrSignOutPage(folderName))) Then
                 ' Get permissions from the file and store the code for them
@@ -296,7 +296,7 @@ Partial Public Class PagesSecurityStep
                 rowData("PageName") = pageName
                 ' Stores the path relative to the application directory, e.g.
                 ' "C:\App\Orders\Show.aspx" becomes "Orders\Show.aspx".
-                rowData("FolderName") = folderName.Replace(ApplicationFunctions.GetApplicationDirectory & "\", "")
+                rowData("FolderName") = folderName.Replace(ApplicationFunctions.GetApplicationDirectory & Path.DirectorySeparatorChar, "")
                 rowData("Permissions") = _x
                 rowData("PermissionsChanged") = False
                 ' The code and the initial code start out equal. Reset rebuilds the display text
@@ -332,7 +332,7 @@ Partial Public Class PagesSecurityStep
         ' Reduces the full path to a relative path with forward slashes so it matches the sign-in
         ' and sign-out settings. For example, "C:\App\Security\SignIn.aspx" becomes
         ' "Security/SignIn.aspx". The comparison ignores case.
-        page = page.Replace(ApplicationFunctions.GetApplicationDirectory & "\", "")
+        page = page.Replace(ApplicationFunctions.GetApplicationDirectory & Path.DirectorySeparatorChar, "")
         page = page.Replace("\", "/")
         If StringUtils.InvariantUCase(signIn) = StringUtils.InvariantUCase(page) OrElse _
                 StringUtils.InvariantUCase(signOut) = StringUtils.InvariantUCase(page) Then
