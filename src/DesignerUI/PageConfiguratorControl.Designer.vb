@@ -185,38 +185,13 @@ Partial Class PageConfiguratorControl
         Me.ProgressTimer = New System.Windows.Forms.Timer(Me.Components)
         Me.KillerTimer = New System.Windows.Forms.Timer(Me.Components)
         Me.SuspendLayout()
-        '
-        'ExternalBrowser
-        '
-        Me.ExternalBrowser.Name = "ExternalBrowser"
-        Me.ExternalBrowser.Location = New System.Drawing.Point(8, 8)
-        Me.ExternalBrowser.Size = New System.Drawing.Size(320, 96)
-        Me.ExternalBrowser.TabIndex = 0
-        Me.Controls.Add(Me.ExternalBrowser)
         Me.CodeMenuItem.Text = "Code Menu Item"
         Me.DocsMenuItem.Text = "Docs Menu Item"
         Me.ConfigureControlsMenuItem.Text = "Configure Controls Menu Item"
-        '
-        'UrlLabel
-        '
-        Me.UrlLabel.Name = "UrlLabel"
-        Me.UrlLabel.Location = New System.Drawing.Point(8, 110)
-        Me.UrlLabel.Size = New System.Drawing.Size(320, 20)
-        Me.UrlLabel.TabIndex = 1
-        Me.UrlLabel.Text = "Url"
-        Me.Controls.Add(Me.UrlLabel)
         Me.PropertiesMenuItem.Text = "Properties Menu Item"
         Me.DeleteMenuItem.Text = "Delete Menu Item"
         Me.DeletePanelMenuItem.Text = "Delete Panel Menu Item"
         Me.LayoutMenuItem.Text = "Layout Menu Item"
-        '
-        'UrlTextBox
-        '
-        Me.UrlTextBox.Name = "UrlTextBox"
-        Me.UrlTextBox.Location = New System.Drawing.Point(8, 136)
-        Me.UrlTextBox.Size = New System.Drawing.Size(320, 20)
-        Me.UrlTextBox.TabIndex = 2
-        Me.Controls.Add(Me.UrlTextBox)
         Me.TableMenuItem.Text = "Table Menu Item"
         Me.FieldsMenuItem.Text = "Fields Menu Item"
         Me.QueryMenuItem.Text = "Query Menu Item"
@@ -254,147 +229,76 @@ Partial Class PageConfiguratorControl
         Me.LayoutSameRowButton.Text = "Layout Same Row"
         Me.LayoutAltRowButton.Text = "Layout Alt Row"
         Me.LayoutInColumnButton.Text = "Layout In Column"
+        Me.PageTree = New Crownwood.DotNetMagic.Controls.TreeControl()
+        Me.PreviewBrowser = New BrowserPanel()
+        Me.BlockEditor = New PageDesignerPanel()
+        Me.PreviewTitleBar = New Crownwood.DotNetMagic.Controls.TitleBar()
         '
-        'ProgressBarControl
+        'TopControlPanel: the Design Mode / Live Preview buttons above the page
         '
-        Me.ProgressBarControl.Name = "ProgressBarControl"
-        Me.ProgressBarControl.Location = New System.Drawing.Point(8, 162)
-        Me.ProgressBarControl.Size = New System.Drawing.Size(320, 16)
-        Me.ProgressBarControl.TabIndex = 3
-        Me.Controls.Add(Me.ProgressBarControl)
+        Me.EditButton.Name = "EditButton"
+        Me.EditButton.Text = "Design Mode"
+        Me.EditButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.LiveButton.Name = "LiveButton"
+        Me.LiveButton.Text = "Live Preview"
+        Me.LiveButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.ButtonToolStrip.Name = "ButtonToolStrip"
+        Me.ButtonToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.ButtonToolStrip.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ButtonToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EditButton, Me.ToolbarSeparator, Me.LiveButton})
+        Me.TopControlPanel.Name = "TopControlPanel"
+        Me.TopControlPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.TopControlPanel.Height = 27
+        Me.TopControlPanel.Controls.Add(Me.ButtonToolStrip)
         '
-        'PreviewButton
-        '
-        Me.PreviewButton.Name = "PreviewButton"
-        Me.PreviewButton.Location = New System.Drawing.Point(8, 184)
-        Me.PreviewButton.Size = New System.Drawing.Size(90, 24)
-        Me.PreviewButton.TabIndex = 4
-        Me.PreviewButton.Text = "Preview"
-        Me.Controls.Add(Me.PreviewButton)
-        '
-        'StopButton
-        '
-        Me.StopButton.Name = "StopButton"
-        Me.StopButton.Location = New System.Drawing.Point(8, 214)
-        Me.StopButton.Size = New System.Drawing.Size(90, 24)
-        Me.StopButton.TabIndex = 5
-        Me.StopButton.Text = "Stop"
-        Me.Controls.Add(Me.StopButton)
-        '
-        'MainPanel
-        '
-        Me.MainPanel.Name = "MainPanel"
-        Me.MainPanel.Location = New System.Drawing.Point(8, 244)
-        Me.MainPanel.Size = New System.Drawing.Size(320, 96)
-        Me.MainPanel.TabIndex = 6
-        Me.Controls.Add(Me.MainPanel)
-        '
-        'LeftPanel
-        '
-        Me.LeftPanel.Name = "LeftPanel"
-        Me.LeftPanel.Location = New System.Drawing.Point(8, 346)
-        Me.LeftPanel.Size = New System.Drawing.Size(320, 96)
-        Me.LeftPanel.TabIndex = 7
-        Me.Controls.Add(Me.LeftPanel)
-        '
-        'DockingPanel
-        '
-        Me.DockingPanel.Name = "DockingPanel"
-        Me.DockingPanel.Location = New System.Drawing.Point(8, 448)
-        Me.DockingPanel.Size = New System.Drawing.Size(320, 96)
-        Me.DockingPanel.TabIndex = 8
-        Me.Controls.Add(Me.DockingPanel)
-        '
-        'ToolboxPanel
-        '
-        Me.ToolboxPanel.Name = "ToolboxPanel"
-        Me.ToolboxPanel.Location = New System.Drawing.Point(8, 550)
-        Me.ToolboxPanel.Size = New System.Drawing.Size(320, 96)
-        Me.ToolboxPanel.TabIndex = 9
-        Me.Controls.Add(Me.ToolboxPanel)
-        '
-        'BlockEditPanel
+        'BlockEditPanel (Design Mode: the page editor) and PreviewPanel (Live Preview: the address
+        'and the browser), one shown at a time in DockingPanel
         '
         Me.BlockEditPanel.Name = "BlockEditPanel"
-        Me.BlockEditPanel.Location = New System.Drawing.Point(8, 652)
-        Me.BlockEditPanel.Size = New System.Drawing.Size(320, 96)
-        Me.BlockEditPanel.TabIndex = 10
-        Me.Controls.Add(Me.BlockEditPanel)
-        '
-        'PreviewPanel
-        '
-        Me.PreviewPanel.Name = "PreviewPanel"
-        Me.PreviewPanel.Location = New System.Drawing.Point(8, 754)
-        Me.PreviewPanel.Size = New System.Drawing.Size(320, 96)
-        Me.PreviewPanel.TabIndex = 11
-        Me.Controls.Add(Me.PreviewPanel)
-        '
-        'ToolStripPanelControl
-        '
+        Me.BlockEditPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.UrlLabel.Name = "UrlLabel"
+        Me.UrlLabel.Text = "Address"
+        Me.UrlLabel.Dock = System.Windows.Forms.DockStyle.Left
+        Me.UrlLabel.Width = 56
+        Me.UrlLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.UrlTextBox.Name = "UrlTextBox"
+        Me.UrlTextBox.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PreviewButton.Name = "PreviewButton"
+        Me.PreviewButton.Text = "Go"
+        Me.PreviewButton.Dock = System.Windows.Forms.DockStyle.Right
+        Me.PreviewButton.Width = 48
         Me.ToolStripPanelControl.Name = "ToolStripPanelControl"
-        Me.ToolStripPanelControl.Location = New System.Drawing.Point(8, 856)
-        Me.ToolStripPanelControl.Size = New System.Drawing.Size(320, 96)
-        Me.ToolStripPanelControl.TabIndex = 12
-        Me.Controls.Add(Me.ToolStripPanelControl)
+        Me.ToolStripPanelControl.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ToolStripPanelControl.Height = 24
+        Me.ToolStripPanelControl.Controls.Add(Me.UrlTextBox)
+        Me.ToolStripPanelControl.Controls.Add(Me.PreviewButton)
+        Me.ToolStripPanelControl.Controls.Add(Me.UrlLabel)
+        Me.PreviewBrowser.Name = "PreviewBrowser"
+        Me.PreviewBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PreviewPanel.Name = "PreviewPanel"
+        Me.PreviewPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PreviewPanel.Visible = False
+        Me.PreviewPanel.Controls.Add(Me.PreviewBrowser)
+        Me.PreviewPanel.Controls.Add(Me.ToolStripPanelControl)
+        Me.DockingPanel.Name = "DockingPanel"
+        Me.DockingPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.DockingPanel.Controls.Add(Me.BlockEditPanel)
+        Me.DockingPanel.Controls.Add(Me.PreviewPanel)
         '
-        'TopControlPanel
+        'MainPanel: the Page Panels pane (the page's panels, View > Page Panels) beside the page
         '
-        Me.TopControlPanel.Name = "TopControlPanel"
-        Me.TopControlPanel.Location = New System.Drawing.Point(8, 958)
-        Me.TopControlPanel.Size = New System.Drawing.Size(320, 96)
-        Me.TopControlPanel.TabIndex = 13
-        Me.Controls.Add(Me.TopControlPanel)
-        '
-        'ButtonToolStrip
-        '
-        Me.ButtonToolStrip.Name = "ButtonToolStrip"
-        Me.ButtonToolStrip.Location = New System.Drawing.Point(8, 1060)
-        Me.ButtonToolStrip.Size = New System.Drawing.Size(320, 96)
-        Me.ButtonToolStrip.TabIndex = 14
-        Me.Controls.Add(Me.ButtonToolStrip)
-        Me.EditButton.Text = "Edit"
-        Me.LiveButton.Text = "Live"
-        '
-        'BlankPanel
-        '
-        Me.BlankPanel.Name = "BlankPanel"
-        Me.BlankPanel.Location = New System.Drawing.Point(8, 1162)
-        Me.BlankPanel.Size = New System.Drawing.Size(320, 96)
-        Me.BlankPanel.TabIndex = 15
-        Me.Controls.Add(Me.BlankPanel)
-        '
-        'BlankPanelLinkLabel
-        '
-        Me.BlankPanelLinkLabel.Name = "BlankPanelLinkLabel"
-        Me.BlankPanelLinkLabel.Location = New System.Drawing.Point(8, 1264)
-        Me.BlankPanelLinkLabel.Size = New System.Drawing.Size(320, 20)
-        Me.BlankPanelLinkLabel.TabIndex = 16
-        Me.BlankPanelLinkLabel.Text = "Blank Panel Link"
-        Me.Controls.Add(Me.BlankPanelLinkLabel)
+        Me.PageTree.Name = "PageTree"
+        Me.PageTree.HideSelection = False
+        Me.MainPanel.Name = "MainPanel"
+        Me.MainPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.MainPanel.Controls.Add(Me.DockingPanel)
+        Me.DockManager = New Crownwood.DotNetMagic.Docking.DockingManager(Me.MainPanel)
+        Me.ConfigurerContent = Me.DockManager.AddContent(New Crownwood.DotNetMagic.Docking.Content(Me.PageTree, "Page Panels"), System.Windows.Forms.DockStyle.Left, 200)
         '
         'PageConfiguratorControl
         '
-        Me.PageTree = New Crownwood.DotNetMagic.Controls.TreeControl()
-        Me.PageTree.Name = "PageTree"
-        Me.PageTree.Location = New System.Drawing.Point(8, 1290)
-        Me.PageTree.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.PageTree)
-        Me.PreviewBrowser = New BrowserPanel()
-        Me.PreviewBrowser.Name = "PreviewBrowser"
-        Me.PreviewBrowser.Location = New System.Drawing.Point(8, 1392)
-        Me.PreviewBrowser.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.PreviewBrowser)
-        Me.BlockEditor = New PageDesignerPanel()
-        Me.BlockEditor.Name = "BlockEditor"
-        Me.BlockEditor.Location = New System.Drawing.Point(8, 1494)
-        Me.BlockEditor.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.BlockEditor)
-        Me.PreviewTitleBar = New Crownwood.DotNetMagic.Controls.TitleBar()
-        Me.PreviewTitleBar.Name = "PreviewTitleBar"
-        Me.PreviewTitleBar.Location = New System.Drawing.Point(8, 1596)
-        Me.PreviewTitleBar.Size = New System.Drawing.Size(320, 96)
-        Me.Controls.Add(Me.PreviewTitleBar)
-        Me.AutoScroll = True
+        Me.Controls.Add(Me.MainPanel)
+        Me.Controls.Add(Me.TopControlPanel)
         Me.Size = New System.Drawing.Size(480, 640)
         Me.Name = "PageConfiguratorControl"
         Me.ResumeLayout(False)

@@ -882,9 +882,11 @@ Partial Friend Class PageConfiguratorControl
 
     ''' <summary>
     ''' Opens the page at pagePath: its definition (the .xml beside it) becomes CurrentPage, its
-    ''' panels are listed in the page tree, and the design view is shown. A blank path does nothing.
+    ''' panels are listed in the page tree (those of the page editor when the .xml is the page's
+    ''' component definition rather than a page definition), and the design view is shown. A
+    ''' blank path does nothing.
     ''' </summary>
-    Private Sub OpenPage(ByVal pagePath As String)
+    Friend Sub OpenPage(ByVal pagePath As String)
         If pagePath Is Nothing OrElse pagePath.Trim() = "" Then
             Return
         End If
@@ -893,26 +895,50 @@ Partial Friend Class PageConfiguratorControl
         CurrentPageName = Path.GetFileNameWithoutExtension(pagePath)
         CurrentPage = Nothing
         If XmlFilePath.EndsWith("xml") AndAlso File.Exists(XmlFilePath) Then
-            CurrentPage = PageDefinition.LoadFromFile(New FileInfo(XmlFilePath))
+            Try
+                CurrentPage = PageDefinition.LoadFromFile(New FileInfo(XmlFilePath))
+            Catch ex As InvalidOperationException
+                ' The page's bindings (its component definition), not a page definition.
+            End Try
         End If
         IsPageDirty = False
+        ListPanels()
+        CurrentPanelIndex = -1
+        ShowDesign()
+    End Sub
+
+    ''' <summary>
+    ''' Lists the page and its panels in the page tree: those of its definition, else those the
+    ''' page editor finds in its layout (tagged with their tag IDs). The selected panel stays
+    ''' selected while it is on the page.
+    ''' </summary>
+    Friend Sub ListPanels()
+        Dim selectedTag As Object = Nothing
+        If PageTree.SelectedNode IsNot Nothing Then selectedTag = PageTree.SelectedNode.Tag
         PageTree.Nodes.Clear()
+        If CurrentPageName Is Nothing Then
+            Return
+        End If
         Dim pageNode As TreeNode = PageTree.Nodes.Add(CurrentPageName)
         pageNode.Tag = CurrentPage
         If CurrentPage IsNot Nothing AndAlso CurrentPage.Panels IsNot Nothing Then
             For Each panel As PanelControl In CurrentPage.Panels
                 pageNode.Nodes.Add(panel.Name).Tag = panel
             Next
+        ElseIf CurrentPage Is Nothing AndAlso TypeOf Main.MainForm.Instance.objWebBrowserControl.Editor Is PageBuilder.HTMLEditor Then
+            For Each panel As PageBuilder.HTMLEditor.HTMLItem In CType(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor).GetPanelTags()
+                Dim panelNode As TreeNode = pageNode.Nodes.Add(panel.Attribute("NAME"))
+                panelNode.Tag = panel.ID
+                If panel.ID.Equals(selectedTag) Then PageTree.SelectedNode = panelNode
+            Next
         End If
         pageNode.Expand()
-        CurrentPanelIndex = -1
-        ShowDesign()
     End Sub
 
     ''' <summary>
     ''' Closes the current page: no definition, no source path, an empty page tree and control lists.
     ''' </summary>
-    Private Sub ClearPage()
+    Friend Sub ClearPage()
         CurrentPage = Nothing
         SourceFilePath = ""
         CurrentPagePath = Nothing
@@ -961,7 +987,22 @@ Partial Friend Class PageConfiguratorControl
         If TypeOf node.Tag Is PanelControl AndAlso CurrentPage IsNot Nothing AndAlso CurrentPage.Panels IsNot Nothing Then
             CurrentPanelIndex = Array.IndexOf(CurrentPage.Panels, node.Tag)
         End If
+        ' A panel of the page editor is selected in it, for the Edit menu to act on.
+        If TypeOf node.Tag Is String AndAlso TypeOf Main.MainForm.Instance.objWebBrowserControl.Editor Is PageBuilder.HTMLEditor Then
+            CType(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor).SelectTag(CStr(node.Tag))
+        End If
         node.Expand()
+    End Sub
+
+    Private Sub OnPageTreeAfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles PageTree.AfterSelect
+        SelectThisTreeNode(sender)
+    End Sub
+
+    ''' <summary>
+    ''' The button pressed tells which view its click asks for (OnEditButtonClick, OnLiveButtonClick).
+    ''' </summary>
+    Private Sub OnModeButtonMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles EditButton.MouseDown, LiveButton.MouseDown
+        IsEditMode = sender Is EditButton
     End Sub
 
     ''' <summary>

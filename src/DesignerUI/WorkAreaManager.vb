@@ -54,6 +54,9 @@ Namespace DesignerUI
                 tabs.Dock = DockStyle.Fill
                 frmMain.objMainTabControl.tabpageApplication.Controls.Add(tabs)
             End If
+            ' A page's source is its HTML, on its HTML tab as View > HTML Tab says.
+            tabs.tabpageSource.Title = If(IsPageNode(treeNode), "HT&ML", "Source")
+            tabs.ShowSourceTab(Not IsPageNode(treeNode) OrElse frmMain.miView_HTMLTab.Checked)
             Select Case treeNode.NodeType
                 Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Ascx, TypedTreeNode.TreeNodeType.Html, _
                     TypedTreeNode.TreeNodeType.CSharpCodeBehind, TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
@@ -69,8 +72,28 @@ Namespace DesignerUI
                 ' The page editor shows the page in the Design tab's preview (it becomes its Editor).
                 Dim preview As WebBrowserControl = frmMain.objWebBrowserControl
                 Dim editor As New PageBuilder.HTMLEditor(CStr(treeNode.Tag), preview, True)
+                ' Its panels in the Page Panels pane, the page in the view View checks.
+                frmMain.objPageConfigurator.OpenPage(CStr(treeNode.Tag))
+                frmMain.ShowPageViewMode()
             End If
             ContextManager.EnableShowLineNumbers()
+        End Sub
+
+        ' A page (layout, user control or their code) shows on the Design tab.
+        Private Shared Function IsPageNode(ByVal treeNode As TypedTreeNode) As Boolean
+            Select Case treeNode.NodeType
+                Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Ascx, TypedTreeNode.TreeNodeType.Html, _
+                    TypedTreeNode.TreeNodeType.CSharpCodeBehind, TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
+                    Return True
+            End Select
+            Return False
+        End Function
+
+        ''' <summary>View > HTML Tab: the open page's HTML tab is shown, or not.</summary>
+        Friend Shared Sub ShowHtmlTab(ByVal show As Boolean)
+            If _currentNode IsNot Nothing AndAlso IsPageNode(_currentNode) Then
+                PagePropPage.ShowSourceTab(show)
+            End If
         End Sub
 
         Private Shared Sub OnSourceModifiedChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -100,6 +123,7 @@ Namespace DesignerUI
             Next
             tabs.Visible = False
             Main.MainForm.Instance.objWebBrowserControl.Editor = Nothing
+            Main.MainForm.Instance.objPageConfigurator.ClearPage()
         End Sub
 
     End Class

@@ -123,6 +123,8 @@ Partial Friend Class MainForm
 
     Private Sub OnEditClick(ByVal sender As Object, ByVal e As EventArgs) Handles miEdit_Undo.Click, miEdit_Redo.Click, miEdit_Cut.Click, miEdit_Copy.Click, miEdit_Paste.Click, miEdit_Delete.Click, miEdit_SelectAll.Click, miEdit_Find.Click, miEdit_FindNext.Click, miEdit_Replace.Click, miEdit_GoTo.Click
         EditMenuHandler.Edit_Click(sender, e)
+        ' The Page Panels pane lists the panels the page has after the edit.
+        objPageConfigurator.ListPanels()
     End Sub
 
     ' Before the Edit menu opens, its items are enabled as the focused view allows.
@@ -133,10 +135,12 @@ Partial Friend Class MainForm
     ' The toolbar buttons act as the Edit items they stand for.
     Private Sub OnUndoButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles tbbUndo.Click
         EditMenuHandler.Edit_Click(miEdit_Undo, e)
+        objPageConfigurator.ListPanels()
     End Sub
 
     Private Sub OnRedoButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles tbbRedo.Click
         EditMenuHandler.Edit_Click(miEdit_Redo, e)
+        objPageConfigurator.ListPanels()
     End Sub
 
 #End Region
@@ -158,6 +162,12 @@ Partial Friend Class MainForm
     Private Sub OnViewConfiguratorClick(ByVal sender As Object, ByVal e As EventArgs) Handles miView_Configurator.Click
         miView_Configurator.Checked = Not miView_Configurator.Checked
         DesignerSettings.Current.ViewConfigurator = miView_Configurator.Checked
+        ' The Page Panels pane of the page configurator, beside the page.
+        If miView_Configurator.Checked Then
+            objPageConfigurator.DockManager.ShowContent(objPageConfigurator.ConfigurerContent)
+        Else
+            objPageConfigurator.DockManager.HideContent(objPageConfigurator.ConfigurerContent)
+        End If
     End Sub
 
     ' ShowOutputArea sets the check mark itself.
@@ -184,11 +194,32 @@ Partial Friend Class MainForm
         miView_LivePreview.Checked = sender Is miView_LivePreview
         miView_DesignMode.Checked = Not miView_LivePreview.Checked
         DesignerSettings.Current.ViewLivePreview = miView_LivePreview.Checked
+        ShowPageViewMode()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the open page as View says: in the page editor (Design Mode) or running on the
+    ''' development web server (Live Preview). A live preview that cannot start leaves the page in
+    ''' Design Mode, and View says so.
+    ''' </summary>
+    Friend Sub ShowPageViewMode()
+        If String.IsNullOrEmpty(objPageConfigurator.SourceFilePath) Then
+            Return
+        End If
+        objPageConfigurator.IsEditMode = miView_DesignMode.Checked
+        If objPageConfigurator.IsEditMode Then
+            objPageConfigurator.OnEditButtonClick(Me, EventArgs.Empty)
+        Else
+            objPageConfigurator.OnLiveButtonClick(Me, EventArgs.Empty)
+        End If
+        miView_LivePreview.Checked = objPageConfigurator.IsLivePreviewActive
+        miView_DesignMode.Checked = Not miView_LivePreview.Checked
     End Sub
 
     Private Sub OnViewHtmlTabClick(ByVal sender As Object, ByVal e As EventArgs) Handles miView_HTMLTab.Click
         miView_HTMLTab.Checked = Not miView_HTMLTab.Checked
         DesignerSettings.Current.ViewHTMLTab = miView_HTMLTab.Checked
+        WorkAreaManager.ShowHtmlTab(miView_HTMLTab.Checked)
     End Sub
 
     Private Sub OnViewBuildDialogClick(ByVal sender As Object, ByVal e As EventArgs) Handles miView_BuildDialog.Click

@@ -13,6 +13,9 @@ Namespace DesignerUI.Main
     Partial Friend Class MainForm
         Inherits System.Windows.Forms.Form
 
+        ''' <summary>The Design tab of the open page (View > Page Panels, Live Preview, Design Mode).</summary>
+        Friend objPageConfigurator As PageConfiguratorControl
+
         ''' <summary>The Toolbox pane, docked with the tree and See Also panes.</summary>
         Friend WithEvents objToolboxContent As Crownwood.DotNetMagic.Docking.Content
 
@@ -53,7 +56,13 @@ Namespace DesignerUI.Main
             ' The open page's preview on its Design tab; the Edit menu and the editors expect it.
             Me.objWebBrowserControl = New WebBrowserHostControl()
             Me.objWebBrowserControl.Dock = DockStyle.Fill
-            Me.objPagePropertiesTabControl.tabpageDesign.Controls.Add(Me.objWebBrowserControl)
+            ' The Design tab is the page configurator: the Page Panels pane beside the page, shown
+            ' in the editor (Design Mode) or running (Live Preview).
+            Me.objPageConfigurator = New PageConfiguratorControl()
+            Me.objPageConfigurator.Dock = DockStyle.Fill
+            Me.objPagePropertiesTabControl.tabpageDesign.Controls.Add(Me.objPageConfigurator)
+            Me.objPageConfigurator.BlockEditPanel.Controls.Add(Me.objWebBrowserControl)
+            If Not Me.miView_Configurator.Checked Then Me.objPageConfigurator.DockManager.HideContent(Me.objPageConfigurator.ConfigurerContent)
             ' The page editor's source panel, whose undo and redo the page editor asks for too.
             Me.CurrentPageBuilderPanel = New PageBuilderPanel()
         End Sub

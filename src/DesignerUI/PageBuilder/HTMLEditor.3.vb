@@ -498,9 +498,10 @@ Partial Public Class HTMLEditor
             Return False
         End If
 
-        ' A custom control is deleted together with every GEN:CONTROL of the same Group, the code
-        ' regions named after that group in SourceCode and ControlsCode, and its compositor.
-        If item.TagName = "GEN:CONTROL" Then
+        ' A custom control (a GEN:CONTROL with a Group) is deleted together with every GEN:CONTROL
+        ' of the same Group, the code regions named after that group in SourceCode and
+        ' ControlsCode, and its compositor. Any other tag, a plain GEN:CONTROL too, alone.
+        If item.TagName = "GEN:CONTROL" AndAlso GetHtmlAttrib("Group", item.TagHTML) <> "" Then
             Dim partialOutput As String
             Dim groupName As String = GetHtmlAttrib("Group", item.TagHTML)
             Dim localController As CodeParser

@@ -225,7 +225,8 @@ Namespace DesignerUI.PageBuilder
 
         ''' <summary>
         ''' The IDs of the start and end tag of a panel, by the 1-based panel index GetPanelIndex
-        ''' gives. A GEN:MENU panel has no end tag of its own: both IDs are its tag's. False when
+        ''' gives. A GEN:MENU panel, or one written as a single tag (<GEN:CONTROL ... />), has no
+        ''' end tag of its own: both IDs are its tag's. False when
         ''' there is no such panel or its end tag is missing.
         ''' </summary>
         Private Function GetPanelTagIDRange(ByVal goalPanelIndex As Integer, ByRef startPanelTagID As String, ByRef endPanelTagID As String) As Boolean
@@ -250,7 +251,7 @@ Namespace DesignerUI.PageBuilder
                             goalNestingLevel = nestingLevel
                         End If
                     End If
-                    If Not item.IsStartTag OrElse item.TagName = "GEN:MENU" Then
+                    If Not item.IsStartTag OrElse item.TagName = "GEN:MENU" OrElse IsSelfClosingTag(item) Then
                         If nestingLevel = goalNestingLevel Then
                             endPanelTagID = item.ID
                             Return True
@@ -261,6 +262,27 @@ Namespace DesignerUI.PageBuilder
             Next
 
             Return False
+        End Function
+
+        ''' <summary>
+        ''' The start tags of the page's panels in the order GetPanelTagIDRange counts them (its
+        ''' panel index less one), as the page configurator lists them.
+        ''' </summary>
+        Public Function GetPanelTags() As ArrayList
+            Dim panels As New ArrayList
+            For Each obj As Object In Me.LookupList
+                Dim item As BaseItem = CType(obj, BaseItem)
+                If item.IsAPanel AndAlso Not item.IsGroupAHiddenSpecialOne AndAlso item.IsStartTag AndAlso item.IsHTML Then
+                    panels.Add(item)
+                End If
+            Next
+            Return panels
+        End Function
+
+        ' A tag written whole, with no end tag (<GEN:CONTROL NAME="Title" />).
+        Private Shared Function IsSelfClosingTag(ByVal item As BaseItem) As Boolean
+            Dim tag As HTMLItem = TryCast(item, HTMLItem)
+            Return tag IsNot Nothing AndAlso tag.IsStartTag AndAlso tag.TagHTML.TrimEnd().EndsWith("/>")
         End Function
 
         ' The items of a panel, from its start tag to its end tag, as they stand in the start tag's

@@ -94,6 +94,17 @@ Namespace DesignerUI.Main
         End Property
 
         ''' <summary>
+        ''' Shows the Source (a page's HTML) tab in its place after Design, or takes it away.
+        ''' </summary>
+        Friend Sub ShowSourceTab(ByVal show As Boolean)
+            If show AndAlso Not TabPages.Contains(tabpageSource) Then
+                TabPages.Insert(1, tabpageSource)
+            ElseIf Not show AndAlso TabPages.Contains(tabpageSource) Then
+                TabPages.Remove(tabpageSource)
+            End If
+        End Sub
+
+        ''' <summary>
         ''' Has the code customizations tab reload what it shows.
         ''' </summary>
         Friend Sub RefreshCodeCustomizationsTab()
