@@ -216,6 +216,16 @@ Partial Friend Class MainForm
         miView_DesignMode.Checked = Not miView_LivePreview.Checked
     End Sub
 
+    ''' <summary>
+    ''' The Design Mode and Live Preview buttons above the page choose the view as View does; the
+    ''' configurator has shown it, View says which it is.
+    ''' </summary>
+    Private Sub OnPageViewButtonClick(ByVal sender As Object, ByVal e As EventArgs)
+        miView_LivePreview.Checked = objPageConfigurator.IsLivePreviewActive
+        miView_DesignMode.Checked = Not miView_LivePreview.Checked
+        DesignerSettings.Current.ViewLivePreview = miView_LivePreview.Checked
+    End Sub
+
     Private Sub OnViewHtmlTabClick(ByVal sender As Object, ByVal e As EventArgs) Handles miView_HTMLTab.Click
         miView_HTMLTab.Checked = Not miView_HTMLTab.Checked
         DesignerSettings.Current.ViewHTMLTab = miView_HTMLTab.Checked

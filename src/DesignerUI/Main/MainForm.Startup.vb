@@ -63,6 +63,8 @@ Namespace DesignerUI.Main
             Me.objPagePropertiesTabControl.tabpageDesign.Controls.Add(Me.objPageConfigurator)
             Me.objPageConfigurator.BlockEditPanel.Controls.Add(Me.objWebBrowserControl)
             If Not Me.miView_Configurator.Checked Then Me.objPageConfigurator.DockManager.HideContent(Me.objPageConfigurator.ConfigurerContent)
+            AddHandler Me.objPageConfigurator.EditButton.Click, AddressOf OnPageViewButtonClick
+            AddHandler Me.objPageConfigurator.LiveButton.Click, AddressOf OnPageViewButtonClick
             ' The page editor's source panel, whose undo and redo the page editor asks for too.
             Me.CurrentPageBuilderPanel = New PageBuilderPanel()
         End Sub
