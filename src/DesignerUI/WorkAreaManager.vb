@@ -96,6 +96,18 @@ Namespace DesignerUI
             End If
         End Sub
 
+        ''' <summary>
+        ''' The open page's HTML tab shows the page as the page editor has it now (its edits, saved
+        ''' or not), unless the tab holds edits of its own.
+        ''' </summary>
+        Friend Shared Sub RefreshHtmlTab()
+            Dim editor As PageBuilder.HTMLEditor = TryCast(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor)
+            If editor Is Nothing OrElse _sourceDocument Is Nothing OrElse _sourceDocument.Modified Then
+                Return
+            End If
+            _sourceDocument.Text = editor.LayoutHTML()
+        End Sub
+
         Private Shared Sub OnSourceModifiedChanged(ByVal sender As Object, ByVal e As EventArgs)
             If _sourceDocument IsNot Nothing AndAlso _sourceDocument.Modified Then
                 ContextManager.SaveContext = ContextManager.SaveState.FileEditInProgress

@@ -127,6 +127,10 @@ Public Class JobsViewTests
 
         tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Title")
         _form.miEdit_Delete.PerformClick()
+        ' The page's HTML tab shows the page as edited.
+        _form.objPagePropertiesTabControl.SelectedTab = _form.objPagePropertiesTabControl.tabpageSource
+        Assert.DoesNotContain("NAME=""Title""", CType(_form.objPagePropertiesTabControl.tabpageSource.Controls(0), PagePropertiesSourcePage).tbxSourceCode.Document.Text)
+        _form.objPagePropertiesTabControl.SelectedTab = _form.objPagePropertiesTabControl.tabpageDesign
         _form.miFile_Save.PerformClick()
         Dim html As String = IO.File.ReadAllText(_page)
         Assert.DoesNotContain("NAME=""Title""", html)

@@ -726,7 +726,7 @@ Namespace DesignerUI.PageBuilder
             Return -1
         End Function
 
-        Private Function LayoutHTML() As String
+        Friend Function LayoutHTML() As String
             Dim builder As System.Text.StringBuilder
             Try
                 builder = New System.Text.StringBuilder(DefaultLayoutBuilderSize)

@@ -82,6 +82,12 @@ Namespace DesignerUI.Main
             Me.Controls.Add(tabpageDesign)
             Me.Controls.Add(tabpageSource)
             Me.Controls.Add(tabpageCodeCustomizations)
+            AddHandler SelectionChanged, AddressOf OnSelectionChanged
+        End Sub
+
+        ' A page's HTML tab, brought to the front, shows the page as it is now.
+        Private Sub OnSelectionChanged(ByVal sender As Crownwood.DotNetMagic.Controls.TabControl, ByVal oldPage As Crownwood.DotNetMagic.Controls.TabPage, ByVal newPage As Crownwood.DotNetMagic.Controls.TabPage)
+            If newPage Is tabpageSource Then WorkAreaManager.RefreshHtmlTab()
         End Sub
 
         Friend Property IsRefreshing() As Boolean
