@@ -83,6 +83,10 @@ Public Class JobsViewTests
             Assert.False(configurator.BlockEditPanel.Visible)
             Assert.Equal(_page, configurator.UrlTextBox.Text)
             Assert.False(_form.miView_DesignMode.Checked)
+            ' The server serves this application only: for another one opened after it, it is not there.
+            SessionState.Item("AppDirectory") = IO.Path.GetTempPath()
+            Assert.False(DesignerMode.IsLayoutLoaded())
+            SessionState.Item("AppDirectory") = _app
         Finally
             ' The development web server the preview started ends with the test.
             Dim server As Process = CType(GetType(DesignerMode).GetField("_webServer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Process)

@@ -27,6 +27,8 @@ Namespace Designer
         Friend Const IisSiteRoot As String = "IIS://localhost/W3SVC/1/Root"
 
         Private Shared _webServer As Process
+        ' The application folder the server serves.
+        Private Shared _webServerFolder As String
         Private Shared _webServerStarting As Boolean
         Private Shared _endsWithDesigner As Boolean
 
@@ -53,9 +55,12 @@ Namespace Designer
             Return DevelopmentServerPort
         End Function
 
-        ''' <summary>True while the development web server started by the designer runs.</summary>
+        ''' <summary>
+        ''' True while the development web server started by the designer runs on the open
+        ''' application's folder (not on that of an application open before).
+        ''' </summary>
         Friend Shared Function IsLayoutLoaded() As Boolean
-            Return _webServer IsNot Nothing AndAlso Not _webServer.HasExited
+            Return _webServer IsNot Nothing AndAlso Not _webServer.HasExited AndAlso _webServerFolder = SharedUtils.GetApplicationDirectory()
         End Function
 
         Friend Shared Function IsLayoutLoading() As Boolean
@@ -82,6 +87,8 @@ Namespace Designer
             If IsLayoutLoaded() Then Return
             Dim appDirectory As String = SharedUtils.GetApplicationDirectory()
             If appDirectory = "" Then Return
+            ' A server still serving an application open before ends first: the port is the same.
+            EndLayout(Nothing, EventArgs.Empty)
             _webServerStarting = True
             Try
                 Dim info As ProcessStartInfo
@@ -97,6 +104,7 @@ Namespace Designer
                 info.UseShellExecute = False
                 info.CreateNoWindow = True
                 _webServer = Process.Start(info)
+                _webServerFolder = appDirectory
                 If Not _endsWithDesigner Then
                     AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf EndLayout
                     _endsWithDesigner = True
@@ -117,10 +125,16 @@ Namespace Designer
             End Try
         End Sub
 
-        ''' <summary>The development web server the designer started ends with the designer.</summary>
+        ''' <summary>
+        ''' The development web server the designer started ends with the designer, and before one
+        ''' for another application starts.
+        ''' </summary>
         Private Shared Sub EndLayout(ByVal sender As Object, ByVal e As EventArgs)
             Try
-                If IsLayoutLoaded() Then _webServer.Kill()
+                If _webServer IsNot Nothing AndAlso Not _webServer.HasExited Then
+                    _webServer.Kill()
+                    _webServer.WaitForExit()
+                End If
             Catch ex As InvalidOperationException
                 ' already ended
             End Try
