@@ -141,4 +141,25 @@ Public Class JobsViewTests
         Assert.Contains("NAME=""Pagination""", html)
     End Sub
 
+    ' Job: the page editor's layout source (View > Layout Source) shows the panel chosen in Page
+    ' Panels; an edit of it enables Save, which writes it into the page.
+    <Fact>
+    Public Sub LayoutSourceEditIsSavedIntoThePage()
+        OpenPage()
+        Dim tree As TreeView = _form.objPageConfigurator.PageTree
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Pagination")
+        _form.miView_LayoutSource.PerformClick()
+        Dim source As PageBuilderPanel = _form.CurrentPageBuilderPanel
+        Assert.True(source.Visible)
+        Assert.StartsWith("<GEN:CONTROL NAME=""Pagination""", source.SourceText)
+
+        Dim view As Compona.Windows.Forms.SyntaxBox.EditViewControl = source.SyntaxBoxControl1.Controls.OfType(Of Compona.Windows.Forms.SyntaxBox.EditViewControl)().First()
+        view.SelectionStart = 0
+        view.SelectedText = "<b>Pages</b>"
+        Assert.True(_form.miFile_Save.Enabled)
+        _form.miFile_Save.PerformClick()
+
+        Assert.Contains("<b>Pages</b><GEN:CONTROL NAME=""Pagination""", IO.File.ReadAllText(_page))
+    End Sub
+
 End Class

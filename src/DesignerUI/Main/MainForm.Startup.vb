@@ -67,6 +67,11 @@ Namespace DesignerUI.Main
             AddHandler Me.objPageConfigurator.LiveButton.Click, AddressOf OnPageViewButtonClick
             ' The page editor's source panel, whose undo and redo the page editor asks for too.
             Me.CurrentPageBuilderPanel = New PageBuilderPanel()
+            ' Below the page, the layout source of the item selected in it (View > Layout Source).
+            Me.CurrentPageBuilderPanel.Dock = DockStyle.Bottom
+            Me.CurrentPageBuilderPanel.Height = 160
+            Me.CurrentPageBuilderPanel.Visible = False
+            Me.objPageConfigurator.BlockEditPanel.Controls.Add(Me.CurrentPageBuilderPanel)
         End Sub
 
         ''' <summary>

@@ -25,6 +25,22 @@ Namespace DesignerUI
             SyntaxBoxControl1.Document = _document
             Me.Controls.Add(SyntaxBoxControl1)
             _openPanels.Add(Me)
+            AddHandler _document.ModifiedChanged, AddressOf OnDocumentModifiedChanged
+        End Sub
+
+        ''' <summary>
+        ''' An edit of the source is an unsaved change of the page being designed: File > Save
+        ''' takes it into the page.
+        ''' </summary>
+        Private Sub OnDocumentModifiedChanged(ByVal sender As Object, ByVal e As EventArgs)
+            If Not _document.Modified OrElse Main.MainForm.Instance Is Nothing Then
+                Return
+            End If
+            Dim editor As PageBuilder.HTMLEditor = TryCast(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor)
+            If editor IsNot Nothing Then
+                editor.UnsavedSnippetChanges = True
+                ContextManager.SaveContext = ContextManager.SaveState.FileEditInProgress
+            End If
         End Sub
 
         ''' <summary>The static cleanup the main window runs when it is disposed: disposes every panel still open.</summary>
@@ -46,6 +62,8 @@ Namespace DesignerUI
             End Get
             Set(ByVal value As String)
                 _document.Text = value
+                ' The next edit of this source is a change again.
+                _document.Modified = False
             End Set
         End Property
 
@@ -55,9 +73,21 @@ Namespace DesignerUI
             End Get
         End Property
 
-        ''' <summary>Takes the edited source as the item's source: the panel is no longer dirty.</summary>
+        ''' <summary>
+        ''' Takes the edited source as the item's source: the page editor puts it in the page in
+        ''' place of the item, and the panel is no longer dirty.
+        ''' </summary>
         Public Sub SaveSyntaxBoxContents()
+            Dim edited As Boolean = ItemIsDirty
+            ' Set first: the editor shows the item anew, which saves a dirty panel again.
             OriginalText = SourceText
+            If Not edited OrElse Main.MainForm.Instance Is Nothing OrElse String.IsNullOrEmpty(ItemID) Then
+                Return
+            End If
+            Dim editor As PageBuilder.HTMLEditor = TryCast(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor)
+            If editor IsNot Nothing Then
+                editor.SaveHTMLForItemID(ItemID, SourceText)
+            End If
         End Sub
 
         ''' <summary>Scrolls the source to the line that holds the character at selectionStart.</summary>
