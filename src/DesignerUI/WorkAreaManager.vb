@@ -136,6 +136,12 @@ Namespace DesignerUI
             tabs.Visible = False
             Main.MainForm.Instance.objWebBrowserControl.Editor = Nothing
             Main.MainForm.Instance.objPageConfigurator.ClearPage()
+            ' The layout source belongs to the page that was open.
+            With Main.MainForm.Instance.CurrentPageBuilderPanel
+                .ItemID = Nothing
+                .SourceText = ""
+                .OriginalText = ""
+            End With
         End Sub
 
     End Class
