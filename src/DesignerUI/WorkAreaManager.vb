@@ -57,15 +57,13 @@ Namespace DesignerUI
             ' A page's source is its HTML, on its HTML tab as View > HTML Tab says.
             tabs.tabpageSource.Title = If(IsPageNode(treeNode), "HT&ML", "Source")
             tabs.ShowSourceTab(Not IsPageNode(treeNode) OrElse frmMain.miView_HTMLTab.Checked)
-            Select Case treeNode.NodeType
-                Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Ascx, TypedTreeNode.TreeNodeType.Html, _
-                    TypedTreeNode.TreeNodeType.CSharpCodeBehind, TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
-                    tabs.SelectedTab = tabs.tabpageDesign
-                    ' A page is designed with the toolbox, shown as View > Toolbox says.
-                    ContextManager.ShowMainToolbox(True, True)
-                Case Else
-                    tabs.SelectedTab = tabs.tabpageSource
-            End Select
+            If IsPageNode(treeNode) Then
+                tabs.SelectedTab = tabs.tabpageDesign
+                ' A page is designed with the toolbox, shown as View > Toolbox says.
+                ContextManager.ShowMainToolbox(True, True)
+            Else
+                tabs.SelectedTab = tabs.tabpageSource
+            End If
             tabs.Visible = True
             frmMain.objMainTabControl.tabctrlTabs.SelectedTab = frmMain.objMainTabControl.tabpageApplication
             If tabs.SelectedTab Is tabs.tabpageDesign Then
