@@ -265,6 +265,8 @@ Public Class JobsPageTests
         IO.File.WriteAllText(pageFile, "<html><body><GEN:CONTROL NAME=""PageHeader"" /></body></html>")
         Dim pageNode As New TypedTreeNode("Orders.html", 0, 0, TypedTreeNode.TreeNodeType.Html, TypedTreeNode.TreeNodeStatusType.Active)
         pageNode.Tag = pageFile
+        ' In Design Mode: a Live Preview would start the development web server.
+        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
         Try
             WorkAreaManager.SetDesignerTreeNodeSelected(pageNode, True)
 
