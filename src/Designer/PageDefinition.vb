@@ -276,8 +276,11 @@ Partial Public Class PageDefinition
         serializer = New XmlSerializer(defType)
         ' StreamReader picks the encoding from a byte order mark and otherwise reads UTF-8.
         sr = New StreamReader(file.FullName)
-        LoadFromFile = serializer.Deserialize(sr)
-        sr.Close()
+        Try
+            LoadFromFile = serializer.Deserialize(sr)
+        Finally
+            sr.Close()
+        End Try
     End Function
 
     ''' <summary>

@@ -54,23 +54,56 @@ Namespace DesignerUI
                 tabs.Dock = DockStyle.Fill
                 frmMain.objMainTabControl.tabpageApplication.Controls.Add(tabs)
             End If
-            Select Case treeNode.NodeType
-                Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Ascx, TypedTreeNode.TreeNodeType.Html, _
-                    TypedTreeNode.TreeNodeType.CSharpCodeBehind, TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
-                    tabs.SelectedTab = tabs.tabpageDesign
-                    ' A page is designed with the toolbox, shown as View > Toolbox says.
-                    ContextManager.ShowMainToolbox(True, True)
-                Case Else
-                    tabs.SelectedTab = tabs.tabpageSource
-            End Select
+            ' A page's source is its HTML, on its HTML tab as View > HTML Tab says.
+            tabs.tabpageSource.Title = If(IsPageNode(treeNode), "HT&ML", "Source")
+            tabs.ShowSourceTab(Not IsPageNode(treeNode) OrElse frmMain.miView_HTMLTab.Checked)
+            If IsPageNode(treeNode) Then
+                tabs.SelectedTab = tabs.tabpageDesign
+                ' A page is designed with the toolbox, shown as View > Toolbox says.
+                ContextManager.ShowMainToolbox(True, True)
+            Else
+                tabs.SelectedTab = tabs.tabpageSource
+            End If
             tabs.Visible = True
             frmMain.objMainTabControl.tabctrlTabs.SelectedTab = frmMain.objMainTabControl.tabpageApplication
             If tabs.SelectedTab Is tabs.tabpageDesign Then
                 ' The page editor shows the page in the Design tab's preview (it becomes its Editor).
                 Dim preview As WebBrowserControl = frmMain.objWebBrowserControl
                 Dim editor As New PageBuilder.HTMLEditor(CStr(treeNode.Tag), preview, True)
+                ' Its panels in the Page Panels pane, the page in the view View checks.
+                frmMain.objPageConfigurator.OpenPage(CStr(treeNode.Tag))
+                frmMain.ShowPageViewMode()
             End If
             ContextManager.EnableShowLineNumbers()
+        End Sub
+
+        ' A page (layout, user control or their code) shows on the Design tab.
+        Private Shared Function IsPageNode(ByVal treeNode As TypedTreeNode) As Boolean
+            Select Case treeNode.NodeType
+                Case TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeType.Ascx, TypedTreeNode.TreeNodeType.Html, _
+                    TypedTreeNode.TreeNodeType.CSharpCodeBehind, TypedTreeNode.TreeNodeType.VisualBasicCodeBehind
+                    Return True
+            End Select
+            Return False
+        End Function
+
+        ''' <summary>View > HTML Tab: the open page's HTML tab is shown, or not.</summary>
+        Friend Shared Sub ShowHtmlTab(ByVal show As Boolean)
+            If _currentNode IsNot Nothing AndAlso IsPageNode(_currentNode) Then
+                PagePropPage.ShowSourceTab(show)
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' The open page's HTML tab shows the page as the page editor has it now (its edits, saved
+        ''' or not), unless the tab holds edits of its own.
+        ''' </summary>
+        Friend Shared Sub RefreshHtmlTab()
+            Dim editor As PageBuilder.HTMLEditor = TryCast(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor)
+            If editor Is Nothing OrElse _sourceDocument Is Nothing OrElse _sourceDocument.Modified Then
+                Return
+            End If
+            _sourceDocument.Text = editor.LayoutHTML()
         End Sub
 
         Private Shared Sub OnSourceModifiedChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -100,6 +133,13 @@ Namespace DesignerUI
             Next
             tabs.Visible = False
             Main.MainForm.Instance.objWebBrowserControl.Editor = Nothing
+            Main.MainForm.Instance.objPageConfigurator.ClearPage()
+            ' The layout source belongs to the page that was open.
+            With Main.MainForm.Instance.CurrentPageBuilderPanel
+                .ItemID = Nothing
+                .SourceText = ""
+                .OriginalText = ""
+            End With
         End Sub
 
     End Class

@@ -129,6 +129,8 @@ Partial Friend Class MainForm
             EnableOrDisableUndoButton(miEdit_Undo.Enabled)
             EnableOrDisableRedoButton(miEdit_Redo.Enabled)
         End If
+        ' The Page Panels pane lists the panels the page has after the edit.
+        objPageConfigurator.ListPanels()
     End Sub
 
     ' An Edit item's shortcut finds the item enabled as the focused view allows, as when the Edit
@@ -173,6 +175,12 @@ Partial Friend Class MainForm
     Private Sub OnViewConfiguratorClick(ByVal sender As Object, ByVal e As EventArgs) Handles miView_Configurator.Click
         miView_Configurator.Checked = Not miView_Configurator.Checked
         DesignerSettings.Current.ViewConfigurator = miView_Configurator.Checked
+        ' The Page Panels pane of the page configurator, beside the page.
+        If miView_Configurator.Checked Then
+            objPageConfigurator.DockManager.ShowContent(objPageConfigurator.ConfigurerContent)
+        Else
+            objPageConfigurator.DockManager.HideContent(objPageConfigurator.ConfigurerContent)
+        End If
     End Sub
 
     ' ShowOutputArea sets the check mark itself.
@@ -199,11 +207,42 @@ Partial Friend Class MainForm
         miView_LivePreview.Checked = sender Is miView_LivePreview
         miView_DesignMode.Checked = Not miView_LivePreview.Checked
         DesignerSettings.Current.ViewLivePreview = miView_LivePreview.Checked
+        ShowPageViewMode()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the open page as View says: in the page editor (Design Mode) or running on the
+    ''' development web server (Live Preview). A live preview that cannot start leaves the page in
+    ''' Design Mode, and View says so.
+    ''' </summary>
+    Friend Sub ShowPageViewMode()
+        If String.IsNullOrEmpty(objPageConfigurator.SourceFilePath) Then
+            Return
+        End If
+        objPageConfigurator.IsEditMode = miView_DesignMode.Checked
+        If objPageConfigurator.IsEditMode Then
+            objPageConfigurator.OnEditButtonClick(Me, EventArgs.Empty)
+        Else
+            objPageConfigurator.OnLiveButtonClick(Me, EventArgs.Empty)
+        End If
+        miView_LivePreview.Checked = objPageConfigurator.IsLivePreviewActive
+        miView_DesignMode.Checked = Not miView_LivePreview.Checked
+    End Sub
+
+    ''' <summary>
+    ''' The Design Mode and Live Preview buttons above the page choose the view as View does; the
+    ''' configurator has shown it, View says which it is.
+    ''' </summary>
+    Private Sub OnPageViewButtonClick(ByVal sender As Object, ByVal e As EventArgs)
+        miView_LivePreview.Checked = objPageConfigurator.IsLivePreviewActive
+        miView_DesignMode.Checked = Not miView_LivePreview.Checked
+        DesignerSettings.Current.ViewLivePreview = miView_LivePreview.Checked
     End Sub
 
     Private Sub OnViewHtmlTabClick(ByVal sender As Object, ByVal e As EventArgs) Handles miView_HTMLTab.Click
         miView_HTMLTab.Checked = Not miView_HTMLTab.Checked
         DesignerSettings.Current.ViewHTMLTab = miView_HTMLTab.Checked
+        WorkAreaManager.ShowHtmlTab(miView_HTMLTab.Checked)
     End Sub
 
     Private Sub OnViewBuildDialogClick(ByVal sender As Object, ByVal e As EventArgs) Handles miView_BuildDialog.Click

@@ -82,6 +82,12 @@ Namespace DesignerUI.Main
             Me.Controls.Add(tabpageDesign)
             Me.Controls.Add(tabpageSource)
             Me.Controls.Add(tabpageCodeCustomizations)
+            AddHandler SelectionChanged, AddressOf OnSelectionChanged
+        End Sub
+
+        ' A page's HTML tab, brought to the front, shows the page as it is now.
+        Private Sub OnSelectionChanged(ByVal sender As Crownwood.DotNetMagic.Controls.TabControl, ByVal oldPage As Crownwood.DotNetMagic.Controls.TabPage, ByVal newPage As Crownwood.DotNetMagic.Controls.TabPage)
+            If newPage Is tabpageSource Then WorkAreaManager.RefreshHtmlTab()
         End Sub
 
         Friend Property IsRefreshing() As Boolean
@@ -92,6 +98,17 @@ Namespace DesignerUI.Main
                 _isRefreshing = value
             End Set
         End Property
+
+        ''' <summary>
+        ''' Shows the Source (a page's HTML) tab in its place after Design, or takes it away.
+        ''' </summary>
+        Friend Sub ShowSourceTab(ByVal show As Boolean)
+            If show AndAlso Not TabPages.Contains(tabpageSource) Then
+                TabPages.Insert(1, tabpageSource)
+            ElseIf Not show AndAlso TabPages.Contains(tabpageSource) Then
+                TabPages.Remove(tabpageSource)
+            End If
+        End Sub
 
         ''' <summary>
         ''' Has the code customizations tab reload what it shows.
