@@ -212,6 +212,17 @@ Public Class JobsPageTests
         Assert.InRange(html.IndexOf("RecordFields"), html.IndexOf("Pagination"), html.LastIndexOf("</td></tr>", html.IndexOf("PageFooter")))
     End Sub
 
+    ' Job 14 twice on one page: the second panel's controls get names of their own (Title1, ...),
+    ' so the page holds no two controls of one name.
+    <Fact>
+    Public Sub NewPanelNamesItsControlsUniquelyOnThePage()
+        Dim layout As String = AddShowRecordPanelByMenu(AddShowRecordPanelByMenu(Nothing))
+        Dim html As String = IO.File.ReadAllText(layout)
+        Assert.Equal(1, Text.RegularExpressions.Regex.Matches(html, "NAME=""Title""").Count)
+        Assert.Contains("<GEN:CONTROL NAME=""Title1"" />", html)
+        Assert.Contains("<GEN:CONTROL NAME=""RecordFields1"" />", html)
+    End Sub
+
     ' File > New > Panel on the page of the layout (Nothing: a page OrdersPage of the open
     ' application), selected in the Application Explorer: a Show Record panel chosen and Finish.
     ' Returns the layout.
