@@ -25,7 +25,10 @@ Namespace Genghis.Windows.Forms
             End Get
             Set(ByVal value As Image)
                 _image = value
+                RemoveHandler MeasureItem, AddressOf MeasureImageItem
                 OwnerDraw = value IsNot Nothing AndAlso Text <> "-"
+                ' Its size comes from a MeasureItem handler: Mono asks an owner-drawn item for its size only through one.
+                If OwnerDraw Then AddHandler MeasureItem, AddressOf MeasureImageItem
             End Set
         End Property
 
@@ -34,12 +37,11 @@ Namespace Genghis.Windows.Forms
             Return TypeDescriptor.GetConverter(GetType(Keys)).ConvertToString(CType(Shortcut, Keys))
         End Function
 
-        Protected Overrides Sub OnMeasureItem(ByVal e As MeasureItemEventArgs)
-            MyBase.OnMeasureItem(e)
+        Private Sub MeasureImageItem(ByVal sender As Object, ByVal e As MeasureItemEventArgs)
             Dim font As Font = SystemInformation.MenuFont
             Dim label As String = Text.Replace("&", "") & If(ShortcutText() = "", "", "    " & ShortcutText())
             Dim textSize As SizeF = e.Graphics.MeasureString(label, font)
-            e.ItemWidth = Gap + ImageSize + Gap * 2 + CInt(Math.Ceiling(textSize.Width))
+            e.ItemWidth = Gap + ImageSize + Gap * 3 + CInt(Math.Ceiling(textSize.Width))
             e.ItemHeight = Math.Max(ImageSize + Gap, CInt(Math.Ceiling(textSize.Height)) + Gap)
         End Sub
 

@@ -115,6 +115,42 @@ Public Class JobsOptsTests
         End Using
     End Sub
 
+    ' Tools > Configure Email Server Connection: the menu sizes the item as the item measures
+    ' itself (Mono asks only an item with a MeasureItem handler), and in that size its text is
+    ' drawn on one line, not over its neighbours.
+    <Fact>
+    Public Sub EmailServerMenuItemDrawsItsTextOnOneLine()
+        Using form As New DesignerUI.Main.MainForm(New String() {})
+            Dim item As MenuItem = form.miTools_EmailServerSetup
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim asked As Reflection.PropertyInfo = GetType(MenuItem).GetProperty("MeasureEventDefined", flags)
+            If asked IsNot Nothing Then Assert.True(CBool(asked.GetValue(item, Nothing)))
+            ' Drawn on a window, as the menu is (a bitmap's text is laid out otherwise), and read back.
+            Using sheet As New Form() With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Bounds = New Drawing.Rectangle(0, 0, 400, 60)}
+                sheet.Show()
+                Application.DoEvents()
+                Using screen As Drawing.Graphics = sheet.CreateGraphics(), picture As New Drawing.Bitmap(400, 60)
+                    Dim size As New MeasureItemEventArgs(screen, item.Index)
+                    GetType(MenuItem).GetMethod("OnMeasureItem", flags).Invoke(item, New Object() {size})
+                    screen.Clear(Drawing.Color.White)
+                    Dim bounds As New Drawing.Rectangle(0, 20, size.ItemWidth, size.ItemHeight)
+                    GetType(MenuItem).GetMethod("OnDrawItem", flags).Invoke(item, New Object() {New DrawItemEventArgs(screen, SystemInformation.MenuFont, bounds, item.Index, DrawItemState.None)})
+                    Using copy As Drawing.Graphics = Drawing.Graphics.FromImage(picture)
+                        copy.CopyFromScreen(sheet.PointToScreen(Drawing.Point.Empty), Drawing.Point.Empty, picture.Size)
+                    End Using
+                    ' The rows the text (right of the image) is drawn on: one line of the menu font.
+                    Dim rows As New List(Of Integer)
+                    For y As Integer = 0 To picture.Height - 1
+                        For x As Integer = 24 To picture.Width - 1
+                            If picture.GetPixel(x, y).GetBrightness() < 0.5 Then rows.Add(y) : Exit For
+                        Next
+                    Next
+                    Assert.InRange(rows.Max() - rows.Min(), 1, SystemInformation.MenuFont.Height)
+                End Using
+            End Using
+        End Using
+    End Sub
+
     ' Job 42, Help > About: edition and version; no licence, so no product key.
     <Fact>
     Public Sub AboutShowsEditionAndVersionAndNoKeyWithoutALicence()
