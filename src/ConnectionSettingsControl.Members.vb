@@ -186,6 +186,11 @@ Partial Friend Class ConnectionSettingsControl
         End If
         GalvaVik.Designer.DesignerUtilities2.CreateDataAccess().CheckConnection(connection)
         GalvaVik.Designer.SchemaManagement.Common.SchemaMgr.Link(definition)
+        ' Its definition file in the data access folder keeps it in the application (as the
+        ' Application Wizard keeps its tables); what marks the table later is saved there.
+        Dim filePath As String = GalvaVik.Designer.DesignerUtilities.GetDataAccessPath("", GalvaVik.Designer.NameFormatter.GetTableFileName(definition.TableName))
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(filePath))
+        If Not IO.File.Exists(filePath) Then definition.Definition.XmlDocument.Save(filePath)
         UpdateIsTableLinkedFlag()
         Return True
     End Function

@@ -401,13 +401,16 @@ Partial Public Class PagesSecurityStep
             Dim _pageNode As TreeNode = Main.MainForm.Instance.objTreeView.PresentationLayerNode.Nodes(_i)
             For _j As Integer = 0 To (_pageNode.GetNodeCount(False) - 1)
                 Dim _fileNode As TreeNode = _pageNode.Nodes(_j)
-                If _fileNode.Text.ToLower.EndsWith(_designFilenameSuffix) Then
-                    _nodeName = _fileNode.Text
-                    _nodeTag = CType(_fileNode.Tag, String)
+                ' A page not built yet shows as its layout (.html with a page definition beside it);
+                ' it stands for its .aspx, once even where both show.
+                _nodeTag = Path.ChangeExtension(CType(_fileNode.Tag, String), _designFilenameSuffix)
+                If _fileNode.Text.ToLower.EndsWith(_designFilenameSuffix) OrElse (_fileNode.Text.ToLower.EndsWith(".html") AndAlso _
+                        File.Exists(Path.ChangeExtension(_nodeTag, ".xml")) AndAlso ComponentDefinitionCache.GetComponentDefinition(Path.ChangeExtension(_nodeTag, ".xml"), False).GetSelfAttribute("Type") = "Page") Then
+                    _nodeName = Path.ChangeExtension(_fileNode.Text, _designFilenameSuffix)
                     ' Keys are bare file names and values are full paths. SortedList.Add throws on
                     ' a duplicate key, so the same file name in two folders stops the load. Rows
                     ' come out sorted by file name.
-                    _pageFilenames.Add(_nodeName, _nodeTag)
+                    If Not _nodeTag.Equals(_pageFilenames(_nodeName)) Then _pageFilenames.Add(_nodeName, _nodeTag)
                 End If
             Next
         Next

@@ -568,6 +568,8 @@ Partial Public Class RoleBasedSecurityWizard
                         "Unable to update security table settings for " & tableName, _
                         Designer.MessageHub.MessagePriority.Normal, False)
                 End If
+                ' The linked table takes the marks saved, so the wizard opened again finds it.
+                Common.SchemaMgr.Link(Designer.ApplicationFunctions.GetTableData(tableName, False))
             End If
         End If
     End Sub
@@ -630,6 +632,7 @@ Partial Public Class RoleBasedSecurityWizard
                         "Unable to update security table settings for " & tableName, _
                         Designer.MessageHub.MessagePriority.Normal, False)
                 End If
+                Common.SchemaMgr.Link(Designer.ApplicationFunctions.GetTableData(tableName, False))
             End If
         End If
 

@@ -236,9 +236,9 @@ Partial Public Class RolesTableStep
         End If
 
         Dim sel As RichListItem = CType(Me.tblDBGroup.cmbTable.SelectedItem, RichListItem)
-        ' A table is chosen only if the table combo already has a selection. With an empty stored
-        ' name, the placeholder is chosen instead.
-        If (Not IsNothing(sel)) AndAlso Not rolesTable = "" Then
+        ' A stored table is chosen from the table list (which holds no placeholder). With an empty
+        ' stored name, the placeholder is chosen instead when the combo has a selection.
+        If Not rolesTable = "" Then
             Me.SelectTable(rolesTable)
         ElseIf (Not IsNothing(sel)) Then
             Me.SelectTable("<Please select a table>")

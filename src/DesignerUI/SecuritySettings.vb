@@ -77,19 +77,16 @@ Namespace DesignerUI
             If RoleTableDefn Is Nothing OrElse RoleTableDBConnection Is Nothing Then Return
             Dim roleField As String = RoleTableDefn.RoleRoleId
             If roleField Is Nothing OrElse roleField = "" Then Return
+            ' Read through the connection of the roles table, as the wizard reads its schema.
+            Dim provider As SchemaProvider = SchemaProvider.ForConnection(RoleTableDBConnection)
+            If provider Is Nothing Then Return
             Try
-                Using connection As New OleDb.OleDbConnection(RoleTableDBConnection.ToOleDBConnectionString())
-                    connection.Open()
-                    Using command As New OleDb.OleDbCommand("SELECT DISTINCT [" & roleField & "] FROM [" & RoleTableDefn.TableName & "]", connection)
-                        Using reader As OleDb.OleDbDataReader = command.ExecuteReader()
-                            While reader.Read()
-                                If Not reader.IsDBNull(0) Then lbxRoles.Items.Add(Convert.ToString(reader.GetValue(0)))
-                            End While
-                        End Using
-                    End Using
-                End Using
+                provider.Initialize()
+                lbxRoles.Items.AddRange(provider.Reader.GetColumnValues(RoleTableDefn.TableName, roleField).ToArray())
             Catch ex As Exception
                 lbxRoles.Items.Clear()
+            Finally
+                provider.Uninitialize()
             End Try
         End Sub
 

@@ -14,7 +14,9 @@ Public Class SecurityWizardTests
     ' Tools > Role-Based Security (MainForm.ShowSecurityWizard) on an application with a MariaDB
     ' connection: the wizard starts at the security type; a database table of users leads
     ' through User, Roles, Pages, Sign In and Sign Out, and Finish writes the security settings
-    ' into Web.config and the Sign In and Sign Out pages from the theme's templates.
+    ' into Web.config and the Sign In and Sign Out pages from the theme's templates. The Pages
+    ' step lists a page not built yet (its layout) and the roles of the roles table; the page
+    ' permission set there is written into the page; the wizard opened again shows the roles table.
     <Fact>
     Public Sub SecurityWizardWalkedToFinishWritesWebConfigAndSignInPages()
         Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
@@ -30,10 +32,20 @@ Public Class SecurityWizardTests
         ExecuteSql(Nothing, "CREATE DATABASE " & database)
         ExecuteSql(database, "CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50), Email VARCHAR(100))")
         ExecuteSql(database, "CREATE TABLE UserRoles (UserID INT, RoleID INT, PRIMARY KEY (UserID, RoleID), FOREIGN KEY (UserID) REFERENCES Users(UserID))")
+        ExecuteSql(database, "INSERT INTO Users VALUES (1, 'ann', 'pw', 'ann@shop.org')")
+        ExecuteSql(database, "INSERT INTO UserRoles VALUES (1, 7), (1, 9)")
         File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" &
                           Security.SecurityElement.Escape(connection.ToConfigurationString()) & """ /></appSettings></configuration>")
         File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Namespace>Shop</Namespace><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
         Directory.CreateDirectory(Path.Combine(app, "App_Code", "Data Access Layer"))
+        ' A page File > New > Page made on the theme's page layout, not built yet.
+        Dim layout As String = Path.Combine(app, "Orders", "ShowOrders.html")
+        Directory.CreateDirectory(Path.GetDirectoryName(layout))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Designer", "Design Themes", "Kilimanjaro", "Page.html"), layout)
+        File.WriteAllText(Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""ShowOrders"" Layout=""Orders\ShowOrders.html"" Type=""Page"" /></ComponentDefinition>")
+        Dim pages As New List(Of String)
+        Dim roles As New List(Of String)
+        Dim reopenedRolesTable As String = Nothing
         Dim stepNames As New List(Of String)
         Dim failure As String = Nothing
         Using form As New Main.MainForm(New String() {}), walker As New Timer(), watchdog As New Timer()
@@ -51,6 +63,15 @@ Public Class SecurityWizardTests
                                         walker.Stop()
                                         Try
                                             Dim wizard As RoleBasedSecurityWizard = dialog.Wizard
+                                            If stepNames.Count > 0 Then
+                                                ' Opened again: the security type and user table are kept; the roles step shows its table.
+                                                CType(wizard.WizardNextButton, Button).PerformClick()
+                                                CType(wizard.WizardNextButton, Button).PerformClick()
+                                                Dim reopenedStep As RolesTableStep = TryCast(wizard.GetCurrentStep(), RolesTableStep)
+                                                If reopenedStep IsNot Nothing Then reopenedRolesTable = reopenedStep.tblDBGroup.cmbTable.Text
+                                                dialog.Close()
+                                                Return
+                                            End If
                                             Dim securityStep As SecurityModeStep = CType(wizard.GetCurrentStep(), SecurityModeStep)
                                             securityStep.rbtnRoleBasedSecurity.Checked = True
                                             securityStep.rbtnProprietoryRoles.Checked = True
@@ -67,6 +88,18 @@ Public Class SecurityWizardTests
                                                 If rolesStep IsNot Nothing Then
                                                     rolesStep.tblDBGroup.cmbTable.SelectedIndex = rolesStep.tblDBGroup.cmbTable.FindStringExact("UserRoles")
                                                 End If
+                                                Dim pagesStep As PagesSecurityStep = TryCast(wizard.GetCurrentStep(), PagesSecurityStep)
+                                                If pagesStep IsNot Nothing Then
+                                                    For Each row As DataRowView In CType(pagesStep.dgPages.DataSource, DataView)
+                                                        pages.Add(CStr(row("PageName")))
+                                                    Next
+                                                    For Each role As Object In pagesStep.SecuritySettings1.lbxRoles.Items
+                                                        roles.Add(role.ToString())
+                                                    Next
+                                                    pagesStep.chkSelectAll.Checked = True
+                                                    pagesStep.SecuritySettings1.rbtnSignedIn.Checked = True
+                                                    pagesStep.btnSet.PerformClick()
+                                                End If
                                                 If Not nextButton.Enabled Then Exit Do
                                                 nextButton.PerformClick()
                                             Loop Until stepNames.Count > 8
@@ -78,6 +111,8 @@ Public Class SecurityWizardTests
                                             dialog.Close()
                                         End Try
                                     End Sub
+            walker.Start()
+            Main.MainForm.ShowSecurityWizard(form)
             walker.Start()
             Main.MainForm.ShowSecurityWizard(form)
         End Using
@@ -94,6 +129,10 @@ Public Class SecurityWizardTests
             Assert.Contains("<GEN:TEXTBOX NAME=""Password"" />", signIn)
             Assert.Contains("<GEN:PUSHBUTTON NAME=""OKButton"" />", File.ReadAllText(Path.Combine(app, "Security", "SignOut.html")))
             Assert.Equal("UserRoles", DesignerApplicationSettings.Current.RolesTable)
+            Assert.Equal(New String() {"ShowOrders.aspx"}, pages.ToArray())
+            Assert.Equal(New String() {"7", "9"}, roles.ToArray())
+            Assert.Equal("UserRoles", reopenedRolesTable)
+            Assert.Contains("LoginRequired=""NOT_ANONYMOUS""", File.ReadAllText(layout))
         Finally
             SessionState.Remove("AppDirectory")
             ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & database)

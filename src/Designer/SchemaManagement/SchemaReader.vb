@@ -137,6 +137,17 @@ Namespace Designer.SchemaManagement
             Return result
         End Function
 
+        ''' <summary>The distinct values of a column of a table (the roles of a roles table), in order; nulls left out.</summary>
+        Friend Function GetColumnValues(ByVal tableName As String, ByVal columnName As String) As ArrayList
+            Dim adapterType As BaseClasses.Data.SqlProvider.AdapterMetaData.SQLAdapterType = CType([Enum].Parse(GetType(BaseClasses.Data.SqlProvider.AdapterMetaData.SQLAdapterType), _kind.ToString()), BaseClasses.Data.SqlProvider.AdapterMetaData.SQLAdapterType)
+            Dim column As String = BaseClasses.Data.SqlProvider.RDbAdapterUtils.EncodeIdentifier(columnName, adapterType)
+            Dim result As New ArrayList()
+            For Each row As DataRow In Query("SELECT DISTINCT " & column & " FROM " & BaseClasses.Data.SqlProvider.RDbAdapterUtils.EncodeIdentifier(tableName, adapterType) & " WHERE " & column & " IS NOT NULL ORDER BY 1").Rows
+                result.Add(Convert.ToString(row(0), Globalization.CultureInfo.InvariantCulture))
+            Next
+            Return result
+        End Function
+
         ''' <summary>
         ''' The columns of a table in their order: COLUMN_NAME, DATA_TYPE, CHAR_LENGTH,
         ''' NUMERIC_PRECISION, NUMERIC_SCALE, IS_NULLABLE (YES/NO), COLUMN_DEFAULT, IS_IDENTITY (1/0).
