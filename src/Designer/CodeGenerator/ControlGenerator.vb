@@ -525,6 +525,8 @@ Namespace Designer.CodeGenerator
                     directive.Replace("${CodeLanguage}", If(generator.LanguageValue = System.Management.CodeLanguage.VB, "VB", "C#")).Replace("${CodeBehindFile}", Path.GetFileName(GetCodeFileName(generator, "")))
                     directive.Replace("${CultureName}", AppInfoSettings.Current.GetOptionString("Culture", Nothing, "en-US")).Replace("${AppNameSpace}", XslCodeGenerator.ApplicationNamespace).Replace("${SafeClassName}", generator.PageClassNameValue)
                     markup.AddDirective(directive.ToString())
+                    ' The BaseClasses controls of the layout (the page's BasePageSettings) have their tag prefix.
+                    markup.AddDirective(WebMarkupConstants.PageDirectiveTemplates.BaseClassesRegister)
                 End If
                 Render(markup)
                 WriteGeneratedFile(GetComponentFileName(), text.ToString(), files, messageDelegate)
