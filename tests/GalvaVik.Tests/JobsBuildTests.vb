@@ -127,6 +127,9 @@ Public Class JobsBuildTests
         Assert.Contains("CodeFile=""ShowCustomersTable.aspx.vb""", aspx)
         Assert.Contains("Inherits=""Shop.ShowCustomersTable""", aspx)
         Assert.Contains("<asp:Literal ID=""Name"" runat=""server"">", aspx)
+        ' The page's security settings control (from the theme's page layout) has its tag prefix.
+        Assert.Contains("<%@ Register Tagprefix=""BaseClasses"" Namespace=""BaseClasses.Web.UI.WebControls"" Assembly=""BaseClasses"" %>", aspx)
+        Assert.Contains("<BaseClasses:BasePageSettings id=""PageSettings"" runat=""server"" />", aspx)
         Assert.Contains("Partial Public Class ShowCustomersTable", File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx.vb")))
     End Sub
 
