@@ -133,6 +133,34 @@ Public Class JobsBuildTests
         Assert.Contains("Partial Public Class ShowCustomersTable", File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx.vb")))
     End Sub
 
+    ' A page whose properties bind its Pagination control to the page (Tools > Page Properties'
+    ' OK writes them into the page's definition) is built with the Init handler that hooks it up.
+    <Fact>
+    Public Sub BuildHooksUpTheEventBindingsOfAPage()
+        AppInfoSettings.GetApplicationSettings()
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Customers", "Customers", "ShowTable")
+        page.DestinationLayoutPageName = "ShowCustomersTable"
+        Dim customers As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition><Column InternalName=""0""><columnName>Name</columnName><columnType>String</columnType></Column></ColumnDefinition><TableName>Customers</TableName></XMLDefinition>")
+        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(customers, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
+        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+        Dim cbfPath As String = FileManager.GetCBFFilePath(Path.Combine(_app, "Customers", "ShowCustomersTable.html"))
+        Dim bindings As New ComponentDefinitions.ComponentDefinition(cbfPath)
+        bindings.AddCompositor("Pagination", New ComponentDefinitions.ComponentAttributeGroup("Pagination", Nothing))
+        bindings.setEventBindingsInSelf(New Object() {New ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair("Pagination", "ShowCustomersTable.html")})
+        bindings.PrintToFile(cbfPath)
+        SessionState.Item("AppNamespace") = "Shop"
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+            Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
+        End Using
+        SessionState.Remove("AppNamespace")
+        Dim code As String = File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx.vb"))
+        Assert.Contains("Handles MyBase.Init", code)
+        Assert.Contains("BaseClasses.ApplicationEventArgs.RegisterEventConsumer(CType(Me, BaseClasses.IEventConsumer), CType(Pagination, BaseClasses.IEventProducer), False)", code)
+    End Sub
+
     ' A new application on the wizard's default framework (Designer.config) comes from a project
     ' template with its build files, and the data access classes of a table build.
     <Fact>

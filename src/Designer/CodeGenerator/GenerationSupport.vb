@@ -101,6 +101,33 @@ Namespace Designer.CodeGenerator
             Return GeneratedFileHelper.T(componentName)
         End Function
 
+        ''' <summary>
+        ''' The Init handler that hooks up the event bindings of the page or control (its Self's
+        ''' EventBinding elements) in language (VB or CSharp); empty when it has none. A producer or
+        ''' consumer named as the page (selfName) or its layout is the page itself.
+        ''' </summary>
+        Public Function EventHookup(ByVal bindings As System.Xml.XPath.XPathNodeIterator, ByVal selfName As String, ByVal language As String) As String
+            Dim codeLang As System.Management.CodeLanguage = If(language = "VB", System.Management.CodeLanguage.VB, System.Management.CodeLanguage.CSharp)
+            Dim pairs As New List(Of ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair)
+            While bindings.MoveNext()
+                pairs.Add(New ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair(Reference(bindings.Current.GetAttribute("Producer", ""), selfName, codeLang), Reference(bindings.Current.GetAttribute("Consumer", ""), selfName, codeLang)))
+            End While
+            If pairs.Count = 0 Then Return ""
+            Using writer As New ImlCodeBehindWriter()
+                writer.Indent = 2
+                writer.WriteEventHookupMethod("", "Me", pairs.ToArray(), codeLang)
+                Return writer.InnerWriter.ToString()
+            End Using
+        End Function
+
+        ' "OrdersTable.html" on the page OrdersTable gives Me (this); "Order Pager.Page Size" gives "OrderPager.PageSize".
+        Private Function Reference(ByVal name As String, ByVal selfName As String, ByVal codeLang As System.Management.CodeLanguage) As String
+            If String.Equals(name, selfName, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(name, selfName & ".html", StringComparison.OrdinalIgnoreCase) Then
+                Return If(codeLang = System.Management.CodeLanguage.VB, "Me", "this")
+            End If
+            Return String.Join(".", Array.ConvertAll(name.Split("."c), AddressOf Identifier))
+        End Function
+
     End Class
 
 End Namespace

@@ -30,6 +30,10 @@
         <xsl:text>using System;&#10;&#10;namespace </xsl:text><xsl:value-of select="$gNamespace"/><xsl:text>&#10;{&#10;</xsl:text>
         <xsl:text>    public partial class </xsl:text><xsl:value-of select="$gClassName"/><xsl:text> : </xsl:text><xsl:value-of select="$gBaseClass"/><xsl:text>&#10;    {&#10;</xsl:text>
         <xsl:apply-templates select="Compositor" mode="declare"/>
+        <xsl:if test="Self/EventBinding">
+          <xsl:text>&#10;        public </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>()&#10;        {&#10;            this.Init += new System.EventHandler(this.Me_Init);&#10;        }&#10;&#10;</xsl:text>
+        </xsl:if>
+        <xsl:value-of select="gen:EventHookup(Self/EventBinding, Self/@Name, 'CSharp')"/>
         <xsl:text>    }&#10;}&#10;</xsl:text>
       </xsl:otherwise>
     </xsl:choose>

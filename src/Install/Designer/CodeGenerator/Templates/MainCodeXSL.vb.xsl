@@ -29,6 +29,8 @@
         <xsl:text>Namespace </xsl:text><xsl:value-of select="$gNamespace"/><xsl:text>&#10;</xsl:text>
         <xsl:text>    Partial Public Class </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>&#10;        Inherits </xsl:text><xsl:value-of select="$gBaseClass"/><xsl:text>&#10;&#10;</xsl:text>
         <xsl:apply-templates select="Compositor" mode="declare"/>
+        <xsl:if test="Self/EventBinding"><xsl:text>&#10;</xsl:text></xsl:if>
+        <xsl:value-of select="gen:EventHookup(Self/EventBinding, Self/@Name, 'VB')"/>
         <xsl:text>    End Class&#10;End Namespace&#10;</xsl:text>
       </xsl:otherwise>
     </xsl:choose>
