@@ -114,6 +114,7 @@ Namespace Designer.CodeGenerator
             End While
             If pairs.Count = 0 Then Return ""
             Using writer As New ImlCodeBehindWriter()
+                writer.WriteLine()
                 writer.Indent = 2
                 writer.WriteEventHookupMethod("", "Me", pairs.ToArray(), codeLang)
                 Return writer.InnerWriter.ToString()

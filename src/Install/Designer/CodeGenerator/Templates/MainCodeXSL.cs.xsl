@@ -28,10 +28,12 @@
       <xsl:otherwise>
         <xsl:text>// Generated from </xsl:text><xsl:value-of select="Self/@Name"/><xsl:text>. Changes are lost when it is generated again.&#10;</xsl:text>
         <xsl:text>using System;&#10;&#10;namespace </xsl:text><xsl:value-of select="$gNamespace"/><xsl:text>&#10;{&#10;</xsl:text>
-        <xsl:text>    public partial class </xsl:text><xsl:value-of select="$gClassName"/><xsl:text> : </xsl:text><xsl:value-of select="$gBaseClass"/><xsl:text>&#10;    {&#10;</xsl:text>
+        <xsl:text>    public partial class </xsl:text><xsl:value-of select="$gClassName"/><xsl:text> : </xsl:text><xsl:value-of select="$gBaseClass"/>
+        <xsl:if test="Self/EventBinding"><xsl:text>, BaseClasses.IEventConsumer, BaseClasses.IEventProducer</xsl:text></xsl:if>
+        <xsl:text>&#10;    {&#10;</xsl:text>
         <xsl:apply-templates select="Compositor" mode="declare"/>
         <xsl:if test="Self/EventBinding">
-          <xsl:text>&#10;        public </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>()&#10;        {&#10;            this.Init += new System.EventHandler(this.Me_Init);&#10;        }&#10;&#10;</xsl:text>
+          <xsl:text>&#10;        public </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>()&#10;        {&#10;            this.Init += new System.EventHandler(this.Me_Init);&#10;        }&#10;</xsl:text>
         </xsl:if>
         <xsl:value-of select="gen:EventHookup(Self/EventBinding, Self/@Name, 'CSharp')"/>
         <xsl:text>    }&#10;}&#10;</xsl:text>

@@ -27,9 +27,10 @@
       <xsl:otherwise>
         <xsl:text>' Generated from </xsl:text><xsl:value-of select="Self/@Name"/><xsl:text>. Changes are lost when it is generated again.&#10;</xsl:text>
         <xsl:text>Namespace </xsl:text><xsl:value-of select="$gNamespace"/><xsl:text>&#10;</xsl:text>
-        <xsl:text>    Partial Public Class </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>&#10;        Inherits </xsl:text><xsl:value-of select="$gBaseClass"/><xsl:text>&#10;&#10;</xsl:text>
+        <xsl:text>    Partial Public Class </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>&#10;        Inherits </xsl:text><xsl:value-of select="$gBaseClass"/><xsl:text>&#10;</xsl:text>
+        <xsl:if test="Self/EventBinding"><xsl:text>        Implements BaseClasses.IEventConsumer, BaseClasses.IEventProducer&#10;</xsl:text></xsl:if>
+        <xsl:text>&#10;</xsl:text>
         <xsl:apply-templates select="Compositor" mode="declare"/>
-        <xsl:if test="Self/EventBinding"><xsl:text>&#10;</xsl:text></xsl:if>
         <xsl:value-of select="gen:EventHookup(Self/EventBinding, Self/@Name, 'VB')"/>
         <xsl:text>    End Class&#10;End Namespace&#10;</xsl:text>
       </xsl:otherwise>
