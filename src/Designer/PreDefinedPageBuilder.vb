@@ -155,7 +155,8 @@ Namespace Designer
             ' Prepare HTML for the complete page
             Dim pagePanelBuilder As New PanelBuilder(Me.PreDefinedPageProps.PagePanelProps, Me.CdfComponent)
 
-            Dim pageHTML As String = pagePanelBuilder.GetHTML()
+            ' A user control is its panel alone, without the page layout around it.
+            Dim pageHTML As String = If(Me.PreDefinedPageProps.PagePanelProps.PanelTemplateObj.PanelType = "UserControl", "", pagePanelBuilder.GetHTML())
 
             ' Prepare the inner HTML and merge with the page panel
             Dim panelHTML As String = ""
@@ -246,7 +247,7 @@ Namespace Designer
                 ' Create the "self" (the DIV tag) definition for the pre-defined template
                 ' Set the compositor attributes for the self
                 Dim preDefinedPageName As String = Me.PreDefinedPageProps.DestinationLayoutPageName
-                Dim preDefinedPageType As String = "Page"
+                Dim preDefinedPageType As String = If(Me.PreDefinedPageProps.PagePanelProps.PanelTemplateObj.PanelType = "UserControl", "UserControl", "Page")
                 Dim modifiedPageDirectory As String = Path.GetFileName(Me.PreDefinedPageProps.DestinationLayoutPageDirectory)
                 Dim preDefinedTemplateUrl As String = modifiedPageDirectory & "\" & Me.PreDefinedPageProps.DestinationLayoutPageName & ".html"
                 Dim tableName As String = ""

@@ -42,6 +42,7 @@ Namespace DesignerUI
       If folder = "" Then folder = NameFormatter.ToIdentifier(tableDef.TableName)
       Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(SharedUtils.GetApplicationDirectory(), folder, tableDef.TableName, kind)
       page.DestinationLayoutPageName = Path.GetFileNameWithoutExtension(LocationStep.PageNameBoxField.Text.Trim())
+      If LocationStep.AscxRadioButton.Checked Then page.PagePanelProps.PanelTemplateObj.PanelType = "UserControl"
       page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(tableDef, page.PanelProps.PanelTemplateObj, Nothing, True, Not kind.StartsWith("Show", StringComparison.OrdinalIgnoreCase), SchemaManagement.Common.SchemaMgr)
       Dim builder As New PreDefinedPageBuilder(page, False, Nothing)
       builder.Process()

@@ -367,6 +367,34 @@ Public Class JobsPageTests
         Assert.True(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrdersTable.xml")))
     End Sub
 
+    ' Job 13, the user control choice: File > New > Page's Finish marks the page a user control
+    ' (its page panel "UserControl"), which is written as its panel alone with Type UserControl,
+    ' and Build generates it as an .ascx whose code-behind is a UserControl.
+    <Fact>
+    Public Sub NewUserControlIsWrittenAndBuiltAsAnAscx()
+        OpenApplication()
+        IO.File.WriteAllText(IO.Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Theme>Kilimanjaro</Theme><FrameworkVersion>2.0</FrameworkVersion><CodeLanguage>VB</CodeLanguage></AppInfo>")
+        Designer.AppInfoSettings.GetApplicationSettings()
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Orders", "Orders", "ShowRecord")
+        page.DestinationLayoutPageName = "OrderCard"
+        page.PagePanelProps.PanelTemplateObj.PanelType = "UserControl"
+        Dim orders As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition><Column InternalName=""0""><columnName>Amount</columnName><columnType>Number</columnType></Column></ColumnDefinition><TableName>Orders</TableName></XMLDefinition>")
+        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(orders, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
+        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+
+        Assert.DoesNotContain("<html", IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrderCard.html")))
+        Assert.Contains("Type=""UserControl""", IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrderCard.xml")))
+        Designer.CodeGenerator.XslCodeGenerator.LoadPageTransform()
+        Dim generator As New Designer.CodeGenerator.XslCodeGenerator()
+        generator.LanguageValue = System.Management.CodeLanguage.VB
+        Designer.CodeGenerator.ComponentGenerator2.GenerateCodeForComponentAndCDF(IO.Path.Combine(_app, "Orders", "OrderCard.xml"), DateTime.Now, generator, Nothing, Nothing)
+        Dim ascx As String = IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrderCard.ascx"))
+        Assert.StartsWith("<%@ Control ", ascx)
+        Assert.Contains("<asp:Literal ID=""Amount"" runat=""server"">", ascx)
+        Assert.Contains("Inherits System.Web.UI.UserControl", IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrderCard.ascx.vb")))
+        Assert.False(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrderCard.aspx")))
+    End Sub
+
     ' Job 18 (Tools > Page Properties): selecting a page in the Application Explorer opens it in
     ' the page editor on the Design tab, the editor the Properties item hands the page to.
     <Fact>

@@ -289,6 +289,11 @@ Namespace Designer.CodeGenerator
             End Set
         End Property
 
+        ''' <summary>The root of a layout (a user control's) writes the layout's tags.</summary>
+        Friend Overrides Function IsContainer() As Boolean
+            Return m_Element IsNot Nothing AndAlso m_Element Is m_Element.OwnerDocument.DocumentElement
+        End Function
+
         Friend Overridable Function GetComponentFileType() As GeneratedFileHelper.GeneratedFileType
             Return GeneratedFileHelper.GeneratedFileType.Component
         End Function

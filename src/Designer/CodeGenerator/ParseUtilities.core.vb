@@ -26,6 +26,8 @@ Namespace Designer.CodeGenerator
                 XslCodeGenerator.ApplicationNamespace = DesignerContext.GetAppNamespace()
                 Dim layoutElement As System.Xml.XmlElement = ComponentLoader.LoadLayoutXml(layoutPath, False)
                 Dim component As ComponentCodeGenerator = CType(ComponentLoader.CreateComponent(layoutElement, definition, False), ComponentCodeGenerator)
+                ' The code-behind of a user control derives from UserControl, that of a page from Page.
+                generator.BaseClassNameValue = If(component.GetComponentFileType() = GeneratedFileHelper.GeneratedFileType.Page, "System.Web.UI.Page", "System.Web.UI.UserControl")
                 Dim onMessage As MessageHandler = Sub(sender As Object, e As StatusMessageEventArgs) messages.Add(New Object() {e.Level, e.Message})
                 Dim onIncrement As GenerationUtilities.ProgressIncrementHandler = _
                     Sub(steps As Integer)

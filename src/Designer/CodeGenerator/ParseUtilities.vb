@@ -235,6 +235,8 @@ Namespace Designer.CodeGenerator
             Select Case id
                 Case ComponentType.BlockPage.ToString, ComponentType.Page.ToString
                     Return New ScriptManagerPageGenerator
+                Case ComponentType.UserControl.ToString
+                    Return New ComponentCodeGenerator
                 Case ComponentType.Record.ToString
                     Return New ComponentCodeGenerator
                 Case ComponentType.ActionTable.ToString
