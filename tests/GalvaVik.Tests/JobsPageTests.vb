@@ -384,7 +384,7 @@ Public Class JobsPageTests
 
         Assert.DoesNotContain("<html", IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrderCard.html")))
         Assert.Contains("Type=""UserControl""", IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrderCard.xml")))
-        Designer.CodeGenerator.XslCodeGenerator.LoadPageTransform()
+        Designer.CodeGenerator.XslCodeGenerator.LoadVisualBasicTransform()
         Dim generator As New Designer.CodeGenerator.XslCodeGenerator()
         generator.LanguageValue = System.Management.CodeLanguage.VB
         Designer.CodeGenerator.ComponentGenerator2.GenerateCodeForComponentAndCDF(IO.Path.Combine(_app, "Orders", "OrderCard.xml"), DateTime.Now, generator, Nothing, Nothing)
