@@ -211,7 +211,8 @@ Public Class JobsBuildTests
                 End Using
             Finally
                 Dim server As Process = CType(GetType(DesignerMode).GetField("_webServer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Process)
-                server.Kill()
+                ' A server that has ended (its port taken) leaves the failure above to be seen.
+                If Not server.HasExited Then server.Kill()
                 server.WaitForExit()
             End Try
         End Using

@@ -235,6 +235,8 @@ Public Class JobsPageTests
             IO.File.WriteAllText(IO.Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""OrdersPage"" Layout=""Orders\OrdersPage.html"" Type=""Page"" /></ComponentDefinition>")
         End If
         _form.HandleRefreshTree()
+        ' In Design Mode: a Live Preview would start the development web server, left running.
+        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
         _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & layout.Substring(_app.Length).Replace("/"c, "\"c))
         Dim closer As New Timer()
         closer.Interval = 300
