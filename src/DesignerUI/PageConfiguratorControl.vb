@@ -925,8 +925,8 @@ Partial Friend Class PageConfiguratorControl
             For Each panel As PanelControl In CurrentPage.Panels
                 pageNode.Nodes.Add(panel.Name).Tag = panel
             Next
-        ElseIf CurrentPage Is Nothing AndAlso TypeOf Main.MainForm.Instance.objWebBrowserControl.Editor Is PageBuilder.HTMLEditor Then
-            For Each panel As PageBuilder.HTMLEditor.HTMLItem In CType(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor).GetPanelTags()
+        ElseIf CurrentPage Is Nothing AndAlso Main.MainForm.Instance.objWebBrowserControl.PageEditor IsNot Nothing Then
+            For Each panel As PageBuilder.HTMLEditor.HTMLItem In Main.MainForm.Instance.objWebBrowserControl.PageEditor.GetPanelTags()
                 Dim panelNode As TreeNode = pageNode.Nodes.Add(panel.Attribute("NAME"))
                 panelNode.Tag = panel.ID
                 If panel.ID.Equals(selectedTag) Then PageTree.SelectedNode = panelNode
@@ -988,8 +988,8 @@ Partial Friend Class PageConfiguratorControl
             CurrentPanelIndex = Array.IndexOf(CurrentPage.Panels, node.Tag)
         End If
         ' A panel of the page editor is selected in it, for the Edit menu to act on.
-        If TypeOf node.Tag Is String AndAlso TypeOf Main.MainForm.Instance.objWebBrowserControl.Editor Is PageBuilder.HTMLEditor Then
-            CType(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor).SelectTag(CStr(node.Tag))
+        If TypeOf node.Tag Is String AndAlso Main.MainForm.Instance.objWebBrowserControl.PageEditor IsNot Nothing Then
+            Main.MainForm.Instance.objWebBrowserControl.PageEditor.SelectTag(CStr(node.Tag))
         End If
         node.Expand()
     End Sub

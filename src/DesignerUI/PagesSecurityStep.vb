@@ -404,8 +404,7 @@ Partial Public Class PagesSecurityStep
                 ' A page not built yet shows as its layout (.html with a page definition beside it);
                 ' it stands for its .aspx, once even where both show.
                 _nodeTag = Path.ChangeExtension(CType(_fileNode.Tag, String), _designFilenameSuffix)
-                If _fileNode.Text.ToLower.EndsWith(_designFilenameSuffix) OrElse (_fileNode.Text.ToLower.EndsWith(".html") AndAlso _
-                        File.Exists(Path.ChangeExtension(_nodeTag, ".xml")) AndAlso ComponentDefinitionCache.GetComponentDefinition(Path.ChangeExtension(_nodeTag, ".xml"), False).GetSelfAttribute("Type") = "Page") Then
+                If _fileNode.Text.ToLower.EndsWith(_designFilenameSuffix) OrElse (_fileNode.Text.ToLower.EndsWith(".html") AndAlso ApplicationFunctions.IsPageLayout(_nodeTag)) Then
                     _nodeName = Path.ChangeExtension(_fileNode.Text, _designFilenameSuffix)
                     ' Keys are bare file names and values are full paths. SortedList.Add throws on
                     ' a duplicate key, so the same file name in two folders stops the load. Rows

@@ -53,8 +53,7 @@ Partial Friend Class StartPageSettingsForm
         ' A page not built yet is listed by its layout with the page definition beside it.
         For Each layout As String In ApplicationFunctions.GetFilesOfPattern(appDirectory, "*.html", True)
             Dim page As String = Path.ChangeExtension(layout, ".aspx").Substring(appDirectory.Length).Replace("\", "/").TrimStart("/"c)
-            If pages.Contains(page) OrElse excluded.ContainsKey(page) OrElse Not File.Exists(Path.ChangeExtension(layout, ".xml")) Then Continue For
-            If ComponentDefinitionCache.GetComponentDefinition(Path.ChangeExtension(layout, ".xml"), False).GetSelfAttribute("Type") = "Page" Then pages.Add(page)
+            If Not pages.Contains(page) AndAlso Not excluded.ContainsKey(page) AndAlso ApplicationFunctions.IsPageLayout(layout) Then pages.Add(page)
         Next
         pages.Sort(StringComparer.OrdinalIgnoreCase)
 

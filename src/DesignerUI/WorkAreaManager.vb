@@ -55,9 +55,10 @@ Namespace DesignerUI
                 frmMain.objMainTabControl.tabpageApplication.Controls.Add(tabs)
             End If
             ' A page's source is its HTML, on its HTML tab as View > HTML Tab says.
-            tabs.tabpageSource.Title = If(IsPageNode(treeNode), "HT&ML", "Source")
-            tabs.ShowSourceTab(Not IsPageNode(treeNode) OrElse frmMain.miView_HTMLTab.Checked)
-            If IsPageNode(treeNode) Then
+            Dim isPage As Boolean = IsPageNode(treeNode)
+            tabs.tabpageSource.Title = If(isPage, "HT&ML", "Source")
+            tabs.ShowSourceTab(Not isPage OrElse frmMain.miView_HTMLTab.Checked)
+            If isPage Then
                 tabs.SelectedTab = tabs.tabpageDesign
                 ' A page is designed with the toolbox, shown as View > Toolbox says.
                 ContextManager.ShowMainToolbox(True, True)
@@ -99,7 +100,7 @@ Namespace DesignerUI
         ''' or not), unless the tab holds edits of its own.
         ''' </summary>
         Friend Shared Sub RefreshHtmlTab()
-            Dim editor As PageBuilder.HTMLEditor = TryCast(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor)
+            Dim editor As PageBuilder.HTMLEditor = Main.MainForm.Instance.objWebBrowserControl.PageEditor
             If editor Is Nothing OrElse _sourceDocument Is Nothing OrElse _sourceDocument.Modified Then
                 Return
             End If

@@ -17,6 +17,15 @@ Namespace Designer
         End Function
 
         ''' <summary>
+        ''' Whether the file (a layout, .html) is a page not built yet: its page definition (.xml with
+        ''' Type Page) stands beside it.
+        ''' </summary>
+        Friend Shared Function IsPageLayout(ByVal layoutPath As String) As Boolean
+            Dim definitionPath As String = System.IO.Path.ChangeExtension(layoutPath, ".xml")
+            Return System.IO.File.Exists(definitionPath) AndAlso ComponentDefinitionCache.GetComponentDefinition(definitionPath, False).GetSelfAttribute("Type") = "Page"
+        End Function
+
+        ''' <summary>
         ''' The name a column goes by in generated code: the Visual Basic name of the table's column
         ''' found by any of its names, or of columnName itself when the table has no such column.
         ''' </summary>

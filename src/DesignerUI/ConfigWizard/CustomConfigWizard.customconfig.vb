@@ -16,7 +16,7 @@ Partial Friend Class CustomConfigWizard
     Friend Property HTMLEditor() As PageBuilder.HTMLEditor
         Get
             If HtmlEditorValue Is Nothing AndAlso Not MainForm.Instance Is Nothing AndAlso Not MainForm.Instance.objWebBrowserControl Is Nothing Then
-                Return TryCast(MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor)
+                Return MainForm.Instance.objWebBrowserControl.PageEditor
             End If
             Return HtmlEditorValue
         End Get

@@ -36,7 +36,7 @@ Namespace DesignerUI
             If Not _document.Modified OrElse Main.MainForm.Instance Is Nothing Then
                 Return
             End If
-            Dim editor As PageBuilder.HTMLEditor = TryCast(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor)
+            Dim editor As PageBuilder.HTMLEditor = Main.MainForm.Instance.objWebBrowserControl.PageEditor
             If editor IsNot Nothing Then
                 editor.UnsavedSnippetChanges = True
                 ContextManager.SaveContext = ContextManager.SaveState.FileEditInProgress
@@ -84,7 +84,7 @@ Namespace DesignerUI
             If Not edited OrElse Main.MainForm.Instance Is Nothing OrElse String.IsNullOrEmpty(ItemID) Then
                 Return
             End If
-            Dim editor As PageBuilder.HTMLEditor = TryCast(Main.MainForm.Instance.objWebBrowserControl.Editor, PageBuilder.HTMLEditor)
+            Dim editor As PageBuilder.HTMLEditor = Main.MainForm.Instance.objWebBrowserControl.PageEditor
             If editor IsNot Nothing Then
                 editor.SaveHTMLForItemID(ItemID, SourceText)
             End If

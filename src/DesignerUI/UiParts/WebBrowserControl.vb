@@ -63,6 +63,13 @@ Namespace DesignerUI
             End Set
         End Property
 
+        ''' <summary>The editor as the page editor (HTMLEditor); Nothing when another editor or none.</summary>
+        Friend ReadOnly Property PageEditor() As PageBuilder.HTMLEditor
+            Get
+                Return TryCast(_editor, PageBuilder.HTMLEditor)
+            End Get
+        End Property
+
         Friend Sub Navigate(ByVal url As String)
             Browser.Navigate(url)
         End Sub
