@@ -99,16 +99,21 @@ Public Class JobsBuildTests
         Assert.True(File.Exists(Path.Combine(_app, "Temp", "Shop.dll")))
     End Sub
 
-    ' Build writes each page of the application (its layout and definition, as File > New > Page
-    ' writes them) as the .aspx and code-behind the application serves.
-    <Fact>
-    Public Sub BuildWritesEachPageAsItsAspxAndCodeBehind()
+    ' Writes Customers/ShowCustomersTable from the shipped ShowTable definition, as File > New > Page does.
+    Private Sub WriteShowCustomersTablePage()
         AppInfoSettings.GetApplicationSettings()
         Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Customers", "Customers", "ShowTable")
         page.DestinationLayoutPageName = "ShowCustomersTable"
         Dim customers As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition><Column InternalName=""0""><columnName>Name</columnName><columnType>String</columnType></Column></ColumnDefinition><TableName>Customers</TableName></XMLDefinition>")
         page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(customers, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
         Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+    End Sub
+
+    ' Build writes each page of the application (its layout and definition, as File > New > Page
+    ' writes them) as the .aspx and code-behind the application serves.
+    <Fact>
+    Public Sub BuildWritesEachPageAsItsAspxAndCodeBehind()
+        WriteShowCustomersTablePage()
         SessionState.Item("AppNamespace") = "Shop"
         DesignerSettings.Current.ViewBuildDialog = True
         Using form As MainForm = ShownMainForm()
@@ -137,12 +142,7 @@ Public Class JobsBuildTests
     ' OK writes them into the page's definition) is built with the Init handler that hooks it up.
     <Fact>
     Public Sub BuildHooksUpTheEventBindingsOfAPage()
-        AppInfoSettings.GetApplicationSettings()
-        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Customers", "Customers", "ShowTable")
-        page.DestinationLayoutPageName = "ShowCustomersTable"
-        Dim customers As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition><Column InternalName=""0""><columnName>Name</columnName><columnType>String</columnType></Column></ColumnDefinition><TableName>Customers</TableName></XMLDefinition>")
-        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(customers, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
-        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+        WriteShowCustomersTablePage()
         Dim cbfPath As String = FileManager.GetCBFFilePath(Path.Combine(_app, "Customers", "ShowCustomersTable.html"))
         Dim bindings As New ComponentDefinitions.ComponentDefinition(cbfPath)
         bindings.AddCompositor("Pagination", New ComponentDefinitions.ComponentAttributeGroup("Pagination", Nothing))

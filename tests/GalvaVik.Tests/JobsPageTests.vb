@@ -161,14 +161,7 @@ Public Class JobsPageTests
         Dim titles As New List(Of String)
         Dim closer As New Timer()
         closer.Interval = 300
-        AddHandler closer.Tick, Sub()
-                                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                                        If open.GetType().Name = "MessageBoxForm" Then
-                                            titles.Add(open.Text)
-                                            open.Close()
-                                        End If
-                                    Next
-                                End Sub
+        AddHandler closer.Tick, Sub() TestWindows.CloseMessageBoxes(titles)
         closer.Start()
         Try
             _form.miFile_New_Panel.PerformClick()
@@ -304,14 +297,7 @@ Public Class JobsPageTests
         Dim stepAfterNext As Object = Nothing
         Dim boxCloser As New Timer()
         boxCloser.Interval = 300
-        AddHandler boxCloser.Tick, Sub()
-                                       For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                                           If open.GetType().Name = "MessageBoxForm" Then
-                                               messages.Add(open.Text)
-                                               open.Close()
-                                           End If
-                                       Next
-                                   End Sub
+        AddHandler boxCloser.Tick, Sub() TestWindows.CloseMessageBoxes(messages)
         Dim closer As New Timer()
         closer.Interval = 300
         AddHandler closer.Tick, Sub()
