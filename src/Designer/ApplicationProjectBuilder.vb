@@ -1798,6 +1798,24 @@ Friend Class ApplicationProjectBuilder
 
 #Region "Compile Response File"
 
+    ''' <summary>
+    ''' The value of the /name: option of the CompileApplication.rsp in appDirectory (what the
+    ''' application's build compiles with, e.g. "out" gives its assembly relative to appDirectory),
+    ''' "" when the file has no such option, Nothing when there is no such file.
+    ''' </summary>
+    Friend Shared Function GetRspOption(ByVal appDirectory As String, ByVal name As String) As String
+        Dim rspFile As String = appDirectory & "\CompileApplication.rsp"
+        If Not System.IO.File.Exists(rspFile) Then
+            Return Nothing
+        End If
+        Dim rex As New System.Text.RegularExpressions.Regex("^/" & name & ":(.+)$", System.Text.RegularExpressions.RegexOptions.Multiline Or System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim match As System.Text.RegularExpressions.Match = rex.Match(System.IO.File.ReadAllText(rspFile))
+        If Not match.Success Then
+            Return ""
+        End If
+        Return match.Groups(1).Value.Trim().Trim(""""c)
+    End Function
+
     Friend Shared Function RemoveReferenceFromRsp(ByVal path As String) As Boolean
 
         Try

@@ -31,7 +31,12 @@ Public Class DocumentationGenerator
 
         targetAppPath = CommonUtils.GetApplicationPath("", "")
         targetAppName = ApplicationFunctions.GetApplicationName
-        targetAppNameSpace = ApplicationFunctions.GetApplicationNamespace
+        ' The root namespace the application's build compiles with (none for App_Code, whose code
+        ' declares the application's namespace itself); the application's without a response file.
+        targetAppNameSpace = ApplicationProjectBuilder.GetRspOption(targetAppPath, "rootnamespace")
+        If IsNothing(targetAppNameSpace) Then
+            targetAppNameSpace = ApplicationFunctions.GetApplicationNamespace
+        End If
 
         ' Uses the current application's path, name and namespace.
         ExtractVBComments(targetAppPath, targetAppName, targetAppNameSpace, messageRecipient)
@@ -166,8 +171,8 @@ Public Class DocumentationGenerator
 
         targetAppPath = CommonUtils.GetApplicationPath("", "")
         targetAppName = ApplicationFunctions.GetApplicationName
-        ' No bin subfolder and no output directory, so the assembly is read from bin and NDoc's
-        ' default output location is kept.
+        ' No bin subfolder and no output directory, so the assembly is read where the build writes
+        ' it and NDoc's default output location (doc in the application folder) is kept.
         Generate(targetAppPath, "", targetAppName, Nothing, messageRecipient)
     End Sub
 
@@ -243,7 +248,14 @@ Public Class DocumentationGenerator
             ' stays in bin itself.
             assemblyFile = appDirectory & "\bin\" & binSubDir & "\" & appName & ".dll"
         Else
-            assemblyFile = appDirectory & "\bin\" & appName & ".dll"
+            ' The assembly the application's build writes (its response file's /out:, Temp for
+            ' the VS2005 and later templates); bin without one.
+            assemblyFile = ApplicationProjectBuilder.GetRspOption(appDirectory, "out")
+            If assemblyFile <> "" Then
+                assemblyFile = appDirectory & "\" & assemblyFile
+            Else
+                assemblyFile = appDirectory & "\bin\" & appName & ".dll"
+            End If
         End If
 
         ' Doc parser xml file location

@@ -6,6 +6,10 @@ Imports System.Text
 
 Namespace BaseClasses.Configuration
 
+    ''' <summary>The database connections and application settings of generated applications.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
+
     ''' <summary>
     ''' One database connection: its name, server type, server (for Access the .mdb file), database,
     ''' account and OLE DB provider. It is kept in configuration as a connection string

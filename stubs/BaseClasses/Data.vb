@@ -8,6 +8,10 @@ Imports System.Xml
 
 Namespace BaseClasses.Data
 
+    ''' <summary>The columns, table definitions and records of the data access classes.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
+
     <Serializable()>
     Public Class BaseColumn
 

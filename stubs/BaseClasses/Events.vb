@@ -6,6 +6,10 @@ Imports System.Runtime.CompilerServices
 
 Namespace BaseClasses
 
+    ''' <summary>The event-binding interfaces of generated pages and their registration.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
+
     ''' <summary>A control that raises application events.</summary>
     Public Interface IEventProducer
     End Interface

@@ -10,6 +10,10 @@ Imports BaseClasses.Data.SqlProvider
 
 Namespace GalvaVik.Base
 
+    ''' <summary>The markers shared by the classes of the runtime library under the product's name.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
+
     ''' <summary>Marks a class of which the program keeps a single instance.</summary>
     Public Interface ISingleton
     End Interface
@@ -17,6 +21,10 @@ Namespace GalvaVik.Base
 End Namespace
 
 Namespace GalvaVik.Base.Data
+
+    ''' <summary>The base classes of generated table access and record classes.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
 
     <Serializable()>
     Public Class BaseColumn
@@ -260,6 +268,10 @@ Namespace GalvaVik.Base.Data
 End Namespace
 
 Namespace GalvaVik.Base.Data.SqlProvider
+
+    ''' <summary>The data adapter that runs a table's SQL through ADO.NET with parameters.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
 
     ''' <summary>
     ''' Runs a table's SQL on the connection named in the application's configuration (appSettings:

@@ -6,6 +6,10 @@ Imports System.Resources
 
 Namespace BaseClasses.Resources
 
+    ''' <summary>The message resources of generated applications.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
+
     ''' <summary>
     ''' Reads the resources baseName.resx (and baseName.culture.resx) of a folder, falling back from
     ''' a culture to its parents and then to the neutral file.
@@ -49,6 +53,10 @@ Namespace BaseClasses.Resources
 End Namespace
 
 Namespace BaseClasses.Web
+
+    ''' <summary>The web helpers of generated pages.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
 
     ''' <summary>
     ''' Writes .aspx markup: HTML and server control tags with their attributes, indented, and page

@@ -5,6 +5,10 @@ Imports System.Data.Common
 
 Namespace BaseClasses.Data.SqlProvider
 
+    ''' <summary>The SQL helpers, adapter metadata and transactions of the data access classes.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
+
     ''' <summary>What an adapter needs to know of its kind of database to write its SQL.</summary>
     <Serializable()>
     Public Class AdapterMetaData

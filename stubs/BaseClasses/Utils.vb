@@ -7,6 +7,10 @@ Imports System.Text
 
 Namespace BaseClasses.Utils
 
+    ''' <summary>String, file, network and other helpers.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
+
     Public Class StringUtils
 
         Public Shared Function InvariantUCase(ByVal s As String) As String

@@ -6,6 +6,10 @@ Imports System.Web
 
 Namespace BaseClasses.Web.UI.WebControls
 
+    ''' <summary>The controls generated pages carry, such as the page settings control.</summary>
+    Friend NotInheritable Class NamespaceDoc
+    End Class
+
     ''' <summary>
     ''' The page's permission: LoginRequired holds "" (everyone), NOT_ANONYMOUS (signed-in users),
     ''' ANONYMOUS (users not signed in), NO_ACCESS (no one) or role names, separated by ";". A user

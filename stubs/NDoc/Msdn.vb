@@ -71,6 +71,8 @@ Namespace NDoc.Documenter.Msdn
                 Dim byNamespace As New SortedDictionary(Of String, List(Of Type))(StringComparer.Ordinal)
                 For Each t As Type In LoadTypes(slashDoc.AssemblyFilename)
                     If Not IsDocumented(t) Then Continue For
+                    ' A NamespaceDoc class only carries its namespace's summary.
+                    If _config.UseNamespaceDocSummaries AndAlso t.Name = "NamespaceDoc" Then Continue For
                     Dim ns As String = If(t.Namespace, "")
                     If Not byNamespace.ContainsKey(ns) Then byNamespace(ns) = New List(Of Type)
                     byNamespace(ns).Add(t)
@@ -78,6 +80,7 @@ Namespace NDoc.Documenter.Msdn
                 For Each ns As String In byNamespace.Keys
                     Dim nsSummary As String = Nothing
                     docs.TryGetValue("N:" & ns, nsSummary)
+                    If String.IsNullOrEmpty(nsSummary) AndAlso _config.UseNamespaceDocSummaries Then docs.TryGetValue("T:" & If(ns = "", "", ns & ".") & "NamespaceDoc", nsSummary)
                     If _config.SkipNamespacesWithoutSummaries AndAlso String.IsNullOrEmpty(nsSummary) Then Continue For
                     index.Append("<h2>").Append(Encode(ns)).Append("</h2>")
                     If _config.UseNamespaceDocSummaries AndAlso Not String.IsNullOrEmpty(nsSummary) Then index.Append("<p>").Append(Encode(nsSummary)).Append("</p>")
@@ -173,9 +176,15 @@ Namespace NDoc.Documenter.Msdn
         ' The /doc file's member summaries by id (T:, M:, P:, F:, E:, N:).
         Private Shared Function ReadSummaries(ByVal xmlFile As String) As Dictionary(Of String, String)
             Dim result As New Dictionary(Of String, String)(StringComparer.Ordinal)
-            If String.IsNullOrEmpty(xmlFile) OrElse Not File.Exists(xmlFile) Then Return result
+            If String.IsNullOrEmpty(xmlFile) Then Return result
             Dim doc As New XmlDocument()
-            doc.Load(xmlFile)
+            ' Loaded without asking File.Exists first: under Mono's MONO_IOMAP, File.Exists misses a
+            ' file in "bin" when the folder is there as both bin and Bin, which opening still finds.
+            Try
+                doc.Load(xmlFile)
+            Catch ex As IOException
+                Return result
+            End Try
             For Each member As XmlElement In doc.SelectNodes("/doc/members/member")
                 Dim summary As XmlNode = member.SelectSingleNode("summary")
                 If summary IsNot Nothing Then result(member.GetAttribute("name")) = summary.InnerText.Trim()

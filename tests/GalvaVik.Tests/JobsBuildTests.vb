@@ -165,6 +165,67 @@ Public Class JobsBuildTests
     ' template with its build files, and the data access classes of a table build.
     <Fact>
     Public Sub TheTableClassesOfANewApplicationOnTheDefaultFrameworkBuild()
+        WriteCustomersTableClasses()
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+            Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
+        End Using
+    End Sub
+
+    ' Build > Generate Documentation on the built application writes the help pages of its classes
+    ' (Index.html and a page a type, with the summaries of the code) from the assembly the build made.
+    <Fact>
+    Public Sub GenerateDocumentationWritesThePagesOfTheBuiltApplicationsClasses()
+        WriteCustomersTableClasses()
+        ' The folder opening the application makes (DesignerContext.OpenApplicationByDirectory).
+        Directory.CreateDirectory(Path.Combine(_app, "bin"))
+        DesignerSettings.Current.ViewBuildDialog = False
+        Dim currentDirectory As String = Directory.GetCurrentDirectory()
+        SessionState.Item("AppNamespace") = "Shop"
+        Try
+            Using form As MainForm = ShownMainForm()
+                form.miBuild_Build.PerformClick()
+                WaitForBuild()
+                Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
+                form.miBuild_GenerateDocumentation.PerformClick()
+                Dim page As String = Path.Combine(_app, "doc", "Shop.BaseCustomersRecord.html")
+                Assert.True(File.Exists(page), form.objOutputArea.Text)
+                Assert.Contains("One row of the Customers table", File.ReadAllText(page))
+                Assert.Contains("Shop.BaseCustomersRecord.html", File.ReadAllText(Path.Combine(_app, "doc", "Index.html")))
+            End Using
+        Finally
+            SessionState.Remove("AppNamespace")
+            Directory.SetCurrentDirectory(currentDirectory)
+        End Try
+    End Sub
+
+    ' Build > Generate Base Class Documentation writes the pages of the BaseClasses library the
+    ' designer ships, from its sources in the install root, into Help\BaseClassesDoc.
+    <Fact>
+    Public Sub GenerateBaseClassDocumentationWritesThePagesOfTheShippedBaseClasses()
+        Dim docFolder As String = SharedUtils.GetDesignerPath("Help", "BaseClassesDoc")
+        Dim currentDirectory As String = Directory.GetCurrentDirectory()
+        Try
+            Using form As MainForm = ShownMainForm()
+                form.miBuild_GenerateBaseClassDocumentation.PerformClick()
+                Dim page As String = Path.Combine(docFolder, "BaseClasses.Web.UI.WebControls.BasePageSettings.html")
+                Assert.True(File.Exists(page), form.objOutputArea.Text)
+                Assert.Contains("LoginRequired holds", File.ReadAllText(page))
+                Dim index As String = File.ReadAllText(Path.Combine(docFolder, "Index.html"))
+                Assert.Contains("<p>String, file, network and other helpers.</p>", index)
+                Assert.Contains("GalvaVik.Base.Data.PhysicalRecord.html"">PhysicalRecord</a> The base of a generated record class", index)
+            End Using
+        Finally
+            Directory.SetCurrentDirectory(currentDirectory)
+            Directory.Delete(docFolder, True)
+        End Try
+    End Sub
+
+    ' Writes the Customers table's definition and its data access classes into the application on
+    ' the wizard's default framework, whose project template has the build files.
+    Private Sub WriteCustomersTableClasses()
         Dim format As ApplicationProjectBuilder.ProjectFileFormatValue = ApplicationProjectBuilder.MapFrameworkToFormat(
             DesignerSettings.GetFrameworkFromString(DesignerSettings.GetFrameworkString(DesignerSettings.WhichFrameworkVersion.CurrentDesignerWindowsVersion)))
         Assert.True(File.Exists(Path.Combine(DesignerUtilities.GetProjectTemplatePath(System.Management.CodeLanguage.VB, format), "CompileApplication.rsp")))
@@ -177,12 +238,6 @@ Public Class JobsBuildTests
         Call New DataAccessBuilder(DataAccessBuilder.CreateCacheEntry("Customers", tbf), Nothing, templates,
                                    Path.Combine(_app, "App_Code", "Data Access Layer"), Path.Combine(_app, "App_Code", "Business Layer")).Build()
         SessionState.Remove("AppNamespace")
-        DesignerSettings.Current.ViewBuildDialog = False
-        Using form As MainForm = ShownMainForm()
-            form.miBuild_Build.PerformClick()
-            WaitForBuild()
-            Assert.True(MainForm.buildSuccessMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
-        End Using
     End Sub
 
     <Fact>

@@ -59,7 +59,8 @@ Partial Friend Class MainForm
 
     ''' <summary>
     ''' Build &gt; Generate Base Class Documentation: the same for the BaseClasses library the
-    ''' designer ships, written to Help\BaseClassesDoc where Customize &gt; Base Classes looks first.
+    ''' designer ships (its sources in the install root's BaseClasses folder), written to
+    ''' Help\BaseClassesDoc. Customize &gt; Base Classes Documentation opens the online pages.
     ''' </summary>
     Private Sub OnGenerateBaseClassDocumentationClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_GenerateBaseClassDocumentation.Click
         Dim generator As New DocumentationGenerator()
@@ -67,7 +68,8 @@ Partial Friend Class MainForm
         Dim baseClassesDirectory As String = DesignerUtilities.GetBaseClassesPath("", "")
         Cursor.Current = Cursors.WaitCursor
         Try
-            generator.ExtractVBComments(baseClassesDirectory, "BaseClasses", "BaseClasses", recipient)
+            ' Its sources declare their namespaces in full (it is compiled with no root namespace).
+            generator.ExtractVBComments(baseClassesDirectory, "BaseClasses", "", recipient)
             generator.Generate(baseClassesDirectory, ApplicationProjectBuilder.GetProjectFileFormat().ToString(), "BaseClasses", _
                 SharedUtils.GetDesignerPath("Help", "BaseClassesDoc"), recipient)
         Catch ex As Exception
