@@ -1343,6 +1343,8 @@ Partial Friend Class WizardHelpers
         AppInfoSettings.GetApplicationSettings()
 
         If isEditMode Then
+            ' The open application's virtual directory is read from the session (as an open sets it).
+            SessionState.Item("AppVirtualDirectory") = appVirtualDir
             ' Track Changes
             MessageHub.PostMessage(MessageHub.MessageLevel.Information, "Updated application information file AppInfo.xml.", MessageHub.MessagePriority.Trace, True)
         Else

@@ -521,9 +521,9 @@ Namespace DesignerUI
         <System.Runtime.CompilerServices.IndexerName("SchemaMgr")> _
         Public ReadOnly Property SchemaMgr(ByVal reset As Boolean) As SchemaManager
             Get
-                ' Cached until reset is True. Edit mode builds a manager without an application
-                ' name, while new-application mode passes AppName. AppName needs the information
-                ' step to be registered.
+                ' Cached until reset is True. Edit mode works on the open application's tables (the
+                ' designer's manager, read again from the application), while new-application mode
+                ' builds one with AppName. AppName needs the information step to be registered.
                 If Not _SchemaMgr Is Nothing AndAlso reset = False Then
                     Return _SchemaMgr
                 End If
@@ -533,7 +533,8 @@ Namespace DesignerUI
                 Dim manager As SchemaManager
                 If Me.Mode = EditMode.EditAppliction Then
                     ' Edit mode because you open a layout file.
-                    manager = New SchemaManager()
+                    Common.LoadLinkedTables()
+                    manager = Common.SchemaMgr
                 Else 'New app
                     manager = New SchemaManager(Me.AppName)
                 End If
@@ -992,6 +993,14 @@ Namespace DesignerUI
             Loop
             Return Nothing
         End Function
+
+        ''' <summary>
+        ''' Finish from any step: FinishStep validates (and saves) each step in turn, the current
+        ''' one among them, and the finish step then closes the wizard.
+        ''' </summary>
+        Protected Overrides Sub OnFinishClicked(ByVal e As System.EventArgs)
+            FinishStep()
+        End Sub
 
         Public Overrides Sub FinishStep()
             ' The wizard's parent must be an AppWizardDialog or this cast throws.

@@ -13,6 +13,8 @@ Partial Public Class FinishStep
         Me.IsEditMode = isEditMode
         ' Back from this step goes to the step named "Step4".
         PreviousStep = "Step4"
+        ' The step Finish leads to (AppWizard.GetFinishStep looks for it).
+        IsFinish = True
 
     End Sub
 

@@ -113,6 +113,32 @@ Public Class JobsAppTests
         Assert.Equal(language, AppInfoSettings.Current.GetOptionString("Culture", Nothing, ""))
     End Sub
 
+    ' File > Open Application, then File > Recent Applications: the Application Explorer shows
+    ' the application just opened, not the one open before.
+    <Fact>
+    Public Sub OpeningAnotherApplicationShowsItsOwnTree()
+        Dim messages As New List(Of String)
+        Dim otherDir As String = _root & "\Other"
+        Using form As MainForm = ShowMainWindowWithShopOpen()
+            WizardHelpers.ApplyDelegate.Invoke(False, "Other", "Other", otherDir, "Other", System.Management.CodeLanguage.VB, "Kilimanjaro", "en-US", "en-US", False,
+                                               DesignerSettings.WhichFrameworkVersion.V3_5, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, New AutoResetEvent(False), Nothing)
+            ApplicationFolderHelper.OpenApplication(otherDir, True)
+            WaitUntil(Function() Not ContextManager.IsUILocked, messages)
+            Assert.Equal("Other", WebConfigFolder(form))
+
+            form.miFile_RecentApplications.MenuItems.Cast(Of MenuItem)().First(Function(item) item.Text.EndsWith(_appDir)).PerformClick()
+            WaitUntil(Function() Not ContextManager.IsUILocked, messages)
+            Assert.Equal("Shop", WebConfigFolder(form))
+        End Using
+        Assert.Empty(messages)
+    End Sub
+
+    ' The folder of the Web.config the explorer lists among the application's pages.
+    Private Shared Function WebConfigFolder(ByVal form As MainForm) As String
+        Dim webConfig As TreeNode = form.objTreeView.PresentationLayerNode.Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "Web.config")
+        Return Path.GetFileName(Path.GetDirectoryName(CStr(webConfig.Tag).Replace("\"c, "/"c)))
+    End Function
+
     Private Shared Sub AnswerFramework20Warning()
         For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = ".NET Framework 2.0 Not Installed").ToArray()
             box.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Yes").PerformClick()
@@ -201,36 +227,18 @@ Public Class JobsAppTests
     ' business classes into the application, where the explorer and the build read them.
     <Fact>
     Public Sub TablesStepWritesTheDefinitionAndClassesOfEachChosenTable()
-        Execute("CREATE DATABASE " & _database)
-        Execute("CREATE TABLE " & _database & ".Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50))")
-        Execute("CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, FOREIGN KEY (CustomerID) REFERENCES " & _database & ".Customers (CustomerID))")
+        CreateShopDatabase()
         Dim messages As New List(Of String)
         Using form As MainForm = ShowMainWindowWithShopOpen()
-            ' The application's connection, kept as the Database Server step keeps it.
-            Dim connection As New DatabaseConnection()
-            connection.TypeOfServer = DatabaseConnection.ServerType.MySqlServer
-            connection.ConnectionName = "DatabaseShop1"
-            connection.DatabaseServer = "127.0.0.1"
-            connection.DatabaseName = _database
-            connection.UserName = "galvavik"
-            connection.Password = "galvavik"
-            Dim connections As New DatabaseConnectionManager()
-            connections.CheckConnection(connection)
+            Dim connection As DatabaseConnection = AddShopConnection()
             Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
                 wizard.Show()
                 ' The step's list of databases opens on the connection's database of its server.
                 Dim selection As DatabaseTableSelection = CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep).userDatabaseTableSelection
-                selection.Initialize(New DatabaseConnection() {connections.GetConnection("DatabaseShop1")}, wizard.SchemaMgr, New TableInfo() {}, False, False)
+                selection.Initialize(New DatabaseConnection() {connection}, wizard.SchemaMgr, New TableInfo() {}, False, False)
                 Assert.Equal("&Databases on 127.0.0.1:", selection.lblDatabases.Text)
                 Assert.Equal(_database, selection.treeServers.SelectedNode.Text)
-                Dim tables As New ArrayList()
-                For Each table As String In New String() {"Customers", "Orders"}
-                    tables.Add(New TableToManage(table, connections.GetConnection("DatabaseShop1"), False))
-                Next
-                Dim worker As New TableSelectionThread(wizard, CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep), tables)
-                worker.Start()
-                WaitUntil(Function() Not worker.WorkThread.IsAlive, messages)
-                Application.DoEvents()
+                LinkTables(wizard, messages, "Customers", "Orders")
             End Using
         End Using
         Assert.Empty(messages)
@@ -241,6 +249,42 @@ Public Class JobsAppTests
             Assert.True(File.Exists(Path.Combine(_appDir, "App_Code", "Business Layer", NamingPolicy.GetRecordClassFileName(table, System.Management.CodeLanguage.VB))))
         Next
         Assert.Equal(2, DesignerContext.GetApplicationTables(False).Count)
+    End Sub
+
+    ' The database: Customers, Orders (with a foreign key to Customers) and Products.
+    Private Sub CreateShopDatabase()
+        Execute("CREATE DATABASE " & _database)
+        Execute("CREATE TABLE " & _database & ".Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50))")
+        Execute("CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, FOREIGN KEY (CustomerID) REFERENCES " & _database & ".Customers (CustomerID))")
+        Execute("CREATE TABLE " & _database & ".Products (ProductID INT PRIMARY KEY, Title VARCHAR(50))")
+    End Sub
+
+    ' The open application's connection to the database, kept as the Database Server step keeps it.
+    Private Function AddShopConnection() As DatabaseConnection
+        Dim connection As New DatabaseConnection()
+        connection.TypeOfServer = DatabaseConnection.ServerType.MySqlServer
+        connection.ConnectionName = "DatabaseShop1"
+        connection.DatabaseServer = "127.0.0.1"
+        connection.DatabaseName = _database
+        connection.UserName = "galvavik"
+        connection.Password = "galvavik"
+        Dim connections As New DatabaseConnectionManager()
+        connections.CheckConnection(connection)
+        Return connections.GetConnection("DatabaseShop1")
+    End Function
+
+    ' What the Tables step's worker does with the tables chosen: each is linked to the open
+    ' application with its definition, classes and pages.
+    Private Shared Sub LinkTables(ByVal wizard As AppWizard, ByVal messages As List(Of String), ByVal ParamArray tableNames As String())
+        Dim connection As DatabaseConnection = New DatabaseConnectionManager().GetConnection("DatabaseShop1")
+        Dim tables As New ArrayList()
+        For Each table As String In tableNames
+            tables.Add(New TableToManage(table, connection, False))
+        Next
+        Dim worker As New TableSelectionThread(wizard, CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep), tables)
+        worker.Start()
+        WaitUntil(Function() Not worker.WorkThread.IsAlive, messages)
+        Application.DoEvents()
     End Sub
 
     ' Finish > Build and Run: a build that fails (here: no application is open) is reported as
@@ -301,6 +345,65 @@ Public Class JobsAppTests
         Assert.Equal("fr-FR", settings.GetOptionString("UICulture", Nothing, ""))
         Assert.Equal("de-DE", settings.GetOptionString("Culture", Nothing, ""))
         Assert.Equal("<configuration />", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
+    End Sub
+
+    ' Tools > Application Wizard on the open application: the wizard shows the tables linked to
+    ' it; Finish from its first step saves a new virtual directory and a table added and closes
+    ' the wizard; opened again, the wizard shows both.
+    <Fact>
+    Public Sub ApplicationWizardFinishSavesTheChangesAndTheyStay()
+        CreateShopDatabase()
+        Dim messages As New List(Of String)
+        Dim linked As String() = Nothing
+        Dim reopened As String() = Nothing
+        Dim virtualDirectory As String = Nothing
+        Using form As MainForm = ShowMainWindowWithShopOpen()
+            AddShopConnection()
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+                wizard.Show()
+                LinkTables(wizard, messages, "Customers", "Orders")
+            End Using
+            ' A wizard that does not close is closed after 60 s, so the test ends.
+            Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 60000, 5000),
+                  answer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf AnswerFramework20Warning)), Nothing, 3000, 1000)
+                WhenWizardShown(Sub(wizard)
+                                    Dim tables As TableSelectionStep = CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep)
+                                    linked = tables.GetSelectedTables().Select(Function(table) table.TableName).OrderBy(Function(name) name).ToArray()
+                                    tables.userDatabaseTableSelection.AddToSelectedTree(New TableInfo("127.0.0.1", _database, "Products", "Products", TableDefinition2.TABLETYPES.GENERIC))
+                                    CType(wizard.GetCurrentStep(), ApplicationInfoStep).txtAppVirtualDirectory.Text = "ShopWeb"
+                                    wizard.FinishButton.PerformClick()
+                                End Sub)
+                form.miTools_ApplicationWizard.PerformClick()
+                Assert.Empty(Application.OpenForms.OfType(Of AppWizardDialog)())
+                Assert.Equal("ShopWeb", AppInfoSettings.GetApplicationSettings(_appDir).GetOptionString("VirtualDirectory", Nothing, ""))
+
+                WhenWizardShown(Sub(wizard)
+                                    virtualDirectory = CType(wizard.GetCurrentStep(), ApplicationInfoStep).txtAppVirtualDirectory.Text
+                                    Dim tables As TableSelectionStep = CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep)
+                                    reopened = tables.GetSelectedTables().Select(Function(table) table.TableName).OrderBy(Function(name) name).ToArray()
+                                    wizard.CancelButton.PerformClick()
+                                End Sub)
+                form.miTools_ApplicationWizard.PerformClick()
+            End Using
+        End Using
+        Assert.Empty(messages)
+        Assert.Equal(New String() {"Customers", "Orders"}, linked)
+        Assert.Equal("ShopWeb", virtualDirectory)
+        Assert.Equal(New String() {"Customers", "Orders", "Products"}, reopened)
+        Assert.True(File.Exists(Path.Combine(_appDir, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Products"))))
+    End Sub
+
+    ' Runs act on the Application Wizard once its dialog is open (the dialog is modal).
+    Private Shared Sub WhenWizardShown(ByVal act As Action(Of AppWizard))
+        Dim timer As New System.Windows.Forms.Timer()
+        timer.Interval = 500
+        AddHandler timer.Tick, Sub()
+                                   Dim open As AppWizardDialog = Application.OpenForms.OfType(Of AppWizardDialog)().FirstOrDefault()
+                                   If open Is Nothing Then Return
+                                   timer.Dispose()
+                                   act(open.WizardRef)
+                               End Sub
+        timer.Start()
     End Sub
 
 End Class

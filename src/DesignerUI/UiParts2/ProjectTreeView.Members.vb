@@ -67,10 +67,13 @@ Namespace DesignerUI
         ''' <summary>
         ''' Loads the tree again from the application: an empty tree gets its layers first (the
         ''' pages of the application folder, the business and data access code, the databases with
-        ''' their tables). The selected node stays selected when it is still there.
+        ''' their tables). A tree of another application (opened or made since) is cleared first.
+        ''' The selected node stays selected when it is still there.
         ''' </summary>
         Friend Sub RefreshTree()
             If RefreshSuspended OrElse Not ApplicationFolderHelper.IsApplicationLoaded() Then Return
+            If String.Compare(CurrentPath, SharedUtils.GetApplicationDirectory(), True) <> 0 Then ClearTree()
+            CurrentPath = SharedUtils.GetApplicationDirectory()
             Dim selected As TypedTreeNode = FindSelectedNode()
             If Nodes.Count = 0 Then
                 PagesNodeField = AddNode(Nothing, PresentationLayerName, TreeImage.folder_aspx_gif, TreeImage.folder_aspx_gif, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active)
