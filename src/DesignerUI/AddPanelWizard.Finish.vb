@@ -27,7 +27,9 @@ Namespace DesignerUI
     ''' <summary>
     ''' Adds the panel of the definition chosen to the page: its markup (the definition's template)
     ''' goes into the page's layout, at the end of its content, and the page's component
-    ''' definition gets a compositor for it, named after its kind (ShowTablePanel1, ...).
+    ''' definition gets a compositor for it, named after its kind (ShowTablePanel1, ...). The
+    ''' markup stands in a group tag of the compositor's name, as the page editor's save keeps
+    ''' only the compositors whose tag is on the page.
     ''' </summary>
     Private Sub AddPanel()
       Dim definitionFile As FileInfo = CType(SelectionStep.SelectedPageNode.Tag, FileInfo)
@@ -58,10 +60,11 @@ Namespace DesignerUI
                                                  End Function)
 
       Dim number As Integer = 1
-      While ComponentDef.IsCompositorExisting(kind & "Panel" & number)
+      While ComponentDef.IsCompositorExisting(kind & "Panel" & number) OrElse page.MasterDictionary.ContainsKey((kind & "Panel" & number).ToUpperInvariant())
         number += 1
       End While
       Dim panelName As String = kind & "Panel" & number
+      panelHtml = "<GEN:GROUP NAME=""" & panelName & """>" & panelHtml & "</GEN:GROUP>"
       Dim panel As New ComponentAttributeGroup(panelName, SelectionStep.SelectedPageNode.Text)
       panel.CreateOrUpdateAttribute("Template", DesignerUtilities.GetPageDefinitionsPath("", definitionFile.Name).Substring(SharedUtils.GetCodePath().Length + 1))
       ComponentDef.AddCompositor(panelName, panel)

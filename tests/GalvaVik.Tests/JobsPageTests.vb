@@ -216,6 +216,24 @@ Public Class JobsPageTests
         Assert.Contains("<GEN:CONTROL NAME=""RecordFields1"" />", html)
     End Sub
 
+    ' Job 14, then an edit of the page (its panel's Buttons deleted in Page Panels) and File >
+    ' Save: the page editor drops the compositors whose tag is not on the page; the added panel's
+    ' compositor names its tag, so the page keeps both, also when opened again.
+    <Fact>
+    Public Sub NewPanelIsKeptWhenThePageIsSaved()
+        Dim layout As String = AddShowRecordPanelByMenu(Nothing)
+        Dim tree As TreeView = _form.objPageConfigurator.PageTree
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Buttons")
+        _form.miEdit_Delete.PerformClick()
+        _form.miFile_Save.PerformClick()
+
+        Dim definition As New ComponentDefinitions.ComponentDefinition(IO.Path.ChangeExtension(layout, ".xml"))
+        Assert.True(definition.IsCompositorExisting("ShowRecordPanel1"))
+        Dim html As String = IO.File.ReadAllText(layout)
+        Assert.Contains("<GEN:GROUP NAME=""ShowRecordPanel1"">", html)
+        Assert.DoesNotContain("NAME=""Buttons""", html)
+    End Sub
+
     ' File > New > Panel on the page of the layout (Nothing: a page OrdersPage of the open
     ' application), selected in the Application Explorer: a Show Record panel chosen and Finish.
     ' Returns the layout.
