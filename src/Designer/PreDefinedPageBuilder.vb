@@ -345,12 +345,15 @@ Namespace Designer
 
         ''' <summary>
         ''' The URL is built from the last folder name of the layout directory and the page name
-        ''' with ".aspx", e.g. "Orders" and "SignIn.aspx".
+        ''' with ".aspx", e.g. "Orders" and "SignIn.aspx". It goes into the application settings
+        ''' and into the Login setting of Web.config, which the application and Tools > Configure
+        ''' Start Page read.
         ''' </summary>
         Private Sub SetApplicationSignInPage()
             Dim pageUrl As String = DesignerUtilities.CombinePath(Path.GetFileName(Me.PreDefinedPageProps.DestinationLayoutPageDirectory), Me.PreDefinedPageProps.DestinationLayoutPageName & ".aspx")
             Dim template As String = Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.FilePath
             ApplicationFunctions.SetSignInPage(pageUrl)
+            DesignerContext.SetConfigValueKey6(pageUrl)
             ApplicationFunctions.SetSignInTemplate(template)
         End Sub
 

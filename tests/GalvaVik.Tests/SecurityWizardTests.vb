@@ -124,6 +124,7 @@ Public Class SecurityWizardTests
             Assert.Contains("key=""ProprietorySecurity"" value=""ProprietorySecurity""", settings)
             Assert.Contains("key=""ProprietoryRoles"" value=""ProprietoryRoles""", settings)
             Assert.Contains("key=""UserIdentityTableClassName"" value=""Shop.UsersTable,Shop""", settings)
+            Assert.Contains("key=""Login"" value=""Security/SignIn.aspx""", settings)
             Dim signIn As String = File.ReadAllText(Path.Combine(app, "Security", "SignIn.html"))
             Assert.Contains("<GEN:CONTROL NAME=""PageHeader"" />", signIn)
             Assert.Contains("<GEN:TEXTBOX NAME=""Password"" />", signIn)
@@ -147,6 +148,40 @@ Public Class SecurityWizardTests
                 command.ExecuteNonQuery()
             End Using
         End Using
+    End Sub
+
+    ' The sign-in page the wizard's Finish builds (CreateSignInPage: a page of the Sign In kind in
+    ' the Security folder) is the one the application sends users to: Web.config's Login names it,
+    ' and Tools > Configure Start Page shows it as the Sign In page and its OK keeps it.
+    <Fact>
+    Public Sub SignInPageIsNamedInWebConfigAndConfigureStartPage()
+        Dim app As String = TempFolder()
+        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings /></configuration>")
+        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
+        SessionState.Item("AppDirectory") = app
+        Try
+            AppInfoSettings.GetApplicationSettings()
+            Dim page As New PreDefinedPageProperties()
+            page.DestinationDirectory = "Security"
+            page.ApplicationSourceDirectory = app
+            page.DestinationLayoutPageName = "SignIn"
+            page.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.GetBlankApplicationPageTemplate("Kilimanjaro").FilePath
+            page.PanelProps.PanelTemplateObj.FilePath = "Sign In.html"
+            page.PanelProps.PanelTemplateObj.PanelType = "Sign In"
+            Call New PreDefinedPageBuilder(page, Nothing).Process()
+
+            Assert.Contains("key=""Login"" value=""Security/SignIn.aspx""", File.ReadAllText(Path.Combine(app, "Web.config")))
+            Using form As New StartPageSettingsForm()
+                form.Show()
+                Assert.Equal("Security/SignIn.aspx", form._signInPageComboBox.Text)
+                form._okButton.PerformClick()
+            End Using
+            Assert.Equal("Security/SignIn.aspx", DesignerContext.GetConfigValueKey6())
+            Assert.Equal("Security/SignIn.aspx", ApplicationFunctions.GetSignInPage())
+        Finally
+            SessionState.Remove("AppDirectory")
+            Directory.Delete(app, True)
+        End Try
     End Sub
 
     ' The "Grant access to" panel of the page security step gives the code the wizard writes into
