@@ -212,13 +212,15 @@ Partial Friend Class CodeTelescopeControl
 
     ''' <summary>
     ''' The documentation comment (''' or ///) on the lines just above the declaration at that
-    ''' position, without its markers and tags; "" when there is none.
+    ''' position, and above its attribute lines (&lt;System.Serializable()&gt; _, [Serializable]),
+    ''' without its markers and tags; "" when there is none.
     ''' </summary>
     Friend Shared Function GetDocumentation(ByVal code As String, ByVal position As Integer) As String
         Dim lines As String() = code.Substring(0, Math.Max(0, Math.Min(position, code.Length))).Replace(vbCr, "").Split(ControlChars.Lf)
         Dim doc As New List(Of String)
         For index As Integer = lines.Length - 2 To 0 Step -1
             Dim line As String = lines(index).Trim()
+            If doc.Count = 0 AndAlso (line.StartsWith("<") OrElse line.StartsWith("[")) Then Continue For
             If Not (line.StartsWith("'''") OrElse line.StartsWith("///")) Then Exit For
             doc.Insert(0, System.Text.RegularExpressions.Regex.Replace(line.Substring(3), "<[^>]*>", "").Trim())
         Next

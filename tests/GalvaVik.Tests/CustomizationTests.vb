@@ -86,6 +86,31 @@ Public Class CustomizationTests
         End Try
     End Sub
 
+    ' Job 35 on a generated class: its documentation comment stands above its attribute line
+    ' (<System.Serializable()> _), which does not hide it.
+    <Fact>
+    Public Sub CodeDocumentationOfAClassIsReadAboveItsAttributes()
+        Dim app As String = Path.Combine(Path.GetTempPath(), "gvtele_" & Guid.NewGuid().ToString("N").Substring(0, 10))
+        Directory.CreateDirectory(Path.Combine(app, "App_Code", "Business Layer"))
+        File.WriteAllText(Path.Combine(app, "App_Code", "Business Layer", "BaseCustomersRecord.vb"), "''' <summary>" & vbCrLf & _
+            "''' One row of the Customers table." & vbCrLf & "''' </summary>" & vbCrLf & "<System.Serializable()> _" & vbCrLf & _
+            "Public Class BaseCustomersRecord" & vbCrLf & "End Class" & vbCrLf)
+        SessionState.Item("AppDirectory") = app
+        Try
+            Using form As New MainForm(New String() {})
+                form.Show()
+                form.miCustomize_CodeTelescope.PerformClick()
+                Dim telescope As CodeTelescopeControl = FindControls(Of CodeTelescopeControl)(form).Single()
+                Dim layer As TreeNode = telescope._navTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Data Access Layer")
+                telescope._navTree.SelectedNode = layer.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "BaseCustomersRecord")
+                Assert.EndsWith("BaseCustomersRecord: One row of the Customers table.", telescope._browserLabel.Text)
+            End Using
+        Finally
+            SessionState.Remove("AppDirectory")
+            Directory.Delete(app, True)
+        End Try
+    End Sub
+
     Private Shared Function FindControls(Of T As Control)(ByVal parent As Control) As IEnumerable(Of T)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) If(TypeOf c Is T, New T() {CType(c, T)}, FindControls(Of T)(c)))
     End Function
