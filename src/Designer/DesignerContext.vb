@@ -1356,9 +1356,9 @@ Namespace Designer
             Dim languagePagePath As String = appDirectory & "\Language\SetLanguagePage.xml"
             isVertical = False
             menuStyle = CStr(AppInfoSettings.Current.GetOptionValue("MenuStyle", "NewAppOptions/MenuControls"))
-            If menuStyle.Equals("Vertical") Then
+            If menuStyle = "Vertical" Then
                 isVertical = True
-            ElseIf menuStyle.Equals("DefaultToTheme") Then
+            ElseIf menuStyle = "DefaultToTheme" Then
                 isVertical = IsThemeMenuVertical(appDirectory)
             End If
             If File.Exists(languagePagePath) AndAlso MigrationHelpers.CheckIfSaveSuccess(languagePagePath, False, True, "saved") Then

@@ -192,8 +192,8 @@ Namespace Designer
                     ' Web.Config that cannot be written is queued. Web.Config can be queued once
                     ' for each matching connection.
                     If DeferWrites = True Then
-                        If Not MigrationHelpers.CheckIfSaveSuccess(ProjectPath & "\Web.Config", False, False, "saved") Then
-                            PendingFiles.Add(ProjectPath & "\Web.Config")
+                        If Not MigrationHelpers.CheckIfSaveSuccess(ProjectPath & "\Web.config", False, False, "saved") Then
+                            PendingFiles.Add(ProjectPath & "\Web.config")
                         End If
                     Else
                         dbConfig.Provider = Nothing
@@ -424,8 +424,9 @@ Namespace Designer
 
         Private Sub CopyStyleFiles()
             ' This removes every Styles\Style.* file, such as Style.css and Style.LeftToRight.css.
-            ' Styles.css and BaseStyles.css do not match the pattern. GetFiles throws if the
-            ' Styles folder is missing.
+            ' Styles.css and BaseStyles.css do not match the pattern. Without a Styles folder there
+            ' is none.
+            If Not Directory.Exists(Me.ProjectPath & "\Styles") Then Return
             Dim files() As String =
             System.IO.Directory.GetFiles(Me.ProjectPath & "\Styles\", "Style.*")
 
@@ -630,6 +631,7 @@ Namespace Designer
         End Sub
 
         Private Sub CopyBaseStyleFiles()
+            If Not Directory.Exists(Me.ProjectPath & "\Styles") Then Return
             Dim files() As String =
             System.IO.Directory.GetFiles(Me.ProjectPath & "\Styles\", "BaseStyles.*")
 

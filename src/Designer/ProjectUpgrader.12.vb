@@ -265,7 +265,7 @@ Namespace Designer
 		''' Web.Config must exist or File.Copy throws.
 		''' </summary>
 		Private Sub BackupWebConfig()
-			Dim moveTo_WebConfig As String = ProjectPath & "\Web.Config"
+			Dim moveTo_WebConfig As String = ProjectPath & "\Web.config"
 			Dim newWebConfig As String = moveTo_WebConfig & ".back"
 			DeleteFileIfExists(newWebConfig)
 			CopyFileForce(moveTo_WebConfig, newWebConfig)
@@ -728,11 +728,13 @@ Namespace Designer
 
 		''' <summary>
 		''' In a dry run every text is replaced by one fixed message, so callers that pass details
-		''' still only show progress.
+		''' still only show progress. Otherwise the text is also kept in the migration notes.
 		''' </summary>
 		Private Sub LogMessage(ByVal s As String)
 			If DeferWrites Then
 				s = "Preparing for migration: verifying files permission to be overwritten"
+			Else
+				MigrationNotes.AppendLine(s)
 			End If
 			If ContextValue IsNot Nothing Then
 				ContextValue.Invoke(Nothing, New StatusMessageEventArgs(s, MessageHub.MessageLevel.Information, MessageHub.MessagePriority.Normal))

@@ -160,8 +160,7 @@ Namespace Designer
 			extension = DesignerUtilities.GetCodeLanguageExtension(DesignerContext.GetCodeLanguage())
 			htmlSource = DesignerUtilities.GetProjectTemplateFolderName() & "\Shared\DateSelector.html"
 			htmlTarget = sharedFolder & "DateSelector.html"
-			Me.CopyFileForce(htmlSource, htmlTarget, True)
-			Me.LogCopy(htmlSource, htmlTarget)
+			Me.CopyFileIfExists(htmlSource, htmlTarget)
 			xmlSource = DesignerUtilities.GetProjectTemplateFolderName() & "\Shared\DateSelector.xml"
 			xmlTarget = sharedFolder & "DateSelector.xml"
 			Me.CopyFileIfExists(xmlSource, xmlTarget)

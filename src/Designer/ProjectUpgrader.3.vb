@@ -396,33 +396,25 @@ Namespace Designer
             Dim sourceUserControl As String = templatePath + "\Shared\BaseApplicationUserControl."
             Dim targetUserControl As String = ProjectPath + "\Shared\BaseApplicationUserControl."
             Dim language As CodeLanguage = AppInfoSettings.Current.GetCodeLanguageFromString()
-            ' For any other language, no base class files are copied.
+            ' For any other language, no base class files are copied, nor those the template lacks.
             If (language = CodeLanguage.CSharp) Then
-                FileCopy(sourcePage + "cs", targetPage + "cs")
-                LogCopy(sourcePage + "cs", targetPage + "cs")
+                CopyFileIfExists(sourcePage + "cs", targetPage + "cs")
                 ' Tokens are replaced in the copied target, never in the template.
                 ReplaceTemplateTokens(targetPage + "cs")
-                FileCopy(sourceRecordControl + "cs", targetRecordControl + "cs")
-                LogCopy(sourceRecordControl + "cs", targetRecordControl + "cs")
+                CopyFileIfExists(sourceRecordControl + "cs", targetRecordControl + "cs")
                 ReplaceTemplateTokens(targetRecordControl + "cs")
-                FileCopy(sourceTableControl + "cs", targetTableControl + "cs")
-                LogCopy(sourceTableControl + "cs", targetTableControl + "cs")
+                CopyFileIfExists(sourceTableControl + "cs", targetTableControl + "cs")
                 ReplaceTemplateTokens(targetTableControl + "cs")
-                FileCopy(sourceUserControl + "cs", targetUserControl + "cs")
-                LogCopy(sourceUserControl + "cs", targetUserControl + "cs")
+                CopyFileIfExists(sourceUserControl + "cs", targetUserControl + "cs")
                 ReplaceTemplateTokens(targetUserControl + "cs")
             ElseIf (language = CodeLanguage.VB) Then
-                FileCopy(sourcePage + "vb", targetPage + "vb")
-                LogCopy(sourcePage + "vb", targetPage + "vb")
+                CopyFileIfExists(sourcePage + "vb", targetPage + "vb")
                 ReplaceTemplateTokens(targetPage + "vb")
-                FileCopy(sourceRecordControl + "vb", targetRecordControl + "vb")
-                LogCopy(sourceRecordControl + "vb", targetRecordControl + "vb")
+                CopyFileIfExists(sourceRecordControl + "vb", targetRecordControl + "vb")
                 ReplaceTemplateTokens(targetRecordControl + "vb")
-                FileCopy(sourceTableControl + "vb", targetTableControl + "vb")
-                LogCopy(sourceTableControl + "vb", targetTableControl + "vb")
+                CopyFileIfExists(sourceTableControl + "vb", targetTableControl + "vb")
                 ReplaceTemplateTokens(targetTableControl + "vb")
-                FileCopy(sourceUserControl + "vb", targetUserControl + "vb")
-                LogCopy(sourceUserControl + "vb", targetUserControl + "vb")
+                CopyFileIfExists(sourceUserControl + "vb", targetUserControl + "vb")
                 ReplaceTemplateTokens(targetUserControl + "vb")
             End If
         End Sub

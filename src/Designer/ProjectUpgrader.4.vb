@@ -245,23 +245,28 @@ Namespace Designer
 
 			Dim applicationFile As String = DesignerUtilities.GetProjectTemplateFolderName() & "\ApplicationWebForm.js"
 			Dim ApplicationFileInTheme As String = Me.ProjectPath & "\ApplicationWebForm.js"
-			' Overwrites the project copy with the template version every time.
-			Me.CopyFileForce(applicationFile, ApplicationFileInTheme, True)
-			' Clearing read-only is skipped in deferred mode, where the copy is not made directly.
-			If Not DeferWrites Then
-				BaseClasses.Utils.FileUtils.SetFileReadOnly(ApplicationFileInTheme, False)
-			End If
+			' Overwrites the project copy with the template version every time (when the project
+			' template has the script).
+			If File.Exists(applicationFile) Then
+				Me.CopyFileForce(applicationFile, ApplicationFileInTheme, True)
+				' Clearing read-only is skipped in deferred mode, where the copy is not made directly.
+				If Not DeferWrites Then
+					BaseClasses.Utils.FileUtils.SetFileReadOnly(ApplicationFileInTheme, False)
+				End If
 
-			Me.LogCopy(applicationFile, ApplicationFileInTheme)
+				Me.LogCopy(applicationFile, ApplicationFileInTheme)
+			End If
 
 			Dim applicationUISpecificFile As String = DesignerUtilities.GetProjectTemplateFolderName() & "\ApplicationWebUIValidation.js"
 			Dim applicationUISpecificFileInTheme As String = Me.ProjectPath & "\ApplicationWebUIValidation.js"
-			Me.CopyFileForce(applicationUISpecificFile, applicationUISpecificFileInTheme, True)
-			If Not DeferWrites Then
-				BaseClasses.Utils.FileUtils.SetFileReadOnly(applicationUISpecificFileInTheme, False)
-			End If
+			If File.Exists(applicationUISpecificFile) Then
+				Me.CopyFileForce(applicationUISpecificFile, applicationUISpecificFileInTheme, True)
+				If Not DeferWrites Then
+					BaseClasses.Utils.FileUtils.SetFileReadOnly(applicationUISpecificFileInTheme, False)
+				End If
 
-			Me.LogCopy(applicationUISpecificFile, applicationUISpecificFileInTheme)
+				Me.LogCopy(applicationUISpecificFile, applicationUISpecificFileInTheme)
+			End If
 		End Sub
 
 		Private Function MigrateHtmlPage2(ByVal fileName As String, ByVal fileContentsStringBuilder As StringBuilder) As Boolean

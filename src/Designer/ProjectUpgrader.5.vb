@@ -353,7 +353,7 @@ Namespace Designer
 		Friend Sub RemoveEnterKeyCaptureTags()
 			' The start page setting becomes a project-relative html path, so "Shared/SignIn.aspx"
 			' becomes "shared\signin.html".
-			Dim requestPath As String = StringUtils.InvariantLCase(DesignerContext.GetConfigValueKey6()).Replace("/", "\").Replace(".aspx", ".html")
+			Dim requestPath As String = StringUtils.InvariantLCase(If(DesignerContext.GetConfigValueKey6(), "")).Replace("/", "\").Replace(".aspx", ".html")
 			' A blank start page setting leaves every file untouched.
 			If requestPath.Trim <> "" Then
 				Dim defaultLanguage As String = DesignerContext.GetApplicationShortName()
@@ -373,11 +373,11 @@ Namespace Designer
 		''' queued under DeferWrites. The config settings change only on the non-deferred path.
 		''' </summary>
 		Friend Function MoveSharedPagesToSecurity() As Boolean
-			Dim requestPath As String = StringUtils.InvariantLCase(DesignerContext.GetConfigValueKey6()).Replace("/", "\").Replace(".aspx", ".html")
+			Dim requestPath As String = StringUtils.InvariantLCase(If(DesignerContext.GetConfigValueKey6(), "")).Replace("/", "\").Replace(".aspx", ".html")
 			Dim defaultLanguage As String = DesignerContext.GetApplicationShortName()
 			requestPath = requestPath.Replace("\" & defaultLanguage, "")
 
-			Dim webConfigFileShared As String = Me.ProjectPath & "\Web.Config"
+			Dim webConfigFileShared As String = Me.ProjectPath & "\Web.config"
 			Dim rtlDone As Boolean = False
 			' Only pages configured under a shared folder are moved. Others keep their location
 			' and settings.
@@ -433,7 +433,7 @@ Namespace Designer
 				End If
 			End If
 
-			Dim errorPageName As String = StringUtils.InvariantLCase(DesignerContext.GetConfigValueKey7()).Replace("/", "\").Replace(".aspx", ".html")
+			Dim errorPageName As String = StringUtils.InvariantLCase(If(DesignerContext.GetConfigValueKey7(), "")).Replace("/", "\").Replace(".aspx", ".html")
 			If StringUtils.InvariantLCase(errorPageName).IndexOf(StringUtils.InvariantLCase("shared\"), StringComparison.InvariantCulture) > -1 Then
 				Dim sharedFileName As New IO.FileInfo(errorPageName)
 				Dim startPageName As String = sharedFileName.Name

@@ -22,7 +22,7 @@ Namespace Designer
             ' this document's name table.
             nsmgr.AddNamespace("GEN", GalvaVik.Designer.ImlParser.IsdXmlSerializer.NameSpaceUri)
 
-            Dim currentref As String = GalvaVik.Designer.DesignerContext.GetConfigValueKey6()
+            Dim currentref As String = If(GalvaVik.Designer.DesignerContext.GetConfigValueKey6(), "")
             ' For example, "/Security/SignIn.aspx" becomes "security\signin.html". The leading
             ' backslash is dropped so that joining it to ProjectPath does not double the
             ' separator.

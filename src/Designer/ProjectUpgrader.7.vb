@@ -227,7 +227,7 @@ Partial Friend Class ProjectUpgrader
   End Sub
 
   Private Sub UpgradeWebConfig()
-    Dim applicationConfigFile As String = String.Concat(ProjectPath, "\", "Web.Config")
+    Dim applicationConfigFile As String = String.Concat(ProjectPath, "\", "Web.config")
     If DeferWrites Then
       ' The same deferral rule applies as for definition files.
       If Not DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(applicationConfigFile, False, False, "saved") Then

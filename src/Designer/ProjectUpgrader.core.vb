@@ -32,7 +32,7 @@ Partial Friend Class ProjectUpgrader
     ''' <summary>
     ''' Loads the application's settings and runs every upgrade step, oldest first; each step
     ''' checks the application's version itself and does nothing for a newer one. At the end the
-    ''' application carries this program's version.
+    ''' application carries this program's version, and what was done is in MigrationNotes.txt.
     ''' </summary>
     Friend Sub MigrateApplication()
         LoadApplicationSettings()
@@ -63,6 +63,8 @@ Partial Friend Class ProjectUpgrader
         AppInfoSettings.Current.SetOptionValue("Version", SharedUtils.GetVersionMajorMinorBuild(), Nothing)
         AppInfoSettings.Current.SaveAppSettings()
         LogMessage("Migrated " & ProjectPath & " to version " & TargetVersion.ToString())
+        ' The notes the migration wizard's Finish step shows.
+        File.WriteAllText(ProjectPath & MigrationNotesFileName, MigrationNotes.ToString(), System.Text.Encoding.UTF8)
     End Sub
 
     ''' <summary>

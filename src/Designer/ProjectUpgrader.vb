@@ -36,6 +36,9 @@ Partial Class ProjectUpgrader
 
     Friend MigrationApplied As Boolean
 
+    ''' <summary>What the migration did, line by line (LogMessage): MigrationNotes.txt.</summary>
+    Friend MigrationNotes As New StringBuilder()
+
     Friend TargetVersion As Version
 
     Friend Const StylesheetLinks As String = "<link rel=""stylesheet"" rev=""stylesheet"" type=""text/css"" href=""../Styles/BaseStyles.css""/>" + vbCrLf + _
@@ -321,10 +324,10 @@ Partial Class ProjectUpgrader
         Dim projectFile As VsProjectFile
         Dim fileText, newConstructor, oldRecordConstructor, oldConstructor, backupPath, warningText, csCode, vbCode, selectorPath, eventAttribute, textAttribute, selectorText As String
         Dim language As System.Management.CodeLanguage
-        If ProjectVersion < version201 Then
+        dataAccessPath = SharedUtils.GetApplicationDirectory() & "\DataAccess"
+        ' An application without the DataAccess folder of those versions has no such files.
+        If ProjectVersion < version201 AndAlso Directory.Exists(dataAccessPath) Then
             projectFile = New VsProjectFile()
-            dataAccessPath = SharedUtils.GetApplicationDirectory() & "\DataAccess"
-            ' GetFiles throws if the DataAccess folder does not exist.
             files = Directory.GetFiles(dataAccessPath)
             renameFile = False
             firstRename = True

@@ -23,22 +23,35 @@ Partial Friend Class ApplicationFolderHelper
     End Sub
 
     ''' <summary>
-    ''' Checks that the folder holds an application, saves the open one, then opens the folder on a
-    ''' worker thread with the designer locked. The worker reports to OpenApplicationCompleted
-    ''' through MainForm.EndOpenApplication.
+    ''' Checks that the folder holds an application, saves the open one, migrates an older one
+    ''' (the migration wizard), then opens the folder on a worker thread with the designer locked.
+    ''' The worker reports to OpenApplicationCompleted through MainForm.EndOpenApplication.
     ''' </summary>
     Friend Shared Sub OpenApplication(ByVal applicationPath As String, ByVal usedFolderSelectionDialog As Boolean)
         If IsNothing(applicationPath) OrElse applicationPath.Trim() = "" Then
             Return
         End If
+        Dim isOlderApplication As Boolean
         Try
             ApplicationImporter.ValidateFolder(applicationPath)
+            isOlderApplication = DesignerContext.ReadApplicationVersion(applicationPath) < New Version(SharedUtils.GetVersionMajorMinorBuild())
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Open Application", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return
         End Try
         If Not FileMenuHandler.Save() Then
             Return
+        End If
+        ' An application older than the designer opens through the migration wizard, which brings
+        ' it to the designer's version. Cancelled, it is left half migrated and not open.
+        If isOlderApplication Then
+            Using migrationDialog As New MigrationWizardDialog(applicationPath)
+                If migrationDialog.ShowDialog(Main.MainForm.Instance) <> DialogResult.OK Then
+                    DesignerContext.ResetSessionState()
+                    ContextManager.SetNoOpenApplication()
+                    Return
+                End If
+            End Using
         End If
         ContextManager.LockDesignerUI()
         Dim opener As New OpenApplicationThread(applicationPath, Nothing, True, True, True, usedFolderSelectionDialog)

@@ -163,6 +163,7 @@ Namespace DesignerUI
         .miTools_ApplicationWizard.Enabled = False
         .miTools_RoleBasedSecurity.Enabled = False
         .miTools_ConfigureStartPage.Enabled = False
+        .miTools_EmailServerSetup.Enabled = False
         DisableDatabaseOptions(MainForm.Instance)
         .miCustomize_CodeCustomizationWizard.Enabled = False
         .miCustomize_CodeTelescope.Enabled = False
@@ -185,6 +186,8 @@ Namespace DesignerUI
         .tbbRefreshTree.Enabled = False
         .tbbBuild.Enabled = False
         .tbbRun.Enabled = False
+        .miRun_Application2.Enabled = False
+        .miRun_RuntTroubleShootingWizard2.Enabled = False
         .tbbNew.Enabled = False
         .tbbVisualStudio.Enabled = False
         .tbbComponentProperties.Enabled = False
@@ -251,6 +254,7 @@ Namespace DesignerUI
         .miTools_ConfigureMenu.Enabled = False
         .miTools_RoleBasedSecurity.Enabled = False
         .miTools_ConfigureStartPage.Enabled = False
+        .miTools_EmailServerSetup.Enabled = False
         .miCustomize_CodeCustomizationWizard.Enabled = False
         .miCustomize_CodeTelescope.Enabled = False
         .miCustomize_LaunchVisualStudio.Enabled = False
@@ -285,6 +289,8 @@ Namespace DesignerUI
         .tbbRefreshTree.Enabled = False
         .tbbBuild.Enabled = False
         .tbbRun.Enabled = False
+        .miRun_Application2.Enabled = False
+        .miRun_RuntTroubleShootingWizard2.Enabled = False
         .tbbVisualStudio.Enabled = False
         .tbbNew.Enabled = True
         .miFile_New_Query2a.Enabled = False
@@ -318,6 +324,8 @@ Namespace DesignerUI
         .miTools_Relink_RefreshAllSchema.Enabled = False
         .miTools_Relink_RefreshSelectedSchema.Enabled = False
         .miDatabase_NewQuery.Enabled = False
+        .miDatabase_New_VirtualPrimaryKey.Enabled = False
+        .miDatabase_New_VirtualForeignKey.Enabled = False
       End With
     End Sub
     Private Shared Sub EnableDatabaseOptions(ByVal mf As MainForm)
@@ -327,6 +335,8 @@ Namespace DesignerUI
         .miTools_Relink_RefreshAllSchema.Enabled = True
         .miTools_Relink_RefreshSelectedSchema.Enabled = True
         .miDatabase_NewQuery.Enabled = True
+        .miDatabase_New_VirtualPrimaryKey.Enabled = True
+        .miDatabase_New_VirtualForeignKey.Enabled = True
       End With
     End Sub
     ''' <summary>
@@ -385,6 +395,7 @@ Namespace DesignerUI
         .miTools_ApplicationWizard.Enabled = True
         .miTools_RoleBasedSecurity.Enabled = True
         .miTools_ConfigureStartPage.Enabled = True
+        .miTools_EmailServerSetup.Enabled = True
         EnableDatabaseOptions(MainForm.Instance)
         .miCustomize_CodeCustomizationWizard.Enabled = True
         .miCustomize_CodeTelescope.Enabled = True
@@ -418,6 +429,7 @@ Namespace DesignerUI
         .tbbVisualStudio.Enabled = True
         .tbbRun.Enabled = True
         .miRun_Application2.Enabled = True
+        .miRun_RuntTroubleShootingWizard2.Enabled = True
         EnableDisableRunCurrentPage(True)
         .miBuild_RunTroubleShootingWizard.Enabled = True
         .miDeploy_RunTroubleShootingWizard.Enabled = True

@@ -130,6 +130,7 @@ Partial Class MWFinishStep
         Me.Controls.Add(Me.Label2)
         Me.Name = "MWFinishStep"
         Me.PreviousStep = "Step4"
+        Me.IsFinish = True
         Me.StepDescription = "Congratulations!  Your application has been migrated."
         Me.StepTitle = "Finish"
         Me.Controls.SetChildIndex(Me.Label2, 0)

@@ -59,8 +59,8 @@ Partial Public Class MWMigrateStep : Inherits BaseStep
         '
         Me.lblStepDescription.Name = "lblStepDescription"
         Me.lblStepDescription.Size = New System.Drawing.Size(472, 16)
-        Me.lblStepDescription.Text = "Migrate the generated portion of your application to the latest version of Iron Sp" & _
-      "eed Designer."
+        Me.lblStepDescription.Text = "Migrate the generated portion of your application to the latest version of GalvaVik" & _
+      " Designer."
         '
         'errProvider
         '
@@ -194,8 +194,8 @@ Partial Public Class MWMigrateStep : Inherits BaseStep
         Me.Name = "MWMigrateStep"
         Me.NextStep = "Step4"
         Me.PreviousStep = "Step2"
-        Me.StepDescription = "Migrate the generated portion of your application to the latest version of Iron Sp" & _
-      "eed Designer."
+        Me.StepDescription = "Migrate the generated portion of your application to the latest version of GalvaVik" & _
+      " Designer."
         Me.StepTitle = "User"
         Me.Controls.SetChildIndex(Me.lblDescription1, 0)
         Me.Controls.SetChildIndex(Me.pnlStepDescription, 0)

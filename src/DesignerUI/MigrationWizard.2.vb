@@ -146,6 +146,9 @@ Namespace DesignerUI
         Protected Overrides Sub OnFinishClicked(ByVal e As EventArgs)
             Try
                 JumpToStep(_step5)
+                ' The Finish button's OK is set on the wizard's own form, which the dialog hosts: the
+                ' hosting dialog closes with it.
+                _parentDlg.DialogResult = Me.finish.DialogResult
 
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
             Catch ex As Exception

@@ -44,7 +44,7 @@ Partial Friend Class MigrationWizardDialog
         KeyPreview = True
         WizardPath = Path
 
-        AddHandler Activated, AddressOf MigrationWizardDialog_Activated
+        AddHandler Load, AddressOf MigrationWizardDialog_Load
     End Sub
 
 #End Region

@@ -3,10 +3,10 @@ Namespace DesignerUI
 Partial Friend Class MigrationWizardDialog
 
     ''' <summary>
-    ''' On its first activation the dialog creates the migration wizard and hosts it, filling the
-    ''' dialog; later activations keep that wizard.
+    ''' When it loads, the dialog creates the migration wizard and hosts it, filling the dialog, as
+    ''' the other wizard dialogs do (an activation need not come before the first click).
     ''' </summary>
-    Private Sub MigrationWizardDialog_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MigrationWizardDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         If Wizard IsNot Nothing Then Return
         Wizard = New MigrationWizard(Me)
         WizardHost.Embed(Me, Wizard)

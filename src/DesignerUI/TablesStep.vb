@@ -832,11 +832,13 @@ Namespace DesignerUI
 
                 End If
             ElseIf (PageBuilderWizardDialog.Instance.QueryName = "") Then
-                ' Multi-table panels need a query name, which is generated only while none is set.
-                ' One-record panels use it as their data source.
+                ' Multi-table panels and custom queries need a query name, which is generated only
+                ' while none is set. One-record panels use it as their data source; a custom query
+                ' has no panel record.
                 PageBuilderWizardDialog.Instance.QueryName = CurrentWizard.CreateQueryName()
-                If (PageBuilderWizardDialog.Instance.Record.PanelType = "Edit One Record") _
-                 OrElse (PageBuilderWizardDialog.Instance.Record.PanelType = "Show One Record") Then
+                If Not CurrentWizardDialog.CurrentWizardType = PageBuilderWizardDialog.WizardType.CustomQuery AndAlso _
+                 ((PageBuilderWizardDialog.Instance.Record.PanelType = "Edit One Record") _
+                 OrElse (PageBuilderWizardDialog.Instance.Record.PanelType = "Show One Record")) Then
                     PageBuilderWizardDialog.Instance.DataSourceArg = PageBuilderWizardDialog.Instance.QueryName
                 End If
             End If

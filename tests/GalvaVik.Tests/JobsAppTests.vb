@@ -176,6 +176,51 @@ Public Class JobsAppTests
         End Using
     End Sub
 
+    ' File > Open Application on an application older than the designer (its AppInfo.xml names
+    ' 0.5.0): it opens through the migration wizard, whose steps are passed with Next, and after
+    ' Finish it is at the designer's version and open.
+    <Fact>
+    Public Sub OlderApplicationOpensThroughTheMigrationWizard()
+        CreateShop(False, "en-US")
+        Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_appDir)
+        settings.SetOptionValue("Version", "0.5.0", Nothing)
+        settings.SaveAppSettings()
+        Dim messages As New List(Of String)
+        Dim stepsSeen As New List(Of String)
+        Using form As New MainForm(New String() {})
+            form.Show()
+            Using driver As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(Sub() PassMigrationWizard(stepsSeen, messages))), Nothing, 2000, 1000)
+                ApplicationFolderHelper.OpenApplication(_appDir, True)
+                WaitUntil(Function() Not ContextManager.IsUILocked, messages)
+            End Using
+            Assert.Empty(messages)
+            Assert.Equal(New String() {"MWInfoStep", "MWBackupStep", "MWMigrateStep", "MWCodeCustomizationStep", "MWFinishStep"}, stepsSeen.Distinct().ToArray())
+            Assert.Equal(SharedUtils.GetVersionMajorMinorBuild(), AppInfoSettings.GetApplicationSettings(_appDir).GetOptionString("Version", Nothing, ""))
+            Assert.Equal(_appDir, SharedUtils.GetApplicationDirectory())
+            Assert.True(form.miFile_CloseApplication.Enabled)
+        End Using
+    End Sub
+
+    ' Notes the migration wizard's step and presses Next, or Finish on its last step; a message
+    ' box is noted and closed.
+    Private Shared Sub PassMigrationWizard(ByVal stepsSeen As List(Of String), ByVal messages As List(Of String))
+        TestWindows.CloseMessageBoxes(messages)
+        Dim dialog As MigrationWizardDialog = Application.OpenForms.OfType(Of MigrationWizardDialog)().FirstOrDefault()
+        If dialog Is Nothing OrElse dialog.Wizard Is Nothing OrElse Application.OpenForms.OfType(Of StatusDialog)().Any() Then Return
+        Dim wizard As MigrationWizard = dialog.Wizard
+        stepsSeen.Add(wizard.CurrentStep.GetType().Name)
+        ' A wizard that does not get on is closed, so the test ends.
+        If stepsSeen.Count > 20 Then
+            dialog.Close()
+            Return
+        End If
+        If wizard.WizardNextButton.Enabled Then
+            CType(wizard.WizardNextButton, Button).PerformClick()
+        Else
+            CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+        End If
+    End Sub
+
     <Fact>
     Public Sub CloseApplicationLeavesNoApplicationOpen()
         Using form As MainForm = ShowMainWindowWithShopOpen()

@@ -214,6 +214,32 @@ Public Class JobsDbTests
         Assert.Empty(_messages)
     End Sub
 
+    ' Databases > New Custom Query over two tables with the name left empty (the name dialog
+    ' offers a generated one): Next on the Tables step gives the query its generated name, and
+    ' Finish writes it.
+    <Fact>
+    Public Sub NewCustomQueryWithoutANameIsWrittenUnderItsGeneratedName()
+        CreateShopDatabase()
+        WhenShown(Of NewQueryNameDialog)(Sub(nameDialog) nameDialog.btnOK.PerformClick())
+        WhenShown(Of PageBuilderWizardDialog)(Sub(queryDialog)
+                                                  queryDialog.CurrentDBConnection = New DatabaseConnectionManager().GetConnection("DatabaseShop")
+                                                  For Each table As String In New String() {"customers", "orders"}
+                                                      queryDialog.AddTableName(table, New TableInfo(Server, _database, table, table, Definition.TABLETYPES.GENERIC))
+                                                  Next
+                                                  queryDialog.EnsureAllTablesAreLinked(Nothing)
+                                                  Dim wizard As CustomQueryWizard = queryDialog.Controls.OfType(Of CustomQueryWizard)().First()
+                                                  wizard.JumpToStep(CustomQueryWizard.TablesStepName)
+                                                  CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                                  Assert.Equal("qry", queryDialog.QueryName)
+                                                  CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                              End Sub)
+
+        _form.miDatabase_NewQuery.PerformClick()
+
+        Assert.Contains("<TableName>qry</TableName>", File.ReadAllText(Path.Combine(DataAccessFolder, "qry.xml")))
+        Assert.Empty(_messages)
+    End Sub
+
     ' Databases > New > Virtual Primary Key: the fields chosen become the key of their table's
     ' definition.
     <Fact>

@@ -24,6 +24,25 @@ Public Class StartupTests
         End Using
     End Sub
 
+    ' The items that need an application (Tools > Configure Email Server Connection, the virtual
+    ' keys, Build > Performance Tuning and Troubleshooting Wizard, the Run drop-down's Application
+    ' and Troubleshooting Wizard) cannot be started with none open: not in the no-licence state
+    ' the window opens in, nor behind the licence once File > Close Application has closed it.
+    <Fact>
+    Public Sub ItemsThatNeedAnApplicationCannotBeStartedWithNoneOpen()
+        Using form As New MainForm(New String() {})
+            form.Show()
+            Application.DoEvents()
+            Dim enabled As Func(Of Boolean()) = Function() New Boolean() {form.miTools_EmailServerSetup.Enabled, form.miDatabase_New_VirtualPrimaryKey.Enabled, form.miDatabase_New_VirtualForeignKey.Enabled,
+                form.miBuild_RunTuningDialog.Enabled, form.miBuild_RunTroubleShootingWizard.Enabled, form.miRun_Application2.Enabled, form.miRun_RuntTroubleShootingWizard2.Enabled}
+            Assert.DoesNotContain(True, enabled())
+            GalvaVik.DesignerUI.ContextManager.SetOpenApplication(True)
+            Assert.DoesNotContain(False, enabled())
+            form.miFile_CloseApplication.PerformClick()
+            Assert.DoesNotContain(True, enabled())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub NoFeatureIsAvailableWithoutALicence()
         Designer.Licensing.LicenseManager.RefreshLicense()

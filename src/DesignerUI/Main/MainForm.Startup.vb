@@ -304,6 +304,8 @@ Namespace DesignerUI.Main
             KillSplashScreen()
 
             If Not GalvaVik.Tools.M.A(False) Then
+                ' No application is open, and without a licence nothing else works either.
+                ContextManager.SetNoOpenApplication()
                 ContextManager.SetNoValidLicense()
             ElseIf DesignerSettings.Current.LastOpenApplication <> "" Then
                 ApplicationFolderHelper.OpenApplication(DesignerSettings.Current.LastOpenApplication, False)

@@ -3,8 +3,8 @@ Namespace DesignerUI
     ''' The progress window of a long piece of background work (migrating an application or its
     ''' code customizations). Built with a work thread, it starts the thread when it is shown,
     ''' moves its bar one step for each status message the thread reports through its Context, and
-    ''' closes when the thread reports the outcome. Built without one, it only stands for the
-    ''' window that gets the wait cursor while the designer is locked.
+    ''' ends (its ShowDialog returns OK) when the thread reports the outcome. Built without one,
+    ''' it only stands for the window that gets the wait cursor while the designer is locked.
     ''' </summary>
     Public Class StatusDialog
         Inherits Form
@@ -61,7 +61,9 @@ Namespace DesignerUI
             If Not args.Success AndAlso Not args.ProcessingException Is Nothing Then
                 MessageBox.Show(Me, args.ProcessingException.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
-            Close()
+            ' Its result ends the window's ShowDialog; a close request would be refused under Mono
+            ' while the modal window it was opened from is the active one.
+            DialogResult = DialogResult.OK
         End Sub
     End Class
 End Namespace
