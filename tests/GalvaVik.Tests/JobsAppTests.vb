@@ -120,11 +120,16 @@ Public Class JobsAppTests
         Dim messages As New List(Of String)
         Dim otherDir As String = _root & "\Other"
         Using form As MainForm = ShowMainWindowWithShopOpen()
+            ' Shop's Web.config is open in the work area; Other's tree comes without it.
+            form.objTreeView.SelectedNode = form.objTreeView.PresentationLayerNode.Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "Web.config")
+            Application.DoEvents()
+            Assert.NotEmpty(form.objPagePropertiesTabControl.tabpageSource.Controls)
             WizardHelpers.ApplyDelegate.Invoke(False, "Other", "Other", otherDir, "Other", System.Management.CodeLanguage.VB, "Kilimanjaro", "en-US", "en-US", False,
                                                DesignerSettings.WhichFrameworkVersion.V3_5, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, New AutoResetEvent(False), Nothing)
             ApplicationFolderHelper.OpenApplication(otherDir, True)
             WaitUntil(Function() Not ContextManager.IsUILocked, messages)
             Assert.Equal("Other", WebConfigFolder(form))
+            Assert.Empty(form.objPagePropertiesTabControl.tabpageSource.Controls)
 
             form.miFile_RecentApplications.MenuItems.Cast(Of MenuItem)().First(Function(item) item.Text.EndsWith(_appDir)).PerformClick()
             WaitUntil(Function() Not ContextManager.IsUILocked, messages)

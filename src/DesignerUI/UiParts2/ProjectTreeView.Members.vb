@@ -67,12 +67,16 @@ Namespace DesignerUI
         ''' <summary>
         ''' Loads the tree again from the application: an empty tree gets its layers first (the
         ''' pages of the application folder, the business and data access code, the databases with
-        ''' their tables). A tree of another application (opened or made since) is cleared first.
+        ''' their tables). A tree of another application (opened or made since) is cleared first, with
+        ''' the file of it that the work area showed.
         ''' The selected node stays selected when it is still there.
         ''' </summary>
         Friend Sub RefreshTree()
             If RefreshSuspended OrElse Not ApplicationFolderHelper.IsApplicationLoaded() Then Return
-            If String.Compare(CurrentPath, SharedUtils.GetApplicationDirectory(), True) <> 0 Then ClearTree()
+            If String.Compare(CurrentPath, SharedUtils.GetApplicationDirectory(), True) <> 0 Then
+                ClearTree()
+                WorkAreaManager.ClearWorkArea()
+            End If
             CurrentPath = SharedUtils.GetApplicationDirectory()
             Dim selected As TypedTreeNode = FindSelectedNode()
             If Nodes.Count = 0 Then
