@@ -283,6 +283,9 @@ Namespace Designer
                     End If
                 End If
 
+                ' The title of a record or table panel names its table (as the text above).
+                Dim panelTitle As String = text
+
                 ' Set default description
                 If Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign In" Then
                     description = "Sign In page."
@@ -302,6 +305,10 @@ Namespace Designer
                 modifiedPageDirectory, _
                 preDefinedPageType, _
                 description)
+                If Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso Me.PreDefinedPageProps.PanelProps.TablePropsList IsNot Nothing AndAlso _
+                    (Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.IsRecordPanel OrElse Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.IsTablePanel) Then
+                    PanelBuilder.AddPanelCompositors(Me.CdfComponent, Me.PreDefinedPageProps.PanelProps, panelTitle)
+                End If
             End If
         End Sub
 

@@ -149,7 +149,19 @@ Namespace GalvaVik.Base.Data
             Return record
         End Function
 
-        Friend Function PrimaryKeyColumn() As Global.BaseClasses.Data.BaseColumn
+        ''' <summary>The records of every row of the table, read as not mutable.</summary>
+        Public Function GetRecords() As BaseRecord()
+            Dim records As New List(Of BaseRecord)
+            For Each values As Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object) In DataAdapter.SelectRows(TableDefinition, PrimaryKeyColumn())
+                Dim record As PhysicalRecord = NewRecord()
+                record.Load(values, False)
+                records.Add(record)
+            Next
+            Return records.ToArray()
+        End Function
+
+        ''' <summary>The table's primary key column (the one whose value the address of a record page gives).</summary>
+        Public Function PrimaryKeyColumn() As Global.BaseClasses.Data.BaseColumn
             For Each c As Global.BaseClasses.Data.BaseColumn In TableDefinition.Columns
                 If c.IsPrimaryKey Then Return c
             Next
@@ -339,6 +351,30 @@ Namespace GalvaVik.Base.Data.SqlProvider
                                    Return result
                                End Using
                            End Using
+                       End Function)
+        End Function
+
+        ''' <summary>The values of every row of the table, in the order of its key column.</summary>
+        Friend Function SelectRows(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn) As List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
+            Dim names As New List(Of String)
+            For Each c As Global.BaseClasses.Data.BaseColumn In table.Columns
+                names.Add(Quote(c.Name))
+            Next
+            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & Quote(table.Name) & " ORDER BY " & Quote(keyColumn.Name)
+            Return Run(Function(connection, tx)
+                           Dim rows As New List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
+                           Using cmd As DbCommand = NewCommand(connection, tx, sql, New Object() {})
+                               Using reader As DbDataReader = cmd.ExecuteReader()
+                                   While reader.Read()
+                                       Dim row As New Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
+                                       For i As Integer = 0 To table.Columns.Count - 1
+                                           row(table.Columns(i)) = If(reader.IsDBNull(i), Nothing, reader.GetValue(i))
+                                       Next
+                                       rows.Add(row)
+                                   End While
+                               End Using
+                           End Using
+                           Return rows
                        End Function)
         End Function
 

@@ -340,3 +340,153 @@ Public Class JobsBuildTests
     End Sub
 
 End Class
+
+''' <summary>
+''' The pages of each kind the wizard and File > New > Page make, on a new C# application with a
+''' MariaDB table (gvtest_i28_...): built and run as Build > Run Application does (the development
+''' web server on port 8080), then asked for and posted to as a browser does.
+''' </summary>
+Public Class BuiltPagesTests
+    Implements IDisposable
+
+    Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "gvpages_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _app As String = Path.Combine(_root, "Shop")
+    Private ReadOnly _database As String = "gvtest_i28_" & Guid.NewGuid().ToString("N").Substring(0, 8)
+    Private ReadOnly _runUsingIIS As Boolean = DesignerSettings.Current.RunUsingIIS
+    Private ReadOnly _generateOnRun As Boolean = DesignerSettings.Current.GenerateOnRun
+    Private ReadOnly _form As MainForm
+
+    Private Const Url As String = "http://127.0.0.1:8080/Customers/"
+
+    Private Function Query(ByVal sql As String) As Object
+        Using connection As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik")
+            connection.Open()
+            Using command As New MySql.Data.MySqlClient.MySqlCommand(sql, connection)
+                Return command.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ' A new C# application (the wizard's apply delegate), opened, its connection to the database
+    ' added and the Customers table chosen at the Tables step.
+    Public Sub New()
+        Query("CREATE DATABASE " & _database)
+        Query("CREATE TABLE " & _database & ".Customers (CustomerID INT AUTO_INCREMENT PRIMARY KEY, Name VARCHAR(50) NOT NULL, City VARCHAR(50))")
+        Query("INSERT INTO " & _database & ".Customers (Name, City) VALUES ('Alice Archer', 'Oslo'), ('Bob Baker', 'Bergen')")
+        Dim done As New AutoResetEvent(False)
+        WizardHelpers.ExecuteAndSignal(False, "Shop", "Shop", _app, "Shop", System.Management.CodeLanguage.CSharp, "Kilimanjaro", "en-US", "en-US", False,
+                                       DesignerSettings.WhichFrameworkVersion.Framework20, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done)
+        _form = New MainForm(New String() {})
+        _form.Show()
+        ApplicationFolderHelper.OpenApplication(_app, True)
+        Dim waitUntil As DateTime = DateTime.Now.AddSeconds(30)
+        Do While ContextManager.IsUILocked AndAlso DateTime.Now < waitUntil
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+        ContextManager.SetOpenApplication(True)
+        Dim connection As New BaseClasses.Configuration.DatabaseConnection()
+        connection.TypeOfServer = BaseClasses.Configuration.DatabaseConnection.ServerType.MySqlServer
+        connection.ConnectionName = "DatabaseShop1"
+        connection.DatabaseServer = "127.0.0.1"
+        connection.DatabaseName = _database
+        connection.UserName = "galvavik"
+        connection.Password = "galvavik"
+        Dim connections As New DatabaseConnectionManager()
+        connections.CheckConnection(connection)
+        Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+            wizard.Show()
+            Dim worker As New TableSelectionThread(wizard, CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep),
+                                                   New ArrayList() From {New SchemaManagement.TableToManage("Customers", connections.GetConnection("DatabaseShop1"), False)})
+            worker.Start()
+            Do While worker.WorkThread.IsAlive
+                Application.DoEvents()
+                Thread.Sleep(20)
+            Loop
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim server As Process = CType(GetType(DesignerMode).GetField("_webServer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Process)
+        If server IsNot Nothing AndAlso Not server.HasExited Then
+            server.Kill()
+            server.WaitForExit()
+        End If
+        _form.Dispose()
+        DesignerSettings.Current.RunUsingIIS = _runUsingIIS
+        DesignerSettings.Current.GenerateOnRun = _generateOnRun
+        Query("DROP DATABASE IF EXISTS " & _database)
+        Directory.Delete(_root, True)
+    End Sub
+
+    ' File > New > Page's page of the kind for Customers, then Build > Run Application (which builds first).
+    Private Sub RunWithPage(ByVal kind As String)
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Customers", "Customers", kind)
+        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
+        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(New SchemaManagement.XmlTableDefinition(File.ReadAllText(tbf)), page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
+        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+        DesignerSettings.Current.RunUsingIIS = False
+        DesignerSettings.Current.GenerateOnRun = True
+        ' No browser here: its error box is closed.
+        Using closer As New System.Threading.Timer(Sub(state) _form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 2000, 1000)
+            _form.miBuild_RunApplication.PerformClick()
+            Dim waitUntil As DateTime = DateTime.Now.AddSeconds(120)
+            Do
+                Application.DoEvents()
+                Thread.Sleep(20)
+            Loop While (BuildMenuHandler.CancelableThread IsNot Nothing OrElse DesignerCache.BuildInProgress) AndAlso DateTime.Now < waitUntil
+        End Using
+        Assert.True(MainForm.buildSuccessMsg = _form.objMainStatusBar.Text, _form.objOutputArea.Text)
+    End Sub
+
+    ' Posts the page's form back (its view state and the SaveButton) with the values given.
+    Private Shared Function Post(ByVal page As String, ByVal values As Specialized.NameValueCollection) As String
+        Using client As New Net.WebClient()
+            Dim form As String = client.DownloadString(Url & page)
+            values("__VIEWSTATE") = Text.RegularExpressions.Regex.Match(form, "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value
+            values("SaveButton") = "Save"
+            Return Text.Encoding.UTF8.GetString(client.UploadValues(Url & page, values))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ShowTableListsTheRowsUnderTheFieldNames()
+        RunWithPage("ShowTable")
+        Dim html As String = New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")
+        Assert.Matches("(?s)>Customers<.*>Name<.*>City<.*Alice Archer.*Oslo.*Bob Baker.*Bergen", html)
+    End Sub
+
+    <Fact>
+    Public Sub ShowRecordShowsTheRecordTheAddressGives()
+        RunWithPage("ShowRecord")
+        Dim html As String = New Net.WebClient().DownloadString(Url & "ShowCustomersRecord.aspx?CustomerID=2")
+        Assert.Contains("Bob Baker", html)
+        Assert.DoesNotContain("Alice Archer", html)
+    End Sub
+
+    <Fact>
+    Public Sub AddRecordInsertsTheRowPosted()
+        RunWithPage("AddRecord")
+        Post("AddCustomersRecord.aspx", New Specialized.NameValueCollection() From {{"Name", "Carla Cole"}, {"City", "Tromso"}})
+        Assert.Equal("Tromso", Query("SELECT City FROM " & _database & ".Customers WHERE Name = 'Carla Cole'"))
+    End Sub
+
+    <Fact>
+    Public Sub EditRecordWritesTheChangedValue()
+        RunWithPage("EditRecord")
+        Assert.Contains("value=""Oslo""", New Net.WebClient().DownloadString(Url & "EditCustomersRecord.aspx?CustomerID=1"))
+        Post("EditCustomersRecord.aspx?CustomerID=1", New Specialized.NameValueCollection() From {{"CustomerID", "1"}, {"Name", "Alice Archer"}, {"City", "Stavanger"}})
+        Assert.Equal("Stavanger", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
+    End Sub
+
+    <Fact>
+    Public Sub EditTableWritesTheChangedRows()
+        RunWithPage("EditTable")
+        Post("EditCustomersTable.aspx", New Specialized.NameValueCollection() From {
+             {"TableRows$ctl00$CustomerID", "1"}, {"TableRows$ctl00$Name", "Alice Archer"}, {"TableRows$ctl00$City", "Oslo"},
+             {"TableRows$ctl01$CustomerID", "2"}, {"TableRows$ctl01$Name", "Bob Baker"}, {"TableRows$ctl01$City", "Molde"}})
+        Assert.Equal("Molde", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 2"))
+        Assert.Equal("Oslo", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
+    End Sub
+
+End Class

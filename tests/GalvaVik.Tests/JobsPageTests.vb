@@ -212,7 +212,7 @@ Public Class JobsPageTests
         Dim layout As String = AddShowRecordPanelByMenu(AddShowRecordPanelByMenu(Nothing))
         Dim html As String = IO.File.ReadAllText(layout)
         Assert.Equal(1, Text.RegularExpressions.Regex.Matches(html, "NAME=""Title""").Count)
-        Assert.Contains("<GEN:CONTROL NAME=""Title1"" />", html)
+        Assert.Contains("<GEN:LITERAL NAME=""Title1"" />", html)
         Assert.Contains("<GEN:CONTROL NAME=""RecordFields1"" />", html)
     End Sub
 
@@ -378,7 +378,7 @@ Public Class JobsPageTests
         Designer.CodeGenerator.ComponentGenerator2.GenerateCodeForComponentAndCDF(IO.Path.Combine(_app, "Orders", "OrderCard.xml"), DateTime.Now, generator, Nothing, Nothing)
         Dim ascx As String = IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrderCard.ascx"))
         Assert.StartsWith("<%@ Control ", ascx)
-        Assert.Contains("<asp:Literal ID=""Amount"" runat=""server"">", ascx)
+        Assert.Contains("<asp:Literal ID=""Amount"" runat=""server"" Mode=""Encode"">", ascx)
         Assert.Contains("Inherits System.Web.UI.UserControl", IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrderCard.ascx.vb")))
         Assert.False(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrderCard.aspx")))
     End Sub

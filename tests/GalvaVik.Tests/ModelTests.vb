@@ -60,8 +60,11 @@ Public Class ModelTests
         generator.PageClassNameValue = "ShowOrders"
         Dim code As String = generator.CodeFunctions(def)
         Assert.Contains("public partial class ShowOrders : System.Web.UI.Page", code)
-        Assert.Contains("protected System.Web.UI.WebControls.Repeater OrdersTable;", code)
-        Assert.Contains("protected System.Web.UI.WebControls.Button Save;", code)
+        ' The page's controls are declared by ASP.NET from its markup: declared again, the page would not compile.
+        Assert.DoesNotContain("OrdersTable;", code)
+        Dim controls As String = generator.RenderPageControls(def)
+        Assert.Contains("protected System.Web.UI.WebControls.Repeater OrdersTable;", controls)
+        Assert.Contains("protected System.Web.UI.WebControls.Button Save;", controls)
     End Sub
 
     <Fact>

@@ -97,6 +97,11 @@ Namespace Designer.CodeGenerator
             Return "System.Web.UI.Control"
         End Function
 
+        ''' <summary>The table access class generated for the table (NamingPolicy), e.g. "Customers" gives CustomersTable.</summary>
+        Public Function TableClass(ByVal tableName As String) As String
+            Return NamingPolicy.GetTableAccessClassName(tableName)
+        End Function
+
         Public Function Identifier(ByVal componentName As String) As String
             Return GeneratedFileHelper.T(componentName)
         End Function

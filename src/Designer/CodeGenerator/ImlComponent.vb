@@ -289,13 +289,18 @@ Namespace Designer.CodeGenerator
         End Sub
     End Class
 
-    ''' <summary>The value of a field, shown in a Literal.</summary>
+    ''' <summary>The value of a field, shown in a Literal; a TextBox where its FieldDisplayStyle is TextBox.</summary>
     Public Class ImlFieldValueComponent
         Inherits ImlComponent
 
         Public Sub New()
             MyBase.New()
             BaseClassType = "Literal"
+        End Sub
+
+        Protected Overrides Sub RenderPrimaryTag()
+            If cdfAttributes.GetAttribute("FieldDisplayStyle") = "TextBox" Then BaseClassType = "TextBox"
+            MyBase.RenderPrimaryTag()
         End Sub
     End Class
 

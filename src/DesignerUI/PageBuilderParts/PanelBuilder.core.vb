@@ -46,8 +46,9 @@ Namespace Designer
         End Sub
 
         ''' <summary>
-        ''' The template's markup with its field placeholders filled: RecordFields gets a row of
-        ''' label and value per field, TableRows a header row of labels and a row of values.
+        ''' The template's markup with its field placeholders filled: RecordFields gets a record
+        ''' panel (GEN:RECORD) of a row of label and value per field, TableRows a header row of
+        ''' labels and a table panel (GEN:TABLE) repeating the row of values for each record.
         ''' </summary>
         Friend Function GetHTML() As String
             Dim html As String = ReadTemplate()
@@ -93,6 +94,44 @@ Namespace Designer
             Return pageHTML & panelHTML
         End Function
 
+        ''' <summary>
+        ''' The compositors of a record or table panel in the page's definition, naming what its tags
+        ''' show: the Title (title), the RecordFields or TableRows panel (its table and kind), each
+        ''' field's label (its name) and value (its field; a text box where the panel edits or
+        ''' adds), and the SaveButton.
+        ''' </summary>
+        Friend Shared Sub AddPanelCompositors(ByVal definition As ComponentDefinition, ByVal panelProps As PanelProperties, ByVal title As String)
+            Dim template As PanelTemplate = panelProps.PanelTemplateObj
+            Dim editable As Boolean = template.PanelType.StartsWith("Add") OrElse template.PanelType.StartsWith("Edit")
+            Dim group As New ComponentAttributeGroup("Title", "Literal")
+            group.CreateOrUpdatePassthroughAttribute("Text", title)
+            definition.AddCompositor("Title", group)
+            Dim panelName As String = If(template.IsTablePanel, "TableRows", "RecordFields")
+            group = New ComponentAttributeGroup(panelName, If(template.IsTablePanel, "Table", "Record"))
+            group.CreateOrUpdateAttribute("Table", panelProps.TablePropsList.TableDef.GetTableName())
+            group.CreateOrUpdateAttribute("PanelType", template.PanelType)
+            definition.AddCompositor(panelName, group)
+            For Each field As TableProperties In panelProps.TablePropsList
+                If Not field.ShowField Then Continue For
+                group = New ComponentAttributeGroup(GetFieldLabelName(field.FieldName), "Label")
+                group.CreateOrUpdatePassthroughAttribute("Text", field.FieldName)
+                definition.AddCompositor(GetFieldLabelName(field.FieldName), group)
+                group = New ComponentAttributeGroup(GetFieldValueName(field.FieldName), "FieldValue")
+                group.CreateOrUpdateAttribute("Field", field.FieldName)
+                If editable Then
+                    group.CreateOrUpdateAttribute("FieldDisplayStyle", "TextBox")
+                Else
+                    group.CreateOrUpdatePassthroughAttribute("Mode", "Encode")
+                End If
+                definition.AddCompositor(GetFieldValueName(field.FieldName), group)
+            Next
+            If editable Then
+                group = New ComponentAttributeGroup("SaveButton", "PushButton")
+                group.CreateOrUpdatePassthroughAttribute("Text", "Save")
+                definition.AddCompositor("SaveButton", group)
+            End If
+        End Sub
+
         ''' <summary>The properties of the panel record describes: its template, on the names of its page.</summary>
         Friend Shared Function InstantiatePanelProps(ByVal record As RecordInfo, ByVal schemeMgr As SchemaManagement.SchemaManager) As PanelProperties
             Dim props As PanelProperties
@@ -131,12 +170,12 @@ Namespace Designer
 
         Private Function RecordFieldsHtml() As String
             Dim html As New StringBuilder()
-            html.Append("<table cellpadding=""0"" cellspacing=""0"">")
+            html.Append("<GEN:RECORD NAME=""RecordFields""><table cellpadding=""0"" cellspacing=""0"">")
             For Each fieldName As String In _fieldNames
                 html.Append("<tr><td class=""fieldLabel"">").Append(LabelTag(fieldName)).Append("</td>")
                 html.Append("<td class=""fieldValue"">").Append(ValueTag(fieldName)).Append("</td></tr>")
             Next
-            html.Append("</table>")
+            html.Append("</table></GEN:RECORD>")
             Return html.ToString()
         End Function
 
@@ -146,11 +185,11 @@ Namespace Designer
             For Each fieldName As String In _fieldNames
                 html.Append("<th class=""fieldLabel"">").Append(LabelTag(fieldName)).Append("</th>")
             Next
-            html.Append("</tr><tr>")
+            html.Append("</tr><GEN:TABLE NAME=""TableRows""><tr>")
             For Each fieldName As String In _fieldNames
                 html.Append("<td class=""fieldValue"">").Append(ValueTag(fieldName)).Append("</td>")
             Next
-            html.Append("</tr></table>")
+            html.Append("</tr></GEN:TABLE></table>")
             Return html.ToString()
         End Function
 

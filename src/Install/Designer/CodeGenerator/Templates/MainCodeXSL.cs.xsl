@@ -1,7 +1,11 @@
 <?xml version="1.0" encoding="utf-8"?>
 <!-- C# code of a page or user control, from its component definition.
      gMode: Page, PageControls, UserControl, UserControlControls or IUserControl;
-     gClassType: "base" or "safe" limits the control declarations to that class. -->
+     gClassType: "base" or "safe" limits the control declarations to that class.
+     A page's controls are declared from its markup by ASP.NET (PageControls lists them); a page
+     with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
+     shows the rows of its table in the controls of its fields (the compositors with a Field), and
+     its SaveButton adds the record or writes the changes. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
                 xmlns:gen="urn:galvavik-designer:codegen" exclude-result-prefixes="gen">
   <xsl:output method="text" encoding="utf-8"/>
@@ -31,7 +35,8 @@
         <xsl:text>    public partial class </xsl:text><xsl:value-of select="$gClassName"/><xsl:text> : </xsl:text><xsl:value-of select="$gBaseClass"/>
         <xsl:if test="Self/EventBinding"><xsl:text>, BaseClasses.IEventConsumer, BaseClasses.IEventProducer</xsl:text></xsl:if>
         <xsl:text>&#10;    {&#10;</xsl:text>
-        <xsl:apply-templates select="Compositor" mode="declare"/>
+        <xsl:if test="$gMode != 'Page'"><xsl:apply-templates select="Compositor" mode="declare"/></xsl:if>
+        <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Type = 'Table' or @Type = 'Record'][1]" mode="data"/></xsl:if>
         <xsl:if test="Self/EventBinding">
           <xsl:text>&#10;        public </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>()&#10;        {&#10;            this.Init += new System.EventHandler(this.Me_Init);&#10;        }&#10;</xsl:text>
         </xsl:if>
@@ -39,6 +44,66 @@
         <xsl:text>    }&#10;}&#10;</xsl:text>
       </xsl:otherwise>
     </xsl:choose>
+  </xsl:template>
+
+  <xsl:template match="Compositor" mode="data">
+    <xsl:variable name="table" select="gen:TableClass(@Table)"/>
+    <xsl:variable name="panel" select="gen:Identifier(@Name)"/>
+    <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
+    <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton']"/>
+    <xsl:text>        protected override void OnLoad(EventArgs e)&#10;        {&#10;            base.OnLoad(e);&#10;            if (IsPostBack) return;&#10;</xsl:text>
+    <xsl:choose>
+      <xsl:when test="@Type = 'Table'">
+        <xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords();&#10;</xsl:text>
+        <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records;&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind();&#10;</xsl:text>
+        <xsl:text>            string[] keys = new string[records.Length];&#10;            for (int i = 0; i &lt; records.Length; i++)&#10;            {&#10;</xsl:text>
+        <xsl:text>                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], (</xsl:text><xsl:value-of select="$record"/><xsl:text>)records[i]);&#10;</xsl:text>
+        <xsl:text>                keys[i] = ((</xsl:text><xsl:value-of select="$record"/><xsl:text>)records[i]).GetID().ToString();&#10;            }&#10;            ViewState["Keys"] = keys;&#10;</xsl:text>
+      </xsl:when>
+      <xsl:when test="not(starts-with(@PanelType, 'Add'))">
+        <xsl:text>            string key = Request.QueryString[</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.PrimaryKeyColumn().Name];&#10;</xsl:text>
+        <xsl:text>            </xsl:text><xsl:value-of select="$record"/><xsl:text> record = key == null ? null : (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(key, false);&#10;</xsl:text>
+        <xsl:text>            if (record != null) ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>, record);&#10;</xsl:text>
+      </xsl:when>
+    </xsl:choose>
+    <xsl:text>        }&#10;&#10;</xsl:text>
+    <xsl:if test="$save">
+      <xsl:text>        protected override void OnInit(EventArgs e)&#10;        {&#10;            base.OnInit(e);&#10;            SaveButton.Click += new EventHandler(SaveButton_Click);&#10;        }&#10;&#10;</xsl:text>
+      <xsl:text>        private void SaveButton_Click(object sender, EventArgs e)&#10;        {&#10;</xsl:text>
+      <xsl:choose>
+        <xsl:when test="@Type = 'Table'">
+          <xsl:text>            string[] keys = (string[])ViewState["Keys"];&#10;            for (int i = 0; i &lt; </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count; i++)&#10;</xsl:text>
+          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(keys[i], true));&#10;</xsl:text>
+        </xsl:when>
+        <xsl:when test="starts-with(@PanelType, 'Add')">
+          <xsl:text>            </xsl:text><xsl:value-of select="$record"/><xsl:text> record = (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord();&#10;</xsl:text>
+          <xsl:text>            ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>, record);&#10;            record.Create();&#10;</xsl:text>
+        </xsl:when>
+        <xsl:otherwise>
+          <xsl:text>            ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>, (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(Request.QueryString[</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.PrimaryKeyColumn().Name], true));&#10;</xsl:text>
+        </xsl:otherwise>
+      </xsl:choose>
+      <xsl:text>        }&#10;&#10;</xsl:text>
+      <xsl:text>        private void ReadValues(System.Web.UI.Control container, </xsl:text><xsl:value-of select="$record"/><xsl:text> record)&#10;        {&#10;</xsl:text>
+      <xsl:for-each select="../Compositor[@Field]">
+        <xsl:text>            ReadValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>
+      </xsl:for-each>
+      <xsl:text>        }&#10;&#10;</xsl:text>
+      <xsl:text>        // A value changed in its box is set on the record (written at once to a record read from the table).&#10;</xsl:text>
+      <xsl:text>        private static void ReadValue(System.Web.UI.Control container, string controlId, </xsl:text><xsl:value-of select="$record"/><xsl:text> record, string field)&#10;        {&#10;</xsl:text>
+      <xsl:text>            GalvaVik.Base.Data.BaseColumn column = Column(field);&#10;</xsl:text>
+      <xsl:text>            string text = ((System.Web.UI.ITextControl)container.FindControl(controlId)).Text;&#10;</xsl:text>
+      <xsl:text>            if (text != record.GetValue(column).ToString()) record.SetString(text, column);&#10;        }&#10;&#10;</xsl:text>
+    </xsl:if>
+    <xsl:text>        private void ShowValues(System.Web.UI.Control container, </xsl:text><xsl:value-of select="$record"/><xsl:text> record)&#10;        {&#10;</xsl:text>
+    <xsl:for-each select="../Compositor[@Field]">
+      <xsl:text>            ShowValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>
+    </xsl:for-each>
+    <xsl:text>        }&#10;&#10;</xsl:text>
+    <xsl:text>        private static void ShowValue(System.Web.UI.Control container, string controlId, </xsl:text><xsl:value-of select="$record"/><xsl:text> record, string field)&#10;        {&#10;</xsl:text>
+    <xsl:text>            ((System.Web.UI.ITextControl)container.FindControl(controlId)).Text = record.GetValue(Column(field)).ToString();&#10;        }&#10;&#10;</xsl:text>
+    <xsl:text>        private static GalvaVik.Base.Data.BaseColumn Column(string field)&#10;        {&#10;</xsl:text>
+    <xsl:text>            return (GalvaVik.Base.Data.BaseColumn)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.TableDefinition.ColumnList.GetByAnyName(field);&#10;        }&#10;</xsl:text>
   </xsl:template>
 
   <xsl:template match="Compositor" mode="declare">

@@ -1,6 +1,10 @@
 <?xml version="1.0" encoding="utf-8"?>
 <!-- Visual Basic code of a page or user control, from its component definition.
-     gMode: Page, PageControls, UserControl, UserControlControls or IUserControl. -->
+     gMode: Page, PageControls, UserControl, UserControlControls or IUserControl.
+     A page's controls are declared from its markup by ASP.NET (PageControls lists them); a page
+     with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
+     shows the rows of its table in the controls of its fields (the compositors with a Field), and
+     its SaveButton adds the record or writes the changes. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
                 xmlns:gen="urn:galvavik-designer:codegen" exclude-result-prefixes="gen">
   <xsl:output method="text" encoding="utf-8"/>
@@ -30,11 +34,73 @@
         <xsl:text>    Partial Public Class </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>&#10;        Inherits </xsl:text><xsl:value-of select="$gBaseClass"/><xsl:text>&#10;</xsl:text>
         <xsl:if test="Self/EventBinding"><xsl:text>        Implements BaseClasses.IEventConsumer, BaseClasses.IEventProducer&#10;</xsl:text></xsl:if>
         <xsl:text>&#10;</xsl:text>
-        <xsl:apply-templates select="Compositor" mode="declare"/>
+        <xsl:if test="$gMode != 'Page'"><xsl:apply-templates select="Compositor" mode="declare"/></xsl:if>
+        <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Type = 'Table' or @Type = 'Record'][1]" mode="data"/></xsl:if>
         <xsl:value-of select="gen:EventHookup(Self/EventBinding, Self/@Name, 'VB')"/>
         <xsl:text>    End Class&#10;End Namespace&#10;</xsl:text>
       </xsl:otherwise>
     </xsl:choose>
+  </xsl:template>
+
+  <xsl:template match="Compositor" mode="data">
+    <xsl:variable name="table" select="gen:TableClass(@Table)"/>
+    <xsl:variable name="panel" select="gen:Identifier(@Name)"/>
+    <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
+    <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton']"/>
+    <xsl:text>        Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)&#10;            MyBase.OnLoad(e)&#10;            If IsPostBack Then Return&#10;</xsl:text>
+    <xsl:choose>
+      <xsl:when test="@Type = 'Table'">
+        <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords()&#10;</xsl:text>
+        <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind()&#10;</xsl:text>
+        <xsl:text>            Dim keys(records.Length - 1) As String&#10;            For i As Integer = 0 To records.Length - 1&#10;</xsl:text>
+        <xsl:text>                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), CType(records(i), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;</xsl:text>
+        <xsl:text>                keys(i) = CType(records(i), </xsl:text><xsl:value-of select="$record"/><xsl:text>).GetID().ToString()&#10;            Next&#10;            ViewState("Keys") = keys&#10;</xsl:text>
+      </xsl:when>
+      <xsl:when test="not(starts-with(@PanelType, 'Add'))">
+        <xsl:text>            Dim key As String = Request.QueryString(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.PrimaryKeyColumn().Name)&#10;</xsl:text>
+        <xsl:text>            If key Is Nothing Then Return&#10;</xsl:text>
+        <xsl:text>            Dim record As </xsl:text><xsl:value-of select="$record"/><xsl:text> = CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(key, False), </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
+        <xsl:text>            If record IsNot Nothing Then ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>, record)&#10;</xsl:text>
+      </xsl:when>
+    </xsl:choose>
+    <xsl:text>        End Sub&#10;&#10;</xsl:text>
+    <xsl:if test="$save">
+      <xsl:text>        Protected Overrides Sub OnInit(ByVal e As System.EventArgs)&#10;            MyBase.OnInit(e)&#10;            AddHandler SaveButton.Click, AddressOf SaveButton_Click&#10;        End Sub&#10;&#10;</xsl:text>
+      <xsl:text>        Private Sub SaveButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)&#10;</xsl:text>
+      <xsl:choose>
+        <xsl:when test="@Type = 'Table'">
+          <xsl:text>            Dim keys As String() = CType(ViewState("Keys"), String())&#10;            For i As Integer = 0 To </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count - 1&#10;</xsl:text>
+          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(keys(i), True), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;            Next&#10;</xsl:text>
+        </xsl:when>
+        <xsl:when test="starts-with(@PanelType, 'Add')">
+          <xsl:text>            Dim record As </xsl:text><xsl:value-of select="$record"/><xsl:text> = CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord(), </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
+          <xsl:text>            ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>, record)&#10;            record.Create()&#10;</xsl:text>
+        </xsl:when>
+        <xsl:otherwise>
+          <xsl:text>            ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>, CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(Request.QueryString(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.PrimaryKeyColumn().Name), True), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;</xsl:text>
+        </xsl:otherwise>
+      </xsl:choose>
+      <xsl:text>        End Sub&#10;&#10;</xsl:text>
+      <xsl:text>        Private Sub ReadValues(ByVal container As System.Web.UI.Control, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
+      <xsl:for-each select="../Compositor[@Field]">
+        <xsl:text>            ReadValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
+      </xsl:for-each>
+      <xsl:text>        End Sub&#10;&#10;</xsl:text>
+      <xsl:text>        ' A value changed in its box is set on the record (written at once to a record read from the table).&#10;</xsl:text>
+      <xsl:text>        Private Shared Sub ReadValue(ByVal container As System.Web.UI.Control, ByVal controlId As String, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>, ByVal field As String)&#10;</xsl:text>
+      <xsl:text>            Dim column As GalvaVik.Base.Data.BaseColumn = GetColumn(field)&#10;</xsl:text>
+      <xsl:text>            Dim text As String = CType(container.FindControl(controlId), System.Web.UI.ITextControl).Text&#10;</xsl:text>
+      <xsl:text>            If text &lt;&gt; record.GetValue(column).ToString() Then record.SetString(text, column)&#10;        End Sub&#10;&#10;</xsl:text>
+    </xsl:if>
+    <xsl:text>        Private Sub ShowValues(ByVal container As System.Web.UI.Control, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
+    <xsl:for-each select="../Compositor[@Field]">
+      <xsl:text>            ShowValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
+    </xsl:for-each>
+    <xsl:text>        End Sub&#10;&#10;</xsl:text>
+    <xsl:text>        Private Shared Sub ShowValue(ByVal container As System.Web.UI.Control, ByVal controlId As String, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>, ByVal field As String)&#10;</xsl:text>
+    <xsl:text>            CType(container.FindControl(controlId), System.Web.UI.ITextControl).Text = record.GetValue(GetColumn(field)).ToString()&#10;        End Sub&#10;&#10;</xsl:text>
+    <xsl:text>        Private Shared Function GetColumn(ByVal field As String) As GalvaVik.Base.Data.BaseColumn&#10;</xsl:text>
+    <xsl:text>            Return CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.TableDefinition.ColumnList.GetByAnyName(field), GalvaVik.Base.Data.BaseColumn)&#10;        End Function&#10;</xsl:text>
   </xsl:template>
 
   <xsl:template match="Compositor" mode="declare">
