@@ -453,7 +453,7 @@ Public Class BuiltPagesTests
     Public Sub ShowTableListsTheRowsUnderTheFieldNames()
         RunWithPage("ShowTable")
         Dim html As String = New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")
-        Assert.Matches("(?s)>Customers<.*>Name<.*>City<.*Alice Archer.*Oslo.*Bob Baker.*Bergen", html)
+        Assert.Matches("(?s)>\s*Customers\s*<.*>Name<.*>City<.*Alice Archer.*Oslo.*Bob Baker.*Bergen", html)
     End Sub
 
     <Fact>
