@@ -131,7 +131,7 @@ Public Class JobsBuildTests
         Dim aspx As String = File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx"))
         Assert.Contains("CodeFile=""ShowCustomersTable.aspx.vb""", aspx)
         Assert.Contains("Inherits=""Shop.ShowCustomersTable""", aspx)
-        Assert.Contains("<asp:Literal ID=""Name"" runat=""server"">", aspx)
+        Assert.Contains("<asp:Literal ID=""Name"" runat=""server"" Mode=""Encode"">", aspx)
         ' The page's security settings control (from the theme's page layout) has its tag prefix.
         Assert.Contains("<%@ Register Tagprefix=""BaseClasses"" Namespace=""BaseClasses.Web.UI.WebControls"" Assembly=""BaseClasses"" %>", aspx)
         Assert.Contains("<BaseClasses:BasePageSettings id=""PageSettings"" runat=""server"" />", aspx)
@@ -354,6 +354,7 @@ Public Class BuiltPagesTests
     Private ReadOnly _database As String = "gvtest_i28_" & Guid.NewGuid().ToString("N").Substring(0, 8)
     Private ReadOnly _runUsingIIS As Boolean = DesignerSettings.Current.RunUsingIIS
     Private ReadOnly _generateOnRun As Boolean = DesignerSettings.Current.GenerateOnRun
+    Private ReadOnly _viewBuildDialog As Boolean = DesignerSettings.Current.ViewBuildDialog
     Private ReadOnly _form As MainForm
 
     Private Const Url As String = "http://127.0.0.1:8080/Customers/"
@@ -412,9 +413,11 @@ Public Class BuiltPagesTests
             server.Kill()
             server.WaitForExit()
         End If
+        TestWindows.CloseDialogs()
         _form.Dispose()
         DesignerSettings.Current.RunUsingIIS = _runUsingIIS
         DesignerSettings.Current.GenerateOnRun = _generateOnRun
+        DesignerSettings.Current.ViewBuildDialog = _viewBuildDialog
         Query("DROP DATABASE IF EXISTS " & _database)
         Directory.Delete(_root, True)
     End Sub
@@ -427,6 +430,7 @@ Public Class BuiltPagesTests
         Call New PreDefinedPageBuilder(page, False, Nothing).Process()
         DesignerSettings.Current.RunUsingIIS = False
         DesignerSettings.Current.GenerateOnRun = True
+        DesignerSettings.Current.ViewBuildDialog = False
         ' No browser here: its error box is closed.
         Using closer As New System.Threading.Timer(Sub(state) _form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 2000, 1000)
             _form.miBuild_RunApplication.PerformClick()

@@ -61,7 +61,7 @@ Public Class JobsViewTests
         If Not _form.miView_Configurator.Checked Then _form.miView_Configurator.PerformClick()
         Dim pane As Control = _form.objPageConfigurator.PageTree
         Assert.True(pane.Visible)
-        Assert.Equal(New String() {"PageHeader", "Menu", "Title", "Pagination", "PageFooter"}, PanelNames())
+        Assert.Equal(New String() {"PageHeader", "Menu", "TableRows", "Pagination", "PageFooter"}, PanelNames())
 
         _form.miView_Configurator.PerformClick()
 
@@ -121,23 +121,23 @@ Public Class JobsViewTests
     Public Sub EditDeleteUndoAndSaveActOnThePage()
         OpenPage()
         Dim tree As TreeView = _form.objPageConfigurator.PageTree
-        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Title")
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "TableRows")
 
         _form.miEdit_Delete.PerformClick()
         Assert.Equal(New String() {"PageHeader", "Menu", "Pagination", "PageFooter"}, PanelNames())
 
         _form.miEdit_Undo.PerformClick()
-        Assert.Contains("Title", PanelNames())
+        Assert.Contains("TableRows", PanelNames())
 
-        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Title")
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "TableRows")
         _form.miEdit_Delete.PerformClick()
         ' The page's HTML tab shows the page as edited.
         _form.objPagePropertiesTabControl.SelectedTab = _form.objPagePropertiesTabControl.tabpageSource
-        Assert.DoesNotContain("NAME=""Title""", CType(_form.objPagePropertiesTabControl.tabpageSource.Controls(0), PagePropertiesSourcePage).tbxSourceCode.Document.Text)
+        Assert.DoesNotContain("NAME=""TableRows""", CType(_form.objPagePropertiesTabControl.tabpageSource.Controls(0), PagePropertiesSourcePage).tbxSourceCode.Document.Text)
         _form.objPagePropertiesTabControl.SelectedTab = _form.objPagePropertiesTabControl.tabpageDesign
         _form.miFile_Save.PerformClick()
         Dim html As String = IO.File.ReadAllText(_page)
-        Assert.DoesNotContain("NAME=""Title""", html)
+        Assert.DoesNotContain("NAME=""TableRows""", html)
         Assert.Contains("NAME=""Pagination""", html)
     End Sub
 
