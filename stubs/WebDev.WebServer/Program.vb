@@ -9,6 +9,7 @@ Imports System.Net
 Imports System.Threading
 Imports System.Web
 Imports System.Web.Hosting
+Imports System.Xml
 
 Public Module Program
 
@@ -26,7 +27,13 @@ Public Module Program
             Return 1
         End If
         physicalPath = Path.GetFullPath(physicalPath).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then physicalPath = WithCompiledAppCode(physicalPath)
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            Dim served As String = WithVisualBasicCompiler(physicalPath)
+            ' Mono's inotify watcher sees no change behind the links; its managed one does, so a
+            ' page edited while the server runs is compiled again.
+            If served <> physicalPath Then Environment.SetEnvironmentVariable("MONO_MANAGED_WATCHER", "1")
+            physicalPath = served
+        End If
 
         Dim listener As New HttpListener()
         listener.Prefixes.Add("http://localhost:" & port & "/")
@@ -41,36 +48,72 @@ Public Module Program
     End Function
 
     ''' <summary>
-    ''' Mono's ASP.NET compiles App_Code's .vb files with vbnc, which Mono on this machine does not
-    ''' have. Where the application's build has compiled them (the /out: assembly of its
-    ''' CompileApplication.rsp), the folder is served through a new folder of links to its files
-    ''' that has that assembly in bin (with the files of the folder's Bin) and no App_Code.
+    ''' Mono's ASP.NET compiles Visual Basic (pages, their code files, App_Code) with vbnc, which
+    ''' Mono on this machine does not have. A folder with .vb files is served through a new folder
+    ''' of links to its files (under the temp folder) whose Web.config, the folder's own or else a
+    ''' plain one, registers RoslynVBCodeProvider for Visual Basic in system.web/compilation, where
+    ''' ASP.NET looks first for a page's compiler. App_Code it compiles with the machine's provider
+    ''' all the same: where the application's build has compiled App_Code (the /out: assembly of its
+    ''' CompileApplication.rsp), the new folder has that assembly in bin (with the files of the
+    ''' folder's Bin) and no App_Code.
     ''' </summary>
-    Private Function WithCompiledAppCode(ByVal folder As String) As String
+    Private Function WithVisualBasicCompiler(ByVal folder As String) As String
         ' The links are made by the system, which reads no Windows separators.
         folder = folder.Replace("\"c, Path.DirectorySeparatorChar)
-        Dim appCode As String = Path.Combine(folder, "App_Code")
-        Dim rsp As String = Path.Combine(folder, "CompileApplication.rsp")
-        If Not Directory.Exists(appCode) OrElse Directory.GetFiles(appCode, "*.vb", SearchOption.AllDirectories).Length = 0 OrElse Not File.Exists(rsp) Then Return folder
+        If Directory.GetFiles(folder, "*.vb", SearchOption.AllDirectories).Length = 0 Then Return folder
         Dim compiled As String = Nothing
-        For Each line As String In File.ReadAllLines(rsp)
-            If line.Trim().StartsWith("/out:", StringComparison.OrdinalIgnoreCase) Then compiled = Path.Combine(folder, line.Trim().Substring(5).Trim(""""c).Replace("\"c, "/"c))
-        Next
-        If compiled Is Nothing OrElse Not File.Exists(compiled) Then Return folder
+        Dim rsp As String = Path.Combine(folder, "CompileApplication.rsp")
+        If File.Exists(rsp) Then
+            For Each line As String In File.ReadAllLines(rsp)
+                If line.Trim().StartsWith("/out:", StringComparison.OrdinalIgnoreCase) Then compiled = Path.Combine(folder, line.Trim().Substring(5).Trim(""""c).Replace("\"c, "/"c))
+            Next
+            If compiled IsNot Nothing AndAlso Not File.Exists(compiled) Then compiled = Nothing
+        End If
         Dim served As String = Path.Combine(Path.GetTempPath(), "WebDev.WebServer." & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(served, "bin"))
+        Dim webConfig As String = Path.Combine(served, "Web.config")
+        Dim config As New XmlDocument()
+        config.LoadXml("<configuration />")
         For Each entry As String In Directory.GetFileSystemEntries(folder)
             Dim name As String = Path.GetFileName(entry)
             If name.Equals("bin", StringComparison.OrdinalIgnoreCase) Then
                 For Each file As String In Directory.GetFiles(entry)
                     symlink(file, Path.Combine(served, "bin", Path.GetFileName(file)))
                 Next
-            ElseIf Not name.Equals("App_Code", StringComparison.OrdinalIgnoreCase) Then
+            ElseIf name.Equals("web.config", StringComparison.OrdinalIgnoreCase) Then
+                config.Load(entry)
+                webConfig = Path.Combine(served, name)
+            ElseIf compiled Is Nothing OrElse Not name.Equals("App_Code", StringComparison.OrdinalIgnoreCase) Then
                 symlink(entry, Path.Combine(served, name))
             End If
         Next
-        File.Copy(compiled, Path.Combine(served, "bin", Path.GetFileName(compiled)), True)
+        If compiled IsNot Nothing Then File.Copy(compiled, Path.Combine(served, "bin", Path.GetFileName(compiled)), True)
+
+        ' <system.web><compilation><compilers><compiler language="vb;..." type="RoslynVBCodeProvider, WebDev.WebServer" />
+        Dim compilers As XmlElement = ChildElement(ChildElement(ChildElement(config.DocumentElement, "system.web"), "compilation"), "compilers")
+        Dim registered As Boolean = False
+        For Each compiler As XmlElement In compilers.SelectNodes("*[local-name()='compiler']")
+            If Array.IndexOf(compiler.GetAttribute("language").ToLowerInvariant().Split(";"c), "vb") >= 0 Then
+                compiler.SetAttribute("type", GetType(RoslynVBCodeProvider).AssemblyQualifiedName)
+                registered = True
+            End If
+        Next
+        If Not registered Then
+            Dim compiler As XmlElement = CType(compilers.AppendChild(config.CreateElement("compiler", compilers.NamespaceURI)), XmlElement)
+            compiler.SetAttribute("language", "vb;vbs;visualbasic;vbscript")
+            compiler.SetAttribute("extension", ".vb")
+            compiler.SetAttribute("type", GetType(RoslynVBCodeProvider).AssemblyQualifiedName)
+        End If
+        config.Save(webConfig)
         Return served & Path.DirectorySeparatorChar
+    End Function
+
+    ''' <summary>The first child element of parent with the name, added when it has none.</summary>
+    Private Function ChildElement(ByVal parent As XmlElement, ByVal name As String) As XmlElement
+        For Each child As XmlNode In parent.ChildNodes
+            If child.NodeType = XmlNodeType.Element AndAlso child.LocalName = name Then Return CType(child, XmlElement)
+        Next
+        Return CType(parent.AppendChild(parent.OwnerDocument.CreateElement(name, parent.NamespaceURI)), XmlElement)
     End Function
 
     <System.Runtime.InteropServices.DllImport("libc")>
