@@ -39,11 +39,11 @@ Public Module Program
         listener.Prefixes.Add("http://localhost:" & port & "/")
         listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
         listener.Start()
-        Dim host As RequestHost = CType(ApplicationHost.CreateApplicationHost(GetType(RequestHost), virtualPath, physicalPath), RequestHost)
+        _host = CType(ApplicationHost.CreateApplicationHost(GetType(RequestHost), virtualPath, physicalPath), RequestHost)
         Console.WriteLine("Serving " & physicalPath & " at http://localhost:" & port & virtualPath)
         Do
             Dim context As HttpListenerContext = listener.GetContext()
-            ThreadPool.QueueUserWorkItem(Sub(state) Serve(host, context, virtualPath, physicalPath))
+            ThreadPool.QueueUserWorkItem(Sub(state) Serve(context, virtualPath, physicalPath))
         Loop
     End Function
 
@@ -120,7 +120,11 @@ Public Module Program
     Private Function symlink(ByVal target As String, ByVal linkPath As String) As Integer
     End Function
 
-    Private Sub Serve(ByVal host As RequestHost, ByVal context As HttpListenerContext, ByVal virtualPath As String, ByVal physicalPath As String)
+    ''' <summary>The ASP.NET domain's host of the requests.</summary>
+    Private _host As RequestHost
+    Private ReadOnly _hostLock As New Object()
+
+    Private Sub Serve(ByVal context As HttpListenerContext, ByVal virtualPath As String, ByVal physicalPath As String)
         Dim request As New RequestData()
         request.Verb = context.Request.HttpMethod
         request.Path = context.Request.Url.AbsolutePath
@@ -140,7 +144,18 @@ Public Module Program
         End Using
         Dim response As New ResponseChannel(context.Response)
         Try
-            host.ProcessRequest(request, response)
+            Dim host As RequestHost = _host
+            Try
+                host.ProcessRequest(request, response)
+            Catch ex As AppDomainUnloadedException
+                ' ASP.NET has ended the application's domain (as it does after compiling pages
+                ' again a number of times): a new one serves the request.
+                SyncLock _hostLock
+                    If _host Is host Then _host = CType(ApplicationHost.CreateApplicationHost(GetType(RequestHost), virtualPath, physicalPath), RequestHost)
+                    host = _host
+                End SyncLock
+                host.ProcessRequest(request, response)
+            End Try
             response.WaitForEnd()
         Catch ex As Exception
             Console.Error.WriteLine(ex.ToString())
