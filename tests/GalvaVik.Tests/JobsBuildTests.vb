@@ -253,6 +253,7 @@ Public Class JobsBuildTests
         SessionState.Item("AppNamespace") = "Shop"
         DesignerSettings.Current.RunUsingIIS = False
         DesignerSettings.Current.GenerateOnRun = True
+        DesignerSettings.Current.ViewBuildDialog = False
         Dim url As String = "http://127.0.0.1:8080/Customers/ShowCustomersTable.aspx"
         Using form As MainForm = ShownMainForm()
             Using closer As New System.Threading.Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 2000, 1000)
