@@ -88,9 +88,14 @@ Namespace DesignerUI
             ApplicationProjectBuilder.UpdateInstallerProperties()
         End Sub
 
-        ''' <summary>The application's own deployment project, from its project templates.</summary>
+        ''' <summary>
+        ''' The application's own deployment project, from its project templates, and the web
+        ''' deployment project and MSI installer project in the chosen folder, where the installer
+        ''' of a 2.0 application is looked for.
+        ''' </summary>
         Private Sub PrepareVs2005Installer()
             ApplicationProjectBuilder.SetupDeploymentProject()
+            ApplicationProjectBuilder.PrepareDeploymentFiles(True, Me.FolderTextBoxField.Text.Trim())
             ApplicationProjectBuilder.UpdateInstallerProperties()
         End Sub
 

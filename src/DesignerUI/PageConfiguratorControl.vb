@@ -712,9 +712,9 @@ Partial Friend Class PageConfiguratorControl
 #Region "Live preview"
 
     ''' <summary>
-    ''' A path that is blank, is not .ascx or .aspx, or cannot be served through the Temp preview
-    ''' page is returned unchanged, so the result is either a plain path or a preview URL. Each
-    ''' successful call rewrites the shared temp page.
+    ''' A path that is blank or is not .ascx or .aspx is returned unchanged; one that cannot be
+    ''' served through the Temp preview page is returned as the preview page would be given it (an
+    ''' .aspx page as its address). Each successful call rewrites the shared temp page.
     ''' </summary>
     Private Function BuildPreviewUrl(ByVal pagePath As String) As String
 
@@ -748,6 +748,9 @@ Partial Friend Class PageConfiguratorControl
             ' 12 + 1 = 13 and the result is "../Shared/Header.ascx".
             ndx = pagePath.IndexOf(strRootUrl) + strRootUrl.Length + 1
             pagePath = "../" & pagePath.Substring(ndx).Replace("\", "/")
+        Else
+            ' A page is opened by its address on the application's web server.
+            pagePath = DesignerContext.BuildPageUrl(pagePath, False)
         End If
         Dim strDocPath As String = SharedUtils.GetDesignerPath("DesignerUI/Html", "LivePreview.aspx")
         TempPreviewPath = SharedUtils.GetApplicationDirectory() & "/Temp/_temp_1.aspx"

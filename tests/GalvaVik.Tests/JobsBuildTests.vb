@@ -25,11 +25,6 @@ Public Class JobsBuildTests
         Dim done As New AutoResetEvent(False)
         WizardHelpers.ExecuteAndSignal(False, "Shop", "Shop", _app, "ShopVD", System.Management.CodeLanguage.VB, "Kilimanjaro", "en-US", "en-US", False,
                                        DesignerSettings.WhichFrameworkVersion.Framework20, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done)
-        ' The project template's Web.config comes with the new-application work; until then the
-        ' application gets the plainest one.
-        If Not File.Exists(Path.Combine(_app, "Web.config")) Then
-            File.WriteAllText(Path.Combine(_app, "Web.config"), "<configuration><appSettings /></configuration>")
-        End If
         SessionState.Item("AppDirectory") = _app
         SessionState.Item("AppShortName") = "Shop"
         SessionState.Item("AppVirtualDirectory") = "ShopVD"
@@ -242,6 +237,72 @@ Public Class JobsBuildTests
                 ' A server that has ended (its port taken) leaves the failure above to be seen.
                 If Not server.HasExited Then server.Kill()
                 server.WaitForExit()
+            End Try
+        End Using
+    End Sub
+
+    ' Issue 26: the Application Wizard's Build and Run (Build > Always Build and Run in Application
+    ' Wizard on) serves the built application as Run does: the development web server is started
+    ' on its folder and its start page answers on the port.
+    <Fact>
+    Public Sub WizardBuildAndRunServesTheApplicationOnTheDevelopmentServer()
+        Dim runAfterBuild As Boolean = DesignerSettings.Current.RunAfterBuild
+        DesignerSettings.Current.RunUsingIIS = False
+        DesignerSettings.Current.RunAfterBuild = True
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            Try
+                Using wizard As New AppWizard(AppWizard.EditMode.NewApplication, AppWizard.ApplicationIntroStepName, False)
+                    wizard.Show()
+                    Dim worker As New FinishThread(wizard, CType(wizard.GetStep(AppWizard.FinishStepName), FinishStep))
+                    ' No browser here: its error box is closed.
+                    Using closer As New System.Threading.Timer(Sub(state) form.BeginInvoke(New MethodInvoker(Sub() TestWindows.CloseMessageBoxes(New List(Of String)))), Nothing, 2000, 1000)
+                        worker.Start()
+                        Do While worker.WorkThread.IsAlive
+                            Application.DoEvents()
+                            Thread.Sleep(20)
+                        Loop
+                    End Using
+                End Using
+                Assert.True(DesignerMode.IsLayoutLoaded(), form.objOutputArea.Text)
+                Using client As New System.Net.WebClient()
+                    Assert.Contains("This is the start page of the Shop application.", client.DownloadString("http://127.0.0.1:8080/Shared/Default.aspx"))
+                End Using
+            Finally
+                DesignerSettings.Current.RunAfterBuild = runAfterBuild
+                Dim server As Process = CType(GetType(DesignerMode).GetField("_webServer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Process)
+                If server IsNot Nothing AndAlso Not server.HasExited Then server.Kill()
+            End Try
+        End Using
+    End Sub
+
+    ' Issue 26: View > Live Preview of a built page opens the shipped preview page, written into
+    ' the application's Temp folder, by its address on the development web server, given the
+    ' page's address there.
+    <Fact>
+    Public Sub LivePreviewOfABuiltPageIsAnAddressOnTheDevelopmentServer()
+        Dim viewLivePreview As Boolean = DesignerSettings.Current.ViewLivePreview
+        WriteShowCustomersTablePage()
+        SessionState.Item("AppNamespace") = "Shop"
+        DesignerSettings.Current.RunUsingIIS = False
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+            If Not form.miView_DesignMode.Checked Then form.miView_DesignMode.PerformClick()
+            Dim node As New TypedTreeNode("ShowCustomersTable.html", 0, 0, TypedTreeNode.TreeNodeType.Html, TypedTreeNode.TreeNodeStatusType.Active)
+            node.Tag = Path.Combine(_app, "Customers", "ShowCustomersTable.html")
+            WorkAreaManager.SetDesignerTreeNodeSelected(node, True)
+            form.miView_LivePreview.PerformClick()
+            Try
+                Assert.StartsWith("http://localhost:8080/Temp/_temp_1.aspx?URL=http://localhost:8080/Customers/ShowCustomersTable.aspx&PageType=aspx&", form.objPageConfigurator.UrlTextBox.Text)
+                Assert.Contains("Response.Redirect(pageURL)", File.ReadAllText(Path.Combine(_app, "Temp", "_temp_1.aspx")))
+            Finally
+                WorkAreaManager.ClearWorkArea()
+                DesignerSettings.Current.ViewLivePreview = viewLivePreview
+                SessionState.Remove("AppNamespace")
+                Dim server As Process = CType(GetType(DesignerMode).GetField("_webServer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Process)
+                If server IsNot Nothing AndAlso Not server.HasExited Then server.Kill()
             End Try
         End Using
     End Sub

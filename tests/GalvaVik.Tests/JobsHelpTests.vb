@@ -177,4 +177,42 @@ Public Class JobsHelpTests
         End Try
     End Sub
 
+    ' Issue 26: Generate Deployment Installer on a new application of the wizard's default
+    ' framework (2.0): its project file (from the project template) gives the application's own
+    ' deployment solution the project's GUID, and the installer projects go into the chosen folder.
+    <Fact>
+    Public Sub DeploymentInstallerOfANewFramework20ApplicationIsWrittenIntoTheChosenFolder()
+        Dim app As String = Path.Combine(_folder, "Shop")
+        WizardHelpers.ExecuteAndSignal(False, "Shop", "Shop", app, "Shop", System.Management.CodeLanguage.VB, "Kilimanjaro", "en-US", "en-US", False,
+                                       DesignerSettings.WhichFrameworkVersion.Framework20, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, New Threading.AutoResetEvent(False))
+        SessionState.Item("AppDirectory") = app
+        SessionState.Item("AppShortName") = "Shop"
+        Dim target As String = Path.Combine(_folder, "Deploy")
+        Dim installerChosen As Boolean = False
+        Try
+            Using form As New MainForm(New String() {})
+                Using closer As New Timer()
+                    closer.Interval = 200
+                    AddHandler closer.Tick, Sub()
+                                                Dim options As DeploymentOptionsForm = Application.OpenForms.OfType(Of DeploymentOptionsForm)().FirstOrDefault()
+                                                If options Is Nothing Then Return
+                                                closer.Stop()
+                                                installerChosen = options.GenerateMsiInstallerCheckBoxField.Checked
+                                                options.FolderTextBoxField.Text = target
+                                                options.OkButtonField.PerformClick()
+                                            End Sub
+                    closer.Start()
+                    form.miDeploy_GenerateDeploymentInstaller.PerformClick()
+                End Using
+            End Using
+            Assert.True(installerChosen)
+            Dim projectGuid As String = ApplicationProjectBuilder.ExtractProjectGuid(File.ReadAllText(Path.Combine(app, "Shop.vbproj")))
+            Assert.Contains("{" & projectGuid & "}", File.ReadAllText(Path.Combine(app, "Shop Deployment.sln")))
+            Assert.Contains("Shop_setup", File.ReadAllText(Path.Combine(target, "Shop.sln")))
+            Assert.Contains("Shop.msi", File.ReadAllText(Path.Combine(target, "Shop_setup", "Shop_setup.vdproj")))
+        Finally
+            SessionState.Remove("AppShortName")
+        End Try
+    End Sub
+
 End Class

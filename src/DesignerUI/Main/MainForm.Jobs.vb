@@ -853,7 +853,8 @@ Partial Friend Class MainForm
     ''' Called on the UI thread when the Application Wizard's build has ended: the designer locked
     ''' by Build and Run is unlocked and Cancel withdrawn. After a successful build the application
     ''' is opened in the browser when run is set or "Always Build and Run in Application Wizard"
-    ''' is on; after a failed one the Output area shows why.
+    ''' is on, as Run opens it (the development web server started first); after a failed one
+    ''' the Output area shows why.
     ''' </summary>
     Friend Sub ProcessingDone(ByVal success As Boolean, ByVal run As Boolean)
         BuildMenuHandler.CancelableThread = Nothing
@@ -862,7 +863,7 @@ Partial Friend Class MainForm
         If Not success Then
             ContextManager.ShowOutputArea(True)
         ElseIf run OrElse DesignerSettings.Current.RunAfterBuild Then
-            WebBrowserUtils.Browse(DesignerContext.BuildApplicationUrl())
+            RegenerationManager.Browse(Nothing)
         End If
     End Sub
 
