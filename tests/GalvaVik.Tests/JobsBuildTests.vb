@@ -381,7 +381,7 @@ Public Class JobsBuildTests
 
     ' Issue 26: View > Live Preview of a built page opens the shipped preview page, written into
     ' the application's Temp folder, by its address on the development web server, given the
-    ' page's address there.
+    ' page's address there; the server answers it with the page.
     <Fact>
     Public Sub LivePreviewOfABuiltPageIsAnAddressOnTheDevelopmentServer()
         Dim viewLivePreview As Boolean = DesignerSettings.Current.ViewLivePreview
@@ -399,7 +399,22 @@ Public Class JobsBuildTests
             form.miView_LivePreview.PerformClick()
             Try
                 Assert.StartsWith("http://localhost:8080/Temp/_temp_1.aspx?URL=http://localhost:8080/Customers/ShowCustomersTable.aspx&PageType=aspx&", form.objPageConfigurator.UrlTextBox.Text)
-                Assert.Contains("Response.Redirect(pageURL)", File.ReadAllText(Path.Combine(_app, "Temp", "_temp_1.aspx")))
+                ' The development web server, started by Live Preview, answers the address (once it
+                ' listens): the preview page opens the page.
+                Dim location As String = Nothing
+                Dim waitUntil As DateTime = DateTime.Now.AddSeconds(30)
+                Do While location Is Nothing AndAlso DateTime.Now < waitUntil
+                    Dim request As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create("http://127.0.0.1:8080" & form.objPageConfigurator.UrlTextBox.Text.Substring("http://localhost:8080".Length)), System.Net.HttpWebRequest)
+                    request.AllowAutoRedirect = False
+                    Try
+                        Using answer As System.Net.HttpWebResponse = CType(request.GetResponse(), System.Net.HttpWebResponse)
+                            location = answer.Headers("Location")
+                        End Using
+                    Catch ex As System.Net.WebException When ex.Status = System.Net.WebExceptionStatus.ConnectFailure
+                        Thread.Sleep(500)
+                    End Try
+                Loop
+                Assert.Equal("http://localhost:8080/Customers/ShowCustomersTable.aspx", location)
             Finally
                 WorkAreaManager.ClearWorkArea()
                 DesignerSettings.Current.ViewLivePreview = viewLivePreview
