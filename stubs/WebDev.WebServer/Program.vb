@@ -49,7 +49,8 @@ Public Module Program
 
     ''' <summary>
     ''' Mono's ASP.NET compiles Visual Basic (pages, their code files, App_Code) with vbnc, which
-    ''' Mono on this machine does not have. A folder with .vb files is served through a new folder
+    ''' Mono on this machine does not have. Any folder may hold Visual Basic pages (the designer's
+    ''' Live Preview page is one, in an application of either language): it is served through a new folder
     ''' of links to its files (under the temp folder) whose Web.config, the folder's own or else a
     ''' plain one, registers RoslynVBCodeProvider for Visual Basic in system.web/compilation, where
     ''' ASP.NET looks first for a page's compiler. App_Code it compiles with the machine's provider
@@ -60,7 +61,6 @@ Public Module Program
     Private Function WithVisualBasicCompiler(ByVal folder As String) As String
         ' The links are made by the system, which reads no Windows separators.
         folder = folder.Replace("\"c, Path.DirectorySeparatorChar)
-        If Directory.GetFiles(folder, "*.vb", SearchOption.AllDirectories).Length = 0 Then Return folder
         Dim compiled As String = Nothing
         Dim rsp As String = Path.Combine(folder, "CompileApplication.rsp")
         If File.Exists(rsp) Then
