@@ -471,17 +471,20 @@ Public Class BuiltPagesTests
         End Using
     End Function
 
-    ' A new C# application (the wizard's apply delegate), opened, its connection to the database
-    ' added and the Customers table chosen at the Tables step.
     Public Sub New()
         Query("CREATE DATABASE " & _database)
         Query("CREATE TABLE " & _database & ".Customers (CustomerID INT AUTO_INCREMENT PRIMARY KEY, Name VARCHAR(50) NOT NULL, City VARCHAR(50))")
         Query("INSERT INTO " & _database & ".Customers (Name, City) VALUES ('Alice Archer', 'Oslo'), ('Bob Baker', 'Bergen')")
-        Dim done As New AutoResetEvent(False)
-        WizardHelpers.ExecuteAndSignal(False, "Shop", "Shop", _app, "Shop", System.Management.CodeLanguage.CSharp, "Kilimanjaro", "en-US", "en-US", False,
-                                       DesignerSettings.WhichFrameworkVersion.Framework20, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done)
         _form = New MainForm(New String() {})
         _form.Show()
+    End Sub
+
+    ' A new application in the language (the wizard's apply delegate), opened, its connection to
+    ' the database added and the Customers table chosen at the Tables step.
+    Private Sub MakeApplication(ByVal language As System.Management.CodeLanguage)
+        Dim done As New AutoResetEvent(False)
+        WizardHelpers.ExecuteAndSignal(False, "Shop", "Shop", _app, "Shop", language, "Kilimanjaro", "en-US", "en-US", False,
+                                       DesignerSettings.WhichFrameworkVersion.Framework20, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done)
         ApplicationFolderHelper.OpenApplication(_app, True)
         Dim waitUntil As DateTime = DateTime.Now.AddSeconds(30)
         Do While ContextManager.IsUILocked AndAlso DateTime.Now < waitUntil
@@ -525,8 +528,10 @@ Public Class BuiltPagesTests
         Directory.Delete(_root, True)
     End Sub
 
-    ' File > New > Page's page of the kind for Customers, then Build > Run Application (which builds first).
-    Private Sub RunWithPage(ByVal kind As String)
+    ' File > New > Page's page of the kind for Customers on a new application in the language (C#
+    ' unless given), then Build > Run Application (which builds first).
+    Private Sub RunWithPage(ByVal kind As String, Optional ByVal language As System.Management.CodeLanguage = System.Management.CodeLanguage.CSharp)
+        MakeApplication(language)
         Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Customers", "Customers", kind)
         Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
         page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(New SchemaManagement.XmlTableDefinition(File.ReadAllText(tbf)), page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
@@ -581,6 +586,16 @@ Public Class BuiltPagesTests
     <Fact>
     Public Sub EditRecordWritesTheChangedValue()
         RunWithPage("EditRecord")
+        Assert.Contains("value=""Oslo""", New Net.WebClient().DownloadString(Url & "EditCustomersRecord.aspx?CustomerID=1"))
+        Post("EditCustomersRecord.aspx?CustomerID=1", New Specialized.NameValueCollection() From {{"CustomerID", "1"}, {"Name", "Alice Archer"}, {"City", "Stavanger"}})
+        Assert.Equal("Stavanger", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
+    End Sub
+
+    ' The Visual Basic template's load and save: an Edit Record page of a Visual Basic application,
+    ' compiled by the development server with Roslyn's Visual Basic compiler.
+    <Fact>
+    Public Sub EditRecordOfAVisualBasicApplicationWritesTheChangedValue()
+        RunWithPage("EditRecord", System.Management.CodeLanguage.VB)
         Assert.Contains("value=""Oslo""", New Net.WebClient().DownloadString(Url & "EditCustomersRecord.aspx?CustomerID=1"))
         Post("EditCustomersRecord.aspx?CustomerID=1", New Specialized.NameValueCollection() From {{"CustomerID", "1"}, {"Name", "Alice Archer"}, {"City", "Stavanger"}})
         Assert.Equal("Stavanger", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
