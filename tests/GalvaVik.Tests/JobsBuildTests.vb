@@ -458,7 +458,7 @@ Public Class BuiltPagesTests
     Private ReadOnly _runUsingIIS As Boolean = DesignerSettings.Current.RunUsingIIS
     Private ReadOnly _generateOnRun As Boolean = DesignerSettings.Current.GenerateOnRun
     Private ReadOnly _viewBuildDialog As Boolean = DesignerSettings.Current.ViewBuildDialog
-    Private ReadOnly _form As MainForm
+    Private _form As MainForm
 
     Private Const Url As String = "http://127.0.0.1:8080/Customers/"
 
@@ -475,8 +475,6 @@ Public Class BuiltPagesTests
         Query("CREATE DATABASE " & _database)
         Query("CREATE TABLE " & _database & ".Customers (CustomerID INT AUTO_INCREMENT PRIMARY KEY, Name VARCHAR(50) NOT NULL, City VARCHAR(50))")
         Query("INSERT INTO " & _database & ".Customers (Name, City) VALUES ('Alice Archer', 'Oslo'), ('Bob Baker', 'Bergen')")
-        _form = New MainForm(New String() {})
-        _form.Show()
     End Sub
 
     ' A new application in the language (the wizard's apply delegate), opened, its connection to
@@ -485,6 +483,8 @@ Public Class BuiltPagesTests
         Dim done As New AutoResetEvent(False)
         WizardHelpers.ExecuteAndSignal(False, "Shop", "Shop", _app, "Shop", language, "Kilimanjaro", "en-US", "en-US", False,
                                        DesignerSettings.WhichFrameworkVersion.Framework20, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done)
+        _form = New MainForm(New String() {})
+        _form.Show()
         ApplicationFolderHelper.OpenApplication(_app, True)
         Dim waitUntil As DateTime = DateTime.Now.AddSeconds(30)
         Do While ContextManager.IsUILocked AndAlso DateTime.Now < waitUntil
