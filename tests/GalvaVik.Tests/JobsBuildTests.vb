@@ -293,49 +293,6 @@ Public Class JobsBuildTests
         End Using
     End Sub
 
-    ' Issue 27: Run serves a page of a Visual Basic application, its directive Language="VB" and
-    ' its code file compiled by the development web server with the .NET SDK's Visual Basic
-    ' compiler (Mono's vbnc is not here); a syntax error typed into the code file meanwhile is
-    ' answered with that compiler's error.
-    <Fact>
-    Public Sub RunServesTheVisualBasicPagesAndTheCompilersErrors()
-        WriteShowCustomersTablePage()
-        SessionState.Item("AppNamespace") = "Shop"
-        DesignerSettings.Current.RunUsingIIS = False
-        DesignerSettings.Current.GenerateOnRun = True
-        DesignerSettings.Current.ViewBuildDialog = False
-        Dim url As String = "http://127.0.0.1:8080/Customers/ShowCustomersTable.aspx"
-        Using form As MainForm = ShownMainForm()
-            Using closer As New System.Threading.Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 2000, 1000)
-                form.miBuild_RunApplication.PerformClick()
-                WaitForBuild()
-            End Using
-            Try
-                Using client As New System.Net.WebClient()
-                    Assert.Contains("<title>ShowCustomersTable</title>", client.DownloadString(url))
-                    Dim codeFile As String = Path.Combine(_app, "Customers", "ShowCustomersTable.aspx.vb")
-                    File.WriteAllText(codeFile, File.ReadAllText(codeFile).Replace("End Class", "Dim broken As Integer = (1 +" & vbLf & "End Class"))
-                    ' The server sees the change within seconds, and compiles the page again.
-                    Dim answer As String = Nothing
-                    Dim waitUntil As DateTime = DateTime.Now.AddSeconds(30)
-                    Do While answer Is Nothing AndAlso DateTime.Now < waitUntil
-                        Try
-                            client.DownloadString(url)
-                            Thread.Sleep(500)
-                        Catch ex As System.Net.WebException When ex.Response IsNot Nothing
-                            answer = New StreamReader(ex.Response.GetResponseStream()).ReadToEnd()
-                        End Try
-                    Loop
-                    Assert.Contains("BC30201: Expression expected.", answer)
-                    Assert.DoesNotContain("vbnc", answer)
-                End Using
-            Finally
-                EndDevelopmentServer()
-            End Try
-        End Using
-        SessionState.Remove("AppNamespace")
-    End Sub
-
     ' Ends the development web server Run has started.
     Private Shared Sub EndDevelopmentServer()
         Dim server As Process = CType(GetType(DesignerMode).GetField("_webServer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Process)
@@ -667,13 +624,32 @@ Public Class BuiltPagesTests
     End Sub
 
     ' The Visual Basic template's load and save: an Edit Record page of a Visual Basic application,
-    ' compiled by the development server with Roslyn's Visual Basic compiler.
+    ' compiled by the development server with Roslyn's Visual Basic compiler (Mono's vbnc is not
+    ' here); a syntax error typed into the page's code file meanwhile is answered with that
+    ' compiler's error.
     <Fact>
     Public Sub EditRecordOfAVisualBasicApplicationWritesTheChangedValue()
         RunWithPage("EditRecord", System.Management.CodeLanguage.VB)
-        Assert.Contains("value=""Oslo""", New Net.WebClient().DownloadString(Url & "EditCustomersRecord.aspx?CustomerID=1"))
+        Dim page As String = Url & "EditCustomersRecord.aspx?CustomerID=1"
+        Assert.Contains("value=""Oslo""", New Net.WebClient().DownloadString(page))
         Post("EditCustomersRecord.aspx?CustomerID=1", New Specialized.NameValueCollection() From {{"CustomerID", "1"}, {"Name", "Alice Archer"}, {"City", "Stavanger"}})
         Assert.Equal("Stavanger", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
+
+        Dim codeFile As String = Path.Combine(_app, "Customers", "EditCustomersRecord.aspx.vb")
+        File.WriteAllText(codeFile, File.ReadAllText(codeFile).Replace("End Class", "Dim broken As Integer = (1 +" & vbLf & "End Class"))
+        ' The server sees the change within seconds, and compiles the page again.
+        Dim answer As String = Nothing
+        Dim waitUntil As DateTime = DateTime.Now.AddSeconds(30)
+        Do While answer Is Nothing AndAlso DateTime.Now < waitUntil
+            Try
+                Call New Net.WebClient().DownloadString(page)
+                Thread.Sleep(500)
+            Catch ex As Net.WebException When ex.Response IsNot Nothing
+                answer = New StreamReader(ex.Response.GetResponseStream()).ReadToEnd()
+            End Try
+        Loop
+        Assert.Contains("BC30201: Expression expected.", answer)
+        Assert.DoesNotContain("vbnc", answer)
     End Sub
 
     <Fact>
