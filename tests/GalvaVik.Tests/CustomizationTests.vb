@@ -63,47 +63,44 @@ Public Class CustomizationTests
     ' shows its documentation.
     <Fact>
     Public Sub CodeDocumentationListsTheApplicationsClassesAndMembers()
-        Dim app As String = Path.Combine(Path.GetTempPath(), "gvtele_" & Guid.NewGuid().ToString("N").Substring(0, 10))
-        Directory.CreateDirectory(Path.Combine(app, "App_Code", "Business Layer"))
-        File.WriteAllText(Path.Combine(app, "App_Code", "Business Layer", "OrdersRecord.vb"), "Public Class OrdersRecord" & vbCrLf & _
-            "    ''' <summary>Ships the order.</summary>" & vbCrLf & "    Public Sub Ship()" & vbCrLf & "    End Sub" & vbCrLf & "End Class" & vbCrLf)
-        SessionState.Item("AppDirectory") = app
-        Try
-            Using form As New MainForm(New String() {})
-                form.Show()
-                form.miCustomize_CodeTelescope.PerformClick()
-                Dim telescope As CodeTelescopeControl = FindControls(Of CodeTelescopeControl)(form).Single()
+        OnCodeTelescope("OrdersRecord.vb", "Public Class OrdersRecord" & vbCrLf & _
+            "    ''' <summary>Ships the order.</summary>" & vbCrLf & "    Public Sub Ship()" & vbCrLf & "    End Sub" & vbCrLf & "End Class" & vbCrLf,
+            Sub(telescope)
                 Dim layer As TreeNode = telescope._navTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Data Access Layer")
                 Dim record As TreeNode = layer.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "OrdersRecord")
                 Assert.Equal("Ship", record.Nodes(0).Text)
                 telescope._navTree.SelectedNode = record.Nodes(0)
                 Assert.EndsWith("Ship: Ships the order.", telescope._browserLabel.Text)
                 Assert.Equal("&Insert", telescope._insertBtn.Text)
-            End Using
-        Finally
-            SessionState.Remove("AppDirectory")
-            Directory.Delete(app, True)
-        End Try
+            End Sub)
     End Sub
 
     ' Job 35 on a generated class: its documentation comment stands above its attribute line
     ' (<System.Serializable()> _), which does not hide it.
     <Fact>
     Public Sub CodeDocumentationOfAClassIsReadAboveItsAttributes()
+        OnCodeTelescope("BaseCustomersRecord.vb", "''' <summary>" & vbCrLf & _
+            "''' One row of the Customers table." & vbCrLf & "''' </summary>" & vbCrLf & "<System.Serializable()> _" & vbCrLf & _
+            "Public Class BaseCustomersRecord" & vbCrLf & "End Class" & vbCrLf,
+            Sub(telescope)
+                Dim layer As TreeNode = telescope._navTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Data Access Layer")
+                telescope._navTree.SelectedNode = layer.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "BaseCustomersRecord")
+                Assert.EndsWith("BaseCustomersRecord: One row of the Customers table.", telescope._browserLabel.Text)
+            End Sub)
+    End Sub
+
+    ' Customize > Your Application's Code Documentation on an application whose Business Layer
+    ' folder holds the one code file; check looks at the tab it opens.
+    Private Shared Sub OnCodeTelescope(ByVal fileName As String, ByVal code As String, ByVal check As Action(Of CodeTelescopeControl))
         Dim app As String = Path.Combine(Path.GetTempPath(), "gvtele_" & Guid.NewGuid().ToString("N").Substring(0, 10))
         Directory.CreateDirectory(Path.Combine(app, "App_Code", "Business Layer"))
-        File.WriteAllText(Path.Combine(app, "App_Code", "Business Layer", "BaseCustomersRecord.vb"), "''' <summary>" & vbCrLf & _
-            "''' One row of the Customers table." & vbCrLf & "''' </summary>" & vbCrLf & "<System.Serializable()> _" & vbCrLf & _
-            "Public Class BaseCustomersRecord" & vbCrLf & "End Class" & vbCrLf)
+        File.WriteAllText(Path.Combine(app, "App_Code", "Business Layer", fileName), code)
         SessionState.Item("AppDirectory") = app
         Try
             Using form As New MainForm(New String() {})
                 form.Show()
                 form.miCustomize_CodeTelescope.PerformClick()
-                Dim telescope As CodeTelescopeControl = FindControls(Of CodeTelescopeControl)(form).Single()
-                Dim layer As TreeNode = telescope._navTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Data Access Layer")
-                telescope._navTree.SelectedNode = layer.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "BaseCustomersRecord")
-                Assert.EndsWith("BaseCustomersRecord: One row of the Customers table.", telescope._browserLabel.Text)
+                check(FindControls(Of CodeTelescopeControl)(form).Single())
             End Using
         Finally
             SessionState.Remove("AppDirectory")

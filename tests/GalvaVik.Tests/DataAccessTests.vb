@@ -101,13 +101,7 @@ Public Class SchemaLookupTests
     End Sub
 
     Private Function Load(ByVal tableName As String) As GalvaVik.Designer.Schema.TableDefinition2
-        Dim connection As New BaseClasses.Configuration.DatabaseConnection()
-        connection.TypeOfServer = BaseClasses.Configuration.DatabaseConnection.ServerType.MySqlServer
-        connection.ConnectionName = "Shop"
-        connection.DatabaseServer = "127.0.0.1"
-        connection.DatabaseName = _database
-        connection.UserName = "galvavik"
-        connection.Password = "galvavik"
+        Dim connection As BaseClasses.Configuration.DatabaseConnection = TestDatabases.MySqlConnection("Shop", _database)
         Return SchemaLookup.LoadTableDefinition(tableName, Nothing, connection, True, False)
     End Function
 

@@ -311,13 +311,7 @@ Public Class JobsAppTests
 
     ' The open application's connection to the database, kept as the Database Server step keeps it.
     Private Function AddShopConnection() As DatabaseConnection
-        Dim connection As New DatabaseConnection()
-        connection.TypeOfServer = DatabaseConnection.ServerType.MySqlServer
-        connection.ConnectionName = "DatabaseShop1"
-        connection.DatabaseServer = "127.0.0.1"
-        connection.DatabaseName = _database
-        connection.UserName = "galvavik"
-        connection.Password = "galvavik"
+        Dim connection As BaseClasses.Configuration.DatabaseConnection = TestDatabases.MySqlConnection("DatabaseShop1", _database)
         Dim connections As New DatabaseConnectionManager()
         connections.CheckConnection(connection)
         Return connections.GetConnection("DatabaseShop1")

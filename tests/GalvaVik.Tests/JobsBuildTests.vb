@@ -524,13 +524,7 @@ Public Class BuiltPagesTests
             Thread.Sleep(20)
         Loop
         ContextManager.SetOpenApplication(True)
-        Dim connection As New BaseClasses.Configuration.DatabaseConnection()
-        connection.TypeOfServer = BaseClasses.Configuration.DatabaseConnection.ServerType.MySqlServer
-        connection.ConnectionName = "DatabaseShop1"
-        connection.DatabaseServer = "127.0.0.1"
-        connection.DatabaseName = _database
-        connection.UserName = "galvavik"
-        connection.Password = "galvavik"
+        Dim connection As BaseClasses.Configuration.DatabaseConnection = TestDatabases.MySqlConnection("DatabaseShop1", _database)
         Dim connections As New DatabaseConnectionManager()
         connections.CheckConnection(connection)
         Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)

@@ -50,14 +50,7 @@ Public Class JobsTests
     End Sub
 
     Private Function TestConnection() As DatabaseConnection
-        Dim connection As New DatabaseConnection()
-        connection.TypeOfServer = DatabaseConnection.ServerType.MySqlServer
-        connection.ConnectionName = "TestDatabase"
-        connection.DatabaseServer = Server
-        connection.DatabaseName = _database
-        connection.UserName = "galvavik"
-        connection.Password = "galvavik"
-        Return connection
+        Return TestDatabases.MySqlConnection("TestDatabase", _database)
     End Function
 
     Private Function LinkedCustomers() As XmlTableDefinition

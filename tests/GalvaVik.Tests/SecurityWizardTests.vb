@@ -22,13 +22,7 @@ Public Class SecurityWizardTests
         Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
         Dim app As String = TempFolder()
         Dim messages As New List(Of String)
-        Dim connection As New BaseClasses.Configuration.DatabaseConnection()
-        connection.TypeOfServer = BaseClasses.Configuration.DatabaseConnection.ServerType.MySqlServer
-        connection.ConnectionName = "DatabaseShop"
-        connection.DatabaseServer = "127.0.0.1"
-        connection.DatabaseName = database
-        connection.UserName = "galvavik"
-        connection.Password = "galvavik"
+        Dim connection As BaseClasses.Configuration.DatabaseConnection = TestDatabases.MySqlConnection("DatabaseShop", database)
         ExecuteSql(Nothing, "CREATE DATABASE " & database)
         ExecuteSql(database, "CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50), Email VARCHAR(100))")
         ExecuteSql(database, "CREATE TABLE UserRoles (UserID INT, RoleID INT, PRIMARY KEY (UserID, RoleID), FOREIGN KEY (UserID) REFERENCES Users(UserID))")

@@ -25,3 +25,20 @@ Friend Module TestWindows
     End Sub
 
 End Module
+
+''' <summary>The tests' databases on this machine's MariaDB.</summary>
+Friend Module TestDatabases
+
+    ''' <summary>A MySQL connection named connectionName to the database, as the Database Server step keeps it, with the tests' user.</summary>
+    Friend Function MySqlConnection(ByVal connectionName As String, ByVal database As String) As BaseClasses.Configuration.DatabaseConnection
+        Dim connection As New BaseClasses.Configuration.DatabaseConnection()
+        connection.TypeOfServer = BaseClasses.Configuration.DatabaseConnection.ServerType.MySqlServer
+        connection.ConnectionName = connectionName
+        connection.DatabaseServer = "127.0.0.1"
+        connection.DatabaseName = database
+        connection.UserName = "galvavik"
+        connection.Password = "galvavik"
+        Return connection
+    End Function
+
+End Module
