@@ -31,7 +31,7 @@ Public Module Program
             Dim served As String = WithVisualBasicCompiler(physicalPath)
             ' Mono's inotify watcher sees no change behind the links; its managed one does, so a
             ' page edited while the server runs is compiled again.
-            If served <> physicalPath Then Environment.SetEnvironmentVariable("MONO_MANAGED_WATCHER", "1")
+            Environment.SetEnvironmentVariable("MONO_MANAGED_WATCHER", "1")
             physicalPath = served
         End If
 
