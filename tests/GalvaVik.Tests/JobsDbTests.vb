@@ -86,11 +86,11 @@ Public Class JobsDbTests
     End Property
 
     ' The shop's database (customers, and orders with a foreign key to them) as the application's
-    ' connection DatabaseShop.
-    Private Sub CreateShopDatabase()
+    ' connection DatabaseShop; the customers' key column has the given name.
+    Private Sub CreateShopDatabase(Optional ByVal customerKey As String = "id")
         Execute(Nothing, "CREATE DATABASE " & _database)
-        Execute(_database, "CREATE TABLE customers (id INT PRIMARY KEY, name VARCHAR(50))")
-        Execute(_database, "CREATE TABLE orders (order_id INT PRIMARY KEY, customer_id INT, amount DECIMAL(10,2), FOREIGN KEY (customer_id) REFERENCES customers(id))")
+        Execute(_database, "CREATE TABLE customers (" & customerKey & " INT PRIMARY KEY, name VARCHAR(50))")
+        Execute(_database, "CREATE TABLE orders (order_id INT PRIMARY KEY, customer_id INT, amount DECIMAL(10,2), FOREIGN KEY (customer_id) REFERENCES customers(" & customerKey & "))")
         File.WriteAllText(Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" &
                           Security.SecurityElement.Escape(TestConnection().ToConfigurationString()) & """ /></appSettings></configuration>")
     End Sub
@@ -166,37 +166,48 @@ Public Class JobsDbTests
         End Using
     End Sub
 
-    ' File > New > Custom Query: a query over two related tables, joined by their foreign key and
-    ' with a WHERE clause the user adds, is saved in the application with its tables.
-    <Fact>
-    Public Sub NewCustomQueryIsSavedWithItsJoinAndItsWhereClause()
-        CreateShopDatabase()
+    ' Answers the name dialog of a new custom query with name; in its wizard, picks the shop's
+    ' customers and orders and the columns ("table.field") as the server, tables and fields steps
+    ' keep the user's choice, goes to the query step, hands the wizard to atQueryStep and finishes.
+    Private Sub WhenQueryWizardShown(ByVal name As String, ByVal columns As String(), ByVal atQueryStep As Action(Of CustomQueryWizard))
         WhenShown(Of NewQueryNameDialog)(Sub(nameDialog)
-                                             nameDialog.txtNewQueryName.Text = "CustomerOrders"
+                                             nameDialog.txtNewQueryName.Text = name
                                              nameDialog.btnOK.PerformClick()
                                          End Sub)
         WhenShown(Of PageBuilderWizardDialog)(Sub(queryDialog)
-                                                  ' What the server, tables and fields steps keep of the user's choice.
                                                   queryDialog.CurrentDBConnection = New DatabaseConnectionManager().GetConnection("DatabaseShop")
                                                   For Each table As String In New String() {"customers", "orders"}
                                                       queryDialog.AddTableName(table, New TableInfo(Server, _database, table, table, Definition.TABLETYPES.GENERIC))
                                                   Next
                                                   queryDialog.EnsureAllTablesAreLinked(Nothing)
-                                                  queryDialog.InsertColumnDef("customers", "name", "customers", -1)
-                                                  queryDialog.InsertColumnDef("orders", "amount", "orders", -1)
+                                                  For Each column As String In columns
+                                                      Dim parts As String() = column.Split("."c)
+                                                      queryDialog.InsertColumnDef(parts(0), parts(1), parts(0), -1)
+                                                  Next
                                                   Dim wizard As CustomQueryWizard = queryDialog.Controls.OfType(Of CustomQueryWizard)().First()
                                                   wizard.JumpToStep(CustomQueryWizard.TablesStepName)
                                                   wizard.JumpToStep(wizard._queryStep)
-                                                  WhenShown(Of Dialogs.QueryWhereClauseEditor)(Sub(editor)
-                                                                                                  editor.cmbTableViewQuery.SelectedIndex = editor.cmbTableViewQuery.FindStringExact("orders")
-                                                                                                  editor.cmbField.SelectedIndex = editor.cmbField.FindStringExact("amount")
-                                                                                                  editor.cmbOperator.SelectedIndex = editor.cmbOperator.FindStringExact("is greater than")
-                                                                                                  editor.txtConstant.Text = "5"
-                                                                                                  editor.btnOK.PerformClick()
-                                                                                              End Sub)
-                                                  wizard._queryStep.PageBuilderQueryPanel1.AddClauseButtonControl.PerformClick()
+                                                  atQueryStep(wizard)
                                                   CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
                                               End Sub)
+    End Sub
+
+    ' File > New > Custom Query: a query over two related tables, joined by their foreign key and
+    ' with a WHERE clause the user adds, is saved in the application with its tables.
+    <Fact>
+    Public Sub NewCustomQueryIsSavedWithItsJoinAndItsWhereClause()
+        CreateShopDatabase()
+        WhenQueryWizardShown("CustomerOrders", New String() {"customers.name", "orders.amount"},
+                             Sub(wizard)
+                                 WhenShown(Of Dialogs.QueryWhereClauseEditor)(Sub(editor)
+                                                                                 editor.cmbTableViewQuery.SelectedIndex = editor.cmbTableViewQuery.FindStringExact("orders")
+                                                                                 editor.cmbField.SelectedIndex = editor.cmbField.FindStringExact("amount")
+                                                                                 editor.cmbOperator.SelectedIndex = editor.cmbOperator.FindStringExact("is greater than")
+                                                                                 editor.txtConstant.Text = "5"
+                                                                                 editor.btnOK.PerformClick()
+                                                                             End Sub)
+                                 wizard._queryStep.PageBuilderQueryPanel1.AddClauseButtonControl.PerformClick()
+                             End Sub)
 
         _form.miFile_New_Query.PerformClick()
 
@@ -230,6 +241,24 @@ Public Class JobsDbTests
         _form.miDatabase_NewQuery.PerformClick()
 
         Assert.Contains("<TableName>qry</TableName>", File.ReadAllText(Path.Combine(DataAccessFolder, "qry.xml")))
+        Assert.Empty(_messages)
+    End Sub
+
+    ' Databases > New Custom Query over two tables that share a column name (customer_id): the
+    ' query's later column of that name goes by its table's alias too, so the record class the
+    ' build generates for the query has a member for each.
+    <Fact>
+    Public Sub NewCustomQueryGivesColumnsOfTheSameNameDistinctNames()
+        CreateShopDatabase("customer_id")
+        WhenQueryWizardShown("CustOrders", New String() {"customers.customer_id", "orders.customer_id"}, Sub(wizard) Return)
+
+        _form.miDatabase_NewQuery.PerformClick()
+
+        Dim templates As String = Path.Combine(SharedUtils.GetCodePath(), "Designer", "CodeGenerator", "Templates", "VS2005", "DataAccess")
+        Call New DataAccessBuilder(DataAccessBuilder.CreateCacheEntry("CustOrders", Path.Combine(DataAccessFolder, "CustOrders.xml")), Nothing, templates, DataAccessFolder, DataAccessFolder).createRecordGen()
+        Dim record As String = File.ReadAllText(Path.Combine(DataAccessFolder, "BaseCustOrdersRecord.vb"))
+        Assert.Contains("Public Function GetCustomer_idFieldValue()", record)
+        Assert.Contains("Public Function GetOrders_customer_idFieldValue()", record)
         Assert.Empty(_messages)
     End Sub
 

@@ -262,9 +262,11 @@ Namespace Designer.SchemaManagement
 
         ''' <summary>
         ''' Adds to this (virtual) table a copy of a column of another table, tagged with the
-        ''' alias and the name of the table it comes from.
+        ''' alias and the name of the table it comes from. A column whose name a column of this
+        ''' table already goes by gets its table alias before it as code name (Orders_CustomerID).
         ''' </summary>
         Friend Function AddColumnAsVirtual(ByVal tableAlias As String, ByVal tableName As String, ByVal source As AliasColumnDefinition) As ColumnDefinition
+            Dim nameTaken As Boolean = GetColumnByAnyName(source.UniqueName) IsNot Nothing
             Dim columns As XmlElement = _definition.ColumnDefinition
             Dim highest As Integer = -1
             For Each column As ColumnDefinition In GetColumns()
@@ -283,6 +285,7 @@ Namespace Designer.SchemaManagement
             Designer.Definition.WriteColumnTag(copy, Designer.Definition.columnTags.PK, "N")
             Designer.Definition.WriteColumnTag(copy, Designer.Definition.columnTags.TABLE_ALIAS_NAME, tableAlias)
             Designer.Definition.WriteColumnTag(copy, Designer.Definition.columnTags.TABLE_CLASS_NAME, tableName)
+            If nameTaken Then Designer.Definition.WriteColumnTag(copy, Designer.Definition.columnTags.CODE_NAME, tableAlias & "_" & source.UniqueName)
             columns.AppendChild(copy)
             Return New ColumnDefinition(copy, Me)
         End Function
