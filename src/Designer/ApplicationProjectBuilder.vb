@@ -1762,11 +1762,11 @@ Friend Class ApplicationProjectBuilder
             End If
 
             ' The deployment solution and project are not copied here; SetupDeploymentProject
-            ' handles them.
-            If setLanguagePageFile = solutionFile Then
+            ' handles them. Their paths are compared whichever separators they are written with.
+            If SharedUtils.JoinPath(setLanguagePageFile) = SharedUtils.JoinPath(solutionFile) Then
                 Continue For
             End If
-            If setLanguagePageFile = deploymentPrj Then
+            If SharedUtils.JoinPath(setLanguagePageFile) = SharedUtils.JoinPath(deploymentPrj) Then
                 Continue For
             End If
 

@@ -290,16 +290,16 @@ Namespace Designer
 			Dim fileName As String = Nothing
 			extension = GetCodeFileExtension()
 			isTemplate = CBool(Me.IsMatchingPattern(backupPath))
-			Dim separatorIndex As Integer = backupPath.LastIndexOf("\", StringComparison.InvariantCulture) + 1
+			Dim separatorIndex As Integer = backupPath.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1
 			Dim folder As String = backupPath.Substring(0, separatorIndex)
 			fileName = backupPath.Substring(separatorIndex)
 			' For template files, only the part before the first dot is looked at.
 			' "OrdersSqlAccess.vb.back" becomes "OrdersSqlTable.vb", and "OrdersAccess.vb.back"
-			' becomes "OrdersTable.vb". Names ending in Record gain the extension. Names ending in
-			' SqlTable, SqlView, Table or View are left as they are, and any other name gives
-			' Nothing.
+			' becomes "OrdersTable.vb". Names ending in Record, SqlTable, SqlView, Table or View
+			' keep their name with the extension, and any other name gives Nothing.
 			If isTemplate Then
 				Dim baseName As String = fileName.Substring(0, fileName.IndexOf(".", StringComparison.InvariantCulture))
+				fileName = baseName & extension
 				If baseName.EndsWith("SqlAccess", StringComparison.InvariantCulture) Then
 					fileName = baseName.Substring(0, baseName.LastIndexOf("SqlAccess", StringComparison.InvariantCulture)) & "SqlTable" & extension
 				ElseIf Not baseName.EndsWith("SqlTable", StringComparison.InvariantCulture) AndAlso Not baseName.EndsWith("SqlView", StringComparison.InvariantCulture) Then
@@ -315,13 +315,12 @@ Namespace Designer
 				End If
 			Else
 				' For other files, "Edit.safe.aspx.vb.back" becomes "Edit.aspx.vb". Any other name
-				' loses ".back" and is lower-cased, so "Default.aspx.vb.back" becomes
-				' "default.aspx.vb".
+				' loses ".back", so "Default.aspx.vb.back" becomes "Default.aspx.vb".
 				Dim lowerName As String = StringUtils.InvariantLCase(fileName)
 				If lowerName.IndexOf(".safe", StringComparison.InvariantCulture) > -1 Then
 					fileName = fileName.Substring(0, fileName.IndexOf(".", StringComparison.InvariantCulture)) & ".aspx" & extension
 				Else
-					fileName = lowerName.Replace(".back", "")
+					fileName = fileName.Substring(0, lowerName.LastIndexOf(".back", StringComparison.InvariantCulture))
 				End If
 			End If
 			If IsNothing(fileName) Then
@@ -498,49 +497,60 @@ Namespace Designer
 		End Function
 
 		''' <summary>
+		''' The source with the matches of an older release's pattern replaced; a pattern that is
+		''' not set leaves it as it is.
+		''' </summary>
+		Private Shared Function ReplaceLegacyName(ByVal pattern As Regex, ByVal source As String, ByVal replacement As String) As String
+			If pattern Is Nothing Then
+				Return source
+			End If
+			Return pattern.Replace(source, replacement)
+		End Function
+
+		''' <summary>
 		''' Each pattern runs on the output of the one before it, so moving a step can let a later
 		''' pattern match text that an earlier one wrote. After the fixed renames, every distinct
 		''' key captured by group 1 of ReplacementKeyPattern has each "&lt;key&gt;Access" in the
 		''' source replaced by its formatted name from ReplacementTable.
 		''' </summary>
 		Private Function RewriteLegacySource(ByVal source As String) As String
-			source = AspxControlRegex.Replace(source, "")
-			source = BaseClassesPattern.Replace(source, "BaseClasses")
-			source = ApplicationEventPattern.Replace(source, "ApplicationEvent")
-			source = FindControlPattern.Replace(source, "FindControlRecursively")
-			source = PostGetUiDataHandlerPattern.Replace(source, "Private Sub Rec_PostGetUIData(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.PostGetUIData")
-			source = LinkTagRegex.Replace(source, "GetRecordList(")
-			source = EmptyStripPattern.Replace(source, "")
-			source = ButtonTagRegex.Replace(source, "Handles MyBase.PostCommitTransaction")
-			source = AuthorizeCallPattern.Replace(source, "Authorize(")
-			source = EnforceSslCallPattern.Replace(source, "EnforceSSL(")
-			source = ExportCallPattern.Replace(source, "Export(")
-			source = DeleteRecordControlCallPattern.Replace(source, "DeleteRecordControl(")
-			source = GetSelectedRecordControlCallPattern.Replace(source, "GetSelectedRecordControl(")
-			source = ComponentNameRegex.Replace(source, "ResetFilterControls(")
-			source = AttributeRegex.Replace(source, "ExportFieldData(")
-			source = GetRecordListCountCallPattern.Replace(source, "GetRecordListCount(")
-			source = GetColumnValuesCallPattern.Replace(source, "GetColumnValues(")
-			source = GetColumnStatisticsCallPattern.Replace(source, "GetColumnStatistics(")
-			source = ExportRecordDataCallPattern.Replace(source, "ExportRecordData(")
-			source = CompositorRegex.Replace(source, "DeleteRecordList(")
-			source = PassthroughRegex.Replace(source, "PreGetUIData(")
-			source = ImportRegex.Replace(source, "PostGetUIData(")
-			source = NamespaceRegex.Replace(source, "PreSetUIData(")
-			source = ClassDeclarationRegex.Replace(source, "PostSetUIData(")
-			source = MethodDeclarationRegex.Replace(source, "RecordControlAdded(")
-			source = EventHandlerRegex.Replace(source, "RecordControlDeleted(")
-			source = ControlIdRegex.Replace(source, "PreChangePageIndex(")
-			source = ModuleDirectiveRegex.Replace(source, "PostChangePageIndex(")
-			source = NavigationRegex.Replace(source, "PreChangePageSize(")
-			source = PostChangePageSizeCallPattern.Replace(source, "PostChangePageSize(")
-			source = ConnectionRegex.Replace(source, "PrimaryKeyTable")
-			source = KeylessTablePattern.Replace(source, "KeylessTable")
-			source = ParameterRegex.Replace(source, "VirtualTable")
-			source = PrimaryKeyRecordPattern.Replace(source, "PrimaryKeyRecord")
-			source = KeylessRecordPattern.Replace(source, "KeylessRecord")
-			source = KeylessVirtualRecordPattern.Replace(source, "KeylessVirtualRecord")
-			source = BaseTablePattern.Replace(source, "BaseClasses.Data.BaseTable")
+			source = ReplaceLegacyName(AspxControlRegex, source, "")
+			source = ReplaceLegacyName(BaseClassesPattern, source, "BaseClasses")
+			source = ReplaceLegacyName(ApplicationEventPattern, source, "ApplicationEvent")
+			source = ReplaceLegacyName(FindControlPattern, source, "FindControlRecursively")
+			source = ReplaceLegacyName(PostGetUiDataHandlerPattern, source, "Private Sub Rec_PostGetUIData(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.PostGetUIData")
+			source = ReplaceLegacyName(LinkTagRegex, source, "GetRecordList(")
+			source = ReplaceLegacyName(EmptyStripPattern, source, "")
+			source = ReplaceLegacyName(ButtonTagRegex, source, "Handles MyBase.PostCommitTransaction")
+			source = ReplaceLegacyName(AuthorizeCallPattern, source, "Authorize(")
+			source = ReplaceLegacyName(EnforceSslCallPattern, source, "EnforceSSL(")
+			source = ReplaceLegacyName(ExportCallPattern, source, "Export(")
+			source = ReplaceLegacyName(DeleteRecordControlCallPattern, source, "DeleteRecordControl(")
+			source = ReplaceLegacyName(GetSelectedRecordControlCallPattern, source, "GetSelectedRecordControl(")
+			source = ReplaceLegacyName(ComponentNameRegex, source, "ResetFilterControls(")
+			source = ReplaceLegacyName(AttributeRegex, source, "ExportFieldData(")
+			source = ReplaceLegacyName(GetRecordListCountCallPattern, source, "GetRecordListCount(")
+			source = ReplaceLegacyName(GetColumnValuesCallPattern, source, "GetColumnValues(")
+			source = ReplaceLegacyName(GetColumnStatisticsCallPattern, source, "GetColumnStatistics(")
+			source = ReplaceLegacyName(ExportRecordDataCallPattern, source, "ExportRecordData(")
+			source = ReplaceLegacyName(CompositorRegex, source, "DeleteRecordList(")
+			source = ReplaceLegacyName(PassthroughRegex, source, "PreGetUIData(")
+			source = ReplaceLegacyName(ImportRegex, source, "PostGetUIData(")
+			source = ReplaceLegacyName(NamespaceRegex, source, "PreSetUIData(")
+			source = ReplaceLegacyName(ClassDeclarationRegex, source, "PostSetUIData(")
+			source = ReplaceLegacyName(MethodDeclarationRegex, source, "RecordControlAdded(")
+			source = ReplaceLegacyName(EventHandlerRegex, source, "RecordControlDeleted(")
+			source = ReplaceLegacyName(ControlIdRegex, source, "PreChangePageIndex(")
+			source = ReplaceLegacyName(ModuleDirectiveRegex, source, "PostChangePageIndex(")
+			source = ReplaceLegacyName(NavigationRegex, source, "PreChangePageSize(")
+			source = ReplaceLegacyName(PostChangePageSizeCallPattern, source, "PostChangePageSize(")
+			source = ReplaceLegacyName(ConnectionRegex, source, "PrimaryKeyTable")
+			source = ReplaceLegacyName(KeylessTablePattern, source, "KeylessTable")
+			source = ReplaceLegacyName(ParameterRegex, source, "VirtualTable")
+			source = ReplaceLegacyName(PrimaryKeyRecordPattern, source, "PrimaryKeyRecord")
+			source = ReplaceLegacyName(KeylessRecordPattern, source, "KeylessRecord")
+			source = ReplaceLegacyName(KeylessVirtualRecordPattern, source, "KeylessVirtualRecord")
+			source = ReplaceLegacyName(BaseTablePattern, source, "BaseClasses.Data.BaseTable")
 			InitializeReplacementTable()
 			Dim key As String
 			Dim keyMatch As Match = ReplacementKeyPattern.Match(source)

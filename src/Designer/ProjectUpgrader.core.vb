@@ -19,8 +19,8 @@ Partial Friend Class ProjectUpgrader
         TargetVersion = SharedUtils.GetVersion()
         ' A data access backup ("OrdersAccess.vb.back") lies in the DataAccess folder or in the
         ' App_Code Data Access Layer and Business Layer folders; GetBackupTargetPath maps those
-        ' by their class name.
-        HtmlTagRegex = New Regex("\\(DataAccess|Data Access Layer|Business Layer)\\[^\\]+\.back$", RegexOptions.IgnoreCase)
+        ' by their class name. Its path may be written with either separator.
+        HtmlTagRegex = New Regex("[\\/](DataAccess|Data Access Layer|Business Layer)[\\/][^\\/]+\.back$", RegexOptions.IgnoreCase)
         ' "OrdersAccess" gives the key "Orders", looked up in ReplacementTable.
         ReplacementKeyPattern = New Regex("\b(\w+?)Access\b")
     End Sub
@@ -60,6 +60,11 @@ Partial Friend Class ProjectUpgrader
         UpgradeToVersion600()
         UpgradeLegacyFiles()
         RecordGenerationSettings()
+        ' What a new application of its framework and page style has and the steps above took
+        ' away (its project and solution files, its base page, its style sheets) is put back.
+        ApplicationProjectBuilder.CopyTemplateProject()
+        AppWizardUtils.CopyThemeFiles(ProjectPath, AppInfoSettings.Current.GetOptionString("Theme", Nothing, ""), False)
+        AppWizardUtils.SetupAppThemeDirection(ProjectPath, AppInfoSettings.Current.GetOptionBoolean("RightToLeft", Nothing, False))
         AppInfoSettings.Current.SetOptionValue("Version", SharedUtils.GetVersionMajorMinorBuild(), Nothing)
         AppInfoSettings.Current.SaveAppSettings()
         LogMessage("Migrated " & ProjectPath & " to version " & TargetVersion.ToString())

@@ -149,7 +149,6 @@ Partial Class ProjectUpgrader
             End If
             AppInfo = Me.CreateApplicationSettings()
             AppInfo.PropertyTablePathSet(appInfoPath)
-            AppInfo.SetOptionValue("Directory", ProjectPath, Nothing)
             shortName = AppInfo.GetOptionString("Short_Name", Nothing, "")
             SessionState.Item("AppShortName") = shortName
             ProjectVersion = AppInfo.GetVersionAsVersion()
@@ -161,7 +160,9 @@ Partial Class ProjectUpgrader
             End If
         End Try
         ' Runs whether the settings were loaded or rebuilt, making them the current settings for
-        ' later steps.
+        ' later steps. Their Directory is the folder migrated (a copied application names the
+        ' folder it was copied from), where they are saved.
+        AppInfo.SetOptionValue("Directory", ProjectPath, Nothing)
         AppInfoSettings.ReplaceWith(AppInfo)
     End Sub
 

@@ -43,8 +43,10 @@ Partial Friend Class ApplicationFolderHelper
             Return
         End If
         ' An application older than the designer opens through the migration wizard, which brings
-        ' it to the designer's version. Cancelled, it is left half migrated and not open.
+        ' it to the designer's version. Cancelled, it is left half migrated and not open. Its steps
+        ' back up, upgrade and record the session's application: the one being opened is made it.
         If isOlderApplication Then
+            DesignerContext.OpenApplicationDirectory(applicationPath, Nothing)
             Using migrationDialog As New MigrationWizardDialog(applicationPath)
                 If migrationDialog.ShowDialog(Main.MainForm.Instance) <> DialogResult.OK Then
                     DesignerContext.ResetSessionState()

@@ -42,10 +42,10 @@ Public Class JobsAppTests
     End Sub
 
     ' What the wizard's apply delegate does for a new application named Shop.
-    Private Sub CreateShop(ByVal isEditMode As Boolean, ByVal culture As String)
+    Private Sub CreateShop(ByVal isEditMode As Boolean, ByVal culture As String, Optional ByVal framework As DesignerSettings.WhichFrameworkVersion = DesignerSettings.WhichFrameworkVersion.V3_5)
         Dim done As New AutoResetEvent(False)
         WizardHelpers.ApplyDelegate.Invoke(isEditMode, "Shop", "Shop", _appDir, "Shop", System.Management.CodeLanguage.VB, "Kilimanjaro", culture, culture, False,
-                                           DesignerSettings.WhichFrameworkVersion.V3_5, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done, Nothing)
+                                           framework, DesignerSettings.WhichCompilerValue.DotNetFramework, False, False, Nothing, done, Nothing)
         Assert.True(done.WaitOne(0))
     End Sub
 
@@ -152,8 +152,8 @@ Public Class JobsAppTests
 
     ' The main window as Main shows it, with the application opened as File > Open Application
     ' opens a folder chosen in the folder dialog.
-    Private Function ShowMainWindowWithShopOpen(Optional ByVal culture As String = "en-US") As MainForm
-        CreateShop(False, culture)
+    Private Function ShowMainWindowWithShopOpen(Optional ByVal culture As String = "en-US", Optional ByVal framework As DesignerSettings.WhichFrameworkVersion = DesignerSettings.WhichFrameworkVersion.V3_5) As MainForm
+        CreateShop(False, culture, framework)
         Dim form As New MainForm(New String() {})
         form.Show()
         ' A failed open reports in a message box: it is closed after 20 s so the test ends.
@@ -207,28 +207,48 @@ Public Class JobsAppTests
         End Using
     End Sub
 
-    ' File > Open Application on an application older than the designer (its AppInfo.xml names
-    ' 0.5.0): it opens through the migration wizard, whose steps are passed with Next, and after
-    ' Finish it is at the designer's version and open.
+    ' File > Open Application, with Shop (framework 2.0, its tables' classes written) open, on a
+    ' copy of it made older by hand (its AppInfo.xml names 0.9.0): the copy opens through the
+    ' migration wizard, whose steps are passed with Next. The copy, not Shop, is backed up,
+    ' upgraded and left at the designer's version and open; its tables' classes are moved back
+    ' from their backups without a word, and it has the project files and style sheets of a new
+    ' application.
     <Fact>
     Public Sub OlderApplicationOpensThroughTheMigrationWizard()
-        CreateShop(False, "en-US")
-        Dim settings As AppInfoSettings = AppInfoSettings.GetApplicationSettings(_appDir)
-        settings.SetOptionValue("Version", "0.5.0", Nothing)
-        settings.SaveAppSettings()
+        CreateShopDatabase()
         Dim messages As New List(Of String)
         Dim stepsSeen As New List(Of String)
-        Using form As New MainForm(New String() {})
-            form.Show()
+        Dim oldDir As String = _root & "\ShopOld"
+        Using form As MainForm = ShowMainWindowWithShopOpen("en-US", DesignerSettings.WhichFrameworkVersion.V2_0)
+            AddShopConnection()
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+                wizard.Show()
+                LinkTables(wizard, messages, "Customers", "Orders")
+            End Using
+            BaseClasses.Utils.FileUtils.CopyDirectory(_appDir, oldDir)
+            Dim appInfo As String = Path.Combine(oldDir, AppInfoSettings.FileName)
+            File.WriteAllText(appInfo, File.ReadAllText(appInfo).Replace("<Version>" & SharedUtils.GetVersionMajorMinorBuild() & "<", "<Version>0.9.0<"))
+            Dim shopAppInfo As String = File.ReadAllText(Path.Combine(_appDir, AppInfoSettings.FileName))
             Using driver As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(Sub() PassMigrationWizard(stepsSeen, messages))), Nothing, 2000, 1000)
-                ApplicationFolderHelper.OpenApplication(_appDir, True)
+                ApplicationFolderHelper.OpenApplication(oldDir, True)
                 WaitUntil(Function() Not ContextManager.IsUILocked, messages)
             End Using
             Assert.Empty(messages)
             Assert.Equal(New String() {"MWInfoStep", "MWBackupStep", "MWMigrateStep", "MWCodeCustomizationStep", "MWFinishStep"}, stepsSeen.Distinct().ToArray())
-            Assert.Equal(SharedUtils.GetVersionMajorMinorBuild(), AppInfoSettings.GetApplicationSettings(_appDir).GetOptionString("Version", Nothing, ""))
-            Assert.Equal(_appDir, SharedUtils.GetApplicationDirectory())
+            Assert.True(Directory.Exists(oldDir & " Backup"))
+            Assert.False(Directory.Exists(_appDir & " Backup"))
+            Assert.Equal(shopAppInfo, File.ReadAllText(Path.Combine(_appDir, AppInfoSettings.FileName)))
+            Assert.Equal(SharedUtils.GetVersionMajorMinorBuild(), AppInfoSettings.GetApplicationSettings(oldDir).GetOptionString("Version", Nothing, ""))
+            Assert.Equal(oldDir, SharedUtils.GetApplicationDirectory())
             Assert.True(form.miFile_CloseApplication.Enabled)
+            Assert.Equal("", File.ReadAllText(Path.Combine(oldDir, "MigrationCustomCode.txt")))
+            For Each classFile As String In New String() {"Business Layer\CustomersRecord.vb", "Business Layer\OrdersTable.vb", "Data Access Layer\CustomersSqlTable.vb"}
+                Assert.Equal(File.ReadAllText(Path.Combine(_appDir, "App_Code", classFile)), File.ReadAllText(Path.Combine(oldDir, "App_Code", classFile)))
+            Next
+            For Each newFile As String In New String() {"Shop.sln", "Shop.vbproj", "Styles\Style.css"}
+                Assert.True(File.Exists(Path.Combine(oldDir, newFile)), newFile)
+            Next
+            Assert.False(File.Exists(Path.Combine(oldDir, "Shop Deployment.sln")))
         End Using
     End Sub
 
