@@ -2659,14 +2659,18 @@ Namespace Designer
         End Function
 
         ''' <summary>
-        ''' The recently opened applications the settings keep: the last opened one
+        ''' The recently opened applications, most recent first: those of File > Recent
+        ''' Applications, which begin with the last opened one the settings keep
         ''' (DesignerSettings.LastOpenApplication). Unless includeMissing, a folder that no longer
         ''' exists is left out.
         ''' </summary>
         Friend Shared Function GetMruList(ByVal includeMissing As Boolean) As ArrayList
             Dim list As New ArrayList()
-            Dim lastOpened As String = DesignerSettings.Current.LastOpenApplication
-            If lastOpened <> "" AndAlso (includeMissing OrElse Directory.Exists(lastOpened)) Then list.Add(lastOpened)
+            Dim recent As ArrayList = DesignerUI.FileMenuHandler._recentApplications
+            If recent Is Nothing Then recent = New ArrayList(New String() {DesignerSettings.Current.LastOpenApplication})
+            For Each opened As String In recent
+                If opened <> "" AndAlso (includeMissing OrElse Directory.Exists(opened)) Then list.Add(opened)
+            Next
             Return list
         End Function
 

@@ -11,8 +11,9 @@ Namespace DesignerUI
         ''' <summary>The most applications the Recent Applications menu lists.</summary>
         Private Const MaxRecentApplications As Integer = 5
 
-        ' Most recent first; seeded with the application the designer last opened.
-        Private Shared _recentApplications As ArrayList
+        ' Most recent first; seeded with the application the designer last opened. The Start tab
+        ' lists them too (DesignerContext.GetMruList).
+        Friend Shared _recentApplications As ArrayList
 
         Private Sub New()
         End Sub

@@ -7,29 +7,38 @@ Imports GalvaVik.DesignerUI.Main
 ''' <summary>The Start tab's jobs, with the main window open as the program starts it.</summary>
 Public Class JobsStartPageTests
 
-    ' Back on the Start tab, the recent link shows the application opened last and leads to its folder.
+    ' Back on the Start tab, the recent link shows the application opened last and leads to its
+    ' folder; the next lists the one opened before, as File > Recent Applications does (issue 32).
     <Fact>
     Public Sub RecentLinkNamesTheApplicationJustOpened()
         Dim app As String = Path.Combine(Path.GetTempPath(), "gvsp_" & Guid.NewGuid().ToString("N").Substring(0, 10))
+        Dim before As String = app & "_before"
         Dim lastOpened As String = DesignerSettings.Current.LastOpenApplication
-        Directory.CreateDirectory(Path.Combine(app, "Bin"))
-        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings /></configuration>")
-        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
+        For Each folder As String In New String() {before, app}
+            Directory.CreateDirectory(Path.Combine(folder, "Bin"))
+            File.WriteAllText(Path.Combine(folder, "Web.config"), "<configuration><appSettings /></configuration>")
+            File.WriteAllText(Path.Combine(folder, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
+        Next
         Try
             Using form As New MainForm(New String() {})
                 form.Show()
                 Application.DoEvents()
-                Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
+                ' Opened as File > New > Application opens the application it has made.
+                Assert.True(DesignerUI.FileMenuHandler.OpenApplication(before, True, False, False, False))
+                Assert.True(DesignerUI.FileMenuHandler.OpenApplication(app, True, False, False, False))
                 form.objMainTabControl.tabctrlTabs.SelectedTab = form.objMainTabControl.tabpageApplication
                 form.objMainTabControl.tabctrlTabs.SelectedTab = form.objMainTabControl.tabpageStartPage
                 Dim page As DesignerUI.StartPageControl = form.objMainTabControl.startPage
                 Assert.Equal(Path.GetFileName(app), page._recentApp1Link.Text)
                 Assert.Equal(app, CStr(page.LinkTargets(page._recentApp1Link.Text)))
+                Assert.Equal(Path.GetFileName(before), page._recentApp2Link.Text)
+                Assert.Equal("&2 " & before, form.miFile_RecentApplications.MenuItems(1).Text)
             End Using
         Finally
             DesignerSettings.Current.LastOpenApplication = lastOpened
             SessionState.Remove("AppDirectory")
             Directory.Delete(app, True)
+            Directory.Delete(before, True)
         End Try
     End Sub
 
