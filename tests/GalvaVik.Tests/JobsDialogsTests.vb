@@ -99,6 +99,15 @@ Public Class JobsDialogsTests
         Assert.False(DesignerSettings.Current.OverrideReadOnly)
     End Sub
 
+    ' Issue 32: Build > Source Control opens on the stored choice.
+    <Fact>
+    Public Sub SourceControlOpensOnTheStoredChoice()
+        DesignerSettings.Current.OverrideReadOnly = False
+        Dim alertChecked As Boolean = False
+        ClickAndAnswer(Of FileHandlingOptionsForm)(Function(f) f.miBuild_OverrideReadOnly, Sub(dialog) alertChecked = dialog.rbnAlert.Checked)
+        Assert.True(alertChecked)
+    End Sub
+
     ' Build > Performance Tuning: the storage chosen is written to Web.config and preselected
     ' the next time.
     <Fact>

@@ -523,12 +523,13 @@ Partial Friend Class MainForm
 
     ''' <summary>
     ''' Source Control: Overwrite lets the generator replace read-only (checked-in) files, Alert
-    ''' asks first. The choice holds for this session and is stored as OverrideReadOnly.
+    ''' asks first. The choice holds for this session and is stored as OverrideReadOnly, which
+    ''' the dialog opens on.
     ''' </summary>
     Private Sub OnOverrideReadOnlyClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_OverrideReadOnly.Click
         Dim optionsForm As New FileHandlingOptionsForm()
-        optionsForm.rbnOverwrite.Checked = CanOverwriteReadOnlyFiles
-        optionsForm.rbnAlert.Checked = Not CanOverwriteReadOnlyFiles
+        optionsForm.rbnOverwrite.Checked = DesignerSettings.Current.OverrideReadOnly
+        optionsForm.rbnAlert.Checked = Not DesignerSettings.Current.OverrideReadOnly
         If optionsForm.ShowDialog(Me) = DialogResult.OK Then
             CanOverwriteReadOnlyFiles = optionsForm.rbnOverwrite.Checked
             DesignerSettings.Current.OverrideReadOnly = optionsForm.rbnOverwrite.Checked
