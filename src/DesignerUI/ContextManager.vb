@@ -630,6 +630,9 @@ Namespace DesignerUI
       MainForm.Instance.Cursor = Cursors.Default
       RestoreMenuEnabling()
       MainForm.Instance.Activate()
+      ' Activate alone leaves the keys where a window manager ignores it (X11), as with the build
+      ' dialog that took them: the window's active control gets them back.
+      MainForm.Instance.Focus()
     End Sub
     'Combined call for Build or Deploy
     Public Shared Sub SetBuildInProgress()

@@ -253,7 +253,9 @@ Partial Friend Class RegenerationManager
             _compiler = Nothing
             For Each line As String In (outputText & vbLf & errorText).Split(ControlChars.Lf)
                 If line.Trim() <> "" Then
-                    Post(Designer.MessageHub.MessageLevel.Information, line.TrimEnd())
+                    ' Its errors and warnings ("File.vb(12) : error BC30182: ...") are the build dialog's too.
+                    Dim kind As String = System.Text.RegularExpressions.Regex.Match(line, ": (error|warning) \w+: ").Groups(1).Value
+                    Post(If(kind = "error", Designer.MessageHub.MessageLevel.InternalError, If(kind = "warning", Designer.MessageHub.MessageLevel.Warning, Designer.MessageHub.MessageLevel.Information)), line.TrimEnd())
                 End If
             Next
             If Cancelled Then

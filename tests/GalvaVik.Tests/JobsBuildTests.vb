@@ -235,9 +235,11 @@ Public Class JobsBuildTests
         SessionState.Remove("AppNamespace")
     End Sub
 
+    ' A compile error fails the build: the Output pane tells why, and the build dialog's Show Errors
+    ' and Warnings lists the compiler's error (issue 32).
     <Fact>
     Public Sub ACompileErrorFailsTheBuildAndTheOutputPaneTellsWhy()
-        DesignerSettings.Current.ViewBuildDialog = False
+        DesignerSettings.Current.ViewBuildDialog = True
         WriteCode("Public Class Customer")
         Using form As MainForm = ShownMainForm()
             form.miBuild_Build.PerformClick()
@@ -245,6 +247,30 @@ Public Class JobsBuildTests
             Assert.Equal(MainForm.buildFailedMsg, form.objMainStatusBar.Text)
             Assert.Contains("Customer.vb", form.objOutputArea.Text)
             Assert.Contains("Build failed: ", form.objOutputArea.Text)
+            Dim buildDialog As BuildProgressForm = Application.OpenForms.OfType(Of BuildProgressForm)().Single()
+            Assert.Contains(buildDialog.ErrorMessages.Cast(Of String)(), Function(line) line.Contains("Customer.vb(1") AndAlso line.Contains(": error BC"))
+            buildDialog.Close()
+        End Using
+    End Sub
+
+    ' Issue 32: once a failed build has ended and its dialog (which took the keys when it showed)
+    ' is closed, the code view that had the keys has them again.
+    <Fact>
+    Public Sub AfterAFailedBuildTheCodeViewTakesTheKeysAgain()
+        DesignerSettings.Current.ViewBuildDialog = True
+        WriteCode("Public Class Customer")
+        Using form As MainForm = ShownMainForm()
+            Dim node As New TypedTreeNode("Customer.vb", 16, 16, TypedTreeNode.TreeNodeType.VisualBasicClass, TypedTreeNode.TreeNodeStatusType.Active)
+            node.Tag = Path.Combine(_app, "App_Code", "Customer.vb")
+            WorkAreaManager.SetDesignerTreeNodeSelected(node, True)
+            Dim view As Control = CType(form.objPagePropertiesTabControl.tabpageSource.Controls(0), PagePropertiesSourcePage).tbxSourceCode.Controls.OfType(Of Compona.Windows.Forms.SyntaxBox.EditViewControl)().Single()
+            view.Focus()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+            Application.OpenForms.OfType(Of BuildProgressForm)().Single().Close()
+            Application.DoEvents()
+            Assert.True(view.Focused)
+            WorkAreaManager.ClearWorkArea()
         End Using
     End Sub
 
