@@ -308,6 +308,8 @@ Namespace Designer
                 If Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso Me.PreDefinedPageProps.PanelProps.TablePropsList IsNot Nothing AndAlso _
                     (Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.IsRecordPanel OrElse Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.IsTablePanel) Then
                     PanelBuilder.AddPanelCompositors(Me.CdfComponent, Me.PreDefinedPageProps.PanelProps, panelTitle)
+                ElseIf Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso (Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign In" OrElse Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign Out") Then
+                    PanelBuilder.AddSignInPanelCompositors(Me.CdfComponent, Me.PreDefinedPageProps.PanelProps, text)
                 End If
             End If
         End Sub

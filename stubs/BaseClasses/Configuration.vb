@@ -337,6 +337,22 @@ Namespace BaseClasses.Configuration
                 Return value.Trim()
             End Get
         End Property
+
+        ''' <summary>The user table's access class, "Namespace.Class,Assembly" (its UserIdentityTableClassName setting).</summary>
+        Friend ReadOnly Property UserIdentityTableClassName() As String
+            Get
+                Return System.Configuration.ConfigurationManager.AppSettings(ConfigurationKey.UserIdentityTableClassName.ToString())
+            End Get
+        End Property
+
+        ''' <summary>The application's start page (its Navigation setting), Shared/Default.aspx without one.</summary>
+        Friend ReadOnly Property StartPageUrl() As String
+            Get
+                Dim value As String = System.Configuration.ConfigurationManager.AppSettings(ConfigurationKey.Navigation.ToString())
+                If String.IsNullOrEmpty(value) OrElse value.Trim() = "" Then Return "Shared/Default.aspx"
+                Return value.Trim()
+            End Get
+        End Property
     End Class
 
 End Namespace

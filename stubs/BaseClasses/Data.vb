@@ -243,6 +243,8 @@ Namespace BaseClasses.Data
         Public Property TableType As TableTypes = TableTypes.Generic
         Public Property VirtualFromClauseTable As TableDefinition
         Public Property VirtualFromClauseTableAlias As String
+        ''' <summary>The columns the designer's security wizard marked: the user table's user ID, name and password, the roles table's user ID and role; Nothing where unmarked.</summary>
+        Friend UserIdColumn, UserNameColumn, UserPasswordColumn, RoleUserIdColumn, RoleColumn As BaseColumn
 
         Public ReadOnly Property Columns As ColumnList
             Get
@@ -482,7 +484,19 @@ Namespace BaseClasses.Data
                     fk.Columns.Add(column)
                 End If
             Next
+            tableDef.UserIdColumn = MarkedColumn(tableDef, "UserUserIDField")
+            tableDef.UserNameColumn = MarkedColumn(tableDef, "UserUserNameField")
+            tableDef.UserPasswordColumn = MarkedColumn(tableDef, "UserPassword")
+            tableDef.RoleUserIdColumn = MarkedColumn(tableDef, "RoleUserID")
+            tableDef.RoleColumn = MarkedColumn(tableDef, "RoleRoleID")
         End Sub
+
+        ''' <summary>The column the definition's element tag names; Nothing when it names none.</summary>
+        Private Function MarkedColumn(ByVal tableDef As TableDefinition, ByVal tag As String) As BaseColumn
+            Dim name As String = GetText(_document.DocumentElement, tag)
+            If String.IsNullOrEmpty(name) Then Return Nothing
+            Return tableDef.Columns.GetByAnyName(name)
+        End Function
 
         Private Shared Function ColumnNum(ByVal el As XmlElement) As Integer
             Dim n As Integer

@@ -182,7 +182,7 @@ Namespace GalvaVik.Base.Data
         End Function
 
         ''' <summary>The type "Namespace.Class,Assembly" names, looked up in the loaded assemblies when that assembly is not found.</summary>
-        Private Shared Function FindType(ByVal name As String) As Type
+        Friend Shared Function FindType(ByVal name As String) As Type
             Dim t As Type = Type.GetType(name, False, True)
             If t IsNot Nothing Then Return t
             Dim typeName As String = name.Split(","c)(0).Trim()
@@ -190,7 +190,7 @@ Namespace GalvaVik.Base.Data
                 t = a.GetType(typeName, False, True)
                 If t IsNot Nothing Then Return t
             Next
-            Throw New TypeLoadException("Record class " & name & " was not found.")
+            Throw New TypeLoadException("Class " & name & " was not found.")
         End Function
     End Class
 
@@ -381,6 +381,30 @@ Namespace GalvaVik.Base.Data.SqlProvider
                                        Dim row As New Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
                                        For i As Integer = 0 To table.Columns.Count - 1
                                            row(table.Columns(i)) = If(reader.IsDBNull(i), Nothing, reader.GetValue(i))
+                                       Next
+                                       rows.Add(row)
+                                   End While
+                               End Using
+                           End Using
+                           Return rows
+                       End Function)
+        End Function
+
+        ''' <summary>The values of the columns in each row whose whereColumn holds value.</summary>
+        Friend Function SelectValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal columns As Global.BaseClasses.Data.BaseColumn(), ByVal whereColumn As Global.BaseClasses.Data.BaseColumn, ByVal value As Object) As List(Of Object())
+            Dim names As New List(Of String)
+            For Each c As Global.BaseClasses.Data.BaseColumn In columns
+                names.Add(Quote(c.Name))
+            Next
+            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & Quote(table.Name) & " WHERE " & Quote(whereColumn.Name) & " = " & AdapterMetaData.ParameterMarker(0)
+            Return Run(Function(connection, tx)
+                           Dim rows As New List(Of Object())
+                           Using cmd As DbCommand = NewCommand(connection, tx, sql, New Object() {value})
+                               Using reader As DbDataReader = cmd.ExecuteReader()
+                                   While reader.Read()
+                                       Dim row(columns.Length - 1) As Object
+                                       For i As Integer = 0 To columns.Length - 1
+                                           row(i) = If(reader.IsDBNull(i), Nothing, reader.GetValue(i))
                                        Next
                                        rows.Add(row)
                                    End While

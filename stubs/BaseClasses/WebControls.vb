@@ -1,8 +1,10 @@
 ' Stands in for BaseClasses.Web.UI.WebControls of the outside BaseClasses runtime library: the page
 ' settings control a generated page carries (<BaseClasses:BasePageSettings LoginRequired="..." />),
-' which lets through only the users its permission code allows.
+' which lets through only the users its permission code allows, and the signed-in user that a
+' generated Sign In page signs in against the application's user table and a Sign Out page signs out.
 Imports System.Security.Principal
 Imports System.Web
+Imports System.Web.Security
 
 Namespace BaseClasses.Web.UI.WebControls
 
@@ -22,6 +24,7 @@ Namespace BaseClasses.Web.UI.WebControls
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
+            SignedInUser.Restore(Context)
             If IsAllowed(Context.User) Then Return
             Dim signIn As String = Configuration.ApplicationSettings.Current.SignInPageUrl
             If Not Context.Request.IsAuthenticated AndAlso signIn <> "" Then
@@ -44,6 +47,78 @@ Namespace BaseClasses.Web.UI.WebControls
                 End Select
             Next
             Return False
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' The user signed in: the user table (the application's UserIdentityTableClassName setting)
+    ''' holds the user's name and password in the columns the security wizard marked, and the roles
+    ''' table the user's roles. A user signed in carries the name and roles in the sign-in cookie (a
+    ''' forms authentication ticket), from which each page's settings control takes the user.
+    ''' </summary>
+    Public NotInheritable Class SignedInUser
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>
+        ''' Signs the user in when the user table has userName with password; the user's roles are
+        ''' the values of the role column in the rows of rolesTable (Nothing: none) holding the
+        ''' user's ID. False, signing no one in, when the name or password is not the user's.
+        ''' </summary>
+        Public Shared Function SignIn(ByVal userName As String, ByVal password As String, ByVal rolesTable As GalvaVik.Base.Data.PhysicalTableAccess) As Boolean
+            Dim users As GalvaVik.Base.Data.PhysicalTableAccess = TableAccess(Configuration.ApplicationSettings.Current.UserIdentityTableClassName)
+            Dim table As GalvaVik.Base.Data.TableDefinition = users.TableDefinition
+            Dim userId As Object = Nothing
+            For Each row As Object() In users.DataAdapter.SelectValues(table, {table.UserIdColumn, table.UserPasswordColumn}, table.UserNameColumn, userName)
+                If String.Equals(Convert.ToString(row(1)), password, StringComparison.Ordinal) Then userId = row(0)
+            Next
+            If userId Is Nothing Then Return False
+            Dim roles As New List(Of String)
+            If rolesTable IsNot Nothing Then
+                Dim roleTable As GalvaVik.Base.Data.TableDefinition = rolesTable.TableDefinition
+                For Each row As Object() In rolesTable.DataAdapter.SelectValues(roleTable, {roleTable.RoleColumn}, roleTable.RoleUserIdColumn, userId)
+                    roles.Add(Convert.ToString(row(0), System.Globalization.CultureInfo.InvariantCulture))
+                Next
+            End If
+            Dim ticket As New FormsAuthenticationTicket(1, userName, DateTime.Now, DateTime.Now.AddMinutes(30), False, String.Join(";", roles))
+            HttpContext.Current.Response.Cookies.Add(New HttpCookie(FormsAuthentication.FormsCookieName, FormsAuthentication.Encrypt(ticket)))
+            Return True
+        End Function
+
+        ''' <summary>Signs the user out: the sign-in cookie is removed.</summary>
+        Public Shared Sub SignOut()
+            FormsAuthentication.SignOut()
+        End Sub
+
+        ''' <summary>Goes to the page the address's ReturnUrl names (one of this site), else to the application's start page.</summary>
+        Public Shared Sub ReturnToPage()
+            Dim context As HttpContext = HttpContext.Current
+            Dim url As String = context.Request.QueryString("ReturnUrl")
+            If url Is Nothing OrElse Not url.StartsWith("/") OrElse url.StartsWith("//") Then
+                url = VirtualPathUtility.ToAbsolute("~/" & Configuration.ApplicationSettings.Current.StartPageUrl.TrimStart("~"c, "/"c))
+            End If
+            context.Response.Redirect(url, True)
+        End Sub
+
+        ''' <summary>Makes the user of the request's sign-in cookie, with the roles it carries, the request's user.</summary>
+        Friend Shared Sub Restore(ByVal context As HttpContext)
+            Dim cookie As HttpCookie = context.Request.Cookies(FormsAuthentication.FormsCookieName)
+            If cookie Is Nothing OrElse String.IsNullOrEmpty(cookie.Value) Then Return
+            Dim ticket As FormsAuthenticationTicket
+            Try
+                ticket = FormsAuthentication.Decrypt(cookie.Value)
+            Catch ex As Exception
+                Return
+            End Try
+            If ticket Is Nothing OrElse ticket.Expired Then Return
+            context.User = New GenericPrincipal(New FormsIdentity(ticket), ticket.UserData.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries))
+        End Sub
+
+        ''' <summary>The single instance of the table access class "Namespace.Class,Assembly" names.</summary>
+        Private Shared Function TableAccess(ByVal className As String) As GalvaVik.Base.Data.PhysicalTableAccess
+            Dim t As Type = GalvaVik.Base.Data.PhysicalTableAccess.FindType(className)
+            Return CType(t.GetProperty("Instance", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.FlattenHierarchy).GetValue(Nothing, Nothing), GalvaVik.Base.Data.PhysicalTableAccess)
         End Function
     End Class
 

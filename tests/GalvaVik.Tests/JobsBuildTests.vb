@@ -555,13 +555,14 @@ Public Class BuiltPagesTests
     End Sub
 
     ' File > New > Page's page of the kind for Customers on a new application in the language (C#
-    ' unless given), then Build > Run Application (which builds first).
-    Private Sub RunWithPage(ByVal kind As String, Optional ByVal language As System.Management.CodeLanguage = System.Management.CodeLanguage.CSharp)
+    ' unless given), what beforeRun does then, and Build > Run Application (which builds first).
+    Private Sub RunWithPage(ByVal kind As String, Optional ByVal language As System.Management.CodeLanguage = System.Management.CodeLanguage.CSharp, Optional ByVal beforeRun As Action = Nothing)
         MakeApplication(language)
         Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Customers", "Customers", kind)
         Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
         page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(New SchemaManagement.XmlTableDefinition(File.ReadAllText(tbf)), page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
         Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+        If beforeRun IsNot Nothing Then beforeRun()
         DesignerSettings.Current.RunUsingIIS = False
         DesignerSettings.Current.GenerateOnRun = True
         DesignerSettings.Current.ViewBuildDialog = False
@@ -645,6 +646,102 @@ Public Class BuiltPagesTests
         Assert.Contains("BC30201: Expression expected.", answer)
         Assert.DoesNotContain("vbnc", answer)
     End Sub
+
+    ' Issue 33: Tools > Application Security Wizard on a Visual Basic application with a table of
+    ' users (admin/secret) gives the Customers page to signed-in users; its Sign In page signs
+    ' admin in against the table and returns to that page, a wrong password signs no one in, and
+    ' its Sign Out page signs out.
+    <Fact>
+    Public Sub SignInPageSignsInAgainstTheUserTableAndSignOutPageSignsOut()
+        Query("CREATE TABLE " & _database & ".Users (UserID INT AUTO_INCREMENT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))")
+        Query("CREATE TABLE " & _database & ".UserRoles (UserID INT, RoleID INT, PRIMARY KEY (UserID, RoleID), FOREIGN KEY (UserID) REFERENCES Users(UserID))")
+        Query("INSERT INTO " & _database & ".Users (UserName, Password) VALUES ('admin', 'secret')")
+        RunWithPage("EditTable", System.Management.CodeLanguage.VB, AddressOf SecureCustomersPage)
+        Dim cookies As New Net.CookieContainer()
+        Dim signIn As String = "Security/SignIn.aspx?ReturnUrl=%2fCustomers%2fEditCustomersTable.aspx"
+        Assert.StartsWith("302 /Security/SignIn.aspx?ReturnUrl=", Ask(cookies, "Customers/EditCustomersTable.aspx"))
+        Dim form As String = Ask(cookies, signIn)
+        Assert.Contains("type=""password""", form)
+        Dim viewState As String = "__VIEWSTATE=" & Uri.EscapeDataString(Text.RegularExpressions.Regex.Match(form, "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value)
+        Assert.Contains("The user name or password is not correct.", Ask(cookies, signIn, viewState & "&UserName=admin&Password=wrong&OKButton=OK"))
+        Assert.StartsWith("302 /Security/SignIn.aspx", Ask(cookies, "Customers/EditCustomersTable.aspx"))
+        Assert.StartsWith("302 /Customers/EditCustomersTable.aspx ", Ask(cookies, signIn, viewState & "&UserName=admin&Password=secret&OKButton=OK"))
+        Assert.Matches("^200 .*Alice Archer", Ask(cookies, "Customers/EditCustomersTable.aspx").Replace(vbLf, " "))
+        Ask(cookies, "Security/SignOut.aspx")
+        Assert.StartsWith("302 /Security/SignIn.aspx", Ask(cookies, "Customers/EditCustomersTable.aspx"))
+    End Sub
+
+    ' Tools > Application Security Wizard: users from the Users table (the fields its User step
+    ' fills), roles from UserRoles, the Customers page for signed-in users, the Sign In and Sign
+    ' Out pages as the steps offer them; Finish.
+    Private Sub SecureCustomersPage()
+        Dim messages As New List(Of String)
+        Using walker As New System.Windows.Forms.Timer(), watchdog As New System.Windows.Forms.Timer()
+            ' A message box the wizard shows is noted and closed, so the test waits on none.
+            watchdog.Interval = 1000
+            AddHandler watchdog.Tick, Sub() TestWindows.CloseMessageBoxes(messages)
+            watchdog.Start()
+            walker.Interval = 500
+            AddHandler walker.Tick, Sub()
+                                        Dim dialog As WizardForm = WizardForm.CurrentForm
+                                        If dialog Is Nothing OrElse Not dialog.Visible Then Return
+                                        walker.Stop()
+                                        Try
+                                            Dim wizard As RoleBasedSecurityWizard = dialog.Wizard
+                                            CType(wizard.GetCurrentStep(), SecurityModeStep).rbtnRoleBasedSecurity.Checked = True
+                                            CType(wizard.GetCurrentStep(), SecurityModeStep).rbtnProprietoryRoles.Checked = True
+                                            ' Security, User, Roles, Pages, Sign In, Sign Out, Finish.
+                                            For stepNumber As Integer = 1 To 6
+                                                CType(wizard.WizardNextButton, Button).PerformClick()
+                                                Dim usersStep As UserTableStep = TryCast(wizard.GetCurrentStep(), UserTableStep)
+                                                If usersStep IsNot Nothing Then
+                                                    usersStep.tblDBGroup.cmbServers.SelectedIndex = 0
+                                                    usersStep.tblDBGroup.cmbDatabase.SelectedIndex = 0
+                                                    usersStep.tblDBGroup.cmbTable.SelectedIndex = usersStep.tblDBGroup.cmbTable.FindStringExact("Users")
+                                                End If
+                                                Dim rolesStep As RolesTableStep = TryCast(wizard.GetCurrentStep(), RolesTableStep)
+                                                If rolesStep IsNot Nothing Then rolesStep.tblDBGroup.cmbTable.SelectedIndex = rolesStep.tblDBGroup.cmbTable.FindStringExact("UserRoles")
+                                                Dim pagesStep As PagesSecurityStep = TryCast(wizard.GetCurrentStep(), PagesSecurityStep)
+                                                If pagesStep IsNot Nothing Then
+                                                    ' All pages checked (which enables Set), then all but the Customers page unchecked.
+                                                    pagesStep.chkSelectAll.Checked = True
+                                                    For i As Integer = 0 To CType(pagesStep.dgPages.DataSource, DataView).Count - 1
+                                                        pagesStep.dgPages(i, 0) = CStr(pagesStep.dgPages(i, 1)) = "EditCustomersTable.aspx"
+                                                    Next
+                                                    pagesStep.SecuritySettings1.rbtnSignedIn.Checked = True
+                                                    pagesStep.btnSet.PerformClick()
+                                                End If
+                                            Next
+                                            CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                        Finally
+                                            If dialog.Visible Then dialog.Close()
+                                        End Try
+                                    End Sub
+            walker.Start()
+            ' The Pages step lists the pages the Application Explorer shows.
+            _form.objTreeView.RefreshRoot("")
+            MainForm.ShowSecurityWizard(_form)
+        End Using
+        Assert.Empty(messages)
+    End Sub
+
+    ' Asks for the page (posting the form values where given) with the cookies, following no
+    ' redirect: its status, the address it redirects to and the page.
+    Private Shared Function Ask(ByVal cookies As Net.CookieContainer, ByVal page As String, Optional ByVal values As String = Nothing) As String
+        Dim request As Net.HttpWebRequest = CType(Net.WebRequest.Create("http://127.0.0.1:8080/" & page), Net.HttpWebRequest)
+        request.CookieContainer = cookies
+        request.AllowAutoRedirect = False
+        If values IsNot Nothing Then
+            request.Method = "POST"
+            request.ContentType = "application/x-www-form-urlencoded"
+            Using writer As New StreamWriter(request.GetRequestStream())
+                writer.Write(values)
+            End Using
+        End If
+        Using response As Net.HttpWebResponse = CType(request.GetResponse(), Net.HttpWebResponse)
+            Return CInt(response.StatusCode) & " " & response.Headers("Location") & " " & New StreamReader(response.GetResponseStream()).ReadToEnd()
+        End Using
+    End Function
 
     <Fact>
     Public Sub EditTableWritesTheChangedRows()

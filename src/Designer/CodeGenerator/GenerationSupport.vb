@@ -102,6 +102,13 @@ Namespace Designer.CodeGenerator
             Return NamingPolicy.GetTableAccessClassName(tableName)
         End Function
 
+        ''' <summary>The table access class of the application's roles table (the security wizard's); "" when it has none.</summary>
+        Public Function RolesTableClass() As String
+            Dim table As String = DesignerApplicationSettings.Current.RolesTable
+            If String.IsNullOrEmpty(table) Then Return ""
+            Return TableClass(table)
+        End Function
+
         Public Function Identifier(ByVal componentName As String) As String
             Return GeneratedFileHelper.T(componentName)
         End Function

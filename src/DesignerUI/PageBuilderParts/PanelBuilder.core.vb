@@ -132,6 +132,36 @@ Namespace Designer
             End If
         End Sub
 
+        ''' <summary>
+        ''' The compositors of a Sign In or Sign Out panel in the page's definition: the Title
+        ''' (title), the labels, the user name and password boxes (the password masked) and the
+        ''' message of a Sign In panel, the message of a Sign Out panel, and the buttons the panel
+        ''' has selected with their texts; the OKButton names the panel's kind (PanelType).
+        ''' </summary>
+        Friend Shared Sub AddSignInPanelCompositors(ByVal definition As ComponentDefinition, ByVal panelProps As PanelProperties, ByVal title As String)
+            Dim signIn As Boolean = panelProps.PanelTemplateObj.PanelType = "Sign In"
+            AddTextCompositor(definition, "Title", "Literal", title)
+            If signIn Then
+                AddTextCompositor(definition, "UserNameLabel", "Label", "User Name")
+                AddTextCompositor(definition, "UserName", "TextBox", Nothing)
+                AddTextCompositor(definition, "PasswordLabel", "Label", "Password")
+                AddTextCompositor(definition, "Password", "TextBox", Nothing).CreateOrUpdatePassthroughAttribute("TextMode", "Password")
+                AddTextCompositor(definition, "SignInMessage", "Label", Nothing)
+            Else
+                AddTextCompositor(definition, "SignOutMessage", "Label", "You have signed out.")
+            End If
+            If panelProps.OKButtonSelected Then AddTextCompositor(definition, "OKButton", "PushButton", "OK").CreateOrUpdateAttribute("PanelType", panelProps.PanelTemplateObj.PanelType)
+            If panelProps.CancelButtonSelected Then AddTextCompositor(definition, "CancelButton", "PushButton", "Cancel")
+        End Sub
+
+        ''' <summary>Adds the compositor name of the type, with its Text where text is given.</summary>
+        Private Shared Function AddTextCompositor(ByVal definition As ComponentDefinition, ByVal name As String, ByVal type As String, ByVal text As String) As ComponentAttributeGroup
+            Dim group As New ComponentAttributeGroup(name, type)
+            If text IsNot Nothing Then group.CreateOrUpdatePassthroughAttribute("Text", text)
+            definition.AddCompositor(name, group)
+            Return group
+        End Function
+
         ''' <summary>The properties of the panel record describes: its template, on the names of its page.</summary>
         Friend Shared Function InstantiatePanelProps(ByVal record As RecordInfo, ByVal schemeMgr As SchemaManagement.SchemaManager) As PanelProperties
             Dim props As PanelProperties

@@ -5,7 +5,9 @@
      A page's controls are declared from its markup by ASP.NET (PageControls lists them); a page
      with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
      shows the rows of its table in the controls of its fields (the compositors with a Field), and
-     its SaveButton adds the record or writes the changes. -->
+     its SaveButton adds the record or writes the changes. A Sign In page (its OKButton's PanelType)
+     signs the user of its UserName and Password in against the application's user table and returns
+     to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
                 xmlns:gen="urn:galvavik-designer:codegen" exclude-result-prefixes="gen">
   <xsl:output method="text" encoding="utf-8"/>
@@ -37,6 +39,7 @@
         <xsl:text>&#10;    {&#10;</xsl:text>
         <xsl:if test="$gMode != 'Page'"><xsl:apply-templates select="Compositor" mode="declare"/></xsl:if>
         <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Type = 'Table' or @Type = 'Record'][1]" mode="data"/></xsl:if>
+        <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Name = 'OKButton'][@PanelType = 'Sign In' or @PanelType = 'Sign Out']" mode="signIn"/></xsl:if>
         <xsl:if test="Self/EventBinding">
           <xsl:text>&#10;        public </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>()&#10;        {&#10;            this.Init += new System.EventHandler(this.Me_Init);&#10;        }&#10;</xsl:text>
         </xsl:if>
@@ -104,6 +107,37 @@
     <xsl:text>            ((System.Web.UI.ITextControl)container.FindControl(controlId)).Text = record.GetValue(Column(field)).ToString();&#10;        }&#10;&#10;</xsl:text>
     <xsl:text>        private static GalvaVik.Base.Data.BaseColumn Column(string field)&#10;        {&#10;</xsl:text>
     <xsl:text>            return (GalvaVik.Base.Data.BaseColumn)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.TableDefinition.ColumnList.GetByAnyName(field);&#10;        }&#10;</xsl:text>
+  </xsl:template>
+
+  <xsl:template match="Compositor" mode="signIn">
+    <xsl:variable name="user" select="'BaseClasses.Web.UI.WebControls.SignedInUser'"/>
+    <xsl:variable name="roles" select="gen:RolesTableClass()"/>
+    <xsl:variable name="cancel" select="../Compositor[@Name = 'CancelButton']"/>
+    <xsl:text>        protected override void OnInit(EventArgs e)&#10;        {&#10;            base.OnInit(e);&#10;            OKButton.Click += new EventHandler(OKButton_Click);&#10;</xsl:text>
+    <xsl:if test="$cancel"><xsl:text>            CancelButton.Click += new EventHandler(CancelButton_Click);&#10;</xsl:text></xsl:if>
+    <xsl:text>        }&#10;&#10;</xsl:text>
+    <xsl:choose>
+      <xsl:when test="@PanelType = 'Sign In'">
+        <xsl:text>        // The user name and password are checked against the user table; a user signed in returns to the page asked for.&#10;</xsl:text>
+        <xsl:text>        private void OKButton_Click(object sender, EventArgs e)&#10;        {&#10;</xsl:text>
+        <xsl:text>            if (</xsl:text><xsl:value-of select="$user"/><xsl:text>.SignIn(UserName.Text, Password.Text, </xsl:text>
+        <xsl:choose>
+          <xsl:when test="$roles != ''"><xsl:value-of select="$roles"/><xsl:text>.Instance</xsl:text></xsl:when>
+          <xsl:otherwise><xsl:text>null</xsl:text></xsl:otherwise>
+        </xsl:choose>
+        <xsl:text>))&#10;                </xsl:text><xsl:value-of select="$user"/><xsl:text>.ReturnToPage();&#10;</xsl:text>
+        <xsl:if test="../Compositor[@Name = 'SignInMessage']"><xsl:text>            else&#10;                SignInMessage.Text = "The user name or password is not correct.";&#10;</xsl:text></xsl:if>
+        <xsl:text>        }&#10;</xsl:text>
+      </xsl:when>
+      <xsl:otherwise>
+        <xsl:text>        // The user is signed out when the page opens.&#10;</xsl:text>
+        <xsl:text>        protected override void OnLoad(EventArgs e)&#10;        {&#10;            base.OnLoad(e);&#10;            if (!IsPostBack) </xsl:text><xsl:value-of select="$user"/><xsl:text>.SignOut();&#10;        }&#10;&#10;</xsl:text>
+        <xsl:text>        private void OKButton_Click(object sender, EventArgs e)&#10;        {&#10;            </xsl:text><xsl:value-of select="$user"/><xsl:text>.ReturnToPage();&#10;        }&#10;</xsl:text>
+      </xsl:otherwise>
+    </xsl:choose>
+    <xsl:if test="$cancel">
+      <xsl:text>&#10;        private void CancelButton_Click(object sender, EventArgs e)&#10;        {&#10;            </xsl:text><xsl:value-of select="$user"/><xsl:text>.ReturnToPage();&#10;        }&#10;</xsl:text>
+    </xsl:if>
   </xsl:template>
 
   <xsl:template match="Compositor" mode="declare">

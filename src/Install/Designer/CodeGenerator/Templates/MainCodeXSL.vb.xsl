@@ -4,7 +4,9 @@
      A page's controls are declared from its markup by ASP.NET (PageControls lists them); a page
      with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
      shows the rows of its table in the controls of its fields (the compositors with a Field), and
-     its SaveButton adds the record or writes the changes. -->
+     its SaveButton adds the record or writes the changes. A Sign In page (its OKButton's PanelType)
+     signs the user of its UserName and Password in against the application's user table and returns
+     to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
                 xmlns:gen="urn:galvavik-designer:codegen" exclude-result-prefixes="gen">
   <xsl:output method="text" encoding="utf-8"/>
@@ -36,6 +38,7 @@
         <xsl:text>&#10;</xsl:text>
         <xsl:if test="$gMode != 'Page'"><xsl:apply-templates select="Compositor" mode="declare"/></xsl:if>
         <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Type = 'Table' or @Type = 'Record'][1]" mode="data"/></xsl:if>
+        <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Name = 'OKButton'][@PanelType = 'Sign In' or @PanelType = 'Sign Out']" mode="signIn"/></xsl:if>
         <xsl:value-of select="gen:EventHookup(Self/EventBinding, Self/@Name, 'VB')"/>
         <xsl:text>    End Class&#10;End Namespace&#10;</xsl:text>
       </xsl:otherwise>
@@ -101,6 +104,37 @@
     <xsl:text>            CType(container.FindControl(controlId), System.Web.UI.ITextControl).Text = record.GetValue(GetColumn(field)).ToString()&#10;        End Sub&#10;&#10;</xsl:text>
     <xsl:text>        Private Shared Function GetColumn(ByVal field As String) As GalvaVik.Base.Data.BaseColumn&#10;</xsl:text>
     <xsl:text>            Return CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.TableDefinition.ColumnList.GetByAnyName(field), GalvaVik.Base.Data.BaseColumn)&#10;        End Function&#10;</xsl:text>
+  </xsl:template>
+
+  <xsl:template match="Compositor" mode="signIn">
+    <xsl:variable name="user" select="'BaseClasses.Web.UI.WebControls.SignedInUser'"/>
+    <xsl:variable name="roles" select="gen:RolesTableClass()"/>
+    <xsl:variable name="cancel" select="../Compositor[@Name = 'CancelButton']"/>
+    <xsl:text>        Protected Overrides Sub OnInit(ByVal e As System.EventArgs)&#10;            MyBase.OnInit(e)&#10;            AddHandler OKButton.Click, AddressOf OKButton_Click&#10;</xsl:text>
+    <xsl:if test="$cancel"><xsl:text>            AddHandler CancelButton.Click, AddressOf CancelButton_Click&#10;</xsl:text></xsl:if>
+    <xsl:text>        End Sub&#10;&#10;</xsl:text>
+    <xsl:choose>
+      <xsl:when test="@PanelType = 'Sign In'">
+        <xsl:text>        ' The user name and password are checked against the user table; a user signed in returns to the page asked for.&#10;</xsl:text>
+        <xsl:text>        Private Sub OKButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)&#10;</xsl:text>
+        <xsl:text>            If </xsl:text><xsl:value-of select="$user"/><xsl:text>.SignIn(UserName.Text, Password.Text, </xsl:text>
+        <xsl:choose>
+          <xsl:when test="$roles != ''"><xsl:value-of select="$roles"/><xsl:text>.Instance</xsl:text></xsl:when>
+          <xsl:otherwise><xsl:text>Nothing</xsl:text></xsl:otherwise>
+        </xsl:choose>
+        <xsl:text>) Then&#10;                </xsl:text><xsl:value-of select="$user"/><xsl:text>.ReturnToPage()&#10;</xsl:text>
+        <xsl:if test="../Compositor[@Name = 'SignInMessage']"><xsl:text>            Else&#10;                SignInMessage.Text = "The user name or password is not correct."&#10;</xsl:text></xsl:if>
+        <xsl:text>            End If&#10;        End Sub&#10;</xsl:text>
+      </xsl:when>
+      <xsl:otherwise>
+        <xsl:text>        ' The user is signed out when the page opens.&#10;</xsl:text>
+        <xsl:text>        Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)&#10;            MyBase.OnLoad(e)&#10;            If Not IsPostBack Then </xsl:text><xsl:value-of select="$user"/><xsl:text>.SignOut()&#10;        End Sub&#10;&#10;</xsl:text>
+        <xsl:text>        Private Sub OKButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)&#10;            </xsl:text><xsl:value-of select="$user"/><xsl:text>.ReturnToPage()&#10;        End Sub&#10;</xsl:text>
+      </xsl:otherwise>
+    </xsl:choose>
+    <xsl:if test="$cancel">
+      <xsl:text>&#10;        Private Sub CancelButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)&#10;            </xsl:text><xsl:value-of select="$user"/><xsl:text>.ReturnToPage()&#10;        End Sub&#10;</xsl:text>
+    </xsl:if>
   </xsl:template>
 
   <xsl:template match="Compositor" mode="declare">
