@@ -676,52 +676,29 @@ Public Class BuiltPagesTests
     ' Out pages as the steps offer them; Finish.
     Private Sub SecureCustomersPage()
         Dim messages As New List(Of String)
-        Using walker As New System.Windows.Forms.Timer(), watchdog As New System.Windows.Forms.Timer()
-            ' A message box the wizard shows is noted and closed, so the test waits on none.
-            watchdog.Interval = 1000
-            AddHandler watchdog.Tick, Sub() TestWindows.CloseMessageBoxes(messages)
-            watchdog.Start()
-            walker.Interval = 500
-            AddHandler walker.Tick, Sub()
-                                        Dim dialog As WizardForm = WizardForm.CurrentForm
-                                        If dialog Is Nothing OrElse Not dialog.Visible Then Return
-                                        walker.Stop()
-                                        Try
-                                            Dim wizard As RoleBasedSecurityWizard = dialog.Wizard
-                                            CType(wizard.GetCurrentStep(), SecurityModeStep).rbtnRoleBasedSecurity.Checked = True
-                                            CType(wizard.GetCurrentStep(), SecurityModeStep).rbtnProprietoryRoles.Checked = True
-                                            ' Security, User, Roles, Pages, Sign In, Sign Out, Finish.
-                                            For stepNumber As Integer = 1 To 6
-                                                CType(wizard.WizardNextButton, Button).PerformClick()
-                                                Dim usersStep As UserTableStep = TryCast(wizard.GetCurrentStep(), UserTableStep)
-                                                If usersStep IsNot Nothing Then
-                                                    usersStep.tblDBGroup.cmbServers.SelectedIndex = 0
-                                                    usersStep.tblDBGroup.cmbDatabase.SelectedIndex = 0
-                                                    usersStep.tblDBGroup.cmbTable.SelectedIndex = usersStep.tblDBGroup.cmbTable.FindStringExact("Users")
-                                                End If
-                                                Dim rolesStep As RolesTableStep = TryCast(wizard.GetCurrentStep(), RolesTableStep)
-                                                If rolesStep IsNot Nothing Then rolesStep.tblDBGroup.cmbTable.SelectedIndex = rolesStep.tblDBGroup.cmbTable.FindStringExact("UserRoles")
-                                                Dim pagesStep As PagesSecurityStep = TryCast(wizard.GetCurrentStep(), PagesSecurityStep)
-                                                If pagesStep IsNot Nothing Then
-                                                    ' All pages checked (which enables Set), then all but the Customers page unchecked.
-                                                    pagesStep.chkSelectAll.Checked = True
-                                                    For i As Integer = 0 To CType(pagesStep.dgPages.DataSource, DataView).Count - 1
-                                                        pagesStep.dgPages(i, 0) = CStr(pagesStep.dgPages(i, 1)) = "EditCustomersTable.aspx"
-                                                    Next
-                                                    pagesStep.SecuritySettings1.rbtnSignedIn.Checked = True
-                                                    pagesStep.btnSet.PerformClick()
-                                                End If
-                                            Next
-                                            CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
-                                        Finally
-                                            If dialog.Visible Then dialog.Close()
-                                        End Try
-                                    End Sub
-            walker.Start()
-            ' The Pages step lists the pages the Application Explorer shows.
-            _form.objTreeView.RefreshRoot("")
-            MainForm.ShowSecurityWizard(_form)
-        End Using
+        ' The Pages step lists the pages the Application Explorer shows.
+        _form.objTreeView.RefreshRoot("")
+        SecurityWizardTests.WalkSecurityWizard(_form, messages,
+            Sub(wizard)
+                CType(wizard.GetCurrentStep(), SecurityModeStep).rbtnRoleBasedSecurity.Checked = True
+                CType(wizard.GetCurrentStep(), SecurityModeStep).rbtnProprietoryRoles.Checked = True
+                ' Security, User, Roles, Pages, Sign In, Sign Out, Finish.
+                For stepNumber As Integer = 1 To 6
+                    CType(wizard.WizardNextButton, Button).PerformClick()
+                    SecurityWizardTests.ChooseUsersAndRolesTables(wizard)
+                    Dim pagesStep As PagesSecurityStep = TryCast(wizard.GetCurrentStep(), PagesSecurityStep)
+                    If pagesStep IsNot Nothing Then
+                        ' All pages checked (which enables Set), then all but the Customers page unchecked.
+                        pagesStep.chkSelectAll.Checked = True
+                        For i As Integer = 0 To CType(pagesStep.dgPages.DataSource, DataView).Count - 1
+                            pagesStep.dgPages(i, 0) = CStr(pagesStep.dgPages(i, 1)) = "EditCustomersTable.aspx"
+                        Next
+                        pagesStep.SecuritySettings1.rbtnSignedIn.Checked = True
+                        pagesStep.btnSet.PerformClick()
+                    End If
+                Next
+                CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+            End Sub)
         Assert.Empty(messages)
     End Sub
 

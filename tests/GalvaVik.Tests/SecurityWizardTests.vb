@@ -42,28 +42,18 @@ Public Class SecurityWizardTests
         Dim reopenedRolesTable As String = Nothing
         Dim stepNames As New List(Of String)
         Dim failure As String = Nothing
-        Using form As New Main.MainForm(New String() {}), walker As New Timer(), watchdog As New Timer()
+        Using form As New Main.MainForm(New String() {})
             Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
             form.Show()
             form.objTreeView.RefreshRoot("")
-            ' A message box the designer shows is noted and closed, so the test waits on none.
-            watchdog.Interval = 1000
-            AddHandler watchdog.Tick, Sub() TestWindows.CloseMessageBoxes(messages)
-            watchdog.Start()
-            walker.Interval = 500
-            AddHandler walker.Tick, Sub()
-                                        Dim dialog As WizardForm = WizardForm.CurrentForm
-                                        If dialog Is Nothing OrElse Not dialog.Visible Then Return
-                                        walker.Stop()
+            Dim walk As Action(Of RoleBasedSecurityWizard) = Sub(wizard)
                                         Try
-                                            Dim wizard As RoleBasedSecurityWizard = dialog.Wizard
                                             If stepNames.Count > 0 Then
                                                 ' Opened again: the security type and user table are kept; the roles step shows its table.
                                                 CType(wizard.WizardNextButton, Button).PerformClick()
                                                 CType(wizard.WizardNextButton, Button).PerformClick()
                                                 Dim reopenedStep As RolesTableStep = TryCast(wizard.GetCurrentStep(), RolesTableStep)
                                                 If reopenedStep IsNot Nothing Then reopenedRolesTable = reopenedStep.tblDBGroup.cmbTable.Text
-                                                dialog.Close()
                                                 Return
                                             End If
                                             Dim securityStep As SecurityModeStep = CType(wizard.GetCurrentStep(), SecurityModeStep)
@@ -72,16 +62,7 @@ Public Class SecurityWizardTests
                                             Dim nextButton As Button = CType(wizard.WizardNextButton, Button)
                                             Do
                                                 stepNames.Add(wizard.GetCurrentStep().Name)
-                                                Dim tableStep As UserTableStep = TryCast(wizard.GetCurrentStep(), UserTableStep)
-                                                If tableStep IsNot Nothing Then
-                                                    tableStep.tblDBGroup.cmbServers.SelectedIndex = 0
-                                                    tableStep.tblDBGroup.cmbDatabase.SelectedIndex = 0
-                                                    tableStep.tblDBGroup.cmbTable.SelectedIndex = tableStep.tblDBGroup.cmbTable.FindStringExact("Users")
-                                                End If
-                                                Dim rolesStep As RolesTableStep = TryCast(wizard.GetCurrentStep(), RolesTableStep)
-                                                If rolesStep IsNot Nothing Then
-                                                    rolesStep.tblDBGroup.cmbTable.SelectedIndex = rolesStep.tblDBGroup.cmbTable.FindStringExact("UserRoles")
-                                                End If
+                                                ChooseUsersAndRolesTables(wizard)
                                                 Dim pagesStep As PagesSecurityStep = TryCast(wizard.GetCurrentStep(), PagesSecurityStep)
                                                 If pagesStep IsNot Nothing Then
                                                     For Each row As DataRowView In CType(pagesStep.dgPages.DataSource, DataView)
@@ -97,18 +78,14 @@ Public Class SecurityWizardTests
                                                 If Not nextButton.Enabled Then Exit Do
                                                 nextButton.PerformClick()
                                             Loop Until stepNames.Count > 8
+                                            ' A Finish that failed leaves the dialog open (closed by WalkSecurityWizard); the asserts below tell why.
                                             CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
-                                            ' A Finish that failed leaves the dialog open; the asserts below tell why.
-                                            If dialog.Visible Then dialog.Close()
                                         Catch ex As Exception
                                             failure = ex.ToString()
-                                            dialog.Close()
                                         End Try
                                     End Sub
-            walker.Start()
-            Main.MainForm.ShowSecurityWizard(form)
-            walker.Start()
-            Main.MainForm.ShowSecurityWizard(form)
+            WalkSecurityWizard(form, messages, walk)
+            WalkSecurityWizard(form, messages, walk)
         End Using
         Try
             Assert.True(failure Is Nothing, failure)
@@ -133,6 +110,44 @@ Public Class SecurityWizardTests
             ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & database)
             Directory.Delete(app, True)
         End Try
+    End Sub
+
+    ' Tools > Application Security Wizard (MainForm.ShowSecurityWizard) on owner: once its dialog
+    ' shows, walk works the wizard, and the dialog is closed if it is still open after; a message
+    ' box the designer shows meanwhile is noted in messages and closed, so the test waits on none.
+    Friend Shared Sub WalkSecurityWizard(ByVal owner As IWin32Window, ByVal messages As List(Of String), ByVal walk As Action(Of RoleBasedSecurityWizard))
+        Using walker As New Timer(), watchdog As New Timer()
+            watchdog.Interval = 1000
+            AddHandler watchdog.Tick, Sub() TestWindows.CloseMessageBoxes(messages)
+            watchdog.Start()
+            walker.Interval = 500
+            AddHandler walker.Tick, Sub()
+                                        Dim dialog As WizardForm = WizardForm.CurrentForm
+                                        If dialog Is Nothing OrElse Not dialog.Visible Then Return
+                                        walker.Stop()
+                                        Try
+                                            walk(dialog.Wizard)
+                                        Finally
+                                            If dialog.Visible Then dialog.Close()
+                                        End Try
+                                    End Sub
+            walker.Start()
+            Main.MainForm.ShowSecurityWizard(owner)
+        End Using
+    End Sub
+
+    ' On the User step, the Users table of the first server and database; on the Roles step, UserRoles.
+    Friend Shared Sub ChooseUsersAndRolesTables(ByVal wizard As RoleBasedSecurityWizard)
+        Dim tableStep As UserTableStep = TryCast(wizard.GetCurrentStep(), UserTableStep)
+        If tableStep IsNot Nothing Then
+            tableStep.tblDBGroup.cmbServers.SelectedIndex = 0
+            tableStep.tblDBGroup.cmbDatabase.SelectedIndex = 0
+            tableStep.tblDBGroup.cmbTable.SelectedIndex = tableStep.tblDBGroup.cmbTable.FindStringExact("Users")
+        End If
+        Dim rolesStep As RolesTableStep = TryCast(wizard.GetCurrentStep(), RolesTableStep)
+        If rolesStep IsNot Nothing Then
+            rolesStep.tblDBGroup.cmbTable.SelectedIndex = rolesStep.tblDBGroup.cmbTable.FindStringExact("UserRoles")
+        End If
     End Sub
 
     Private Shared Sub ExecuteSql(ByVal database As String, ByVal sql As String)
