@@ -12,6 +12,10 @@ Namespace DesignerUI
         Private Shared _currentNode As TypedTreeNode
         ' The text of that file in the code view.
         Private Shared _sourceDocument As Compona.SourceCode.SyntaxDocument
+        ' The HTML tab's edited text the page editor took, and its layout then (Nothing while it
+        ' has taken none).
+        Private Shared _textTaken As String
+        Private Shared _layoutTaken As String
 
         Private Sub New()
         End Sub
@@ -96,16 +100,44 @@ Namespace DesignerUI
         End Sub
 
         ''' <summary>
-        ''' The open page's HTML tab shows the page as the page editor has it now (its edits, saved
-        ''' or not), unless the tab holds edits of its own.
+        ''' The open page's HTML tab shows the page as the page editor has it now: its file, or
+        ''' the editor's layout while the Design tab has unsaved edits. The tab keeps edits of its
+        ''' own that the Design tab has not changed since it took them.
         ''' </summary>
         Friend Shared Sub RefreshHtmlTab()
             Dim editor As PageBuilder.HTMLEditor = Main.MainForm.Instance.objWebBrowserControl.PageEditor
-            If editor Is Nothing OrElse _sourceDocument Is Nothing OrElse _sourceDocument.Modified Then
+            If editor Is Nothing OrElse _sourceDocument Is Nothing Then
                 Return
             End If
-            _sourceDocument.Text = editor.LayoutHTML()
+            If _sourceDocument.Modified AndAlso (_layoutTaken Is Nothing OrElse editor.LayoutHTML() = _layoutTaken) Then
+                Return
+            End If
+            _sourceDocument.Text = If(editor.HasUnsavedChanges, editor.LayoutHTML(), File.ReadAllText(CStr(_currentNode.Tag)))
+            _sourceDocument.Modified = False
+            _textTaken = Nothing
+            _layoutTaken = Nothing
         End Sub
+
+        ''' <summary>
+        ''' The Design tab, brought to the front, works on the layout as the HTML tab has edited it.
+        ''' </summary>
+        Friend Shared Sub TakeHtmlTabEdits()
+            Dim editor As PageBuilder.HTMLEditor = Main.MainForm.Instance.objWebBrowserControl.PageEditor
+            If editor Is Nothing OrElse Not IsSourceModified OrElse _sourceDocument.Text = _textTaken Then
+                Return
+            End If
+            _textTaken = _sourceDocument.Text
+            editor.TakeLayout(TextWithFileLineEnds())
+            _layoutTaken = editor.LayoutHTML()
+            Main.MainForm.Instance.objPageConfigurator.ListPanels()
+        End Sub
+
+        ''' <summary>True while the code view holds edits that its file has not.</summary>
+        Friend Shared ReadOnly Property IsSourceModified() As Boolean
+            Get
+                Return _sourceDocument IsNot Nothing AndAlso _sourceDocument.Modified
+            End Get
+        End Property
 
         Private Shared Sub OnSourceModifiedChanged(ByVal sender As Object, ByVal e As EventArgs)
             If _sourceDocument IsNot Nothing AndAlso _sourceDocument.Modified Then
@@ -113,17 +145,37 @@ Namespace DesignerUI
             End If
         End Sub
 
-        ''' <summary>Writes the code view's edited text to the file it shows.</summary>
+        ''' <summary>
+        ''' Writes the code view's edited text to the file it shows, as edited; the page editor
+        ''' then works on the page as written. A page edited in the Design tab since it took the
+        ''' HTML tab's edits is left for the page editor to write.
+        ''' </summary>
         Friend Shared Sub SaveSourceFile()
             If _sourceDocument Is Nothing OrElse _currentNode Is Nothing OrElse Not _sourceDocument.Modified Then Return
-            File.WriteAllText(CStr(_currentNode.Tag), _sourceDocument.Text)
+            Dim editor As PageBuilder.HTMLEditor = Main.MainForm.Instance.objWebBrowserControl.PageEditor
+            Dim editedSinceTaken As Boolean = editor IsNot Nothing AndAlso _layoutTaken IsNot Nothing AndAlso editor.LayoutHTML() <> _layoutTaken
             _sourceDocument.Modified = False
+            _textTaken = Nothing
+            _layoutTaken = Nothing
+            If editedSinceTaken Then Return
+            ' The file keeps its byte order mark.
+            Dim onDisk As Byte() = File.ReadAllBytes(CStr(_currentNode.Tag))
+            File.WriteAllText(CStr(_currentNode.Tag), TextWithFileLineEnds(), New System.Text.UTF8Encoding(onDisk.Length >= 3 AndAlso onDisk(0) = &HEF AndAlso onDisk(1) = &HBB AndAlso onDisk(2) = &HBF))
+            If editor IsNot Nothing Then editor.Refresh()
         End Sub
+
+        ' The code view's text with the line ends of its file (the view joins its lines with CR LF).
+        Private Shared Function TextWithFileLineEnds() As String
+            If Array.IndexOf(File.ReadAllBytes(CStr(_currentNode.Tag)), CByte(13)) >= 0 Then Return _sourceDocument.Text
+            Return _sourceDocument.Text.Replace(vbCrLf, vbLf)
+        End Function
 
         ''' <summary>Empties the page tabs and hides them.</summary>
         Friend Shared Sub ClearWorkArea()
             _currentNode = Nothing
             _sourceDocument = Nothing
+            _textTaken = Nothing
+            _layoutTaken = Nothing
             Dim tabs As Main.PagePropertiesTabControl = PagePropPage
             If IsNothing(tabs) Then
                 Return

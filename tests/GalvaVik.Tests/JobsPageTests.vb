@@ -352,8 +352,21 @@ Public Class JobsPageTests
     ' the application's page style, written as the page's layout and component definition.
     <Fact>
     Public Sub NewPageIsWrittenFromTheShippedDefinitionAndPageStyle()
+        Dim html As String = IO.File.ReadAllText(BuildOrdersTablePage())
+        Assert.Contains("<title>OrdersTable</title>", html)
+        Assert.Contains("<GEN:CONTROL NAME=""PageHeader"" />", html)
+        Assert.Contains("<GEN:CONTROL NAME=""Pagination"" />", html)
+        Assert.Contains("<GEN:FIELDVALUE NAME=""Amount"" />", html)
+        ' The fields' table stands in the panel's cell, not in an empty table of its own.
+        Assert.DoesNotContain("<table><table", html)
+        Assert.True(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrdersTable.xml")))
+    End Sub
+
+    ' The Show Table page OrdersTable of the open application's page style, as File > New > Page
+    ' builds it for a table Orders with a field Amount. Returns its layout.
+    Private Function BuildOrdersTablePage() As String
         OpenApplication()
-        IO.File.WriteAllText(IO.Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Theme>Kilimanjaro</Theme></AppInfo>")
+        IO.File.WriteAllText(IO.Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Theme>Kilimanjaro</Theme><FrameworkVersion>2.0</FrameworkVersion></AppInfo>")
         Designer.AppInfoSettings.GetApplicationSettings()
 
         Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Orders", "Orders", "ShowTable")
@@ -362,15 +375,39 @@ Public Class JobsPageTests
         page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(orders, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
         Dim builder As New PreDefinedPageBuilder(page, False, Nothing)
         builder.Process()
+        Return IO.Path.Combine(_app, "Orders", "OrdersTable.html")
+    End Function
 
-        Dim html As String = IO.File.ReadAllText(IO.Path.Combine(_app, "Orders", "OrdersTable.html"))
-        Assert.Contains("<title>OrdersTable</title>", html)
-        Assert.Contains("<GEN:CONTROL NAME=""PageHeader"" />", html)
-        Assert.Contains("<GEN:CONTROL NAME=""Pagination"" />", html)
-        Assert.Contains("<GEN:FIELDVALUE NAME=""Amount"" />", html)
-        ' The fields' table stands in the panel's cell, not in an empty table of its own.
-        Assert.DoesNotContain("<table><table", html)
-        Assert.True(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrdersTable.xml")))
+    ' Job: an edit in a page's HTML tab marks the page changed; File > Save writes the layout as
+    ' edited, and the Design tab works on it, so its save keeps the edit (and the table's rows tag
+    ' where it was).
+    <Fact>
+    Public Sub HtmlTabEditIsSavedAsEditedAndKeptByTheDesignTab()
+        Dim layout As String = BuildOrdersTablePage()
+        _form.HandleRefreshTree()
+        ' In Design Mode: a Live Preview would start the development web server.
+        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Orders\OrdersTable.html")
+        Dim tabs As PagePropertiesTabControl = _form.objPagePropertiesTabControl
+        tabs.SelectedTab = tabs.tabpageSource
+        Dim view As TextBoxBase = tabs.tabpageSource.Controls(0).Controls(0).Controls.OfType(Of TextBoxBase)().First()
+        view.Select(view.Text.IndexOf("OrdersTable</title>"), "OrdersTable".Length)
+        view.SelectedText = "Order List"
+        Dim expected As String = IO.File.ReadAllText(layout).Replace("<title>OrdersTable</title>", "<title>Order List</title>")
+        Assert.True(_form.miFile_Save.Enabled)
+
+        _form.miFile_Save.PerformClick()
+        Assert.Equal(expected, IO.File.ReadAllText(layout))
+
+        tabs.SelectedTab = tabs.tabpageDesign
+        Dim tree As TreeView = _form.objPageConfigurator.PageTree
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Pagination")
+        _form.miEdit_Delete.PerformClick()
+        _form.miFile_Save.PerformClick()
+        Dim html As String = IO.File.ReadAllText(layout)
+        Assert.Contains("<title>Order List</title>", html)
+        Assert.DoesNotContain("Pagination", html)
+        Assert.Contains("</tr><GEN:TABLE NAME=""TableRows""><tr>", html)
     End Sub
 
     ' Job 13, the user control choice: File > New > Page's Finish marks the page a user control

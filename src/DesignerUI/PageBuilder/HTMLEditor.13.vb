@@ -728,6 +728,26 @@ Namespace DesignerUI.PageBuilder
 			Me.SetCollapsedGroups(collapsedGroups, True)
 		End Sub
 
+		''' <summary>
+		''' Takes the layout edited in the page's HTML tab as the page's layout, as one edit that
+		''' Undo takes back and Save writes.
+		''' </summary>
+		Friend Sub TakeLayout(ByVal html As String)
+			Me.BeginEdit()
+			Try
+				Me.ReloadHTML(html)
+			Finally
+				Me.EndEdit(True)
+			End Try
+		End Sub
+
+		''' <summary>True while the page has edits of the Design tab that its file has not.</summary>
+		Friend ReadOnly Property HasUnsavedChanges() As Boolean
+			Get
+				Return Me._undoBuffer.AreThereUnsavedChanges OrElse Me.UnsavedSnippetChanges
+			End Get
+		End Property
+
 		Public Function EditHTML() As Boolean
 			Dim result As Boolean = False	' succeed or fail
 

@@ -424,7 +424,8 @@ Partial Public Class HTMLEditor
       ' the same item keeps the caret where it was.
       If MainForm.Instance.CurrentPageBuilderPanel.SourceText <> layoutHTML Then
         MainForm.Instance.CurrentPageBuilderPanel.SourceText = layoutHTML
-        MainForm.Instance.CurrentPageBuilderPanel.OriginalText = layoutHTML
+        ' As the panel holds it (its lines joined with CR LF), so that only an edit makes it dirty.
+        MainForm.Instance.CurrentPageBuilderPanel.OriginalText = MainForm.Instance.CurrentPageBuilderPanel.SourceText
         cursorPosition = 0
         MainForm.Instance.CurrentPageBuilderPanel.SyntaxBoxControl1.GotoLine(0)
         MainForm.Instance.CurrentPageBuilderPanel.SyntaxBoxControl1.ScrollIntoView(0)

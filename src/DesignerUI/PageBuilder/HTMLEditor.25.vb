@@ -266,9 +266,9 @@ Namespace DesignerUI.PageBuilder
 
             'Update the Save in the parent frame.
             Private Sub UpdateUnsavedChanges()
-                ' SaveContext follows the current frame: FileEditInProgress when it is unsaved,
-                ' Disabled otherwise.
-                If AreThereUnsavedChanges Then
+                ' SaveContext follows the current frame: FileEditInProgress when it is unsaved or
+                ' the page's HTML tab holds edits, Disabled otherwise.
+                If AreThereUnsavedChanges OrElse WorkAreaManager.IsSourceModified Then
                     ContextManager.SaveContext = ContextManager.SaveState.FileEditInProgress
                 Else
                     ContextManager.SaveContext = ContextManager.SaveState.Disabled

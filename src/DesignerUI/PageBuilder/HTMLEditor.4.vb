@@ -321,7 +321,8 @@ Partial Public Class HTMLEditor
         If IsNothing(currentMainForm) Then Exit Sub
 
         Dim enableState As New MainForm.ToolbarEnableState()
-        enableState.Save = False
+        ' Save stays as the open page's changes ask for it (its HTML tab's edits among them).
+        enableState.Save = (ContextManager.SaveContext <> ContextManager.SaveState.Disabled)
         enableState.Redo = False
         enableState.Undo = False
         enableState.MoveRight = False

@@ -390,9 +390,11 @@ Partial Public Class HTMLEditor
                                 Dim tableTagName As String
                                 tableTagName = item.ParentItem.TagName
                                 ' An empty parent tag name means the item has no real enclosing
-                                ' element, so there is nothing to hoist into.
+                                ' element, so there is nothing to hoist into. A tag in a TABLE
+                                ' already wraps whole rows.
                                 If tableTagName = "TD" OrElse _
                                    tableTagName = "TH" OrElse _
+                                   tableTagName = "TABLE" OrElse _
                                    tableTagName = "" Then
                                     GoTo ContinueDo
                                 End If

@@ -85,9 +85,11 @@ Namespace DesignerUI.Main
             AddHandler SelectionChanged, AddressOf OnSelectionChanged
         End Sub
 
-        ' A page's HTML tab, brought to the front, shows the page as it is now.
+        ' A page's HTML tab, brought to the front, shows the page as it is now; its Design tab
+        ' works on the HTML tab's edits.
         Private Sub OnSelectionChanged(ByVal sender As Crownwood.DotNetMagic.Controls.TabControl, ByVal oldPage As Crownwood.DotNetMagic.Controls.TabPage, ByVal newPage As Crownwood.DotNetMagic.Controls.TabPage)
             If newPage Is tabpageSource Then WorkAreaManager.RefreshHtmlTab()
+            If newPage Is tabpageDesign Then WorkAreaManager.TakeHtmlTabEdits()
         End Sub
 
         Friend Property IsRefreshing() As Boolean
