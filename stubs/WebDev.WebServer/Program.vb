@@ -28,7 +28,9 @@ Public Module Program
         End If
         physicalPath = Path.GetFullPath(physicalPath).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         If Type.GetType("Mono.Runtime") IsNot Nothing Then
-            Dim served As String = WithVisualBasicCompiler(physicalPath)
+            ' The links are made by the system, which reads no Windows separators.
+            _followed = physicalPath.Replace("\"c, Path.DirectorySeparatorChar)
+            Dim served As String = WithVisualBasicCompiler(_followed)
             ' Mono's inotify watcher sees no change behind the links; its managed one does, so a
             ' page edited while the server runs is compiled again.
             Environment.SetEnvironmentVariable("MONO_MANAGED_WATCHER", "1")
@@ -51,16 +53,27 @@ Public Module Program
     ''' Mono's ASP.NET compiles Visual Basic (pages, their code files, App_Code) with vbnc, which
     ''' Mono on this machine does not have. Any folder may hold Visual Basic pages (the designer's
     ''' Live Preview page is one, in an application of either language): it is served through a new folder
-    ''' of links to its files (under the temp folder) whose Web.config, the folder's own or else a
-    ''' plain one, registers RoslynVBCodeProvider for Visual Basic in system.web/compilation, where
-    ''' ASP.NET looks first for a page's compiler. App_Code it compiles with the machine's provider
-    ''' all the same: where the application's build has compiled App_Code (the /out: assembly of its
-    ''' CompileApplication.rsp), the new folder has that assembly in bin (with the files of the
-    ''' folder's Bin) and no App_Code.
+    ''' of links to its files (under the temp folder), which Follow keeps as the folder is.
     ''' </summary>
     Private Function WithVisualBasicCompiler(ByVal folder As String) As String
-        ' The links are made by the system, which reads no Windows separators.
-        folder = folder.Replace("\"c, Path.DirectorySeparatorChar)
+        Dim served As String = Path.Combine(Path.GetTempPath(), "WebDev.WebServer." & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(served, "bin"))
+        Follow(folder, served)
+        Return served & Path.DirectorySeparatorChar
+    End Function
+
+    ''' <summary>
+    ''' Makes the served folder what the folder is now, as the real server serves the live folder.
+    ''' Each entry of the folder is linked; the served Web.config, the folder's own or else a plain
+    ''' one, registers RoslynVBCodeProvider for Visual Basic in system.web/compilation, where
+    ''' ASP.NET looks first for a page's compiler. App_Code ASP.NET compiles with the machine's
+    ''' provider all the same: where the application's build has compiled App_Code (the /out:
+    ''' assembly of its CompileApplication.rsp), the served folder has that assembly in bin (with
+    ''' the files of the folder's Bin) and no App_Code. True when the served Web.config or bin has
+    ''' changed, which ASP.NET reads only as the application starts.
+    ''' </summary>
+    Private Function Follow(ByVal folder As String, ByVal served As String) As Boolean
+        Dim changed As Boolean = False
         Dim compiled As String = Nothing
         Dim rsp As String = Path.Combine(folder, "CompileApplication.rsp")
         If File.Exists(rsp) Then
@@ -69,8 +82,6 @@ Public Module Program
             Next
             If compiled IsNot Nothing AndAlso Not File.Exists(compiled) Then compiled = Nothing
         End If
-        Dim served As String = Path.Combine(Path.GetTempPath(), "WebDev.WebServer." & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Path.Combine(served, "bin"))
         Dim webConfig As String = Path.Combine(served, "Web.config")
         Dim config As New XmlDocument()
         config.LoadXml("<configuration />")
@@ -78,16 +89,26 @@ Public Module Program
             Dim name As String = Path.GetFileName(entry)
             If name.Equals("bin", StringComparison.OrdinalIgnoreCase) Then
                 For Each file As String In Directory.GetFiles(entry)
-                    symlink(file, Path.Combine(served, "bin", Path.GetFileName(file)))
+                    If symlink(file, Path.Combine(served, "bin", Path.GetFileName(file))) = 0 Then changed = True
                 Next
             ElseIf name.Equals("web.config", StringComparison.OrdinalIgnoreCase) Then
                 config.Load(entry)
                 webConfig = Path.Combine(served, name)
             ElseIf compiled Is Nothing OrElse Not name.Equals("App_Code", StringComparison.OrdinalIgnoreCase) Then
+                ' An entry linked before keeps its link.
                 symlink(entry, Path.Combine(served, name))
+            ElseIf unlink(Path.Combine(served, name)) = 0 Then
+                ' App_Code was linked before the application was built.
+                changed = True
             End If
         Next
-        If compiled IsNot Nothing Then File.Copy(compiled, Path.Combine(served, "bin", Path.GetFileName(compiled)), True)
+        If compiled IsNot Nothing Then
+            Dim copy As String = Path.Combine(served, "bin", Path.GetFileName(compiled))
+            If File.GetLastWriteTimeUtc(compiled) > File.GetLastWriteTimeUtc(copy) Then
+                File.Copy(compiled, copy, True)
+                changed = True
+            End If
+        End If
 
         ' <system.web><compilation><compilers><compiler language="vb;..." type="RoslynVBCodeProvider, WebDev.WebServer" />
         Dim compilers As XmlElement = ChildElement(ChildElement(ChildElement(config.DocumentElement, "system.web"), "compilation"), "compilers")
@@ -104,8 +125,11 @@ Public Module Program
             compiler.SetAttribute("extension", ".vb")
             compiler.SetAttribute("type", GetType(RoslynVBCodeProvider).AssemblyQualifiedName)
         End If
-        config.Save(webConfig)
-        Return served & Path.DirectorySeparatorChar
+        If Not File.Exists(webConfig) OrElse File.ReadAllText(webConfig) <> config.OuterXml Then
+            File.WriteAllText(webConfig, config.OuterXml)
+            changed = True
+        End If
+        Return changed
     End Function
 
     ''' <summary>The first child element of parent with the name, added when it has none.</summary>
@@ -120,9 +144,15 @@ Public Module Program
     Private Function symlink(ByVal target As String, ByVal linkPath As String) As Integer
     End Function
 
+    <System.Runtime.InteropServices.DllImport("libc")>
+    Private Function unlink(ByVal linkPath As String) As Integer
+    End Function
+
     ''' <summary>The ASP.NET domain's host of the requests.</summary>
     Private _host As RequestHost
     Private ReadOnly _hostLock As New Object()
+    ''' <summary>Under Mono, the folder the served folder of links follows.</summary>
+    Private _followed As String
 
     Private Sub Serve(ByVal context As HttpListenerContext, ByVal virtualPath As String, ByVal physicalPath As String)
         Dim request As New RequestData()
@@ -144,6 +174,17 @@ Public Module Program
         End Using
         Dim response As New ResponseChannel(context.Response)
         Try
+            SyncLock _hostLock
+                If _followed IsNot Nothing AndAlso Follow(_followed, physicalPath) Then
+                    ' The application's Web.config or bin has changed: a new domain reads them.
+                    Try
+                        AppDomain.Unload(_host.Domain)
+                    Catch ex As Exception When TypeOf ex Is AppDomainUnloadedException OrElse TypeOf ex Is CannotUnloadAppDomainException
+                        ' ASP.NET has ended it itself, having seen the change.
+                    End Try
+                    _host = CType(ApplicationHost.CreateApplicationHost(GetType(RequestHost), virtualPath, physicalPath), RequestHost)
+                End If
+            End SyncLock
             Dim host As RequestHost = _host
             Try
                 host.ProcessRequest(request, response)
@@ -237,6 +278,13 @@ Public Class RequestHost
     Public Sub ProcessRequest(ByVal request As RequestData, ByVal response As ResponseChannel)
         HttpRuntime.ProcessRequest(New WorkerRequest(request, response))
     End Sub
+
+    ''' <summary>The ASP.NET domain, ended when the application's Web.config or bin changes.</summary>
+    Public ReadOnly Property Domain() As AppDomain
+        Get
+            Return AppDomain.CurrentDomain
+        End Get
+    End Property
 
     Public Overrides Function InitializeLifetimeService() As Object
         Return Nothing

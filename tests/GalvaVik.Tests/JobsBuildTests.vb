@@ -554,27 +554,37 @@ Public Class BuiltPagesTests
         Directory.Delete(_root, True)
     End Sub
 
+    ' File > New > Page's page of the kind for Customers in the folder.
+    Private Sub AddPage(ByVal folder As String, ByVal kind As String)
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, folder, "Customers", kind)
+        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
+        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(New SchemaManagement.XmlTableDefinition(File.ReadAllText(tbf)), page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
+        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+    End Sub
+
+    ' Clicks the Build menu's item and lets the window work until the build has ended successfully.
+    Private Sub BuildWith(ByVal item As MenuItem)
+        item.PerformClick()
+        Dim waitUntil As DateTime = DateTime.Now.AddSeconds(120)
+        Do
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop While (BuildMenuHandler.CancelableThread IsNot Nothing OrElse DesignerCache.BuildInProgress) AndAlso DateTime.Now < waitUntil
+        Assert.True(MainForm.buildSuccessMsg = _form.objMainStatusBar.Text, _form.objOutputArea.Text)
+    End Sub
+
     ' File > New > Page's page of the kind for Customers on a new application in the language (C#
     ' unless given), then Build > Run Application (which builds first).
     Private Sub RunWithPage(ByVal kind As String, Optional ByVal language As System.Management.CodeLanguage = System.Management.CodeLanguage.CSharp)
         MakeApplication(language)
-        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Customers", "Customers", kind)
-        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
-        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(New SchemaManagement.XmlTableDefinition(File.ReadAllText(tbf)), page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
-        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+        AddPage("Customers", kind)
         DesignerSettings.Current.RunUsingIIS = False
         DesignerSettings.Current.GenerateOnRun = True
         DesignerSettings.Current.ViewBuildDialog = False
         ' No browser here: its error box is closed.
         Using closer As New System.Threading.Timer(Sub(state) _form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 2000, 1000)
-            _form.miBuild_RunApplication.PerformClick()
-            Dim waitUntil As DateTime = DateTime.Now.AddSeconds(120)
-            Do
-                Application.DoEvents()
-                Thread.Sleep(20)
-            Loop While (BuildMenuHandler.CancelableThread IsNot Nothing OrElse DesignerCache.BuildInProgress) AndAlso DateTime.Now < waitUntil
+            BuildWith(_form.miBuild_RunApplication)
         End Using
-        Assert.True(MainForm.buildSuccessMsg = _form.objMainStatusBar.Text, _form.objOutputArea.Text)
     End Sub
 
     ' Posts the page's form back (its view state and the SaveButton) with the values given.
@@ -654,6 +664,16 @@ Public Class BuiltPagesTests
              {"TableRows$ctl01$CustomerID", "2"}, {"TableRows$ctl01$Name", "Bob Baker"}, {"TableRows$ctl01$City", "Molde"}})
         Assert.Equal("Molde", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 2"))
         Assert.Equal("Oslo", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
+    End Sub
+
+    ' Issue 34: the server Run has started serves the application as last built: a page added in
+    ' a folder of its own and built while it runs answers at the next request.
+    <Fact>
+    Public Sub APageBuiltWhileTheServerRunsAnswersAtTheNextRequest()
+        RunWithPage("ShowTable")
+        AddPage("Clients", "ShowRecord")
+        BuildWith(_form.miBuild_Build)
+        Assert.Contains("Bob Baker", New Net.WebClient().DownloadString("http://127.0.0.1:8080/Clients/ShowClientsRecord.aspx?CustomerID=2"))
     End Sub
 
 End Class
