@@ -305,6 +305,11 @@ Namespace Designer
                 modifiedPageDirectory, _
                 preDefinedPageType, _
                 description)
+                ' A page carries the application's header and footer in its layout's places for them.
+                If preDefinedPageType = "Page" Then
+                    CompositorHelper.CreateHeaderCompositor("PageHeader", DesignerUI.PageDesignerHelpers.HeaderHtmlPath, Nothing, False, Me.CdfComponent)
+                    CompositorHelper.CreateFooterCompositor("PageFooter", DesignerUI.PageDesignerHelpers.FooterHtmlPath, Nothing, False, Me.CdfComponent)
+                End If
                 If Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso Me.PreDefinedPageProps.PanelProps.TablePropsList IsNot Nothing AndAlso _
                     (Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.IsRecordPanel OrElse Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.IsTablePanel) Then
                     PanelBuilder.AddPanelCompositors(Me.CdfComponent, Me.PreDefinedPageProps.PanelProps, panelTitle)

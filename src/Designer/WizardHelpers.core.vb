@@ -96,6 +96,9 @@ Partial Friend Class WizardHelpers
             MessageHub.PostMessage(MessageHub.MessageLevel.Information, "Created the project of " & appShortName & ".", MessageHub.MessagePriority.Trace, True)
         End If
         CopyThemeFiles(appDir, appTheme, False, True, Not isEditMode, False, Nothing, isRightToLeftLanguage, False)
+        ' The pages link the page style's sheet in the application's Styles folder (../Styles/Style.css).
+        AppWizardUtils.CopyThemeFiles(appDir, appTheme, True)
+        AppWizardUtils.SetupAppThemeDirection(appDir, isRightToLeftLanguage)
         ' The theme buttons are those of the open application; a new one is not open yet and has
         ' its Shared files from CopyThemeFiles.
         If isEditMode Then UpdateThemeButtons()

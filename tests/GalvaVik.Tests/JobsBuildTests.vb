@@ -133,6 +133,47 @@ Public Class JobsBuildTests
         Assert.Contains("Partial Public Class ShowCustomersTable", File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx.vb")))
     End Sub
 
+    ' Builds the application (Build > Build) and returns the page WriteShowCustomersTablePage wrote, built.
+    Private Function BuiltShowCustomersTablePage() As String
+        SessionState.Item("AppNamespace") = "Shop"
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+        End Using
+        SessionState.Remove("AppNamespace")
+        Return File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx"))
+    End Function
+
+    ' Issue 34: the built page links the application's style sheet, the page style's in its Styles folder.
+    <Fact>
+    Public Sub BuiltPagesLinkTheApplicationsStyleSheet()
+        WriteShowCustomersTablePage()
+        Dim aspx As String = BuiltShowCustomersTablePage()
+        Dim href As String = Text.RegularExpressions.Regex.Match(aspx, "<link rel=""stylesheet"" type=""text/css"" href=""([^""]+)""").Groups(1).Value
+        Assert.Contains("table.panel", File.ReadAllText(Path.Combine(_app, "Customers", href)))
+    End Sub
+
+    ' Issue 34: the page File > New > Page makes carries the application's header and footer; Page
+    ' Properties' PageFooter box takes the footer away and gives it back; the built page shows both.
+    <Fact>
+    Public Sub BuiltPagesShowTheApplicationsHeaderAndFooter()
+        WriteShowCustomersTablePage()
+        Using properties As New BindingWizard(Path.Combine(_app, "Customers", "ShowCustomersTable.html"))
+            properties.Show()
+            Dim footer As TreeNode = properties.treeBinderMain.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "PageFooter")
+            Assert.True(footer.Checked)
+            footer.Checked = False
+            Assert.False(properties.ComponentBinding.IsCompositorExisting("PageFooter"))
+            footer.Checked = True
+            properties.cmdOK.PerformClick()
+        End Using
+        Dim aspx As String = BuiltShowCustomersTablePage()
+        Assert.Contains("<img src=""../Images/logo.gif""", aspx)
+        Assert.True(File.Exists(Path.Combine(_app, "Images", "logo.gif")))
+        Assert.Contains("<table class=""footer""", aspx)
+    End Sub
+
     ' A page whose properties bind its Pagination control to the page (Tools > Page Properties'
     ' OK writes them into the page's definition) is built with the Init handler that hooks it up.
     <Fact>

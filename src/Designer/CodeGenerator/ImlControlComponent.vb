@@ -14,7 +14,8 @@ Imports GalvaVik.Globalization
 
 Namespace Designer.CodeGenerator
      ''' <summary>
-     ''' Container that writes no tag of its own; only its children are rendered.
+     ''' Container that writes no tag of its own; only its children are rendered, or, bound to a
+     ''' header or footer, the layout that compositor names (relative to the page's layout).
      ''' </summary>
      Public Class ImlControlComponent
          Inherits ImlComponent
@@ -24,6 +25,13 @@ Namespace Designer.CodeGenerator
          End Sub
 
          Protected Overrides Sub RenderPrimaryTag()
+             Dim type As String = cdfAttributes.GetAttribute("Type")
+             If (type = "Header" OrElse type = "Footer") AndAlso cdfAttributes.GetAttribute("Layout") <> "" Then
+                 Dim panel As New ImlBasePanelComponent()
+                 panel.InitializeState(ComponentLoader.LoadLayoutXml(SharedUtils.JoinPath(IO.Path.GetDirectoryName(InstanceDefinition.GetLayoutPath()), cdfAttributes.GetAttribute("Layout")), False), m_Definition)
+                 panel.RenderTags(uiWriter)
+                 Return
+             End If
              Me.RenderChildTags()
          End Sub
 

@@ -126,8 +126,9 @@ Namespace DesignerUI
         End Sub
 
         ''' <summary>
-        ''' Checking a tag binds it (the bindings get a compositor of its name), unchecking unbinds it;
-        ''' the page itself stays bound.
+        ''' Checking a tag binds it (the bindings get a compositor of its name; the PageHeader and
+        ''' PageFooter places get the application's header and footer), unchecking unbinds it; the
+        ''' page itself stays bound.
         ''' </summary>
         Private Sub treeBinderMain_AfterCheck(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles treeBinderMain.AfterCheck
             If _filling Then Return
@@ -138,7 +139,14 @@ Namespace DesignerUI
             Dim args As New BinderTreeNodeArgs(e.Node)
             If e.Node.Checked Then
                 If ComponentBinding.IsCompositorExisting(e.Node.Text) Then Return
-                ComponentBinding.AddCompositor(e.Node.Text, New ComponentAttributeGroup(e.Node.Text, Nothing))
+                Select Case e.Node.Text
+                    Case "PageHeader"
+                        CompositorHelper.CreateHeaderCompositor(e.Node.Text, PageDesignerHelpers.HeaderHtmlPath, Nothing, False, ComponentBinding)
+                    Case "PageFooter"
+                        CompositorHelper.CreateFooterCompositor(e.Node.Text, PageDesignerHelpers.FooterHtmlPath, Nothing, False, ComponentBinding)
+                    Case Else
+                        ComponentBinding.AddCompositor(e.Node.Text, New ComponentAttributeGroup(e.Node.Text, Nothing))
+                End Select
                 CbfIsDirty = True
                 RaiseEvent NodeBound(Me, args)
             Else
