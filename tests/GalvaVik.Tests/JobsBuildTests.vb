@@ -133,6 +133,47 @@ Public Class JobsBuildTests
         Assert.Contains("Partial Public Class ShowCustomersTable", File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx.vb")))
     End Sub
 
+    ' Builds the application (Build > Build) and returns the page WriteShowCustomersTablePage wrote, built.
+    Private Function BuiltShowCustomersTablePage() As String
+        SessionState.Item("AppNamespace") = "Shop"
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+        End Using
+        SessionState.Remove("AppNamespace")
+        Return File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx"))
+    End Function
+
+    ' Issue 34: the built page links the application's style sheet, the page style's in its Styles folder.
+    <Fact>
+    Public Sub BuiltPagesLinkTheApplicationsStyleSheet()
+        WriteShowCustomersTablePage()
+        Dim aspx As String = BuiltShowCustomersTablePage()
+        Dim href As String = Text.RegularExpressions.Regex.Match(aspx, "<link rel=""stylesheet"" type=""text/css"" href=""([^""]+)""").Groups(1).Value
+        Assert.Contains("table.panel", File.ReadAllText(Path.Combine(_app, "Customers", href)))
+    End Sub
+
+    ' Issue 34: the page File > New > Page makes carries the application's header and footer; Page
+    ' Properties' PageFooter box takes the footer away and gives it back; the built page shows both.
+    <Fact>
+    Public Sub BuiltPagesShowTheApplicationsHeaderAndFooter()
+        WriteShowCustomersTablePage()
+        Using properties As New BindingWizard(Path.Combine(_app, "Customers", "ShowCustomersTable.html"))
+            properties.Show()
+            Dim footer As TreeNode = properties.treeBinderMain.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "PageFooter")
+            Assert.True(footer.Checked)
+            footer.Checked = False
+            Assert.False(properties.ComponentBinding.IsCompositorExisting("PageFooter"))
+            footer.Checked = True
+            properties.cmdOK.PerformClick()
+        End Using
+        Dim aspx As String = BuiltShowCustomersTablePage()
+        Assert.Contains("<img src=""../Images/logo.gif""", aspx)
+        Assert.True(File.Exists(Path.Combine(_app, "Images", "logo.gif")))
+        Assert.Contains("<table class=""footer""", aspx)
+    End Sub
+
     ' A page whose properties bind its Pagination control to the page (Tools > Page Properties'
     ' OK writes them into the page's definition) is built with the Init handler that hooks it up.
     <Fact>
@@ -580,28 +621,38 @@ Public Class BuiltPagesTests
         Directory.Delete(_root, True)
     End Sub
 
+    ' File > New > Page's page of the kind for Customers in the folder.
+    Private Sub AddPage(ByVal folder As String, ByVal kind As String)
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, folder, "Customers", kind)
+        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
+        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(New SchemaManagement.XmlTableDefinition(File.ReadAllText(tbf)), page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
+        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+    End Sub
+
+    ' Clicks the Build menu's item and lets the window work until the build has ended successfully.
+    Private Sub BuildWith(ByVal item As MenuItem)
+        item.PerformClick()
+        Dim waitUntil As DateTime = DateTime.Now.AddSeconds(120)
+        Do
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop While (BuildMenuHandler.CancelableThread IsNot Nothing OrElse DesignerCache.BuildInProgress) AndAlso DateTime.Now < waitUntil
+        Assert.True(MainForm.buildSuccessMsg = _form.objMainStatusBar.Text, _form.objOutputArea.Text)
+    End Sub
+
     ' File > New > Page's page of the kind for Customers on a new application in the language (C#
     ' unless given), what beforeRun does then, and Build > Run Application (which builds first).
     Private Sub RunWithPage(ByVal kind As String, Optional ByVal language As System.Management.CodeLanguage = System.Management.CodeLanguage.CSharp, Optional ByVal beforeRun As Action = Nothing)
         MakeApplication(language)
-        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Customers", "Customers", kind)
-        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
-        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(New SchemaManagement.XmlTableDefinition(File.ReadAllText(tbf)), page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
-        Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+        AddPage("Customers", kind)
         If beforeRun IsNot Nothing Then beforeRun()
         DesignerSettings.Current.RunUsingIIS = False
         DesignerSettings.Current.GenerateOnRun = True
         DesignerSettings.Current.ViewBuildDialog = False
         ' No browser here: its error box is closed.
         Using closer As New System.Threading.Timer(Sub(state) _form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 2000, 1000)
-            _form.miBuild_RunApplication.PerformClick()
-            Dim waitUntil As DateTime = DateTime.Now.AddSeconds(120)
-            Do
-                Application.DoEvents()
-                Thread.Sleep(20)
-            Loop While (BuildMenuHandler.CancelableThread IsNot Nothing OrElse DesignerCache.BuildInProgress) AndAlso DateTime.Now < waitUntil
+            BuildWith(_form.miBuild_RunApplication)
         End Using
-        Assert.True(MainForm.buildSuccessMsg = _form.objMainStatusBar.Text, _form.objOutputArea.Text)
     End Sub
 
     ' Posts the page's form back (its view state and the SaveButton) with the values given.
@@ -754,6 +805,16 @@ Public Class BuiltPagesTests
              {"TableRows$ctl01$CustomerID", "2"}, {"TableRows$ctl01$Name", "Bob Baker"}, {"TableRows$ctl01$City", "Molde"}})
         Assert.Equal("Molde", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 2"))
         Assert.Equal("Oslo", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
+    End Sub
+
+    ' Issue 34: the server Run has started serves the application as last built: a page added in
+    ' a folder of its own and built while it runs answers at the next request.
+    <Fact>
+    Public Sub APageBuiltWhileTheServerRunsAnswersAtTheNextRequest()
+        RunWithPage("ShowTable")
+        AddPage("Clients", "ShowRecord")
+        BuildWith(_form.miBuild_Build)
+        Assert.Contains("Bob Baker", New Net.WebClient().DownloadString("http://127.0.0.1:8080/Clients/ShowClientsRecord.aspx?CustomerID=2"))
     End Sub
 
 End Class
