@@ -112,23 +112,17 @@ Namespace Designer
         End Sub
 
         ''' <summary>
-        ''' Copies the files of a page style (its Design Themes folder) into the application's
-        ''' Styles folder; existing files are replaced only with overwrite.
+        ''' Copies the style sheets of a page style (the .css files of its Design Themes folder) into
+        ''' the application's Styles folder; existing files are replaced only with overwrite.
         ''' </summary>
         Friend Shared Sub CopyThemeFiles(ByVal appDirectory As String, ByVal theme As String, ByVal overwrite As Boolean)
             Dim source As String = SharedUtils.GetDesignThemesPath(theme, "")
             If Not Directory.Exists(source) Then Throw New DirectoryNotFoundException("The page style " & theme & " is not installed in " & source & ".")
-            CopyFolder(source, SharedUtils.JoinPath(appDirectory, "Styles"), overwrite)
-        End Sub
-
-        Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String, ByVal overwrite As Boolean)
+            Dim target As String = SharedUtils.JoinPath(appDirectory, "Styles")
             Directory.CreateDirectory(target)
-            For Each file As String In Directory.GetFiles(source)
+            For Each file As String In Directory.GetFiles(source, "*.css")
                 Dim destination As String = Path.Combine(target, Path.GetFileName(file))
                 If overwrite OrElse Not IO.File.Exists(destination) Then IO.File.Copy(file, destination, True)
-            Next
-            For Each folder As String In Directory.GetDirectories(source)
-                CopyFolder(folder, Path.Combine(target, Path.GetFileName(folder)), overwrite)
             Next
         End Sub
 
