@@ -360,7 +360,8 @@ Public NotInheritable Class CacheUtils
         Dim expiration As ICacheItemExpiration
         Dim sliding As New System.TimeSpan(0, 0, 60) ' timespan of 60 seconds.
         expiration = New Microsoft.ApplicationBlocks.Cache.Expirations.SlidingTime(sliding)
-        expirationsArray = New ICacheItemExpiration() {expiration}
+        ' A change to the table's definition file (the security wizard marking its user columns) also ends the entry.
+        expirationsArray = New ICacheItemExpiration() {expiration, New Microsoft.ApplicationBlocks.Cache.Expirations.FileDependency(item.FilePath.Replace("\"c, Path.DirectorySeparatorChar))}
 
         ' Add items to cache
         Dim callback As CacheItemRemovedCallback = Nothing

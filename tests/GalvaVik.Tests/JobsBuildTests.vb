@@ -748,6 +748,17 @@ Public Class BuiltPagesTests
         Assert.StartsWith("302 /Security/SignIn.aspx", Ask(cookies, "Customers/EditCustomersTable.aspx"))
     End Sub
 
+    ' A table definition marked after the code was written from it (the security wizard marks the
+    ' columns of its table of users) is built into the table's definition class at the next Build.
+    <Fact>
+    Public Sub ATableDefinitionMarkedAfterTheCodeWasWrittenIsBuiltAsMarked()
+        MakeApplication(System.Management.CodeLanguage.VB)
+        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
+        File.WriteAllText(tbf, File.ReadAllText(tbf).Replace("</XMLDefinition>", "<IsUserTable>Y</IsUserTable></XMLDefinition>"))
+        BuildWith(_form.miBuild_Build)
+        Assert.Contains("<IsUserTable>Y</IsUserTable>", File.ReadAllText(Path.Combine(_app, "App_Code", "Data Access Layer", "CustomersDefinition.vb")))
+    End Sub
+
     ' Tools > Application Security Wizard: users from the Users table (the fields its User step
     ' fills), roles from UserRoles, the Customers page for signed-in users, the Sign In and Sign
     ' Out pages as the steps offer them; Finish.
