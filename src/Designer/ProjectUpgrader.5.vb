@@ -351,9 +351,9 @@ Namespace Designer
 		End Sub
 
 		Friend Sub RemoveEnterKeyCaptureTags()
-			' The start page setting becomes a project-relative html path, so "Shared/SignIn.aspx"
-			' becomes "shared\signin.html".
-			Dim requestPath As String = StringUtils.InvariantLCase(If(DesignerContext.GetConfigValueKey6(), "")).Replace("/", "\").Replace(".aspx", ".html")
+			' The start page setting becomes a project-relative html path, its case kept (the file's
+			' name where names are case-sensitive), so "Shared/SignIn.aspx" becomes "Shared\SignIn.html".
+			Dim requestPath As String = If(DesignerContext.GetConfigValueKey6(), "").Replace("/", "\").Replace(".aspx", ".html")
 			' A blank start page setting leaves every file untouched.
 			If requestPath.Trim <> "" Then
 				Dim defaultLanguage As String = DesignerContext.GetApplicationShortName()

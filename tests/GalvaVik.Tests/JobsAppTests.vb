@@ -212,7 +212,7 @@ Public Class JobsAppTests
     ' migration wizard, whose steps are passed with Next. The copy, not Shop, is backed up,
     ' upgraded and left at the designer's version and open; its tables' classes are moved back
     ' from their backups without a word, and it has the project files and style sheets of a new
-    ' application.
+    ' application. Its Sign In page (named with capitals) is found by the migration.
     <Fact>
     Public Sub OlderApplicationOpensThroughTheMigrationWizard()
         CreateShopDatabase()
@@ -225,6 +225,8 @@ Public Class JobsAppTests
                 wizard.Show()
                 LinkTables(wizard, messages, "Customers", "Orders")
             End Using
+            ' The Sign In page the security wizard makes (Web.config's Login names Security/SignIn.aspx).
+            SecurityWizardTests.MakeSignInPage(_appDir)
             BaseClasses.Utils.FileUtils.CopyDirectory(_appDir, oldDir)
             Dim appInfo As String = Path.Combine(oldDir, AppInfoSettings.FileName)
             File.WriteAllText(appInfo, File.ReadAllText(appInfo).Replace("<Version>" & SharedUtils.GetVersionMajorMinorBuild() & "<", "<Version>0.9.0<"))

@@ -170,14 +170,7 @@ Public Class SecurityWizardTests
         SessionState.Item("AppDirectory") = app
         Try
             AppInfoSettings.GetApplicationSettings()
-            Dim page As New PreDefinedPageProperties()
-            page.DestinationDirectory = "Security"
-            page.ApplicationSourceDirectory = app
-            page.DestinationLayoutPageName = "SignIn"
-            page.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.GetBlankApplicationPageTemplate("Kilimanjaro").FilePath
-            page.PanelProps.PanelTemplateObj.FilePath = "Sign In.html"
-            page.PanelProps.PanelTemplateObj.PanelType = "Sign In"
-            Call New PreDefinedPageBuilder(page, Nothing).Process()
+            MakeSignInPage(app)
 
             Assert.Contains("key=""Login"" value=""Security/SignIn.aspx""", File.ReadAllText(Path.Combine(app, "Web.config")))
             Using form As New StartPageSettingsForm()
@@ -191,6 +184,19 @@ Public Class SecurityWizardTests
             SessionState.Remove("AppDirectory")
             Directory.Delete(app, True)
         End Try
+    End Sub
+
+    ' The Sign In page of the application in app as the wizard's Finish makes it (CreateSignInPage):
+    ' Security/SignIn, on the Kilimanjaro page style.
+    Friend Shared Sub MakeSignInPage(ByVal app As String)
+        Dim page As New PreDefinedPageProperties()
+        page.DestinationDirectory = "Security"
+        page.ApplicationSourceDirectory = app
+        page.DestinationLayoutPageName = "SignIn"
+        page.PagePanelProps.PanelTemplateObj.FilePath = DesignTemplateHelper.GetBlankApplicationPageTemplate("Kilimanjaro").FilePath
+        page.PanelProps.PanelTemplateObj.FilePath = "Sign In.html"
+        page.PanelProps.PanelTemplateObj.PanelType = "Sign In"
+        Call New PreDefinedPageBuilder(page, Nothing).Process()
     End Sub
 
     ' The "Grant access to" panel of the page security step gives the code the wizard writes into
