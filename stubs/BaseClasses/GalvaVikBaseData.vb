@@ -368,38 +368,32 @@ Namespace GalvaVik.Base.Data.SqlProvider
 
         ''' <summary>The values of every row of the table, in the order of its key column.</summary>
         Friend Function SelectRows(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn) As List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
-            Dim names As New List(Of String)
-            For Each c As Global.BaseClasses.Data.BaseColumn In table.Columns
-                names.Add(Quote(c.Name))
+            Dim rows As New List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
+            For Each values As Object() In ReadValues(table, table.Columns.ToArray(), " ORDER BY " & Quote(keyColumn.Name), New Object() {})
+                Dim row As New Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
+                For i As Integer = 0 To values.Length - 1
+                    row(table.Columns(i)) = values(i)
+                Next
+                rows.Add(row)
             Next
-            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & Quote(table.Name) & " ORDER BY " & Quote(keyColumn.Name)
-            Return Run(Function(connection, tx)
-                           Dim rows As New List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
-                           Using cmd As DbCommand = NewCommand(connection, tx, sql, New Object() {})
-                               Using reader As DbDataReader = cmd.ExecuteReader()
-                                   While reader.Read()
-                                       Dim row As New Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
-                                       For i As Integer = 0 To table.Columns.Count - 1
-                                           row(table.Columns(i)) = If(reader.IsDBNull(i), Nothing, reader.GetValue(i))
-                                       Next
-                                       rows.Add(row)
-                                   End While
-                               End Using
-                           End Using
-                           Return rows
-                       End Function)
+            Return rows
         End Function
 
         ''' <summary>The values of the columns in each row whose whereColumn holds value.</summary>
         Friend Function SelectValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal columns As Global.BaseClasses.Data.BaseColumn(), ByVal whereColumn As Global.BaseClasses.Data.BaseColumn, ByVal value As Object) As List(Of Object())
+            Return ReadValues(table, columns, " WHERE " & Quote(whereColumn.Name) & " = " & AdapterMetaData.ParameterMarker(0), New Object() {value})
+        End Function
+
+        ''' <summary>The values of the columns in each row of the table that the clause, with its parameter values, selects.</summary>
+        Private Function ReadValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal columns As Global.BaseClasses.Data.BaseColumn(), ByVal clause As String, ByVal values As Object()) As List(Of Object())
             Dim names As New List(Of String)
             For Each c As Global.BaseClasses.Data.BaseColumn In columns
                 names.Add(Quote(c.Name))
             Next
-            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & Quote(table.Name) & " WHERE " & Quote(whereColumn.Name) & " = " & AdapterMetaData.ParameterMarker(0)
+            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & Quote(table.Name) & clause
             Return Run(Function(connection, tx)
                            Dim rows As New List(Of Object())
-                           Using cmd As DbCommand = NewCommand(connection, tx, sql, New Object() {value})
+                           Using cmd As DbCommand = NewCommand(connection, tx, sql, values)
                                Using reader As DbDataReader = cmd.ExecuteReader()
                                    While reader.Read()
                                        Dim row(columns.Length - 1) As Object
