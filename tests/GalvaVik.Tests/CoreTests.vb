@@ -112,6 +112,30 @@ Public Class CoreTests
         Assert.Equal("3", reread.Item("Changed").Value)
     End Sub
 
+    ' The main window's start thread reads the proxy settings of Designer.config while the window
+    ' writes its settings there: each write lands whole and the file stays readable.
+    <Fact>
+    Public Sub DesignerConfigWrittenWhileTheStartThreadReadsItStaysWhole()
+        Dim width As String = DesignerSettings.Current.WindowWidth
+        Dim reading As Boolean = True
+        Dim reader As New Threading.Thread(Sub()
+                                               Do While reading
+                                                   DesignerUI.Main.MainForm.GetRequestTimeOut()
+                                               Loop
+                                           End Sub)
+        reader.Start()
+        Try
+            For i As Integer = 1 To 300
+                DesignerSettings.Current.WindowWidth = CStr(800 + i Mod 2)
+            Next
+        Finally
+            reading = False
+            reader.Join()
+            DesignerSettings.Current.WindowWidth = width
+        End Try
+        Assert.Equal(width, New DesignerSettings(DesignerSettings.Current.FilePath).WindowWidth)
+    End Sub
+
     <Fact>
     Public Sub WizardChecksRejectBadNamesAndAcceptGoodOnes()
         Assert.Equal("", AppWizardUtils.ValidateNameSpace("Shop.Web"))

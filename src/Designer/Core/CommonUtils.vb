@@ -13,7 +13,9 @@ Namespace Designer
         ''' The whole text of a file.
         ''' </summary>
         Friend Shared Function ReadTextFile(ByVal filename As String) As String
-            Return File.ReadAllText(filename)
+            SyncLock FileAccessLock
+                Return File.ReadAllText(filename)
+            End SyncLock
         End Function
 
         ''' <summary>

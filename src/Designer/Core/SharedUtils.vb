@@ -233,6 +233,13 @@ Namespace Designer
         End Sub
 
         ''' <summary>
+        ''' Taken by WriteXmlFile and CommonUtils.ReadTextFile: the main window's start thread reads
+        ''' Designer.config while the window writes it, and a write opened while a read is open
+        ''' fails (under Mono after emptying the file).
+        ''' </summary>
+        Protected Shared ReadOnly FileAccessLock As New Object()
+
+        ''' <summary>
         ''' Saves an XML document indented, in UTF-8 unless another encoding is given.
         ''' </summary>
         Friend Shared Sub WriteXmlFile(ByVal filename As String, ByVal doc As XmlDocument, Optional ByVal encoding As Encoding = Nothing)
@@ -241,9 +248,11 @@ Namespace Designer
             Dim settings As New XmlWriterSettings()
             settings.Indent = True
             settings.Encoding = If(encoding, New UTF8Encoding(False))
-            Using writer As XmlWriter = XmlWriter.Create(filename, settings)
-                doc.Save(writer)
-            End Using
+            SyncLock FileAccessLock
+                Using writer As XmlWriter = XmlWriter.Create(filename, settings)
+                    doc.Save(writer)
+                End Using
+            End SyncLock
         End Sub
 
 #End Region
