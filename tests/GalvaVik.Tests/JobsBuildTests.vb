@@ -618,6 +618,9 @@ Public Class BuiltPagesTests
         DesignerSettings.Current.GenerateOnRun = _generateOnRun
         DesignerSettings.Current.ViewBuildDialog = _viewBuildDialog
         Query("DROP DATABASE IF EXISTS " & _database)
+        SessionState.Remove("AppDirectory")
+        SessionState.Remove("AppShortName")
+        SessionState.Remove("AppVirtualDirectory")
         Directory.Delete(_root, True)
     End Sub
 
