@@ -36,9 +36,7 @@ Public Class JobsBuildTests
         DesignerSettings.Current.RunUsingIIS = _runUsingIIS
         DesignerSettings.Current.GenerateOnRun = _generateOnRun
         DesignerSettings.Current.ViewBuildDialog = _viewBuildDialog
-        SessionState.Remove("AppDirectory")
-        SessionState.Remove("AppShortName")
-        SessionState.Remove("AppVirtualDirectory")
+        DesignerContext.ResetSessionState()
         Directory.Delete(Path.GetDirectoryName(_app), True)
     End Sub
 
@@ -618,9 +616,7 @@ Public Class BuiltPagesTests
         DesignerSettings.Current.GenerateOnRun = _generateOnRun
         DesignerSettings.Current.ViewBuildDialog = _viewBuildDialog
         Query("DROP DATABASE IF EXISTS " & _database)
-        SessionState.Remove("AppDirectory")
-        SessionState.Remove("AppShortName")
-        SessionState.Remove("AppVirtualDirectory")
+        DesignerContext.ResetSessionState()
         Directory.Delete(_root, True)
     End Sub
 
