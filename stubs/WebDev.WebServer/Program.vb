@@ -53,7 +53,8 @@ Public Module Program
     ''' Mono's ASP.NET compiles Visual Basic (pages, their code files, App_Code) with vbnc, which
     ''' Mono on this machine does not have. Any folder may hold Visual Basic pages (the designer's
     ''' Live Preview page is one, in an application of either language): it is served through a new folder
-    ''' of links to its files (under the temp folder), which Follow keeps as the folder is.
+    ''' (under the temp folder) of links to its folders and copies of its files, which Follow keeps as the
+    ''' folder is.
     ''' </summary>
     Private Function WithVisualBasicCompiler(ByVal folder As String) As String
         Dim served As String = Path.Combine(Path.GetTempPath(), "WebDev.WebServer." & Guid.NewGuid().ToString("N"))
@@ -64,9 +65,10 @@ Public Module Program
 
     ''' <summary>
     ''' Makes the served folder what the folder is now, as the real server serves the live folder.
-    ''' Each entry of the folder is linked; the served Web.config, the folder's own or else a plain
-    ''' one, registers RoslynVBCodeProvider for Visual Basic in system.web/compilation, where
-    ''' ASP.NET looks first for a page's compiler. App_Code ASP.NET compiles with the machine's
+    ''' Each folder of the folder is linked, each file copied (again when it has changed: Mono's
+    ''' ASP.NET would serve a linked file cut to the length of the link); the served Web.config, the
+    ''' folder's own or else a plain one, registers RoslynVBCodeProvider for Visual Basic in
+    ''' system.web/compilation, where ASP.NET looks first for a page's compiler. App_Code ASP.NET compiles with the machine's
     ''' provider all the same: where the application's build has compiled App_Code (the /out:
     ''' assembly of its CompileApplication.rsp), the served folder has that assembly in bin (with
     ''' the files of the folder's Bin) and no App_Code. True when the served Web.config or bin has
@@ -89,26 +91,20 @@ Public Module Program
             Dim name As String = Path.GetFileName(entry)
             If name.Equals("bin", StringComparison.OrdinalIgnoreCase) Then
                 For Each file As String In Directory.GetFiles(entry)
-                    If symlink(file, Path.Combine(served, "bin", Path.GetFileName(file))) = 0 Then changed = True
+                    If CopyNewer(file, Path.Combine(served, "bin", Path.GetFileName(file))) Then changed = True
                 Next
             ElseIf name.Equals("web.config", StringComparison.OrdinalIgnoreCase) Then
                 config.Load(entry)
                 webConfig = Path.Combine(served, name)
             ElseIf compiled Is Nothing OrElse Not name.Equals("App_Code", StringComparison.OrdinalIgnoreCase) Then
-                ' An entry linked before keeps its link.
-                symlink(entry, Path.Combine(served, name))
+                ' A folder linked before keeps its link.
+                If Directory.Exists(entry) Then symlink(entry, Path.Combine(served, name)) Else CopyNewer(entry, Path.Combine(served, name))
             ElseIf unlink(Path.Combine(served, name)) = 0 Then
                 ' App_Code was linked before the application was built.
                 changed = True
             End If
         Next
-        If compiled IsNot Nothing Then
-            Dim copy As String = Path.Combine(served, "bin", Path.GetFileName(compiled))
-            If File.GetLastWriteTimeUtc(compiled) > File.GetLastWriteTimeUtc(copy) Then
-                File.Copy(compiled, copy, True)
-                changed = True
-            End If
-        End If
+        If compiled IsNot Nothing AndAlso CopyNewer(compiled, Path.Combine(served, "bin", Path.GetFileName(compiled))) Then changed = True
 
         ' <system.web><compilation><compilers><compiler language="vb;..." type="RoslynVBCodeProvider, WebDev.WebServer" />
         Dim compilers As XmlElement = ChildElement(ChildElement(ChildElement(config.DocumentElement, "system.web"), "compilation"), "compilers")
@@ -130,6 +126,13 @@ Public Module Program
             changed = True
         End If
         Return changed
+    End Function
+
+    ''' <summary>Copies source over copy when it is newer than copy (or copy is not there); true when copied.</summary>
+    Private Function CopyNewer(ByVal source As String, ByVal copy As String) As Boolean
+        If File.GetLastWriteTimeUtc(source) <= File.GetLastWriteTimeUtc(copy) Then Return False
+        File.Copy(source, copy, True)
+        Return True
     End Function
 
     ''' <summary>The first child element of parent with the name, added when it has none.</summary>
