@@ -105,6 +105,10 @@ Public Module Program
             End If
         Next
         If compiled IsNot Nothing AndAlso CopyNewer(compiled, Path.Combine(served, "bin", Path.GetFileName(compiled))) Then changed = True
+        ' A file gone from the folder goes from the served folder too.
+        For Each copy As String In Directory.GetFiles(served)
+            If Not Path.GetFileName(copy).Equals("web.config", StringComparison.OrdinalIgnoreCase) AndAlso Not File.Exists(Path.Combine(folder, Path.GetFileName(copy))) Then File.Delete(copy)
+        Next
 
         ' <system.web><compilation><compilers><compiler language="vb;..." type="RoslynVBCodeProvider, WebDev.WebServer" />
         Dim compilers As XmlElement = ChildElement(ChildElement(ChildElement(config.DocumentElement, "system.web"), "compilation"), "compilers")
