@@ -351,6 +351,7 @@ Namespace DesignerUI
         .miFile_Save.Enabled = False
         .tbbSave.Enabled = False
         FileMenuHandler.UpdateRecentApplications()
+        .objMainTabControl.UpdateStartPage()
         SaveContext = SaveState.Disabled
         SetLayoutPageSelected(False)
         If enableMenus = True Then

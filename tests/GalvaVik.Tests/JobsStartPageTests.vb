@@ -42,4 +42,28 @@ Public Class JobsStartPageTests
         End Try
     End Sub
 
+    ' The Application Wizard opens the application it has made with the Start tab still shown; the
+    ' tab's first recent link names it at once, as File > Recent Applications does (issue 38).
+    <Fact>
+    Public Sub RecentLinkNamesTheApplicationTheWizardMade()
+        Dim app As String = Path.Combine(Path.GetTempPath(), "gvsw_" & Guid.NewGuid().ToString("N").Substring(0, 10))
+        Dim lastOpened As String = DesignerSettings.Current.LastOpenApplication
+        Directory.CreateDirectory(Path.Combine(app, "Bin"))
+        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings /></configuration>")
+        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
+        Try
+            Using form As New MainForm(New String() {})
+                form.Show()
+                Application.DoEvents()
+                ' As ApplicationInfoStep.SuccessfulProcessingCleanup opens it.
+                Assert.True(DesignerUI.FileMenuHandler.OpenApplication(app, False, False, False, False))
+                Assert.Equal(Path.GetFileName(app), form.objMainTabControl.startPage._recentApp1Link.Text)
+            End Using
+        Finally
+            DesignerSettings.Current.LastOpenApplication = lastOpened
+            SessionState.Remove("AppDirectory")
+            Directory.Delete(app, True)
+        End Try
+    End Sub
+
 End Class
