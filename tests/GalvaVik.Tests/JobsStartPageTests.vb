@@ -7,8 +7,9 @@ Imports GalvaVik.DesignerUI.Main
 ''' <summary>The Start tab's jobs, with the main window open as the program starts it.</summary>
 Public Class JobsStartPageTests
 
-    ' Back on the Start tab, the recent link shows the application opened last and leads to its
-    ' folder; the next lists the one opened before, as File > Recent Applications does (issue 32).
+    ' The recent link shows the application opened last at once, with the Start tab still in front as
+    ' the Application Wizard leaves it (issue 38), and leads to its folder; the next lists the one
+    ' opened before, as File > Recent Applications does (issue 32).
     <Fact>
     Public Sub RecentLinkNamesTheApplicationJustOpened()
         Dim app As String = Path.Combine(Path.GetTempPath(), "gvsp_" & Guid.NewGuid().ToString("N").Substring(0, 10))
@@ -24,7 +25,8 @@ Public Class JobsStartPageTests
                 form.Show()
                 Application.DoEvents()
                 ' Opened as File > New > Application opens the application it has made.
-                Assert.True(DesignerUI.FileMenuHandler.OpenApplication(before, True, False, False, False))
+                Assert.True(DesignerUI.FileMenuHandler.OpenApplication(before, False, False, False, False))
+                Assert.Equal(Path.GetFileName(before), form.objMainTabControl.startPage._recentApp1Link.Text)
                 Assert.True(DesignerUI.FileMenuHandler.OpenApplication(app, True, False, False, False))
                 form.objMainTabControl.tabctrlTabs.SelectedTab = form.objMainTabControl.tabpageApplication
                 form.objMainTabControl.tabctrlTabs.SelectedTab = form.objMainTabControl.tabpageStartPage
@@ -39,30 +41,6 @@ Public Class JobsStartPageTests
             SessionState.Remove("AppDirectory")
             Directory.Delete(app, True)
             Directory.Delete(before, True)
-        End Try
-    End Sub
-
-    ' The Application Wizard opens the application it has made with the Start tab still shown; the
-    ' tab's first recent link names it at once, as File > Recent Applications does (issue 38).
-    <Fact>
-    Public Sub RecentLinkNamesTheApplicationTheWizardMade()
-        Dim app As String = Path.Combine(Path.GetTempPath(), "gvsw_" & Guid.NewGuid().ToString("N").Substring(0, 10))
-        Dim lastOpened As String = DesignerSettings.Current.LastOpenApplication
-        Directory.CreateDirectory(Path.Combine(app, "Bin"))
-        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings /></configuration>")
-        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
-        Try
-            Using form As New MainForm(New String() {})
-                form.Show()
-                Application.DoEvents()
-                ' As ApplicationInfoStep.SuccessfulProcessingCleanup opens it.
-                Assert.True(DesignerUI.FileMenuHandler.OpenApplication(app, False, False, False, False))
-                Assert.Equal(Path.GetFileName(app), form.objMainTabControl.startPage._recentApp1Link.Text)
-            End Using
-        Finally
-            DesignerSettings.Current.LastOpenApplication = lastOpened
-            SessionState.Remove("AppDirectory")
-            Directory.Delete(app, True)
         End Try
     End Sub
 
