@@ -161,7 +161,10 @@ Namespace DesignerUI
             ' The file keeps its byte order mark.
             Dim onDisk As Byte() = File.ReadAllBytes(CStr(_currentNode.Tag))
             File.WriteAllText(CStr(_currentNode.Tag), TextWithFileLineEnds(), New System.Text.UTF8Encoding(onDisk.Length >= 3 AndAlso onDisk(0) = &HEF AndAlso onDisk(1) = &HBB AndAlso onDisk(2) = &HBF))
-            If editor IsNot Nothing Then editor.Refresh()
+            If editor Is Nothing Then Return
+            editor.Refresh()
+            ' The Page Panels pane lists the reloaded panels and selects its choice in the editor again.
+            Main.MainForm.Instance.objPageConfigurator.ListPanels()
         End Sub
 
         ' The code view's text with the line ends of its file (the view joins its lines with CR LF).

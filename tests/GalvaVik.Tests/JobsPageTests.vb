@@ -384,13 +384,8 @@ Public Class JobsPageTests
     <Fact>
     Public Sub HtmlTabEditIsSavedAsEditedAndKeptByTheDesignTab()
         Dim layout As String = BuildOrdersTablePage()
-        _form.HandleRefreshTree()
-        ' In Design Mode: a Live Preview would start the development web server.
-        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
-        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Orders\OrdersTable.html")
+        Dim view As TextBoxBase = OpenOrdersTableHtmlTab()
         Dim tabs As PagePropertiesTabControl = _form.objPagePropertiesTabControl
-        tabs.SelectedTab = tabs.tabpageSource
-        Dim view As TextBoxBase = tabs.tabpageSource.Controls(0).Controls(0).Controls.OfType(Of TextBoxBase)().First()
         view.Select(view.Text.IndexOf("OrdersTable</title>"), "OrdersTable".Length)
         view.SelectedText = "Order List"
         Dim expected As String = IO.File.ReadAllText(layout).Replace("<title>OrdersTable</title>", "<title>Order List</title>")
@@ -409,6 +404,40 @@ Public Class JobsPageTests
         Assert.DoesNotContain("Pagination", html)
         Assert.Contains("</tr><GEN:TABLE NAME=""TableRows""><tr>", html)
     End Sub
+
+    ' Issue 38: the panel chosen in Page Panels after an HTML-tab save is the one Edit > Delete
+    ' takes off, also when it was chosen before the save (the reloaded page editor had selected
+    ' PageHeader while the pane kept its old choice).
+    <Fact>
+    Public Sub PanelChosenAfterAnHtmlTabSaveIsTheOneDeleted()
+        Dim layout As String = BuildOrdersTablePage()
+        Dim view As TextBoxBase = OpenOrdersTableHtmlTab()
+        Dim tree As TreeView = _form.objPageConfigurator.PageTree
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Pagination")
+        view.Select(view.Text.IndexOf("OrdersTable</title>"), "OrdersTable".Length)
+        view.SelectedText = "Order List"
+        _form.miFile_Save.PerformClick()
+
+        _form.objPagePropertiesTabControl.SelectedTab = _form.objPagePropertiesTabControl.tabpageDesign
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Pagination")
+        _form.miEdit_Delete.PerformClick()
+        _form.miFile_Save.PerformClick()
+        Dim html As String = IO.File.ReadAllText(layout)
+        Assert.Contains("<GEN:CONTROL NAME=""PageHeader"" />", html)
+        Assert.DoesNotContain("Pagination", html)
+    End Sub
+
+    ' The page OrdersTable opened from the Application Explorer, in Design Mode, with its HTML tab
+    ' in front; returns the tab's text view.
+    Private Function OpenOrdersTableHtmlTab() As TextBoxBase
+        _form.HandleRefreshTree()
+        ' In Design Mode: a Live Preview would start the development web server.
+        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Orders\OrdersTable.html")
+        Dim tabs As PagePropertiesTabControl = _form.objPagePropertiesTabControl
+        tabs.SelectedTab = tabs.tabpageSource
+        Return tabs.tabpageSource.Controls(0).Controls(0).Controls.OfType(Of TextBoxBase)().First()
+    End Function
 
     ' Job 13, the user control choice: File > New > Page's Finish marks the page a user control
     ' (its page panel "UserControl"), which is written as its panel alone with Type UserControl,
