@@ -629,6 +629,11 @@ Namespace DesignerUI
       MainForm.Instance.objMainTabControl.Enabled = True
       MainForm.Instance.Cursor = Cursors.Default
       RestoreMenuEnabling()
+      ' The page still open offers again what its editor allows (Properties among them), which
+      ' the open-application state has turned off.
+      If Not IsNothing(MainForm.Instance.objWebBrowserControl.PageEditor) Then
+        MainForm.Instance.objWebBrowserControl.PageEditor.UpdateToolbarEnableState()
+      End If
       MainForm.Instance.Activate()
       ' Activate alone leaves the keys where a window manager ignores it (X11), as with the build
       ' dialog that took them: the window's active control gets them back.

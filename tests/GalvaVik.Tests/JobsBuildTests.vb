@@ -20,6 +20,7 @@ Public Class JobsBuildTests
     Private ReadOnly _runUsingIIS As Boolean = DesignerSettings.Current.RunUsingIIS
     Private ReadOnly _generateOnRun As Boolean = DesignerSettings.Current.GenerateOnRun
     Private ReadOnly _viewBuildDialog As Boolean = DesignerSettings.Current.ViewBuildDialog
+    Private ReadOnly _livePreview As Boolean = DesignerSettings.Current.ViewLivePreview
 
     Public Sub New()
         Dim done As New AutoResetEvent(False)
@@ -36,6 +37,7 @@ Public Class JobsBuildTests
         DesignerSettings.Current.RunUsingIIS = _runUsingIIS
         DesignerSettings.Current.GenerateOnRun = _generateOnRun
         DesignerSettings.Current.ViewBuildDialog = _viewBuildDialog
+        DesignerSettings.Current.ViewLivePreview = _livePreview
         DesignerContext.ResetSessionState()
         Directory.Delete(Path.GetDirectoryName(_app), True)
     End Sub
@@ -309,6 +311,25 @@ Public Class JobsBuildTests
             Application.OpenForms.OfType(Of BuildProgressForm)().Single().Close()
             Application.DoEvents()
             Assert.True(view.Focused)
+            WorkAreaManager.ClearWorkArea()
+        End Using
+    End Sub
+
+    ' Issue 38: after a build, Tools > Properties and the toolbar's Properties are offered on the
+    ' page still open, as before it.
+    <Fact>
+    Public Sub AfterABuildTheOpenPageOffersItsPropertiesAgain()
+        WriteShowCustomersTablePage()
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            If Not form.miView_DesignMode.Checked Then form.miView_DesignMode.PerformClick()
+            form.HandleRefreshTree()
+            form.objTreeView.SelectedNode = form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\ShowCustomersTable.html")
+            Assert.True(form.miTools_PageProperties.Enabled)
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+            Assert.True(form.miTools_PageProperties.Enabled)
+            Assert.True(form.tbbPageProperties.Enabled)
             WorkAreaManager.ClearWorkArea()
         End Using
     End Sub
