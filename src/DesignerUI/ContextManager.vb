@@ -351,7 +351,6 @@ Namespace DesignerUI
         .miFile_Save.Enabled = False
         .tbbSave.Enabled = False
         FileMenuHandler.UpdateRecentApplications()
-        .objMainTabControl.UpdateStartPage()
         SaveContext = SaveState.Disabled
         SetLayoutPageSelected(False)
         If enableMenus = True Then
@@ -361,6 +360,7 @@ Namespace DesignerUI
         End If
         SetCancelEnabled(False)
         SetTitle()
+        .objMainTabControl.UpdateStartPage()
       End With
 
 
