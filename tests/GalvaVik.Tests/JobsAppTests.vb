@@ -403,7 +403,14 @@ Public Class JobsAppTests
                     If CType(infoStep.cbMessages.Items(i), System.Web.UI.WebControls.ListItem).Value = "fr-FR" Then infoStep.cbMessages.SelectedIndex = i
                 Next
                 wizard.ClickNext()
-                WaitUntil(Function() AppInfoSettings.GetApplicationSettings(_appDir).GetOptionString("UICulture", Nothing, "") = "fr-FR" OrElse messages.Count > 0, messages)
+                WaitUntil(Function()
+                              Try
+                                  Return AppInfoSettings.GetApplicationSettings(_appDir).GetOptionString("UICulture", Nothing, "") = "fr-FR" OrElse messages.Count > 0
+                              Catch ex As Xml.XmlException
+                                  ' The wizard's thread is writing AppInfo.xml at this moment.
+                                  Return False
+                              End Try
+                          End Function, messages)
             End Using
         End Using
         Assert.Empty(messages)
