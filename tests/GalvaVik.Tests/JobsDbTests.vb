@@ -64,7 +64,10 @@ Public Class JobsDbTests
         timer.Interval = 500
         AddHandler timer.Tick, Sub()
                                    Dim open As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                   If open Is Nothing Then Return
+                                   ' A form is listed from its Load on, and a Load that handles messages (as
+                                   ' the designer's status messages and lock do) runs this timer: the form
+                                   ' is taken once it is shown.
+                                   If open Is Nothing OrElse Not open.Visible Then Return
                                    timer.Dispose()
                                    Try
                                        check(open)
