@@ -222,8 +222,7 @@ Public Class JobsPageTests
     <Fact>
     Public Sub NewPanelIsKeptWhenThePageIsSaved()
         Dim layout As String = AddShowRecordPanelByMenu(Nothing)
-        Dim tree As TreeView = _form.objPageConfigurator.PageTree
-        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Buttons")
+        ChoosePanel("Buttons")
         _form.miEdit_Delete.PerformClick()
         _form.miFile_Save.PerformClick()
 
@@ -395,8 +394,7 @@ Public Class JobsPageTests
         Assert.Equal(expected, IO.File.ReadAllText(layout))
 
         tabs.SelectedTab = tabs.tabpageDesign
-        Dim tree As TreeView = _form.objPageConfigurator.PageTree
-        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Pagination")
+        ChoosePanel("Pagination")
         _form.miEdit_Delete.PerformClick()
         _form.miFile_Save.PerformClick()
         Dim html As String = IO.File.ReadAllText(layout)
@@ -412,19 +410,24 @@ Public Class JobsPageTests
     Public Sub PanelChosenAfterAnHtmlTabSaveIsTheOneDeleted()
         Dim layout As String = BuildOrdersTablePage()
         Dim view As TextBoxBase = OpenOrdersTableHtmlTab()
-        Dim tree As TreeView = _form.objPageConfigurator.PageTree
-        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Pagination")
+        ChoosePanel("Pagination")
         view.Select(view.Text.IndexOf("OrdersTable</title>"), "OrdersTable".Length)
         view.SelectedText = "Order List"
         _form.miFile_Save.PerformClick()
 
         _form.objPagePropertiesTabControl.SelectedTab = _form.objPagePropertiesTabControl.tabpageDesign
-        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Pagination")
+        ChoosePanel("Pagination")
         _form.miEdit_Delete.PerformClick()
         _form.miFile_Save.PerformClick()
         Dim html As String = IO.File.ReadAllText(layout)
         Assert.Contains("<GEN:CONTROL NAME=""PageHeader"" />", html)
         Assert.DoesNotContain("Pagination", html)
+    End Sub
+
+    ' Chooses the open page's panel of that name in the Page Panels pane, as a click on it does.
+    Private Sub ChoosePanel(ByVal name As String)
+        Dim tree As TreeView = _form.objPageConfigurator.PageTree
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
     End Sub
 
     ' The page OrdersTable opened from the Application Explorer, in Design Mode, with its HTML tab
