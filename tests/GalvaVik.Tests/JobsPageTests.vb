@@ -364,18 +364,44 @@ Public Class JobsPageTests
     ' The Show Table page OrdersTable of the open application's page style, as File > New > Page
     ' builds it for a table Orders with a field Amount. Returns its layout.
     Private Function BuildOrdersTablePage() As String
+        Return BuildShowTablePage("Orders", "OrdersTable", "<Column InternalName=""0""><columnName>Amount</columnName><columnType>Number</columnType></Column>")
+    End Function
+
+    ' The Show Table page of a table with those columns, in the open application's page style, as
+    ' File > New > Page builds it under pageName, or the Application Wizard under its own name
+    ' (ShowOrdersTable) when pageName is Nothing. Returns its layout.
+    Private Function BuildShowTablePage(ByVal table As String, ByVal pageName As String, ByVal columns As String) As String
         OpenApplication()
         IO.File.WriteAllText(IO.Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Theme>Kilimanjaro</Theme><FrameworkVersion>2.0</FrameworkVersion></AppInfo>")
         Designer.AppInfoSettings.GetApplicationSettings()
 
-        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, "Orders", "Orders", "ShowTable")
-        page.DestinationLayoutPageName = "OrdersTable"
-        Dim orders As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition><Column InternalName=""0""><columnName>Amount</columnName><columnType>Number</columnType></Column></ColumnDefinition><TableName>Orders</TableName></XMLDefinition>")
-        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(orders, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, table, table, "ShowTable")
+        If pageName IsNot Nothing Then page.DestinationLayoutPageName = pageName
+        Dim definition As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition>" & columns & "</ColumnDefinition><TableName>" & table & "</TableName></XMLDefinition>")
+        page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(definition, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
         Dim builder As New PreDefinedPageBuilder(page, False, Nothing)
         builder.Process()
-        Return IO.Path.Combine(_app, "Orders", "OrdersTable.html")
+        Return IO.Path.Combine(_app, table, page.DestinationLayoutPageName & ".html")
     End Function
+
+    ' Issue 44: a page the Application Wizard writes, opened from the Application Explorer on the
+    ' Design tab, is handed to the browser with every item of its layout, past the page style's
+    ' single GEN:CONTROL tags (PageHeader, Menu ...).
+    <Fact>
+    Public Sub DesignTabHandsTheBrowserEveryItemOfThePage()
+        BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
+            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>")
+        OpenPage("Customers\ShowCustomersTable.html")
+
+        ' The page the editor last wrote for its browser (WebBrowserControl.UpdateContent).
+        Dim written As String = IO.Directory.GetFiles(IO.Path.GetTempPath(), "GalvaVikPreview_" & Process.GetCurrentProcess().Id & "_*.htm").OrderBy(Function(f) CInt(IO.Path.GetFileNameWithoutExtension(f).Split("_"c).Last())).Last()
+        Dim html As String = IO.File.ReadAllText(written)
+        Assert.Contains(">Title</span>", html)
+        Assert.Contains(">CityLabel</span>", html)
+        Assert.Contains(">City</span>", html)
+        Assert.Contains("ISDNAME=""Pagination""", html)
+        Assert.Contains("ISDNAME=""PageFooter""", html)
+    End Sub
 
     ' Job: an edit in a page's HTML tab marks the page changed; File > Save writes the layout as
     ' edited, and the Design tab works on it, so its save keeps the edit (and the table's rows tag
@@ -433,14 +459,20 @@ Public Class JobsPageTests
     ' The page OrdersTable opened from the Application Explorer, in Design Mode, with its HTML tab
     ' in front; returns the tab's text view.
     Private Function OpenOrdersTableHtmlTab() As TextBoxBase
-        _form.HandleRefreshTree()
-        ' In Design Mode: a Live Preview would start the development web server.
-        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
-        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Orders\OrdersTable.html")
+        OpenPage("Orders\OrdersTable.html")
         Dim tabs As PagePropertiesTabControl = _form.objPagePropertiesTabControl
         tabs.SelectedTab = tabs.tabpageSource
         Return tabs.tabpageSource.Controls(0).Controls(0).Controls.OfType(Of TextBoxBase)().First()
     End Function
+
+    ' The page at that path of the application's pages opened from the Application Explorer, in
+    ' Design Mode.
+    Private Sub OpenPage(ByVal path As String)
+        _form.HandleRefreshTree()
+        ' In Design Mode: a Live Preview would start the development web server.
+        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\" & path)
+    End Sub
 
     ' Job 13, the user control choice: File > New > Page's Finish marks the page a user control
     ' (its page panel "UserControl"), which is written as its panel alone with Type UserControl,

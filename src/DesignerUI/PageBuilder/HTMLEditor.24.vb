@@ -790,12 +790,12 @@ Namespace DesignerUI.PageBuilder
 
                         item = i.Current
                         Dim generatedTagFound As Boolean = False
-                        ' GEN:CONTROL flips the editor-wide flag. The first one turns skipping on
+                        ' A GEN:CONTROL with a Group flips the editor-wide flag. The first one turns skipping on
                         ' and the next turns it off. Because the flag is on the Editor, a pair can
                         ' span nested items and separate calls. GEN:CONTROL items themselves
                         ' always pass this check.
                         If StringUtils.InvariantUCase(item.TagName).Equals(StringUtils.InvariantUCase("GEN:CONTROL")) Then
-                            GEN_Control_Tag_Encountered()
+                            If Editor.GetHtmlAttrib("Group", CType(item, HTMLItem).TagHTML) <> "" Then GEN_Control_Tag_Encountered()
                             generatedTagFound = True
                         End If
                         If Editor._skipAppendingHTML = True And generatedTagFound = False Then
