@@ -32,10 +32,12 @@ Namespace DesignerUI
                         errors.Add("The table " & table.TableName & " was not found in " & table.Connection.DatabaseName & ".")
                     Else
                         Dim definition As XmlTableDefinition = scanned.TableDefintionAccordingToSchema
-                        schemaMgr.Link(definition)
                         Dim filePath As String = DesignerUtilities.GetDataAccessPath("", NameFormatter.GetTableFileName(definition.TableName))
                         Directory.CreateDirectory(Path.GetDirectoryName(filePath))
                         definition.Definition.XmlDocument.Save(filePath)
+                        Dim saved As New XmlTableDefinition(filePath)
+                        saved.Connection = definition.Connection
+                        schemaMgr.Link(saved)
                         tableNames.Add(definition.TableName)
                     End If
                 Catch ex As Exception

@@ -323,6 +323,27 @@ Public Class JobsAppTests
         Assert.Equal(2, DesignerContext.GetApplicationTables(False).Count)
     End Sub
 
+    ' Databases > Synchronize Database Schema on the application the Tables step has just linked
+    ' its tables to, left open: a column added in the database is written into the table's
+    ' definition file.
+    <Fact>
+    Public Sub SynchronizeAfterTheTablesStepWritesAnAddedColumnIntoTheDefinition()
+        CreateShopDatabase()
+        Dim messages As New List(Of String)
+        Using form As MainForm = ShowMainWindowWithShopOpen()
+            AddShopConnection()
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+                wizard.Show()
+                LinkTables(wizard, messages, "Customers", "Orders")
+            End Using
+            Execute("ALTER TABLE " & _database & ".Customers ADD COLUMN Phone VARCHAR(20)")
+            form.miTools_Relink_RefreshAllSchema.PerformClick()
+        End Using
+        Assert.Empty(messages)
+        Dim definitionFile As String = Path.Combine(_appDir, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
+        Assert.NotNull(New XmlTableDefinition(definitionFile).GetColumnByAnyName("Phone"))
+    End Sub
+
     ' The database: Customers, Orders (with a foreign key to Customers) and Products.
     Private Sub CreateShopDatabase()
         Execute("CREATE DATABASE " & _database)
