@@ -821,6 +821,10 @@ Namespace DesignerUI
             MenuActions.AllowEditing()
         End Sub
 
+        Private Sub OnCodeCustomizationsClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles CodeCustomizationsItem.Click
+            Main.MainForm.Instance.OnCodeCustomizationWizardClick(sender, e)
+        End Sub
+
         Friend Sub OnCodeTelescopeClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles CodeTelescopeMenuItem.Click
             ' Nothing happens until an application is loaded.
             If Not ApplicationFolderHelper.IsApplicationLoaded() Then

@@ -59,7 +59,7 @@ Public Class JobsDbTests
     End Sub
 
     ' Runs check on the first open form of type T once it is shown, then closes that form.
-    Private Shared Sub WhenShown(Of T As Form)(ByVal check As Action(Of T))
+    Friend Shared Sub WhenShown(Of T As Form)(ByVal check As Action(Of T))
         Dim timer As New Timer()
         timer.Interval = 500
         AddHandler timer.Tick, Sub()

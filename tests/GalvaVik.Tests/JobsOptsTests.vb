@@ -188,19 +188,25 @@ Public Class JobsOptsTests
         Assert.DoesNotContain("UserIdentityTableClassName", settings)
     End Sub
 
-    ' Job 34, Customize > Code Customization Wizard: the dialog holds the wizard, which opens on
-    ' its introduction step; Cancel closes it.
+    ' Job 34, Customize > Code Customization Wizard, as the Application Explorer's right-click Code
+    ' Customizations opens it (modal): the dialog holds the wizard, which opens on its introduction
+    ' step; Cancel closes it.
     <Fact>
     Public Sub CodeCustomizationWizardOpensOnItsIntroduction()
-        Using owner As New Main.MainForm(New String() {}), dialog As New CustomizationWizardDialog()
-            dialog.Show()
-            Assert.Same(dialog, CustomizationWizardDialog.CurrentDialog)
-            Assert.Equal(4, dialog.Wizard.Steps.Count)
-            Assert.Same(dialog.Wizard.GetStep(CustomizationWizard.IntroductionStepName), dialog.Wizard.GetCurrentStep())
-            ' Escape (the wizard's Cancel) closes the dialog and keeps its size for the next time.
-            dialog.CancelButton.PerformClick()
+        Using owner As New Main.MainForm(New String() {})
+            Dim shown As CustomizationWizardDialog = Nothing
+            JobsDbTests.WhenShown(Of CustomizationWizardDialog)(Sub(dialog)
+                                                                    shown = dialog
+                                                                    Assert.Same(dialog, CustomizationWizardDialog.CurrentDialog)
+                                                                    Assert.Equal(4, dialog.Wizard.Steps.Count)
+                                                                    Assert.Same(dialog.Wizard.GetStep(CustomizationWizard.IntroductionStepName), dialog.Wizard.GetCurrentStep())
+                                                                    ' Escape (the wizard's Cancel) closes the dialog and keeps its size for the next time.
+                                                                    dialog.CancelButton.PerformClick()
+                                                                End Sub)
+            owner.objTreeView.CodeCustomizationsItem.PerformClick()
+            Assert.NotNull(shown)
             Assert.Null(CustomizationWizardDialog.CurrentDialog)
-            Assert.Equal(dialog.Size, owner.CustomizationWizardSize)
+            Assert.Equal(shown.Size, owner.CustomizationWizardSize)
         End Using
     End Sub
 

@@ -350,7 +350,7 @@ Partial Friend Class MainForm
 
 #Region "Customize menu"
 
-    Private Sub OnCodeCustomizationWizardClick(ByVal sender As Object, ByVal e As EventArgs) Handles miCustomize_CodeCustomizationWizard.Click
+    Friend Sub OnCodeCustomizationWizardClick(ByVal sender As Object, ByVal e As EventArgs) Handles miCustomize_CodeCustomizationWizard.Click
         Dim wizardForm As New CustomizationWizardDialog()
         wizardForm.ShowDialog(Me)
     End Sub
