@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports GalvaVik.Designer
 Imports GalvaVik.Designer.SchemaManagement
 
@@ -71,6 +72,34 @@ Public Class PredefinedPagesTests
         reread.Process(Nothing)
         Assert.DoesNotContain("edited", File.ReadAllText(menuPath))
         Assert.False(New PredefinedMenuBuilder(menuPath, "", "").IsReadonly)
+    End Sub
+
+    ' A column named like a control the page definitions hold (Title): the pages the wizard
+    ' writes for its table give its field a name of its own, so no page holds two controls of one
+    ' name and the panel's Title literal keeps the table's name.
+    <Fact>
+    Public Sub AColumnNamedLikeATemplateControlGetsANameOfItsOwnOnEachPage()
+        Dim app As String = TempFolder()
+        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Theme>Kilimanjaro</Theme></AppInfo>")
+        SessionState.Item("AppDirectory") = app
+        Try
+            AppInfoSettings.GetApplicationSettings()
+            Dim products As New Schema.TableDefinition2("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition><Column InternalName=""0""><columnName>Title</columnName><columnType>String</columnType></Column></ColumnDefinition><TableName>Products</TableName></XMLDefinition>")
+            Assert.True(WizardHelpers.GenerateTablePages(New Schema.TableDefinition2() {products}, Nothing, Nothing))
+        Finally
+            SessionState.Remove("AppDirectory")
+        End Try
+
+        For Each layout As String In Directory.GetFiles(Path.Combine(app, "Products"), "*.html")
+            Dim names As New List(Of String)
+            For Each control As Match In Regex.Matches(File.ReadAllText(layout), "<GEN:\w+ NAME=""([^""]+)""")
+                names.Add(control.Groups(1).Value.ToUpperInvariant())
+            Next
+            Assert.Equal(names.Count, names.Distinct().Count())
+        Next
+        Assert.Equal(1, Regex.Matches(File.ReadAllText(Path.Combine(app, "Products", "EditProductsRecord.html")), "NAME=""Title""").Count)
+        Dim definition As New ComponentDefinitions.ComponentDefinition(Path.Combine(app, "Products", "ShowProductsTable.xml"))
+        Assert.Equal("Products", definition.GetCompositorPassthroughAttribute("Title", "Text"))
     End Sub
 
 End Class

@@ -19,15 +19,24 @@ Namespace Designer
 
         ''' <summary>
         ''' A builder of the panel panelProps describes: its template and the shown fields of its
-        ''' table. The page's component definition does not change the markup.
+        ''' table. Each field's controls take a name that neither the page (the panel's master
+        ''' dictionary) nor a control of the template holds: a field Title beside the template's
+        ''' Title literal is Title1 (label Title1Label). The master dictionary is read, not written,
+        ''' so each builder of the panel gives the same names. The page's component definition does
+        ''' not change the markup.
         ''' </summary>
         Friend Sub New(ByVal panelProps As PanelProperties, ByVal definition As ComponentDefinition)
             If panelProps.PanelTemplateObj IsNot Nothing Then
                 _templatePath = panelProps.PanelTemplateObj.FilePath
             End If
             If panelProps.TablePropsList IsNot Nothing Then
+                Dim names As New PageDefinition()
+                names.SetUniqueNameList(CType(panelProps.MasterDictionary.Clone(), Hashtable))
+                For Each control As Match In Regex.Matches(GetPlaceHolderHTML(""), "<GEN:\w+\s+NAME\s*=\s*""([^""]+)""", RegexOptions.IgnoreCase)
+                    names.ResolveText(control.Groups(1).Value)
+                Next
                 For Each field As TableProperties In panelProps.TablePropsList
-                    If field.ShowField Then _fieldNames.Add(field.FieldName)
+                    If field.ShowField Then _fieldNames.Add(names.ResolveText(GetFieldValueName(field.FieldName)))
                 Next
             End If
         End Sub
@@ -111,19 +120,21 @@ Namespace Designer
             group.CreateOrUpdateAttribute("Table", panelProps.TablePropsList.TableDef.GetTableName())
             group.CreateOrUpdateAttribute("PanelType", template.PanelType)
             definition.AddCompositor(panelName, group)
+            Dim names As New Queue(Of String)(New PanelBuilder(panelProps, definition)._fieldNames)
             For Each field As TableProperties In panelProps.TablePropsList
                 If Not field.ShowField Then Continue For
-                group = New ComponentAttributeGroup(GetFieldLabelName(field.FieldName), "Label")
+                Dim name As String = names.Dequeue()
+                group = New ComponentAttributeGroup(GetFieldLabelName(name), "Label")
                 group.CreateOrUpdatePassthroughAttribute("Text", field.FieldName)
-                definition.AddCompositor(GetFieldLabelName(field.FieldName), group)
-                group = New ComponentAttributeGroup(GetFieldValueName(field.FieldName), "FieldValue")
+                definition.AddCompositor(GetFieldLabelName(name), group)
+                group = New ComponentAttributeGroup(GetFieldValueName(name), "FieldValue")
                 group.CreateOrUpdateAttribute("Field", field.FieldName)
                 If editable Then
                     group.CreateOrUpdateAttribute("FieldDisplayStyle", "TextBox")
                 Else
                     group.CreateOrUpdatePassthroughAttribute("Mode", "Encode")
                 End If
-                definition.AddCompositor(GetFieldValueName(field.FieldName), group)
+                definition.AddCompositor(GetFieldValueName(name), group)
             Next
             If editable Then
                 group = New ComponentAttributeGroup("SaveButton", "PushButton")
