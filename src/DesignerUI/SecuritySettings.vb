@@ -57,13 +57,13 @@ Namespace DesignerUI
         End Function
 
         ''' <summary>
-        ''' Starts at Everyone; the sign-in choices need a user table and the role choice a roles
-        ''' table.
+        ''' Starts at Everyone; the sign-in choices need no table, the role choice needs a user
+        ''' table and a roles table.
         ''' </summary>
         Friend Sub InitializeRadioButtons()
             Dim hasUsers As Boolean = UserTableDefn IsNot Nothing
-            rbtnSignedIn.Enabled = hasUsers
-            rbtnNotSignedIn.Enabled = hasUsers
+            rbtnSignedIn.Enabled = True
+            rbtnNotSignedIn.Enabled = True
             rbtnSpecificRoles.Enabled = hasUsers AndAlso RoleTableDefn IsNot Nothing
             rbtnEveryone.Checked = True
         End Sub

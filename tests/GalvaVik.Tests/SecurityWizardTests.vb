@@ -112,6 +112,64 @@ Public Class SecurityWizardTests
         End Try
     End Sub
 
+    ' A database table of users and no roles: on the Pages step "Signed-in users" can be clicked
+    ' (the wizard has no roles table there), and Set and Finish write it into the selected page.
+    <Fact>
+    Public Sub SignedInUsersCanBeChosenWithoutARolesTable()
+        Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim app As String = TempFolder()
+        Dim messages As New List(Of String)
+        Dim connection As BaseClasses.Configuration.DatabaseConnection = TestDatabases.MySqlConnection("DatabaseShop", database)
+        ExecuteSql(Nothing, "CREATE DATABASE " & database)
+        ExecuteSql(database, "CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))")
+        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" &
+                          Security.SecurityElement.Escape(connection.ToConfigurationString()) & """ /></appSettings></configuration>")
+        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Namespace>Shop</Namespace><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
+        Directory.CreateDirectory(Path.Combine(app, "App_Code", "Data Access Layer"))
+        Dim layout As String = Path.Combine(app, "Orders", "ShowOrders.html")
+        Directory.CreateDirectory(Path.GetDirectoryName(layout))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Designer", "Design Themes", "Kilimanjaro", "Page.html"), layout)
+        File.WriteAllText(Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""ShowOrders"" Layout=""Orders\ShowOrders.html"" Type=""Page"" /></ComponentDefinition>")
+        Dim failure As String = Nothing
+        Using form As New Main.MainForm(New String() {})
+            Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
+            form.Show()
+            form.objTreeView.RefreshRoot("")
+            WalkSecurityWizard(form, messages, Sub(wizard)
+                                                   Try
+                                                       Dim securityStep As SecurityModeStep = CType(wizard.GetCurrentStep(), SecurityModeStep)
+                                                       securityStep.rbtnRoleBasedSecurity.Checked = True
+                                                       securityStep.rbtnNoneRoles.Checked = True
+                                                       Dim nextButton As Button = CType(wizard.WizardNextButton, Button)
+                                                       Do
+                                                           ChooseUsersAndRolesTables(wizard)
+                                                           Dim pagesStep As PagesSecurityStep = TryCast(wizard.GetCurrentStep(), PagesSecurityStep)
+                                                           If pagesStep IsNot Nothing Then
+                                                               pagesStep.chkSelectAll.Checked = True
+                                                               ' Clicked as a user would: a greyed button is not taken (.NET's PerformClick asks CanSelect; Mono's does not).
+                                                               If pagesStep.SecuritySettings1.rbtnSignedIn.CanSelect Then pagesStep.SecuritySettings1.rbtnSignedIn.PerformClick()
+                                                               pagesStep.btnSet.PerformClick()
+                                                           End If
+                                                           If Not nextButton.Enabled Then Exit Do
+                                                           nextButton.PerformClick()
+                                                       Loop Until TypeOf wizard.GetCurrentStep() Is RBSFinishStep
+                                                       CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                                   Catch ex As Exception
+                                                       failure = ex.ToString()
+                                                   End Try
+                                               End Sub)
+        End Using
+        Try
+            Assert.True(failure Is Nothing, failure)
+            Assert.Empty(messages)
+            Assert.Contains("LoginRequired=""NOT_ANONYMOUS""", File.ReadAllText(layout))
+        Finally
+            SessionState.Remove("AppDirectory")
+            ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & database)
+            Directory.Delete(app, True)
+        End Try
+    End Sub
+
     ' Tools > Application Security Wizard (MainForm.ShowSecurityWizard) on owner: once its dialog
     ' shows, walk works the wizard, and the dialog is closed if it is still open after; a message
     ' box the designer shows meanwhile is noted in messages and closed, so the test waits on none.
