@@ -28,15 +28,7 @@ Public Class SecurityWizardTests
         ExecuteSql(database, "CREATE TABLE UserRoles (UserID INT, RoleID INT, PRIMARY KEY (UserID, RoleID), FOREIGN KEY (UserID) REFERENCES Users(UserID))")
         ExecuteSql(database, "INSERT INTO Users VALUES (1, 'ann', 'pw', 'ann@shop.org')")
         ExecuteSql(database, "INSERT INTO UserRoles VALUES (1, 7), (1, 9)")
-        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" &
-                          Security.SecurityElement.Escape(connection.ToConfigurationString()) & """ /></appSettings></configuration>")
-        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Namespace>Shop</Namespace><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
-        Directory.CreateDirectory(Path.Combine(app, "App_Code", "Data Access Layer"))
-        ' A page File > New > Page made on the theme's page layout, not built yet.
-        Dim layout As String = Path.Combine(app, "Orders", "ShowOrders.html")
-        Directory.CreateDirectory(Path.GetDirectoryName(layout))
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Designer", "Design Themes", "Kilimanjaro", "Page.html"), layout)
-        File.WriteAllText(Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""ShowOrders"" Layout=""Orders\ShowOrders.html"" Type=""Page"" /></ComponentDefinition>")
+        Dim layout As String = ShopWithUnbuiltPage(app, connection)
         Dim pages As New List(Of String)
         Dim roles As New List(Of String)
         Dim reopenedRolesTable As String = Nothing
@@ -122,14 +114,7 @@ Public Class SecurityWizardTests
         Dim connection As BaseClasses.Configuration.DatabaseConnection = TestDatabases.MySqlConnection("DatabaseShop", database)
         ExecuteSql(Nothing, "CREATE DATABASE " & database)
         ExecuteSql(database, "CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))")
-        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" &
-                          Security.SecurityElement.Escape(connection.ToConfigurationString()) & """ /></appSettings></configuration>")
-        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Namespace>Shop</Namespace><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
-        Directory.CreateDirectory(Path.Combine(app, "App_Code", "Data Access Layer"))
-        Dim layout As String = Path.Combine(app, "Orders", "ShowOrders.html")
-        Directory.CreateDirectory(Path.GetDirectoryName(layout))
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Designer", "Design Themes", "Kilimanjaro", "Page.html"), layout)
-        File.WriteAllText(Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""ShowOrders"" Layout=""Orders\ShowOrders.html"" Type=""Page"" /></ComponentDefinition>")
+        Dim layout As String = ShopWithUnbuiltPage(app, connection)
         Dim failure As String = Nothing
         Using form As New Main.MainForm(New String() {})
             Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
@@ -169,6 +154,20 @@ Public Class SecurityWizardTests
             Directory.Delete(app, True)
         End Try
     End Sub
+
+    ' The application Shop in app on connection, with a page File > New > Page made on the
+    ' theme's page layout, not built yet; returns that page's layout.
+    Private Shared Function ShopWithUnbuiltPage(ByVal app As String, ByVal connection As BaseClasses.Configuration.DatabaseConnection) As String
+        File.WriteAllText(Path.Combine(app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" &
+                          Security.SecurityElement.Escape(connection.ToConfigurationString()) & """ /></appSettings></configuration>")
+        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Namespace>Shop</Namespace><FrameworkVersion>2.0</FrameworkVersion><Theme>Kilimanjaro</Theme></AppInfo>")
+        Directory.CreateDirectory(Path.Combine(app, "App_Code", "Data Access Layer"))
+        Dim layout As String = Path.Combine(app, "Orders", "ShowOrders.html")
+        Directory.CreateDirectory(Path.GetDirectoryName(layout))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Designer", "Design Themes", "Kilimanjaro", "Page.html"), layout)
+        File.WriteAllText(Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""ShowOrders"" Layout=""Orders\ShowOrders.html"" Type=""Page"" /></ComponentDefinition>")
+        Return layout
+    End Function
 
     ' Tools > Application Security Wizard (MainForm.ShowSecurityWizard) on owner: once its dialog
     ' shows, walk works the wizard, and the dialog is closed if it is still open after; a message
