@@ -105,16 +105,18 @@ Partial Friend Class WizardHelpers
     End Sub
 
     ''' <summary>
-    ''' Writes the pages of each table, one of each kind the page definitions list (PageKinds),
-    ''' into the table's folder; overwrite also rewrites definitions that exist. onGenerated is
-    ''' called with each page's definition file as it is written.
+    ''' Writes the pages of each table, one of each kind the page definitions list (PageKinds) and
+    ''' Application Generation Options tick, into the folder chosen there (PlanPage); overwrite
+    ''' also rewrites definitions that exist. onGenerated is called with each page's definition
+    ''' file as it is written.
     ''' </summary>
     Private Shared Sub GeneratePages(ByVal tables As Schema.TableDefinition2(), ByVal dataCache As Schema.ApplicationDataCache, ByVal fileChecksums As Checksums, ByVal onGenerated As Schema.PageGenerator.GenerateCallback, ByVal overwrite As Boolean)
         Dim appDirectory As String = SharedUtils.GetApplicationDirectory()
         For Each table As Schema.TableDefinition2 In tables
             Dim folder As String = Checksums.GetTableDirectoryName(table)
             For Each kind As String In PreDefinedPageScanner.GetPageKinds()
-                Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(appDirectory, folder, table.GetTableName(), kind)
+                Dim page As PreDefinedPageProperties = PredefinedPageManger.PlanPage(appDirectory, folder, table.GetTableName(), kind)
+                If page Is Nothing Then Continue For
                 page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(CType(table, SchemaManagement.XmlTableDefinition), page.PanelProps.PanelTemplateObj, Nothing, True, Not kind.StartsWith("Show", StringComparison.OrdinalIgnoreCase), Nothing)
                 Dim builder As New PreDefinedPageBuilder(page, overwrite, Nothing)
                 builder.Process()

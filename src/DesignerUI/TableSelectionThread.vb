@@ -47,7 +47,7 @@ Namespace DesignerUI
             Catch ex As Exception
                 errors.Add("Unable to generate the data access classes: " & ex.Message)
             End Try
-            ' The pages of each table, one of each kind the page definitions list.
+            ' The pages of each table, one of each kind the page definitions list and the options tick.
             Dim linked As New ArrayList()
             For Each definition As XmlTableDefinition In schemaMgr.GetCurrentlyLinkedTableDefinitions()
                 If tableNames.Contains(definition.TableName) Then linked.Add(New Schema.TableDefinition2(definition))

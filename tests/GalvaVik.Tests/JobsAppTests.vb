@@ -323,6 +323,29 @@ Public Class JobsAppTests
         Assert.Equal(2, DesignerContext.GetApplicationTables(False).Count)
     End Sub
 
+    ' Tools > Application Generation Options with only Show Table and Add Record ticked and the
+    ' page location Pages: a table the Tables step adds is planned and written with those two
+    ' pages alone, in Pages.
+    <Fact>
+    Public Sub TablesStepMakesOnlyThePageKindsTickedInTheChosenLocation()
+        CreateShopDatabase()
+        Dim messages As New List(Of String)
+        Using form As MainForm = ShowMainWindowWithShopOpen()
+            AddShopConnection()
+            DesignerApplicationSettings.Current.StdPages = "VT,AR"
+            DesignerApplicationSettings.Current.LayoutFileLocation = "Pages"
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+                wizard.Show()
+                LinkTables(wizard, messages, "Customers")
+                Dim pages() As PreDefinedPageProperties = wizard.PredefinedMgr.GetTablePages(wizard.SchemaMgr.GetCurrentlyLinkedTableDefinitions()(0), wizard.SchemaMgr)
+                Assert.Equal(New String() {"Pages/ShowCustomersTable", "Pages/AddCustomersRecord"}, Array.ConvertAll(pages, Function(p) p.DestinationDirectory & "/" & p.DestinationLayoutPageName))
+            End Using
+        End Using
+        Assert.Empty(messages)
+        Assert.Equal(New String() {"AddCustomersRecord.html", "ShowCustomersTable.html"}, Directory.GetFiles(Path.Combine(_appDir, "Pages"), "*.html").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+        Assert.False(Directory.Exists(Path.Combine(_appDir, "Customers")))
+    End Sub
+
     ' The database: Customers, Orders (with a foreign key to Customers) and Products.
     Private Sub CreateShopDatabase()
         Execute("CREATE DATABASE " & _database)

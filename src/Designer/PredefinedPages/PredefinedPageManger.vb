@@ -5,7 +5,8 @@ Namespace Designer
 
     ''' <summary>
     ''' Holds the pages the Application Wizard creates, per table, and the menu that leads to them.
-    ''' The pages of a table are one per kind in PageDefinitions.xml: the kind "ShowTable" gives
+    ''' The pages of a table are one per kind in PageDefinitions.xml ticked in Application
+    ''' Generation Options, in the Page Location chosen there (PlanPage): the kind "ShowTable" gives
     ''' the page ShowOrdersTable in the folder Orders for the table Orders; the list page
     ''' ("ShowTable") carries the table's menu entry. Pages an application already has (found by
     ''' the scanner) are kept as they are and take the place of the planned ones.
@@ -64,8 +65,8 @@ Namespace Designer
 #Region " Pages "
 
         ''' <summary>
-        ''' The pages of a table; planned (one per page kind) the first time the table is asked for.
-        ''' Nothing as table gives no pages.
+        ''' The pages of a table; planned (one per page kind ticked, PlanPage) the first time the
+        ''' table is asked for. Nothing as table gives no pages.
         ''' </summary>
         Friend Function GetTablePages(ByVal tableDef As XmlTableDefinition, ByVal schemaMgr As SchemaManager) As PreDefinedPageProperties()
             If tableDef Is Nothing Then
@@ -76,7 +77,8 @@ Namespace Designer
             Dim pages As ArrayList = GetPagesOf(folder)
             If pages.Count = 0 Then
                 For Each kind As String In PreDefinedPageScanner.GetPageKinds()
-                    pages.Add(CreatePage(_DirectoryName, folder, tableDef.TableName, kind))
+                    Dim page As PreDefinedPageProperties = PlanPage(_DirectoryName, folder, tableDef.TableName, kind)
+                    If page IsNot Nothing Then pages.Add(page)
                 Next
             End If
             Return CType(pages.ToArray(GetType(PreDefinedPageProperties)), PreDefinedPageProperties())
@@ -269,6 +271,21 @@ Namespace Designer
             If String.Compare(kind, ListPageKind, True) = 0 Then
                 page.MenuName = DesignerUtilities.FormatDisplayName(tableName)
             End If
+            Return page
+        End Function
+
+        ''' <summary>
+        ''' The page of one kind for a table as Tools > Application Generation Options ask: Nothing
+        ''' when the kind is not ticked there (StdPages: ET Edit Table, VT Show Table, AR Add Record,
+        ''' ER Edit Record, VR Show Record), else in the chosen Page Location (LayoutFileLocation;
+        ''' "" or "&lt;Table Name&gt;" is the table's own folder).
+        ''' </summary>
+        Friend Shared Function PlanPage(ByVal applicationDirectory As String, ByVal folder As String, ByVal tableName As String, ByVal kind As String) As PreDefinedPageProperties
+            Dim code As String = If(kind.StartsWith("Show"), "V", kind.Substring(0, 1)) & If(kind.EndsWith("Table"), "T", "R")
+            If DesignerApplicationSettings.Current.StdPages.IndexOf(code) < 0 Then Return Nothing
+            Dim page As PreDefinedPageProperties = CreatePage(applicationDirectory, folder, tableName, kind)
+            Dim location As String = DesignerApplicationSettings.Current.LayoutFileLocation
+            If location <> "" AndAlso location <> "<Table Name>" Then page.DestinationDirectory = location
             Return page
         End Function
 
