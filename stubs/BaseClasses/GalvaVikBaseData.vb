@@ -168,6 +168,16 @@ Namespace GalvaVik.Base.Data
             Return records.ToArray()
         End Function
 
+        ''' <summary>The records of the page pageIndex (from 0) of pageSize rows, in the order of GetRecords.</summary>
+        Public Function GetRecords(ByVal pageIndex As Integer, ByVal pageSize As Integer) As BaseRecord()
+            Return GetRecords().Skip(pageIndex * pageSize).Take(pageSize).ToArray()
+        End Function
+
+        ''' <summary>The number of pages of pageSize rows the table's rows fill; 1 where it has none.</summary>
+        Public Function GetPageCount(ByVal pageSize As Integer) As Integer
+            Return Math.Max(1, (DataAdapter.SelectRows(TableDefinition, PrimaryKeyColumn()).Count + pageSize - 1) \ pageSize)
+        End Function
+
         ''' <summary>The table's primary key column (the one whose value the address of a record page gives).</summary>
         Public Function PrimaryKeyColumn() As Global.BaseClasses.Data.BaseColumn
             For Each c As Global.BaseClasses.Data.BaseColumn In TableDefinition.Columns

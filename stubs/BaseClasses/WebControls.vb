@@ -1,7 +1,8 @@
 ' Stands in for BaseClasses.Web.UI.WebControls of the outside BaseClasses runtime library: the page
 ' settings control a generated page carries (<BaseClasses:BasePageSettings LoginRequired="..." />),
 ' which lets through only the users its permission code allows, and the signed-in user that a
-' generated Sign In page signs in against the application's user table and a Sign Out page signs out.
+' generated Sign In page signs in against the application's user table and a Sign Out page signs out,
+' and the number validator of a table page's page size box (written asp:NumberValidator).
 Imports System.Security.Principal
 Imports System.Web
 Imports System.Web.Security
@@ -47,6 +48,24 @@ Namespace BaseClasses.Web.UI.WebControls
                 End Select
             Next
             Return False
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' Lets through a number of at least MinValue with at most MaxDecimalPlaces decimals (a
+    ''' page's page size box); an empty box is left to its required field validator.
+    ''' </summary>
+    Public Class NumberValidator
+        Inherits System.Web.UI.WebControls.BaseValidator
+
+        Public Property MaxDecimalPlaces As Integer = 28
+        Public Property MinValue As Decimal = Decimal.MinValue
+
+        Protected Overrides Function EvaluateIsValid() As Boolean
+            Dim text As String = GetControlValidationValue(ControlToValidate).Trim()
+            Dim value As Decimal
+            If text = "" Then Return True
+            Return Decimal.TryParse(text, value) AndAlso value >= MinValue AndAlso Math.Round(value, MaxDecimalPlaces) = value
         End Function
     End Class
 

@@ -692,6 +692,19 @@ Public Class BuiltPagesTests
         Assert.Matches("(?s)>\s*Customers\s*<.*>Name<.*>City<.*Alice Archer.*Oslo.*Bob Baker.*Bergen", html)
     End Sub
 
+    ' Issue 46: a Show Table page of a Visual Basic application on a table of 25 rows shows its
+    ' first 10 rows, and its Next button the rows 11 to 20.
+    <Fact>
+    Public Sub ShowTableShowsTenRowsAPageAndNextTheNextTen()
+        For i As Integer = 3 To 25
+            Query("INSERT INTO " & _database & ".Customers (Name, City) VALUES ('Customer " & i & "', 'Oslo')")
+        Next
+        RunWithPage("ShowTable", System.Management.CodeLanguage.VB)
+        Dim rows As Func(Of String, String()) = Function(html) Text.RegularExpressions.Regex.Matches(html, "Customer \d+|Alice Archer|Bob Baker").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
+        Assert.Equal(10, rows(New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")).Length)
+        Assert.Equal(Enumerable.Range(11, 10).Select(Function(i) "Customer " & i).ToArray(), rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"NextPageButton", "Next"}})))
+    End Sub
+
     <Fact>
     Public Sub ShowRecordShowsTheRecordTheAddressGives()
         RunWithPage("ShowRecord")

@@ -361,6 +361,19 @@ Public Class JobsPageTests
         Assert.True(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrdersTable.xml")))
     End Sub
 
+    ' Issue 46: the Show Table page File > New > Page (and the Application Wizard) builds has its
+    ' Pagination on the theme's Pagination layout, linked to TableRows and moving its pages, and
+    ' TableRows its default page size.
+    <Fact>
+    Public Sub NewTablePageHasThePaginationOfItsRowsWithTheirPageSize()
+        Dim definition As New ComponentDefinitions.ComponentDefinition(IO.Path.ChangeExtension(BuildOrdersTablePage(), ".xml"))
+        Assert.Equal("Pagination", definition.GetCompositorAttribute("Pagination", "Type"))
+        Assert.Equal("..\Shared\Pagination.html", definition.GetCompositorAttribute("Pagination", "Layout"))
+        Assert.Equal("10", definition.GetCompositorPassthroughAttribute("TableRows", "PageSize"))
+        Assert.Equal("Pagination-CurrentPage", definition.GetCompositorPassthroughAttribute("TableRows", "PaginationCurrentPage"))
+        Assert.Equal("TableRows", definition.GetCompositorPassthroughAttribute("Pagination", "NextPage-Consumers"))
+    End Sub
+
     ' The Show Table page OrdersTable of the open application's page style, as File > New > Page
     ' builds it for a table Orders with a field Amount. Returns its layout.
     Private Function BuildOrdersTablePage() As String

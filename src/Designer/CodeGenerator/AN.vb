@@ -309,6 +309,7 @@ Namespace Designer.CodeGenerator
             Friend Const FieldValueClass As String = "field_value"
             Friend Const ImagePathFormat As String = "../Images/{0}"
             Friend Const BaseClassesRegister As String = "<%@ Register Tagprefix=""BaseClasses"" Namespace=""BaseClasses.Web.UI.WebControls"" Assembly=""BaseClasses"" %>"
+            Friend Const BaseClassesAspRegister As String = "<%@ Register Tagprefix=""asp"" Namespace=""BaseClasses.Web.UI.WebControls"" Assembly=""BaseClasses"" %>"
             ''' <summary>
             ''' The Codebehind form omits Culture and EnableEventValidation, which the CodeFile form
             ''' sets.

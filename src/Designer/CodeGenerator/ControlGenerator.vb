@@ -525,8 +525,10 @@ Namespace Designer.CodeGenerator
                     directive.Replace("${CodeLanguage}", If(generator.LanguageValue = System.Management.CodeLanguage.VB, "VB", "C#")).Replace("${CodeBehindFile}", Path.GetFileName(GetCodeFileName(generator, "")))
                     directive.Replace("${CultureName}", AppInfoSettings.Current.GetOptionString("Culture", Nothing, "en-US")).Replace("${AppNameSpace}", XslCodeGenerator.ApplicationNamespace).Replace("${SafeClassName}", generator.PageClassNameValue)
                     markup.AddDirective(directive.ToString())
-                    ' The BaseClasses controls of the layout (the page's BasePageSettings) have their tag prefix.
+                    ' The BaseClasses controls of the layout (the page's BasePageSettings) have their tag prefix;
+                    ' those the generator writes asp: (a page size's NumberValidator) have asp too.
                     markup.AddDirective(WebMarkupConstants.PageDirectiveTemplates.BaseClassesRegister)
+                    markup.AddDirective(WebMarkupConstants.PageDirectiveTemplates.BaseClassesAspRegister)
                 End If
                 Render(markup)
                 WriteGeneratedFile(GetComponentFileName(), text.ToString(), files, messageDelegate)

@@ -21,7 +21,7 @@ Namespace Designer.CodeGenerator
             "Consumers", "ParentIdField", "ParentControlName", "ChildIdField", "ChildControlName", _
             "DataReaderSortBy", "DataReaderAlwaysSortBy", "VirtualId", "RedirectURL", "RedirectArgument", _
             "PaginationCurrentPage", "PaginationTotalItems", "PaginationTotalPages", "PaginationPageSize", _
-            "HtmlEncodeWhiteSpace", "Field", "Table"}
+            "HtmlEncodeWhiteSpace", "Field", "Table", "PageSize"}
 
         Public Sub New()
         End Sub

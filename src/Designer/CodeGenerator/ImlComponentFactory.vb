@@ -99,7 +99,14 @@ Namespace Designer.CodeGenerator
                 Case "GROUP"
                     component = New ImlGroupComponent
                 Case "CONTROL"
-                    component = New ImlControlComponent
+                    ' A CONTROL bound to a paging control or push button (a Pagination layout's) is one.
+                    If typeVal = "PagingControl" Then
+                        component = New ImlPagination
+                    ElseIf typeVal = "PushButton" Then
+                        component = New ImlPushButton
+                    Else
+                        component = New ImlControlComponent
+                    End If
                 Case "PUSHBUTTON"
                     component = New ImlPushButton
                 Case "LINKBUTTON"

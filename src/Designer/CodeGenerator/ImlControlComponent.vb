@@ -15,7 +15,8 @@ Imports GalvaVik.Globalization
 Namespace Designer.CodeGenerator
      ''' <summary>
      ''' Container that writes no tag of its own; only its children are rendered, or, bound to a
-     ''' header or footer, the layout that compositor names (relative to the page's layout).
+     ''' header, footer or pagination, the layout that compositor names (relative to the page's
+     ''' layout).
      ''' </summary>
      Public Class ImlControlComponent
          Inherits ImlComponent
@@ -26,7 +27,7 @@ Namespace Designer.CodeGenerator
 
          Protected Overrides Sub RenderPrimaryTag()
              Dim type As String = cdfAttributes.GetAttribute("Type")
-             If (type = "Header" OrElse type = "Footer") AndAlso cdfAttributes.GetAttribute("Layout") <> "" Then
+             If (type = "Header" OrElse type = "Footer" OrElse type = "Pagination") AndAlso cdfAttributes.GetAttribute("Layout") <> "" Then
                  Dim panel As New ImlBasePanelComponent()
                  panel.InitializeState(ComponentLoader.LoadLayoutXml(SharedUtils.JoinPath(IO.Path.GetDirectoryName(InstanceDefinition.GetLayoutPath()), cdfAttributes.GetAttribute("Layout")), False), m_Definition)
                  panel.RenderTags(uiWriter)

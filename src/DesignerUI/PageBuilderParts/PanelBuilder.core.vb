@@ -98,7 +98,7 @@ Namespace Designer
         ''' The compositors of a record or table panel in the page's definition, naming what its tags
         ''' show: the Title (title), the RecordFields or TableRows panel (its table and kind), each
         ''' field's label (its name) and value (its field; a text box where the panel edits or
-        ''' adds), and the SaveButton.
+        ''' adds), the SaveButton, and a table panel's Pagination.
         ''' </summary>
         Friend Shared Sub AddPanelCompositors(ByVal definition As ComponentDefinition, ByVal panelProps As PanelProperties, ByVal title As String)
             Dim template As PanelTemplate = panelProps.PanelTemplateObj
@@ -107,10 +107,16 @@ Namespace Designer
             group.CreateOrUpdatePassthroughAttribute("Text", title)
             definition.AddCompositor("Title", group)
             Dim panelName As String = If(template.IsTablePanel, "TableRows", "RecordFields")
-            group = New ComponentAttributeGroup(panelName, If(template.IsTablePanel, "Table", "Record"))
-            group.CreateOrUpdateAttribute("Table", panelProps.TablePropsList.TableDef.GetTableName())
+            If template.IsTablePanel Then
+                CompositorHelper.ConfigureTableCompositor(panelName, panelProps.TablePropsList.TableDef.GetTableName(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, False, False, definition)
+                AddPaginationCompositors(definition, panelName)
+                group = definition.GetCompositor(panelName)
+            Else
+                group = New ComponentAttributeGroup(panelName, "Record")
+                group.CreateOrUpdateAttribute("Table", panelProps.TablePropsList.TableDef.GetTableName())
+                definition.AddCompositor(panelName, group)
+            End If
             group.CreateOrUpdateAttribute("PanelType", template.PanelType)
-            definition.AddCompositor(panelName, group)
             For Each field As TableProperties In panelProps.TablePropsList
                 If Not field.ShowField Then Continue For
                 group = New ComponentAttributeGroup(GetFieldLabelName(field.FieldName), "Label")
@@ -130,6 +136,27 @@ Namespace Designer
                 group.CreateOrUpdatePassthroughAttribute("Text", "Save")
                 definition.AddCompositor("SaveButton", group)
             End If
+        End Sub
+
+        ''' <summary>
+        ''' The Pagination of the table panel tableName (the theme's Shared\Pagination.html in the
+        ''' page's Pagination control), linked to the table and moving its pages: the Previous and
+        ''' Next buttons, the current page and page count, the page size box and its button.
+        ''' </summary>
+        Private Shared Sub AddPaginationCompositors(ByVal definition As ComponentDefinition, ByVal tableName As String)
+            CompositorHelper.EnsureCompositor("Pagination", "Pagination", definition)
+            definition.CreateOrUpdateCompositorAttribute("Pagination", "Layout", "..\Shared\Pagination.html")
+            CompositorHelper.LinkPaginationAttributes(tableName, "Pagination", definition)
+            CompositorHelper.CreateProducerConsumerBindings("Pagination", "Pagination", tableName, "Table", False, definition)
+            AddTextCompositor(definition, "PreviousPageButton", "PushButton", "Previous")
+            AddTextCompositor(definition, "NextPageButton", "PushButton", "Next")
+            AddTextCompositor(definition, "PageSizeButton", "PushButton", "Go")
+            ' A paging control shows its value in a control of its own; its check box stays hidden.
+            For Each paging As String() In {New String() {"CurrentPage", "CurrentPage"}, New String() {"PageCount", "TotalPages"}, New String() {"PageSize", "PageSize"}}
+                Dim control As ComponentAttributeGroup = AddTextCompositor(definition, paging(0), "PagingControl", Nothing)
+                control.CreateOrUpdateAttribute("PaginationType", paging(1))
+                control.CreateOrUpdatePassthroughAttribute("Visible", "False")
+            Next
         End Sub
 
         ''' <summary>

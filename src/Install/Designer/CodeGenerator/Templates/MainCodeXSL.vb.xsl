@@ -3,10 +3,11 @@
      gMode: Page, PageControls, UserControl, UserControlControls or IUserControl.
      A page's controls are declared from its markup by ASP.NET (PageControls lists them); a page
      with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
-     shows the rows of its table in the controls of its fields (the compositors with a Field), and
-     its SaveButton adds the record or writes the changes. A Sign In page (its OKButton's PanelType)
-     signs the user of its UserName and Password in against the application's user table and returns
-     to the page asked for; a Sign Out page signs the user out. -->
+     shows the rows of its table in the controls of its fields (the compositors with a Field), a
+     table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
+     page size buttons), and its SaveButton adds the record or writes the changes. A Sign In page
+     (its OKButton's PanelType) signs the user of its UserName and Password in against the
+     application's user table and returns to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
                 xmlns:gen="urn:galvavik-designer:codegen" exclude-result-prefixes="gen">
   <xsl:output method="text" encoding="utf-8"/>
@@ -50,10 +51,24 @@
     <xsl:variable name="panel" select="gen:Identifier(@Name)"/>
     <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
     <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton']"/>
+    <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table']"/>
+    <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
     <xsl:text>        Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)&#10;            MyBase.OnLoad(e)&#10;            If IsPostBack Then Return&#10;</xsl:text>
     <xsl:choose>
       <xsl:when test="@Type = 'Table'">
-        <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords()&#10;</xsl:text>
+        <xsl:if test="$pager"><xsl:text>            </xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text = "</xsl:text><xsl:value-of select="Passthrough[@Name = 'PageSize']"/><xsl:text>"&#10;</xsl:text></xsl:if>
+        <xsl:text>            ShowRows(0)&#10;        End Sub&#10;&#10;</xsl:text>
+        <xsl:text>        ' The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        Private Sub ShowRows(ByVal pageIndex As Integer)&#10;</xsl:text>
+        <xsl:choose>
+          <xsl:when test="$pager">
+            <xsl:text>            If IsPostBack AndAlso Not IsValid Then Return&#10;            Dim size As Integer = Integer.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text)&#10;</xsl:text>
+            <xsl:text>            pageIndex = System.Math.Max(0, System.Math.Min(pageIndex, </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size) - 1))&#10;</xsl:text>
+            <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size)&#10;</xsl:text>
+            <xsl:text>            ViewState("PageIndex") = pageIndex&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString()&#10;</xsl:text>
+            <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size).ToString()&#10;</xsl:text>
+          </xsl:when>
+          <xsl:otherwise><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords()&#10;</xsl:text></xsl:otherwise>
+        </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind()&#10;</xsl:text>
         <xsl:text>            Dim keys(records.Length - 1) As String&#10;            For i As Integer = 0 To records.Length - 1&#10;</xsl:text>
         <xsl:text>                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), CType(records(i), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;</xsl:text>
@@ -67,8 +82,13 @@
       </xsl:when>
     </xsl:choose>
     <xsl:text>        End Sub&#10;&#10;</xsl:text>
+    <xsl:if test="$save or $pager">
+      <xsl:text>        Protected Overrides Sub OnInit(ByVal e As System.EventArgs)&#10;            MyBase.OnInit(e)&#10;</xsl:text>
+      <xsl:if test="$save"><xsl:text>            AddHandler SaveButton.Click, AddressOf SaveButton_Click&#10;</xsl:text></xsl:if>
+      <xsl:if test="$pager"><xsl:text>            AddHandler PreviousPageButton.Click, Sub(sender, args) ShowRows(CInt(ViewState("PageIndex")) - 1)&#10;            AddHandler NextPageButton.Click, Sub(sender, args) ShowRows(CInt(ViewState("PageIndex")) + 1)&#10;            AddHandler PageSizeButton.Click, Sub(sender, args) ShowRows(0)&#10;</xsl:text></xsl:if>
+      <xsl:text>        End Sub&#10;&#10;</xsl:text>
+    </xsl:if>
     <xsl:if test="$save">
-      <xsl:text>        Protected Overrides Sub OnInit(ByVal e As System.EventArgs)&#10;            MyBase.OnInit(e)&#10;            AddHandler SaveButton.Click, AddressOf SaveButton_Click&#10;        End Sub&#10;&#10;</xsl:text>
       <xsl:text>        Private Sub SaveButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)&#10;</xsl:text>
       <xsl:choose>
         <xsl:when test="@Type = 'Table'">
