@@ -172,6 +172,14 @@ Namespace Designer
             Return False
         End Function
 
+        ''' <summary>True when a panel of this type offers any button; the wizards ask it before their Buttons step.</summary>
+        Public Function AreAnyButtonsSupported(ByVal isRecordWizard As Boolean) As Boolean
+            For Each button As ButtonActionTypes In [Enum].GetValues(GetType(ButtonActionTypes))
+                If Item(button) Then Return True
+            Next
+            Return False
+        End Function
+
     End Class
 
     ''' <summary>The named sections of a panel layout (DataLayout.Name).</summary>

@@ -382,35 +382,35 @@ Partial Friend Class PageConfiguratorControl
 
 #Region "IDE Events"
 
-    Private Sub OnConfigureControlsClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnConfigureControlsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ConfigureControlsMenuItem.Click
         DoConfigureControls(False, DesignerStartup.StartingTab.Properties, False)
     End Sub
 
-    Private Sub OnSecurityClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSecurityClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SecurityMenuItem.Click
         DoConfigureControls(False, DesignerStartup.StartingTab.Security, False)
     End Sub
 
-    Private Sub OnApplicationSecurityClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnApplicationSecurityClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ApplicationSecurityMenuItem.Click
         DoConfigureControls(False, DesignerStartup.StartingTab.Security, True)
     End Sub
 
-    Private Sub OnDisplayStyleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDisplayStyleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DisplayStyleMenuItem.Click
         DoConfigureControls(False, DesignerStartup.StartingTab.Record, False)
     End Sub
 
-    Private Sub OnInitialValueClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnInitialValueClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles InitialValueMenuItem.Click
         DoConfigureControls(False, DesignerStartup.StartingTab.Initialize, False)
     End Sub
 
-    Private Sub OnDataBindingClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDataBindingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataBindingMenuItem.Click
         DoConfigureControls(False, DesignerStartup.StartingTab.Bindings, False)
     End Sub
 
-    Private Sub OnAttributesClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnAttributesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AttributesMenuItem.Click
         DoConfigureControls(False, DesignerStartup.StartingTab.Styles, False)
     End Sub
 
-    Private Sub OnPanelWizardClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPanelWizardClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelWizardMenuItem.Click
         LaunchWizard()
 
     End Sub
@@ -924,14 +924,17 @@ Partial Friend Class PageConfiguratorControl
         End If
         Dim pageNode As TreeNode = PageTree.Nodes.Add(CurrentPageName)
         pageNode.Tag = CurrentPage
+        pageNode.ContextMenuStrip = PageContextMenu
         If CurrentPage IsNot Nothing AndAlso CurrentPage.Panels IsNot Nothing Then
             For Each panel As PanelControl In CurrentPage.Panels
                 pageNode.Nodes.Add(panel.Name).Tag = panel
+                pageNode.LastNode.ContextMenuStrip = ControlContextMenu
             Next
         ElseIf CurrentPage Is Nothing AndAlso Main.MainForm.Instance.objWebBrowserControl.PageEditor IsNot Nothing Then
             For Each panel As PageBuilder.HTMLEditor.HTMLItem In Main.MainForm.Instance.objWebBrowserControl.PageEditor.GetPanelTags()
                 Dim panelNode As TreeNode = pageNode.Nodes.Add(panel.Attribute("NAME"))
                 panelNode.Tag = panel.ID
+                panelNode.ContextMenuStrip = ControlContextMenu
                 If panel.ID.Equals(selectedTag) Then PageTree.SelectedNode = panelNode
             Next
         End If
@@ -1024,9 +1027,9 @@ Partial Friend Class PageConfiguratorControl
 #Region "Configure controls"
 
     ''' <summary>
-    ''' Opens the binding dialog on startTab for the selected panel, or for the whole page when
-    ''' wholePage is set or no panel is selected. applicationWide opens the application's
-    ''' role-based security instead. A page that was changed is read again.
+    ''' Opens the page's Page Properties (its bindings, BindingWizard) on the panel chosen in the
+    ''' page editor; its one tab leaves startTab nothing to choose. applicationWide opens the
+    ''' application's role-based security instead. A page that was changed is read again.
     ''' </summary>
     Private Sub DoConfigureControls(ByVal wholePage As Boolean, ByVal startTab As DesignerStartup.StartingTab, ByVal applicationWide As Boolean)
         If applicationWide Then
@@ -1036,37 +1039,21 @@ Partial Friend Class PageConfiguratorControl
         If SourceFilePath Is Nothing OrElse SourceFilePath.Trim() = "" Then
             Return
         End If
-        Dim node As New TypedTreeNode(CurrentPageName, 0, 0, TypedTreeNode.TreeNodeType.Aspx, TypedTreeNode.TreeNodeStatusType.Active)
-        node.NodeDesc = HtmlFilePath
-        Dim panel As PanelControl = SelectedPanel()
-        If Not wholePage AndAlso panel IsNot Nothing AndAlso panel.PanelPath IsNot Nothing AndAlso panel.PanelPath.Trim() <> "" Then
-            node.NodeDesc = panel.PanelPath
+        If Main.MainForm.Instance.objWebBrowserControl.PageEditor.Bind(wholePage, BindingWizard.StartingTab.Styles, BindingWizard.BindingMode.DefaultMode, False) Then
+            OpenPage(SourceFilePath)
+            RaiseConfigurationChanged()
         End If
-        Dim wizard As New PanelWizardDialog()
-        Try
-            wizard.PreLoad(node, Nothing, startTab)
-            If wizard.ShowDialog(Me) = DialogResult.OK Then
-                OpenPage(SourceFilePath)
-                RaiseConfigurationChanged()
-            End If
-        Finally
-            wizard.Dispose()
-        End Try
     End Sub
 
     ''' <summary>
-    ''' Runs the panel wizard for the current page and reads the page again when it finishes with OK.
+    ''' Runs the Table or Record Panel Wizard on the panel chosen in the page editor and reads the
+    ''' page again when it finishes.
     ''' </summary>
     Private Sub LaunchWizard()
-        Dim wizard As New PanelWizardDialog()
-        Try
-            If wizard.ShowDialog(Me) = DialogResult.OK Then
-                OpenPage(SourceFilePath)
-                RaiseConfigurationChanged()
-            End If
-        Finally
-            wizard.Dispose()
-        End Try
+        If PageBuilderWizardDialog.ShowPanelWizard(Main.MainForm.Instance.objWebBrowserControl.PageEditor, Me) Then
+            OpenPage(SourceFilePath)
+            RaiseConfigurationChanged()
+        End If
     End Sub
 
 #End Region

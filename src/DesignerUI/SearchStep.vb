@@ -65,10 +65,10 @@ Partial Public Class SearchStep
 
         Dim validOperators As ArrayList = New ArrayList(50)
 
-        validOperators.Add(New DropDownListItemProperties("is equal to", "Equals"))
-        validOperators.Add(New DropDownListItemProperties("contains", "Contains"))
-        validOperators.Add(New DropDownListItemProperties("starts with", "Starts_With"))
-        validOperators.Add(New DropDownListItemProperties("ends with", "Ends_With"))
+        validOperators.Add(New NamedValue("is equal to", "Equals"))
+        validOperators.Add(New NamedValue("contains", "Contains"))
+        validOperators.Add(New NamedValue("starts with", "Starts_With"))
+        validOperators.Add(New NamedValue("ends with", "Ends_With"))
 
         TagBinderBase.PopulateComboBox(initialOperatorValue, validOperators, operatorList, True, False, False)
 

@@ -13,6 +13,7 @@ Public Class JobsPageTests
     Private ReadOnly _livePreview As Boolean = DesignerSettings.Current.ViewLivePreview
     Private ReadOnly _appExplorer As Boolean = DesignerSettings.Current.ViewAppExplorer
     Private _app As String
+    Private _database As String
 
     Public Sub New()
         _form = New MainForm(New String() {})
@@ -29,6 +30,7 @@ Public Class JobsPageTests
             SessionState.Remove("AppShortName")
             IO.Directory.Delete(_app, True)
         End If
+        If _database IsNot Nothing Then Query("DROP DATABASE IF EXISTS " & _database)
     End Sub
 
     ' Job 9: with a page open on its Design tab but no page editor, Edit > Select All goes to the
@@ -422,6 +424,94 @@ Public Class JobsPageTests
         Dim html As String = IO.File.ReadAllText(layout)
         Assert.Contains("<GEN:CONTROL NAME=""PageHeader"" />", html)
         Assert.DoesNotContain("Pagination", html)
+    End Sub
+
+    ' Issue 43: Page Panels › Panel Wizard… on the table panel chosen in the pane opens the Table
+    ' Panel Wizard (the page builder's dialog hosting TableWizard) on that panel's record.
+    <Fact>
+    Public Sub PanelWizardItemOpensTheTablePanelWizardOnTheChosenPanel()
+        BuildOrdersTablePage()
+        OpenOrdersTablePage()
+        ChoosePanel("TableRows")
+        Dim wizard As Form = Nothing
+        Dim record As Object = Nothing
+        WhenPanelWizardShown(Sub(dialog, shown)
+                                 wizard = shown
+                                 record = dialog.Record
+                             End Sub)
+
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+
+        Assert.IsType(Of TableWizard)(wizard)
+        Assert.Equal("TableRows", record.Name)
+    End Sub
+
+    ' Issue 43: on a page of the application's database, Page Panels › Panel Wizard… on its table
+    ' panel, with table Orders added on the Tables step and Finish, leaves the page's component
+    ' definition (as the page editor holds it) binding the Orders fields to the panel.
+    <Fact>
+    Public Sub PanelWizardFinishBindsTheChosenTablesFieldsToThePanel()
+        BuildOrdersTablePage()
+        _database = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        For Each sql As String In New String() {"CREATE DATABASE " & _database, "CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))"}
+            Query(sql)
+        Next
+        IO.File.WriteAllText(IO.Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" & Security.SecurityElement.Escape(TestDatabases.MySqlConnection("DatabaseShop", _database).ToConfigurationString()) & """ /></appSettings></configuration>")
+        OpenOrdersTablePage()
+        ChoosePanel("TableRows")
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 Dim tables As DatabaseTableSelection = wizard.Controls.Find("DatabaseTableSelection1", True).OfType(Of DatabaseTableSelection)().First()
+                                 tables.tvAvailableTables.SelectedNode = tables.tvAvailableTables.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Tables").Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Orders")
+                                 tables.btnAdd.PerformClick()
+                                 CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                             End Sub)
+
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+
+        Dim binding As ComponentDefinitions.ComponentDefinition = _form.objWebBrowserControl.PageEditor.ComponentBinding
+        For Each field As String In New String() {"OrderID", "CustomerID", "Amount"}
+            Assert.Equal("Orders", binding.GetCompositor(field).GetAttribute("Table"))
+            Assert.Equal("TableRows", binding.GetCompositor(field).GetAttribute("InsideControl"))
+        Next
+    End Sub
+
+    ' Runs act on the Table or Record Panel Wizard (its dialog and hosted wizard) once its first
+    ' step is shown; the dialog is closed afterwards if act left it open.
+    Private Shared Sub WhenPanelWizardShown(ByVal act As Action(Of PageBuilderWizardDialog, Form))
+        Dim timer As New Timer()
+        timer.Interval = 300
+        AddHandler timer.Tick, Sub()
+                                   Dim dialog As PageBuilderWizardDialog = PageBuilderWizardDialog.Instance
+                                   If dialog Is Nothing OrElse Not dialog.Visible Then Return
+                                   Dim wizard As PageBuilderBaseWizard = dialog.Controls.OfType(Of PageBuilderBaseWizard)().First()
+                                   If wizard.CurrentStep Is Nothing Then Return
+                                   timer.Dispose()
+                                   Try
+                                       act(dialog, wizard)
+                                   Finally
+                                       If dialog.Visible Then dialog.Close()
+                                   End Try
+                               End Sub
+        timer.Start()
+    End Sub
+
+    ' The page OrdersTable opened from the Application Explorer, in Design Mode.
+    Private Sub OpenOrdersTablePage()
+        _form.HandleRefreshTree()
+        ' In Design Mode: a Live Preview would start the development web server.
+        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Orders\OrdersTable.html")
+    End Sub
+
+    Private Shared Sub Query(ByVal sql As String)
+        Using connection As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik")
+            connection.Open()
+            Using command As New MySql.Data.MySqlClient.MySqlCommand(sql, connection)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
     End Sub
 
     ' Chooses the open page's panel of that name in the Page Panels pane, as a click on it does.

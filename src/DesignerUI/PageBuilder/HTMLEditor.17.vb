@@ -78,7 +78,7 @@ Partial Public Class HTMLEditor
     ''' This method is intended to be used by the rest of this Designer when it wants to answer the
     ''' question "what table or record did the user select most recently."
     ''' </remarks>
-    Private ReadOnly Property MostRecentlySelectedRecord() As DesignerUI.PageBuilder.RecordInfo
+    Friend ReadOnly Property MostRecentlySelectedRecord() As DesignerUI.PageBuilder.RecordInfo
         Get
             Dim currentPageInfo As DesignerUI.PageBuilder.PageInfo
             Dim ID As String
@@ -757,7 +757,7 @@ Partial Public Class HTMLEditor
 #End Region
 
 #Region " EndEdit "
-    Private Sub EndEdit(Optional ByVal changesAreCustomChanges As Boolean = True)
+    Friend Sub EndEdit(Optional ByVal changesAreCustomChanges As Boolean = True)
 
         ' Focus is restored even when the editor is read-only or no edit is open.
         RestoreFocus()

@@ -108,17 +108,19 @@ Namespace DesignerUI.PageBuilder
                     Dim queryDef As ComponentDefinitionTypes.QueryDefinition = Nothing
                     GetSortOrder(name, defaultSortOrder, secondarySortOrder)
                     GetQueryDef(name, queryDef)
-                    Dim record As RecordInfo = page.CreateRecord(name, "", _fullFilePath, item.ID, tableName, item, False, isFirstPanel, queryDef, defaultSortOrder, secondarySortOrder, ComponentBinding)
+                    Dim record As RecordInfo = page.CreateRecord(name, If(ComponentBinding.IsCompositorExisting(name), ComponentBinding.GetCompositor(name).GetAttribute("PanelType"), ""), _fullFilePath, item.ID, tableName, item, False, isFirstPanel, queryDef, defaultSortOrder, secondarySortOrder, ComponentBinding)
+                    record.CanHaveMultipleRecords = (item.TagName = "GEN:TABLE")
                     isFirstPanel = False
                     openRecords.Push(record)
                 ElseIf openRecords.Count > 0 Then
                     ' Fields, labels and filters belong to the innermost open panel, when they
-                    ' are bound to its table.
+                    ' are bound to its table (one that names no table is bound to the panel's).
                     Dim record As RecordInfo = CType(openRecords.Peek(), RecordInfo)
                     Dim tableName As String = ""
                     Dim fieldName As String = ""
                     GetTableName(name, tableName)
                     GetFieldName(name, fieldName)
+                    If tableName = "" AndAlso fieldName <> "" Then tableName = record.TableAlias
                     Dim created As Object = Nothing
                     If tableName <> "" AndAlso tableName = record.TableAlias Then
                         Select Case item.TagName

@@ -106,6 +106,36 @@ Namespace DesignerUI
             _instance = Me
         End Sub
 
+        ''' <summary>
+        ''' The Table Panel Wizard (a multi-record panel) or the Record Panel Wizard (a one-record
+        ''' panel) on the record of the panel most recently selected in the page editor; its Finish
+        ''' updates the page. True when it finished.
+        ''' </summary>
+        Public Shared Function ShowPanelWizard(ByVal editor As PageBuilder.HTMLEditor, ByVal owner As IWin32Window) As Boolean
+            Dim record As PageBuilder.RecordInfo = editor.MostRecentlySelectedRecord
+            If IsNothing(record) Then Return False
+            record.PrepareForWizard()
+            Using dialog As New PageBuilderWizardDialog(If(record.CanHaveMultipleRecords, WizardType.Table, WizardType.Record), record)
+                dialog.HTMLEditor = editor
+                dialog.CurrentPanelType = record.PanelType
+                dialog.TemplateFilePath = CommonUtils.GetDesignThemesPath(DesignerApplicationSettings.Current.Theme, If(record.CanHaveMultipleRecords, "Table_View.html", "Record.html"))
+                If record.CanHaveMultipleRecords Then
+                    dialog.Text = "Table Panel Wizard"
+                    dialog.HostWizard(New TableWizard(True, ""))
+                Else
+                    dialog.Text = "Record Panel Wizard"
+                    dialog.HostWizard(New RecordWizard(True, ""))
+                End If
+                ' One edit of the page, so that its Finish is undone and saved as one.
+                editor.CallBeginEdit()
+                Try
+                    Return dialog.ShowDialog(owner) = DialogResult.OK
+                Finally
+                    editor.EndEdit(True)
+                End Try
+            End Using
+        End Function
+
         Public Sub HostWizard(ByVal wizard As System.Windows.Forms.Form)
             Me.ClientSize = wizard.ClientSize
             WizardHost.Embed(Me, wizard)
