@@ -69,8 +69,9 @@ Namespace DesignerUI
       ' The cast calls Form.ShowDialog; without it the call would bind to this Shared ShowDialog
       ' and recurse.
       DirectCast(wizardDialog, Form).ShowDialog()
-      ' A page written shows in the Application Explorer, selected; the panel wizard opens on it
-      ' when the Finish step's box is ticked.
+      ' A page written shows in the Application Explorer, selected (open in the page editor); the
+      ' Table or Record Panel Wizard opens on its panel when the Finish step's box is ticked, and
+      ' its Finish saves the page.
       Dim layoutPath As String = wizardDialog.PageBuilder.CreatedLayoutPath
       If wizardDialog.DialogResult <> DialogResult.OK OrElse layoutPath = "" Then Return
       Dim tree As ProjectTreeView = Main.MainForm.Instance.objTreeView
@@ -78,8 +79,9 @@ Namespace DesignerUI
       Dim pageNode As TypedTreeNode = tree.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\" & layoutPath.Substring(SharedUtils.GetApplicationDirectory().Length).Trim("\"c, "/"c).Replace("/"c, "\"c))
       If Not IsNothing(pageNode) Then tree.SelectTreeNode(pageNode, True)
       If wizardDialog.PageBuilder.FinishStep.LaunchPanelCheckBox.Checked Then
-        Dim compDef As ComponentDefinitions.ComponentDefinition = ComponentDefinitionCache.GetComponentDefinition(FileManager.GetCBFFilePath(layoutPath), False)
-        AddPanelWizardDialog.ShowWizard(tree, compDef, AddPanelWizardDialog.InsertPanelPosition.None, "")
+        Dim editor As PageBuilder.HTMLEditor = Main.MainForm.Instance.objWebBrowserControl.PageEditor
+        If editor.GetPageInfo().NumberOfRecords > 0 Then editor.SelectTag(editor.GetPageInfo().GetRecord(0).StartingID)
+        If PageBuilderWizardDialog.ShowPanelWizard(editor, Main.MainForm.Instance) Then FileMenuHandler.Save()
       End If
     End Sub
 

@@ -477,6 +477,51 @@ Public Class JobsPageTests
         Next
     End Sub
 
+    ' Issue 43, File > New > Page with "Launch the panel wizard" ticked: once the page is written,
+    ' the panel wizard opens on its panel, the Table Panel Wizard on the page's table panel, not
+    ' the Add Panel Wizard; its Cancel leaves the page as written.
+    <Fact>
+    Public Sub NewPageLaunchOpensThePanelWizardOnTheNewPagesPanel()
+        Dim layout As String = BuildOrdersTablePage()
+        Dim written As String = IO.File.ReadAllText(layout)
+        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+        Dim closer As New Timer()
+        closer.Interval = 300
+        AddHandler closer.Tick, Sub()
+                                    Dim dialog As PageCreationDialog = PageCreationDialog.CurrentInstance
+                                    If dialog Is Nothing OrElse Not dialog.Visible Then Return
+                                    ' As the wizard's Finish leaves it, the page written.
+                                    dialog.WizardController.CreatedLayoutPath = layout
+                                    dialog.DialogResult = DialogResult.OK
+                                End Sub
+        closer.Start()
+        Dim addPanelWizard As Boolean = False
+        Dim wizard As Form = Nothing
+        Dim watcher As New Timer()
+        watcher.Interval = 300
+        AddHandler watcher.Tick, Sub()
+                                     If AddPanelWizardDialog.Instance IsNot Nothing AndAlso AddPanelWizardDialog.Instance.Visible Then
+                                         addPanelWizard = True
+                                         AddPanelWizardDialog.Instance.Close()
+                                     End If
+                                 End Sub
+        watcher.Start()
+        WhenPanelWizardShown(Sub(dialog, shown)
+                                 wizard = shown
+                                 CType(shown.Controls.Find("cancel", True)(0), Button).PerformClick()
+                             End Sub)
+        Try
+            PageCreationDialog.ShowDialog()
+        Finally
+            closer.Dispose()
+            watcher.Dispose()
+        End Try
+
+        Assert.False(addPanelWizard)
+        Assert.IsType(Of TableWizard)(wizard)
+        Assert.Equal(written, IO.File.ReadAllText(layout))
+    End Sub
+
     ' Runs act on the Table or Record Panel Wizard (its dialog and hosted wizard) once its first
     ' step is shown; the dialog is closed afterwards if act left it open.
     Private Shared Sub WhenPanelWizardShown(ByVal act As Action(Of PageBuilderWizardDialog, Form))
