@@ -486,34 +486,79 @@ Public Class JobsPageTests
     End Sub
 
     ' Issue 43: on a page of the application's database, Page Panels › Panel Wizard… on its table
-    ' panel, with table Orders added on the Tables step and Finish, leaves the page's component
-    ' definition (as the page editor holds it) binding the Orders fields to the panel.
+    ' panel, with table Orders added on the Tables step, Finish and Save, leaves the page's saved
+    ' component definition binding the Orders fields to the panel and its saved layout holding
+    ' their tags.
     <Fact>
     Public Sub PanelWizardFinishBindsTheChosenTablesFieldsToThePanel()
-        BuildOrdersTablePage()
-        _database = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
-        For Each sql As String In New String() {"CREATE DATABASE " & _database, "CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))"}
-            Query(sql)
-        Next
-        IO.File.WriteAllText(IO.Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" & Security.SecurityElement.Escape(TestDatabases.MySqlConnection("DatabaseShop", _database).ToConfigurationString()) & """ /></appSettings></configuration>")
+        Dim layout As String = BuildOrdersTablePage()
+        UseShopDatabase("CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))")
         OpenOrdersTablePage()
         ChoosePanel("TableRows")
         WhenPanelWizardShown(Sub(dialog, wizard)
-                                 CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
-                                 Dim tables As DatabaseTableSelection = wizard.Controls.Find("DatabaseTableSelection1", True).OfType(Of DatabaseTableSelection)().First()
-                                 tables.tvAvailableTables.SelectedNode = tables.tvAvailableTables.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Tables").Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Orders")
-                                 tables.btnAdd.PerformClick()
-                                 CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 ChooseTable(wizard, "Orders")
                                  CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
                              End Sub)
 
         _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        _form.miFile_Save.PerformClick()
 
-        Dim binding As ComponentDefinitions.ComponentDefinition = _form.objWebBrowserControl.PageEditor.ComponentBinding
+        Dim binding As New ComponentDefinitions.ComponentDefinition()
+        binding.FromStrXml(IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+        Dim html As String = IO.File.ReadAllText(layout)
         For Each field As String In New String() {"OrderID", "CustomerID", "Amount"}
             Assert.Equal("Orders", binding.GetCompositor(field).GetAttribute("Table"))
             Assert.Equal("TableRows", binding.GetCompositor(field).GetAttribute("InsideControl"))
+            Assert.Contains("<GEN:FieldValue Name=""" & field & """", html, StringComparison.OrdinalIgnoreCase)
         Next
+    End Sub
+
+    ' Issue 43: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, with City
+    ' taken off on the Fields step, Finish and Save, takes City's value and its column label off
+    ' the saved page.
+    <Fact>
+    Public Sub PanelWizardFinishTakesARemovedFieldAndItsLabelOffThePanel()
+        Dim layout As String = BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
+            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>")
+        UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))")
+        OpenPage("Customers\ShowCustomersTable.html")
+        ChoosePanel("TableRows")
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 ChooseTable(wizard, "Customers")
+                                 Dim fields As ListBox = wizard.Controls.Find("lbxSelectedFields", True).OfType(Of ListBox)().First()
+                                 fields.SelectedIndex = -1
+                                 fields.SelectedIndex = Enumerable.Range(0, fields.Items.Count).First(Function(i) fields.Items(i).ToString().EndsWith("City"))
+                                 CType(fields.Parent.Controls.Find("btnRemove", True)(0), Button).PerformClick()
+                                 CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                             End Sub)
+
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        _form.miFile_Save.PerformClick()
+
+        Dim html As String = IO.File.ReadAllText(layout)
+        Assert.Contains("NAME=""Name""", html)
+        Assert.DoesNotContain("NAME=""City""", html)
+        Assert.DoesNotContain("CityLabel", html)
+    End Sub
+
+    ' The application's database Shop (DatabaseShop in its Web.config) made anew with the tables
+    ' of those statements ({0} the database).
+    Private Sub UseShopDatabase(ByVal ParamArray tables As String())
+        _database = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Query("CREATE DATABASE " & _database)
+        For Each sql As String In tables
+            Query(String.Format(sql, _database))
+        Next
+        IO.File.WriteAllText(IO.Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" & Security.SecurityElement.Escape(TestDatabases.MySqlConnection("DatabaseShop", _database).ToConfigurationString()) & """ /></appSettings></configuration>")
+    End Sub
+
+    ' In the panel wizard: Next to its Tables step, the table added, Next to its Fields step.
+    Private Shared Sub ChooseTable(ByVal wizard As Form, ByVal table As String)
+        CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+        Dim tables As DatabaseTableSelection = wizard.Controls.Find("DatabaseTableSelection1", True).OfType(Of DatabaseTableSelection)().First()
+        tables.tvAvailableTables.SelectedNode = tables.tvAvailableTables.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Tables").Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = table)
+        tables.btnAdd.PerformClick()
+        CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
     End Sub
 
     ' Issue 43, File > New > Page with "Launch the panel wizard" ticked: once the page is written,

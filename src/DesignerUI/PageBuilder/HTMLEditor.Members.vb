@@ -83,6 +83,10 @@ Namespace DesignerUI.PageBuilder
             Dim page As New PageInfo(_fullFilePath)
             Dim isFirstPanel As Boolean = True
             Dim openRecords As New Stack
+            ' A table panel's field labels stand in its header, before its GEN:TABLE tag; its
+            ' record starts at them.
+            Dim headerLabels As New ArrayList
+            Dim tableHeaders As New ArrayList
 
             For Each obj As Object In LookupList()
                 Dim item As BaseItem = CType(obj, BaseItem)
@@ -108,8 +112,10 @@ Namespace DesignerUI.PageBuilder
                     Dim queryDef As ComponentDefinitionTypes.QueryDefinition = Nothing
                     GetSortOrder(name, defaultSortOrder, secondarySortOrder)
                     GetQueryDef(name, queryDef)
-                    Dim record As RecordInfo = page.CreateRecord(name, If(ComponentBinding.IsCompositorExisting(name), ComponentBinding.GetCompositor(name).GetAttribute("PanelType"), ""), _fullFilePath, item.ID, tableName, item, False, isFirstPanel, queryDef, defaultSortOrder, secondarySortOrder, ComponentBinding)
+                    Dim record As RecordInfo = page.CreateRecord(name, If(ComponentBinding.IsCompositorExisting(name), ComponentBinding.GetCompositor(name).GetAttribute("PanelType"), ""), _fullFilePath, If(headerLabels.Count > 0, CType(headerLabels(0), BaseItem).ID, item.ID), tableName, item, False, isFirstPanel, queryDef, defaultSortOrder, secondarySortOrder, ComponentBinding)
                     record.CanHaveMultipleRecords = (item.TagName = "GEN:TABLE")
+                    If headerLabels.Count > 0 Then tableHeaders.Add(New Object() {record, headerLabels.ToArray()})
+                    headerLabels.Clear()
                     isFirstPanel = False
                     openRecords.Push(record)
                 ElseIf openRecords.Count > 0 Then
@@ -136,8 +142,24 @@ Namespace DesignerUI.PageBuilder
                         page.AddToMasterDictionary(name)
                     End If
                 Else
+                    If item.TagName = "GEN:FIELDLABEL" Then headerLabels.Add(item)
                     page.AddToMasterDictionary(name)
                 End If
+            Next
+
+            ' A header label names its field, or is the label of a field value by its name.
+            For Each header As Object() In tableHeaders
+                Dim record As RecordInfo = CType(header(0), RecordInfo)
+                For Each label As HTMLItem In CType(header(1), Object())
+                    Dim fieldName As String = ""
+                    GetFieldName(label.Attribute("NAME"), fieldName)
+                    Dim i As Integer = 0
+                    Do While fieldName = "" AndAlso Not IsNothing(record.GetFieldValue(i))
+                        If String.Compare(PanelBuilder.GetFieldLabelName(record.GetFieldValue(i).Name), label.Attribute("NAME"), True) = 0 Then fieldName = record.GetFieldValue(i).FieldName
+                        i += 1
+                    Loop
+                    record.CreateFieldLabel(label.Attribute("NAME"), record.TableAlias, fieldName, label, False)
+                Next
             Next
 
             page.Initializing = False

@@ -106,7 +106,7 @@ Namespace Designer
         ''' <summary>
         ''' The compositors of a record or table panel in the page's definition, naming what its tags
         ''' show: the Title (title), the RecordFields or TableRows panel (its table and kind), each
-        ''' field's label (its name) and value (its field; a text box where the panel edits or
+        ''' field's label (its name) and value (its table and field; a text box where the panel edits or
         ''' adds), the SaveButton, and a table panel's Pagination.
         ''' </summary>
         Friend Shared Sub AddPanelCompositors(ByVal definition As ComponentDefinition, ByVal panelProps As PanelProperties, ByVal title As String)
@@ -134,6 +134,7 @@ Namespace Designer
                 group.CreateOrUpdatePassthroughAttribute("Text", field.FieldName)
                 definition.AddCompositor(GetFieldLabelName(name), group)
                 group = New ComponentAttributeGroup(GetFieldValueName(name), "FieldValue")
+                group.CreateOrUpdateAttribute("Table", panelProps.TablePropsList.TableDef.GetTableName())
                 group.CreateOrUpdateAttribute("Field", field.FieldName)
                 If editable Then
                     group.CreateOrUpdateAttribute("FieldDisplayStyle", "TextBox")
