@@ -84,9 +84,9 @@ Namespace DesignerUI.PageBuilder
             Dim isFirstPanel As Boolean = True
             Dim openRecords As New Stack
             ' A table panel's field labels stand in its header, before its GEN:TABLE tag; its
-            ' record starts at them.
+            ' record starts at them. Labels that name no field are joined to their fields last.
             Dim headerLabels As New ArrayList
-            Dim tableHeaders As New ArrayList
+            Dim labels As New ArrayList
 
             For Each obj As Object In LookupList()
                 Dim item As BaseItem = CType(obj, BaseItem)
@@ -114,7 +114,9 @@ Namespace DesignerUI.PageBuilder
                     GetQueryDef(name, queryDef)
                     Dim record As RecordInfo = page.CreateRecord(name, If(ComponentBinding.IsCompositorExisting(name), ComponentBinding.GetCompositor(name).GetAttribute("PanelType"), ""), _fullFilePath, If(headerLabels.Count > 0, CType(headerLabels(0), BaseItem).ID, item.ID), tableName, item, False, isFirstPanel, queryDef, defaultSortOrder, secondarySortOrder, ComponentBinding)
                     record.CanHaveMultipleRecords = (item.TagName = "GEN:TABLE")
-                    If headerLabels.Count > 0 Then tableHeaders.Add(New Object() {record, headerLabels.ToArray()})
+                    For Each label As BaseItem In headerLabels
+                        labels.Add(New Object() {record, label})
+                    Next
                     headerLabels.Clear()
                     isFirstPanel = False
                     openRecords.Push(record)
@@ -139,6 +141,7 @@ Namespace DesignerUI.PageBuilder
                         End Select
                     End If
                     If IsNothing(created) Then
+                        If item.TagName = "GEN:FIELDLABEL" AndAlso fieldName = "" Then labels.Add(New Object() {record, item})
                         page.AddToMasterDictionary(name)
                     End If
                 Else
@@ -147,19 +150,18 @@ Namespace DesignerUI.PageBuilder
                 End If
             Next
 
-            ' A header label names its field, or is the label of a field value by its name.
-            For Each header As Object() In tableHeaders
-                Dim record As RecordInfo = CType(header(0), RecordInfo)
-                For Each label As HTMLItem In CType(header(1), Object())
-                    Dim fieldName As String = ""
-                    GetFieldName(label.Attribute("NAME"), fieldName)
-                    Dim i As Integer = 0
-                    Do While fieldName = "" AndAlso Not IsNothing(record.GetFieldValue(i))
-                        If String.Compare(PanelBuilder.GetFieldLabelName(record.GetFieldValue(i).Name), label.Attribute("NAME"), True) = 0 Then fieldName = record.GetFieldValue(i).FieldName
-                        i += 1
-                    Loop
-                    record.CreateFieldLabel(label.Attribute("NAME"), record.TableAlias, fieldName, label, False)
-                Next
+            ' Such a label names its field, or is the label of a field value by its name.
+            For Each pair As Object() In labels
+                Dim record As RecordInfo = CType(pair(0), RecordInfo)
+                Dim label As HTMLItem = CType(pair(1), HTMLItem)
+                Dim fieldName As String = ""
+                GetFieldName(label.Attribute("NAME"), fieldName)
+                Dim i As Integer = 0
+                Do While fieldName = "" AndAlso Not IsNothing(record.GetFieldValue(i))
+                    If String.Compare(PanelBuilder.GetFieldLabelName(record.GetFieldValue(i).Name), label.Attribute("NAME"), True) = 0 Then fieldName = record.GetFieldValue(i).FieldName
+                    i += 1
+                Loop
+                record.CreateFieldLabel(label.Attribute("NAME"), record.TableAlias, fieldName, label, False)
             Next
 
             page.Initializing = False
