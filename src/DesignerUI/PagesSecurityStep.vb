@@ -230,6 +230,9 @@ Partial Public Class PagesSecurityStep
                     hitTestInfo.Column = columnCheckbox AndAlso _
                     hitTestInfo.Type = System.Windows.Forms.DataGrid.HitTestType.Cell Then
                 ' clicked in a cell of the selected column so toggle value and we are done.
+                ' The column's edit is dropped first: Mono's bool column keeps the value its edit began
+                ' with and would write it back over this one when the edit ends.
+                dgPages.EndEdit(dgPages.TableStyles("Pages").GridColumnStyles(columnCheckbox), hitTestInfo.Row, True)
                 dgPages(hitTestInfo.Row, columnCheckbox) = Not CType(dgPages(hitTestInfo.Row, columnCheckbox), Boolean)
             ElseIf hitTestInfo.Row >= 0 AndAlso hitTestInfo.Row < currencyManager.Count AndAlso _
                     hitTestInfo.Column = columnNonCheckbox Then
