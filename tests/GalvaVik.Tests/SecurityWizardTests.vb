@@ -104,62 +104,12 @@ Public Class SecurityWizardTests
         End Try
     End Sub
 
-    ' A database table of users and no roles: on the Pages step "Signed-in users" can be clicked
-    ' (the wizard has no roles table there), and Set and Finish write it into the selected page.
+    ' A database table of users and no roles: on the Pages step one click on a page's box ticks it,
+    ' as a user clicks it (the mouse is on the box and the grid gets the button's down and up);
+    ' "Signed-in users" can be clicked (the wizard has no roles table there); Set, pressed as a
+    ' user presses it (the grid loses the focus), and Finish write it into that page.
     <Fact>
     Public Sub SignedInUsersCanBeChosenWithoutARolesTable()
-        Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
-        Dim app As String = TempFolder()
-        Dim messages As New List(Of String)
-        Dim connection As BaseClasses.Configuration.DatabaseConnection = TestDatabases.MySqlConnection("DatabaseShop", database)
-        ExecuteSql(Nothing, "CREATE DATABASE " & database)
-        ExecuteSql(database, "CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))")
-        Dim layout As String = ShopWithUnbuiltPage(app, connection)
-        Dim failure As String = Nothing
-        Using form As New Main.MainForm(New String() {})
-            Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
-            form.Show()
-            form.objTreeView.RefreshRoot("")
-            WalkSecurityWizard(form, messages, Sub(wizard)
-                                                   Try
-                                                       Dim securityStep As SecurityModeStep = CType(wizard.GetCurrentStep(), SecurityModeStep)
-                                                       securityStep.rbtnRoleBasedSecurity.Checked = True
-                                                       securityStep.rbtnNoneRoles.Checked = True
-                                                       Dim nextButton As Button = CType(wizard.WizardNextButton, Button)
-                                                       Do
-                                                           ChooseUsersAndRolesTables(wizard)
-                                                           Dim pagesStep As PagesSecurityStep = TryCast(wizard.GetCurrentStep(), PagesSecurityStep)
-                                                           If pagesStep IsNot Nothing Then
-                                                               pagesStep.chkSelectAll.Checked = True
-                                                               ' Clicked as a user would: a greyed button is not taken (.NET's PerformClick asks CanSelect; Mono's does not).
-                                                               If pagesStep.SecuritySettings1.rbtnSignedIn.CanSelect Then pagesStep.SecuritySettings1.rbtnSignedIn.PerformClick()
-                                                               pagesStep.btnSet.PerformClick()
-                                                           End If
-                                                           If Not nextButton.Enabled Then Exit Do
-                                                           nextButton.PerformClick()
-                                                       Loop Until TypeOf wizard.GetCurrentStep() Is RBSFinishStep
-                                                       CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
-                                                   Catch ex As Exception
-                                                       failure = ex.ToString()
-                                                   End Try
-                                               End Sub)
-        End Using
-        Try
-            Assert.True(failure Is Nothing, failure)
-            Assert.Empty(messages)
-            Assert.Contains("LoginRequired=""NOT_ANONYMOUS""", File.ReadAllText(layout))
-        Finally
-            SessionState.Remove("AppDirectory")
-            ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & database)
-            Directory.Delete(app, True)
-        End Try
-    End Sub
-
-    ' One click on a page's box on the Pages step ticks it, as a user clicks it (the mouse is on the
-    ' box and the grid gets the button's down and up); Set with "Signed-in users", pressed as a user
-    ' presses it (the grid loses the focus), and Finish write it into that page.
-    <Fact>
-    Public Sub OneClickOnAPageBoxTicksItForSet()
         Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
         Dim app As String = TempFolder()
         Dim messages As New List(Of String)
@@ -196,7 +146,8 @@ Public Class SecurityWizardTests
                                                            If pagesStep IsNot Nothing Then
                                                                Dim box As Drawing.Rectangle = pagesStep.dgPages.GetCellBounds(1, 0)
                                                                click(pagesStep.dgPages, New Drawing.Point(box.X + box.Width \ 2, box.Y + box.Height \ 2))
-                                                               pagesStep.SecuritySettings1.rbtnSignedIn.PerformClick()
+                                                               ' A greyed button is not taken (.NET's PerformClick asks CanSelect; Mono's does not).
+                                                               If pagesStep.SecuritySettings1.rbtnSignedIn.CanSelect Then pagesStep.SecuritySettings1.rbtnSignedIn.PerformClick()
                                                                click(pagesStep.btnSet, New Drawing.Point(5, 5))
                                                            End If
                                                            If Not nextButton.Enabled Then Exit Do
