@@ -24,7 +24,7 @@ Public Class JobsAppTests
 
     Private ReadOnly _database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
 
-    Private Shared Sub Execute(ByVal sql As String)
+    Friend Shared Sub Execute(ByVal sql As String)
         Using connection As New MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik")
             connection.Open()
             Using command As New MySqlCommand(sql, connection)

@@ -693,13 +693,22 @@ Public Class BuiltPagesTests
     End Sub
 
     ' Issue 46: a Show Table page of a Visual Basic application on a table of 25 rows shows its
-    ' first 10 rows, and its Next button the rows 11 to 20.
+    ' first 10 rows, and its Next button the rows 11 to 20, also once the page was edited in the
+    ' page editor (its footer deleted in Page Panels) and saved.
     <Fact>
     Public Sub ShowTableShowsTenRowsAPageAndNextTheNextTen()
         For i As Integer = 3 To 25
             Query("INSERT INTO " & _database & ".Customers (Name, City) VALUES ('Customer " & i & "', 'Oslo')")
         Next
-        RunWithPage("ShowTable", System.Management.CodeLanguage.VB)
+        RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
+                                                                        _form.HandleRefreshTree()
+                                                                        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+                                                                        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\ShowCustomersTable.html")
+                                                                        Dim panels As TreeView = _form.objPageConfigurator.PageTree
+                                                                        panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "PageFooter")
+                                                                        _form.miEdit_Delete.PerformClick()
+                                                                        _form.miFile_Save.PerformClick()
+                                                                    End Sub)
         Dim rows As Func(Of String, String()) = Function(html) Text.RegularExpressions.Regex.Matches(html, "Customer \d+|Alice Archer|Bob Baker").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
         Assert.Equal(10, rows(New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")).Length)
         Assert.Equal(Enumerable.Range(11, 10).Select(Function(i) "Customer " & i).ToArray(), rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"NextPageButton", "Next"}})))

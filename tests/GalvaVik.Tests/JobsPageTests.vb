@@ -30,7 +30,7 @@ Public Class JobsPageTests
             SessionState.Remove("AppShortName")
             IO.Directory.Delete(_app, True)
         End If
-        If _database IsNot Nothing Then Query("DROP DATABASE IF EXISTS " & _database)
+        If _database IsNot Nothing Then JobsAppTests.Execute("DROP DATABASE IF EXISTS " & _database)
     End Sub
 
     ' Job 9: with a page open on its Design tab but no page editor, Edit > Select All goes to the
@@ -493,7 +493,7 @@ Public Class JobsPageTests
         BuildOrdersTablePage()
         _database = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
         For Each sql As String In New String() {"CREATE DATABASE " & _database, "CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))"}
-            Query(sql)
+            JobsAppTests.Execute(sql)
         Next
         IO.File.WriteAllText(IO.Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" & Security.SecurityElement.Escape(TestDatabases.MySqlConnection("DatabaseShop", _database).ToConfigurationString()) & """ /></appSettings></configuration>")
         OpenOrdersTablePage()
@@ -587,15 +587,6 @@ Public Class JobsPageTests
         ' In Design Mode: a Live Preview would start the development web server.
         If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
         _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Orders\OrdersTable.html")
-    End Sub
-
-    Private Shared Sub Query(ByVal sql As String)
-        Using connection As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik")
-            connection.Open()
-            Using command As New MySql.Data.MySqlClient.MySqlCommand(sql, connection)
-                command.ExecuteNonQuery()
-            End Using
-        End Using
     End Sub
 
     ' Chooses the open page's panel of that name in the Page Panels pane, as a click on it does.

@@ -634,7 +634,7 @@ Namespace DesignerUI.PageBuilder
 				Me._forcePageInfoRebuild = True
 				Dim pageInfo As PageInfo = Me.GetPageInfo()
 				If Not IsNothing(pageInfo) Then
-					PanelBinder.CleanCompositors(pageInfo.MasterDictionary, Me._componentBinding)
+					PanelBinder.CleanCompositors(pageInfo.MasterDictionary, Me._componentBinding, Me._fullFilePath)
 				End If
 				Dim fileHTML As String = Me.LayoutHTML()
 

@@ -771,7 +771,7 @@ Partial Public Class HTMLEditor
             If deletedTags AndAlso InvariantUCase(recentSelect.TagName).StartsWith(InvariantUCase("GEN")) Then
                 Dim ipi As PageInfo = GetPageInfo()
                 If Not IsNothing(ipi) Then
-                    PanelBinder.CleanCompositors(ipi.MasterDictionary, _componentBinding)
+                    PanelBinder.CleanCompositors(ipi.MasterDictionary, _componentBinding, _fullFilePath)
                 End If
             End If
 

@@ -2,6 +2,8 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Globalization
+Imports System.IO
+Imports System.Text.RegularExpressions
 Imports GalvaVik.Designer.ComponentDefinitions
 
 Namespace DesignerUI.PageBuilder
@@ -39,18 +41,29 @@ Namespace DesignerUI.PageBuilder
 
         ''' <summary>
         ''' Drops the compositors whose tag is no longer on the page: those whose name is not in
-        ''' the page's dictionary of GEN tag names (kept in upper case).
+        ''' the page's dictionary of GEN tag names (kept in upper case), nor in the Layout (relative
+        ''' to the page's layout at layoutPath) of a compositor kept, as a table's Pagination.
         ''' </summary>
-        Public Shared Sub CleanCompositors(ByVal masterDictionary As Hashtable, ByVal cbf As ComponentDefinition)
+        Public Shared Sub CleanCompositors(ByVal masterDictionary As Hashtable, ByVal cbf As ComponentDefinition, ByVal layoutPath As String)
             If IsNothing(masterDictionary) OrElse IsNothing(cbf) Then
                 Return
             End If
+            Dim names As New Hashtable(masterDictionary)
+            For Each compositor As ComponentAttributeGroup In cbf.GetCompositors()
+                Dim layout As String = compositor.GetAttribute("Layout")
+                If layout = "" OrElse Not names.ContainsKey(compositor.GetAttribute("Name").ToUpper(CultureInfo.InvariantCulture)) Then Continue For
+                layout = Path.Combine(Path.GetDirectoryName(layoutPath), layout.Replace("\"c, Path.DirectorySeparatorChar))
+                If Not File.Exists(layout) Then Continue For
+                For Each tag As Match In Regex.Matches(File.ReadAllText(layout), "<GEN:\w+\s+NAME\s*=\s*""([^""]+)""", RegexOptions.IgnoreCase)
+                    names(tag.Groups(1).Value.ToUpper(CultureInfo.InvariantCulture)) = True
+                Next
+            Next
             For Each compositor As ComponentAttributeGroup In cbf.GetCompositors()
                 If Not compositor.IsAttributePresent("Name") Then
                     Continue For
                 End If
                 Dim name As String = compositor.GetAttribute("Name")
-                If name <> "" AndAlso Not masterDictionary.ContainsKey(name.ToUpper(CultureInfo.InvariantCulture)) Then
+                If name <> "" AndAlso Not names.ContainsKey(name.ToUpper(CultureInfo.InvariantCulture)) Then
                     cbf.RemoveCompositor(name)
                 End If
             Next
