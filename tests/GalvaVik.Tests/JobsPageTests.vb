@@ -30,7 +30,7 @@ Public Class JobsPageTests
             SessionState.Remove("AppShortName")
             IO.Directory.Delete(_app, True)
         End If
-        If _database IsNot Nothing Then Query("DROP DATABASE IF EXISTS " & _database)
+        If _database IsNot Nothing Then JobsAppTests.Execute("DROP DATABASE IF EXISTS " & _database)
     End Sub
 
     ' Job 9: with a page open on its Design tab but no page editor, Edit > Select All goes to the
@@ -545,9 +545,9 @@ Public Class JobsPageTests
     ' of those statements ({0} the database).
     Private Sub UseShopDatabase(ByVal ParamArray tables As String())
         _database = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
-        Query("CREATE DATABASE " & _database)
+        JobsAppTests.Execute("CREATE DATABASE " & _database)
         For Each sql As String In tables
-            Query(String.Format(sql, _database))
+            JobsAppTests.Execute(String.Format(sql, _database))
         Next
         IO.File.WriteAllText(IO.Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" & Security.SecurityElement.Escape(TestDatabases.MySqlConnection("DatabaseShop", _database).ToConfigurationString()) & """ /></appSettings></configuration>")
     End Sub
@@ -632,15 +632,6 @@ Public Class JobsPageTests
         ' In Design Mode: a Live Preview would start the development web server.
         If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
         _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Orders\OrdersTable.html")
-    End Sub
-
-    Private Shared Sub Query(ByVal sql As String)
-        Using connection As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik")
-            connection.Open()
-            Using command As New MySql.Data.MySqlClient.MySqlCommand(sql, connection)
-                command.ExecuteNonQuery()
-            End Using
-        End Using
     End Sub
 
     ' Chooses the open page's panel of that name in the Page Panels pane, as a click on it does.

@@ -104,8 +104,10 @@ Public Class SecurityWizardTests
         End Try
     End Sub
 
-    ' A database table of users and no roles: on the Pages step "Signed-in users" can be clicked
-    ' (the wizard has no roles table there), and Set and Finish write it into the selected page.
+    ' A database table of users and no roles: on the Pages step one click on a page's box ticks it,
+    ' as a user clicks it (the mouse is on the box and the grid gets the button's down and up);
+    ' "Signed-in users" can be clicked (the wizard has no roles table there); Set, pressed as a
+    ' user presses it (the grid loses the focus), and Finish write it into that page.
     <Fact>
     Public Sub SignedInUsersCanBeChosenWithoutARolesTable()
         Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
@@ -115,7 +117,19 @@ Public Class SecurityWizardTests
         ExecuteSql(Nothing, "CREATE DATABASE " & database)
         ExecuteSql(database, "CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))")
         Dim layout As String = ShopWithUnbuiltPage(app, connection)
+        ' A second page, listed first (EditOrders.aspx), so the box clicked is not the grid's current cell.
+        File.Copy(layout, Path.Combine(app, "Orders", "EditOrders.html"))
+        File.WriteAllText(Path.Combine(app, "Orders", "EditOrders.xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""EditOrders"" Layout=""Orders\EditOrders.html"" Type=""Page"" /></ComponentDefinition>")
         Dim failure As String = Nothing
+        Dim wndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim click As Action(Of Control, Drawing.Point) = Sub(target, point)
+                                                              Cursor.Position = target.PointToScreen(point)
+                                                              Application.DoEvents()
+                                                              Dim position As New IntPtr((point.Y << 16) Or point.X)
+                                                              wndProc.Invoke(target, New Object() {Message.Create(target.Handle, &H201, New IntPtr(1), position)})
+                                                              wndProc.Invoke(target, New Object() {Message.Create(target.Handle, &H202, IntPtr.Zero, position)})
+                                                              Application.DoEvents()
+                                                          End Sub
         Using form As New Main.MainForm(New String() {})
             Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
             form.Show()
@@ -130,10 +144,11 @@ Public Class SecurityWizardTests
                                                            ChooseUsersAndRolesTables(wizard)
                                                            Dim pagesStep As PagesSecurityStep = TryCast(wizard.GetCurrentStep(), PagesSecurityStep)
                                                            If pagesStep IsNot Nothing Then
-                                                               pagesStep.chkSelectAll.Checked = True
-                                                               ' Clicked as a user would: a greyed button is not taken (.NET's PerformClick asks CanSelect; Mono's does not).
+                                                               Dim box As Drawing.Rectangle = pagesStep.dgPages.GetCellBounds(1, 0)
+                                                               click(pagesStep.dgPages, New Drawing.Point(box.X + box.Width \ 2, box.Y + box.Height \ 2))
+                                                               ' A greyed button is not taken (.NET's PerformClick asks CanSelect; Mono's does not).
                                                                If pagesStep.SecuritySettings1.rbtnSignedIn.CanSelect Then pagesStep.SecuritySettings1.rbtnSignedIn.PerformClick()
-                                                               pagesStep.btnSet.PerformClick()
+                                                               click(pagesStep.btnSet, New Drawing.Point(5, 5))
                                                            End If
                                                            If Not nextButton.Enabled Then Exit Do
                                                            nextButton.PerformClick()
