@@ -550,6 +550,10 @@ Public Class JobsPageTests
             JobsAppTests.Execute(String.Format(sql, _database))
         Next
         IO.File.WriteAllText(IO.Path.Combine(_app, "Web.config"), "<configuration><appSettings><add key=""DatabaseShop"" value=""" & Security.SecurityElement.Escape(TestDatabases.MySqlConnection("DatabaseShop", _database).ToConfigurationString()) & """ /></appSettings></configuration>")
+        ' As the program does when a user opens the application (DesignerContext): its schema
+        ' cache and its linked tables are read anew, not kept from an application opened before.
+        Schema.ApplicationCache.Reset()
+        SchemaManagement.Common.LoadLinkedTables()
     End Sub
 
     ' In the panel wizard: Next to its Tables step, the table added, Next to its Fields step.
