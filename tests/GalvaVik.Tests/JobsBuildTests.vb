@@ -685,9 +685,17 @@ Public Class BuiltPagesTests
         End Using
     End Function
 
+    ' The City label bound to its field, as the Table Panel Wizard's Finish binds a field's label
+    ' (BindFieldLabel), still shows its text, not the field's value.
     <Fact>
     Public Sub ShowTableListsTheRowsUnderTheFieldNames()
-        RunWithPage("ShowTable")
+        RunWithPage("ShowTable", beforeRun:=Sub()
+                                                Dim cbf As String = FileManager.GetCBFFilePath(Path.Combine(_app, "Customers", "ShowCustomersTable.html"))
+                                                Dim definition As New ComponentDefinitions.ComponentDefinition(cbf)
+                                                definition.CreateOrUpdateCompositorAttribute("CityLabel", "Table", "Customers")
+                                                definition.CreateOrUpdateCompositorAttribute("CityLabel", "Field", "City")
+                                                definition.PrintToFile(cbf)
+                                            End Sub)
         Dim html As String = New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")
         Assert.Matches("(?s)>\s*Customers\s*<.*>Name<.*>City<.*Alice Archer.*Oslo.*Bob Baker.*Bergen", html)
     End Sub

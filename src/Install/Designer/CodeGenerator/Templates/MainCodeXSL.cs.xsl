@@ -4,7 +4,7 @@
      gClassType: "base" or "safe" limits the control declarations to that class.
      A page's controls are declared from its markup by ASP.NET (PageControls lists them); a page
      with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
-     shows the rows of its table in the controls of its fields (the compositors with a Field), a
+     shows the rows of its table in the controls of its fields (its FieldValue compositors with a Field), a
      table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
      page size buttons), and its SaveButton adds the record or writes the changes. A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
@@ -108,7 +108,7 @@
       </xsl:choose>
       <xsl:text>        }&#10;&#10;</xsl:text>
       <xsl:text>        private void ReadValues(System.Web.UI.Control container, </xsl:text><xsl:value-of select="$record"/><xsl:text> record)&#10;        {&#10;</xsl:text>
-      <xsl:for-each select="../Compositor[@Field]">
+      <xsl:for-each select="../Compositor[@Field][@Type = 'FieldValue']">
         <xsl:text>            ReadValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>
       </xsl:for-each>
       <xsl:text>        }&#10;&#10;</xsl:text>
@@ -119,7 +119,7 @@
       <xsl:text>            if (text != record.GetValue(column).ToString()) record.SetString(text, column);&#10;        }&#10;&#10;</xsl:text>
     </xsl:if>
     <xsl:text>        private void ShowValues(System.Web.UI.Control container, </xsl:text><xsl:value-of select="$record"/><xsl:text> record)&#10;        {&#10;</xsl:text>
-    <xsl:for-each select="../Compositor[@Field]">
+    <xsl:for-each select="../Compositor[@Field][@Type = 'FieldValue']">
       <xsl:text>            ShowValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>
     </xsl:for-each>
     <xsl:text>        }&#10;&#10;</xsl:text>

@@ -3,7 +3,7 @@
      gMode: Page, PageControls, UserControl, UserControlControls or IUserControl.
      A page's controls are declared from its markup by ASP.NET (PageControls lists them); a page
      with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
-     shows the rows of its table in the controls of its fields (the compositors with a Field), a
+     shows the rows of its table in the controls of its fields (its FieldValue compositors with a Field), a
      table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
      page size buttons), and its SaveButton adds the record or writes the changes. A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
@@ -105,7 +105,7 @@
       </xsl:choose>
       <xsl:text>        End Sub&#10;&#10;</xsl:text>
       <xsl:text>        Private Sub ReadValues(ByVal container As System.Web.UI.Control, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
-      <xsl:for-each select="../Compositor[@Field]">
+      <xsl:for-each select="../Compositor[@Field][@Type = 'FieldValue']">
         <xsl:text>            ReadValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
       </xsl:for-each>
       <xsl:text>        End Sub&#10;&#10;</xsl:text>
@@ -116,7 +116,7 @@
       <xsl:text>            If text &lt;&gt; record.GetValue(column).ToString() Then record.SetString(text, column)&#10;        End Sub&#10;&#10;</xsl:text>
     </xsl:if>
     <xsl:text>        Private Sub ShowValues(ByVal container As System.Web.UI.Control, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
-    <xsl:for-each select="../Compositor[@Field]">
+    <xsl:for-each select="../Compositor[@Field][@Type = 'FieldValue']">
       <xsl:text>            ShowValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
     </xsl:for-each>
     <xsl:text>        End Sub&#10;&#10;</xsl:text>
