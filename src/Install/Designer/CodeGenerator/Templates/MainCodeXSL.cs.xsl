@@ -66,10 +66,10 @@
         <xsl:choose>
           <xsl:when test="$pager">
             <xsl:text>            if (IsPostBack &amp;&amp; !IsValid) return;&#10;            int size = int.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text);&#10;</xsl:text>
-            <xsl:text>            pageIndex = Math.Max(0, Math.Min(pageIndex, </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size) - 1));&#10;</xsl:text>
+            <xsl:text>            int pages = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size);&#10;            pageIndex = Math.Max(0, Math.Min(pageIndex, pages - 1));&#10;</xsl:text>
             <xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size);&#10;</xsl:text>
             <xsl:text>            ViewState["PageIndex"] = pageIndex;&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString();&#10;</xsl:text>
-            <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size).ToString();&#10;</xsl:text>
+            <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = pages.ToString();&#10;</xsl:text>
           </xsl:when>
           <xsl:otherwise><xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords();&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>

@@ -62,10 +62,10 @@
         <xsl:choose>
           <xsl:when test="$pager">
             <xsl:text>            If IsPostBack AndAlso Not IsValid Then Return&#10;            Dim size As Integer = Integer.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text)&#10;</xsl:text>
-            <xsl:text>            pageIndex = System.Math.Max(0, System.Math.Min(pageIndex, </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size) - 1))&#10;</xsl:text>
+            <xsl:text>            Dim pages As Integer = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size)&#10;            pageIndex = System.Math.Max(0, System.Math.Min(pageIndex, pages - 1))&#10;</xsl:text>
             <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size)&#10;</xsl:text>
             <xsl:text>            ViewState("PageIndex") = pageIndex&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString()&#10;</xsl:text>
-            <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size).ToString()&#10;</xsl:text>
+            <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = pages.ToString()&#10;</xsl:text>
           </xsl:when>
           <xsl:otherwise><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords()&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
