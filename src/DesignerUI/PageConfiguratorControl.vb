@@ -1011,17 +1011,6 @@ Partial Friend Class PageConfiguratorControl
         IsEditMode = sender Is EditButton
     End Sub
 
-    ''' <summary>
-    ''' The panel of the selected page-tree node; Nothing when the page itself or nothing is
-    ''' selected.
-    ''' </summary>
-    Private Function SelectedPanel() As PanelControl
-        If PageTree.SelectedNode Is Nothing Then
-            Return Nothing
-        End If
-        Return TryCast(PageTree.SelectedNode.Tag, PanelControl)
-    End Function
-
 #End Region
 
 #Region "Configure controls"

@@ -54,7 +54,7 @@ Namespace DesignerUI.PageBuilder
                 If layout = "" OrElse Not names.ContainsKey(compositor.GetAttribute("Name").ToUpper(CultureInfo.InvariantCulture)) Then Continue For
                 layout = Path.Combine(Path.GetDirectoryName(layoutPath), layout.Replace("\"c, Path.DirectorySeparatorChar))
                 If Not File.Exists(layout) Then Continue For
-                For Each tag As Match In Regex.Matches(File.ReadAllText(layout), "<GEN:\w+\s+NAME\s*=\s*""([^""]+)""", RegexOptions.IgnoreCase)
+                For Each tag As Match In Regex.Matches(File.ReadAllText(layout), Designer.PanelBuilder.GenTagNamePattern, RegexOptions.IgnoreCase)
                     names(tag.Groups(1).Value.ToUpper(CultureInfo.InvariantCulture)) = True
                 Next
             Next

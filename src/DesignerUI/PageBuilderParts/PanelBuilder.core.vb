@@ -14,6 +14,9 @@ Namespace Designer
         ''' </summary>
         Private Const ControlTagPattern As String = "<GEN:CONTROL\s+NAME\s*=\s*""{0}""\s*/>"
 
+        ''' <summary>The GEN tags of a layout, the name of each in the first group.</summary>
+        Friend Const GenTagNamePattern As String = "<GEN:\w+\s+NAME\s*=\s*""([^""]+)"""
+
         Private ReadOnly _templatePath As String
         Private ReadOnly _fieldNames As New List(Of String)
 
@@ -32,7 +35,7 @@ Namespace Designer
             If panelProps.TablePropsList IsNot Nothing Then
                 Dim names As New PageDefinition()
                 names.SetUniqueNameList(CType(panelProps.MasterDictionary.Clone(), Hashtable))
-                For Each control As Match In Regex.Matches(GetPlaceHolderHTML(""), "<GEN:\w+\s+NAME\s*=\s*""([^""]+)""", RegexOptions.IgnoreCase)
+                For Each control As Match In Regex.Matches(GetPlaceHolderHTML(""), GenTagNamePattern, RegexOptions.IgnoreCase)
                     names.ResolveText(control.Groups(1).Value)
                 Next
                 For Each field As TableProperties In panelProps.TablePropsList
