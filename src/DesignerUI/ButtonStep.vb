@@ -403,7 +403,7 @@ Partial Public Class ButtonStep
         ' but Checked is then False and the handler exits.
         If Not _supressButtonSelectionEvents _
           AndAlso cbxAddButton.Checked _
-          AndAlso PageBuilderWizardDialog.Instance.record(Designer.PanelTemplate.ButtonActionTypes.AddButton) _
+          AndAlso PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.AddButton) _
           AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
             cbxAddButton.Checked = False
         End If
@@ -412,7 +412,7 @@ Partial Public Class ButtonStep
     Private Sub cbxNewButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbxNewButton.CheckedChanged
         If Not _supressButtonSelectionEvents _
             AndAlso cbxNewButton.Checked _
-            AndAlso PageBuilderWizardDialog.Instance.record(Designer.PanelTemplate.ButtonActionTypes.NewButton) _
+            AndAlso PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.NewButton) _
             AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
             cbxNewButton.Checked = False
         End If
@@ -423,7 +423,7 @@ Partial Public Class ButtonStep
             ' The primary-key warning is skipped only when the user has declined the rebuild. If
             ' no rebuild prompt is needed, or the user accepts it, the key check still runs. A
             ' missing TableDefinition skips the key check entirely.
-            If PageBuilderWizardDialog.Instance.record(Designer.PanelTemplate.ButtonActionTypes.EditButton) _
+            If PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.EditButton) _
                     AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
 
                 cbxEditButton.Checked = False
@@ -440,7 +440,7 @@ Partial Public Class ButtonStep
     Private Sub cbxDeleteButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbxDeleteButton.CheckedChanged
         If Not _supressButtonSelectionEvents AndAlso cbxDeleteButton.Checked Then
 
-            If PageBuilderWizardDialog.Instance.record(Designer.PanelTemplate.ButtonActionTypes.DeleteButton) _
+            If PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.DeleteButton) _
                         AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
 
                 cbxDeleteButton.Checked = False
@@ -457,7 +457,7 @@ Partial Public Class ButtonStep
     Private Sub cbxExportButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbxExportButton.CheckedChanged
         If Not _supressButtonSelectionEvents _
             AndAlso cbxExportButton.Checked _
-            AndAlso PageBuilderWizardDialog.Instance.record(Designer.PanelTemplate.ButtonActionTypes.ExportButton) _
+            AndAlso PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.ExportButton) _
             AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
             cbxExportButton.Checked = False
         End If
@@ -467,7 +467,7 @@ Partial Public Class ButtonStep
         ' This handler does not test _supressButtonSelectionEvents, so it also runs while
         ' InitializeButtonSelections checks the OK box.
         If cbxOKButton.Checked _
-            AndAlso PageBuilderWizardDialog.Instance.record(Designer.PanelTemplate.ButtonActionTypes.OKButton) _
+            AndAlso PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.OKButton) _
             AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
             cbxOKButton.Checked = False
         End If
@@ -476,7 +476,7 @@ Partial Public Class ButtonStep
     Private Sub cbxCancelButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbxCancelButton.CheckedChanged
         If Not _supressButtonSelectionEvents _
             AndAlso cbxCancelButton.Checked _
-            AndAlso PageBuilderWizardDialog.Instance.record(Designer.PanelTemplate.ButtonActionTypes.CancelButton) _
+            AndAlso PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.CancelButton) _
             AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
             cbxCancelButton.Checked = False
         End If
@@ -485,7 +485,7 @@ Partial Public Class ButtonStep
     Private Sub cbxSaveButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbxSaveButton.CheckedChanged
         If Not _supressButtonSelectionEvents _
             AndAlso cbxSaveButton.Checked _
-            AndAlso PageBuilderWizardDialog.Instance.record(Designer.PanelTemplate.ButtonActionTypes.SaveButton) _
+            AndAlso PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.SaveButton) _
             AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
             cbxSaveButton.Checked = False
         End If
@@ -497,7 +497,7 @@ Partial Public Class ButtonStep
     Private Sub cbxSaveTableButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbxSaveTableButton.CheckedChanged
         If Not _supressButtonSelectionEvents _
             AndAlso cbxSaveTableButton.Checked _
-            AndAlso PageBuilderWizardDialog.Instance.record(Designer.PanelTemplate.ButtonActionTypes.SaveButton) _
+            AndAlso PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.SaveButton) _
             AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
             cbxSaveTableButton.Checked = False
         End If

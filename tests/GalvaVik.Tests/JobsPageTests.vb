@@ -541,6 +541,45 @@ Public Class JobsPageTests
         Assert.DoesNotContain("CityLabel", html)
     End Sub
 
+    ' Issue 43: on the panel wizard's Buttons step, ticking a button asks once whether the panel may
+    ' be rebuilt for it and, answered Yes, keeps the tick.
+    <Fact>
+    Public Sub PanelWizardButtonsStepKeepsATickedButtonOnceItsRebuildIsAllowed()
+        BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>")
+        UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY)")
+        OpenPage("Customers\ShowCustomersTable.html")
+        ChoosePanel("TableRows")
+        Dim questions As New List(Of String)
+        Dim ticked As Object = Nothing
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 ChooseTable(wizard, "Customers")
+                                 CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 Dim box As CheckBox = wizard.Controls.Find("cbxNewButton", True).OfType(Of CheckBox)().First()
+                                 Using yes As New Timer()
+                                     yes.Interval = 200
+                                     AddHandler yes.Tick, Sub()
+                                                              For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToArray()
+                                                                  questions.Add(open.Text)
+                                                                  open.DialogResult = DialogResult.Yes
+                                                              Next
+                                                          End Sub
+                                     yes.Start()
+                                     Try
+                                         box.Checked = True
+                                         ticked = box.Checked
+                                     Catch ex As Exception
+                                         ticked = ex.Message
+                                     End Try
+                                 End Using
+                             End Sub)
+
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+
+        Assert.Equal(True, ticked)
+        Assert.Equal(New String() {"Rebuild Panel"}, questions)
+    End Sub
+
     ' The application's database Shop (DatabaseShop in its Web.config) made anew with the tables
     ' of those statements ({0} the database).
     Private Sub UseShopDatabase(ByVal ParamArray tables As String())
