@@ -35,6 +35,7 @@ Partial Public Class PageBuilderBaseWizard
 		Me.bottomPanel.Controls.SetChildIndex(Me.cancel, 0)
 		Me.bottomPanel.Controls.SetChildIndex(Me.finish, 0)
 		Me.bottomPanel.Controls.SetChildIndex(Me.help, 0)
+		Me.ClientSize = New System.Drawing.Size(928, 595)
 		Me.Name = "PageBuilderBaseWizard"
 	End Sub
 

@@ -32,6 +32,7 @@ Namespace DesignerUI
             '
             Me.pnlStepDescription.Controls.Add(Me.userDescriptionTip)
             Me.pnlStepDescription.Name = "pnlStepDescription"
+            Me.pnlStepDescription.Size = New System.Drawing.Size(568, 16)
             Me.pnlStepDescription.Controls.SetChildIndex(Me.lblStepDescription, 0)
             Me.pnlStepDescription.Controls.SetChildIndex(Me.userDescriptionTip, 0)
             '
@@ -69,6 +70,7 @@ Namespace DesignerUI
             '
             Me.Controls.Add(Me.DatabaseServerSelection1)
             Me.Name = "PageBuilderDatabaseServerStep"
+            Me.Size = New System.Drawing.Size(568, 368)
             Me.NextStep = "TablesStep"
             Me.StepDescription = "Select a database server."
             Me.StepTitle = "Database Servers"

@@ -610,6 +610,37 @@ Public Class JobsPageTests
         Assert.Equal(written, IO.File.ReadAllText(layout))
     End Sub
 
+    ' Issue 43: the Table Panel Wizard's window holds its steps: every step's name in the
+    ' breadcrumb strip, left of the logo, and every control of its Database Servers step (the
+    ' server types, the connection and help texts, the Add buttons) inside the step.
+    <Fact>
+    Public Sub TablePanelWizardShowsEveryStepNameAndItsDatabaseServersStepWhole()
+        BuildOrdersTablePage()
+        OpenOrdersTablePage()
+        ChoosePanel("TableRows")
+        Dim cut As New List(Of String)
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 Dim strip As Control = wizard.Controls.Find("breadCrumbPanel", True)(0)
+                                 Dim logo As PictureBox = strip.Controls.OfType(Of PictureBox)().First()
+                                 cut.AddRange(From crumb In strip.Controls.OfType(Of TSWizards.BreadCrumb)() Where crumb.Right > logo.Left Select crumb.Text)
+                                 Dim shownStep As Control = CType(wizard, PageBuilderBaseWizard).CurrentStep
+                                 Dim stepArea As Drawing.Rectangle = shownStep.RectangleToScreen(shownStep.ClientRectangle)
+                                 Dim controls As New Queue(Of Control)(shownStep.Controls.Cast(Of Control)())
+                                 While controls.Count > 0
+                                     Dim c As Control = controls.Dequeue()
+                                     If Not c.Visible Then Continue While
+                                     If Not stepArea.Contains(c.Parent.RectangleToScreen(c.Bounds)) Then cut.Add(c.Name)
+                                     For Each child As Control In c.Controls
+                                         controls.Enqueue(child)
+                                     Next
+                                 End While
+                             End Sub)
+
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+
+        Assert.Empty(cut)
+    End Sub
+
     ' Runs act on the Table or Record Panel Wizard (its dialog and hosted wizard) once its first
     ' step is shown; the dialog is closed afterwards if act left it open.
     Private Shared Sub WhenPanelWizardShown(ByVal act As Action(Of PageBuilderWizardDialog, Form))
