@@ -236,9 +236,9 @@ Public Class JobsPageTests
     End Sub
 
     ' File > New > Panel on the page of the layout (Nothing: a page OrdersPage of the open
-    ' application), selected in the Application Explorer: a Show Record panel chosen and Finish.
-    ' Returns the layout.
-    Private Function AddShowRecordPanelByMenu(ByVal layout As String) As String
+    ' application), selected in the Application Explorer: a panel of that kind (Show Record unless
+    ' told) chosen and Finish. Returns the layout.
+    Private Function AddShowRecordPanelByMenu(ByVal layout As String, Optional ByVal kind As String = "ShowRecord") As String
         If layout Is Nothing Then
             OpenApplication()
             IO.Directory.CreateDirectory(IO.Path.Combine(_app, "Orders"))
@@ -257,7 +257,7 @@ Public Class JobsPageTests
                                     If dialog Is Nothing OrElse Not dialog.Visible Then Return
                                     Dim wizard As AddPanelWizard = dialog.Controller
                                     Dim kinds As TreeView = wizard.SelectionStep.PanelCreationTreeControl
-                                    kinds.SelectedNode = kinds.Nodes(0).Nodes(0).Nodes(1)
+                                    kinds.SelectedNode = kinds.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = kind)
                                     For Each button As String In New String() {"next", "next", "finish"}
                                         CType(wizard.Controls.Find(button, True)(0), Button).PerformClick()
                                     Next
@@ -539,6 +539,46 @@ Public Class JobsPageTests
         Assert.Contains("NAME=""Name""", html)
         Assert.DoesNotContain("NAME=""City""", html)
         Assert.DoesNotContain("CityLabel", html)
+    End Sub
+
+    ' Issue 43: on ShowCustomersTable with a Show Table panel added by File › New › Panel, Page
+    ' Panels › Panel Wizard… on its TableRows1, with table Orders added and Finish, leaves the
+    ' page's component definition binding the Orders fields to that panel.
+    <Fact>
+    Public Sub PanelWizardFinishBindsTheOrdersFieldsToAPanelAddedByNewPanel()
+        Dim layout As String = BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
+            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>")
+        UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))", "CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))")
+        AddShowRecordPanelByMenu(layout, "ShowTable")
+        ChoosePanel("TableRows1")
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 ChooseTable(wizard, "Orders")
+                                 CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                             End Sub)
+        ' The panel has no fields yet: adding the table rebuilds it, as the user agrees.
+        Dim rebuild As New Timer()
+        rebuild.Interval = 300
+        AddHandler rebuild.Tick, Sub()
+                                     For Each question As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = "Rebuild Panel").ToArray()
+                                         question.DialogResult = DialogResult.Yes
+                                     Next
+                                 End Sub
+        rebuild.Start()
+        Try
+            _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        Finally
+            rebuild.Dispose()
+        End Try
+        _form.miFile_Save.PerformClick()
+
+        Dim binding As New ComponentDefinitions.ComponentDefinition()
+        binding.FromStrXml(IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+        Assert.Equal("Orders", binding.GetCompositor("TableRows1").GetAttribute("Table"))
+        For Each field As String() In {New String() {"OrderID", "OrderID"}, New String() {"CustomerID1", "CustomerID"}, New String() {"Amount", "Amount"}}
+            Assert.Equal("Orders", binding.GetCompositor(field(0)).GetAttribute("Table"))
+            Assert.Equal(field(1), binding.GetCompositor(field(0)).GetAttribute("Field"))
+            Assert.Equal("TableRows1", binding.GetCompositor(field(0)).GetAttribute("InsideControl"))
+        Next
     End Sub
 
     ' The application's database Shop (DatabaseShop in its Web.config) made anew with the tables

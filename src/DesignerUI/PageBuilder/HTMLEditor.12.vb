@@ -575,6 +575,18 @@ Namespace DesignerUI.PageBuilder
                                         End Select
                                     Next i
                                     ReloadHTML(bufferArray.ToString)
+                                    ' A placeholder's rebuilt panel is bound as the wizard chose it: its
+                                    ' table, its fields and their labels.
+                                    If record.IsPlaceHolder Then
+                                        Dim binder As New CBFEditor(Me._componentBinding, record)
+                                        binder.UpdateRecord(record)
+                                        For i = 0 To 9999
+                                            Dim fieldValue As FieldValueInfo = record.GetFieldValueByOrder(i)
+                                            If IsNothing(fieldValue) Then Exit For
+                                            binder.AddFieldValue(fieldValue)
+                                            If Not IsNothing(record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName)) Then binder.AddFieldLabel(record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName))
+                                        Next i
+                                    End If
                                     If needsNewFilterList.Count > 0 AndAlso errorInfo.Success Then
                                         Dim schema As XmlTableDefinition = record.TableDefinition
                                         Dim name As String = recordName

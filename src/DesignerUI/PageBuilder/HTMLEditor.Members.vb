@@ -104,7 +104,12 @@ Namespace DesignerUI.PageBuilder
                 End If
 
                 Dim name As String = CType(item, HTMLItem).Attribute("NAME")
-                If isPanel Then
+                ' A panel the Add Panel Wizard added holds its rows as a placeholder until the panel
+                ' wizard builds them: a GEN:CONTROL of a Table or Record compositor.
+                Dim panelKind As String = ""
+                If item.TagName = "GEN:CONTROL" AndAlso Not IsNothing(ComponentBinding) AndAlso ComponentBinding.IsCompositorExisting(name) Then panelKind = ComponentBinding.GetCompositor(name).GetAttribute("Type")
+                Dim isPlaceHolder As Boolean = (panelKind = "Table" OrElse panelKind = "Record")
+                If isPanel OrElse isPlaceHolder Then
                     Dim tableName As String = ""
                     Dim defaultSortOrder As String = ""
                     Dim secondarySortOrder As String = ""
@@ -113,13 +118,14 @@ Namespace DesignerUI.PageBuilder
                     GetSortOrder(name, defaultSortOrder, secondarySortOrder)
                     GetQueryDef(name, queryDef)
                     Dim record As RecordInfo = page.CreateRecord(name, If(ComponentBinding.IsCompositorExisting(name), ComponentBinding.GetCompositor(name).GetAttribute("PanelType"), ""), _fullFilePath, If(headerLabels.Count > 0, CType(headerLabels(0), BaseItem).ID, item.ID), tableName, item, False, isFirstPanel, queryDef, defaultSortOrder, secondarySortOrder, ComponentBinding)
-                    record.CanHaveMultipleRecords = (item.TagName = "GEN:TABLE")
+                    record.CanHaveMultipleRecords = (item.TagName = "GEN:TABLE" OrElse panelKind = "Table")
+                    record.IsPlaceHolder = isPlaceHolder
                     For Each label As BaseItem In headerLabels
                         labels.Add(New Object() {record, label})
                     Next
                     headerLabels.Clear()
                     isFirstPanel = False
-                    openRecords.Push(record)
+                    If Not isPlaceHolder Then openRecords.Push(record)
                 ElseIf openRecords.Count > 0 Then
                     ' Fields, labels and filters belong to the innermost open panel, when they
                     ' are bound to its table (one that names no table is bound to the panel's).

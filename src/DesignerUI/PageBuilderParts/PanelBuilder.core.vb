@@ -45,16 +45,17 @@ Namespace Designer
         End Sub
 
         ''' <summary>
-        ''' A builder of the panel of record: its template (PanelPath) and the columns of its
-        ''' table. The component definition and the schema manager do not change the markup.
+        ''' A builder of the panel of record: its template (PanelPath) and the fields the record
+        ''' shows, under their names on the page. The component definition and the schema manager
+        ''' do not change the markup.
         ''' </summary>
         Friend Sub New(ByVal record As RecordInfo, ByVal definition As ComponentDefinition, ByVal schemaMgr As SchemaManagement.SchemaManager)
             _templatePath = record.PanelPath
-            If record.TableDefinition IsNot Nothing Then
-                For Each column As Schema.ColumnDefinition In record.TableDefinition.GetColumns()
-                    _fieldNames.Add(column.FieldName)
-                Next
-            End If
+            Dim i As Integer = 0
+            Do While record.GetFieldValueByOrder(i) IsNot Nothing
+                _fieldNames.Add(record.GetFieldValueByOrder(i).Name)
+                i += 1
+            Loop
         End Sub
 
         ''' <summary>
@@ -64,9 +65,18 @@ Namespace Designer
         ''' </summary>
         Friend Function GetHTML() As String
             Dim html As String = ReadTemplate()
-            html = ReplaceControlTag(html, "RecordFields", RecordFieldsHtml())
-            html = ReplaceControlTag(html, "TableRows", TableRowsHtml())
+            html = ReplaceControlTag(html, "RecordFields", RecordFieldsHtml("RecordFields"))
+            html = ReplaceControlTag(html, "TableRows", TableRowsHtml("TableRows"))
             Return html
+        End Function
+
+        ''' <summary>
+        ''' The markup that takes the place of record's placeholder (the rows of a panel the Add
+        ''' Panel Wizard added): a table panel (GEN:TABLE) or record panel (GEN:RECORD) of the
+        ''' placeholder's name, holding the record's fields.
+        ''' </summary>
+        Friend Function GetPlaceHolderPanelHTML(ByVal record As RecordInfo) As String
+            Return If(record.CanHaveMultipleRecords, TableRowsHtml(record.Name), RecordFieldsHtml(record.Name))
         End Function
 
         ''' <summary>
@@ -240,9 +250,9 @@ Namespace Designer
             Return Regex.Replace(html, String.Format(ControlTagPattern, controlName), content.Replace("$", "$$"), RegexOptions.IgnoreCase)
         End Function
 
-        Private Function RecordFieldsHtml() As String
+        Private Function RecordFieldsHtml(ByVal name As String) As String
             Dim html As New StringBuilder()
-            html.Append("<GEN:RECORD NAME=""RecordFields""><table cellpadding=""0"" cellspacing=""0"">")
+            html.Append("<GEN:RECORD NAME=""").Append(name).Append("""><table cellpadding=""0"" cellspacing=""0"">")
             For Each fieldName As String In _fieldNames
                 html.Append("<tr><td class=""fieldLabel"">").Append(LabelTag(fieldName)).Append("</td>")
                 html.Append("<td class=""fieldValue"">").Append(ValueTag(fieldName)).Append("</td></tr>")
@@ -251,13 +261,13 @@ Namespace Designer
             Return html.ToString()
         End Function
 
-        Private Function TableRowsHtml() As String
+        Private Function TableRowsHtml(ByVal name As String) As String
             Dim html As New StringBuilder()
             html.Append("<table cellpadding=""0"" cellspacing=""0""><tr>")
             For Each fieldName As String In _fieldNames
                 html.Append("<th class=""fieldLabel"">").Append(LabelTag(fieldName)).Append("</th>")
             Next
-            html.Append("</tr><GEN:TABLE NAME=""TableRows""><tr>")
+            html.Append("</tr><GEN:TABLE NAME=""").Append(name).Append("""><tr>")
             For Each fieldName As String In _fieldNames
                 html.Append("<td class=""fieldValue"">").Append(ValueTag(fieldName)).Append("</td>")
             Next
