@@ -578,6 +578,7 @@ Public Class JobsPageTests
             Assert.Equal("Orders", binding.GetCompositor(field(0)).GetAttribute("Table"))
             Assert.Equal(field(1), binding.GetCompositor(field(0)).GetAttribute("Field"))
             Assert.Equal("TableRows1", binding.GetCompositor(field(0)).GetAttribute("InsideControl"))
+            Assert.Equal("%ISD_DEFAULT%Orders%" & field(1), binding.GetCompositorPassthroughAttribute(field(0) & "Label", "Text"))
         Next
     End Sub
 

@@ -45,7 +45,8 @@ Namespace DesignerUI.PageBuilder
 
         ''' <summary>
         ''' The label of column: a sort link (FieldSort) that sorts recordName's table when
-        ''' hyperlink is set, else plain text (Literal). labelText, when given, replaces the text.
+        ''' hyperlink is set, else plain text (Literal). labelText, when given, replaces the text; a
+        ''' label with no text shows the column's name (the generator's default label token).
         ''' </summary>
         Public Sub BindFieldLabel(ByVal name As String, ByVal recordName As String, ByVal layoutName As String, ByVal hyperlink As Boolean, ByVal labelText As String, ByVal column As Designer.Schema.ColumnDefinition, ByVal insideControl As String, ByVal insideItemTemplate As Boolean)
             If hyperlink Then
@@ -57,6 +58,8 @@ Namespace DesignerUI.PageBuilder
             SetLayout(name, layoutName)
             If labelText IsNot Nothing Then
                 _cdfComponent.CreateOrUpdateCompositorPassthroughAttribute(name, "Text", labelText)
+            ElseIf Not _cdfComponent.GetCompositor(name).IsPassthroughAttributePresent("Text") Then
+                _cdfComponent.CreateOrUpdateCompositorPassthroughAttribute(name, "Text", Designer.TableDefinition2.DefaultToken & column.TableAliasName & "%" & column.UniqueName)
             End If
             If hyperlink AndAlso recordName IsNot Nothing AndAlso recordName.Trim() <> "" Then
                 CompositorHelper.CreateProducerConsumerBindings(name, "FieldLabel", recordName, "Table", False, _cdfComponent)

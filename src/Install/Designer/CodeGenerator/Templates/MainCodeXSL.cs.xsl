@@ -39,7 +39,7 @@
         <xsl:if test="Self/EventBinding"><xsl:text>, BaseClasses.IEventConsumer, BaseClasses.IEventProducer</xsl:text></xsl:if>
         <xsl:text>&#10;    {&#10;</xsl:text>
         <xsl:if test="$gMode != 'Page'"><xsl:apply-templates select="Compositor" mode="declare"/></xsl:if>
-        <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Type = 'Table' or @Type = 'Record'][1]" mode="data"/></xsl:if>
+        <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Type = 'Table' or @Type = 'Record'][1] | Compositor[@Type = 'Table' or @Type = 'Record'][position() &gt; 1][@Type = 'Table']" mode="data"/></xsl:if>
         <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Name = 'OKButton'][@PanelType = 'Sign In' or @PanelType = 'Sign Out']" mode="signIn"/></xsl:if>
         <xsl:if test="Self/EventBinding">
           <xsl:text>&#10;        public </xsl:text><xsl:value-of select="$gClassName"/><xsl:text>()&#10;        {&#10;            this.Init += new System.EventHandler(this.Me_Init);&#10;        }&#10;</xsl:text>
@@ -54,15 +54,27 @@
     <xsl:variable name="table" select="gen:TableClass(@Table)"/>
     <xsl:variable name="panel" select="gen:Identifier(@Name)"/>
     <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
-    <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton']"/>
-    <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table']"/>
+    <!-- The page's first panel has its save button and pagination; a table panel after it (one
+         added by File > New > Panel) shows all its rows, in methods named after it. Each panel
+         shows its own fields: those inside it, and the first those inside no other panel. -->
+    <xsl:variable name="first" select="not(preceding-sibling::Compositor[@Type = 'Table' or @Type = 'Record'])"/>
+    <xsl:variable name="n"><xsl:if test="not($first)"><xsl:value-of select="$panel"/></xsl:if></xsl:variable>
+    <xsl:variable name="fields" select="../Compositor[@Field][@Type = 'FieldValue'][@InsideControl = current()/@Name or ($first and not(@InsideControl = ../Compositor[@Type = 'Table' or @Type = 'Record']/@Name))]"/>
+    <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton'][$first]"/>
+    <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
-    <xsl:text>        protected override void OnLoad(EventArgs e)&#10;        {&#10;            base.OnLoad(e);&#10;            if (IsPostBack) return;&#10;</xsl:text>
+    <xsl:if test="$first">
+      <xsl:text>        protected override void OnLoad(EventArgs e)&#10;        {&#10;            base.OnLoad(e);&#10;            if (IsPostBack) return;&#10;</xsl:text>
+      <xsl:for-each select="following-sibling::Compositor[@Type = 'Table']"><xsl:text>            ShowRows</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>(0);&#10;</xsl:text></xsl:for-each>
+    </xsl:if>
     <xsl:choose>
       <xsl:when test="@Type = 'Table'">
         <xsl:if test="$pager"><xsl:text>            </xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text = "</xsl:text><xsl:value-of select="Passthrough[@Name = 'PageSize']"/><xsl:text>";&#10;</xsl:text></xsl:if>
-        <xsl:text>            ShowRows(0);&#10;        }&#10;&#10;</xsl:text>
-        <xsl:text>        // The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        private void ShowRows(int pageIndex)&#10;        {&#10;</xsl:text>
+        <xsl:choose>
+          <xsl:when test="$first"><xsl:text>            ShowRows(0);&#10;        }&#10;&#10;</xsl:text></xsl:when>
+          <xsl:otherwise><xsl:text>&#10;</xsl:text></xsl:otherwise>
+        </xsl:choose>
+        <xsl:text>        // The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        private void ShowRows</xsl:text><xsl:value-of select="$n"/><xsl:text>(int pageIndex)&#10;        {&#10;</xsl:text>
         <xsl:choose>
           <xsl:when test="$pager">
             <xsl:text>            if (IsPostBack &amp;&amp; !IsValid) return;&#10;            int size = int.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text);&#10;</xsl:text>
@@ -75,7 +87,7 @@
         </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records;&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind();&#10;</xsl:text>
         <xsl:text>            string[] keys = new string[records.Length];&#10;            for (int i = 0; i &lt; records.Length; i++)&#10;            {&#10;</xsl:text>
-        <xsl:text>                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], (</xsl:text><xsl:value-of select="$record"/><xsl:text>)records[i]);&#10;</xsl:text>
+        <xsl:text>                ShowValues</xsl:text><xsl:value-of select="$n"/><xsl:text>(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], (</xsl:text><xsl:value-of select="$record"/><xsl:text>)records[i]);&#10;</xsl:text>
         <xsl:text>                keys[i] = ((</xsl:text><xsl:value-of select="$record"/><xsl:text>)records[i]).GetID().ToString();&#10;            }&#10;            ViewState["Keys"] = keys;&#10;</xsl:text>
       </xsl:when>
       <xsl:when test="not(starts-with(@PanelType, 'Add'))">
@@ -108,7 +120,7 @@
       </xsl:choose>
       <xsl:text>        }&#10;&#10;</xsl:text>
       <xsl:text>        private void ReadValues(System.Web.UI.Control container, </xsl:text><xsl:value-of select="$record"/><xsl:text> record)&#10;        {&#10;</xsl:text>
-      <xsl:for-each select="../Compositor[@Field][@Type = 'FieldValue']">
+      <xsl:for-each select="$fields">
         <xsl:text>            ReadValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>
       </xsl:for-each>
       <xsl:text>        }&#10;&#10;</xsl:text>
@@ -118,14 +130,14 @@
       <xsl:text>            string text = ((System.Web.UI.ITextControl)container.FindControl(controlId)).Text;&#10;</xsl:text>
       <xsl:text>            if (text != record.GetValue(column).ToString()) record.SetString(text, column);&#10;        }&#10;&#10;</xsl:text>
     </xsl:if>
-    <xsl:text>        private void ShowValues(System.Web.UI.Control container, </xsl:text><xsl:value-of select="$record"/><xsl:text> record)&#10;        {&#10;</xsl:text>
-    <xsl:for-each select="../Compositor[@Field][@Type = 'FieldValue']">
-      <xsl:text>            ShowValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>
+    <xsl:text>        private void ShowValues</xsl:text><xsl:value-of select="$n"/><xsl:text>(System.Web.UI.Control container, </xsl:text><xsl:value-of select="$record"/><xsl:text> record)&#10;        {&#10;</xsl:text>
+    <xsl:for-each select="$fields">
+      <xsl:text>            ShowValue</xsl:text><xsl:value-of select="$n"/><xsl:text>(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>
     </xsl:for-each>
     <xsl:text>        }&#10;&#10;</xsl:text>
-    <xsl:text>        private static void ShowValue(System.Web.UI.Control container, string controlId, </xsl:text><xsl:value-of select="$record"/><xsl:text> record, string field)&#10;        {&#10;</xsl:text>
-    <xsl:text>            ((System.Web.UI.ITextControl)container.FindControl(controlId)).Text = record.GetValue(Column(field)).ToString();&#10;        }&#10;&#10;</xsl:text>
-    <xsl:text>        private static GalvaVik.Base.Data.BaseColumn Column(string field)&#10;        {&#10;</xsl:text>
+    <xsl:text>        private static void ShowValue</xsl:text><xsl:value-of select="$n"/><xsl:text>(System.Web.UI.Control container, string controlId, </xsl:text><xsl:value-of select="$record"/><xsl:text> record, string field)&#10;        {&#10;</xsl:text>
+    <xsl:text>            ((System.Web.UI.ITextControl)container.FindControl(controlId)).Text = record.GetValue(Column</xsl:text><xsl:value-of select="$n"/><xsl:text>(field)).ToString();&#10;        }&#10;&#10;</xsl:text>
+    <xsl:text>        private static GalvaVik.Base.Data.BaseColumn Column</xsl:text><xsl:value-of select="$n"/><xsl:text>(string field)&#10;        {&#10;</xsl:text>
     <xsl:text>            return (GalvaVik.Base.Data.BaseColumn)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.TableDefinition.ColumnList.GetByAnyName(field);&#10;        }&#10;</xsl:text>
   </xsl:template>
 

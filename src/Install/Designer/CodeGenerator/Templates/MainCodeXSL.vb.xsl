@@ -38,7 +38,7 @@
         <xsl:if test="Self/EventBinding"><xsl:text>        Implements BaseClasses.IEventConsumer, BaseClasses.IEventProducer&#10;</xsl:text></xsl:if>
         <xsl:text>&#10;</xsl:text>
         <xsl:if test="$gMode != 'Page'"><xsl:apply-templates select="Compositor" mode="declare"/></xsl:if>
-        <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Type = 'Table' or @Type = 'Record'][1]" mode="data"/></xsl:if>
+        <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Type = 'Table' or @Type = 'Record'][1] | Compositor[@Type = 'Table' or @Type = 'Record'][position() &gt; 1][@Type = 'Table']" mode="data"/></xsl:if>
         <xsl:if test="$gMode = 'Page'"><xsl:apply-templates select="Compositor[@Name = 'OKButton'][@PanelType = 'Sign In' or @PanelType = 'Sign Out']" mode="signIn"/></xsl:if>
         <xsl:value-of select="gen:EventHookup(Self/EventBinding, Self/@Name, 'VB')"/>
         <xsl:text>    End Class&#10;End Namespace&#10;</xsl:text>
@@ -50,15 +50,27 @@
     <xsl:variable name="table" select="gen:TableClass(@Table)"/>
     <xsl:variable name="panel" select="gen:Identifier(@Name)"/>
     <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
-    <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton']"/>
-    <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table']"/>
+    <!-- The page's first panel has its save button and pagination; a table panel after it (one
+         added by File > New > Panel) shows all its rows, in methods named after it. Each panel
+         shows its own fields: those inside it, and the first those inside no other panel. -->
+    <xsl:variable name="first" select="not(preceding-sibling::Compositor[@Type = 'Table' or @Type = 'Record'])"/>
+    <xsl:variable name="n"><xsl:if test="not($first)"><xsl:value-of select="$panel"/></xsl:if></xsl:variable>
+    <xsl:variable name="fields" select="../Compositor[@Field][@Type = 'FieldValue'][@InsideControl = current()/@Name or ($first and not(@InsideControl = ../Compositor[@Type = 'Table' or @Type = 'Record']/@Name))]"/>
+    <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton'][$first]"/>
+    <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
-    <xsl:text>        Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)&#10;            MyBase.OnLoad(e)&#10;            If IsPostBack Then Return&#10;</xsl:text>
+    <xsl:if test="$first">
+      <xsl:text>        Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)&#10;            MyBase.OnLoad(e)&#10;            If IsPostBack Then Return&#10;</xsl:text>
+      <xsl:for-each select="following-sibling::Compositor[@Type = 'Table']"><xsl:text>            ShowRows</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>(0)&#10;</xsl:text></xsl:for-each>
+    </xsl:if>
     <xsl:choose>
       <xsl:when test="@Type = 'Table'">
         <xsl:if test="$pager"><xsl:text>            </xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text = "</xsl:text><xsl:value-of select="Passthrough[@Name = 'PageSize']"/><xsl:text>"&#10;</xsl:text></xsl:if>
-        <xsl:text>            ShowRows(0)&#10;        End Sub&#10;&#10;</xsl:text>
-        <xsl:text>        ' The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        Private Sub ShowRows(ByVal pageIndex As Integer)&#10;</xsl:text>
+        <xsl:choose>
+          <xsl:when test="$first"><xsl:text>            ShowRows(0)&#10;        End Sub&#10;&#10;</xsl:text></xsl:when>
+          <xsl:otherwise><xsl:text>&#10;</xsl:text></xsl:otherwise>
+        </xsl:choose>
+        <xsl:text>        ' The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        Private Sub ShowRows</xsl:text><xsl:value-of select="$n"/><xsl:text>(ByVal pageIndex As Integer)&#10;</xsl:text>
         <xsl:choose>
           <xsl:when test="$pager">
             <xsl:text>            If IsPostBack AndAlso Not IsValid Then Return&#10;            Dim size As Integer = Integer.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text)&#10;</xsl:text>
@@ -71,7 +83,7 @@
         </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind()&#10;</xsl:text>
         <xsl:text>            Dim keys(records.Length - 1) As String&#10;            For i As Integer = 0 To records.Length - 1&#10;</xsl:text>
-        <xsl:text>                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), CType(records(i), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;</xsl:text>
+        <xsl:text>                ShowValues</xsl:text><xsl:value-of select="$n"/><xsl:text>(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), CType(records(i), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;</xsl:text>
         <xsl:text>                keys(i) = CType(records(i), </xsl:text><xsl:value-of select="$record"/><xsl:text>).GetID().ToString()&#10;            Next&#10;            ViewState("Keys") = keys&#10;</xsl:text>
       </xsl:when>
       <xsl:when test="not(starts-with(@PanelType, 'Add'))">
@@ -105,7 +117,7 @@
       </xsl:choose>
       <xsl:text>        End Sub&#10;&#10;</xsl:text>
       <xsl:text>        Private Sub ReadValues(ByVal container As System.Web.UI.Control, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
-      <xsl:for-each select="../Compositor[@Field][@Type = 'FieldValue']">
+      <xsl:for-each select="$fields">
         <xsl:text>            ReadValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
       </xsl:for-each>
       <xsl:text>        End Sub&#10;&#10;</xsl:text>
@@ -115,14 +127,14 @@
       <xsl:text>            Dim text As String = CType(container.FindControl(controlId), System.Web.UI.ITextControl).Text&#10;</xsl:text>
       <xsl:text>            If text &lt;&gt; record.GetValue(column).ToString() Then record.SetString(text, column)&#10;        End Sub&#10;&#10;</xsl:text>
     </xsl:if>
-    <xsl:text>        Private Sub ShowValues(ByVal container As System.Web.UI.Control, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
-    <xsl:for-each select="../Compositor[@Field][@Type = 'FieldValue']">
-      <xsl:text>            ShowValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
+    <xsl:text>        Private Sub ShowValues</xsl:text><xsl:value-of select="$n"/><xsl:text>(ByVal container As System.Web.UI.Control, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
+    <xsl:for-each select="$fields">
+      <xsl:text>            ShowValue</xsl:text><xsl:value-of select="$n"/><xsl:text>(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
     </xsl:for-each>
     <xsl:text>        End Sub&#10;&#10;</xsl:text>
-    <xsl:text>        Private Shared Sub ShowValue(ByVal container As System.Web.UI.Control, ByVal controlId As String, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>, ByVal field As String)&#10;</xsl:text>
-    <xsl:text>            CType(container.FindControl(controlId), System.Web.UI.ITextControl).Text = record.GetValue(GetColumn(field)).ToString()&#10;        End Sub&#10;&#10;</xsl:text>
-    <xsl:text>        Private Shared Function GetColumn(ByVal field As String) As GalvaVik.Base.Data.BaseColumn&#10;</xsl:text>
+    <xsl:text>        Private Shared Sub ShowValue</xsl:text><xsl:value-of select="$n"/><xsl:text>(ByVal container As System.Web.UI.Control, ByVal controlId As String, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>, ByVal field As String)&#10;</xsl:text>
+    <xsl:text>            CType(container.FindControl(controlId), System.Web.UI.ITextControl).Text = record.GetValue(GetColumn</xsl:text><xsl:value-of select="$n"/><xsl:text>(field)).ToString()&#10;        End Sub&#10;&#10;</xsl:text>
+    <xsl:text>        Private Shared Function GetColumn</xsl:text><xsl:value-of select="$n"/><xsl:text>(ByVal field As String) As GalvaVik.Base.Data.BaseColumn&#10;</xsl:text>
     <xsl:text>            Return CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.TableDefinition.ColumnList.GetByAnyName(field), GalvaVik.Base.Data.BaseColumn)&#10;        End Function&#10;</xsl:text>
   </xsl:template>
 
