@@ -318,7 +318,7 @@ Partial Public Class FieldsStep
                 ' here would change SelectedNodes while it is being enumerated.
                 selectedNodes.Add(selectedNode)
                 tableDef = CType(selectedNode.Tag, DatabaseTable)
-                CurrentWizardDialog.InsertColumnDef(tableDef.TableName, selectedNode.Text, tableDef.TableAlias, orderNumber)
+                CurrentWizardDialog.InsertColumnDef(tableDef.TableName, selectedNode.Text, tableDef.TableAlias, If(orderNumber >= 0, orderNumber + 1, -1))
                 If orderNumber >= 0 Then
                     orderNumber += 1
                 End If

@@ -470,6 +470,7 @@ Public Class JobsPageTests
     <Fact>
     Public Sub PanelWizardItemOpensTheTablePanelWizardOnTheChosenPanel()
         BuildOrdersTablePage()
+        UseShopDatabase("CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))")
         OpenOrdersTablePage()
         ChoosePanel("TableRows")
         Dim wizard As Form = Nothing
@@ -486,9 +487,9 @@ Public Class JobsPageTests
     End Sub
 
     ' Issue 43: on a page of the application's database, Page Panels › Panel Wizard… on its table
-    ' panel, with table Orders added on the Tables step, Finish and Save, leaves the page's saved
-    ' component definition binding the Orders fields to the panel and its saved layout holding
-    ' their tags.
+    ' panel showing Amount, with OrderID and CustomerID added after it on the Fields step, Finish
+    ' and Save, leaves the page's saved component definition binding the Orders fields to the
+    ' panel and its saved layout holding their labels and values in that order, column by column.
     <Fact>
     Public Sub PanelWizardFinishBindsTheChosenTablesFieldsToThePanel()
         Dim layout As String = BuildOrdersTablePage()
@@ -496,7 +497,14 @@ Public Class JobsPageTests
         OpenOrdersTablePage()
         ChoosePanel("TableRows")
         WhenPanelWizardShown(Sub(dialog, wizard)
-                                 ChooseTable(wizard, "Orders")
+                                 ToFieldsStep(wizard)
+                                 Dim fieldsStep As FieldsStep = CType(wizard, PageBuilderBaseWizard)._fieldsStep
+                                 Dim tree As TreeView = fieldsStep.Controls.Find("tvSelectedTables", True).OfType(Of TreeView)().First()
+                                 fieldsStep.Controls.Find("lbxSelectedFields", True).OfType(Of ListBox)().First().SelectedIndex = 0
+                                 For Each field As String In New String() {"OrderID", "CustomerID"}
+                                     tree.SelectedNode = tree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = field)
+                                     CType(fieldsStep.Controls.Find("btnAdd", True)(0), Button).PerformClick()
+                                 Next
                                  CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
                              End Sub)
 
@@ -509,13 +517,14 @@ Public Class JobsPageTests
         For Each field As String In New String() {"OrderID", "CustomerID", "Amount"}
             Assert.Equal("Orders", binding.GetCompositor(field).GetAttribute("Table"))
             Assert.Equal("TableRows", binding.GetCompositor(field).GetAttribute("InsideControl"))
-            Assert.Contains("<GEN:FieldValue Name=""" & field & """", html, StringComparison.OrdinalIgnoreCase)
         Next
+        Dim tags As String = String.Join(" ", Text.RegularExpressions.Regex.Matches(html, "<GEN:Field(?:Label|Value) Name=""(\w+)""", Text.RegularExpressions.RegexOptions.IgnoreCase).Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value))
+        Assert.Equal("AmountLabel OrderIDLabel CustomerIDLabel Amount OrderID CustomerID", tags)
     End Sub
 
-    ' Issue 43: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, with City
-    ' taken off on the Fields step, Finish and Save, takes City's value and its column label off
-    ' the saved page.
+    ' Issue 43: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable opens with its
+    ' table chosen and its fields listed in the panel's order; City taken off on the Fields step,
+    ' Finish and Save take City's value and its column label off the saved page.
     <Fact>
     Public Sub PanelWizardFinishTakesARemovedFieldAndItsLabelOffThePanel()
         Dim layout As String = BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
@@ -523,9 +532,11 @@ Public Class JobsPageTests
         UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))")
         OpenPage("Customers\ShowCustomersTable.html")
         ChoosePanel("TableRows")
+        Dim listed As String = Nothing
         WhenPanelWizardShown(Sub(dialog, wizard)
-                                 ChooseTable(wizard, "Customers")
+                                 ToFieldsStep(wizard)
                                  Dim fields As ListBox = wizard.Controls.Find("lbxSelectedFields", True).OfType(Of ListBox)().First()
+                                 listed = String.Join(" ", fields.Items.Cast(Of Object)().Select(Function(item) item.ToString().Substring(item.ToString().LastIndexOf("Customers."))))
                                  fields.SelectedIndex = -1
                                  fields.SelectedIndex = Enumerable.Range(0, fields.Items.Count).First(Function(i) fields.Items(i).ToString().EndsWith("City"))
                                  CType(fields.Parent.Controls.Find("btnRemove", True)(0), Button).PerformClick()
@@ -535,6 +546,7 @@ Public Class JobsPageTests
         _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
         _form.miFile_Save.PerformClick()
 
+        Assert.Equal("Customers.CustomerID Customers.Name Customers.City", listed)
         Dim html As String = IO.File.ReadAllText(layout)
         Assert.Contains("NAME=""Name""", html)
         Assert.DoesNotContain("NAME=""City""", html)
@@ -556,12 +568,10 @@ Public Class JobsPageTests
         SchemaManagement.Common.LoadLinkedTables()
     End Sub
 
-    ' In the panel wizard: Next to its Tables step, the table added, Next to its Fields step.
-    Private Shared Sub ChooseTable(ByVal wizard As Form, ByVal table As String)
+    ' In the panel wizard, opened on a panel with its table chosen: Next to its Tables step, Next
+    ' to its Fields step.
+    Private Shared Sub ToFieldsStep(ByVal wizard As Form)
         CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
-        Dim tables As DatabaseTableSelection = wizard.Controls.Find("DatabaseTableSelection1", True).OfType(Of DatabaseTableSelection)().First()
-        tables.tvAvailableTables.SelectedNode = tables.tvAvailableTables.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Tables").Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = table)
-        tables.btnAdd.PerformClick()
         CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
     End Sub
 
@@ -571,6 +581,7 @@ Public Class JobsPageTests
     <Fact>
     Public Sub NewPageLaunchOpensThePanelWizardOnTheNewPagesPanel()
         Dim layout As String = BuildOrdersTablePage()
+        UseShopDatabase("CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))")
         Dim written As String = IO.File.ReadAllText(layout)
         If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
         Dim closer As New Timer()

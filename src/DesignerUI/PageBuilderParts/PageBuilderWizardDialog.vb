@@ -119,6 +119,18 @@ Namespace DesignerUI
                 dialog.HTMLEditor = editor
                 dialog.CurrentPanelType = record.PanelType
                 dialog.TemplateFilePath = CommonUtils.GetDesignThemesPath(DesignerApplicationSettings.Current.Theme, If(record.CanHaveMultipleRecords, "Table_View.html", "Record.html"))
+                ' The panel's table chosen, and its fields in the panel's order, as the steps hold them
+                ' (a panel on a custom query opens with none chosen).
+                Dim definition As XmlTableDefinition = PageBuilderBaseWizardStep.GetLinkedOrUnlinkedTableDef(record.TableAlias, New DatabaseConnectionManager().GetActiveConnection())
+                If Not IsNothing(definition) AndAlso definition.Type <> Designer.Definition.TABLETYPES.VIRTUAL Then
+                    dialog.CurrentDBConnection = definition.Connection
+                    dialog.IncomingTableName = record.TableAlias
+                    dialog.AddTableName(record.TableAlias, New TableInfo(definition.Connection.DatabaseServerDisplayName, definition.Connection.DatabaseName, record.TableAlias, definition.TableName, definition.Type))
+                    For i As Integer = 0 To Integer.MaxValue
+                        If IsNothing(record.GetFieldValue(i)) Then Exit For
+                        dialog.InsertColumnDef(definition.TableName, record.GetFieldValue(i).FieldName, record.TableAlias, -1)
+                    Next
+                End If
                 If record.CanHaveMultipleRecords Then
                     dialog.Text = "Table Panel Wizard"
                     dialog.HostWizard(New TableWizard(True, ""))
@@ -263,7 +275,7 @@ Namespace DesignerUI
         ''' a place below 0 or past the end appends it. A column the table does not have is skipped.
         ''' </summary>
         Public Sub InsertColumnDef(ByVal tableName As String, ByVal columnName As String, ByVal tableAlias As String, ByVal orderNumber As Integer)
-            Dim definition As XmlTableDefinition = SchemaManager.GetCurrentlyLinkedTableDefinition(tableName)
+            Dim definition As XmlTableDefinition = PageBuilderBaseWizardStep.GetLinkedOrUnlinkedTableDef(tableName, CurrentDBConnection)
             If IsNothing(definition) Then Return
             Dim column As ColumnDefinition = definition.GetColumn(columnName, tableAlias)
             If IsNothing(column) Then column = definition.GetColumn(columnName, "")
