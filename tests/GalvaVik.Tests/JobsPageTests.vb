@@ -564,7 +564,7 @@ Public Class JobsPageTests
         Dim questions As New List(Of String)
         Dim ticked As Object = Nothing
         WhenPanelWizardShown(Sub(dialog, wizard)
-                                 ChooseTable(wizard, "Customers")
+                                 ToFieldsStep(wizard)
                                  CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
                                  CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
                                  Dim box As CheckBox = wizard.Controls.Find("cbxNewButton", True).OfType(Of CheckBox)().First()
@@ -655,6 +655,16 @@ Public Class JobsPageTests
         CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
     End Sub
 
+    ' In the panel wizard on a panel with no table yet: Next to its Tables step, the table added,
+    ' Next to its Fields step.
+    Private Shared Sub ChooseTable(ByVal wizard As Form, ByVal table As String)
+        CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+        Dim tables As DatabaseTableSelection = wizard.Controls.Find("DatabaseTableSelection1", True).OfType(Of DatabaseTableSelection)().First()
+        tables.tvAvailableTables.SelectedNode = tables.tvAvailableTables.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Tables").Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = table)
+        tables.btnAdd.PerformClick()
+        CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+    End Sub
+
     ' Issue 43, File > New > Page with "Launch the panel wizard" ticked: once the page is written,
     ' the panel wizard opens on its panel, the Table Panel Wizard on the page's table panel, not
     ' the Add Panel Wizard; its Cancel leaves the page as written.
@@ -707,6 +717,7 @@ Public Class JobsPageTests
     <Fact>
     Public Sub TablePanelWizardShowsEveryStepNameAndItsDatabaseServersStepWhole()
         BuildOrdersTablePage()
+        UseShopDatabase("CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))")
         OpenOrdersTablePage()
         ChoosePanel("TableRows")
         Dim cut As New List(Of String)
