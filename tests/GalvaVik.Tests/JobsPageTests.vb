@@ -382,15 +382,15 @@ Public Class JobsPageTests
         Return BuildShowTablePage("Orders", "OrdersTable", "<Column InternalName=""0""><columnName>Amount</columnName><columnType>Number</columnType></Column>")
     End Function
 
-    ' The Show Table page of a table with those columns, in the open application's page style, as
-    ' File > New > Page builds it under pageName, or the Application Wizard under its own name
-    ' (ShowOrdersTable) when pageName is Nothing. Returns its layout.
-    Private Function BuildShowTablePage(ByVal table As String, ByVal pageName As String, ByVal columns As String) As String
+    ' The Show Table page (or the page of that kind) of a table with those columns, in the open
+    ' application's page style, as File > New > Page builds it under pageName, or the Application
+    ' Wizard under its own name (ShowOrdersTable) when pageName is Nothing. Returns its layout.
+    Private Function BuildShowTablePage(ByVal table As String, ByVal pageName As String, ByVal columns As String, Optional ByVal kind As String = "ShowTable") As String
         OpenApplication()
         IO.File.WriteAllText(IO.Path.Combine(_app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Theme>Kilimanjaro</Theme><FrameworkVersion>2.0</FrameworkVersion></AppInfo>")
         Designer.AppInfoSettings.GetApplicationSettings()
 
-        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, table, table, "ShowTable")
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, table, table, kind)
         If pageName IsNot Nothing Then page.DestinationLayoutPageName = pageName
         Dim definition As New SchemaManagement.XmlTableDefinition("<XMLDefinition DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition>" & columns & "</ColumnDefinition><TableName>" & table & "</TableName></XMLDefinition>")
         page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(definition, page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
@@ -579,6 +579,55 @@ Public Class JobsPageTests
         Assert.Equal(True, ticked)
         Assert.Equal(New String() {"Rebuild Panel"}, questions)
     End Sub
+
+    ' Issue 43: Page Panels › Panel Wizard… on the record panel of EditCustomersRecord shows the
+    ' page's Save button ticked on its Buttons step; Finish and Save keep it on the page.
+    <Fact>
+    Public Sub PanelWizardButtonsStepShowsThePanelsSaveButtonTicked()
+        Dim layout As String = OpenEditCustomersRecordInPanelWizard(Sub(dialog, wizard, save) Assert.True(save.Checked))
+
+        Assert.Contains("<GEN:PUSHBUTTON NAME=""SaveButton""", IO.File.ReadAllText(layout), StringComparison.OrdinalIgnoreCase)
+        Assert.Contains("Name=""SaveButton""", IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+    End Sub
+
+    ' Issue 43: on EditCustomersRecord, Save unticked on the panel wizard's Buttons step, Finish and
+    ' Save take the Save button's tag and compositor off the page.
+    <Fact>
+    Public Sub PanelWizardFinishTakesAnUntickedButtonOffThePage()
+        Dim layout As String = OpenEditCustomersRecordInPanelWizard(Sub(dialog, wizard, save) save.Checked = False)
+
+        Assert.DoesNotContain("SaveButton", IO.File.ReadAllText(layout))
+        Assert.DoesNotContain("SaveButton", IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+        Assert.Contains("NAME=""City""", IO.File.ReadAllText(layout))
+    End Sub
+
+    ' The Application Wizard's EditCustomersRecord on the shop database; Page Panels › Panel
+    ' Wizard… on its RecordFields, Customers chosen, on to the Buttons step, where act is run on
+    ' its Save box; then Finish and File › Save. Returns the page's layout.
+    Private Function OpenEditCustomersRecordInPanelWizard(ByVal act As Action(Of PageBuilderWizardDialog, Form, CheckBox)) As String
+        Dim layout As String = BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
+            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>", "EditRecord")
+        UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))")
+        OpenPage("Customers\" & IO.Path.GetFileName(layout))
+        ChoosePanel("RecordFields")
+        Dim failure As Exception = Nothing
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 Try
+                                     ChooseTable(wizard, "Customers")
+                                     CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                     CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                     act(dialog, wizard, wizard.Controls.Find("cbxSaveButton", True).OfType(Of CheckBox)().First())
+                                     CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                 Catch ex As Exception
+                                     failure = ex
+                                 End Try
+                             End Sub)
+
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+        _form.miFile_Save.PerformClick()
+        Return layout
+    End Function
 
     ' Issue 43: on ShowCustomersTable with a Show Table panel added by File › New › Panel, Page
     ' Panels › Panel Wizard… on its TableRows1, with table Orders added and Finish, leaves the

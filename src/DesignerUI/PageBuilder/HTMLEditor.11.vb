@@ -1152,8 +1152,9 @@ InsertToLastRecordPanel:
 
 
     Private Sub ButtonFinishProcessing(ByVal [record] As RecordInfo, ByVal cbfEdit As CBFEditor, ByVal errorInfo As ErrorInformation)
-        ' Deleted buttons are removed from the binding file. Other buttons are added only when
-        ' they need binding. Each touched item is marked dirty so its markers are inserted again.
+        ' Deleted buttons are removed from the binding file and their tags selected for deletion.
+        ' Other buttons are added only when they need binding; their items are marked dirty so
+        ' their markers are inserted again.
         ' This loop stops after 10000 buttons.
         Try
             errorInfo.ProblematicStep = "ButtonsStep"
@@ -1176,8 +1177,9 @@ InsertToLastRecordPanel:
                     errorInfo.FieldName = ""
 
                     cbfEdit.DeleteButton(buttonInfo)
+                    ' Selected, its tag is deleted with the panel's other deleted tags.
                     If Not IsNothing(buttonInfo.Item) Then
-                        buttonInfo.Item.IsDirty = True
+                        buttonInfo.Item.Selected = True
                     End If
 
                 Else

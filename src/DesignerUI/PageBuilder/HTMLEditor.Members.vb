@@ -71,7 +71,7 @@ Namespace DesignerUI.PageBuilder
 
         ''' <summary>
         ''' The records (GEN:RECORD and GEN:TABLE panels) of the page, with the field values, labels
-        ''' and filters bound to their tables, and the names of its GEN tags,
+        ''' and filters bound to their tables and the buttons of its one-record panel, and the names of its GEN tags,
         ''' built from the layout when there is none yet or a rebuild was asked for.
         ''' </summary>
         Public Function GetPageInfo() As PageInfo
@@ -109,7 +109,10 @@ Namespace DesignerUI.PageBuilder
                 Dim panelKind As String = ""
                 If item.TagName = "GEN:CONTROL" AndAlso Not IsNothing(ComponentBinding) AndAlso ComponentBinding.IsCompositorExisting(name) Then panelKind = ComponentBinding.GetCompositor(name).GetAttribute("Type")
                 Dim isPlaceHolder As Boolean = (panelKind = "Table" OrElse panelKind = "Record")
-                If isPanel OrElse isPlaceHolder Then
+                Dim buttonAction As PanelTemplate.ButtonActionTypes
+                If item.TagName = "GEN:PUSHBUTTON" AndAlso [Enum].TryParse(name, buttonAction) AndAlso Not IsNothing(page.CreatePageLevelButton(name, buttonAction, item, True)) Then
+                    ' A button named for its action (SaveButton, CancelButton ...) is the page's, kept by its one-record panel.
+                ElseIf isPanel OrElse isPlaceHolder Then
                     Dim tableName As String = ""
                     Dim defaultSortOrder As String = ""
                     Dim secondarySortOrder As String = ""

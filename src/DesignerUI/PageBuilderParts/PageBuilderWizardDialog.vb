@@ -97,6 +97,13 @@ Namespace DesignerUI
             _wizardType = type
             _record = record
             _recordSnapshot = CopyOf(record)
+            ' The panel's buttons, which the Buttons step shows ticked.
+            Dim panel As PageBuilder.RecordInfo = TryCast(record, PageBuilder.RecordInfo)
+            Dim index As Long = 0
+            Do While Not IsNothing(panel) AndAlso Not IsNothing(panel.GetButton(index))
+                ButtonList.Add(panel.GetButton(index))
+                index += 1
+            Loop
             Me.Text = "Panel Wizard"
             Me.ShowInTaskbar = False
             Me.MinimizeBox = False
