@@ -584,39 +584,50 @@ Public Class JobsPageTests
     ' page's Save button ticked on its Buttons step; Finish and Save keep it on the page.
     <Fact>
     Public Sub PanelWizardButtonsStepShowsThePanelsSaveButtonTicked()
-        Dim layout As String = OpenEditCustomersRecordInPanelWizard(Sub(dialog, wizard, save) Assert.True(save.Checked))
+        Dim layout As String = OpenCustomersPageInPanelWizard("EditRecord", "RecordFields", "cbxSaveButton", Sub(dialog, wizard, save) Assert.True(save.Checked))
 
         Assert.Contains("<GEN:PUSHBUTTON NAME=""SaveButton""", IO.File.ReadAllText(layout), StringComparison.OrdinalIgnoreCase)
         Assert.Contains("Name=""SaveButton""", IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+    End Sub
+
+    ' Issue 43: on EditCustomersTable, whose Save button stands under its table panel, the Table
+    ' Panel Wizard's Buttons step shows Save ticked.
+    <Fact>
+    Public Sub TablePanelWizardButtonsStepShowsTheTablesSaveButtonTicked()
+        Dim ticked As Boolean = False
+        OpenCustomersPageInPanelWizard("EditTable", "TableRows", "cbxSaveTableButton", Sub(dialog, wizard, save) ticked = save.Checked)
+
+        Assert.True(ticked)
     End Sub
 
     ' Issue 43: on EditCustomersRecord, Save unticked on the panel wizard's Buttons step, Finish and
     ' Save take the Save button's tag and compositor off the page.
     <Fact>
     Public Sub PanelWizardFinishTakesAnUntickedButtonOffThePage()
-        Dim layout As String = OpenEditCustomersRecordInPanelWizard(Sub(dialog, wizard, save) save.Checked = False)
+        Dim layout As String = OpenCustomersPageInPanelWizard("EditRecord", "RecordFields", "cbxSaveButton", Sub(dialog, wizard, save) save.Checked = False)
 
         Assert.DoesNotContain("SaveButton", IO.File.ReadAllText(layout))
         Assert.DoesNotContain("SaveButton", IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
         Assert.Contains("NAME=""City""", IO.File.ReadAllText(layout))
     End Sub
 
-    ' The Application Wizard's EditCustomersRecord on the shop database; Page Panels › Panel
-    ' Wizard… on its RecordFields, Customers chosen, on to the Buttons step, where act is run on
-    ' its Save box; then Finish and File › Save. Returns the page's layout.
-    Private Function OpenEditCustomersRecordInPanelWizard(ByVal act As Action(Of PageBuilderWizardDialog, Form, CheckBox)) As String
+    ' The Application Wizard's Customers page of that kind (EditCustomersRecord for EditRecord) on
+    ' the shop database; Page Panels › Panel Wizard… on its panel, Customers chosen, on to the
+    ' Buttons step, where act is run on its box of that name; then Finish and File › Save.
+    ' Returns the page's layout.
+    Private Function OpenCustomersPageInPanelWizard(ByVal kind As String, ByVal panel As String, ByVal box As String, ByVal act As Action(Of PageBuilderWizardDialog, Form, CheckBox)) As String
         Dim layout As String = BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
-            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>", "EditRecord")
+            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>", kind)
         UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))")
         OpenPage("Customers\" & IO.Path.GetFileName(layout))
-        ChoosePanel("RecordFields")
+        ChoosePanel(panel)
         Dim failure As Exception = Nothing
         WhenPanelWizardShown(Sub(dialog, wizard)
                                  Try
                                      ChooseTable(wizard, "Customers")
                                      CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
                                      CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
-                                     act(dialog, wizard, wizard.Controls.Find("cbxSaveButton", True).OfType(Of CheckBox)().First())
+                                     act(dialog, wizard, wizard.Controls.Find(box, True).OfType(Of CheckBox)().First())
                                      CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
                                  Catch ex As Exception
                                      failure = ex

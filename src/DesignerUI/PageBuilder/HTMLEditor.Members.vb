@@ -71,7 +71,7 @@ Namespace DesignerUI.PageBuilder
 
         ''' <summary>
         ''' The records (GEN:RECORD and GEN:TABLE panels) of the page, with the field values, labels
-        ''' and filters bound to their tables and the buttons of its one-record panel, and the names of its GEN tags,
+        ''' and filters bound to their tables and their buttons, and the names of its GEN tags,
         ''' built from the layout when there is none yet or a rebuild was asked for.
         ''' </summary>
         Public Function GetPageInfo() As PageInfo
@@ -87,6 +87,7 @@ Namespace DesignerUI.PageBuilder
             ' record starts at them. Labels that name no field are joined to their fields last.
             Dim headerLabels As New ArrayList
             Dim labels As New ArrayList
+            Dim lastRecord As RecordInfo = Nothing
 
             For Each obj As Object In LookupList()
                 Dim item As BaseItem = CType(obj, BaseItem)
@@ -109,9 +110,16 @@ Namespace DesignerUI.PageBuilder
                 Dim panelKind As String = ""
                 If item.TagName = "GEN:CONTROL" AndAlso Not IsNothing(ComponentBinding) AndAlso ComponentBinding.IsCompositorExisting(name) Then panelKind = ComponentBinding.GetCompositor(name).GetAttribute("Type")
                 Dim isPlaceHolder As Boolean = (panelKind = "Table" OrElse panelKind = "Record")
+                ' A button named for its action (SaveButton, CancelButton ...) is the page's, kept by
+                ' its one-record panel, else by the panel it stands after.
                 Dim buttonAction As PanelTemplate.ButtonActionTypes
-                If item.TagName = "GEN:PUSHBUTTON" AndAlso [Enum].TryParse(name, buttonAction) AndAlso Not IsNothing(page.CreatePageLevelButton(name, buttonAction, item, True)) Then
-                    ' A button named for its action (SaveButton, CancelButton ...) is the page's, kept by its one-record panel.
+                Dim button As ButtonInfo = Nothing
+                If item.TagName = "GEN:PUSHBUTTON" AndAlso [Enum].TryParse(name, buttonAction) Then
+                    button = page.CreatePageLevelButton(name, buttonAction, item, True)
+                    If IsNothing(button) AndAlso Not IsNothing(lastRecord) Then button = lastRecord.CreateButton(name, buttonAction, item, True)
+                End If
+                If Not IsNothing(button) Then
+                    Continue For
                 ElseIf isPanel OrElse isPlaceHolder Then
                     Dim tableName As String = ""
                     Dim defaultSortOrder As String = ""
@@ -123,6 +131,7 @@ Namespace DesignerUI.PageBuilder
                     Dim record As RecordInfo = page.CreateRecord(name, If(ComponentBinding.IsCompositorExisting(name), ComponentBinding.GetCompositor(name).GetAttribute("PanelType"), ""), _fullFilePath, If(headerLabels.Count > 0, CType(headerLabels(0), BaseItem).ID, item.ID), tableName, item, False, isFirstPanel, queryDef, defaultSortOrder, secondarySortOrder, ComponentBinding)
                     record.CanHaveMultipleRecords = (item.TagName = "GEN:TABLE" OrElse panelKind = "Table")
                     record.IsPlaceHolder = isPlaceHolder
+                    lastRecord = record
                     For Each label As BaseItem In headerLabels
                         labels.Add(New Object() {record, label})
                     Next
