@@ -636,7 +636,7 @@ Public Class JobsPageTests
         Dim failure As Exception = Nothing
         WhenPanelWizardShown(Sub(dialog, wizard)
                                  Try
-                                     ChooseTable(wizard, "Customers")
+                                     ToFieldsStep(wizard)
                                      CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
                                      CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
                                      act(dialog, wizard, wizard.Controls.Find(box, True).OfType(Of CheckBox)().First())
