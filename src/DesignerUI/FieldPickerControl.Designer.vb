@@ -44,32 +44,37 @@ Partial Friend Class FieldPickerControl
         'AvailableFieldsBox
         '
         Me.AvailableFieldsBox.Name = "AvailableFieldsBox"
-        Me.AvailableFieldsBox.Location = New System.Drawing.Point(8, 8)
-        Me.AvailableFieldsBox.Size = New System.Drawing.Size(320, 96)
+        Me.AvailableFieldsBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.AvailableFieldsBox.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.AvailableFieldsBox.Location = New System.Drawing.Point(8, 26)
+        Me.AvailableFieldsBox.Size = New System.Drawing.Size(190, 300)
         Me.AvailableFieldsBox.TabIndex = 0
         Me.Controls.Add(Me.AvailableFieldsBox)
         '
         'SelectedFieldsBox
         '
         Me.SelectedFieldsBox.Name = "SelectedFieldsBox"
-        Me.SelectedFieldsBox.Location = New System.Drawing.Point(8, 110)
-        Me.SelectedFieldsBox.Size = New System.Drawing.Size(320, 96)
+        Me.SelectedFieldsBox.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.SelectedFieldsBox.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.SelectedFieldsBox.Location = New System.Drawing.Point(304, 26)
+        Me.SelectedFieldsBox.Size = New System.Drawing.Size(168, 300)
         Me.SelectedFieldsBox.TabIndex = 1
         Me.Controls.Add(Me.SelectedFieldsBox)
         '
         'SelectedFieldsCaption
         '
         Me.SelectedFieldsCaption.Name = "SelectedFieldsCaption"
-        Me.SelectedFieldsCaption.Location = New System.Drawing.Point(8, 212)
-        Me.SelectedFieldsCaption.Size = New System.Drawing.Size(320, 20)
+        Me.SelectedFieldsCaption.Location = New System.Drawing.Point(304, 8)
+        Me.SelectedFieldsCaption.Size = New System.Drawing.Size(168, 16)
         Me.SelectedFieldsCaption.TabIndex = 2
-        Me.SelectedFieldsCaption.Text = "Selected Fields Caption"
+        Me.SelectedFieldsCaption.Text = "&Selected fields:"
         Me.Controls.Add(Me.SelectedFieldsCaption)
         '
         'MoveUpControl
         '
         Me.MoveUpControl.Name = "MoveUpControl"
-        Me.MoveUpControl.Location = New System.Drawing.Point(8, 238)
+        Me.MoveUpControl.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.MoveUpControl.Location = New System.Drawing.Point(304, 332)
         Me.MoveUpControl.Size = New System.Drawing.Size(90, 24)
         Me.MoveUpControl.TabIndex = 3
         Me.MoveUpControl.Text = "Move Up"
@@ -78,7 +83,8 @@ Partial Friend Class FieldPickerControl
         'MoveDownControl
         '
         Me.MoveDownControl.Name = "MoveDownControl"
-        Me.MoveDownControl.Location = New System.Drawing.Point(8, 268)
+        Me.MoveDownControl.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.MoveDownControl.Location = New System.Drawing.Point(400, 332)
         Me.MoveDownControl.Size = New System.Drawing.Size(90, 24)
         Me.MoveDownControl.TabIndex = 4
         Me.MoveDownControl.Text = "Move Down"
@@ -87,16 +93,17 @@ Partial Friend Class FieldPickerControl
         'AvailableFieldsCaption
         '
         Me.AvailableFieldsCaption.Name = "AvailableFieldsCaption"
-        Me.AvailableFieldsCaption.Location = New System.Drawing.Point(8, 298)
-        Me.AvailableFieldsCaption.Size = New System.Drawing.Size(320, 20)
+        Me.AvailableFieldsCaption.Location = New System.Drawing.Point(8, 8)
+        Me.AvailableFieldsCaption.Size = New System.Drawing.Size(190, 16)
         Me.AvailableFieldsCaption.TabIndex = 5
-        Me.AvailableFieldsCaption.Text = "Available Fields Caption"
+        Me.AvailableFieldsCaption.Text = "&Available fields:"
         Me.Controls.Add(Me.AvailableFieldsCaption)
         '
         'InfoTipHost
         '
         Me.InfoTipHost.Name = "InfoTipHost"
-        Me.InfoTipHost.Location = New System.Drawing.Point(8, 324)
+        Me.InfoTipHost.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.InfoTipHost.Location = New System.Drawing.Point(8, 336)
         Me.InfoTipHost.Size = New System.Drawing.Size(16, 16)
         Me.InfoTipHost.TabIndex = 6
         Me.Controls.Add(Me.InfoTipHost)
@@ -104,27 +111,26 @@ Partial Friend Class FieldPickerControl
         'WarningCaption
         '
         Me.WarningCaption.Name = "WarningCaption"
-        Me.WarningCaption.Location = New System.Drawing.Point(8, 346)
-        Me.WarningCaption.Size = New System.Drawing.Size(320, 20)
+        Me.WarningCaption.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.WarningCaption.Location = New System.Drawing.Point(28, 336)
+        Me.WarningCaption.Size = New System.Drawing.Size(270, 40)
         Me.WarningCaption.TabIndex = 7
-        Me.WarningCaption.Text = "Warning Caption"
         Me.Controls.Add(Me.WarningCaption)
         '
         'FieldPickerControl
         '
         Me.AddFieldsControl = New Genghis.Windows.Forms.ThemedButton()
         Me.AddFieldsControl.Name = "AddFieldsControl"
-        Me.AddFieldsControl.Location = New System.Drawing.Point(8, 372)
+        Me.AddFieldsControl.Location = New System.Drawing.Point(206, 100)
         Me.AddFieldsControl.Size = New System.Drawing.Size(90, 24)
         Me.AddFieldsControl.Text = "Add Fields"
         Me.Controls.Add(Me.AddFieldsControl)
         Me.RemoveFieldsControl = New Genghis.Windows.Forms.ThemedButton()
         Me.RemoveFieldsControl.Name = "RemoveFieldsControl"
-        Me.RemoveFieldsControl.Location = New System.Drawing.Point(8, 402)
+        Me.RemoveFieldsControl.Location = New System.Drawing.Point(206, 130)
         Me.RemoveFieldsControl.Size = New System.Drawing.Size(90, 24)
         Me.RemoveFieldsControl.Text = "Remove Fields"
         Me.Controls.Add(Me.RemoveFieldsControl)
-        Me.AutoScroll = True
         Me.Size = New System.Drawing.Size(480, 380)
         Me.Name = "FieldPickerControl"
         Me.ResumeLayout(False)

@@ -31,6 +31,8 @@ Partial Public Class SearchStep
     Public Overrides Sub OnShowStep(ByVal e As TSWizards.ShowStepEventArgs)
         MyBase.OnShowStep(e)
         InitializeUI()
+        ' From now on the fields chosen on the step are the search's (UpdateSearchInfo).
+        Me.IsVisibleOnce = True
     End Sub
 
     Public Sub InitializeUI()
@@ -39,6 +41,7 @@ Partial Public Class SearchStep
             Me.CurrentWizard.Cursor = Cursors.WaitCursor
             Me.SuspendLayout()
 
+            FillSearchFields()
             PageBuilderOrderedFieldSelector1.Initialize()
 
             ' The combo box is filled only once, because this runs from both the constructor and
@@ -61,6 +64,28 @@ Partial Public Class SearchStep
 
     End Sub
 
+    ''' <summary>
+    ''' Gives the field picker the panel's columns (the dialog's ColumnDefs), each valued as the
+    ''' identifier of its table and field that the dialog's SearchList holds; those in SearchList
+    ''' are the chosen ones (_searchFields).
+    ''' </summary>
+    Private Sub FillSearchFields()
+        Dim allItems As New ArrayList()
+        For Each colDef As AliasColumnDefinition In PageBuilderWizardDialog.Instance.ColumnDefs
+            Dim tableName As String = colDef.TableDef.TableName
+            If PageBuilderWizardDialog.Instance.MultipleTablesUsed() AndAlso colDef.AliasName <> "" Then tableName = colDef.AliasName
+            allItems.Add(New System.Web.UI.WebControls.ListItem(If(PageBuilderWizardDialog.Instance.MultipleTablesUsed(), tableName & "." & colDef.DisplayName, colDef.DisplayName), CreateTableIdentifier(tableName, colDef.DisplayName)))
+        Next
+        _searchFields.Clear()
+        For Each fieldName As String In PageBuilderWizardDialog.Instance.SearchList
+            For Each item As System.Web.UI.WebControls.ListItem In allItems
+                If String.Equals(item.Value, fieldName, StringComparison.OrdinalIgnoreCase) Then _searchFields.Add(item)
+            Next
+        Next
+        PageBuilderOrderedFieldSelector1.AllFieldItems = allItems
+        PageBuilderOrderedFieldSelector1.SelectedFieldItems = _searchFields
+    End Sub
+
     Protected Sub PopulateSearchFilterOperatorList(ByVal initialOperatorValue As String, ByVal operatorList As ComboBox)
 
         Dim validOperators As ArrayList = New ArrayList(50)
@@ -78,6 +103,14 @@ Partial Public Class SearchStep
     ''' Writes the chosen search fields, operator and case setting to the page record.
     ''' </summary>
     Public Sub UpdateSearchInfo()
+        ' Once the step was shown, its chosen fields are the search list.
+        If Me.IsVisibleOnce Then
+            PageBuilderWizardDialog.Instance.SearchList.Clear()
+            For Each item As System.Web.UI.WebControls.ListItem In _searchFields
+                PageBuilderWizardDialog.Instance.AddSearch(item.Value)
+                PageBuilderWizardDialog.Instance.SearchTable = GetTableNameFromTableAndFieldName(item.Value)
+            Next
+        End If
         If PageBuilderWizardDialog.Instance.SearchTable IsNot Nothing Then
             ' Create a new string for the new list.
             Dim newSearchList As String = ""

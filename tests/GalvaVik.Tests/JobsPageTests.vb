@@ -580,6 +580,35 @@ Public Class JobsPageTests
         Assert.Equal(New String() {"Rebuild Panel"}, questions)
     End Sub
 
+    ' Issue 43: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable: the Search
+    ' step offers the panel's fields, and with Name chosen there Finish gives the panel's record
+    ' a search of its table on Name.
+    <Fact>
+    Public Sub PanelWizardSearchStepGivesThePanelASearchOnTheChosenField()
+        BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
+            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>")
+        UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))")
+        OpenPage("Customers\ShowCustomersTable.html")
+        ChoosePanel("TableRows")
+        Dim search As PageBuilder.SearchInfo = Nothing
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 ChooseTable(wizard, "Customers")
+                                 While Not TypeOf CType(wizard, PageBuilderBaseWizard).CurrentStep Is SearchStep
+                                     CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 End While
+                                 Dim picker As FieldPickerControl = wizard.Controls.Find("PageBuilderOrderedFieldSelector1", True).OfType(Of FieldPickerControl)().First()
+                                 picker.AvailableFieldsBox.SelectedItem = picker.AvailableFieldsBox.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Name")
+                                 picker.AddFieldsControl.PerformClick()
+                                 CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                 search = CType(dialog.Record, PageBuilder.RecordInfo).GetSearch()
+                             End Sub)
+
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+
+        Assert.Equal("Customers", search.TableAlias)
+        Assert.Equal(New String() {"Name"}, search.Fields.Cast(Of String)().ToArray())
+    End Sub
+
     ' The application's database Shop (DatabaseShop in its Web.config) made anew with the tables
     ' of those statements ({0} the database).
     Private Sub UseShopDatabase(ByVal ParamArray tables As String())
