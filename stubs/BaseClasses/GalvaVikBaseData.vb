@@ -157,25 +157,26 @@ Namespace GalvaVik.Base.Data
             Return record
         End Function
 
-        ''' <summary>The records of every row of the table, read as not mutable.</summary>
-        Public Function GetRecords() As BaseRecord()
+        ''' <summary>The records of every row of the table (those the search finds, where one is given), read as not mutable.</summary>
+        Public Function GetRecords(Optional ByVal search As SearchFilter = Nothing) As BaseRecord()
             Dim records As New List(Of BaseRecord)
             For Each values As Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object) In DataAdapter.SelectRows(TableDefinition, PrimaryKeyColumn())
                 Dim record As PhysicalRecord = NewRecord()
                 record.Load(values, False)
-                records.Add(record)
+                If search Is Nothing OrElse search.Matches(record, TableDefinition) Then records.Add(record)
             Next
             Return records.ToArray()
         End Function
 
         ''' <summary>The records of the page pageIndex (from 0) of pageSize rows, in the order of GetRecords.</summary>
-        Public Function GetRecords(ByVal pageIndex As Integer, ByVal pageSize As Integer) As BaseRecord()
-            Return GetRecords().Skip(pageIndex * pageSize).Take(pageSize).ToArray()
+        Public Function GetRecords(ByVal pageIndex As Integer, ByVal pageSize As Integer, Optional ByVal search As SearchFilter = Nothing) As BaseRecord()
+            Return GetRecords(search).Skip(pageIndex * pageSize).Take(pageSize).ToArray()
         End Function
 
-        ''' <summary>The number of pages of pageSize rows the table's rows fill; 1 where it has none.</summary>
-        Public Function GetPageCount(ByVal pageSize As Integer) As Integer
-            Return Math.Max(1, (DataAdapter.SelectRows(TableDefinition, PrimaryKeyColumn()).Count + pageSize - 1) \ pageSize)
+        ''' <summary>The number of pages of pageSize rows the table's rows (those the search finds) fill; 1 where it has none.</summary>
+        Public Function GetPageCount(ByVal pageSize As Integer, Optional ByVal search As SearchFilter = Nothing) As Integer
+            Dim count As Integer = If(search Is Nothing, DataAdapter.SelectRows(TableDefinition, PrimaryKeyColumn()).Count, GetRecords(search).Length)
+            Return Math.Max(1, (count + pageSize - 1) \ pageSize)
         End Function
 
         ''' <summary>The table's primary key column (the one whose value the address of a record page gives).</summary>
@@ -201,6 +202,47 @@ Namespace GalvaVik.Base.Data
                 If t IsNot Nothing Then Return t
             Next
             Throw New TypeLoadException("Class " & name & " was not found.")
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' The search of a table panel: the text typed in its box, looked for in the fields (their names
+    ''' joined by commas) as the operator says (Equals, Contains, Starts_With or Ends_With), with or
+    ''' without regard to case. A record is found when a value of one of the fields matches; an empty
+    ''' text finds every record.
+    ''' </summary>
+    <Serializable()>
+    Public Class SearchFilter
+        Private ReadOnly _text As String
+        Private ReadOnly _fields As String()
+        Private ReadOnly _operator As String
+        Private ReadOnly _comparison As StringComparison
+
+        Public Sub New(ByVal text As String, ByVal fields As String, ByVal searchOperator As String, ByVal caseSensitive As Boolean)
+            _text = If(text, "")
+            _fields = fields.Split(","c)
+            _operator = searchOperator
+            _comparison = If(caseSensitive, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
+        End Sub
+
+        Friend Function Matches(ByVal record As PhysicalRecord, ByVal table As TableDefinition) As Boolean
+            If _text = "" Then Return True
+            For Each field As String In _fields
+                Dim column As BaseColumn = CType(table.ColumnList.GetByAnyName(field.Trim()), BaseColumn)
+                If column Is Nothing Then Continue For
+                Dim value As String = record.GetValue(column).ToString()
+                Select Case _operator
+                    Case "Contains"
+                        If value.IndexOf(_text, _comparison) >= 0 Then Return True
+                    Case "Starts_With"
+                        If value.StartsWith(_text, _comparison) Then Return True
+                    Case "Ends_With"
+                        If value.EndsWith(_text, _comparison) Then Return True
+                    Case Else
+                        If String.Equals(value, _text, _comparison) Then Return True
+                End Select
+            Next
+            Return False
         End Function
     End Class
 

@@ -722,6 +722,25 @@ Public Class BuiltPagesTests
         Assert.Equal(Enumerable.Range(11, 10).Select(Function(i) "Customer " & i).ToArray(), rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"NextPageButton", "Next"}})))
     End Sub
 
+    ' Issue 43: a Show Table page of a Visual Basic application with a search on Name in its
+    ' panel, bound as the Table Panel Wizard's Finish binds it (PanelBinder.BindSearchFilter),
+    ' shows every row, and after a postback with a search text only the rows that text finds.
+    <Fact>
+    Public Sub ShowTableWithASearchShowsOnlyTheRowsItsTextFinds()
+        RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
+                                                                        Dim layout As String = Path.Combine(_app, "Customers", "ShowCustomersTable.html")
+                                                                        File.WriteAllText(layout, Text.RegularExpressions.Regex.Replace(File.ReadAllText(layout), "(<GEN:LITERAL NAME=""Title"" />\s*</td>\s*</tr>)", "$1<tr><td><GEN:SearchFilter NAME=""CustomersSearch"" /></td></tr>", Text.RegularExpressions.RegexOptions.IgnoreCase))
+                                                                        Dim cbf As String = FileManager.GetCBFFilePath(layout)
+                                                                        Dim definition As New ComponentDefinitions.ComponentDefinition(cbf)
+                                                                        Dim table As New SchemaManagement.XmlTableDefinition(File.ReadAllText(Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))))
+                                                                        Call New PageBuilder.PanelBinder(definition).BindSearchFilter("CustomersSearch", "TableRows", "", "", "Contains", False, {table.GetColumnByAnyName("Name")}, "", "", "", "", "TableRows", True)
+                                                                        definition.PrintToFile(cbf)
+                                                                    End Sub)
+        Dim rows As Func(Of String, String()) = Function(html) Text.RegularExpressions.Regex.Matches(html, "Alice Archer|Bob Baker").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
+        Assert.Equal(New String() {"Alice Archer", "Bob Baker"}, rows(New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")))
+        Assert.Equal(New String() {"Bob Baker"}, rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"CustomersSearch", "bob"}})))
+    End Sub
+
     <Fact>
     Public Sub ShowRecordShowsTheRecordTheAddressGives()
         RunWithPage("ShowRecord")

@@ -6,7 +6,9 @@
      with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
      shows the rows of its table in the controls of its fields (its FieldValue compositors with a Field), a
      table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
-     page size buttons), and its SaveButton adds the record or writes the changes. A Sign In page
+     page size buttons), a table with a search (its SearchFilter compositor, a text box) only the
+     rows the text typed there finds in its Fields, and its SaveButton adds the record or writes the
+     changes. A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
      application's user table and returns to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
@@ -56,6 +58,7 @@
     <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
     <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton']"/>
     <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table']"/>
+    <xsl:variable name="search" select="../Compositor[@Type = 'SearchFilter'][Passthrough[@Name = 'SearchArea-Consumers'] = current()/@Name][current()/@Type = 'Table']"/>
     <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
     <xsl:text>        protected override void OnLoad(EventArgs e)&#10;        {&#10;            base.OnLoad(e);&#10;            if (IsPostBack) return;&#10;</xsl:text>
     <xsl:choose>
@@ -63,15 +66,16 @@
         <xsl:if test="$pager"><xsl:text>            </xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text = "</xsl:text><xsl:value-of select="Passthrough[@Name = 'PageSize']"/><xsl:text>";&#10;</xsl:text></xsl:if>
         <xsl:text>            ShowRows(0);&#10;        }&#10;&#10;</xsl:text>
         <xsl:text>        // The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        private void ShowRows(int pageIndex)&#10;        {&#10;</xsl:text>
+        <xsl:if test="$search"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", bool.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"));&#10;</xsl:text></xsl:if>
         <xsl:choose>
           <xsl:when test="$pager">
             <xsl:text>            if (IsPostBack &amp;&amp; !IsValid) return;&#10;            int size = int.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text);&#10;</xsl:text>
-            <xsl:text>            int pages = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size);&#10;            pageIndex = Math.Max(0, Math.Min(pageIndex, pages - 1));&#10;</xsl:text>
-            <xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size);&#10;</xsl:text>
+            <xsl:text>            int pages = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>);&#10;            pageIndex = Math.Max(0, Math.Min(pageIndex, pages - 1));&#10;</xsl:text>
+            <xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>);&#10;</xsl:text>
             <xsl:text>            ViewState["PageIndex"] = pageIndex;&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString();&#10;</xsl:text>
             <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = pages.ToString();&#10;</xsl:text>
           </xsl:when>
-          <xsl:otherwise><xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords();&#10;</xsl:text></xsl:otherwise>
+          <xsl:otherwise><xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>);&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records;&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind();&#10;</xsl:text>
         <xsl:text>            string[] keys = new string[records.Length];&#10;            for (int i = 0; i &lt; records.Length; i++)&#10;            {&#10;</xsl:text>
@@ -85,10 +89,11 @@
       </xsl:when>
     </xsl:choose>
     <xsl:text>        }&#10;&#10;</xsl:text>
-    <xsl:if test="$save or $pager">
+    <xsl:if test="$save or $pager or $search">
       <xsl:text>        protected override void OnInit(EventArgs e)&#10;        {&#10;            base.OnInit(e);&#10;</xsl:text>
       <xsl:if test="$save"><xsl:text>            SaveButton.Click += new EventHandler(SaveButton_Click);&#10;</xsl:text></xsl:if>
       <xsl:if test="$pager"><xsl:text>            PreviousPageButton.Click += (sender, args) => ShowRows((int)ViewState["PageIndex"] - 1);&#10;            NextPageButton.Click += (sender, args) => ShowRows((int)ViewState["PageIndex"] + 1);&#10;            PageSizeButton.Click += (sender, args) => ShowRows(0);&#10;</xsl:text></xsl:if>
+      <xsl:if test="$search"><xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.TextChanged += (sender, args) => { Validate(); ShowRows(0); };&#10;</xsl:text></xsl:if>
       <xsl:text>        }&#10;&#10;</xsl:text>
     </xsl:if>
     <xsl:if test="$save">

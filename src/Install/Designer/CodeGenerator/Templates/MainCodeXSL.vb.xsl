@@ -5,7 +5,9 @@
      with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
      shows the rows of its table in the controls of its fields (its FieldValue compositors with a Field), a
      table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
-     page size buttons), and its SaveButton adds the record or writes the changes. A Sign In page
+     page size buttons), a table with a search (its SearchFilter compositor, a text box) only the
+     rows the text typed there finds in its Fields, and its SaveButton adds the record or writes the
+     changes. A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
      application's user table and returns to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
@@ -52,6 +54,7 @@
     <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
     <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton']"/>
     <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table']"/>
+    <xsl:variable name="search" select="../Compositor[@Type = 'SearchFilter'][Passthrough[@Name = 'SearchArea-Consumers'] = current()/@Name][current()/@Type = 'Table']"/>
     <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
     <xsl:text>        Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)&#10;            MyBase.OnLoad(e)&#10;            If IsPostBack Then Return&#10;</xsl:text>
     <xsl:choose>
@@ -59,15 +62,16 @@
         <xsl:if test="$pager"><xsl:text>            </xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text = "</xsl:text><xsl:value-of select="Passthrough[@Name = 'PageSize']"/><xsl:text>"&#10;</xsl:text></xsl:if>
         <xsl:text>            ShowRows(0)&#10;        End Sub&#10;&#10;</xsl:text>
         <xsl:text>        ' The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        Private Sub ShowRows(ByVal pageIndex As Integer)&#10;</xsl:text>
+        <xsl:if test="$search"><xsl:text>            Dim search As New GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", Boolean.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"))&#10;</xsl:text></xsl:if>
         <xsl:choose>
           <xsl:when test="$pager">
             <xsl:text>            If IsPostBack AndAlso Not IsValid Then Return&#10;            Dim size As Integer = Integer.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text)&#10;</xsl:text>
-            <xsl:text>            Dim pages As Integer = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size)&#10;            pageIndex = System.Math.Max(0, System.Math.Min(pageIndex, pages - 1))&#10;</xsl:text>
-            <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size)&#10;</xsl:text>
+            <xsl:text>            Dim pages As Integer = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>)&#10;            pageIndex = System.Math.Max(0, System.Math.Min(pageIndex, pages - 1))&#10;</xsl:text>
+            <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>)&#10;</xsl:text>
             <xsl:text>            ViewState("PageIndex") = pageIndex&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString()&#10;</xsl:text>
             <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = pages.ToString()&#10;</xsl:text>
           </xsl:when>
-          <xsl:otherwise><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords()&#10;</xsl:text></xsl:otherwise>
+          <xsl:otherwise><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>)&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind()&#10;</xsl:text>
         <xsl:text>            Dim keys(records.Length - 1) As String&#10;            For i As Integer = 0 To records.Length - 1&#10;</xsl:text>
@@ -82,10 +86,11 @@
       </xsl:when>
     </xsl:choose>
     <xsl:text>        End Sub&#10;&#10;</xsl:text>
-    <xsl:if test="$save or $pager">
+    <xsl:if test="$save or $pager or $search">
       <xsl:text>        Protected Overrides Sub OnInit(ByVal e As System.EventArgs)&#10;            MyBase.OnInit(e)&#10;</xsl:text>
       <xsl:if test="$save"><xsl:text>            AddHandler SaveButton.Click, AddressOf SaveButton_Click&#10;</xsl:text></xsl:if>
       <xsl:if test="$pager"><xsl:text>            AddHandler PreviousPageButton.Click, Sub(sender, args) ShowRows(CInt(ViewState("PageIndex")) - 1)&#10;            AddHandler NextPageButton.Click, Sub(sender, args) ShowRows(CInt(ViewState("PageIndex")) + 1)&#10;            AddHandler PageSizeButton.Click, Sub(sender, args) ShowRows(0)&#10;</xsl:text></xsl:if>
+      <xsl:if test="$search"><xsl:text>            AddHandler </xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.TextChanged, Sub(sender, args)&#10;                                                    Validate()&#10;                                                    ShowRows(0)&#10;                                                End Sub&#10;</xsl:text></xsl:if>
       <xsl:text>        End Sub&#10;&#10;</xsl:text>
     </xsl:if>
     <xsl:if test="$save">
