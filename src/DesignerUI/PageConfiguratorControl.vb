@@ -1005,6 +1005,13 @@ Partial Friend Class PageConfiguratorControl
     End Sub
 
     ''' <summary>
+    ''' A right click chooses the panel under the mouse, which the menu it opens then acts on.
+    ''' </summary>
+    Private Sub OnPageTreeNodeMouseClick(ByVal sender As Object, ByVal e As TreeNodeMouseClickEventArgs) Handles PageTree.NodeMouseClick
+        If e.Button = MouseButtons.Right Then PageTree.SelectedNode = e.Node
+    End Sub
+
+    ''' <summary>
     ''' The button pressed tells which view its click asks for (OnEditButtonClick, OnLiveButtonClick).
     ''' </summary>
     Private Sub OnModeButtonMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles EditButton.MouseDown, LiveButton.MouseDown

@@ -465,14 +465,14 @@ Public Class JobsPageTests
         Assert.DoesNotContain("Pagination", html)
     End Sub
 
-    ' Issue 43: Page Panels › Panel Wizard… on the table panel chosen in the pane opens the Table
-    ' Panel Wizard (the page builder's dialog hosting TableWizard) on that panel's record.
+    ' Issue 43: Page Panels › Panel Wizard… from a right click on a table panel in the pane opens
+    ' the Table Panel Wizard (the page builder's dialog hosting TableWizard) on that panel's record.
     <Fact>
     Public Sub PanelWizardItemOpensTheTablePanelWizardOnTheChosenPanel()
         BuildOrdersTablePage()
         UseShopDatabase("CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))")
         OpenOrdersTablePage()
-        ChoosePanel("TableRows")
+        RightClickPanel("TableRows")
         Dim wizard As Form = Nothing
         Dim record As Object = Nothing
         WhenPanelWizardShown(Sub(dialog, shown)
@@ -863,6 +863,18 @@ Public Class JobsPageTests
     Private Sub ChoosePanel(ByVal name As String)
         Dim tree As TreeView = _form.objPageConfigurator.PageTree
         tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
+    End Sub
+
+    ' A right click on the open page's panel of that name in the Page Panels pane, as the mouse
+    ' gives it to the tree (its button's down and up over the node).
+    Private Sub RightClickPanel(ByVal name As String)
+        Dim tree As TreeView = _form.objPageConfigurator.PageTree
+        Dim bounds As Drawing.Rectangle = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name).Bounds
+        Dim position As New IntPtr(((bounds.Y + bounds.Height \ 2) << 16) Or (bounds.X + 4))
+        Dim wndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        wndProc.Invoke(tree, New Object() {Message.Create(tree.Handle, &H204, New IntPtr(2), position)})
+        wndProc.Invoke(tree, New Object() {Message.Create(tree.Handle, &H205, IntPtr.Zero, position)})
+        Application.DoEvents()
     End Sub
 
     ' The page OrdersTable opened from the Application Explorer, in Design Mode, with its HTML tab
