@@ -675,9 +675,20 @@ Public Class JobsPageTests
                              End Sub)
 
         _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        _form.miFile_Save.PerformClick()
 
         Assert.Equal("Customers", search.TableAlias)
         Assert.Equal(New String() {"Name"}, search.Fields.Cast(Of String)().ToArray())
+        ' The saved page holds the search in its panel, the panel not nested, and binds it to Name.
+        Dim html As String = IO.File.ReadAllText(IO.Path.Combine(_app, "Customers", "ShowCustomersTable.html"))
+        Assert.Equal(1, Text.RegularExpressions.Regex.Matches(html, "<GEN:SEARCHFILTER NAME=""" & search.Name & """", Text.RegularExpressions.RegexOptions.IgnoreCase).Count)
+        Assert.Equal(1, Text.RegularExpressions.Regex.Matches(html, "NAME=""TableRows""", Text.RegularExpressions.RegexOptions.IgnoreCase).Count)
+        Assert.Equal(1, Text.RegularExpressions.Regex.Matches(html, "NAME=""Title""", Text.RegularExpressions.RegexOptions.IgnoreCase).Count)
+        Dim binding As New ComponentDefinitions.ComponentDefinition()
+        binding.FromStrXml(IO.File.ReadAllText(IO.Path.Combine(_app, "Customers", "ShowCustomersTable.xml")))
+        Assert.Equal("SearchFilter", binding.GetCompositor(search.Name).GetAttribute("Type"))
+        Assert.Equal("Name", binding.GetCompositor(search.Name).GetPassthroughAttribute("Fields"))
+        Assert.Equal("TableRows", binding.GetCompositor(search.Name).GetPassthroughAttribute("SearchArea-Consumers"))
     End Sub
 
     ' Issue 43: on ShowCustomersTable with a Show Table panel added by File › New › Panel, Page

@@ -513,6 +513,13 @@ Namespace DesignerUI.PageBuilder
 
                             If GetPanelTagIDRange(panelIndex, startTagID, endTagID) Then
                                 Dim panel As HTMLItem = FindGroupFromItemID(item.ID)
+                                ' An existing table panel's rows are rebuilt whole: the table that
+                                ' holds its header of labels and its GEN:TABLE.
+                                If Not record.IsPlaceHolder AndAlso Not IsNothing(panel) AndAlso panel.TagName = "GEN:TABLE" Then
+                                    Do
+                                        panel = CType(panel.ParentItem, HTMLItem)
+                                    Loop Until IsNothing(panel) OrElse panel.TagName = "TABLE"
+                                End If
                                 If Not IsNothing(panel) Then
                                     Dim list As ArrayList
                                     list = LookupList()
@@ -587,6 +594,8 @@ Namespace DesignerUI.PageBuilder
                                             If Not IsNothing(record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName)) Then binder.AddFieldLabel(record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName))
                                         Next i
                                     End If
+                                    ' The searches the rebuilt panel now holds are bound to its rows.
+                                    If record.CanHaveMultipleRecords Then Me.SearchFinishProcessing(record, New CBFEditor(Me._componentBinding, record), errorInfo)
                                     If needsNewFilterList.Count > 0 AndAlso errorInfo.Success Then
                                         Dim schema As XmlTableDefinition = record.TableDefinition
                                         Dim name As String = recordName

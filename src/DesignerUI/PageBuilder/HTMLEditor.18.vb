@@ -536,7 +536,7 @@ Partial Public Class HTMLEditor
       Try
         Dim panelBuilder As PanelBuilder
         panelBuilder = New PanelBuilder(_record, _cbf, _schemaMgr)
-        _html = If(_record.IsPlaceHolder, panelBuilder.GetPlaceHolderPanelHTML(_record), panelBuilder.GetHTML)
+        _html = If(_record.IsPlaceHolder OrElse Not _record.IsNewPanel, panelBuilder.GetPlaceHolderPanelHTML(_record), panelBuilder.GetHTML)
       Catch ex As Exception
         Throw New Exception("Failed to create a new panel. " & ex.Message & ". Verify that the template " & _record.PanelPath & " is valid.")
       End Try

@@ -19,6 +19,7 @@ Namespace Designer
 
         Private ReadOnly _templatePath As String
         Private ReadOnly _fieldNames As New List(Of String)
+        Private ReadOnly _searchNames As New List(Of String)
 
         ''' <summary>
         ''' A builder of the panel panelProps describes: its template and the shown fields of its
@@ -45,15 +46,20 @@ Namespace Designer
         End Sub
 
         ''' <summary>
-        ''' A builder of the panel of record: its template (PanelPath) and the fields the record
-        ''' shows, under their names on the page. The component definition and the schema manager
-        ''' do not change the markup.
+        ''' A builder of the panel of record: its template (PanelPath), the fields the record
+        ''' shows, under their names on the page, and the searches it keeps. The component
+        ''' definition and the schema manager do not change the markup.
         ''' </summary>
         Friend Sub New(ByVal record As RecordInfo, ByVal definition As ComponentDefinition, ByVal schemaMgr As SchemaManagement.SchemaManager)
             _templatePath = record.PanelPath
             Dim i As Integer = 0
             Do While record.GetFieldValueByOrder(i) IsNot Nothing
                 _fieldNames.Add(record.GetFieldValueByOrder(i).Name)
+                i += 1
+            Loop
+            i = 0
+            Do While record.GetSearch(i) IsNot Nothing
+                If record.GetSearch(i).GetActionType() <> BaseInfo.ActionType.Delete Then _searchNames.Add(record.GetSearch(i).Name)
                 i += 1
             Loop
         End Sub
@@ -72,8 +78,8 @@ Namespace Designer
 
         ''' <summary>
         ''' The markup that takes the place of record's placeholder (the rows of a panel the Add
-        ''' Panel Wizard added): a table panel (GEN:TABLE) or record panel (GEN:RECORD) of the
-        ''' placeholder's name, holding the record's fields.
+        ''' Panel Wizard added, or the rows of a table panel): a table panel (GEN:TABLE), under the
+        ''' record's searches, or a record panel (GEN:RECORD) of the record's name, holding its fields.
         ''' </summary>
         Friend Function GetPlaceHolderPanelHTML(ByVal record As RecordInfo) As String
             Return If(record.CanHaveMultipleRecords, TableRowsHtml(record.Name), RecordFieldsHtml(record.Name))
@@ -263,6 +269,9 @@ Namespace Designer
 
         Private Function TableRowsHtml(ByVal name As String) As String
             Dim html As New StringBuilder()
+            For Each searchName As String In _searchNames
+                html.Append("<GEN:SEARCHFILTER NAME=""").Append(searchName).Append(""" />")
+            Next
             html.Append("<table cellpadding=""0"" cellspacing=""0""><tr>")
             For Each fieldName As String In _fieldNames
                 html.Append("<th class=""fieldLabel"">").Append(LabelTag(fieldName)).Append("</th>")
