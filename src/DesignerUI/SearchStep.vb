@@ -66,8 +66,8 @@ Partial Public Class SearchStep
 
     ''' <summary>
     ''' Gives the field picker the panel's columns (the dialog's ColumnDefs), each valued as the
-    ''' identifier of its table and field that the dialog's SearchList holds; those in SearchList
-    ''' are the chosen ones (_searchFields).
+    ''' identifier of its table and field that the dialog's SearchList holds; those in SearchList,
+    ''' or on a later visit those chosen before, are the chosen ones (_searchFields).
     ''' </summary>
     Private Sub FillSearchFields()
         Dim allItems As New ArrayList()
@@ -76,8 +76,11 @@ Partial Public Class SearchStep
             If PageBuilderWizardDialog.Instance.MultipleTablesUsed() AndAlso colDef.AliasName <> "" Then tableName = colDef.AliasName
             allItems.Add(New System.Web.UI.WebControls.ListItem(If(PageBuilderWizardDialog.Instance.MultipleTablesUsed(), tableName & "." & colDef.DisplayName, colDef.DisplayName), CreateTableIdentifier(tableName, colDef.DisplayName)))
         Next
+        ' On a later visit the fields chosen on the step stay chosen.
+        Dim chosen As New ArrayList(PageBuilderWizardDialog.Instance.SearchList)
+        If Me.IsVisibleOnce Then chosen = New ArrayList((From item As System.Web.UI.WebControls.ListItem In _searchFields Select item.Value).ToArray())
         _searchFields.Clear()
-        For Each fieldName As String In PageBuilderWizardDialog.Instance.SearchList
+        For Each fieldName As String In chosen
             For Each item As System.Web.UI.WebControls.ListItem In allItems
                 If String.Equals(item.Value, fieldName, StringComparison.OrdinalIgnoreCase) Then _searchFields.Add(item)
             Next

@@ -653,8 +653,8 @@ Public Class JobsPageTests
     End Function
 
     ' Issue 43: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable: the Search
-    ' step offers the panel's fields, and with Name chosen there Finish gives the panel's record
-    ' a search of its table on Name.
+    ' step offers the panel's fields, and with Name chosen there (kept on Next and Back) Finish
+    ' gives the panel's record a search of its table on Name.
     <Fact>
     Public Sub PanelWizardSearchStepGivesThePanelASearchOnTheChosenField()
         BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
@@ -670,6 +670,9 @@ Public Class JobsPageTests
                                  Dim picker As FieldPickerControl = wizard.Controls.Find("PageBuilderOrderedFieldSelector1", True).OfType(Of FieldPickerControl)().First()
                                  picker.AvailableFieldsBox.SelectedItem = picker.AvailableFieldsBox.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Name")
                                  picker.AddFieldsControl.PerformClick()
+                                 ' On to the next step and back: the choice is kept.
+                                 CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 CType(wizard.Controls.Find("back", True)(0), Button).PerformClick()
                                  CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
                                  search = CType(dialog.Record, PageBuilder.RecordInfo).GetSearch()
                              End Sub)
