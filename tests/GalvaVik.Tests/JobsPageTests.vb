@@ -14,6 +14,10 @@ Public Class JobsPageTests
     Private ReadOnly _appExplorer As Boolean = DesignerSettings.Current.ViewAppExplorer
     Private _app As String
     Private _database As String
+    ' The columns of the shop's Customers table, as a page's definition lists them, and the statement
+    ' that makes it in the shop database ({0} the database).
+    Private Const CustomersColumns As String = "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column><Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>"
+    Private Const CustomersTable As String = "CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))"
 
     Public Sub New()
         _form = New MainForm(New String() {})
@@ -404,8 +408,7 @@ Public Class JobsPageTests
     ' single GEN:CONTROL tags (PageHeader, Menu ...).
     <Fact>
     Public Sub DesignTabHandsTheBrowserEveryItemOfThePage()
-        BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
-            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>")
+        BuildShowTablePage("Customers", Nothing, CustomersColumns)
         OpenPage("Customers\ShowCustomersTable.html")
 
         ' The page the editor last wrote for its browser (WebBrowserControl.UpdateContent).
@@ -527,9 +530,8 @@ Public Class JobsPageTests
     ' Finish and Save take City's value and its column label off the saved page.
     <Fact>
     Public Sub PanelWizardFinishTakesARemovedFieldAndItsLabelOffThePanel()
-        Dim layout As String = BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
-            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>")
-        UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))")
+        Dim layout As String = BuildShowTablePage("Customers", Nothing, CustomersColumns)
+        UseShopDatabase(CustomersTable)
         OpenPage("Customers\ShowCustomersTable.html")
         ChoosePanel("TableRows")
         Dim listed As String = Nothing
@@ -628,9 +630,8 @@ Public Class JobsPageTests
     ' Buttons step, where act is run on its box of that name; then Finish and File › Save.
     ' Returns the page's layout.
     Private Function OpenCustomersPageInPanelWizard(ByVal kind As String, ByVal panel As String, ByVal box As String, ByVal act As Action(Of PageBuilderWizardDialog, Form, CheckBox)) As String
-        Dim layout As String = BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
-            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>", kind)
-        UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))")
+        Dim layout As String = BuildShowTablePage("Customers", Nothing, CustomersColumns, kind)
+        UseShopDatabase(CustomersTable)
         OpenPage("Customers\" & IO.Path.GetFileName(layout))
         ChoosePanel(panel)
         Dim failure As Exception = Nothing
@@ -657,9 +658,8 @@ Public Class JobsPageTests
     ' gives the panel's record a search of its table on Name.
     <Fact>
     Public Sub PanelWizardSearchStepGivesThePanelASearchOnTheChosenField()
-        BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
-            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>")
-        UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))")
+        BuildShowTablePage("Customers", Nothing, CustomersColumns)
+        UseShopDatabase(CustomersTable)
         OpenPage("Customers\ShowCustomersTable.html")
         ChoosePanel("TableRows")
         Dim search As PageBuilder.SearchInfo = Nothing
@@ -699,9 +699,8 @@ Public Class JobsPageTests
     ' page's component definition binding the Orders fields to that panel.
     <Fact>
     Public Sub PanelWizardFinishBindsTheOrdersFieldsToAPanelAddedByNewPanel()
-        Dim layout As String = BuildShowTablePage("Customers", Nothing, "<Column InternalName=""0""><columnName>CustomerID</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>" &
-            "<Column InternalName=""1""><columnName>Name</columnName><columnType>String</columnType></Column><Column InternalName=""2""><columnName>City</columnName><columnType>String</columnType></Column>")
-        UseShopDatabase("CREATE TABLE {0}.Customers (CustomerID INT PRIMARY KEY, Name VARCHAR(50), City VARCHAR(50))", "CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))")
+        Dim layout As String = BuildShowTablePage("Customers", Nothing, CustomersColumns)
+        UseShopDatabase(CustomersTable, "CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))")
         AddShowRecordPanelByMenu(layout, "ShowTable")
         ChoosePanel("TableRows1")
         WhenPanelWizardShown(Sub(dialog, wizard)

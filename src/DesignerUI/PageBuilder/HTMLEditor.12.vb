@@ -584,18 +584,19 @@ Namespace DesignerUI.PageBuilder
                                     ReloadHTML(bufferArray.ToString)
                                     ' A placeholder's rebuilt panel is bound as the wizard chose it: its
                                     ' table, its fields and their labels.
+                                    Dim binder As New CBFEditor(Me._componentBinding, record)
                                     If record.IsPlaceHolder Then
-                                        Dim binder As New CBFEditor(Me._componentBinding, record)
                                         binder.UpdateRecord(record)
                                         For i = 0 To 9999
                                             Dim fieldValue As FieldValueInfo = record.GetFieldValueByOrder(i)
                                             If IsNothing(fieldValue) Then Exit For
                                             binder.AddFieldValue(fieldValue)
-                                            If Not IsNothing(record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName)) Then binder.AddFieldLabel(record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName))
+                                            Dim fieldLabel As FieldLabelInfo = record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName)
+                                            If Not IsNothing(fieldLabel) Then binder.AddFieldLabel(fieldLabel)
                                         Next i
                                     End If
                                     ' The searches the rebuilt panel now holds are bound to its rows.
-                                    If record.CanHaveMultipleRecords Then Me.SearchFinishProcessing(record, New CBFEditor(Me._componentBinding, record), errorInfo)
+                                    If record.CanHaveMultipleRecords Then Me.SearchFinishProcessing(record, binder, errorInfo)
                                     If needsNewFilterList.Count > 0 AndAlso errorInfo.Success Then
                                         Dim schema As XmlTableDefinition = record.TableDefinition
                                         Dim name As String = recordName

@@ -99,10 +99,10 @@ Namespace DesignerUI
             _recordSnapshot = CopyOf(record)
             ' The panel's buttons, which the Buttons step shows ticked.
             Dim panel As PageBuilder.RecordInfo = TryCast(record, PageBuilder.RecordInfo)
-            Dim index As Long = 0
-            Do While Not IsNothing(panel) AndAlso Not IsNothing(panel.GetButton(index))
-                ButtonList.Add(panel.GetButton(index))
-                index += 1
+            Dim button As PageBuilder.ButtonInfo = If(IsNothing(panel), Nothing, panel.GetButton(0L))
+            Do While Not IsNothing(button)
+                ButtonList.Add(button)
+                button = panel.GetButton(CLng(ButtonList.Count))
             Loop
             Me.Text = "Panel Wizard"
             Me.ShowInTaskbar = False
@@ -134,8 +134,9 @@ Namespace DesignerUI
                     dialog.IncomingTableName = record.TableAlias
                     dialog.AddTableName(record.TableAlias, New TableInfo(definition.Connection.DatabaseServerDisplayName, definition.Connection.DatabaseName, record.TableAlias, definition.TableName, definition.Type))
                     For i As Integer = 0 To Integer.MaxValue
-                        If IsNothing(record.GetFieldValue(i)) Then Exit For
-                        dialog.InsertColumnDef(definition.TableName, record.GetFieldValue(i).FieldName, record.TableAlias, -1)
+                        Dim fieldValue As PageBuilder.FieldValueInfo = record.GetFieldValue(i)
+                        If IsNothing(fieldValue) Then Exit For
+                        dialog.InsertColumnDef(definition.TableName, fieldValue.FieldName, record.TableAlias, -1)
                     Next
                 End If
                 If record.CanHaveMultipleRecords Then

@@ -52,16 +52,14 @@ Namespace Designer
         ''' </summary>
         Friend Sub New(ByVal record As RecordInfo, ByVal definition As ComponentDefinition, ByVal schemaMgr As SchemaManagement.SchemaManager)
             _templatePath = record.PanelPath
-            Dim i As Integer = 0
-            Do While record.GetFieldValueByOrder(i) IsNot Nothing
-                _fieldNames.Add(record.GetFieldValueByOrder(i).Name)
-                i += 1
+            Dim fieldValue As FieldValueInfo = record.GetFieldValueByOrder(0)
+            Do While fieldValue IsNot Nothing
+                _fieldNames.Add(fieldValue.Name)
+                fieldValue = record.GetFieldValueByOrder(_fieldNames.Count)
             Loop
-            i = 0
-            Do While record.GetSearch(i) IsNot Nothing
-                If record.GetSearch(i).GetActionType() <> BaseInfo.ActionType.Delete Then _searchNames.Add(record.GetSearch(i).Name)
-                i += 1
-            Loop
+            For Each search As SearchInfo In record.GetSearches()
+                If search.GetActionType() <> BaseInfo.ActionType.Delete Then _searchNames.Add(search.Name)
+            Next
         End Sub
 
         ''' <summary>
