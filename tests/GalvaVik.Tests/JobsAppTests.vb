@@ -221,10 +221,7 @@ Public Class JobsAppTests
         Dim oldDir As String = _root & "\ShopOld"
         Using form As MainForm = ShowMainWindowWithShopOpen("en-US", DesignerSettings.WhichFrameworkVersion.V2_0)
             AddShopConnection()
-            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
-                wizard.Show()
-                LinkTables(wizard, messages, "Customers", "Orders")
-            End Using
+            LinkTablesInTheTablesStep(messages, "Customers", "Orders")
             ' The Sign In page the security wizard makes (Web.config's Login names Security/SignIn.aspx).
             SecurityWizardTests.MakeSignInPage(_appDir)
             BaseClasses.Utils.FileUtils.CopyDirectory(_appDir, oldDir)
@@ -332,10 +329,7 @@ Public Class JobsAppTests
         Dim messages As New List(Of String)
         Using form As MainForm = ShowMainWindowWithShopOpen()
             AddShopConnection()
-            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
-                wizard.Show()
-                LinkTables(wizard, messages, "Customers", "Orders")
-            End Using
+            LinkTablesInTheTablesStep(messages, "Customers", "Orders")
             Execute("ALTER TABLE " & _database & ".Customers ADD COLUMN Phone VARCHAR(20)")
             form.miTools_Relink_RefreshAllSchema.PerformClick()
         End Using
@@ -382,6 +376,15 @@ Public Class JobsAppTests
         connections.CheckConnection(connection)
         Return connections.GetConnection("DatabaseShop1")
     End Function
+
+    ' The Application Wizard opened on its Tables step for the open application, and the tables
+    ' linked there as its worker links them (LinkTables).
+    Private Shared Sub LinkTablesInTheTablesStep(ByVal messages As List(Of String), ByVal ParamArray tableNames As String())
+        Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+            wizard.Show()
+            LinkTables(wizard, messages, tableNames)
+        End Using
+    End Sub
 
     ' What the Tables step's worker does with the tables chosen: each is linked to the open
     ' application with its definition, classes and pages.
@@ -476,10 +479,7 @@ Public Class JobsAppTests
         Dim virtualDirectory As String = Nothing
         Using form As MainForm = ShowMainWindowWithShopOpen()
             AddShopConnection()
-            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
-                wizard.Show()
-                LinkTables(wizard, messages, "Customers", "Orders")
-            End Using
+            LinkTablesInTheTablesStep(messages, "Customers", "Orders")
             ' A wizard that does not close is closed after 60 s, so the test ends.
             Using closer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf TestWindows.CloseDialogs)), Nothing, 60000, 5000),
                   answer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf AnswerFramework20Warning)), Nothing, 3000, 1000)

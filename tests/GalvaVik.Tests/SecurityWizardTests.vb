@@ -19,15 +19,13 @@ Public Class SecurityWizardTests
     ' permission set there is written into the page; the wizard opened again shows the roles table.
     <Fact>
     Public Sub SecurityWizardWalkedToFinishWritesWebConfigAndSignInPages()
-        Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim database As String = NewDatabase("CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50), Email VARCHAR(100))",
+                                             "CREATE TABLE UserRoles (UserID INT, RoleID INT, PRIMARY KEY (UserID, RoleID), FOREIGN KEY (UserID) REFERENCES Users(UserID))",
+                                             "INSERT INTO Users VALUES (1, 'ann', 'pw', 'ann@shop.org')",
+                                             "INSERT INTO UserRoles VALUES (1, 7), (1, 9)")
         Dim app As String = TempFolder()
         Dim messages As New List(Of String)
         Dim connection As BaseClasses.Configuration.DatabaseConnection = TestDatabases.MySqlConnection("DatabaseShop", database)
-        ExecuteSql(Nothing, "CREATE DATABASE " & database)
-        ExecuteSql(database, "CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50), Email VARCHAR(100))")
-        ExecuteSql(database, "CREATE TABLE UserRoles (UserID INT, RoleID INT, PRIMARY KEY (UserID, RoleID), FOREIGN KEY (UserID) REFERENCES Users(UserID))")
-        ExecuteSql(database, "INSERT INTO Users VALUES (1, 'ann', 'pw', 'ann@shop.org')")
-        ExecuteSql(database, "INSERT INTO UserRoles VALUES (1, 7), (1, 9)")
         Dim layout As String = ShopWithUnbuiltPage(app, connection)
         Dim pages As New List(Of String)
         Dim roles As New List(Of String)
@@ -110,12 +108,10 @@ Public Class SecurityWizardTests
     ' user presses it (the grid loses the focus), and Finish write it into that page.
     <Fact>
     Public Sub SignedInUsersCanBeChosenWithoutARolesTable()
-        Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim database As String = NewDatabase("CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))")
         Dim app As String = TempFolder()
         Dim messages As New List(Of String)
         Dim connection As BaseClasses.Configuration.DatabaseConnection = TestDatabases.MySqlConnection("DatabaseShop", database)
-        ExecuteSql(Nothing, "CREATE DATABASE " & database)
-        ExecuteSql(database, "CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))")
         Dim layout As String = ShopWithUnbuiltPage(app, connection)
         ' A second page, listed first (EditOrders.aspx), so the box clicked is not the grid's current cell.
         File.Copy(layout, Path.Combine(app, "Orders", "EditOrders.html"))
@@ -221,6 +217,16 @@ Public Class SecurityWizardTests
             rolesStep.tblDBGroup.cmbTable.SelectedIndex = rolesStep.tblDBGroup.cmbTable.FindStringExact("UserRoles")
         End If
     End Sub
+
+    ' A new test database (gvtest_ and a random part) with those statements run in it; its name.
+    Private Shared Function NewDatabase(ByVal ParamArray statements As String()) As String
+        Dim database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        ExecuteSql(Nothing, "CREATE DATABASE " & database)
+        For Each sql As String In statements
+            ExecuteSql(database, sql)
+        Next
+        Return database
+    End Function
 
     Private Shared Sub ExecuteSql(ByVal database As String, ByVal sql As String)
         Using connection As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Uid=galvavik;Pwd=galvavik" & If(database Is Nothing, "", ";Database=" & database))
