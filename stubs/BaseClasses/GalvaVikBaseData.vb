@@ -157,10 +157,10 @@ Namespace GalvaVik.Base.Data
             Return record
         End Function
 
-        ''' <summary>The records of every row of the table (those the search finds, where one is given), read as not mutable.</summary>
-        Public Function GetRecords(Optional ByVal search As SearchFilter = Nothing) As BaseRecord()
+        ''' <summary>The records of every row of the table (those the query selects, in its order, and the search finds, where given), read as not mutable.</summary>
+        Public Function GetRecords(Optional ByVal search As SearchFilter = Nothing, Optional ByVal query As TableQuery = Nothing) As BaseRecord()
             Dim records As New List(Of BaseRecord)
-            For Each values As Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object) In DataAdapter.SelectRows(TableDefinition, PrimaryKeyColumn())
+            For Each values As Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object) In DataAdapter.SelectRows(TableDefinition, PrimaryKeyColumn(), query)
                 Dim record As PhysicalRecord = NewRecord()
                 record.Load(values, False)
                 If search Is Nothing OrElse search.Matches(record, TableDefinition) Then records.Add(record)
@@ -169,14 +169,14 @@ Namespace GalvaVik.Base.Data
         End Function
 
         ''' <summary>The records of the page pageIndex (from 0) of pageSize rows, in the order of GetRecords.</summary>
-        Public Function GetRecords(ByVal pageIndex As Integer, ByVal pageSize As Integer, Optional ByVal search As SearchFilter = Nothing) As BaseRecord()
-            Return GetRecords(search).Skip(pageIndex * pageSize).Take(pageSize).ToArray()
+        Public Function GetRecords(ByVal pageIndex As Integer, ByVal pageSize As Integer, Optional ByVal search As SearchFilter = Nothing, Optional ByVal query As TableQuery = Nothing) As BaseRecord()
+            Return GetRecords(search, query).Skip(pageIndex * pageSize).Take(pageSize).ToArray()
         End Function
 
-        ''' <summary>The number of pages of pageSize rows the table's rows (those the search finds) fill; 1 where it has none.</summary>
-        Public Function GetPageCount(ByVal pageSize As Integer, Optional ByVal search As SearchFilter = Nothing) As Integer
-            Dim count As Integer = If(search Is Nothing, DataAdapter.SelectRows(TableDefinition, PrimaryKeyColumn()).Count, GetRecords(search).Length)
-            Return Math.Max(1, (count + pageSize - 1) \ pageSize)
+        ''' <summary>The number of pages of pageSize rows the table's rows (those the query selects and the search finds) fill; 1 where it has none.</summary>
+        Public Function GetPageCount(ByVal pageSize As Integer, Optional ByVal search As SearchFilter = Nothing, Optional ByVal query As TableQuery = Nothing) As Integer
+            Dim count As Integer = If(search Is Nothing, DataAdapter.SelectRows(TableDefinition, PrimaryKeyColumn(), query).Count, GetRecords(search, query).Length)
+            Return Math.Max(1, (count - 1) \ pageSize + 1)
         End Function
 
         ''' <summary>The table's primary key column (the one whose value the address of a record page gives).</summary>
@@ -244,6 +244,31 @@ Namespace GalvaVik.Base.Data
             Next
             Return False
         End Function
+    End Class
+
+    ''' <summary>
+    ''' The WHERE clause and sort order of a table panel (its Query and its DataReaderSortBy and
+    ''' DataReaderAlwaysSortBy): conditions a row meets all of, each a field ("[Customers].[City]")
+    ''' compared by an operator of the Query step (=, !=, <, LIKE, LIKE START_WITH, contains, IS NULL ...)
+    ''' with a value or another field; the rows sorted by the sort orders ("Name DESC"; "" for none).
+    ''' </summary>
+    <Serializable()>
+    Public Class TableQuery
+        ''' <summary>Each condition's field, operator, value or other field, and whether it is a field.</summary>
+        Friend ReadOnly Conditions As New List(Of Object())
+        Friend ReadOnly SortOrders As String()
+
+        Public Sub New(ByVal sortOrder As String, ByVal secondarySortOrder As String)
+            SortOrders = {sortOrder, secondarySortOrder}
+        End Sub
+
+        Public Sub Add(ByVal field As String, ByVal [operator] As String, ByVal value As Object)
+            Conditions.Add(New Object() {field, [operator], value, False})
+        End Sub
+
+        Public Sub AddField(ByVal field As String, ByVal [operator] As String, ByVal otherField As String)
+            Conditions.Add(New Object() {field, [operator], otherField, True})
+        End Sub
     End Class
 
     ''' <summary>
@@ -418,10 +443,41 @@ Namespace GalvaVik.Base.Data.SqlProvider
                        End Function)
         End Function
 
-        ''' <summary>The values of every row of the table, in the order of its key column.</summary>
-        Friend Function SelectRows(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn) As List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
+        ''' <summary>The values of every row of the table (those the query selects, in its order, where given), then in the order of its key column.</summary>
+        Friend Function SelectRows(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn, Optional ByVal query As TableQuery = Nothing) As List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
             Dim rows As New List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
-            For Each values As Object() In ReadValues(table, table.Columns.ToArray(), " ORDER BY " & Quote(keyColumn.Name), New Object() {})
+            Dim conditions As New List(Of String)
+            Dim order As New List(Of String)
+            Dim parameters As New List(Of Object)
+            If query IsNot Nothing Then
+                For Each c As Object() In query.Conditions
+                    Dim op As String = CStr(c(1))
+                    Dim pattern As String = "{0}"
+                    Select Case op
+                        Case "!=" : op = "<>"
+                        Case "LIKE START_WITH" : op = "LIKE" : pattern = "{0}%"
+                        Case "LIKE END_WITH" : op = "LIKE" : pattern = "%{0}"
+                        Case "contains" : op = "LIKE" : pattern = "%{0}%"
+                        Case "does not contain" : op = "NOT LIKE" : pattern = "%{0}%"
+                    End Select
+                    If op.EndsWith("NULL") Then
+                        conditions.Add(QuoteField(table, CStr(c(0))) & " " & op)
+                    ElseIf CBool(c(3)) Then
+                        conditions.Add(QuoteField(table, CStr(c(0))) & " " & op & " " & QuoteField(table, CStr(c(2))))
+                    Else
+                        conditions.Add(QuoteField(table, CStr(c(0))) & " " & op & " " & AdapterMetaData.ParameterMarker(parameters.Count))
+                        parameters.Add(If(pattern = "{0}", c(2), String.Format(pattern, c(2))))
+                    End If
+                Next
+                For Each sortOrder As String In query.SortOrders
+                    If String.IsNullOrEmpty(sortOrder) Then Continue For
+                    Dim parts As String() = sortOrder.Trim().Split(" "c)
+                    order.Add(QuoteField(table, parts(0)) & If(parts.Last().ToUpperInvariant() = "DESC", " DESC", " ASC"))
+                Next
+            End If
+            order.Add(Quote(keyColumn.Name))
+            Dim clause As String = If(conditions.Count = 0, "", " WHERE " & String.Join(" AND ", conditions)) & " ORDER BY " & String.Join(", ", order)
+            For Each values As Object() In ReadValues(table, table.Columns.ToArray(), clause, parameters.ToArray())
                 Dim row As New Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
                 For i As Integer = 0 To values.Length - 1
                     row(table.Columns(i)) = values(i)
@@ -429,6 +485,11 @@ Namespace GalvaVik.Base.Data.SqlProvider
                 rows.Add(row)
             Next
             Return rows
+        End Function
+
+        ''' <summary>The quoted name of the table's column a field names ("[Customers].[City]", "Customers.City" or "City").</summary>
+        Private Function QuoteField(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal field As String) As String
+            Return Quote(table.Columns.GetByAnyName(field.Split("."c).Last().Trim("["c, "]"c)).Name)
         End Function
 
         ''' <summary>The values of the columns in each row whose whereColumn holds value.</summary>

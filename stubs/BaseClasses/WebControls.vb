@@ -1,7 +1,8 @@
 ' Stands in for BaseClasses.Web.UI.WebControls of the outside BaseClasses runtime library: the page
 ' settings control a generated page carries (<BaseClasses:BasePageSettings LoginRequired="..." />),
 ' which lets through only the users its permission code allows, and the signed-in user that a
-' generated Sign In page signs in against the application's user table and a Sign Out page signs out,
+' generated Sign In page signs in against the application's user table and a Sign Out page signs out
+' (its user ID a table page's WHERE clause may compare with),
 ' and the number validator of a table page's page size box (written asp:NumberValidator).
 Imports System.Security.Principal
 Imports System.Web
@@ -103,6 +104,15 @@ Namespace BaseClasses.Web.UI.WebControls
             Dim ticket As New FormsAuthenticationTicket(1, userName, DateTime.Now, DateTime.Now.AddMinutes(30), False, String.Join(";", roles))
             HttpContext.Current.Response.Cookies.Add(New HttpCookie(FormsAuthentication.FormsCookieName, FormsAuthentication.Encrypt(ticket)))
             Return True
+        End Function
+
+        ''' <summary>The user ID (in the user table) of the user signed in; Nothing when no one is.</summary>
+        Public Shared Function UserId() As Object
+            Restore(HttpContext.Current)
+            If Not HttpContext.Current.Request.IsAuthenticated Then Return Nothing
+            Dim users As GalvaVik.Base.Data.PhysicalTableAccess = TableAccess(Configuration.ApplicationSettings.Current.UserIdentityTableClassName)
+            Dim table As GalvaVik.Base.Data.TableDefinition = users.TableDefinition
+            Return users.DataAdapter.SelectValues(table, {table.UserIdColumn}, table.UserNameColumn, HttpContext.Current.User.Identity.Name).Select(Function(row) row(0)).FirstOrDefault()
         End Function
 
         ''' <summary>Signs the user out: the sign-in cookie is removed.</summary>

@@ -741,6 +741,40 @@ Public Class BuiltPagesTests
         Assert.Equal(New String() {"Bob Baker"}, rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"CustomersSearch", "bob"}})))
     End Sub
 
+    ' Issue 50: a Show Table page of a Visual Basic application whose panel has the WHERE clause
+    ' City is equal to Oslo, as the Query step's dialog writes it and the wizard's Finish binds it,
+    ' lists only the row it selects.
+    <Fact>
+    Public Sub ShowTableWithAWhereClauseListsOnlyTheRowsItSelects()
+        Dim query As New ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition()
+        query.AddTableAlias("Customers", "Customers")
+        query.whereClauses(1) = New SortedList From {{"TableAlias", "Customers"}, {"Field", "[Customers].[City]"}, {"Operator", "="}, {"Operand.Type", "Constant"}, {"Operand.Value", "Oslo"}}
+        RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub() BindTableRows(Sub(binder) binder.BindTable("TableRows", "Customers", "", "", query, Nothing, Nothing, "", False)))
+        Dim html As String = New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")
+        Assert.Contains("Alice Archer", html)
+        Assert.DoesNotContain("Bob Baker", html)
+    End Sub
+
+    ' Issue 50: a Show Table page whose panel the Order By step sorts by Name descending lists its
+    ' rows in that order, also a page at a time after a page size of "1.0" (a whole number its
+    ' validator lets through).
+    <Fact>
+    Public Sub ShowTableWithASortOrderListsItsRowsInThatOrder()
+        RunWithPage("ShowTable", beforeRun:=Sub() BindTableRows(Sub(binder) binder.BindOrderBy("TableRows", "Name DESC", "")))
+        Assert.Matches("(?s)Bob Baker.*Alice Archer", New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx"))
+        Dim html As String = Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"PageSizeTextBox", "1.0"}, {"PageSizeButton", "Go"}})
+        Assert.Contains("Bob Baker", html)
+        Assert.DoesNotContain("Alice Archer", html)
+    End Sub
+
+    ' The Customers page's panel bound as the Table Panel Wizard's Finish binds it (CBFEditor.UpdateRecord).
+    Private Sub BindTableRows(ByVal bind As Action(Of PageBuilder.PanelBinder))
+        Dim cbf As String = FileManager.GetCBFFilePath(Path.Combine(_app, "Customers", "ShowCustomersTable.html"))
+        Dim definition As New ComponentDefinitions.ComponentDefinition(cbf)
+        bind(New PageBuilder.PanelBinder(definition))
+        definition.PrintToFile(cbf)
+    End Sub
+
     <Fact>
     Public Sub ShowRecordShowsTheRecordTheAddressGives()
         RunWithPage("ShowRecord")

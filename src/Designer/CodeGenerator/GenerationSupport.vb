@@ -113,6 +113,11 @@ Namespace Designer.CodeGenerator
             Return GeneratedFileHelper.T(componentName)
         End Function
 
+        ''' <summary>text with each " doubled, as a Visual Basic string or a C# verbatim string holds it.</summary>
+        Public Function Quoted(ByVal text As String) As String
+            Return text.Replace("""", """""")
+        End Function
+
         ''' <summary>
         ''' The Init handler that hooks up the event bindings of the page or control (its Self's
         ''' EventBinding elements) in language (VB or CSharp); empty when it has none. A producer or

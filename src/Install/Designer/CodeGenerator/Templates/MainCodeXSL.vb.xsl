@@ -4,7 +4,8 @@
      A page's controls are declared from its markup by ASP.NET (PageControls lists them); a page
      with a record or table panel (the compositor of Type Record or Table, its Table and PanelType)
      shows the rows of its table in the controls of its fields (its FieldValue compositors with a Field), a
-     table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
+     table the rows its Query's WHERE clauses select in the order of its DataReaderSortBy and
+     DataReaderAlwaysSortBy, a table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
      page size buttons), a table with a search (its SearchFilter compositor, a text box) only the
      rows the text typed there finds in its Fields, and its SaveButton adds the record or writes the
      changes. A Sign In page
@@ -75,15 +76,28 @@
         </xsl:choose>
         <xsl:text>        ' The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        Private Sub ShowRows</xsl:text><xsl:value-of select="$n"/><xsl:text>(ByVal pageIndex As Integer)&#10;</xsl:text>
         <xsl:if test="$search"><xsl:text>            Dim search As New GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", Boolean.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"))&#10;</xsl:text></xsl:if>
+        <xsl:text>            Dim query As New GalvaVik.Base.Data.TableQuery("</xsl:text><xsl:value-of select="Passthrough[@Name = 'DataReaderSortBy']"/><xsl:text>", "</xsl:text><xsl:value-of select="Passthrough[@Name = 'DataReaderAlwaysSortBy']"/><xsl:text>")&#10;</xsl:text>
+        <xsl:for-each select="Query/WhereClause">
+          <xsl:text>            query.Add</xsl:text><xsl:if test="Operand/Type = 'FieldReference'"><xsl:text>Field</xsl:text></xsl:if><xsl:text>("</xsl:text><xsl:value-of select="Field"/><xsl:text>", "</xsl:text><xsl:value-of select="Operator"/><xsl:text>", </xsl:text>
+          <xsl:choose>
+            <xsl:when test="not(Operand)"><xsl:text>Nothing</xsl:text></xsl:when>
+            <xsl:when test="Operand/Type = 'QueryString'"><xsl:text>Request.QueryString("</xsl:text><xsl:value-of select="gen:Quoted(Operand/Value)"/><xsl:text>")</xsl:text></xsl:when>
+            <xsl:when test="Operand/Type = 'LoggedInUserID'"><xsl:text>BaseClasses.Web.UI.WebControls.SignedInUser.UserId()</xsl:text></xsl:when>
+            <xsl:when test="Operand/Type = 'CustomFunction'"><xsl:value-of select="Operand/Value"/><xsl:text>()</xsl:text></xsl:when>
+            <xsl:when test="Operand/Type = 'BuiltInFunction'"><xsl:value-of select="Operand/Value"/></xsl:when>
+            <xsl:otherwise><xsl:text>"</xsl:text><xsl:value-of select="gen:Quoted(Operand/Value)"/><xsl:text>"</xsl:text></xsl:otherwise>
+          </xsl:choose>
+          <xsl:text>)&#10;</xsl:text>
+        </xsl:for-each>
         <xsl:choose>
           <xsl:when test="$pager">
-            <xsl:text>            If IsPostBack AndAlso Not IsValid Then Return&#10;            Dim size As Integer = Integer.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text)&#10;</xsl:text>
-            <xsl:text>            Dim pages As Integer = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>)&#10;            pageIndex = System.Math.Max(0, System.Math.Min(pageIndex, pages - 1))&#10;</xsl:text>
-            <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>)&#10;</xsl:text>
+            <xsl:text>            If IsPostBack AndAlso Not IsValid Then Return&#10;            Dim size As Integer = CInt(System.Math.Min(Decimal.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text), Integer.MaxValue))&#10;</xsl:text>
+            <xsl:text>            Dim pages As Integer = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>, query:=query)&#10;            pageIndex = System.Math.Max(0, System.Math.Min(pageIndex, pages - 1))&#10;</xsl:text>
+            <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>, query:=query)&#10;</xsl:text>
             <xsl:text>            ViewState("PageIndex") = pageIndex&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString()&#10;</xsl:text>
             <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = pages.ToString()&#10;</xsl:text>
           </xsl:when>
-          <xsl:otherwise><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>)&#10;</xsl:text></xsl:otherwise>
+          <xsl:otherwise><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search, </xsl:text></xsl:if><xsl:text>query:=query)&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind()&#10;</xsl:text>
         <xsl:text>            Dim keys(records.Length - 1) As String&#10;            For i As Integer = 0 To records.Length - 1&#10;</xsl:text>
