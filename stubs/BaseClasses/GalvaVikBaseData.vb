@@ -250,7 +250,7 @@ Namespace GalvaVik.Base.Data
     ''' The WHERE clause and sort order of a table panel (its Query and its DataReaderSortBy and
     ''' DataReaderAlwaysSortBy): conditions a row meets all of, each a field ("[Customers].[City]")
     ''' compared by an operator of the Query step (=, !=, <, LIKE, LIKE START_WITH, contains, IS NULL ...)
-    ''' with a value or another field; the rows sorted by the sort orders ("Name DESC"; "" for none).
+    ''' with a value or another field; the rows sorted by the sort orders ("Name DESC", "City"; "" for none).
     ''' </summary>
     <Serializable()>
     Public Class TableQuery
@@ -471,8 +471,10 @@ Namespace GalvaVik.Base.Data.SqlProvider
                 Next
                 For Each sortOrder As String In query.SortOrders
                     If String.IsNullOrEmpty(sortOrder) Then Continue For
-                    Dim parts As String() = sortOrder.Trim().Split(" "c)
-                    order.Add(QuoteField(table, parts(0)) & If(parts.Last().ToUpperInvariant() = "DESC", " DESC", " ASC"))
+                    Dim field As String = sortOrder.Trim()
+                    Dim descending As Boolean = field.EndsWith(" DESC", StringComparison.OrdinalIgnoreCase)
+                    If descending OrElse field.EndsWith(" ASC", StringComparison.OrdinalIgnoreCase) Then field = field.Substring(0, field.LastIndexOf(" "c)).Trim()
+                    order.Add(QuoteField(table, field) & If(descending, " DESC", " ASC"))
                 Next
             End If
             order.Add(Quote(keyColumn.Name))
