@@ -694,6 +694,25 @@ Public Class JobsPageTests
         Assert.Equal("TableRows", binding.GetCompositor(search.Name).GetPassthroughAttribute("SearchArea-Consumers"))
     End Sub
 
+    ' Issue 50: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable sorted by Name
+    ' descending (its DataReaderSortBy), Finish with no change and Save keep the sort order.
+    <Fact>
+    Public Sub PanelWizardFinishWithNoChangeKeepsThePanelsSortOrder()
+        Dim file As String = IO.Path.ChangeExtension(BuildShowTablePage("Customers", Nothing, CustomersColumns), ".xml")
+        Dim definition As New ComponentDefinitions.ComponentDefinition(file)
+        definition.CreateOrUpdateCompositorPassthroughAttribute("TableRows", "DataReaderSortBy", "Name DESC")
+        definition.PrintToFile(file)
+        UseShopDatabase(CustomersTable)
+        OpenPage("Customers\ShowCustomersTable.html")
+        ChoosePanel("TableRows")
+        WhenPanelWizardShown(Sub(dialog, wizard) CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick())
+
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        _form.miFile_Save.PerformClick()
+
+        Assert.Equal("Name DESC", New ComponentDefinitions.ComponentDefinition(file).GetCompositorPassthroughAttribute("TableRows", "DataReaderSortBy"))
+    End Sub
+
     ' Issue 43: on ShowCustomersTable with a Show Table panel added by File › New › Panel, Page
     ' Panels › Panel Wizard… on its TableRows1, with table Orders added and Finish, leaves the
     ' page's component definition binding the Orders fields to that panel.

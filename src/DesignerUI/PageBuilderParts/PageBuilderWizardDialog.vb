@@ -139,6 +139,9 @@ Namespace DesignerUI
                         dialog.InsertColumnDef(definition.TableName, fieldValue.FieldName, record.TableAlias, -1)
                     Next
                 End If
+                ' The panel's sort orders, which the Order By step shows and its Finish writes back.
+                dialog.DefaultSortOrder = record.DefaultSortOrder
+                dialog.SecondarySortOrder = record.SecondarySortOrder
                 If record.CanHaveMultipleRecords Then
                     dialog.Text = "Table Panel Wizard"
                     dialog.HostWizard(New TableWizard(True, ""))
