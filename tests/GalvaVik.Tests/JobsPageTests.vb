@@ -751,6 +751,9 @@ Public Class JobsPageTests
             Assert.Equal("TableRows1", binding.GetCompositor(field(0)).GetAttribute("InsideControl"))
             Assert.Equal("%ISD_DEFAULT%Orders%" & field(1), binding.GetCompositorPassthroughAttribute(field(0) & "Label", "Text"))
         Next
+        ' Issue 50: its Title1 and Pagination1 have their compositors, the Pagination moving its pages.
+        Assert.Equal("Literal", binding.GetCompositor("Title1").GetAttribute("Type"))
+        Assert.Equal("Pagination1-CurrentPage", binding.GetCompositorPassthroughAttribute("TableRows1", "PaginationCurrentPage"))
     End Sub
 
     ' The application's database Shop (DatabaseShop in its Web.config) made anew with the tables

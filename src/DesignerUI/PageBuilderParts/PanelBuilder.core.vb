@@ -169,14 +169,14 @@ Namespace Designer
 
         ''' <summary>
         ''' The Pagination of the table panel tableName (the theme's Shared\Pagination.html in the
-        ''' page's Pagination control), linked to the table and moving its pages: the Previous and
-        ''' Next buttons, the current page and page count, the page size box and its button.
+        ''' page's Pagination control, or the one named), linked to the table and moving its pages: the
+        ''' Previous and Next buttons, the current page and page count, the page size box and its button.
         ''' </summary>
-        Private Shared Sub AddPaginationCompositors(ByVal definition As ComponentDefinition, ByVal tableName As String)
-            CompositorHelper.EnsureCompositor("Pagination", "Pagination", definition)
-            definition.CreateOrUpdateCompositorAttribute("Pagination", "Layout", "..\Shared\Pagination.html")
-            CompositorHelper.LinkPaginationAttributes(tableName, "Pagination", definition)
-            CompositorHelper.CreateProducerConsumerBindings("Pagination", "Pagination", tableName, "Table", False, definition)
+        Friend Shared Sub AddPaginationCompositors(ByVal definition As ComponentDefinition, ByVal tableName As String, Optional ByVal pagination As String = "Pagination")
+            CompositorHelper.EnsureCompositor(pagination, "Pagination", definition)
+            definition.CreateOrUpdateCompositorAttribute(pagination, "Layout", "..\Shared\Pagination.html")
+            CompositorHelper.LinkPaginationAttributes(tableName, pagination, definition)
+            CompositorHelper.CreateProducerConsumerBindings(pagination, "Pagination", tableName, "Table", False, definition)
             AddTextCompositor(definition, "PreviousPageButton", "PushButton", "Previous")
             AddTextCompositor(definition, "NextPageButton", "PushButton", "Next")
             AddTextCompositor(definition, "PageSizeButton", "PushButton", "Go")
