@@ -695,21 +695,40 @@ Public Class JobsPageTests
     End Sub
 
     ' Issue 50: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable sorted by Name
-    ' descending (its DataReaderSortBy), Finish with no change and Save keep the sort order.
+    ' descending (its DataReaderSortBy), opened again after it gave the panel a search on Name
+    ' "contains", shows both on its Search and Order By steps; Finish with no change and Save keep
+    ' the sort order.
     <Fact>
-    Public Sub PanelWizardFinishWithNoChangeKeepsThePanelsSortOrder()
+    Public Sub PanelWizardOpensWithThePanelsSearchAndSortOrderAndKeepsThem()
         Dim file As String = IO.Path.ChangeExtension(BuildShowTablePage("Customers", Nothing, CustomersColumns), ".xml")
         Dim definition As New ComponentDefinitions.ComponentDefinition(file)
         definition.CreateOrUpdateCompositorPassthroughAttribute("TableRows", "DataReaderSortBy", "Name DESC")
         definition.PrintToFile(file)
         UseShopDatabase(CustomersTable)
         OpenPage("Customers\ShowCustomersTable.html")
-        ChoosePanel("TableRows")
-        WhenPanelWizardShown(Sub(dialog, wizard) CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick())
+        Dim shown As String = Nothing
+        For Each round As Integer In {1, 2}
+            ChoosePanel("TableRows")
+            WhenPanelWizardShown(Sub(dialog, wizard)
+                                     While Not TypeOf CType(wizard, PageBuilderBaseWizard).CurrentStep Is SearchStep
+                                         CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                     End While
+                                     Dim picker As FieldPickerControl = wizard.Controls.Find("PageBuilderOrderedFieldSelector1", True).OfType(Of FieldPickerControl)().First()
+                                     Dim searchOperator As ComboBox = wizard.Controls.Find("cmbOperator", True).OfType(Of ComboBox)().First()
+                                     If round = 1 Then
+                                         picker.AvailableFieldsBox.SelectedItem = picker.AvailableFieldsBox.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Name")
+                                         picker.AddFieldsControl.PerformClick()
+                                         searchOperator.SelectedIndex = 1
+                                     End If
+                                     Dim order As OrderByStep = CType(wizard, TableWizard)._orderByStep
+                                     shown = String.Join(",", picker.SelectedFieldItems.Cast(Of Object)()) & " " & searchOperator.Text & " " & order.cmbSortOrder.Text & " " & order.rbtnSortByDescending.Checked
+                                     CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                 End Sub)
+            _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+            _form.miFile_Save.PerformClick()
+        Next
 
-        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
-        _form.miFile_Save.PerformClick()
-
+        Assert.Equal("Name contains Name True", shown)
         Assert.Equal("Name DESC", New ComponentDefinitions.ComponentDefinition(file).GetCompositorPassthroughAttribute("TableRows", "DataReaderSortBy"))
     End Sub
 

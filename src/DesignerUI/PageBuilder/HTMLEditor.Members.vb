@@ -156,6 +156,8 @@ Namespace DesignerUI.PageBuilder
                                 created = record.CreateFieldLabel(name, tableName, fieldName, item, False)
                             Case "GEN:FIELDFILTER", "GEN:DATEFILTER", "GEN:CATEGORYFILTER"
                                 created = record.CreateFilter(name, tableName, fieldName, FilterInfo.FilterFormatType.Unknown, item)
+                            Case "GEN:FIELDSTATISTIC"
+                                If ComponentBinding.GetCompositor(name).GetAttribute("FieldStatisticScope") = "CurrentPage" Then created = record.CreatePageTotal(name, tableName, fieldName, item) Else created = record.CreateGrandTotal(name, tableName, fieldName, item)
                         End Select
                     End If
                     If IsNothing(created) Then
@@ -163,23 +165,28 @@ Namespace DesignerUI.PageBuilder
                         page.AddToMasterDictionary(name)
                     End If
                 Else
-                    If item.TagName = "GEN:FIELDLABEL" Then headerLabels.Add(item)
+                    If item.TagName = "GEN:FIELDLABEL" OrElse item.TagName = "GEN:SEARCHFILTER" OrElse item.TagName = "GEN:FIELDFILTER" Then headerLabels.Add(item)
                     page.AddToMasterDictionary(name)
                 End If
             Next
 
-            ' Such a label names its field, or is the label of a field value by its name.
+            ' Such a label names its field, or is the label of a field value by its name; one of
+            ' Type FieldSort sorts the rows. A search or filter above a table panel's rows is its.
             For Each pair As Object() In labels
                 Dim record As RecordInfo = CType(pair(0), RecordInfo)
                 Dim label As HTMLItem = CType(pair(1), HTMLItem)
                 Dim fieldName As String = ""
                 GetFieldName(label.Attribute("NAME"), fieldName)
+                Dim compositor As ComponentAttributeGroup = ComponentBinding.GetCompositor(label.Attribute("NAME"))
+                If label.TagName = "GEN:SEARCHFILTER" AndAlso Not IsNothing(compositor) Then record.CreateSearch(label.Attribute("NAME"), compositor.GetAttribute("Table"), compositor.GetPassthroughAttribute("Fields").Split(","c), compositor.GetPassthroughAttribute("FilterOperator"), compositor.GetPassthroughAttribute("CaseSensitive") = "True", label)
+                If label.TagName = "GEN:FIELDFILTER" AndAlso Not IsNothing(compositor) Then record.CreateFilter(label.Attribute("NAME"), compositor.GetAttribute("Table"), fieldName, FilterInfo.FilterFormatType.AboveTable, label)
+                If label.TagName <> "GEN:FIELDLABEL" Then Continue For
                 Dim i As Integer = 0
                 Do While fieldName = "" AndAlso Not IsNothing(record.GetFieldValue(i))
                     If String.Compare(PanelBuilder.GetFieldLabelName(record.GetFieldValue(i).Name), label.Attribute("NAME"), True) = 0 Then fieldName = record.GetFieldValue(i).FieldName
                     i += 1
                 Loop
-                record.CreateFieldLabel(label.Attribute("NAME"), record.TableAlias, fieldName, label, False)
+                record.CreateFieldLabel(label.Attribute("NAME"), record.TableAlias, fieldName, label, Not IsNothing(compositor) AndAlso compositor.GetAttribute("Type") = "FieldSort")
             Next
 
             page.Initializing = False

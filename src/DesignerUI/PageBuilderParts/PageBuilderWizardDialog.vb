@@ -139,9 +139,30 @@ Namespace DesignerUI
                         dialog.InsertColumnDef(definition.TableName, fieldValue.FieldName, record.TableAlias, -1)
                     Next
                 End If
-                ' The panel's sort orders, which the Order By step shows and its Finish writes back.
+                ' The panel's sort orders, search, filters, sorting column labels and totals, which the
+                ' Order By, Search, Filters and Totals steps show and their Finish writes back.
                 dialog.DefaultSortOrder = record.DefaultSortOrder
                 dialog.SecondarySortOrder = record.SecondarySortOrder
+                Dim search As PageBuilder.SearchInfo = record.GetSearch()
+                If Not IsNothing(search) Then
+                    dialog.SearchTable = search.TableAlias
+                    dialog.SearchOperator = search.Operator
+                    dialog.SearchIsCaseSensitive = search.IsCaseSensitive
+                    For Each field As String In search.Fields
+                        dialog.AddSearch(PageBuilderBaseWizardStep.CreateTableIdentifier(search.TableAlias, field))
+                    Next
+                End If
+                For i As Integer = 0 To Integer.MaxValue
+                    Dim filter As PageBuilder.FilterInfo = record.GetFilter(i)
+                    Dim label As PageBuilder.FieldLabelInfo = record.GetFieldLabel(i)
+                    Dim pageTotal As PageBuilder.PageTotalInfo = record.GetPageTotal(i)
+                    Dim grandTotal As PageBuilder.GrandTotalInfo = record.GetGrandTotal(i)
+                    If IsNothing(filter) AndAlso IsNothing(label) AndAlso IsNothing(pageTotal) AndAlso IsNothing(grandTotal) Then Exit For
+                    If Not IsNothing(filter) Then dialog.AddFilter(New FilterObject(filter.TableAlias, filter.FieldName, PageBuilder.FilterInfo.FilterFormatType.AboveTable))
+                    If Not IsNothing(label) AndAlso label.Hyperlink Then dialog.AddSort(New SortObject(label.TableAlias, label.FieldName, True))
+                    If Not IsNothing(pageTotal) Then dialog.PageTotalsList.Add(New TotalsObject(pageTotal.TableAlias, pageTotal.FieldName))
+                    If Not IsNothing(grandTotal) Then dialog.GrandTotalsList.Add(New TotalsObject(grandTotal.TableAlias, grandTotal.FieldName))
+                Next
                 If record.CanHaveMultipleRecords Then
                     dialog.Text = "Table Panel Wizard"
                     dialog.HostWizard(New TableWizard(True, ""))
