@@ -694,16 +694,13 @@ Public Class JobsPageTests
         Assert.Equal("TableRows", binding.GetCompositor(search.Name).GetPassthroughAttribute("SearchArea-Consumers"))
     End Sub
 
-    ' Issue 50: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable sorted by Name
-    ' descending (its DataReaderSortBy), opened again after it gave the panel a search on Name
-    ' "contains", shows both on its Search and Order By steps; Finish with no change and Save keep
-    ' the sort order.
+    ' Issue 50: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, opened again
+    ' after its Finish gave the panel a search on Name "contains" and the sort order Name descending
+    ' and Save, shows both on its Search and Order By steps; Finish with no change and Save keep the
+    ' sort order (DataReaderSortBy).
     <Fact>
     Public Sub PanelWizardOpensWithThePanelsSearchAndSortOrderAndKeepsThem()
         Dim file As String = IO.Path.ChangeExtension(BuildShowTablePage("Customers", Nothing, CustomersColumns), ".xml")
-        Dim definition As New ComponentDefinitions.ComponentDefinition(file)
-        definition.CreateOrUpdateCompositorPassthroughAttribute("TableRows", "DataReaderSortBy", "Name DESC")
-        definition.PrintToFile(file)
         UseShopDatabase(CustomersTable)
         OpenPage("Customers\ShowCustomersTable.html")
         Dim shown As String = Nothing
@@ -715,12 +712,14 @@ Public Class JobsPageTests
                                      End While
                                      Dim picker As FieldPickerControl = wizard.Controls.Find("PageBuilderOrderedFieldSelector1", True).OfType(Of FieldPickerControl)().First()
                                      Dim searchOperator As ComboBox = wizard.Controls.Find("cmbOperator", True).OfType(Of ComboBox)().First()
+                                     Dim order As OrderByStep = CType(wizard, TableWizard)._orderByStep
                                      If round = 1 Then
                                          picker.AvailableFieldsBox.SelectedItem = picker.AvailableFieldsBox.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Name")
                                          picker.AddFieldsControl.PerformClick()
                                          searchOperator.SelectedIndex = 1
+                                         order.cmbSortOrder.SelectedIndex = order.cmbSortOrder.FindStringExact("Name")
+                                         order.rbtnSortByDescending.Checked = True
                                      End If
-                                     Dim order As OrderByStep = CType(wizard, TableWizard)._orderByStep
                                      shown = String.Join(",", picker.SelectedFieldItems.Cast(Of Object)()) & " " & searchOperator.Text & " " & order.cmbSortOrder.Text & " " & order.rbtnSortByDescending.Checked
                                      CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
                                  End Sub)

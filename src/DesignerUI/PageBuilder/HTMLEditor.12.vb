@@ -594,6 +594,9 @@ Namespace DesignerUI.PageBuilder
                                             Dim fieldLabel As FieldLabelInfo = record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName)
                                             If Not IsNothing(fieldLabel) Then binder.AddFieldLabel(fieldLabel)
                                         Next i
+                                    ElseIf record.CanHaveMultipleRecords Then
+                                        ' A rebuilt table panel keeps the sort orders the wizard gave it.
+                                        binder.UpdateSortOrder(record.Name, record.DefaultSortOrder, record.SecondarySortOrder)
                                     End If
                                     ' The searches the rebuilt panel now holds are bound to its rows.
                                     If record.CanHaveMultipleRecords Then Me.SearchFinishProcessing(record, binder, errorInfo)
