@@ -769,9 +769,19 @@ Public Class JobsPageTests
             Assert.Equal("TableRows1", binding.GetCompositor(field(0)).GetAttribute("InsideControl"))
             Assert.Equal("%ISD_DEFAULT%Orders%" & field(1), binding.GetCompositorPassthroughAttribute(field(0) & "Label", "Text"))
         Next
-        ' Issue 50: its Title1 and Pagination1 have their compositors, the Pagination moving its pages.
+        ' Issue 50: its Title1 has its compositor.
         Assert.Equal("Literal", binding.GetCompositor("Title1").GetAttribute("Type"))
-        Assert.Equal("Pagination1-CurrentPage", binding.GetCompositorPassthroughAttribute("TableRows1", "PaginationCurrentPage"))
+    End Sub
+
+    ' Issue 50: File › New › Panel's Show Table panel on a page with no table or record panel gets
+    ' its title and the Pagination compositors, the Pagination moving the panel's rows.
+    <Fact>
+    Public Sub NewTablePanelGetsItsTitleAndPagination()
+        Dim definition As New ComponentDefinitions.ComponentDefinition(IO.Path.ChangeExtension(AddShowRecordPanelByMenu(Nothing, "ShowTable"), ".xml"))
+        Assert.Equal("Table", definition.GetCompositorPassthroughAttribute("Title", "Text"))
+        Assert.Equal("Pagination-CurrentPage", definition.GetCompositorPassthroughAttribute("TableRows", "PaginationCurrentPage"))
+        Assert.Equal("TableRows", definition.GetCompositorPassthroughAttribute("Pagination", "NextPage-Consumers"))
+        Assert.Equal("10", definition.GetCompositorPassthroughAttribute("TableRows", "PageSize"))
     End Sub
 
     ' The application's database Shop (DatabaseShop in its Web.config) made anew with the tables
