@@ -138,6 +138,19 @@ Namespace DesignerUI.PageBuilder
                     headerLabels.Clear()
                     isFirstPanel = False
                     If Not isPlaceHolder Then openRecords.Push(record)
+                ElseIf item.TagName = "GEN:FIELDSTATISTIC" AndAlso Not IsNothing(lastRecord) AndAlso ComponentBinding.IsCompositorExisting(name) Then
+                    ' A total of a column of the table panel before it, in a row after its rows.
+                    Dim tableName As String = ""
+                    Dim fieldName As String = ""
+                    GetTableName(name, tableName)
+                    GetFieldName(name, fieldName)
+                    If tableName <> lastRecord.TableAlias Then
+                        page.AddToMasterDictionary(name)
+                    ElseIf ComponentBinding.GetCompositor(name).GetAttribute("FieldStatisticScope") = "CurrentPage" Then
+                        lastRecord.CreatePageTotal(name, tableName, fieldName, item)
+                    Else
+                        lastRecord.CreateGrandTotal(name, tableName, fieldName, item)
+                    End If
                 ElseIf openRecords.Count > 0 Then
                     ' Fields, labels and filters belong to the innermost open panel, when they
                     ' are bound to its table (one that names no table is bound to the panel's).
@@ -156,8 +169,6 @@ Namespace DesignerUI.PageBuilder
                                 created = record.CreateFieldLabel(name, tableName, fieldName, item, False)
                             Case "GEN:FIELDFILTER", "GEN:DATEFILTER", "GEN:CATEGORYFILTER"
                                 created = record.CreateFilter(name, tableName, fieldName, FilterInfo.FilterFormatType.Unknown, item)
-                            Case "GEN:FIELDSTATISTIC"
-                                If ComponentBinding.GetCompositor(name).GetAttribute("FieldStatisticScope") = "CurrentPage" Then created = record.CreatePageTotal(name, tableName, fieldName, item) Else created = record.CreateGrandTotal(name, tableName, fieldName, item)
                         End Select
                     End If
                     If IsNothing(created) Then
@@ -178,8 +189,9 @@ Namespace DesignerUI.PageBuilder
                 Dim fieldName As String = ""
                 GetFieldName(label.Attribute("NAME"), fieldName)
                 Dim compositor As ComponentAttributeGroup = ComponentBinding.GetCompositor(label.Attribute("NAME"))
-                If label.TagName = "GEN:SEARCHFILTER" AndAlso Not IsNothing(compositor) Then record.CreateSearch(label.Attribute("NAME"), compositor.GetAttribute("Table"), compositor.GetPassthroughAttribute("Fields").Split(","c), compositor.GetPassthroughAttribute("FilterOperator"), compositor.GetPassthroughAttribute("CaseSensitive") = "True", label)
-                If label.TagName = "GEN:FIELDFILTER" AndAlso Not IsNothing(compositor) Then record.CreateFilter(label.Attribute("NAME"), compositor.GetAttribute("Table"), fieldName, FilterInfo.FilterFormatType.AboveTable, label)
+                Dim ofItsTable As Boolean = Not IsNothing(compositor) AndAlso compositor.GetAttribute("Table") = record.TableAlias
+                If label.TagName = "GEN:SEARCHFILTER" AndAlso ofItsTable Then record.CreateSearch(label.Attribute("NAME"), compositor.GetAttribute("Table"), compositor.GetPassthroughAttribute("Fields").Split(","c), compositor.GetPassthroughAttribute("FilterOperator"), compositor.GetPassthroughAttribute("CaseSensitive") = "True", label)
+                If label.TagName = "GEN:FIELDFILTER" AndAlso ofItsTable Then record.CreateFilter(label.Attribute("NAME"), compositor.GetAttribute("Table"), fieldName, FilterInfo.FilterFormatType.AboveTable, label)
                 If label.TagName <> "GEN:FIELDLABEL" Then Continue For
                 Dim i As Integer = 0
                 Do While fieldName = "" AndAlso Not IsNothing(record.GetFieldValue(i))
