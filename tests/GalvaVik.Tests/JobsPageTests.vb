@@ -694,6 +694,43 @@ Public Class JobsPageTests
         Assert.Equal("TableRows", binding.GetCompositor(search.Name).GetPassthroughAttribute("SearchArea-Consumers"))
     End Sub
 
+    ' Issue 50: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, opened again
+    ' after its Finish gave the panel a search on Name "contains" and the sort order Name descending
+    ' and Save, shows both on its Search and Order By steps; Finish with no change and Save keep the
+    ' sort order (DataReaderSortBy).
+    <Fact>
+    Public Sub PanelWizardOpensWithThePanelsSearchAndSortOrderAndKeepsThem()
+        Dim file As String = IO.Path.ChangeExtension(BuildShowTablePage("Customers", Nothing, CustomersColumns), ".xml")
+        UseShopDatabase(CustomersTable)
+        OpenPage("Customers\ShowCustomersTable.html")
+        Dim shown As String = Nothing
+        For Each round As Integer In {1, 2}
+            ChoosePanel("TableRows")
+            WhenPanelWizardShown(Sub(dialog, wizard)
+                                     While Not TypeOf CType(wizard, PageBuilderBaseWizard).CurrentStep Is SearchStep
+                                         CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                     End While
+                                     Dim picker As FieldPickerControl = wizard.Controls.Find("PageBuilderOrderedFieldSelector1", True).OfType(Of FieldPickerControl)().First()
+                                     Dim searchOperator As ComboBox = wizard.Controls.Find("cmbOperator", True).OfType(Of ComboBox)().First()
+                                     Dim order As OrderByStep = CType(wizard, TableWizard)._orderByStep
+                                     If round = 1 Then
+                                         picker.AvailableFieldsBox.SelectedItem = picker.AvailableFieldsBox.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Name")
+                                         picker.AddFieldsControl.PerformClick()
+                                         searchOperator.SelectedIndex = 1
+                                         order.cmbSortOrder.SelectedIndex = order.cmbSortOrder.FindStringExact("Name")
+                                         order.rbtnSortByDescending.Checked = True
+                                     End If
+                                     shown = String.Join(",", picker.SelectedFieldItems.Cast(Of Object)()) & " " & searchOperator.Text & " " & order.cmbSortOrder.Text & " " & order.rbtnSortByDescending.Checked
+                                     CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                 End Sub)
+            _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+            _form.miFile_Save.PerformClick()
+        Next
+
+        Assert.Equal("Name contains Name True", shown)
+        Assert.Equal("Name DESC", New ComponentDefinitions.ComponentDefinition(file).GetCompositorPassthroughAttribute("TableRows", "DataReaderSortBy"))
+    End Sub
+
     ' Issue 43: on ShowCustomersTable with a Show Table panel added by File › New › Panel, Page
     ' Panels › Panel Wizard… on its TableRows1, with table Orders added and Finish, leaves the
     ' page's component definition binding the Orders fields to that panel.
@@ -732,6 +769,19 @@ Public Class JobsPageTests
             Assert.Equal("TableRows1", binding.GetCompositor(field(0)).GetAttribute("InsideControl"))
             Assert.Equal("%ISD_DEFAULT%Orders%" & field(1), binding.GetCompositorPassthroughAttribute(field(0) & "Label", "Text"))
         Next
+        ' Issue 50: its Title1 has its compositor.
+        Assert.Equal("Literal", binding.GetCompositor("Title1").GetAttribute("Type"))
+    End Sub
+
+    ' Issue 50: File › New › Panel's Show Table panel on a page with no table or record panel gets
+    ' its title and the Pagination compositors, the Pagination moving the panel's rows.
+    <Fact>
+    Public Sub NewTablePanelGetsItsTitleAndPagination()
+        Dim definition As New ComponentDefinitions.ComponentDefinition(IO.Path.ChangeExtension(AddShowRecordPanelByMenu(Nothing, "ShowTable"), ".xml"))
+        Assert.Equal("Table", definition.GetCompositorPassthroughAttribute("Title", "Text"))
+        Assert.Equal("Pagination-CurrentPage", definition.GetCompositorPassthroughAttribute("TableRows", "PaginationCurrentPage"))
+        Assert.Equal("TableRows", definition.GetCompositorPassthroughAttribute("Pagination", "NextPage-Consumers"))
+        Assert.Equal("10", definition.GetCompositorPassthroughAttribute("TableRows", "PageSize"))
     End Sub
 
     ' The application's database Shop (DatabaseShop in its Web.config) made anew with the tables

@@ -138,6 +138,19 @@ Namespace DesignerUI.PageBuilder
                     headerLabels.Clear()
                     isFirstPanel = False
                     If Not isPlaceHolder Then openRecords.Push(record)
+                ElseIf item.TagName = "GEN:FIELDSTATISTIC" AndAlso Not IsNothing(lastRecord) AndAlso ComponentBinding.IsCompositorExisting(name) Then
+                    ' A total of a column of the table panel before it, in a row after its rows.
+                    Dim tableName As String = ""
+                    Dim fieldName As String = ""
+                    GetTableName(name, tableName)
+                    GetFieldName(name, fieldName)
+                    If tableName <> lastRecord.TableAlias Then
+                        page.AddToMasterDictionary(name)
+                    ElseIf ComponentBinding.GetCompositor(name).GetAttribute("FieldStatisticScope") = "CurrentPage" Then
+                        lastRecord.CreatePageTotal(name, tableName, fieldName, item)
+                    Else
+                        lastRecord.CreateGrandTotal(name, tableName, fieldName, item)
+                    End If
                 ElseIf openRecords.Count > 0 Then
                     ' Fields, labels and filters belong to the innermost open panel, when they
                     ' are bound to its table (one that names no table is bound to the panel's).
@@ -163,23 +176,29 @@ Namespace DesignerUI.PageBuilder
                         page.AddToMasterDictionary(name)
                     End If
                 Else
-                    If item.TagName = "GEN:FIELDLABEL" Then headerLabels.Add(item)
+                    If item.TagName = "GEN:FIELDLABEL" OrElse item.TagName = "GEN:SEARCHFILTER" OrElse item.TagName = "GEN:FIELDFILTER" Then headerLabels.Add(item)
                     page.AddToMasterDictionary(name)
                 End If
             Next
 
-            ' Such a label names its field, or is the label of a field value by its name.
+            ' Such a label names its field, or is the label of a field value by its name; one of
+            ' Type FieldSort sorts the rows. A search or filter above a table panel's rows is its.
             For Each pair As Object() In labels
                 Dim record As RecordInfo = CType(pair(0), RecordInfo)
                 Dim label As HTMLItem = CType(pair(1), HTMLItem)
                 Dim fieldName As String = ""
                 GetFieldName(label.Attribute("NAME"), fieldName)
+                Dim compositor As ComponentAttributeGroup = ComponentBinding.GetCompositor(label.Attribute("NAME"))
+                Dim ofItsTable As Boolean = Not IsNothing(compositor) AndAlso compositor.GetAttribute("Table") = record.TableAlias
+                If label.TagName = "GEN:SEARCHFILTER" AndAlso ofItsTable Then record.CreateSearch(label.Attribute("NAME"), compositor.GetAttribute("Table"), compositor.GetPassthroughAttribute("Fields").Split(","c), compositor.GetPassthroughAttribute("FilterOperator"), compositor.GetPassthroughAttribute("CaseSensitive") = "True", label)
+                If label.TagName = "GEN:FIELDFILTER" AndAlso ofItsTable Then record.CreateFilter(label.Attribute("NAME"), compositor.GetAttribute("Table"), fieldName, FilterInfo.FilterFormatType.AboveTable, label)
+                If label.TagName <> "GEN:FIELDLABEL" Then Continue For
                 Dim i As Integer = 0
                 Do While fieldName = "" AndAlso Not IsNothing(record.GetFieldValue(i))
                     If String.Compare(PanelBuilder.GetFieldLabelName(record.GetFieldValue(i).Name), label.Attribute("NAME"), True) = 0 Then fieldName = record.GetFieldValue(i).FieldName
                     i += 1
                 Loop
-                record.CreateFieldLabel(label.Attribute("NAME"), record.TableAlias, fieldName, label, False)
+                record.CreateFieldLabel(label.Attribute("NAME"), record.TableAlias, fieldName, label, Not IsNothing(compositor) AndAlso compositor.GetAttribute("Type") = "FieldSort")
             Next
 
             page.Initializing = False
