@@ -625,6 +625,46 @@ Public Class JobsPageTests
         Assert.Contains("NAME=""City""", IO.File.ReadAllText(layout))
     End Sub
 
+    ' Issue 53: on ShowCustomersRecord, the Record Panel Wizard's Master-Detail step with Orders
+    ' (CustomerID) included, Finish and Save add a table panel of Orders under the record, bound
+    ' to it through the relation's key.
+    <Fact>
+    Public Sub MasterDetailFinishAddsTheOrdersPanelBoundToTheRecord()
+        Dim layout As String = BuildShowTablePage("Customers", Nothing, CustomersColumns, "ShowRecord")
+        UseShopDatabase(CustomersTable, "CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2), CONSTRAINT OrdersCustomer FOREIGN KEY (CustomerID) REFERENCES {0}.Customers (CustomerID))")
+        OpenPage("Customers\ShowCustomersRecord.html")
+        ChoosePanel("RecordFields")
+        IncludeTheDetailOnTheMasterDetailStep()
+        Dim messages As New List(Of String)
+        Using closer As New Timer() With {.Interval = 300}
+            AddHandler closer.Tick, Sub() TestWindows.CloseMessageBoxes(messages)
+            closer.Start()
+            _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        End Using
+        _form.miFile_Save.PerformClick()
+
+        Assert.Empty(messages)
+        Dim binding As New ComponentDefinitions.ComponentDefinition()
+        binding.FromStrXml(IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+        Dim detail As ComponentDefinitions.ComponentAttributeGroup = binding.GetCompositors().Single(Function(g) g.GetAttribute("Type") = "Table")
+        Assert.Equal("Orders", detail.GetAttribute("Table"))
+        Assert.Equal("OrdersCustomer", detail.GetPassthroughAttribute("ParentIdField"))
+        Assert.Equal("RecordFields", detail.GetPassthroughAttribute("ParentControlName"))
+        Assert.Contains("<GEN:TABLE NAME=""" & detail.GetAttribute("Name") & """", IO.File.ReadAllText(layout), StringComparison.OrdinalIgnoreCase)
+    End Sub
+
+    ' In the Record Panel Wizard once shown: on to its Master-Detail step, the first detail table
+    ' included, Finish.
+    Friend Shared Sub IncludeTheDetailOnTheMasterDetailStep()
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 While Not TypeOf CType(wizard, PageBuilderBaseWizard).CurrentStep Is MasterDetailStep
+                                     CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 End While
+                                 wizard.Controls.Find("Included", True).OfType(Of CheckBox)().First().Checked = True
+                                 CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                             End Sub)
+    End Sub
+
     ' The Application Wizard's Customers page of that kind (EditCustomersRecord for EditRecord) on
     ' the shop database; Page Panels › Panel Wizard… on its panel, Customers chosen, on to the
     ' Buttons step, where act is run on its box of that name; then Finish and File › Save.
