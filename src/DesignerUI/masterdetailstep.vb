@@ -377,7 +377,8 @@ Partial Public Class MasterDetailStep
     End Sub
 
     ''' <summary>
-    ''' Child tables are created in _rowList order, which is the order set with the arrows.
+    ''' Child tables are created in _rowList order, which is the order set with the arrows; those
+    ''' of rows not ticked are no longer shown.
     ''' </summary>
     Public Sub UpdateMasterDetail()
         Dim i As Integer
@@ -385,6 +386,9 @@ Partial Public Class MasterDetailStep
             Dim row As ChildTableRow = _rowList(i)
             If row.IncludeChecked Then
                 PageBuilderWizardDialog.Instance.record.CreateChildTable(row.FKName, row.TableName)
+            ElseIf Not IsNothing(PageBuilderWizardDialog.Instance.record.GetChildTable(row.FKName)) Then
+                ' A detail table taken off is no longer shown, so its panel is deleted.
+                PageBuilderWizardDialog.Instance.record.GetChildTable(row.FKName).UpdateShown(False)
             End If
         Next
     End Sub

@@ -627,7 +627,7 @@ Public Class JobsPageTests
 
     ' Issue 53: on ShowCustomersRecord, the Record Panel Wizard's Master-Detail step with Orders
     ' (CustomerID) included, Finish and Save add a table panel of Orders under the record, bound
-    ' to it through the relation's key.
+    ' to it through the relation's key; taken off there again, Finish and Save remove it.
     <Fact>
     Public Sub MasterDetailFinishAddsTheOrdersPanelBoundToTheRecord()
         Dim layout As String = BuildShowTablePage("Customers", Nothing, CustomersColumns, "ShowRecord")
@@ -651,16 +651,23 @@ Public Class JobsPageTests
         Assert.Equal("OrdersCustomer", detail.GetPassthroughAttribute("ParentIdField"))
         Assert.Equal("RecordFields", detail.GetPassthroughAttribute("ParentControlName"))
         Assert.Contains("<GEN:TABLE NAME=""" & detail.GetAttribute("Name") & """", IO.File.ReadAllText(layout), StringComparison.OrdinalIgnoreCase)
+        ' Taken off again, the detail panel leaves the page whole.
+        ChoosePanel("RecordFields")
+        IncludeTheDetailOnTheMasterDetailStep(False)
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        _form.miFile_Save.PerformClick()
+        Assert.DoesNotContain("Orders", IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+        Assert.DoesNotContain("Show Multiple Records", IO.File.ReadAllText(layout))
     End Sub
 
     ' In the Record Panel Wizard once shown: on to its Master-Detail step, the first detail table
-    ' included, Finish.
-    Friend Shared Sub IncludeTheDetailOnTheMasterDetailStep()
+    ' included (or taken off), Finish.
+    Friend Shared Sub IncludeTheDetailOnTheMasterDetailStep(Optional ByVal included As Boolean = True)
         WhenPanelWizardShown(Sub(dialog, wizard)
                                  While Not TypeOf CType(wizard, PageBuilderBaseWizard).CurrentStep Is MasterDetailStep
                                      CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
                                  End While
-                                 wizard.Controls.Find("Included", True).OfType(Of CheckBox)().First().Checked = True
+                                 wizard.Controls.Find("Included", True).OfType(Of CheckBox)().First().Checked = included
                                  CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
                              End Sub)
     End Sub

@@ -1054,7 +1054,19 @@ InsertToLastRecordPanel:
 						errorInfo.FieldName = childTableInfo.FieldName
 
 						If Not IsNothing(childTableInfo.Item) Then
-                            DeletePanel(childTableInfo.Item, Nothing)
+                            ' The detail panel goes whole: the table of the template it was
+                            ' added on (GEN:TYPE), with its title, header and pagination.
+                            Dim panelTable As HTMLItem = TryCast(childTableInfo.Item, HTMLItem)
+                            Do Until IsNothing(panelTable) OrElse panelTable("GEN:TYPE") <> ""
+                                panelTable = TryCast(panelTable.ParentItem, HTMLItem)
+                            Loop
+                            If IsNothing(panelTable) Then
+                                DeletePanel(childTableInfo.Item, Nothing)
+                            Else
+                                Dim sb As New StringBuilder
+                                _HTML.AppendLayoutHTML(sb, panelTable.ID, "")
+                                ReloadHTML(sb.ToString())
+                            End If
                         End If
 
                 End Select
