@@ -63,6 +63,8 @@ Namespace BaseClasses.Data
         Friend Property DisplayFormat As String
         ''' <summary>The foreign key's parent table, column and display column names, when the column is one.</summary>
         Friend ForeignTableName, ForeignColumnName, ForeignDisplayColumnName As String
+        ''' <summary>The name of the foreign key (its foreignKey element) the column belongs to, when it is one.</summary>
+        Friend ForeignKeyName As String
 
         ''' <summary>The name that tells this column from every other of its table.</summary>
         Public ReadOnly Property UniqueName As String
@@ -465,6 +467,7 @@ Namespace BaseClasses.Data
                 column.IsIdentity = IsYes(GetText(el, "columnIdentity"))
                 column.DisplayFormat = GetText(el, "columnFormat")
                 If String.IsNullOrEmpty(column.DisplayFormat) Then column.DisplayFormat = Nothing
+                If el("foreignKey") IsNot Nothing Then column.ForeignKeyName = GetText(el("foreignKey"), "columnFKName")
                 column.TableDefinition = tableDef
                 tableDef.Columns.Add(column)
 

@@ -168,6 +168,21 @@ Namespace GalvaVik.Base.Data
             Return records.ToArray()
         End Function
 
+        ''' <summary>
+        ''' The records whose column of the foreign key foreignKeyName holds parentKey, the key of a
+        ''' record of its parent table (the detail rows of a master record), read as not mutable.
+        ''' </summary>
+        Public Function GetRecordsByForeignKey(ByVal foreignKeyName As String, ByVal parentKey As String) As BaseRecord()
+            Dim column As Global.BaseClasses.Data.BaseColumn = TableDefinition.Columns.First(Function(c) c.ForeignKeyName = foreignKeyName)
+            Dim records As New List(Of BaseRecord)
+            For Each values As Object() In DataAdapter.SelectValues(TableDefinition, TableDefinition.Columns.ToArray(), column, column.ParseValue(parentKey).Value)
+                Dim record As PhysicalRecord = NewRecord()
+                record.Load(Enumerable.Range(0, values.Length).ToDictionary(Function(i) TableDefinition.Columns(i), Function(i) values(i)), False)
+                records.Add(record)
+            Next
+            Return records.ToArray()
+        End Function
+
         ''' <summary>The records of the page pageIndex (from 0) of pageSize rows, in the order of GetRecords.</summary>
         Public Function GetRecords(ByVal pageIndex As Integer, ByVal pageSize As Integer, Optional ByVal search As SearchFilter = Nothing) As BaseRecord()
             Return GetRecords(search).Skip(pageIndex * pageSize).Take(pageSize).ToArray()

@@ -577,6 +577,8 @@ Public Class BuiltPagesTests
     Private ReadOnly _generateOnRun As Boolean = DesignerSettings.Current.GenerateOnRun
     Private ReadOnly _viewBuildDialog As Boolean = DesignerSettings.Current.ViewBuildDialog
     Private _form As MainForm
+    ' The tables MakeApplication links.
+    Private _tables As String() = {"Customers"}
 
     Private Const Url As String = "http://127.0.0.1:8080/Customers/"
 
@@ -616,7 +618,7 @@ Public Class BuiltPagesTests
         Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
             wizard.Show()
             Dim worker As New TableSelectionThread(wizard, CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep),
-                                                   New ArrayList() From {New SchemaManagement.TableToManage("Customers", connections.GetConnection("DatabaseShop1"), False)})
+                                                   New ArrayList(Array.ConvertAll(_tables, Function(t) New SchemaManagement.TableToManage(t, connections.GetConnection("DatabaseShop1"), False))))
             worker.Start()
             Do While worker.WorkThread.IsAlive
                 Application.DoEvents()
@@ -739,6 +741,28 @@ Public Class BuiltPagesTests
         Dim rows As Func(Of String, String()) = Function(html) Text.RegularExpressions.Regex.Matches(html, "Alice Archer|Bob Baker").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
         Assert.Equal(New String() {"Alice Archer", "Bob Baker"}, rows(New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")))
         Assert.Equal(New String() {"Bob Baker"}, rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"CustomersSearch", "bob"}})))
+    End Sub
+
+    ' Issue 53: a Show Record page of a Visual Basic application with Orders included on the
+    ' Record Panel Wizard's Master-Detail step shows the record's orders only.
+    <Fact>
+    Public Sub ShowRecordWithAMasterDetailPanelShowsOnlyTheRecordsOrders()
+        Query("CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2), FOREIGN KEY (CustomerID) REFERENCES Customers(CustomerID))")
+        Query("INSERT INTO " & _database & ".Orders VALUES (1, 1, 10.50), (2, 1, 20.00), (3, 2, 30.25)")
+        _tables = {"Customers", "Orders"}
+        RunWithPage("ShowRecord", System.Management.CodeLanguage.VB, Sub()
+                                                                         _form.HandleRefreshTree()
+                                                                         If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+                                                                         _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\ShowCustomersRecord.html")
+                                                                         Dim panels As TreeView = _form.objPageConfigurator.PageTree
+                                                                         panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "RecordFields")
+                                                                         JobsPageTests.IncludeTheDetailOnTheMasterDetailStep()
+                                                                         _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+                                                                         _form.miFile_Save.PerformClick()
+                                                                     End Sub)
+        Dim html As String = New Net.WebClient().DownloadString(Url & "ShowCustomersRecord.aspx?CustomerID=1")
+        Assert.Matches("(?s)Alice Archer.*10\.50.*20\.00", html)
+        Assert.DoesNotContain("30.25", html)
     End Sub
 
     <Fact>

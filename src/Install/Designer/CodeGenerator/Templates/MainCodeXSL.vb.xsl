@@ -53,7 +53,9 @@
     <xsl:variable name="panel" select="gen:Identifier(@Name)"/>
     <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
     <!-- The page's first panel has its save button, pagination and search; a table panel after it (one
-         added by File > New > Panel) shows all its rows, in methods named after it. Each panel
+         added by File > New > Panel) shows all its rows, a detail panel (its ParentIdField the foreign key
+         to the panel its ParentControlName names) those of the record the address gives, in
+         methods named after it. Each panel
          shows its own fields: those inside it, and the first those inside no other panel. -->
     <xsl:variable name="first" select="not(preceding-sibling::Compositor[@Type = 'Table' or @Type = 'Record'])"/>
     <xsl:variable name="n"><xsl:if test="not($first)"><xsl:value-of select="$panel"/></xsl:if></xsl:variable>
@@ -83,6 +85,7 @@
             <xsl:text>            ViewState("PageIndex") = pageIndex&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString()&#10;</xsl:text>
             <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = pages.ToString()&#10;</xsl:text>
           </xsl:when>
+          <xsl:when test="Passthrough[@Name = 'ParentIdField']"><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecordsByForeignKey("</xsl:text><xsl:value-of select="Passthrough[@Name = 'ParentIdField']"/><xsl:text>", Request.QueryString(</xsl:text><xsl:value-of select="gen:TableClass(../Compositor[@Name = current()/Passthrough[@Name = 'ParentControlName']]/@Table)"/><xsl:text>.Instance.PrimaryKeyColumn().Name))&#10;</xsl:text></xsl:when>
           <xsl:otherwise><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>)&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind()&#10;</xsl:text>
