@@ -1112,6 +1112,7 @@ InsertToLastRecordPanel:
                             childRecord.TableDefinition = schemaMgr.GetCurrentlyLinkedTableDefinition(childTableInfo.TableAlias)
                             For Each column As GalvaVik.Designer.SchemaManagement.ColumnDefinition In childRecord.TableDefinition.GetColumns()
                                 childRecord.CreateFieldValue(childTableInfo.TableAlias, column.UniqueName)
+                                childRecord.CreateFieldLabel(childTableInfo.TableAlias, column.UniqueName)
                             Next
                             childRecord.ParentRecord = [record]
                             ' Child record should have a default value of ""
@@ -1142,12 +1143,13 @@ InsertToLastRecordPanel:
 
                             If errorInfo.Success Then
                                 ' The panel is bound to its table, under the record through the
-                                ' relation's key, and its fields to their columns.
+                                ' relation's key, and its fields and their labels to their columns.
                                 Dim childBinder As New CBFEditor(ComponentBinding, childRecord)
                                 childBinder.UpdateRecord(childRecord)
                                 For fieldIndex As Integer = 0 To 9999
                                     If IsNothing(childRecord.GetFieldValue(fieldIndex)) Then Exit For
                                     childBinder.AddFieldValue(childRecord.GetFieldValue(fieldIndex))
+                                    childBinder.AddFieldLabel(childRecord.GetFieldLabel(fieldIndex))
                                 Next
 
                                 'Do the work
