@@ -130,7 +130,8 @@ Namespace DesignerUI.PageBuilder
                     GetQueryDef(name, queryDef)
                     Dim record As RecordInfo = page.CreateRecord(name, If(ComponentBinding.IsCompositorExisting(name), ComponentBinding.GetCompositor(name).GetAttribute("PanelType"), ""), _fullFilePath, If(headerLabels.Count > 0, CType(headerLabels(0), BaseItem).ID, item.ID), tableName, item, False, isFirstPanel, queryDef, defaultSortOrder, secondarySortOrder, ComponentBinding)
                     record.CanHaveMultipleRecords = (item.TagName = "GEN:TABLE" OrElse panelKind = "Table")
-                    ' A detail panel is a child table of the panel its compositor names its parent.
+                    ' A detail panel is a child table of the panel its compositor names as its
+                    ' parent (ParentControlName), on the foreign key it names (ParentIdField).
                     Dim master As RecordInfo = If(ComponentBinding.IsCompositorExisting(name), page.GetRecord(ComponentBinding.GetCompositor(name).GetPassthroughAttribute("ParentControlName")), Nothing)
                     If Not IsNothing(master) Then master.CreateChildTable(ComponentBinding.GetCompositor(name).GetPassthroughAttribute("ParentIdField"), tableName, item)
                     record.IsPlaceHolder = isPlaceHolder

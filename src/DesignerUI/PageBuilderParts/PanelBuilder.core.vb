@@ -69,7 +69,7 @@ Namespace Designer
         ''' panel (GEN:RECORD) of a row of label and value per field, TableRows a header row of
         ''' labels and a table panel (GEN:TABLE) repeating the row of values for each record. The
         ''' panel of a record (a detail panel added to a page) takes the record's name, and the
-        ''' template's other controls names the page does not hold yet.
+        ''' template's other controls take names the page does not hold yet.
         ''' </summary>
         Friend Function GetHTML() As String
             Dim html As String = ReadTemplate()

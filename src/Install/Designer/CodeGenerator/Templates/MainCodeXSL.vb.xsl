@@ -53,9 +53,9 @@
     <xsl:variable name="panel" select="gen:Identifier(@Name)"/>
     <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
     <!-- The page's first panel has its save button, pagination and search; a table panel after it (one
-         added by File > New > Panel) shows all its rows, a detail panel (its ParentIdField the foreign key
-         to the panel its ParentControlName names) those of the record the address gives, in
-         methods named after it. Each panel
+         added by File > New > Panel) shows all its rows, a detail panel (its ParentIdField the
+         foreign key to the panel its ParentControlName names) only those of the record the
+         address gives, in methods named after it. Each panel
          shows its own fields: those inside it, and the first those inside no other panel. -->
     <xsl:variable name="first" select="not(preceding-sibling::Compositor[@Type = 'Table' or @Type = 'Record'])"/>
     <xsl:variable name="n"><xsl:if test="not($first)"><xsl:value-of select="$panel"/></xsl:if></xsl:variable>
