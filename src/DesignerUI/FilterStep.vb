@@ -97,13 +97,14 @@ Namespace DesignerUI
             Next
         End Sub
 
-        ''' <summary>Makes the heading of every sorted column a sort link of the panel's record.</summary>
+        ''' <summary>Makes the heading of every sorted column a sort link of the panel's record, and of every other column plain text.</summary>
         Public Sub UpdateSortInfo()
-            For Each s As SortObject In PageBuilderWizardDialog.Instance.SortList
+            For Each colDef As Designer.AliasColumnDefinition In PageBuilderWizardDialog.Instance.ColumnDefs
+                Dim sorted As Boolean = IndexOfSort(TableOf(colDef), colDef.DisplayName) >= 0
                 If UsesQuery() Then
-                    PageBuilderWizardDialog.Instance.Record.CreateFieldLabel(PageBuilderWizardDialog.Instance.QueryName, s.TableName & "." & s.FieldName, True)
+                    PageBuilderWizardDialog.Instance.Record.CreateFieldLabel(PageBuilderWizardDialog.Instance.QueryName, TableOf(colDef) & "." & colDef.DisplayName, sorted)
                 Else
-                    PageBuilderWizardDialog.Instance.Record.CreateFieldLabel(s.TableName, s.FieldName, True)
+                    PageBuilderWizardDialog.Instance.Record.CreateFieldLabel(TableOf(colDef), colDef.DisplayName, sorted)
                 End If
             Next
         End Sub

@@ -694,6 +694,41 @@ Public Class JobsPageTests
         Assert.Equal("TableRows", binding.GetCompositor(search.Name).GetPassthroughAttribute("SearchArea-Consumers"))
     End Sub
 
+    ' Issue 51: on EditCustomersTable, Filter ticked on City and Sort on Name on the Filters step,
+    ' Finish and Save put the filter's tag above the panel's rows, its compositor filtering the
+    ' panel on City, and make Name's label a sort link of the panel.
+    <Fact>
+    Public Sub TablePanelWizardFiltersStepWritesATickedFilterAndSort()
+        Dim layout As String = BuildShowTablePage("Customers", Nothing, CustomersColumns, "EditTable")
+        UseShopDatabase(CustomersTable)
+        OpenPage("Customers\EditCustomersTable.html")
+        ChoosePanel("TableRows")
+        Dim boxes As New List(Of String)
+        Using closer As New Timer() With {.Interval = 300}
+            AddHandler closer.Tick, Sub() TestWindows.CloseMessageBoxes(boxes)
+            closer.Start()
+            WhenPanelWizardShown(Sub(dialog, wizard)
+                                     While Not TypeOf CType(wizard, PageBuilderBaseWizard).CurrentStep Is FilterStep
+                                         CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                     End While
+                                     Dim rows As Control = wizard.Controls.Find("pnlFieldRows", True)(0)
+                                     rows.Controls.OfType(Of CheckBox)().First(Function(b) b.Text = "Filter" AndAlso CType(b.Tag, String())(1) = "City").Checked = True
+                                     rows.Controls.OfType(Of CheckBox)().First(Function(b) b.Text = "Sort" AndAlso CType(b.Tag, String())(1) = "Name").Checked = True
+                                     CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                 End Sub)
+            _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        End Using
+        _form.miFile_Save.PerformClick()
+
+        Assert.Empty(boxes)
+        Dim filter As String = Text.RegularExpressions.Regex.Match(IO.File.ReadAllText(layout), "<GEN:FieldFilter NAME=""(\w+)"" />(?=.*<GEN:TABLE)", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline).Groups(1).Value
+        Dim binding As New ComponentDefinitions.ComponentDefinition()
+        binding.FromStrXml(IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+        Assert.Equal("City", binding.GetCompositor(filter).GetAttribute("Field"))
+        Assert.Equal("TableRows", binding.GetCompositor(filter).GetPassthroughAttribute("Consumers"))
+        Assert.Equal(New String() {"Label", "FieldSort", "Label"}, {"CustomerIDLabel", "NameLabel", "CityLabel"}.Select(Function(n) binding.GetCompositor(n).GetAttribute("Type")))
+    End Sub
+
     ' Issue 43: on ShowCustomersTable with a Show Table panel added by File › New › Panel, Page
     ' Panels › Panel Wizard… on its TableRows1, with table Orders added and Finish, leaves the
     ' page's component definition binding the Orders fields to that panel.

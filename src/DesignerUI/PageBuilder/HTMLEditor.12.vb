@@ -594,6 +594,13 @@ Namespace DesignerUI.PageBuilder
                                             Dim fieldLabel As FieldLabelInfo = record.GetFieldLabel(fieldValue.TableAlias, fieldValue.FieldName)
                                             If Not IsNothing(fieldLabel) Then binder.AddFieldLabel(fieldLabel)
                                         Next i
+                                    Else
+                                        ' Another panel's labels the wizard changed (a sort link) are bound anew.
+                                        For i = 0 To 9999
+                                            Dim fieldLabel As FieldLabelInfo = record.GetFieldLabel(CLng(i))
+                                            If IsNothing(fieldLabel) Then Exit For
+                                            If fieldLabel.NeedsBinding() Then binder.AddFieldLabel(fieldLabel)
+                                        Next i
                                     End If
                                     ' The searches the rebuilt panel now holds are bound to its rows.
                                     If record.CanHaveMultipleRecords Then Me.SearchFinishProcessing(record, binder, errorInfo)
@@ -614,6 +621,8 @@ Namespace DesignerUI.PageBuilder
                                             Dim newFilter As FilterInfo
                                             For Each newFilter In needsNewFilterList
                                                 Dim matchedFilter As BaseItem = FindCorrespondingFilter(newRecord, newFilter.TableAlias, newFilter.FieldName, newFilter.Format)
+                                                ' A new filter, not bound yet, is the rebuilt panel's tag of its name.
+                                                If IsNothing(matchedFilter) Then matchedFilter = FindGENItemByName(newFilter.Name)
                                                 newRecord.CreateFilter(newFilter.Name, newFilter.TableAlias, newFilter.FieldName, newFilter.Format, matchedFilter)
                                                 newRecord.CreateFilter(newFilter.TableAlias, newFilter.FieldName, newFilter.Format)
                                             Next

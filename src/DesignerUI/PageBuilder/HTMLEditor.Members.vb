@@ -179,7 +179,8 @@ Namespace DesignerUI.PageBuilder
                     If String.Compare(PanelBuilder.GetFieldLabelName(record.GetFieldValue(i).Name), label.Attribute("NAME"), True) = 0 Then fieldName = record.GetFieldValue(i).FieldName
                     i += 1
                 Loop
-                record.CreateFieldLabel(label.Attribute("NAME"), record.TableAlias, fieldName, label, False)
+                ' A sort link (FieldSort) is a label with a hyperlink.
+                record.CreateFieldLabel(label.Attribute("NAME"), record.TableAlias, fieldName, label, ComponentBinding.IsCompositorExisting(label.Attribute("NAME")) AndAlso ComponentBinding.GetCompositor(label.Attribute("NAME")).GetAttribute("Type") = "FieldSort")
             Next
 
             page.Initializing = False

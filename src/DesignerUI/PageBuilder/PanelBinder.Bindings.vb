@@ -51,8 +51,12 @@ Namespace DesignerUI.PageBuilder
         Public Sub BindFieldLabel(ByVal name As String, ByVal recordName As String, ByVal layoutName As String, ByVal hyperlink As Boolean, ByVal labelText As String, ByVal column As Designer.Schema.ColumnDefinition, ByVal insideControl As String, ByVal insideItemTemplate As Boolean)
             If hyperlink Then
                 CompositorHelper.EnsureCompositor(name, "FieldSort", _cdfComponent)
+                ' A label made a sort link is one from now on.
+                _cdfComponent.CreateOrUpdateCompositorAttribute(name, "Type", "FieldSort")
             Else
                 CompositorHelper.EnsureCompositor(name, "Literal", _cdfComponent)
+                ' A sort link no longer sorting is a label.
+                If CompositorHelper.GetCompositorType(name, _cdfComponent) = "FieldSort" Then _cdfComponent.CreateOrUpdateCompositorAttribute(name, "Type", "Label")
             End If
             BindColumn(name, column)
             SetLayout(name, layoutName)

@@ -137,6 +137,9 @@ Namespace DesignerUI
                         Dim fieldValue As PageBuilder.FieldValueInfo = record.GetFieldValue(i)
                         If IsNothing(fieldValue) Then Exit For
                         dialog.InsertColumnDef(definition.TableName, fieldValue.FieldName, record.TableAlias, -1)
+                        ' A field whose label is a sort link is sorted.
+                        Dim label As PageBuilder.FieldLabelInfo = record.GetFieldLabel(record.TableAlias, fieldValue.FieldName)
+                        If Not IsNothing(label) AndAlso label.Hyperlink Then dialog.AddSort(New SortObject(definition.TableName, fieldValue.FieldName, True))
                     Next
                 End If
                 If record.CanHaveMultipleRecords Then

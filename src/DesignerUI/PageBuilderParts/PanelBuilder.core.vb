@@ -20,6 +20,7 @@ Namespace Designer
         Private ReadOnly _templatePath As String
         Private ReadOnly _fieldNames As New List(Of String)
         Private ReadOnly _searchNames As New List(Of String)
+        Private ReadOnly _filters As New List(Of FilterInfo)
 
         ''' <summary>
         ''' A builder of the panel panelProps describes: its template and the shown fields of its
@@ -47,8 +48,8 @@ Namespace Designer
 
         ''' <summary>
         ''' A builder of the panel of record: its template (PanelPath), the fields the record
-        ''' shows, under their names on the page, and the searches it keeps. The component
-        ''' definition and the schema manager do not change the markup.
+        ''' shows, under their names on the page, and the searches and filters above the table it
+        ''' keeps. The component definition and the schema manager do not change the markup.
         ''' </summary>
         Friend Sub New(ByVal record As RecordInfo, ByVal definition As ComponentDefinition, ByVal schemaMgr As SchemaManagement.SchemaManager)
             _templatePath = record.PanelPath
@@ -59,6 +60,10 @@ Namespace Designer
             Loop
             For Each search As SearchInfo In record.GetSearches()
                 If search.GetActionType() <> BaseInfo.ActionType.Delete Then _searchNames.Add(search.Name)
+            Next
+            For i As Integer = 0 To record.GetFilterCount() - 1
+                Dim filter As FilterInfo = record.GetFilter(CLng(i))
+                If filter.Format = FilterInfo.FilterFormatType.AboveTable AndAlso filter.GetActionType() <> BaseInfo.ActionType.Delete Then _filters.Add(filter)
             Next
         End Sub
 
@@ -77,7 +82,8 @@ Namespace Designer
         ''' <summary>
         ''' The markup that takes the place of record's placeholder (the rows of a panel the Add
         ''' Panel Wizard added, or the rows of a table panel): a table panel (GEN:TABLE), under the
-        ''' record's searches, or a record panel (GEN:RECORD) of the record's name, holding its fields.
+        ''' record's searches and a row of its filters (each field's name and its GEN:FIELDFILTER),
+        ''' or a record panel (GEN:RECORD) of the record's name, holding its fields.
         ''' </summary>
         Friend Function GetPlaceHolderPanelHTML(ByVal record As RecordInfo) As String
             Return If(record.CanHaveMultipleRecords, TableRowsHtml(record.Name), RecordFieldsHtml(record.Name))
@@ -270,6 +276,13 @@ Namespace Designer
             For Each searchName As String In _searchNames
                 html.Append("<GEN:SEARCHFILTER NAME=""").Append(searchName).Append(""" />")
             Next
+            If _filters.Count > 0 Then
+                html.Append("<table cellpadding=""0"" cellspacing=""0""><tr>")
+                For Each filter As FilterInfo In _filters
+                    html.Append("<td class=""fieldLabel"">").Append(filter.FieldName).Append("</td><td class=""fieldValue""><GEN:FIELDFILTER NAME=""").Append(filter.Name).Append(""" /></td>")
+                Next
+                html.Append("</tr></table>")
+            End If
             html.Append("<table cellpadding=""0"" cellspacing=""0""><tr>")
             For Each fieldName As String In _fieldNames
                 html.Append("<th class=""fieldLabel"">").Append(LabelTag(fieldName)).Append("</th>")
