@@ -165,7 +165,13 @@ Namespace GalvaVik.Base.Data
                 record.Load(values, False)
                 If search Is Nothing OrElse search.Matches(record, TableDefinition) Then records.Add(record)
             Next
-            Return records.ToArray()
+            Return If(search Is Nothing, records.ToArray(), search.Sort(records, TableDefinition))
+        End Function
+
+        ''' <summary>The values the table's rows hold in the field, each once and in order (the choices of a filter on it).</summary>
+        Public Function GetValues(ByVal field As String) As String()
+            Dim column As Global.BaseClasses.Data.BaseColumn = TableDefinition.ColumnList.GetByAnyName(field)
+            Return DataAdapter.SelectDistinctValues(TableDefinition, column).Where(Function(row) row(0) IsNot Nothing).Select(Function(row) New ColumnValue(row(0)).ToString()).ToArray()
         End Function
 
         ''' <summary>The records of the page pageIndex (from 0) of pageSize rows, in the order of GetRecords.</summary>
@@ -208,8 +214,9 @@ Namespace GalvaVik.Base.Data
     ''' <summary>
     ''' The search of a table panel: the text typed in its box, looked for in the fields (their names
     ''' joined by commas) as the operator says (Equals, Contains, Starts_With or Ends_With), with or
-    ''' without regard to case. A record is found when a value of one of the fields matches; an empty
-    ''' text finds every record.
+    ''' without regard to case. A record is found when a value of one of the fields matches, and the
+    ''' search it is added to (previous: another filter of the panel) finds it too; an empty text finds
+    ''' every record. The records found are ordered by the value of SortField, where one is set.
     ''' </summary>
     <Serializable()>
     Public Class SearchFilter
@@ -217,15 +224,29 @@ Namespace GalvaVik.Base.Data
         Private ReadOnly _fields As String()
         Private ReadOnly _operator As String
         Private ReadOnly _comparison As StringComparison
+        Private ReadOnly _previous As SearchFilter
 
-        Public Sub New(ByVal text As String, ByVal fields As String, ByVal searchOperator As String, ByVal caseSensitive As Boolean)
+        Public Sub New(ByVal text As String, ByVal fields As String, ByVal searchOperator As String, ByVal caseSensitive As Boolean, Optional ByVal previous As SearchFilter = Nothing)
             _text = If(text, "")
             _fields = fields.Split(","c)
             _operator = searchOperator
             _comparison = If(caseSensitive, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
+            _previous = previous
         End Sub
 
+        ''' <summary>The field whose values order the records found (from the lowest, or the highest where Descending); none keeps their order.</summary>
+        Public Property SortField As String
+        Public Property Descending As Boolean
+
+        Friend Function Sort(ByVal records As List(Of BaseRecord), ByVal table As TableDefinition) As BaseRecord()
+            Dim column As BaseColumn = If(String.IsNullOrEmpty(SortField), Nothing, CType(table.ColumnList.GetByAnyName(SortField), BaseColumn))
+            If column Is Nothing Then Return records.ToArray()
+            Dim value As Func(Of BaseRecord, Object) = Function(record) CType(record, PhysicalRecord).GetValue(column).Value
+            Return If(Descending, records.OrderByDescending(value, Comparer(Of Object).Default), records.OrderBy(value, Comparer(Of Object).Default)).ToArray()
+        End Function
+
         Friend Function Matches(ByVal record As PhysicalRecord, ByVal table As TableDefinition) As Boolean
+            If _previous IsNot Nothing AndAlso Not _previous.Matches(record, table) Then Return False
             If _text = "" Then Return True
             For Each field As String In _fields
                 Dim column As BaseColumn = CType(table.ColumnList.GetByAnyName(field.Trim()), BaseColumn)
@@ -434,6 +455,11 @@ Namespace GalvaVik.Base.Data.SqlProvider
         ''' <summary>The values of the columns in each row whose whereColumn holds value.</summary>
         Friend Function SelectValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal columns As Global.BaseClasses.Data.BaseColumn(), ByVal whereColumn As Global.BaseClasses.Data.BaseColumn, ByVal value As Object) As List(Of Object())
             Return ReadValues(table, columns, " WHERE " & Quote(whereColumn.Name) & " = " & AdapterMetaData.ParameterMarker(0), New Object() {value})
+        End Function
+
+        ''' <summary>The values the column holds in the table's rows, each once, in order.</summary>
+        Friend Function SelectDistinctValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal column As Global.BaseClasses.Data.BaseColumn) As List(Of Object())
+            Return ReadValues(table, {column}, " GROUP BY " & Quote(column.Name) & " ORDER BY " & Quote(column.Name), New Object() {})
         End Function
 
         ''' <summary>The values of the columns in each row of the table that the clause, with its parameter values, selects.</summary>

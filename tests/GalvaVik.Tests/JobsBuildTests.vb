@@ -741,6 +741,29 @@ Public Class BuiltPagesTests
         Assert.Equal(New String() {"Bob Baker"}, rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"CustomersSearch", "bob"}})))
     End Sub
 
+    ' Issue 51: a Show Table page with a filter on City above its rows and City's label a sort
+    ' link, bound as the Table Panel Wizard's Finish binds them (PanelBinder), offers the cities;
+    ' Oslo chosen shows only Alice's row, and the link clicked orders the rows by City.
+    <Fact>
+    Public Sub ShowTableWithAFilterShowsOnlyTheRowsOfTheValueChosen()
+        RunWithPage("ShowTable", beforeRun:=Sub()
+                                                                        Dim layout As String = Path.Combine(_app, "Customers", "ShowCustomersTable.html")
+                                                                        File.WriteAllText(layout, Text.RegularExpressions.Regex.Replace(File.ReadAllText(layout), "(<GEN:LITERAL NAME=""Title"" />\s*</td>\s*</tr>)", "$1<tr><td><GEN:FieldFilter NAME=""CityFilter"" /></td></tr>", Text.RegularExpressions.RegexOptions.IgnoreCase))
+                                                                        Dim cbf As String = FileManager.GetCBFFilePath(layout)
+                                                                        Dim definition As New ComponentDefinitions.ComponentDefinition(cbf)
+                                                                        Dim city As SchemaManagement.ColumnDefinition = New SchemaManagement.XmlTableDefinition(File.ReadAllText(Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers")))).GetColumnByAnyName("City")
+                                                                        Call New PageBuilder.PanelBinder(definition).BindFieldFilter("CityFilter", "TableRows", "", city, "TableRows", False)
+                                                                        Call New PageBuilder.PanelBinder(definition).BindFieldLabel("CityLabel", "TableRows", "", True, Nothing, city, "TableRows", False)
+                                                                        definition.PrintToFile(cbf)
+                                                                    End Sub)
+        Dim rows As Func(Of String, String()) = Function(html) Text.RegularExpressions.Regex.Matches(html, "Alice Archer|Bob Baker").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
+        Dim page As String = New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")
+        Assert.Equal(New String() {"Alice Archer", "Bob Baker"}, rows(page))
+        Assert.Matches("<option[^>]*>All</option>\s*<option[^>]*>Bergen</option>\s*<option[^>]*>Oslo</option>\s*</select>", page)
+        Assert.Equal(New String() {"Alice Archer"}, rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"CityFilter", "Oslo"}})))
+        Assert.Equal(New String() {"Bob Baker", "Alice Archer"}, rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"__EVENTTARGET", "CityLabel"}})))
+    End Sub
+
     <Fact>
     Public Sub ShowRecordShowsTheRecordTheAddressGives()
         RunWithPage("ShowRecord")

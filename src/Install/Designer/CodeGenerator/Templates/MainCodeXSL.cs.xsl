@@ -7,8 +7,10 @@
      shows the rows of its table in the controls of its fields (its FieldValue compositors with a Field), a
      table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
      page size buttons), a table with a search (its SearchFilter compositor, a text box) only the
-     rows the text typed there finds in its Fields, and its SaveButton adds the record or writes the
-     changes. A Sign In page
+     rows the text typed there finds in its Fields, a table with filters (FieldFilter compositors,
+     lists of their Field's values) only the rows holding the value chosen in each, ordered by the
+     Field of the sort link (a FieldSort label) clicked, the other way when clicked again, and its
+     SaveButton adds the record or writes the changes. A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
      application's user table and returns to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
@@ -65,9 +67,16 @@
     <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton'][$first]"/>
     <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="search" select="../Compositor[@Type = 'SearchFilter'][Passthrough[@Name = 'SearchArea-Consumers'] = current()/@Name][current()/@Type = 'Table'][$first]"/>
+    <!-- Its filters (FieldFilter drop-down lists of a field's values) and sort links (FieldSort labels). -->
+    <xsl:variable name="filters" select="../Compositor[@Type = 'FieldFilter'][Passthrough[@Name = 'Consumers'] = current()/@Name][current()/@Type = 'Table'][$first]"/>
+    <xsl:variable name="sorts" select="../Compositor[@Type = 'FieldSort'][Passthrough[@Name = 'Consumers'] = current()/@Name][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
     <xsl:if test="$first">
       <xsl:text>        protected override void OnLoad(EventArgs e)&#10;        {&#10;            base.OnLoad(e);&#10;            if (IsPostBack) return;&#10;</xsl:text>
+      <xsl:for-each select="$filters">
+        <xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.DataSource = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetValues("</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>
+        <xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.DataBind();&#10;            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.Items.Insert(0, new System.Web.UI.WebControls.ListItem("All", ""));&#10;</xsl:text>
+      </xsl:for-each>
       <xsl:for-each select="following-sibling::Compositor[@Type = 'Table']"><xsl:text>            ShowRows</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>(0);&#10;</xsl:text></xsl:for-each>
     </xsl:if>
     <xsl:choose>
@@ -79,15 +88,18 @@
         </xsl:choose>
         <xsl:text>        // The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        private void ShowRows</xsl:text><xsl:value-of select="$n"/><xsl:text>(int pageIndex)&#10;        {&#10;</xsl:text>
         <xsl:if test="$search"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", bool.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"));&#10;</xsl:text></xsl:if>
+        <xsl:if test="not($search) and ($filters or $sorts)"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter("", "", "Equals", false);&#10;</xsl:text></xsl:if>
+        <xsl:for-each select="$filters"><xsl:text>            search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.SelectedValue, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>", "Equals", true, search);&#10;</xsl:text></xsl:for-each>
+        <xsl:if test="$sorts"><xsl:text>            search.SortField = (string)ViewState["SortField"];&#10;            search.Descending = Equals(ViewState["Descending"], true);&#10;</xsl:text></xsl:if>
         <xsl:choose>
           <xsl:when test="$pager">
             <xsl:text>            if (IsPostBack &amp;&amp; !IsValid) return;&#10;            int size = int.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text);&#10;</xsl:text>
-            <xsl:text>            int pages = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>);&#10;            pageIndex = Math.Max(0, Math.Min(pageIndex, pages - 1));&#10;</xsl:text>
-            <xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>);&#10;</xsl:text>
+            <xsl:text>            int pages = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>, search</xsl:text></xsl:if><xsl:text>);&#10;            pageIndex = Math.Max(0, Math.Min(pageIndex, pages - 1));&#10;</xsl:text>
+            <xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>, search</xsl:text></xsl:if><xsl:text>);&#10;</xsl:text>
             <xsl:text>            ViewState["PageIndex"] = pageIndex;&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString();&#10;</xsl:text>
             <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = pages.ToString();&#10;</xsl:text>
           </xsl:when>
-          <xsl:otherwise><xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>);&#10;</xsl:text></xsl:otherwise>
+          <xsl:otherwise><xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>search</xsl:text></xsl:if><xsl:text>);&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records;&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind();&#10;</xsl:text>
         <xsl:text>            string[] keys = new string[records.Length];&#10;            for (int i = 0; i &lt; records.Length; i++)&#10;            {&#10;</xsl:text>
@@ -101,12 +113,18 @@
       </xsl:when>
     </xsl:choose>
     <xsl:text>        }&#10;&#10;</xsl:text>
-    <xsl:if test="$save or $pager or $search">
+    <xsl:if test="$save or $pager or $search or $filters or $sorts">
       <xsl:text>        protected override void OnInit(EventArgs e)&#10;        {&#10;            base.OnInit(e);&#10;</xsl:text>
       <xsl:if test="$save"><xsl:text>            SaveButton.Click += new EventHandler(SaveButton_Click);&#10;</xsl:text></xsl:if>
       <xsl:if test="$pager"><xsl:text>            PreviousPageButton.Click += (sender, args) => ShowRows((int)ViewState["PageIndex"] - 1);&#10;            NextPageButton.Click += (sender, args) => ShowRows((int)ViewState["PageIndex"] + 1);&#10;            PageSizeButton.Click += (sender, args) => ShowRows(0);&#10;</xsl:text></xsl:if>
       <xsl:if test="$search"><xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.TextChanged += (sender, args) => { Validate(); ShowRows(0); };&#10;</xsl:text></xsl:if>
+      <xsl:for-each select="$filters"><xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.SelectedIndexChanged += (sender, args) => { Validate(); ShowRows(0); };&#10;</xsl:text></xsl:for-each>
+      <xsl:for-each select="$sorts"><xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.Click += (sender, args) => SortRows("</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text></xsl:for-each>
       <xsl:text>        }&#10;&#10;</xsl:text>
+    </xsl:if>
+    <xsl:if test="$sorts">
+      <xsl:text>        // The rows ordered by the field, from its lowest value, or from its highest where they are so ordered already.&#10;        private void SortRows(string field)&#10;        {&#10;</xsl:text>
+      <xsl:text>            ViewState["Descending"] = (string)ViewState["SortField"] == field &amp;&amp; !Equals(ViewState["Descending"], true);&#10;            ViewState["SortField"] = field;&#10;            Validate();&#10;            ShowRows(0);&#10;        }&#10;&#10;</xsl:text>
     </xsl:if>
     <xsl:if test="$save">
       <xsl:text>        private void SaveButton_Click(object sender, EventArgs e)&#10;        {&#10;</xsl:text>

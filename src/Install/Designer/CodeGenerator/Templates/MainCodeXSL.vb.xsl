@@ -6,8 +6,10 @@
      shows the rows of its table in the controls of its fields (its FieldValue compositors with a Field), a
      table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
      page size buttons), a table with a search (its SearchFilter compositor, a text box) only the
-     rows the text typed there finds in its Fields, and its SaveButton adds the record or writes the
-     changes. A Sign In page
+     rows the text typed there finds in its Fields, a table with filters (FieldFilter compositors,
+     lists of their Field's values) only the rows holding the value chosen in each, ordered by the
+     Field of the sort link (a FieldSort label) clicked, the other way when clicked again, and its
+     SaveButton adds the record or writes the changes. A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
      application's user table and returns to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
@@ -61,9 +63,16 @@
     <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton'][$first]"/>
     <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="search" select="../Compositor[@Type = 'SearchFilter'][Passthrough[@Name = 'SearchArea-Consumers'] = current()/@Name][current()/@Type = 'Table'][$first]"/>
+    <!-- Its filters (FieldFilter drop-down lists of a field's values) and sort links (FieldSort labels). -->
+    <xsl:variable name="filters" select="../Compositor[@Type = 'FieldFilter'][Passthrough[@Name = 'Consumers'] = current()/@Name][current()/@Type = 'Table'][$first]"/>
+    <xsl:variable name="sorts" select="../Compositor[@Type = 'FieldSort'][Passthrough[@Name = 'Consumers'] = current()/@Name][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
     <xsl:if test="$first">
       <xsl:text>        Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)&#10;            MyBase.OnLoad(e)&#10;            If IsPostBack Then Return&#10;</xsl:text>
+      <xsl:for-each select="$filters">
+        <xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.DataSource = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetValues("</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
+        <xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.DataBind()&#10;            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.Items.Insert(0, New System.Web.UI.WebControls.ListItem("All", ""))&#10;</xsl:text>
+      </xsl:for-each>
       <xsl:for-each select="following-sibling::Compositor[@Type = 'Table']"><xsl:text>            ShowRows</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>(0)&#10;</xsl:text></xsl:for-each>
     </xsl:if>
     <xsl:choose>
@@ -75,15 +84,18 @@
         </xsl:choose>
         <xsl:text>        ' The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        Private Sub ShowRows</xsl:text><xsl:value-of select="$n"/><xsl:text>(ByVal pageIndex As Integer)&#10;</xsl:text>
         <xsl:if test="$search"><xsl:text>            Dim search As New GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", Boolean.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"))&#10;</xsl:text></xsl:if>
+        <xsl:if test="not($search) and ($filters or $sorts)"><xsl:text>            Dim search As New GalvaVik.Base.Data.SearchFilter("", "", "Equals", False)&#10;</xsl:text></xsl:if>
+        <xsl:for-each select="$filters"><xsl:text>            search = New GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.SelectedValue, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>", "Equals", True, search)&#10;</xsl:text></xsl:for-each>
+        <xsl:if test="$sorts"><xsl:text>            search.SortField = CStr(ViewState("SortField"))&#10;            search.Descending = CBool(ViewState("Descending"))&#10;</xsl:text></xsl:if>
         <xsl:choose>
           <xsl:when test="$pager">
             <xsl:text>            If IsPostBack AndAlso Not IsValid Then Return&#10;            Dim size As Integer = Integer.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text)&#10;</xsl:text>
-            <xsl:text>            Dim pages As Integer = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>)&#10;            pageIndex = System.Math.Max(0, System.Math.Min(pageIndex, pages - 1))&#10;</xsl:text>
-            <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>)&#10;</xsl:text>
+            <xsl:text>            Dim pages As Integer = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>, search</xsl:text></xsl:if><xsl:text>)&#10;            pageIndex = System.Math.Max(0, System.Math.Min(pageIndex, pages - 1))&#10;</xsl:text>
+            <xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>, search</xsl:text></xsl:if><xsl:text>)&#10;</xsl:text>
             <xsl:text>            ViewState("PageIndex") = pageIndex&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString()&#10;</xsl:text>
             <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = pages.ToString()&#10;</xsl:text>
           </xsl:when>
-          <xsl:otherwise><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>)&#10;</xsl:text></xsl:otherwise>
+          <xsl:otherwise><xsl:text>            Dim records As GalvaVik.Base.Data.BaseRecord() = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>search</xsl:text></xsl:if><xsl:text>)&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind()&#10;</xsl:text>
         <xsl:text>            Dim keys(records.Length - 1) As String&#10;            For i As Integer = 0 To records.Length - 1&#10;</xsl:text>
@@ -98,12 +110,18 @@
       </xsl:when>
     </xsl:choose>
     <xsl:text>        End Sub&#10;&#10;</xsl:text>
-    <xsl:if test="$save or $pager or $search">
+    <xsl:if test="$save or $pager or $search or $filters or $sorts">
       <xsl:text>        Protected Overrides Sub OnInit(ByVal e As System.EventArgs)&#10;            MyBase.OnInit(e)&#10;</xsl:text>
       <xsl:if test="$save"><xsl:text>            AddHandler SaveButton.Click, AddressOf SaveButton_Click&#10;</xsl:text></xsl:if>
       <xsl:if test="$pager"><xsl:text>            AddHandler PreviousPageButton.Click, Sub(sender, args) ShowRows(CInt(ViewState("PageIndex")) - 1)&#10;            AddHandler NextPageButton.Click, Sub(sender, args) ShowRows(CInt(ViewState("PageIndex")) + 1)&#10;            AddHandler PageSizeButton.Click, Sub(sender, args) ShowRows(0)&#10;</xsl:text></xsl:if>
       <xsl:if test="$search"><xsl:text>            AddHandler </xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.TextChanged, Sub(sender, args)&#10;                                                    Validate()&#10;                                                    ShowRows(0)&#10;                                                End Sub&#10;</xsl:text></xsl:if>
+      <xsl:for-each select="$filters"><xsl:text>            AddHandler </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.SelectedIndexChanged, Sub(sender, args)&#10;                                                    Validate()&#10;                                                    ShowRows(0)&#10;                                                End Sub&#10;</xsl:text></xsl:for-each>
+      <xsl:for-each select="$sorts"><xsl:text>            AddHandler </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.Click, Sub(sender, args) SortRows("</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text></xsl:for-each>
       <xsl:text>        End Sub&#10;&#10;</xsl:text>
+    </xsl:if>
+    <xsl:if test="$sorts">
+      <xsl:text>        ' The rows ordered by the field, from its lowest value, or from its highest where they are so ordered already.&#10;        Private Sub SortRows(ByVal field As String)&#10;</xsl:text>
+      <xsl:text>            ViewState("Descending") = CStr(ViewState("SortField")) = field AndAlso Not CBool(ViewState("Descending"))&#10;            ViewState("SortField") = field&#10;            Validate()&#10;            ShowRows(0)&#10;        End Sub&#10;&#10;</xsl:text>
     </xsl:if>
     <xsl:if test="$save">
       <xsl:text>        Private Sub SaveButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)&#10;</xsl:text>
