@@ -595,7 +595,7 @@ Namespace DesignerUI.PageBuilder
                                             If Not IsNothing(fieldLabel) Then binder.AddFieldLabel(fieldLabel)
                                         Next i
                                     Else
-                                        ' Another panel's labels the wizard changed (a sort link) are bound anew.
+                                        ' An existing panel's labels the wizard changed (a sort link made or undone) are bound anew.
                                         For i = 0 To 9999
                                             Dim fieldLabel As FieldLabelInfo = record.GetFieldLabel(CLng(i))
                                             If IsNothing(fieldLabel) Then Exit For
