@@ -179,6 +179,15 @@ Namespace GalvaVik.Base.Data
             Return Math.Max(1, (count + pageSize - 1) \ pageSize)
         End Function
 
+        ''' <summary>The sum of the column's values over the records (a table panel's Sum total); a record without a value adds none.</summary>
+        Public Function GetSum(ByVal records As BaseRecord(), ByVal column As BaseColumn) As ColumnValue
+            Dim sum As Decimal = 0
+            For Each record As PhysicalRecord In records
+                If Not record.GetValue(column).IsNull Then sum += Convert.ToDecimal(record.GetValue(column).Value)
+            Next
+            Return New ColumnValue(sum)
+        End Function
+
         ''' <summary>The table's primary key column (the one whose value the address of a record page gives).</summary>
         Public Function PrimaryKeyColumn() As Global.BaseClasses.Data.BaseColumn
             For Each c As Global.BaseClasses.Data.BaseColumn In TableDefinition.Columns

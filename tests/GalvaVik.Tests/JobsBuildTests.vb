@@ -741,6 +741,34 @@ Public Class BuiltPagesTests
         Assert.Equal(New String() {"Bob Baker"}, rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"CustomersSearch", "bob"}})))
     End Sub
 
+    ' Issue 51: a Show Table page of a Visual Basic application whose Table Panel Wizard's Totals
+    ' step ticks a Grand Total on Amount shows the sum of all its rows under the words Grand Total.
+    <Fact>
+    Public Sub ShowTableWithAGrandTotalShowsTheSumOfAllRows()
+        Query("ALTER TABLE " & _database & ".Customers ADD Amount DECIMAL(10,2) NOT NULL DEFAULT 20.00")
+        Query("INSERT INTO " & _database & ".Customers (Name, City, Amount) VALUES ('Cid Cole', 'Tromso', 30.25)")
+        Query("UPDATE " & _database & ".Customers SET Amount = 10.50 WHERE CustomerID = 1")
+        RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
+                                                                        _form.HandleRefreshTree()
+                                                                        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+                                                                        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\ShowCustomersTable.html")
+                                                                        Dim panels As TreeView = _form.objPageConfigurator.PageTree
+                                                                        panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "TableRows")
+                                                                        JobsPageTests.WhenPanelWizardShown(Sub(dialog, wizard)
+                                                                                                               While Not TypeOf CType(wizard, PageBuilderBaseWizard).CurrentStep Is TotalsStep
+                                                                                                                   CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                                                                                               End While
+                                                                                                               ' Amount's row, the last.
+                                                                                                               wizard.Controls.Find("GrandTotal", True).OfType(Of CheckBox)().Last().Checked = True
+                                                                                                               CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                                                                                           End Sub)
+                                                                        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+                                                                        _form.miFile_Save.PerformClick()
+                                                                    End Sub)
+        Dim html As String = New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx")
+        Assert.Matches("(?s)Grand Total.*>60\.75<", html)
+    End Sub
+
     <Fact>
     Public Sub ShowRecordShowsTheRecordTheAddressGives()
         RunWithPage("ShowRecord")

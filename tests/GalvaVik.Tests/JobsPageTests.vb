@@ -846,7 +846,7 @@ Public Class JobsPageTests
 
     ' Runs act on the Table or Record Panel Wizard (its dialog and hosted wizard) once its first
     ' step is shown; the dialog is closed afterwards if act left it open.
-    Private Shared Sub WhenPanelWizardShown(ByVal act As Action(Of PageBuilderWizardDialog, Form))
+    Friend Shared Sub WhenPanelWizardShown(ByVal act As Action(Of PageBuilderWizardDialog, Form))
         Dim timer As New Timer()
         timer.Interval = 300
         AddHandler timer.Tick, Sub()

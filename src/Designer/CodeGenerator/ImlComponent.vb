@@ -201,7 +201,8 @@ Namespace Designer.CodeGenerator
     End Class
 
     ''' <summary>
-    ''' Localized texts for generated markup, from the application's resources (set Resources);
+    ''' Localized texts for generated markup, from the application's resources (set Resources), else
+    ''' from the resource library (ProjectTemplates\Resources) in the application's message culture;
     ''' "{name}" in a text is replaced by the value of name. A key without a text gives the key.
     ''' </summary>
     Friend Class ImlLocalizer
@@ -209,7 +210,7 @@ Namespace Designer.CodeGenerator
 
         Friend Function GetLocalizedString(ByVal key As String, ByVal replacements As Hashtable) As String
             Dim text As String = Nothing
-            If Resources IsNot Nothing Then text = Resources.GetString(key)
+            If Resources IsNot Nothing Then text = Resources.GetString(key) Else text = BaseClasses.Resources.ResxResourceManager.Create("ProjectTemplate", SharedUtils.GetCombinedPath("ProjectTemplates\Resources", "", ""), Nothing).GetString(key, New Globalization.CultureInfo(AppInfoSettings.Current.GetOptionString("UICulture", Nothing, "")))
             If text Is Nothing Then Return key
             If replacements IsNot Nothing Then
                 For Each entry As DictionaryEntry In replacements

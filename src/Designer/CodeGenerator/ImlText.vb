@@ -9,12 +9,13 @@ Public Class ImlText
     End Sub
 
     ''' <summary>
-    ''' Writes the resolved Text as raw markup with no control tag. Nothing is written when Text is
-    ''' absent.
+    ''' Writes the resolved Text as raw markup with no control tag, a text key (Txt:GrandTotal) as its
+    ''' localized text. Nothing is written when Text is absent.
     ''' </summary>
     Protected Overrides Sub RenderPrimaryTag()
         If cdfAttributes.IsPassthroughAttributePresent("Text", True) Then
             Dim strText As String = cdfAttributes.GetProperty("Text", True).GetResolvedValue(False)
+            If strText.StartsWith(CompositorHelper.TextPrefix) Then strText = G10NRoutines.GetLocalizedString(strText, Nothing)
             uiWriter.Write(strText)
         End If
     End Sub

@@ -6,7 +6,8 @@
      shows the rows of its table in the controls of its fields (its FieldValue compositors with a Field), a
      table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
      page size buttons), a table with a search (its SearchFilter compositor, a text box) only the
-     rows the text typed there finds in its Fields, and its SaveButton adds the record or writes the
+     rows the text typed there finds in its Fields, its FieldStatistic Sums of a field over the rows shown
+     (Scope CurrentPage) or all the rows it reads (AllPages), and its SaveButton adds the record or writes the
      changes. A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
      application's user table and returns to the page asked for; a Sign Out page signs the user out. -->
@@ -89,6 +90,14 @@
         <xsl:text>            Dim keys(records.Length - 1) As String&#10;            For i As Integer = 0 To records.Length - 1&#10;</xsl:text>
         <xsl:text>                ShowValues</xsl:text><xsl:value-of select="$n"/><xsl:text>(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), CType(records(i), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;</xsl:text>
         <xsl:text>                keys(i) = CType(records(i), </xsl:text><xsl:value-of select="$record"/><xsl:text>).GetID().ToString()&#10;            Next&#10;            ViewState("Keys") = keys&#10;</xsl:text>
+        <xsl:for-each select="../Compositor[@Type = 'FieldStatistic'][@FieldStatisticFunction = 'Sum'][@InsideControl = current()/@Name]">
+          <xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.Text = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetSum(</xsl:text>
+          <xsl:choose>
+            <xsl:when test="$pager and @FieldStatisticScope = 'AllPages'"><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>)</xsl:text></xsl:when>
+            <xsl:otherwise><xsl:text>records</xsl:text></xsl:otherwise>
+          </xsl:choose>
+          <xsl:text>, GetColumn</xsl:text><xsl:value-of select="$n"/><xsl:text>("</xsl:text><xsl:value-of select="Passthrough[@Name = 'Field']"/><xsl:text>")).ToString()&#10;</xsl:text>
+        </xsl:for-each>
       </xsl:when>
       <xsl:when test="not(starts-with(@PanelType, 'Add'))">
         <xsl:text>            Dim key As String = Request.QueryString(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.PrimaryKeyColumn().Name)&#10;</xsl:text>
