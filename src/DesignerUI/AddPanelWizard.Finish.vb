@@ -80,18 +80,16 @@ Namespace DesignerUI
         Dim template As PanelTemplate = PredefinedPageManger.CreatePage("", "", "", kind).PanelProps.PanelTemplateObj
         Dim rows As New ComponentAttributeGroup(rowsName, If(template.IsTablePanel, "Table", "Record"))
         rows.CreateOrUpdateAttribute("PanelType", template.PanelType)
+        ComponentDef.AddCompositor(rowsName, rows)
         ' Its title (named as a page of the kind without its table is), and a table panel's
         ' Pagination moving its pages of the default size, as the Application Wizard's pages have
-        ' them (PanelBuilder.AddPanelCompositors). A built page pages its first table or record panel
-        ' only, in the Pagination controls of fixed names: a panel after one gets no second pager.
-        Dim firstPanel As Boolean = Not ComponentDef.GetCompositors().Any(Function(c) c.GetAttribute("Type") = "Table" OrElse c.GetAttribute("Type") = "Record")
-        ComponentDef.AddCompositor(rowsName, rows)
+        ' them (PanelBuilder.AddPanelCompositors).
         If titleName IsNot Nothing Then
           Dim title As New ComponentAttributeGroup(titleName, "Literal")
           title.CreateOrUpdatePassthroughAttribute("Text", If(template.IsTablePanel, "Table", template.PanelType.Split(" "c)(0) & " Table"))
           ComponentDef.AddCompositor(titleName, title)
         End If
-        If template.IsTablePanel AndAlso paginationName IsNot Nothing AndAlso firstPanel Then
+        If template.IsTablePanel AndAlso paginationName IsNot Nothing Then
           rows.CreateOrUpdatePassthroughAttribute("PageSize", "10")
           PanelBuilder.AddPaginationCompositors(ComponentDef, rowsName, paginationName)
         End If

@@ -767,6 +767,26 @@ Public Class BuiltPagesTests
         Assert.DoesNotContain("Alice Archer", html)
     End Sub
 
+    ' Issue 50: on a Visual Basic application's ShowCustomersTable of 12 rows, a Show Table panel
+    ' added by File › New › Panel and given Customers by the Panel Wizard shows its first 10 rows;
+    ' its own page size box and Next show its next page, the first panel's rows staying.
+    <Fact>
+    Public Sub ATablePanelAddedByNewPanelPagesItsRowsWithItsOwnPagination()
+        For i As Integer = 3 To 12
+            Query("INSERT INTO " & _database & ".Customers (Name, City) VALUES ('Customer " & i & "', 'Oslo')")
+        Next
+        RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
+                                                                        JobsPageTests.AddPanelByMenu(_form, "\Customers\ShowCustomersTable.html", "ShowTable")
+                                                                        JobsPageTests.GivePanelItsTable(_form, "TableRows1", "Customers")
+                                                                        _form.miFile_Save.PerformClick()
+                                                                    End Sub)
+        Dim rows As Func(Of String, String()) = Function(html) Text.RegularExpressions.Regex.Matches(html, "Customer \d+|Alice Archer|Bob Baker").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
+        Dim firstPage As String() = rows(New Net.WebClient().DownloadString(Url & "ShowCustomersTable.aspx"))
+        Assert.Equal(firstPage.Take(10).ToArray(), firstPage.Skip(10).ToArray())
+        Dim nextPage As String() = rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"Pagination1PageSizeTextBox", "4"}, {"Pagination1NextPageButton", "Next"}}))
+        Assert.Equal(firstPage.Take(10).Concat({"Customer 5", "Customer 6", "Customer 7", "Customer 8"}).ToArray(), nextPage)
+    End Sub
+
     ' The Customers page's panel bound as the Table Panel Wizard's Finish binds it (CBFEditor.UpdateRecord).
     Private Sub BindTableRows(ByVal bind As Action(Of PageBuilder.PanelBinder))
         Dim cbf As String = FileManager.GetCBFFilePath(Path.Combine(_app, "Customers", "ShowCustomersTable.html"))

@@ -250,10 +250,17 @@ Public Class JobsPageTests
             IO.File.WriteAllText(layout, "<html><body><table class=""page""></table></body></html>")
             IO.File.WriteAllText(IO.Path.ChangeExtension(layout, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Orders"" Name=""OrdersPage"" Layout=""Orders\OrdersPage.html"" Type=""Page"" /></ComponentDefinition>")
         End If
-        _form.HandleRefreshTree()
+        AddPanelByMenu(_form, layout.Substring(_app.Length), kind)
+        Return layout
+    End Function
+
+    ' File > New > Panel on the page at that path of the application's pages, selected in the
+    ' Application Explorer: a panel of that kind chosen and Finish.
+    Friend Shared Sub AddPanelByMenu(ByVal form As MainForm, ByVal page As String, ByVal kind As String)
+        form.HandleRefreshTree()
         ' In Design Mode: a Live Preview would start the development web server, left running.
-        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
-        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & layout.Substring(_app.Length).Replace("/"c, "\"c))
+        If Not form.miView_DesignMode.Checked Then form.miView_DesignMode.PerformClick()
+        form.objTreeView.SelectedNode = form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & page.Replace("/"c, "\"c))
         Dim closer As New Timer()
         closer.Interval = 300
         AddHandler closer.Tick, Sub()
@@ -269,12 +276,11 @@ Public Class JobsPageTests
                                 End Sub
         closer.Start()
         Try
-            _form.miFile_New_Panel.PerformClick()
+            form.miFile_New_Panel.PerformClick()
         Finally
             closer.Dispose()
         End Try
-        Return layout
-    End Function
+    End Sub
 
     ' The open application the jobs below work on, as File > Open Application leaves it (its
     ' folder and name in the session, the explorer loaded): its folder holds a page, the data
@@ -739,25 +745,7 @@ Public Class JobsPageTests
         Dim layout As String = BuildShowTablePage("Customers", Nothing, CustomersColumns)
         UseShopDatabase(CustomersTable, "CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2))")
         AddShowRecordPanelByMenu(layout, "ShowTable")
-        ChoosePanel("TableRows1")
-        WhenPanelWizardShown(Sub(dialog, wizard)
-                                 ChooseTable(wizard, "Orders")
-                                 CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
-                             End Sub)
-        ' The panel has no fields yet: adding the table rebuilds it, as the user agrees.
-        Dim rebuild As New Timer()
-        rebuild.Interval = 300
-        AddHandler rebuild.Tick, Sub()
-                                     For Each question As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = "Rebuild Panel").ToArray()
-                                         question.DialogResult = DialogResult.Yes
-                                     Next
-                                 End Sub
-        rebuild.Start()
-        Try
-            _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
-        Finally
-            rebuild.Dispose()
-        End Try
+        GivePanelItsTable(_form, "TableRows1", "Orders")
         _form.miFile_Save.PerformClick()
 
         Dim binding As New ComponentDefinitions.ComponentDefinition()
@@ -912,6 +900,30 @@ Public Class JobsPageTests
                                    End Try
                                End Sub
         timer.Start()
+    End Sub
+
+    ' Page Panels › Panel Wizard… on the open page's panel of that name (one File › New › Panel
+    ' added): the table added and Finish; the panel, with no fields yet, rebuilt as the user agrees.
+    Friend Shared Sub GivePanelItsTable(ByVal form As MainForm, ByVal panel As String, ByVal table As String)
+        Dim tree As TreeView = form.objPageConfigurator.PageTree
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = panel)
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 ChooseTable(wizard, table)
+                                 CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                             End Sub)
+        Dim rebuild As New Timer()
+        rebuild.Interval = 300
+        AddHandler rebuild.Tick, Sub()
+                                     For Each question As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = "Rebuild Panel").ToArray()
+                                         question.DialogResult = DialogResult.Yes
+                                     Next
+                                 End Sub
+        rebuild.Start()
+        Try
+            form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        Finally
+            rebuild.Dispose()
+        End Try
     End Sub
 
     ' The page OrdersTable opened from the Application Explorer, in Design Mode.

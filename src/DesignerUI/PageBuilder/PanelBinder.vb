@@ -42,7 +42,8 @@ Namespace DesignerUI.PageBuilder
         ''' <summary>
         ''' Drops the compositors whose tag is no longer on the page: those whose name is not in
         ''' the page's dictionary of GEN tag names (kept in upper case), nor in the Layout (relative
-        ''' to the page's layout at layoutPath) of a compositor kept, as a table's Pagination.
+        ''' to the page's layout at layoutPath) of a compositor kept, as a table's Pagination, nor
+        ''' named after that compositor (Pagination1PreviousPageButton).
         ''' </summary>
         Public Shared Sub CleanCompositors(ByVal masterDictionary As Hashtable, ByVal cbf As ComponentDefinition, ByVal layoutPath As String)
             If IsNothing(masterDictionary) OrElse IsNothing(cbf) Then
@@ -56,6 +57,7 @@ Namespace DesignerUI.PageBuilder
                 If Not File.Exists(layout) Then Continue For
                 For Each tag As Match In Regex.Matches(File.ReadAllText(layout), Designer.PanelBuilder.GenTagNamePattern, RegexOptions.IgnoreCase)
                     names(tag.Groups(1).Value.ToUpper(CultureInfo.InvariantCulture)) = True
+                    names((compositor.GetAttribute("Name") & tag.Groups(1).Value).ToUpper(CultureInfo.InvariantCulture)) = True
                 Next
             Next
             For Each compositor As ComponentAttributeGroup In cbf.GetCompositors()

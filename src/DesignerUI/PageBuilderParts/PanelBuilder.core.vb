@@ -170,19 +170,22 @@ Namespace Designer
         ''' <summary>
         ''' The Pagination of the table panel tableName (the theme's Shared\Pagination.html in the
         ''' page's Pagination control, or the one named), linked to the table and moving its pages: the
-        ''' Previous and Next buttons, the current page and page count, the page size box and its button.
+        ''' Previous and Next buttons, the current page and page count, the page size box and its button,
+        ''' named as in the layout, or after the Pagination (Pagination1PreviousPageButton) where
+        ''' another Pagination of the page has those names.
         ''' </summary>
         Friend Shared Sub AddPaginationCompositors(ByVal definition As ComponentDefinition, ByVal tableName As String, Optional ByVal pagination As String = "Pagination")
+            Dim prefix As String = If(definition.IsCompositorExisting("PreviousPageButton"), pagination, "")
             CompositorHelper.EnsureCompositor(pagination, "Pagination", definition)
             definition.CreateOrUpdateCompositorAttribute(pagination, "Layout", "..\Shared\Pagination.html")
             CompositorHelper.LinkPaginationAttributes(tableName, pagination, definition)
             CompositorHelper.CreateProducerConsumerBindings(pagination, "Pagination", tableName, "Table", False, definition)
-            AddTextCompositor(definition, "PreviousPageButton", "PushButton", "Previous")
-            AddTextCompositor(definition, "NextPageButton", "PushButton", "Next")
-            AddTextCompositor(definition, "PageSizeButton", "PushButton", "Go")
+            AddTextCompositor(definition, prefix & "PreviousPageButton", "PushButton", "Previous")
+            AddTextCompositor(definition, prefix & "NextPageButton", "PushButton", "Next")
+            AddTextCompositor(definition, prefix & "PageSizeButton", "PushButton", "Go")
             ' A paging control shows its value in a control of its own; its check box stays hidden.
             For Each paging As String() In {New String() {"CurrentPage", "CurrentPage"}, New String() {"PageCount", "TotalPages"}, New String() {"PageSize", "PageSize"}}
-                Dim control As ComponentAttributeGroup = AddTextCompositor(definition, paging(0), "PagingControl", Nothing)
+                Dim control As ComponentAttributeGroup = AddTextCompositor(definition, prefix & paging(0), "PagingControl", Nothing)
                 control.CreateOrUpdateAttribute("PaginationType", paging(1))
                 control.CreateOrUpdatePassthroughAttribute("Visible", "False")
             Next

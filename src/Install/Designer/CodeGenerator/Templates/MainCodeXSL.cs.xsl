@@ -20,6 +20,8 @@
   <xsl:param name="gNamespace" select="'Application'"/>
   <xsl:param name="gClassName" select="'Page1'"/>
   <xsl:param name="gBaseClass" select="'System.Web.UI.Page'"/>
+  <!-- A table panel's Pagination: the one whose Next moves it. -->
+  <xsl:key name="pager" match="Compositor[@Type = 'Pagination']" use="Passthrough[@Name = 'NextPage-Consumers']"/>
 
   <xsl:template match="/ComponentDefinition">
     <xsl:choose>
@@ -57,23 +59,25 @@
     <xsl:variable name="table" select="gen:TableClass(@Table)"/>
     <xsl:variable name="panel" select="gen:Identifier(@Name)"/>
     <xsl:variable name="record" select="'GalvaVik.Base.Data.PhysicalRecord'"/>
-    <!-- The page's first panel has its save button, pagination and search; a table panel after it (one
-         added by File > New > Panel) shows all its rows, in methods named after it. Each panel
+    <!-- The page's first panel has its save button and search, each table panel its Pagination; a table
+         panel after it (one added by File > New > Panel) shows its rows in methods named after it. Each panel
          shows its own fields: those inside it, and the first those inside no other panel. -->
     <xsl:variable name="first" select="not(preceding-sibling::Compositor[@Type = 'Table' or @Type = 'Record'])"/>
     <xsl:variable name="n"><xsl:if test="not($first)"><xsl:value-of select="$panel"/></xsl:if></xsl:variable>
     <xsl:variable name="fields" select="../Compositor[@Field][@Type = 'FieldValue'][@InsideControl = current()/@Name or ($first and not(@InsideControl = ../Compositor[@Type = 'Table' or @Type = 'Record']/@Name))]"/>
     <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton'][$first]"/>
-    <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table'][$first]"/>
+    <xsl:variable name="pager" select="key('pager', @Name)"/>
+    <xsl:variable name="pagers" select="(. | following-sibling::Compositor[@Type = 'Table'])[$first][key('pager', @Name)]"/>
+    <!-- A Pagination's controls are named after it where another Pagination has their names (PanelBuilder.AddPaginationCompositors). -->
+    <xsl:variable name="p"><xsl:if test="../Compositor[@Name = concat($pager/@Name, 'PreviousPageButton')]"><xsl:value-of select="$pager/@Name"/></xsl:if></xsl:variable>
     <xsl:variable name="search" select="../Compositor[@Type = 'SearchFilter'][Passthrough[@Name = 'SearchArea-Consumers'] = current()/@Name][current()/@Type = 'Table'][$first]"/>
-    <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
+    <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize'][starts-with(@Name, $p)]/@Name, 'TextBox')"/>
     <xsl:if test="$first">
       <xsl:text>        protected override void OnLoad(EventArgs e)&#10;        {&#10;            base.OnLoad(e);&#10;            if (IsPostBack) return;&#10;</xsl:text>
       <xsl:for-each select="following-sibling::Compositor[@Type = 'Table']"><xsl:text>            ShowRows</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>(0);&#10;</xsl:text></xsl:for-each>
     </xsl:if>
     <xsl:choose>
       <xsl:when test="@Type = 'Table'">
-        <xsl:if test="$pager"><xsl:text>            </xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text = "</xsl:text><xsl:value-of select="Passthrough[@Name = 'PageSize']"/><xsl:text>";&#10;</xsl:text></xsl:if>
         <xsl:choose>
           <xsl:when test="$first"><xsl:text>            ShowRows(0);&#10;        }&#10;&#10;</xsl:text></xsl:when>
           <xsl:otherwise><xsl:text>&#10;</xsl:text></xsl:otherwise>
@@ -95,11 +99,12 @@
         </xsl:for-each>
         <xsl:choose>
           <xsl:when test="$pager">
-            <xsl:text>            if (IsPostBack &amp;&amp; !IsValid) return;&#10;            int size = (int)Math.Min(decimal.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text), int.MaxValue);&#10;</xsl:text>
+            <xsl:text>            if (IsPostBack &amp;&amp; !IsValid) return;&#10;            if (!IsPostBack) </xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text = "</xsl:text><xsl:value-of select="Passthrough[@Name = 'PageSize']"/><xsl:text>";&#10;</xsl:text>
+            <xsl:text>            int size = (int)Math.Min(decimal.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text), int.MaxValue);&#10;</xsl:text>
             <xsl:text>            int pages = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>, query: query);&#10;            pageIndex = Math.Max(0, Math.Min(pageIndex, pages - 1));&#10;</xsl:text>
             <xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search"><xsl:text>, search</xsl:text></xsl:if><xsl:text>, query: query);&#10;</xsl:text>
-            <xsl:text>            ViewState["PageIndex"] = pageIndex;&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage']/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString();&#10;</xsl:text>
-            <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages']/@Name"/><xsl:text>Label.Text = pages.ToString();&#10;</xsl:text>
+            <xsl:text>            ViewState["PageIndex</xsl:text><xsl:value-of select="$n"/><xsl:text>"] = pageIndex;&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage'][starts-with(@Name, $p)]/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString();&#10;</xsl:text>
+            <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages'][starts-with(@Name, $p)]/@Name"/><xsl:text>Label.Text = pages.ToString();&#10;</xsl:text>
           </xsl:when>
           <xsl:otherwise><xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search, </xsl:text></xsl:if><xsl:text>query: query);&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
@@ -115,10 +120,10 @@
       </xsl:when>
     </xsl:choose>
     <xsl:text>        }&#10;&#10;</xsl:text>
-    <xsl:if test="$save or $pager or $search">
+    <xsl:if test="$save or $pagers or $search">
       <xsl:text>        protected override void OnInit(EventArgs e)&#10;        {&#10;            base.OnInit(e);&#10;</xsl:text>
       <xsl:if test="$save"><xsl:text>            SaveButton.Click += new EventHandler(SaveButton_Click);&#10;</xsl:text></xsl:if>
-      <xsl:if test="$pager"><xsl:text>            PreviousPageButton.Click += (sender, args) => ShowRows((int)ViewState["PageIndex"] - 1);&#10;            NextPageButton.Click += (sender, args) => ShowRows((int)ViewState["PageIndex"] + 1);&#10;            PageSizeButton.Click += (sender, args) => ShowRows(0);&#10;</xsl:text></xsl:if>
+      <xsl:apply-templates select="$pagers" mode="pager"/>
       <xsl:if test="$search"><xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.TextChanged += (sender, args) => { Validate(); ShowRows(0); };&#10;</xsl:text></xsl:if>
       <xsl:text>        }&#10;&#10;</xsl:text>
     </xsl:if>
@@ -158,6 +163,16 @@
     <xsl:text>            ((System.Web.UI.ITextControl)container.FindControl(controlId)).Text = record.GetValue(Column</xsl:text><xsl:value-of select="$n"/><xsl:text>(field)).ToString();&#10;        }&#10;&#10;</xsl:text>
     <xsl:text>        private static GalvaVik.Base.Data.BaseColumn Column</xsl:text><xsl:value-of select="$n"/><xsl:text>(string field)&#10;        {&#10;</xsl:text>
     <xsl:text>            return (GalvaVik.Base.Data.BaseColumn)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.TableDefinition.ColumnList.GetByAnyName(field);&#10;        }&#10;</xsl:text>
+  </xsl:template>
+
+  <!-- The Previous and Next buttons of a table panel's Pagination move its rows a page, its page size button to the first. -->
+  <xsl:template match="Compositor" mode="pager">
+    <xsl:variable name="n"><xsl:if test="preceding-sibling::Compositor[@Type = 'Table' or @Type = 'Record']"><xsl:value-of select="gen:Identifier(@Name)"/></xsl:if></xsl:variable>
+    <xsl:variable name="pager" select="key('pager', @Name)/@Name"/>
+    <xsl:variable name="p"><xsl:if test="../Compositor[@Name = concat($pager, 'PreviousPageButton')]"><xsl:value-of select="$pager"/></xsl:if></xsl:variable>
+    <xsl:text>            </xsl:text><xsl:value-of select="$p"/><xsl:text>PreviousPageButton.Click += (sender, args) => ShowRows</xsl:text><xsl:value-of select="$n"/><xsl:text>((int)ViewState["PageIndex</xsl:text><xsl:value-of select="$n"/><xsl:text>"] - 1);&#10;</xsl:text>
+    <xsl:text>            </xsl:text><xsl:value-of select="$p"/><xsl:text>NextPageButton.Click += (sender, args) => ShowRows</xsl:text><xsl:value-of select="$n"/><xsl:text>((int)ViewState["PageIndex</xsl:text><xsl:value-of select="$n"/><xsl:text>"] + 1);&#10;</xsl:text>
+    <xsl:text>            </xsl:text><xsl:value-of select="$p"/><xsl:text>PageSizeButton.Click += (sender, args) => ShowRows</xsl:text><xsl:value-of select="$n"/><xsl:text>(0);&#10;</xsl:text>
   </xsl:template>
 
   <xsl:template match="Compositor" mode="signIn">
