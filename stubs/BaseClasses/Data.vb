@@ -243,6 +243,9 @@ Namespace BaseClasses.Data
         Public Property TableType As TableTypes = TableTypes.Generic
         Public Property VirtualFromClauseTable As TableDefinition
         Public Property VirtualFromClauseTableAlias As String
+        ''' <summary>A custom query's tables (the table of each alias) and its WHERE clauses (field, operator, operand type and value) as its definition gives them; empty for a table.</summary>
+        Friend ReadOnly QueryTables As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Friend ReadOnly QueryClauses As New List(Of String())
         ''' <summary>The columns the designer's security wizard marked: the user table's user ID, name and password, the roles table's user ID and role; Nothing where unmarked.</summary>
         Friend UserIdColumn, UserNameColumn, UserPasswordColumn, RoleUserIdColumn, RoleColumn As BaseColumn
 
@@ -484,6 +487,16 @@ Namespace BaseClasses.Data
                     fk.Columns.Add(column)
                 End If
             Next
+            Dim query As XmlElement = GetXMLQueryDefinition()
+            If query IsNot Nothing Then
+                For Each a As XmlElement In query.GetElementsByTagName("Alias")
+                    tableDef.QueryTables(GetText(a, "AliasName")) = GetText(a, "TableName")
+                Next
+                For Each w As XmlElement In query.GetElementsByTagName("WhereClause")
+                    Dim operand As XmlElement = w.Item("Operand")
+                    tableDef.QueryClauses.Add({GetText(w, "Field"), GetText(w, "Operator"), If(operand Is Nothing, Nothing, GetText(operand, "Type")), If(operand Is Nothing, Nothing, GetText(operand, "Value"))})
+                Next
+            End If
             tableDef.UserIdColumn = MarkedColumn(tableDef, "UserUserIDField")
             tableDef.UserNameColumn = MarkedColumn(tableDef, "UserUserNameField")
             tableDef.UserPasswordColumn = MarkedColumn(tableDef, "UserPassword")

@@ -370,6 +370,43 @@ Namespace GalvaVik.Base.Data.SqlProvider
             Return RDbAdapterUtils.EncodeIdentifier(name, AdapterMetaData.AdapterType)
         End Function
 
+        ''' <summary>A column as a SELECT names it: a custom query's column after the alias of its table.</summary>
+        Private Function QuoteColumn(ByVal column As Global.BaseClasses.Data.BaseColumn) As String
+            If column.TableDefinition.QueryTables.Count = 0 Then Return Quote(column.Name)
+            Return Quote(column.PhysicalTableAlias) & "." & Quote(column.Name)
+        End Function
+
+        ''' <summary>
+        ''' What a SELECT reads the table from: the table, or a custom query's tables (those its
+        ''' columns come from) and the WHERE of its clauses, whose "[alias].[field]" names are quoted
+        ''' for this database and whose other operands are added to values as parameters.
+        ''' </summary>
+        Private Function FromClause(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal values As List(Of Object)) As String
+            If table.QueryTables.Count = 0 Then Return Quote(table.Name)
+            Dim tables As New List(Of String)
+            For Each c As Global.BaseClasses.Data.BaseColumn In table.Columns
+                Dim name As String = Quote(table.QueryTables(c.PhysicalTableAlias)) & " " & Quote(c.PhysicalTableAlias)
+                If Not tables.Contains(name) Then tables.Add(name)
+            Next
+            Dim conditions As New List(Of String)
+            For Each clause As String() In table.QueryClauses
+                Dim operand As String = ""
+                If clause(2) = "FieldReference" Then
+                    operand = " " & QuoteBracketed(clause(3))
+                ElseIf clause(2) IsNot Nothing Then
+                    operand = " " & AdapterMetaData.ParameterMarker(values.Count)
+                    values.Add(clause(3))
+                End If
+                conditions.Add(QuoteBracketed(clause(0)) & " " & clause(1) & operand)
+            Next
+            Return String.Join(", ", tables) & If(conditions.Count = 0, "", " WHERE " & String.Join(" AND ", conditions))
+        End Function
+
+        ''' <summary>"[Orders].[CustomerID]" with each name in brackets quoted as this database quotes names.</summary>
+        Private Function QuoteBracketed(ByVal text As String) As String
+            Return RegularExpressions.Regex.Replace(text, "\[([^\]]*)\]", Function(m) Quote(m.Groups(1).Value))
+        End Function
+
         Private Function NewCommand(ByVal connection As DbConnection, ByVal tx As DbTransaction, ByVal sql As String, ByVal values As IList(Of Object)) As DbCommand
             Dim cmd As DbCommand = connection.CreateCommand()
             cmd.Transaction = tx
@@ -421,7 +458,7 @@ Namespace GalvaVik.Base.Data.SqlProvider
         ''' <summary>The values of every row of the table, in the order of its key column.</summary>
         Friend Function SelectRows(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn) As List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
             Dim rows As New List(Of Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object))
-            For Each values As Object() In ReadValues(table, table.Columns.ToArray(), " ORDER BY " & Quote(keyColumn.Name), New Object() {})
+            For Each values As Object() In ReadValues(table, table.Columns.ToArray(), " ORDER BY " & QuoteColumn(keyColumn), New Object() {})
                 Dim row As New Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
                 For i As Integer = 0 To values.Length - 1
                     row(table.Columns(i)) = values(i)
@@ -440,12 +477,15 @@ Namespace GalvaVik.Base.Data.SqlProvider
         Private Function ReadValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal columns As Global.BaseClasses.Data.BaseColumn(), ByVal clause As String, ByVal values As Object()) As List(Of Object())
             Dim names As New List(Of String)
             For Each c As Global.BaseClasses.Data.BaseColumn In columns
-                names.Add(Quote(c.Name))
+                names.Add(QuoteColumn(c))
             Next
-            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & Quote(table.Name) & clause
+            Dim parameters As New List(Of Object)(values)
+            Dim from As String = FromClause(table, parameters)
+            If from.Contains(" WHERE ") AndAlso clause.StartsWith(" WHERE ") Then clause = " AND " & clause.Substring(7)
+            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & from & clause
             Return Run(Function(connection, tx)
                            Dim rows As New List(Of Object())
-                           Using cmd As DbCommand = NewCommand(connection, tx, sql, values)
+                           Using cmd As DbCommand = NewCommand(connection, tx, sql, parameters)
                                Using reader As DbDataReader = cmd.ExecuteReader()
                                    While reader.Read()
                                        Dim row(columns.Length - 1) As Object

@@ -641,10 +641,10 @@ Public Class BuiltPagesTests
         Directory.Delete(_root, True)
     End Sub
 
-    ' File > New > Page's page of the kind for Customers in the folder.
-    Private Sub AddPage(ByVal folder As String, ByVal kind As String)
-        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, folder, "Customers", kind)
-        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
+    ' File > New > Page's page of the kind for Customers (or the table given) in the folder.
+    Private Sub AddPage(ByVal folder As String, ByVal kind As String, Optional ByVal table As String = "Customers")
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, folder, table, kind)
+        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName(table))
         page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(New SchemaManagement.XmlTableDefinition(File.ReadAllText(tbf)), page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
         Call New PreDefinedPageBuilder(page, False, Nothing).Process()
     End Sub
@@ -885,6 +885,35 @@ Public Class BuiltPagesTests
              {"TableRows$ctl01$CustomerID", "2"}, {"TableRows$ctl01$Name", "Bob Baker"}, {"TableRows$ctl01$City", "Molde"}})
         Assert.Equal("Molde", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 2"))
         Assert.Equal("Oslo", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
+    End Sub
+
+    ' Issue 53: Databases > New Custom Query CustOrd on Customers and Orders (all six fields, the
+    ' join found), and a Show Table page on it: the built page lists the query's joined rows.
+    <Fact>
+    Public Sub ShowTableOnACustomQueryListsItsJoinedRows()
+        Query("CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2), FOREIGN KEY (CustomerID) REFERENCES " & _database & ".Customers(CustomerID))")
+        Query("INSERT INTO " & _database & ".Orders VALUES (1, 1, 10.50), (2, 1, 20.00), (3, 2, 30.25)")
+        RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
+                                                                        Using queryDialog As New PageBuilderWizardDialog(PageBuilderWizardDialog.WizardType.CustomQuery, Nothing)
+                                                                            Dim wizard As New CustomQueryWizard(False, CustomQueryWizard.DatabaseServerStepName, "CustOrd")
+                                                                            queryDialog.HostWizard(wizard)
+                                                                            queryDialog.Show()
+                                                                            queryDialog.CurrentDBConnection = New DatabaseConnectionManager().GetConnection("DatabaseShop1")
+                                                                            For Each column As String In {"Customers.CustomerID", "Customers.Name", "Customers.City", "Orders.OrderID", "Orders.CustomerID", "Orders.Amount"}
+                                                                                Dim parts As String() = column.Split("."c)
+                                                                                queryDialog.AddTableName(parts(0), New TableInfo("127.0.0.1", _database, parts(0), parts(0), Definition.TABLETYPES.GENERIC))
+                                                                                queryDialog.EnsureAllTablesAreLinked(Nothing)
+                                                                                queryDialog.InsertColumnDef(parts(0), parts(1), parts(0), -1)
+                                                                            Next
+                                                                            wizard.JumpToStep(CustomQueryWizard.TablesStepName)
+                                                                            wizard.JumpToStep(wizard._queryStep)
+                                                                            CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                                                        End Using
+                                                                        AddPage("CustOrd", "ShowTable", "CustOrd")
+                                                                    End Sub)
+        ' Each row's name and amount; the query gives Alice's two orders in no set order.
+        Dim values As String() = Text.RegularExpressions.Regex.Matches(New Net.WebClient().DownloadString(Url & "../CustOrd/ShowCustOrdTable.aspx"), "Alice Archer|Bob Baker|\d+\.\d\d").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
+        Assert.Equal({"Alice Archer 10.50", "Alice Archer 20.00", "Bob Baker 30.25"}, Enumerable.Range(0, values.Length \ 2).Select(Function(i) values(2 * i) & " " & values(2 * i + 1)).OrderBy(Function(row) row))
     End Sub
 
     ' Issue 34: the server Run has started serves the application as last built: a page added in
