@@ -52,6 +52,8 @@ Namespace BaseClasses.Data
 
         Public Property Name As String
         Public Property InternalName As String
+        ''' <summary>The name the definition gives the column in code, where it has one (a query's later column of a name another has).</summary>
+        Friend Property CodeName As String
         Public Property ColumnType As ColumnTypes = ColumnTypes.VarChar
         ''' <summary>The column's type in the database, e.g. "varchar" or "datetime".</summary>
         Public Property DbDataType As String
@@ -183,12 +185,12 @@ Namespace BaseClasses.Data
             Return Nothing
         End Function
 
-        ''' <summary>The column whose internal name, else whose name, is name.</summary>
+        ''' <summary>The column whose internal name, else whose name or code name, is name.</summary>
         Public Function GetByAnyName(ByVal name As String) As BaseColumn
             Dim result As BaseColumn = GetByInternalName(name)
             If result IsNot Nothing Then Return result
             For Each c As BaseColumn In Me
-                If String.Compare(c.Name, name, StringComparison.OrdinalIgnoreCase) = 0 Then Return c
+                If String.Compare(c.Name, name, StringComparison.OrdinalIgnoreCase) = 0 OrElse String.Compare(c.CodeName, name, StringComparison.OrdinalIgnoreCase) = 0 Then Return c
             Next
             Return Nothing
         End Function
@@ -462,6 +464,7 @@ Namespace BaseClasses.Data
                 column.ColumnType = columnType
                 column.InternalName = el.GetAttribute("InternalName")
                 column.Name = GetText(el, "columnName")
+                column.CodeName = GetText(el, "columnCodeName")
                 column.DbDataType = GetText(el, "columnDBType")
                 column.PhysicalTableAlias = GetText(el, "columnTableAliasName")
                 column.IsPrimaryKey = IsYes(GetText(el, "columnPK"))

@@ -894,26 +894,32 @@ Public Class BuiltPagesTests
         Query("CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2), FOREIGN KEY (CustomerID) REFERENCES " & _database & ".Customers(CustomerID))")
         Query("INSERT INTO " & _database & ".Orders VALUES (1, 1, 10.50), (2, 1, 20.00), (3, 2, 30.25)")
         RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
-                                                                        Using queryDialog As New PageBuilderWizardDialog(PageBuilderWizardDialog.WizardType.CustomQuery, Nothing)
-                                                                            Dim wizard As New CustomQueryWizard(False, CustomQueryWizard.DatabaseServerStepName, "CustOrd")
-                                                                            queryDialog.HostWizard(wizard)
-                                                                            queryDialog.Show()
-                                                                            queryDialog.CurrentDBConnection = New DatabaseConnectionManager().GetConnection("DatabaseShop1")
-                                                                            For Each column As String In {"Customers.CustomerID", "Customers.Name", "Customers.City", "Orders.OrderID", "Orders.CustomerID", "Orders.Amount"}
-                                                                                Dim parts As String() = column.Split("."c)
-                                                                                queryDialog.AddTableName(parts(0), New TableInfo("127.0.0.1", _database, parts(0), parts(0), Definition.TABLETYPES.GENERIC))
-                                                                                queryDialog.EnsureAllTablesAreLinked(Nothing)
-                                                                                queryDialog.InsertColumnDef(parts(0), parts(1), parts(0), -1)
-                                                                            Next
-                                                                            wizard.JumpToStep(CustomQueryWizard.TablesStepName)
-                                                                            wizard.JumpToStep(wizard._queryStep)
-                                                                            CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
-                                                                        End Using
+                                                                        MakeCustOrd("DatabaseShop1", _database)
                                                                         AddPage("CustOrd", "ShowTable", "CustOrd")
                                                                     End Sub)
         ' Each row's name and amount; the query gives Alice's two orders in no set order.
         Dim values As String() = Text.RegularExpressions.Regex.Matches(New Net.WebClient().DownloadString(Url & "../CustOrd/ShowCustOrdTable.aspx"), "Alice Archer|Bob Baker|\d+\.\d\d").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
         Assert.Equal({"Alice Archer 10.50", "Alice Archer 20.00", "Bob Baker 30.25"}, Enumerable.Range(0, values.Length \ 2).Select(Function(i) values(2 * i) & " " & values(2 * i + 1)).OrderBy(Function(row) row))
+    End Sub
+
+    ' Databases > New Custom Query CustOrd on the connection's Customers and Orders, all six fields
+    ' chosen (the join found), Finish.
+    Friend Shared Sub MakeCustOrd(ByVal connection As String, ByVal database As String)
+        Using queryDialog As New PageBuilderWizardDialog(PageBuilderWizardDialog.WizardType.CustomQuery, Nothing)
+            Dim wizard As New CustomQueryWizard(False, CustomQueryWizard.DatabaseServerStepName, "CustOrd")
+            queryDialog.HostWizard(wizard)
+            queryDialog.Show()
+            queryDialog.CurrentDBConnection = New DatabaseConnectionManager().GetConnection(connection)
+            For Each column As String In {"Customers.CustomerID", "Customers.Name", "Customers.City", "Orders.OrderID", "Orders.CustomerID", "Orders.Amount"}
+                Dim parts As String() = column.Split("."c)
+                queryDialog.AddTableName(parts(0), New TableInfo("127.0.0.1", database, parts(0), parts(0), Definition.TABLETYPES.GENERIC))
+                queryDialog.EnsureAllTablesAreLinked(Nothing)
+                queryDialog.InsertColumnDef(parts(0), parts(1), parts(0), -1)
+            Next
+            wizard.JumpToStep(CustomQueryWizard.TablesStepName)
+            wizard.JumpToStep(wizard._queryStep)
+            CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+        End Using
     End Sub
 
     ' Issue 34: the server Run has started serves the application as last built: a page added in

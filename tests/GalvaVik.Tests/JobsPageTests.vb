@@ -555,6 +555,44 @@ Public Class JobsPageTests
         Assert.DoesNotContain("CityLabel", html)
     End Sub
 
+    ' Issue 53: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, the custom
+    ' query CustOrd (Customers + Orders) swapped in for Customers on the Tables step, on to the
+    ' Fields step, Finish and Save bind the panel and its fields to the query.
+    <Fact>
+    Public Sub PanelWizardFinishBindsThePanelToACustomQuery()
+        Dim layout As String = BuildShowTablePage("Customers", Nothing, CustomersColumns)
+        UseShopDatabase(CustomersTable, "CREATE TABLE {0}.Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2), FOREIGN KEY (CustomerID) REFERENCES {0}.Customers(CustomerID))")
+        BuiltPagesTests.MakeCustOrd("DatabaseShop", _database)
+        OpenPage("Customers\ShowCustomersTable.html")
+        ChoosePanel("TableRows")
+        Dim messages As New List(Of String)
+        WhenPanelWizardShown(Sub(dialog, wizard)
+                                 CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 Dim tables As DatabaseTableSelection = wizard.Controls.Find("DatabaseTableSelection1", True).OfType(Of DatabaseTableSelection)().First()
+                                 tables.tvSelectedTables.SelectedNode = tables.tvSelectedTables.Nodes(0)
+                                 tables.btnRemove.PerformClick()
+                                 tables.tvAvailableTables.SelectedNode = tables.tvAvailableTables.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Custom Queries").Nodes(0)
+                                 tables.btnAdd.PerformClick()
+                                 CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                 Using closer As New Timer()
+                                     closer.Interval = 300
+                                     AddHandler closer.Tick, Sub() TestWindows.CloseMessageBoxes(messages)
+                                     closer.Start()
+                                     CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                 End Using
+                             End Sub)
+
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        _form.miFile_Save.PerformClick()
+
+        Assert.Empty(messages)
+        Dim binding As New ComponentDefinitions.ComponentDefinition()
+        binding.FromStrXml(IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+        Assert.Equal("CustOrd", binding.GetCompositor("TableRows").GetAttribute("Table"))
+        Assert.Equal("Amount", binding.GetCompositor("Orders_Amount").GetAttribute("Field"))
+        Assert.Equal("TableRows", binding.GetCompositor("Orders_Amount").GetAttribute("InsideControl"))
+    End Sub
+
     ' Issue 43: on the panel wizard's Buttons step, ticking a button asks once whether the panel may
     ' be rebuilt for it and, answered Yes, keeps the tick.
     <Fact>

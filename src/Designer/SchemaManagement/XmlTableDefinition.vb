@@ -189,14 +189,15 @@ Namespace Designer.SchemaManagement
         End Function
 
         ''' <summary>
-        ''' The column whose name, code name or internal name is the given one (case ignored),
-        ''' or Nothing.
+        ''' The column whose name, code name, name after its table's alias ("Orders.CustomerID", as
+        ''' a query's fields go) or internal name is the given one (case ignored), or Nothing.
         ''' </summary>
         Friend Function GetColumnByAnyName(ByVal name As String) As ColumnDefinition
             If name Is Nothing Then Return Nothing
             For Each column As ColumnDefinition In GetColumns()
                 If String.Equals(column.DisplayName, name, StringComparison.OrdinalIgnoreCase) OrElse _
                    String.Equals(column.UniqueName, name, StringComparison.OrdinalIgnoreCase) OrElse _
+                   String.Equals(column.TableAliasName & "." & column.DisplayName, name, StringComparison.OrdinalIgnoreCase) OrElse _
                    String.Equals(column.InternalName, name, StringComparison.OrdinalIgnoreCase) Then
                     Return column
                 End If
