@@ -114,7 +114,8 @@ Partial Friend Class ConnectionSettingsControl
 
     ''' <summary>
     ''' Records the selected database and fills the table list with the tables read through its
-    ''' connection; with reportError the user is told when they cannot be read.
+    ''' connection and the application's custom queries on it; with reportError the user is told
+    ''' when the tables cannot be read.
     ''' </summary>
     Friend Sub On_CmbDatabase_SelectedIndexChanged(ByVal reportError As Boolean)
         SetCurrentDatabase(SelectedText(cmbDatabase))
@@ -126,6 +127,12 @@ Partial Friend Class ConnectionSettingsControl
                 If tables IsNot Nothing Then
                     For Each table As Object In tables
                         cmbTable.Items.Add(New RichListItem(table.ToString(), table.ToString(), SelectedConnection()))
+                    Next
+                    ' The application's custom queries on the database follow its tables.
+                    For Each query As GalvaVik.Designer.SchemaManagement.XmlTableDefinition In GalvaVik.Designer.ApplicationFunctions.GetLinkedTables(False)
+                        If query.Type = GalvaVik.Designer.Definition.TABLETYPES.VIRTUAL AndAlso query.Connection IsNot Nothing AndAlso String.Compare(query.Connection.DatabaseName, SelectedText(cmbDatabase), True) = 0 Then
+                            cmbTable.Items.Add(New RichListItem(query.TableName, query.TableName, SelectedConnection()))
+                        End If
                     Next
                 ElseIf reportError Then
                     GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me, "Database", "The tables of database " & SelectedText(cmbDatabase) & " could not be read.")
