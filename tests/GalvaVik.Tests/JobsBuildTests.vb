@@ -641,10 +641,10 @@ Public Class BuiltPagesTests
         Directory.Delete(_root, True)
     End Sub
 
-    ' File > New > Page's page of the kind for Customers (or the table given) in the folder.
-    Private Sub AddPage(ByVal folder As String, ByVal kind As String, Optional ByVal table As String = "Customers")
-        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, folder, table, kind)
-        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName(table))
+    ' File > New > Page's page of the kind for Customers in the folder.
+    Private Sub AddPage(ByVal folder As String, ByVal kind As String)
+        Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(_app, folder, "Customers", kind)
+        Dim tbf As String = Path.Combine(_app, "App_Code", "Data Access Layer", NamingPolicy.GetTbfFileName("Customers"))
         page.PanelProps.TablePropsList = AppWizardUtils.GetDefaultTableProps(New SchemaManagement.XmlTableDefinition(File.ReadAllText(tbf)), page.PanelProps.PanelTemplateObj, Nothing, True, False, Nothing)
         Call New PreDefinedPageBuilder(page, False, Nothing).Process()
     End Sub
@@ -888,14 +888,29 @@ Public Class BuiltPagesTests
     End Sub
 
     ' Issue 53: Databases > New Custom Query CustOrd on Customers and Orders (all six fields, the
-    ' join found), and a Show Table page on it: the built page lists the query's joined rows.
+    ' join found), and a Show Table page on it (CustOrd chosen in File > New > Page's Table list,
+    ' which offers it): the built page lists the query's joined rows.
     <Fact>
     Public Sub ShowTableOnACustomQueryListsItsJoinedRows()
         Query("CREATE TABLE " & _database & ".Orders (OrderID INT PRIMARY KEY, CustomerID INT, Amount DECIMAL(10,2), FOREIGN KEY (CustomerID) REFERENCES " & _database & ".Customers(CustomerID))")
         Query("INSERT INTO " & _database & ".Orders VALUES (1, 1, 10.50), (2, 1, 20.00), (3, 2, 30.25)")
         RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
                                                                         MakeCustOrd("DatabaseShop1", _database)
-                                                                        AddPage("CustOrd", "ShowTable", "CustOrd")
+                                                                        ' File > New > Page: Show Table on CustOrd, chosen in the Location step's Table list.
+                                                                        Using dialog As New PageCreationDialog()
+                                                                            dialog.Show()
+                                                                            With dialog.WizardController
+                                                                                .JumpToStep(PageCreationWizard.SelectionStepName)
+                                                                                .SelectionStep.PageCreationTree.SelectedNode = .SelectionStep.PageCreationTree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "ShowTable")
+                                                                                .JumpToStep(PageCreationWizard.LocationStepName)
+                                                                                .LocationStep.PageNameBoxField.Text = "ShowCustOrdTable"
+                                                                                .LocationStep.FieldGroupField.DatabaseGroupTableField.SelectServer("127.0.0.1", False)
+                                                                                .LocationStep.FieldGroupField.DatabaseGroupTableField.SelectDatabase(_database, False)
+                                                                                Assert.NotEqual(-1, .LocationStep.FieldGroupField.DatabaseGroupTableField.SelectTable("CustOrd", False))
+                                                                                .JumpToStep(PageCreationWizard.FinishStepName)
+                                                                                CType(.Controls.Find("finish", True)(0), Button).PerformClick()
+                                                                            End With
+                                                                        End Using
                                                                     End Sub)
         ' Each row's name and amount; the query gives Alice's two orders in no set order.
         Dim values As String() = Text.RegularExpressions.Regex.Matches(New Net.WebClient().DownloadString(Url & "../CustOrd/ShowCustOrdTable.aspx"), "Alice Archer|Bob Baker|\d+\.\d\d").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
