@@ -52,6 +52,8 @@ Namespace BaseClasses.Data
 
         Public Property Name As String
         Public Property InternalName As String
+        ''' <summary>The name the definition gives the column in code, where it has one (a query's later column of a name another has).</summary>
+        Friend Property CodeName As String
         Public Property ColumnType As ColumnTypes = ColumnTypes.VarChar
         ''' <summary>The column's type in the database, e.g. "varchar" or "datetime".</summary>
         Public Property DbDataType As String
@@ -185,12 +187,12 @@ Namespace BaseClasses.Data
             Return Nothing
         End Function
 
-        ''' <summary>The column whose internal name, else whose name, is name.</summary>
+        ''' <summary>The column whose internal name, else whose name or code name, is name.</summary>
         Public Function GetByAnyName(ByVal name As String) As BaseColumn
             Dim result As BaseColumn = GetByInternalName(name)
             If result IsNot Nothing Then Return result
             For Each c As BaseColumn In Me
-                If String.Compare(c.Name, name, StringComparison.OrdinalIgnoreCase) = 0 Then Return c
+                If String.Compare(c.Name, name, StringComparison.OrdinalIgnoreCase) = 0 OrElse String.Compare(c.CodeName, name, StringComparison.OrdinalIgnoreCase) = 0 Then Return c
             Next
             Return Nothing
         End Function
@@ -245,6 +247,9 @@ Namespace BaseClasses.Data
         Public Property TableType As TableTypes = TableTypes.Generic
         Public Property VirtualFromClauseTable As TableDefinition
         Public Property VirtualFromClauseTableAlias As String
+        ''' <summary>A custom query's tables (the table of each alias) and its WHERE clauses (field, operator, operand type and value) as its definition gives them; empty for a table.</summary>
+        Friend ReadOnly QueryTables As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Friend ReadOnly QueryClauses As New List(Of String())
         ''' <summary>The columns the designer's security wizard marked: the user table's user ID, name and password, the roles table's user ID and role; Nothing where unmarked.</summary>
         Friend UserIdColumn, UserNameColumn, UserPasswordColumn, RoleUserIdColumn, RoleColumn As BaseColumn
 
@@ -461,6 +466,7 @@ Namespace BaseClasses.Data
                 column.ColumnType = columnType
                 column.InternalName = el.GetAttribute("InternalName")
                 column.Name = GetText(el, "columnName")
+                column.CodeName = GetText(el, "columnCodeName")
                 column.DbDataType = GetText(el, "columnDBType")
                 column.PhysicalTableAlias = GetText(el, "columnTableAliasName")
                 column.IsPrimaryKey = IsYes(GetText(el, "columnPK"))
@@ -487,6 +493,16 @@ Namespace BaseClasses.Data
                     fk.Columns.Add(column)
                 End If
             Next
+            Dim query As XmlElement = GetXMLQueryDefinition()
+            If query IsNot Nothing Then
+                For Each a As XmlElement In query.GetElementsByTagName("Alias")
+                    tableDef.QueryTables(GetText(a, "AliasName")) = GetText(a, "TableName")
+                Next
+                For Each w As XmlElement In query.GetElementsByTagName("WhereClause")
+                    Dim operand As XmlElement = w.Item("Operand")
+                    tableDef.QueryClauses.Add({GetText(w, "Field"), GetText(w, "Operator"), If(operand Is Nothing, Nothing, GetText(operand, "Type")), If(operand Is Nothing, Nothing, GetText(operand, "Value"))})
+                Next
+            End If
             tableDef.UserIdColumn = MarkedColumn(tableDef, "UserUserIDField")
             tableDef.UserNameColumn = MarkedColumn(tableDef, "UserUserNameField")
             tableDef.UserPasswordColumn = MarkedColumn(tableDef, "UserPassword")
