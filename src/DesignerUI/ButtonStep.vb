@@ -9,8 +9,7 @@ Partial Public Class ButtonStep
     Inherits PageBuilderBaseWizardStep
 
     ''' <summary>
-    ''' These names are passed to CreateButton. Both save boxes use BUTTON_NAME_SAVE, and the OK box
-    ''' is created with BUTTON_NAME_CANCEL.
+    ''' These names are passed to CreateButton. Both save boxes use BUTTON_NAME_SAVE.
     ''' </summary>
     Public Const BUTTON_NAME_ADD As String = "AddButton"
     Public Const BUTTON_NAME_NEW As String = "NewButton"
@@ -295,7 +294,7 @@ Partial Public Class ButtonStep
 
             Case "Show One Record"
                 If cbxOKButton.Checked Then
-                    PageBuilderWizardDialog.Instance.record.CreateButton(ButtonStep.BUTTON_NAME_CANCEL, Designer.PanelTemplate.ButtonActionTypes.OKButton)
+                    PageBuilderWizardDialog.Instance.record.CreateButton(ButtonStep.BUTTON_NAME_OK, Designer.PanelTemplate.ButtonActionTypes.OKButton)
                 End If
 
             Case "Show Multiple Records"

@@ -625,6 +625,27 @@ Public Class JobsPageTests
         Assert.Contains("NAME=""City""", IO.File.ReadAllText(layout))
     End Sub
 
+    ' Issue 52: on EditCustomersRecord, Cancel ticked on the panel wizard's Buttons step (its
+    ' rebuild allowed), Finish and Save put the Cancel button's tag and compositor on the page.
+    <Fact>
+    Public Sub PanelWizardFinishPutsATickedButtonOnThePage()
+        Dim layout As String = OpenCustomersPageInPanelWizard("EditRecord", "RecordFields", "cbxCancelButton",
+            Sub(dialog, wizard, cancel)
+                Using yes As New Timer() With {.Interval = 200}
+                    AddHandler yes.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.DialogResult = DialogResult.Yes)
+                    yes.Start()
+                    cancel.Checked = True
+                End Using
+            End Sub)
+
+        Assert.Contains("<GEN:PUSHBUTTON NAME=""CancelButton""", IO.File.ReadAllText(layout), StringComparison.OrdinalIgnoreCase)
+        Dim binding As New ComponentDefinitions.ComponentDefinition()
+        binding.FromStrXml(IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
+        Assert.Equal("PushButton", binding.GetCompositor("CancelButton").GetAttribute("Type"))
+        Assert.Equal("Cancel", binding.GetCompositor("CancelButton").GetPassthroughAttribute("Text"))
+        Assert.Contains("NAME=""City""", IO.File.ReadAllText(layout))
+    End Sub
+
     ' The Application Wizard's Customers page of that kind (EditCustomersRecord for EditRecord) on
     ' the shop database; Page Panels › Panel Wizard… on its panel, Customers chosen, on to the
     ' Buttons step, where act is run on its box of that name; then Finish and File › Save.

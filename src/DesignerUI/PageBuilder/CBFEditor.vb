@@ -353,6 +353,17 @@ Namespace DesignerUI.PageBuilder
 					danglingFlag = True
 			End Select
 
+			' Edit and Delete act on the rows chosen in the table panel's selection column.
+			If RecInfo.IsTablePanel AndAlso (button.ButtonActionType = ButtonActionTypes.EditButton OrElse button.ButtonActionType = ButtonActionTypes.DeleteButton) Then
+				PanelBinderObj.BindSelection(PanelBuilder.GetRowSelectionName(parentName), parentName)
+			End If
+			' A plain button is bound as the Application Wizard's Save button: a PushButton showing
+			' its text (Cancel for Btn:Cancel).
+			If buttonType = "Button" Then
+				PanelBinderObj.BindPushButton(button.Name, buttonValue.Replace("Btn:", ""))
+				Return
+			End If
+
 			PanelBinderObj.BindButton( _
 				button.Name, buttonType, parentName, parentType, _
 				"", buttonImageURL, buttonText, buttonValidate, buttonAction, _

@@ -597,6 +597,8 @@ Namespace DesignerUI.PageBuilder
                                     End If
                                     ' The searches the rebuilt panel now holds are bound to its rows.
                                     If record.CanHaveMultipleRecords Then Me.SearchFinishProcessing(record, binder, errorInfo)
+                                    ' And the buttons it now holds.
+                                    Me.ButtonFinishProcessing(record, binder, errorInfo)
                                     If needsNewFilterList.Count > 0 AndAlso errorInfo.Success Then
                                         Dim schema As XmlTableDefinition = record.TableDefinition
                                         Dim name As String = recordName

@@ -156,6 +156,21 @@ Namespace DesignerUI.PageBuilder
             CompositorHelper.CreateButtonCompositor(name, buttonType, consumerName, consumerType, buttonLabel, imageUrl, disabledImageUrl, causesValidation, commandName, coupleProducerAndConsumer, commandArgument, consumers, redirectUrl, redirectArgument, tooltip, createTooltipAsResource, text, createTextAsResource, layoutName, insideControl, insideItemTemplate, _cdfComponent)
         End Sub
 
+        ''' <summary>
+        ''' A push button showing text, as the Application Wizard's pages have their Save button; an
+        ''' existing one is kept as it is.
+        ''' </summary>
+        Public Sub BindPushButton(ByVal name As String, ByVal text As String)
+            If CompositorExists(name) Then Return
+            CompositorHelper.EnsureCompositor(name, "PushButton", _cdfComponent)
+            _cdfComponent.CreateOrUpdateCompositorPassthroughAttribute(name, "Text", text)
+        End Sub
+
+        ''' <summary>The check box in each row of the table panel insideControl that chooses its row.</summary>
+        Public Sub BindSelection(ByVal name As String, ByVal insideControl As String)
+            CompositorHelper.AddSelectionCompositor(name, insideControl, True, _cdfComponent)
+        End Sub
+
         ''' <summary>Sum of column over the current page of the table panel it sits in.</summary>
         Public Sub BindPageTotal(ByVal name As String, ByVal column As Designer.Schema.ColumnDefinition, ByVal insideControl As String, ByVal insideItemTemplate As Boolean)
             CompositorHelper.AddPageSumTotal(name, column, insideControl, insideItemTemplate, False, _cdfComponent)

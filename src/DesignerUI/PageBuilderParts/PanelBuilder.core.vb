@@ -20,6 +20,8 @@ Namespace Designer
         Private ReadOnly _templatePath As String
         Private ReadOnly _fieldNames As New List(Of String)
         Private ReadOnly _searchNames As New List(Of String)
+        Private ReadOnly _buttonNames As New List(Of String)
+        Private _selectionName As String
 
         ''' <summary>
         ''' A builder of the panel panelProps describes: its template and the shown fields of its
@@ -60,7 +62,21 @@ Namespace Designer
             For Each search As SearchInfo In record.GetSearches()
                 If search.GetActionType() <> BaseInfo.ActionType.Delete Then _searchNames.Add(search.Name)
             Next
+            ' The buttons the wizard adds, not on the page yet; Edit and Delete act on the rows
+            ' chosen in the table's selection column.
+            Dim index As Long = 0
+            Do While record.GetButton(index) IsNot Nothing
+                Dim button As ButtonInfo = record.GetButton(index)
+                If button.GetActionType() = BaseInfo.ActionType.Create AndAlso button.Item Is Nothing Then _buttonNames.Add(button.Name)
+                If button.IsShown AndAlso (button.ButtonActionType = PanelTemplate.ButtonActionTypes.EditButton OrElse button.ButtonActionType = PanelTemplate.ButtonActionTypes.DeleteButton) Then _selectionName = GetRowSelectionName(record.Name)
+                index += 1
+            Loop
         End Sub
+
+        ''' <summary>The check box that chooses a row of the table panel recordName (TableRowsSelection).</summary>
+        Friend Shared Function GetRowSelectionName(ByVal recordName As String) As String
+            Return recordName & "Selection"
+        End Function
 
         ''' <summary>
         ''' The template's markup with its field placeholders filled: RecordFields gets a record
@@ -77,10 +93,12 @@ Namespace Designer
         ''' <summary>
         ''' The markup that takes the place of record's placeholder (the rows of a panel the Add
         ''' Panel Wizard added, or the rows of a table panel): a table panel (GEN:TABLE), under the
-        ''' record's searches, or a record panel (GEN:RECORD) of the record's name, holding its fields.
+        ''' record's searches, or a record panel (GEN:RECORD) of the record's name, holding its fields;
+        ''' after it the buttons the record adds (GEN:PUSHBUTTON).
         ''' </summary>
         Friend Function GetPlaceHolderPanelHTML(ByVal record As RecordInfo) As String
-            Return If(record.CanHaveMultipleRecords, TableRowsHtml(record.Name), RecordFieldsHtml(record.Name))
+            Dim buttons As String = String.Concat(_buttonNames.Select(Function(name) " <GEN:PUSHBUTTON NAME=""" & name & """ />"))
+            Return If(record.CanHaveMultipleRecords, TableRowsHtml(record.Name), RecordFieldsHtml(record.Name)) & If(buttons = "", "", "<div class=""panelButtons"">" & buttons & "</div>")
         End Function
 
         ''' <summary>
@@ -271,10 +289,12 @@ Namespace Designer
                 html.Append("<GEN:SEARCHFILTER NAME=""").Append(searchName).Append(""" />")
             Next
             html.Append("<table cellpadding=""0"" cellspacing=""0""><tr>")
+            If _selectionName IsNot Nothing Then html.Append("<th></th>")
             For Each fieldName As String In _fieldNames
                 html.Append("<th class=""fieldLabel"">").Append(LabelTag(fieldName)).Append("</th>")
             Next
             html.Append("</tr><GEN:TABLE NAME=""").Append(name).Append("""><tr>")
+            If _selectionName IsNot Nothing Then html.Append("<td><GEN:SELECTION NAME=""").Append(_selectionName).Append(""" /></td>")
             For Each fieldName As String In _fieldNames
                 html.Append("<td class=""fieldValue"">").Append(ValueTag(fieldName)).Append("</td>")
             Next
