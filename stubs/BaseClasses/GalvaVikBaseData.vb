@@ -157,6 +157,12 @@ Namespace GalvaVik.Base.Data
             Return record
         End Function
 
+        ''' <summary>Deletes the row whose primary key is id.</summary>
+        Public Sub DeleteRecord(ByVal id As String)
+            Dim key As Global.BaseClasses.Data.BaseColumn = PrimaryKeyColumn()
+            DataAdapter.DeleteRow(TableDefinition, key, key.ParseValue(id).Value)
+        End Sub
+
         ''' <summary>The records of every row of the table (those the search finds, where one is given), read as not mutable.</summary>
         Public Function GetRecords(Optional ByVal search As SearchFilter = Nothing) As BaseRecord()
             Dim records As New List(Of BaseRecord)
@@ -492,6 +498,16 @@ Namespace GalvaVik.Base.Data.SqlProvider
                            End Using
                        End Function)
         End Function
+
+        ''' <summary>Deletes the row whose key column holds key.</summary>
+        Friend Sub DeleteRow(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn, ByVal key As Object)
+            Dim sql As String = "DELETE FROM " & Quote(table.Name) & " WHERE " & Quote(keyColumn.Name) & " = " & AdapterMetaData.ParameterMarker(0)
+            Run(Function(connection, tx)
+                    Using cmd As DbCommand = NewCommand(connection, tx, sql, New Object() {key})
+                        Return cmd.ExecuteNonQuery()
+                    End Using
+                End Function)
+        End Sub
 
         ''' <summary>Sets one column of the row whose key column holds key.</summary>
         Friend Sub UpdateColumn(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal keyColumn As Global.BaseClasses.Data.BaseColumn, ByVal key As Object, ByVal column As Global.BaseClasses.Data.BaseColumn, ByVal value As Object)

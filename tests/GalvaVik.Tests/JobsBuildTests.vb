@@ -887,6 +887,33 @@ Public Class BuiltPagesTests
         Assert.Equal("Oslo", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
     End Sub
 
+    ' Issue 52: a Visual Basic Show Table page on whose panel the Table Panel Wizard's Buttons step
+    ' ticked Delete and Export: Delete removes the row ticked in its row's check box, Export answers
+    ' with the rows as CSV.
+    <Fact>
+    Public Sub ShowTableDeletesTheTickedRowAndExportsTheRowsAsCsv()
+        RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
+                                                                        _form.HandleRefreshTree()
+                                                                        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+                                                                        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\ShowCustomersTable.html")
+                                                                        Dim panels As TreeView = _form.objPageConfigurator.PageTree
+                                                                        panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "TableRows")
+                                                                        JobsPageTests.WhenPanelWizardShown(Sub(dialog, wizard)
+                                                                                                               For i As Integer = 1 To 4
+                                                                                                                   CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                                                                                               Next
+                                                                                                               JobsPageTests.TickAllowingRebuild(wizard, "cbxDeleteButton")
+                                                                                                               JobsPageTests.TickAllowingRebuild(wizard, "cbxExportButton")
+                                                                                                               CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                                                                                           End Sub)
+                                                                        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+                                                                        _form.miFile_Save.PerformClick()
+                                                                    End Sub)
+        Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl00$TableRowsSelection", "on"}, {"DeleteButton", "Delete"}})
+        Assert.Equal(0L, Query("SELECT COUNT(*) FROM " & _database & ".Customers WHERE CustomerID = 1"))
+        Assert.Equal("CustomerID,Name,City" & vbCrLf & "2,Bob Baker,Bergen" & vbCrLf, Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"ExportButton", "Export"}}))
+    End Sub
+
     ' Issue 34: the server Run has started serves the application as last built: a page added in
     ' a folder of its own and built while it runs answers at the next request.
     <Fact>

@@ -629,14 +629,7 @@ Public Class JobsPageTests
     ' rebuild allowed), Finish and Save put the Cancel button's tag and compositor on the page.
     <Fact>
     Public Sub PanelWizardFinishPutsATickedButtonOnThePage()
-        Dim layout As String = OpenCustomersPageInPanelWizard("EditRecord", "RecordFields", "cbxCancelButton",
-            Sub(dialog, wizard, cancel)
-                Using yes As New Timer() With {.Interval = 200}
-                    AddHandler yes.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.DialogResult = DialogResult.Yes)
-                    yes.Start()
-                    cancel.Checked = True
-                End Using
-            End Sub)
+        Dim layout As String = OpenCustomersPageInPanelWizard("EditRecord", "RecordFields", "cbxCancelButton", Sub(dialog, wizard, cancel) TickAllowingRebuild(wizard, "cbxCancelButton"))
 
         Assert.Contains("<GEN:PUSHBUTTON NAME=""CancelButton""", IO.File.ReadAllText(layout), StringComparison.OrdinalIgnoreCase)
         Dim binding As New ComponentDefinitions.ComponentDefinition()
@@ -644,6 +637,15 @@ Public Class JobsPageTests
         Assert.Equal("PushButton", binding.GetCompositor("CancelButton").GetAttribute("Type"))
         Assert.Equal("Cancel", binding.GetCompositor("CancelButton").GetPassthroughAttribute("Text"))
         Assert.Contains("NAME=""City""", IO.File.ReadAllText(layout))
+    End Sub
+
+    ' Ticks the wizard's box of that name, answering Yes when asked whether the panel may be rebuilt.
+    Friend Shared Sub TickAllowingRebuild(ByVal wizard As Form, ByVal box As String)
+        Using yes As New Timer() With {.Interval = 200}
+            AddHandler yes.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.DialogResult = DialogResult.Yes)
+            yes.Start()
+            wizard.Controls.Find(box, True).OfType(Of CheckBox)().First().Checked = True
+        End Using
     End Sub
 
     ' The Application Wizard's Customers page of that kind (EditCustomersRecord for EditRecord) on
@@ -867,7 +869,7 @@ Public Class JobsPageTests
 
     ' Runs act on the Table or Record Panel Wizard (its dialog and hosted wizard) once its first
     ' step is shown; the dialog is closed afterwards if act left it open.
-    Private Shared Sub WhenPanelWizardShown(ByVal act As Action(Of PageBuilderWizardDialog, Form))
+    Friend Shared Sub WhenPanelWizardShown(ByVal act As Action(Of PageBuilderWizardDialog, Form))
         Dim timer As New Timer()
         timer.Interval = 300
         AddHandler timer.Tick, Sub()

@@ -8,7 +8,10 @@
      table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
      page size buttons), a table with a search (its SearchFilter compositor, a text box) only the
      rows the text typed there finds in its Fields, and its SaveButton adds the record or writes the
-     changes. A Sign In page
+     changes (an edit table's AddButton adds an empty row to it); a table's NewButton opens its Add
+     Record page, its EditButton the Edit Record page of the row ticked in its Selection check box,
+     its DeleteButton deletes the rows ticked and its ExportButton sends its rows as CSV; a record's
+     CancelButton and OKButton return to the page the user came from (else the Show Table page). A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
      application's user table and returns to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
@@ -63,6 +66,10 @@
     <xsl:variable name="n"><xsl:if test="not($first)"><xsl:value-of select="$panel"/></xsl:if></xsl:variable>
     <xsl:variable name="fields" select="../Compositor[@Field][@Type = 'FieldValue'][@InsideControl = current()/@Name or ($first and not(@InsideControl = ../Compositor[@Type = 'Table' or @Type = 'Record']/@Name))]"/>
     <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton'][$first]"/>
+    <!-- The first panel's other buttons the Buttons step adds, named for their action, and the check box in a
+         table's rows that chooses the rows Edit and Delete act on. -->
+    <xsl:variable name="buttons" select="../Compositor[@Type = 'PushButton'][@Name = 'NewButton' or @Name = 'EditButton' or @Name = 'DeleteButton' or @Name = 'ExportButton' or @Name = 'AddButton' or @Name = 'CancelButton' or @Name = 'OKButton'][$first]"/>
+    <xsl:variable name="chosen" select="../Compositor[@Type = 'Selection'][@InsideControl = current()/@Name]/@Name"/>
     <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="search" select="../Compositor[@Type = 'SearchFilter'][Passthrough[@Name = 'SearchArea-Consumers'] = current()/@Name][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
@@ -101,9 +108,11 @@
       </xsl:when>
     </xsl:choose>
     <xsl:text>        }&#10;&#10;</xsl:text>
-    <xsl:if test="$save or $pager or $search">
+    <xsl:if test="$save or $pager or $search or $buttons">
       <xsl:text>        protected override void OnInit(EventArgs e)&#10;        {&#10;            base.OnInit(e);&#10;</xsl:text>
       <xsl:if test="$save"><xsl:text>            SaveButton.Click += new EventHandler(SaveButton_Click);&#10;</xsl:text></xsl:if>
+      <xsl:for-each select="$buttons"><xsl:text>            </xsl:text><xsl:value-of select="@Name"/><xsl:text>.Click += new EventHandler(</xsl:text><xsl:value-of select="@Name"/><xsl:text>_Click);&#10;</xsl:text></xsl:for-each>
+      <xsl:if test="$buttons[@Name = 'CancelButton' or @Name = 'OKButton']"><xsl:text>            Load += (sender, args) => { if (!IsPostBack &amp;&amp; Request.UrlReferrer != null) ViewState["Back"] = Request.UrlReferrer.AbsoluteUri; };&#10;</xsl:text></xsl:if>
       <xsl:if test="$pager"><xsl:text>            PreviousPageButton.Click += (sender, args) => ShowRows((int)ViewState["PageIndex"] - 1);&#10;            NextPageButton.Click += (sender, args) => ShowRows((int)ViewState["PageIndex"] + 1);&#10;            PageSizeButton.Click += (sender, args) => ShowRows(0);&#10;</xsl:text></xsl:if>
       <xsl:if test="$search"><xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.TextChanged += (sender, args) => { Validate(); ShowRows(0); };&#10;</xsl:text></xsl:if>
       <xsl:text>        }&#10;&#10;</xsl:text>
@@ -113,7 +122,8 @@
       <xsl:choose>
         <xsl:when test="@Type = 'Table'">
           <xsl:text>            string[] keys = (string[])ViewState["Keys"];&#10;            for (int i = 0; i &lt; </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count; i++)&#10;</xsl:text>
-          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(keys[i], true));&#10;</xsl:text>
+          <xsl:text>            {&#10;                </xsl:text><xsl:value-of select="$record"/><xsl:text> record = keys[i] == "" ? (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord() : (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(keys[i], true);&#10;</xsl:text>
+          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], record);&#10;                if (!record.IsCreated) record.Create();&#10;            }&#10;</xsl:text>
         </xsl:when>
         <xsl:when test="starts-with(@PanelType, 'Add')">
           <xsl:text>            </xsl:text><xsl:value-of select="$record"/><xsl:text> record = (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord();&#10;</xsl:text>
@@ -135,6 +145,46 @@
       <xsl:text>            string text = ((System.Web.UI.ITextControl)container.FindControl(controlId)).Text;&#10;</xsl:text>
       <xsl:text>            if (text != record.GetValue(column).ToString()) record.SetString(text, column);&#10;        }&#10;&#10;</xsl:text>
     </xsl:if>
+    <xsl:variable name="for" select="@Table"/>
+    <xsl:variable name="folder" select="concat('&quot;../', @Table, '/')"/>
+    <xsl:for-each select="$buttons">
+      <xsl:text>        private void </xsl:text><xsl:value-of select="@Name"/><xsl:text>_Click(object sender, EventArgs e)&#10;        {&#10;</xsl:text>
+      <xsl:if test="@Name = 'EditButton' or @Name = 'DeleteButton'">
+        <xsl:text>            string[] keys = (string[])ViewState["Keys"];&#10;            for (int i = 0; i &lt; </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count; i++)&#10;            {&#10;</xsl:text>
+        <xsl:text>                if (!((System.Web.UI.WebControls.CheckBox)</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i].FindControl("</xsl:text><xsl:value-of select="$chosen"/><xsl:text>")).Checked) continue;&#10;</xsl:text>
+      </xsl:if>
+      <xsl:choose>
+        <xsl:when test="@Name = 'NewButton'"><xsl:text>            Response.Redirect(</xsl:text><xsl:value-of select="concat($folder, 'Add', $for, 'Record.aspx&quot;')"/><xsl:text>);&#10;</xsl:text></xsl:when>
+        <xsl:when test="@Name = 'EditButton'">
+          <xsl:text>                Response.Redirect(</xsl:text><xsl:value-of select="concat($folder, 'Edit', $for, 'Record.aspx?&quot;')"/><xsl:text> + </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.PrimaryKeyColumn().Name + "=" + Server.UrlEncode(keys[i]));&#10;            }&#10;</xsl:text>
+        </xsl:when>
+        <xsl:when test="@Name = 'DeleteButton'">
+          <xsl:text>                </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.DeleteRecord(keys[i]);&#10;            }&#10;            ShowRows((int)(ViewState["PageIndex"] ?? 0));&#10;</xsl:text>
+        </xsl:when>
+        <xsl:when test="@Name = 'ExportButton'">
+          <xsl:text>            Response.ContentType = "text/csv";&#10;            Response.AddHeader("Content-Disposition", "attachment; filename=</xsl:text><xsl:value-of select="$for"/><xsl:text>.csv");&#10;</xsl:text>
+          <xsl:text>            Response.Write("</xsl:text><xsl:for-each select="$fields"><xsl:if test="position() &gt; 1">,</xsl:if><xsl:value-of select="@Field"/></xsl:for-each><xsl:text>\r\n");&#10;</xsl:text>
+          <xsl:if test="$search"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", bool.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"));&#10;</xsl:text></xsl:if>
+          <xsl:text>            foreach (</xsl:text><xsl:value-of select="$record"/><xsl:text> record in </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>))&#10;                Response.Write(string.Join(",", new string[] {</xsl:text>
+          <xsl:for-each select="$fields"><xsl:if test="position() &gt; 1">, </xsl:if><xsl:text>CsvValue(record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")</xsl:text></xsl:for-each>
+          <xsl:text>}) + "\r\n");&#10;            Response.End();&#10;        }&#10;&#10;</xsl:text>
+          <xsl:text>        // The text of the field's value as a CSV field: in quotes where it holds a comma, quote or line break.&#10;</xsl:text>
+          <xsl:text>        private static string CsvValue(</xsl:text><xsl:value-of select="$record"/><xsl:text> record, string field)&#10;        {&#10;</xsl:text>
+          <xsl:text>            string text = record.GetValue(Column(field)).ToString();&#10;</xsl:text>
+          <xsl:text>            return text.IndexOfAny(new char[] { ',', '"', '\r', '\n' }) &lt; 0 ? text : "\"" + text.Replace("\"", "\"\"") + "\"";&#10;        }&#10;&#10;</xsl:text>
+        </xsl:when>
+        <xsl:when test="@Name = 'AddButton'">
+          <xsl:text>            // The rows shown, read again, and an empty one after them, which Save adds.&#10;</xsl:text>
+          <xsl:text>            System.Collections.Generic.List&lt;string&gt; keys = new System.Collections.Generic.List&lt;string&gt;((string[])ViewState["Keys"]);&#10;            keys.Add("");&#10;</xsl:text>
+          <xsl:text>            System.Collections.Generic.List&lt;</xsl:text><xsl:value-of select="$record"/><xsl:text>&gt; records = new System.Collections.Generic.List&lt;</xsl:text><xsl:value-of select="$record"/><xsl:text>&gt;();&#10;            foreach (string key in keys)&#10;</xsl:text>
+          <xsl:text>                records.Add(key == "" ? (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord() : (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(key, false));&#10;</xsl:text>
+          <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records;&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind();&#10;</xsl:text>
+          <xsl:text>            for (int i = 0; i &lt; records.Count; i++)&#10;                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], records[i]);&#10;            ViewState["Keys"] = keys.ToArray();&#10;</xsl:text>
+        </xsl:when>
+        <xsl:otherwise><xsl:text>            Response.Redirect((string)ViewState["Back"] ?? </xsl:text><xsl:value-of select="concat($folder, 'Show', $for, 'Table.aspx&quot;')"/><xsl:text>);&#10;</xsl:text></xsl:otherwise>
+      </xsl:choose>
+      <xsl:if test="@Name != 'ExportButton'"><xsl:text>        }&#10;&#10;</xsl:text></xsl:if>
+    </xsl:for-each>
     <xsl:text>        private void ShowValues</xsl:text><xsl:value-of select="$n"/><xsl:text>(System.Web.UI.Control container, </xsl:text><xsl:value-of select="$record"/><xsl:text> record)&#10;        {&#10;</xsl:text>
     <xsl:for-each select="$fields">
       <xsl:text>            ShowValue</xsl:text><xsl:value-of select="$n"/><xsl:text>(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>

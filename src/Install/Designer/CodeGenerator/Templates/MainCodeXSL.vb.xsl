@@ -7,7 +7,10 @@
      table with a Pagination a page of its PageSize rows at a time (moved by the Previous, Next and
      page size buttons), a table with a search (its SearchFilter compositor, a text box) only the
      rows the text typed there finds in its Fields, and its SaveButton adds the record or writes the
-     changes. A Sign In page
+     changes (an edit table's AddButton adds an empty row to it); a table's NewButton opens its Add
+     Record page, its EditButton the Edit Record page of the row ticked in its Selection check box,
+     its DeleteButton deletes the rows ticked and its ExportButton sends its rows as CSV; a record's
+     CancelButton and OKButton return to the page the user came from (else the Show Table page). A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
      application's user table and returns to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
@@ -59,6 +62,10 @@
     <xsl:variable name="n"><xsl:if test="not($first)"><xsl:value-of select="$panel"/></xsl:if></xsl:variable>
     <xsl:variable name="fields" select="../Compositor[@Field][@Type = 'FieldValue'][@InsideControl = current()/@Name or ($first and not(@InsideControl = ../Compositor[@Type = 'Table' or @Type = 'Record']/@Name))]"/>
     <xsl:variable name="save" select="../Compositor[@Name = 'SaveButton'][$first]"/>
+    <!-- The first panel's other buttons the Buttons step adds, named for their action, and the check box in a
+         table's rows that chooses the rows Edit and Delete act on. -->
+    <xsl:variable name="buttons" select="../Compositor[@Type = 'PushButton'][@Name = 'NewButton' or @Name = 'EditButton' or @Name = 'DeleteButton' or @Name = 'ExportButton' or @Name = 'AddButton' or @Name = 'CancelButton' or @Name = 'OKButton'][$first]"/>
+    <xsl:variable name="chosen" select="../Compositor[@Type = 'Selection'][@InsideControl = current()/@Name]/@Name"/>
     <xsl:variable name="pager" select="../Compositor[@Type = 'Pagination'][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="search" select="../Compositor[@Type = 'SearchFilter'][Passthrough[@Name = 'SearchArea-Consumers'] = current()/@Name][current()/@Type = 'Table'][$first]"/>
     <xsl:variable name="pageSize" select="concat(../Compositor[@PaginationType = 'PageSize']/@Name, 'TextBox')"/>
@@ -98,9 +105,11 @@
       </xsl:when>
     </xsl:choose>
     <xsl:text>        End Sub&#10;&#10;</xsl:text>
-    <xsl:if test="$save or $pager or $search">
+    <xsl:if test="$save or $pager or $search or $buttons">
       <xsl:text>        Protected Overrides Sub OnInit(ByVal e As System.EventArgs)&#10;            MyBase.OnInit(e)&#10;</xsl:text>
       <xsl:if test="$save"><xsl:text>            AddHandler SaveButton.Click, AddressOf SaveButton_Click&#10;</xsl:text></xsl:if>
+      <xsl:for-each select="$buttons"><xsl:text>            AddHandler </xsl:text><xsl:value-of select="@Name"/><xsl:text>.Click, AddressOf </xsl:text><xsl:value-of select="@Name"/><xsl:text>_Click&#10;</xsl:text></xsl:for-each>
+      <xsl:if test="$buttons[@Name = 'CancelButton' or @Name = 'OKButton']"><xsl:text>            AddHandler Load, Sub(sender, args)&#10;                                 If Not IsPostBack AndAlso Request.UrlReferrer IsNot Nothing Then ViewState("Back") = Request.UrlReferrer.AbsoluteUri&#10;                             End Sub&#10;</xsl:text></xsl:if>
       <xsl:if test="$pager"><xsl:text>            AddHandler PreviousPageButton.Click, Sub(sender, args) ShowRows(CInt(ViewState("PageIndex")) - 1)&#10;            AddHandler NextPageButton.Click, Sub(sender, args) ShowRows(CInt(ViewState("PageIndex")) + 1)&#10;            AddHandler PageSizeButton.Click, Sub(sender, args) ShowRows(0)&#10;</xsl:text></xsl:if>
       <xsl:if test="$search"><xsl:text>            AddHandler </xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.TextChanged, Sub(sender, args)&#10;                                                    Validate()&#10;                                                    ShowRows(0)&#10;                                                End Sub&#10;</xsl:text></xsl:if>
       <xsl:text>        End Sub&#10;&#10;</xsl:text>
@@ -110,7 +119,8 @@
       <xsl:choose>
         <xsl:when test="@Type = 'Table'">
           <xsl:text>            Dim keys As String() = CType(ViewState("Keys"), String())&#10;            For i As Integer = 0 To </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count - 1&#10;</xsl:text>
-          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(keys(i), True), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;            Next&#10;</xsl:text>
+          <xsl:text>                Dim record As </xsl:text><xsl:value-of select="$record"/><xsl:text> = If(keys(i) = "", CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord(), </xsl:text><xsl:value-of select="$record"/><xsl:text>), CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(keys(i), True), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;</xsl:text>
+          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), record)&#10;                If Not record.IsCreated Then record.Create()&#10;            Next&#10;</xsl:text>
         </xsl:when>
         <xsl:when test="starts-with(@PanelType, 'Add')">
           <xsl:text>            Dim record As </xsl:text><xsl:value-of select="$record"/><xsl:text> = CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord(), </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
@@ -132,6 +142,47 @@
       <xsl:text>            Dim text As String = CType(container.FindControl(controlId), System.Web.UI.ITextControl).Text&#10;</xsl:text>
       <xsl:text>            If text &lt;&gt; record.GetValue(column).ToString() Then record.SetString(text, column)&#10;        End Sub&#10;&#10;</xsl:text>
     </xsl:if>
+    <xsl:variable name="for" select="@Table"/>
+    <xsl:variable name="folder" select="concat('&quot;../', @Table, '/')"/>
+    <xsl:for-each select="$buttons">
+      <xsl:text>        Private Sub </xsl:text><xsl:value-of select="@Name"/><xsl:text>_Click(ByVal sender As Object, ByVal e As System.EventArgs)&#10;</xsl:text>
+      <xsl:if test="@Name = 'EditButton' or @Name = 'DeleteButton'">
+        <xsl:text>            Dim keys As String() = CType(ViewState("Keys"), String())&#10;            For i As Integer = 0 To </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count - 1&#10;</xsl:text>
+        <xsl:text>                If Not CType(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i).FindControl("</xsl:text><xsl:value-of select="$chosen"/><xsl:text>"), System.Web.UI.WebControls.CheckBox).Checked Then Continue For&#10;</xsl:text>
+      </xsl:if>
+      <xsl:choose>
+        <xsl:when test="@Name = 'NewButton'"><xsl:text>            Response.Redirect(</xsl:text><xsl:value-of select="concat($folder, 'Add', $for, 'Record.aspx&quot;')"/><xsl:text>)&#10;</xsl:text></xsl:when>
+        <xsl:when test="@Name = 'EditButton'">
+          <xsl:text>                Response.Redirect(</xsl:text><xsl:value-of select="concat($folder, 'Edit', $for, 'Record.aspx?&quot;')"/><xsl:text> &amp; </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.PrimaryKeyColumn().Name &amp; "=" &amp; Server.UrlEncode(keys(i)))&#10;            Next&#10;</xsl:text>
+        </xsl:when>
+        <xsl:when test="@Name = 'DeleteButton'">
+          <xsl:text>                </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.DeleteRecord(keys(i))&#10;            Next&#10;            ShowRows(CInt(ViewState("PageIndex")))&#10;</xsl:text>
+        </xsl:when>
+        <xsl:when test="@Name = 'ExportButton'">
+          <xsl:text>            Response.ContentType = "text/csv"&#10;            Response.AddHeader("Content-Disposition", "attachment; filename=</xsl:text><xsl:value-of select="$for"/><xsl:text>.csv")&#10;</xsl:text>
+          <xsl:text>            Response.Write("</xsl:text><xsl:for-each select="$fields"><xsl:if test="position() &gt; 1">,</xsl:if><xsl:value-of select="@Field"/></xsl:for-each><xsl:text>" &amp; Microsoft.VisualBasic.vbCrLf)&#10;</xsl:text>
+          <xsl:if test="$search"><xsl:text>            Dim search As New GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", Boolean.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"))&#10;</xsl:text></xsl:if>
+          <xsl:text>            For Each record As </xsl:text><xsl:value-of select="$record"/><xsl:text> In </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>)&#10;                Response.Write(String.Join(",", New String() {</xsl:text>
+          <xsl:for-each select="$fields"><xsl:if test="position() &gt; 1">, </xsl:if><xsl:text>CsvValue(record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")</xsl:text></xsl:for-each>
+          <xsl:text>}) &amp; Microsoft.VisualBasic.vbCrLf)&#10;            Next&#10;            Response.End()&#10;        End Sub&#10;&#10;</xsl:text>
+          <xsl:text>        ' The text of the field's value as a CSV field: in quotes where it holds a comma, quote or line break.&#10;</xsl:text>
+          <xsl:text>        Private Shared Function CsvValue(ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>, ByVal field As String) As String&#10;</xsl:text>
+          <xsl:text>            Dim text As String = record.GetValue(GetColumn(field)).ToString()&#10;</xsl:text>
+          <xsl:text>            If text.IndexOfAny(("," &amp; """" &amp; Microsoft.VisualBasic.vbCrLf).ToCharArray()) &lt; 0 Then Return text&#10;</xsl:text>
+          <xsl:text>            Return """" &amp; text.Replace("""", """""") &amp; """"&#10;        End Function&#10;&#10;</xsl:text>
+        </xsl:when>
+        <xsl:when test="@Name = 'AddButton'">
+          <xsl:text>            ' The rows shown, read again, and an empty one after them, which Save adds.&#10;</xsl:text>
+          <xsl:text>            Dim keys As New System.Collections.Generic.List(Of String)(CType(ViewState("Keys"), String()))&#10;            keys.Add("")&#10;</xsl:text>
+          <xsl:text>            Dim records As New System.Collections.Generic.List(Of </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;            For Each key As String In keys&#10;</xsl:text>
+          <xsl:text>                records.Add(If(key = "", CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord(), </xsl:text><xsl:value-of select="$record"/><xsl:text>), CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(key, False), </xsl:text><xsl:value-of select="$record"/><xsl:text>)))&#10;            Next&#10;</xsl:text>
+          <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind()&#10;</xsl:text>
+          <xsl:text>            For i As Integer = 0 To records.Count - 1&#10;                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), records(i))&#10;            Next&#10;            ViewState("Keys") = keys.ToArray()&#10;</xsl:text>
+        </xsl:when>
+        <xsl:otherwise><xsl:text>            Response.Redirect(If(CStr(ViewState("Back")), </xsl:text><xsl:value-of select="concat($folder, 'Show', $for, 'Table.aspx&quot;')"/><xsl:text>))&#10;</xsl:text></xsl:otherwise>
+      </xsl:choose>
+      <xsl:if test="@Name != 'ExportButton'"><xsl:text>        End Sub&#10;&#10;</xsl:text></xsl:if>
+    </xsl:for-each>
     <xsl:text>        Private Sub ShowValues</xsl:text><xsl:value-of select="$n"/><xsl:text>(ByVal container As System.Web.UI.Control, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
     <xsl:for-each select="$fields">
       <xsl:text>            ShowValue</xsl:text><xsl:value-of select="$n"/><xsl:text>(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
