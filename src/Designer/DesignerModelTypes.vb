@@ -162,9 +162,9 @@ Namespace Designer
             Select Case button
                 Case ButtonActionTypes.SaveButton, ButtonActionTypes.CancelButton
                     Return IsEditing
-                Case ButtonActionTypes.OKButton, ButtonActionTypes.EditButton
+                Case ButtonActionTypes.OKButton
                     Return Not IsEditing AndAlso Not IsTable
-                Case ButtonActionTypes.AddButton, ButtonActionTypes.NewButton, ButtonActionTypes.DeleteButton, ButtonActionTypes.ExportButton
+                Case ButtonActionTypes.AddButton, ButtonActionTypes.NewButton, ButtonActionTypes.EditButton, ButtonActionTypes.DeleteButton, ButtonActionTypes.ExportButton
                     Return IsTable
                 Case ButtonActionTypes.ViewButton
                     Return IsTable AndAlso Not IsEditing

@@ -888,10 +888,10 @@ Public Class BuiltPagesTests
     End Sub
 
     ' Issue 52: a Visual Basic Show Table page on whose panel the Table Panel Wizard's Buttons step
-    ' ticked Delete and Export: Delete removes the row ticked in its row's check box, Export answers
-    ' with the rows as CSV.
+    ' ticked Edit, Delete and Export: Edit opens the Edit Record page of the row ticked in its row's
+    ' check box, Delete removes the row ticked, Export answers with the rows as CSV.
     <Fact>
-    Public Sub ShowTableDeletesTheTickedRowAndExportsTheRowsAsCsv()
+    Public Sub ShowTableEditsAndDeletesTheTickedRowAndExportsTheRowsAsCsv()
         RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
                                                                         _form.HandleRefreshTree()
                                                                         If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
@@ -902,6 +902,7 @@ Public Class BuiltPagesTests
                                                                                                                For i As Integer = 1 To 4
                                                                                                                    CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
                                                                                                                Next
+                                                                                                               JobsPageTests.TickAllowingRebuild(wizard, "cbxEditButton")
                                                                                                                JobsPageTests.TickAllowingRebuild(wizard, "cbxDeleteButton")
                                                                                                                JobsPageTests.TickAllowingRebuild(wizard, "cbxExportButton")
                                                                                                                CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
@@ -909,6 +910,7 @@ Public Class BuiltPagesTests
                                                                         _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
                                                                         _form.miFile_Save.PerformClick()
                                                                     End Sub)
+        Assert.Contains("value=""Bob Baker""", Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl01$TableRowsSelection", "on"}, {"EditButton", "Edit"}}))
         Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl00$TableRowsSelection", "on"}, {"DeleteButton", "Delete"}})
         Assert.Equal(0L, Query("SELECT COUNT(*) FROM " & _database & ".Customers WHERE CustomerID = 1"))
         Assert.Equal("CustomerID,Name,City" & vbCrLf & "2,Bob Baker,Bergen" & vbCrLf, Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"ExportButton", "Export"}}))
