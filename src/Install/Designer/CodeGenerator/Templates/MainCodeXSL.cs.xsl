@@ -12,10 +12,12 @@
      lists of their Field's values) only the rows holding the value chosen in each, ordered by the
      Field of the sort link (a FieldSort label) clicked, the other way when clicked again, its
      FieldStatistic Sums of a field over the rows shown (Scope CurrentPage) or all the rows it reads
-     (AllPages), and its SaveButton adds the record or writes the changes (an edit table's AddButton adds an empty row to it); a table's NewButton opens its Add
-     Record page, its EditButton the Edit Record page of the row ticked in its Selection check box,
-     its DeleteButton deletes the rows ticked and its ExportButton sends its rows as CSV; a record's
-     CancelButton and OKButton return to the page the user came from (else the Show Table page). A Sign In page
+     (AllPages), and its SaveButton adds the record or writes the changes (an edit table's
+     AddButton adds an empty row to it); a table's NewButton opens its Add Record page, its
+     EditButton the Edit Record page of the row ticked in its Selection check box, its DeleteButton
+     deletes the rows ticked and its ExportButton sends the rows it reads as CSV; a record's
+     CancelButton and OKButton return to the page the user came from (else the Show Table page).
+     A Sign In page
      (its OKButton's PanelType) signs the user of its UserName and Password in against the
      application's user table and returns to the page asked for; a Sign Out page signs the user out. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform"
@@ -102,23 +104,11 @@
           <xsl:otherwise><xsl:text>&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
         <xsl:text>        // The rows of the page pageIndex (the first or last where there is none), else all rows.&#10;        private void ShowRows</xsl:text><xsl:value-of select="$n"/><xsl:text>(int pageIndex)&#10;        {&#10;</xsl:text>
-        <xsl:if test="$search"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", bool.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"));&#10;</xsl:text></xsl:if>
-        <xsl:text>            GalvaVik.Base.Data.TableQuery query = new GalvaVik.Base.Data.TableQuery("</xsl:text><xsl:value-of select="Passthrough[@Name = 'DataReaderSortBy']"/><xsl:text>", "</xsl:text><xsl:value-of select="Passthrough[@Name = 'DataReaderAlwaysSortBy']"/><xsl:text>");&#10;</xsl:text>
-        <xsl:for-each select="Query/WhereClause">
-          <xsl:text>            query.Add</xsl:text><xsl:if test="Operand/Type = 'FieldReference'"><xsl:text>Field</xsl:text></xsl:if><xsl:text>("</xsl:text><xsl:value-of select="Field"/><xsl:text>", "</xsl:text><xsl:value-of select="Operator"/><xsl:text>", </xsl:text>
-          <xsl:choose>
-            <xsl:when test="not(Operand)"><xsl:text>null</xsl:text></xsl:when>
-            <xsl:when test="Operand/Type = 'QueryString'"><xsl:text>Request.QueryString[@"</xsl:text><xsl:value-of select="gen:Quoted(Operand/Value)"/><xsl:text>"]</xsl:text></xsl:when>
-            <xsl:when test="Operand/Type = 'LoggedInUserID'"><xsl:text>BaseClasses.Web.UI.WebControls.SignedInUser.UserId()</xsl:text></xsl:when>
-            <xsl:when test="Operand/Type = 'CustomFunction'"><xsl:value-of select="Operand/Value"/><xsl:text>()</xsl:text></xsl:when>
-            <xsl:when test="Operand/Type = 'BuiltInFunction'"><xsl:value-of select="Operand/Value"/></xsl:when>
-            <xsl:otherwise><xsl:text>@"</xsl:text><xsl:value-of select="gen:Quoted(Operand/Value)"/><xsl:text>"</xsl:text></xsl:otherwise>
-          </xsl:choose>
-          <xsl:text>);&#10;</xsl:text>
-        </xsl:for-each>
-        <xsl:if test="not($search) and ($filters or $sorts)"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter("", "", "Equals", false);&#10;</xsl:text></xsl:if>
-        <xsl:for-each select="$filters"><xsl:text>            search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.SelectedValue, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>", "Equals", true, search);&#10;</xsl:text></xsl:for-each>
-        <xsl:if test="$sorts"><xsl:text>            search.SortField = (string)ViewState["SortField"];&#10;            search.Descending = Equals(ViewState["Descending"], true);&#10;</xsl:text></xsl:if>
+        <xsl:call-template name="rowsQuery">
+          <xsl:with-param name="search" select="$search"/>
+          <xsl:with-param name="filters" select="$filters"/>
+          <xsl:with-param name="sorts" select="$sorts"/>
+        </xsl:call-template>
         <xsl:choose>
           <xsl:when test="$pager">
             <xsl:text>            if (IsPostBack &amp;&amp; !IsValid) return;&#10;            if (!IsPostBack) </xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text = "</xsl:text><xsl:value-of select="Passthrough[@Name = 'PageSize']"/><xsl:text>";&#10;</xsl:text>
@@ -195,6 +185,7 @@
       <xsl:text>            if (text != record.GetValue(column).ToString()) record.SetString(text, column);&#10;        }&#10;&#10;</xsl:text>
     </xsl:if>
     <xsl:variable name="for" select="@Table"/>
+    <xsl:variable name="rows" select="."/>
     <xsl:variable name="folder" select="concat('&quot;../', @Table, '/')"/>
     <xsl:for-each select="$buttons">
       <xsl:text>        private void </xsl:text><xsl:value-of select="@Name"/><xsl:text>_Click(object sender, EventArgs e)&#10;        {&#10;</xsl:text>
@@ -213,8 +204,14 @@
         <xsl:when test="@Name = 'ExportButton'">
           <xsl:text>            Response.ContentType = "text/csv";&#10;            Response.AddHeader("Content-Disposition", "attachment; filename=</xsl:text><xsl:value-of select="$for"/><xsl:text>.csv");&#10;</xsl:text>
           <xsl:text>            Response.Write("</xsl:text><xsl:for-each select="$fields"><xsl:if test="position() &gt; 1">,</xsl:if><xsl:value-of select="@Field"/></xsl:for-each><xsl:text>\r\n");&#10;</xsl:text>
-          <xsl:if test="$search"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", bool.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"));&#10;</xsl:text></xsl:if>
-          <xsl:text>            foreach (</xsl:text><xsl:value-of select="$record"/><xsl:text> record in </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search"><xsl:text>search</xsl:text></xsl:if><xsl:text>))&#10;                Response.Write(string.Join(",", new string[] {</xsl:text>
+          <xsl:for-each select="$rows">
+            <xsl:call-template name="rowsQuery">
+              <xsl:with-param name="search" select="$search"/>
+              <xsl:with-param name="filters" select="$filters"/>
+              <xsl:with-param name="sorts" select="$sorts"/>
+            </xsl:call-template>
+          </xsl:for-each>
+          <xsl:text>            foreach (</xsl:text><xsl:value-of select="$record"/><xsl:text> record in </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>search, </xsl:text></xsl:if><xsl:text>query: query))&#10;                Response.Write(string.Join(",", new string[] {</xsl:text>
           <xsl:for-each select="$fields"><xsl:if test="position() &gt; 1">, </xsl:if><xsl:text>CsvValue(record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")</xsl:text></xsl:for-each>
           <xsl:text>}) + "\r\n");&#10;            Response.End();&#10;        }&#10;&#10;</xsl:text>
           <xsl:text>        // The text of the field's value as a CSV field: in quotes where it holds a comma, quote or line break.&#10;</xsl:text>
@@ -243,6 +240,31 @@
     <xsl:text>            ((System.Web.UI.ITextControl)container.FindControl(controlId)).Text = record.GetValue(Column</xsl:text><xsl:value-of select="$n"/><xsl:text>(field)).ToString();&#10;        }&#10;&#10;</xsl:text>
     <xsl:text>        private static GalvaVik.Base.Data.BaseColumn Column</xsl:text><xsl:value-of select="$n"/><xsl:text>(string field)&#10;        {&#10;</xsl:text>
     <xsl:text>            return (GalvaVik.Base.Data.BaseColumn)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.TableDefinition.ColumnList.GetByAnyName(field);&#10;        }&#10;</xsl:text>
+  </xsl:template>
+
+  <!-- The search (the text of its search box, the value chosen in each filter, the sort link clicked) and the query
+       (its WHERE clauses and sort orders) with which the table panel reads its rows. -->
+  <xsl:template name="rowsQuery">
+    <xsl:param name="search"/>
+    <xsl:param name="filters"/>
+    <xsl:param name="sorts"/>
+    <xsl:if test="$search"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier($search/@Name)"/><xsl:text>.Text, "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'Fields']"/><xsl:text>", "</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'FilterOperator']"/><xsl:text>", bool.Parse("</xsl:text><xsl:value-of select="$search/Passthrough[@Name = 'CaseSensitive']"/><xsl:text>"));&#10;</xsl:text></xsl:if>
+    <xsl:text>            GalvaVik.Base.Data.TableQuery query = new GalvaVik.Base.Data.TableQuery("</xsl:text><xsl:value-of select="Passthrough[@Name = 'DataReaderSortBy']"/><xsl:text>", "</xsl:text><xsl:value-of select="Passthrough[@Name = 'DataReaderAlwaysSortBy']"/><xsl:text>");&#10;</xsl:text>
+    <xsl:for-each select="Query/WhereClause">
+      <xsl:text>            query.Add</xsl:text><xsl:if test="Operand/Type = 'FieldReference'"><xsl:text>Field</xsl:text></xsl:if><xsl:text>("</xsl:text><xsl:value-of select="Field"/><xsl:text>", "</xsl:text><xsl:value-of select="Operator"/><xsl:text>", </xsl:text>
+      <xsl:choose>
+        <xsl:when test="not(Operand)"><xsl:text>null</xsl:text></xsl:when>
+        <xsl:when test="Operand/Type = 'QueryString'"><xsl:text>Request.QueryString[@"</xsl:text><xsl:value-of select="gen:Quoted(Operand/Value)"/><xsl:text>"]</xsl:text></xsl:when>
+        <xsl:when test="Operand/Type = 'LoggedInUserID'"><xsl:text>BaseClasses.Web.UI.WebControls.SignedInUser.UserId()</xsl:text></xsl:when>
+        <xsl:when test="Operand/Type = 'CustomFunction'"><xsl:value-of select="Operand/Value"/><xsl:text>()</xsl:text></xsl:when>
+        <xsl:when test="Operand/Type = 'BuiltInFunction'"><xsl:value-of select="Operand/Value"/></xsl:when>
+        <xsl:otherwise><xsl:text>@"</xsl:text><xsl:value-of select="gen:Quoted(Operand/Value)"/><xsl:text>"</xsl:text></xsl:otherwise>
+      </xsl:choose>
+      <xsl:text>);&#10;</xsl:text>
+    </xsl:for-each>
+    <xsl:if test="not($search) and ($filters or $sorts)"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter("", "", "Equals", false);&#10;</xsl:text></xsl:if>
+    <xsl:for-each select="$filters"><xsl:text>            search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.SelectedValue, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>", "Equals", true, search);&#10;</xsl:text></xsl:for-each>
+    <xsl:if test="$sorts"><xsl:text>            search.SortField = (string)ViewState["SortField"];&#10;            search.Descending = Equals(ViewState["Descending"], true);&#10;</xsl:text></xsl:if>
   </xsl:template>
 
   <!-- The Previous and Next buttons of a table panel's Pagination move its rows a page, its page size button to the first. -->
