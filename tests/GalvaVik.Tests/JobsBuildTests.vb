@@ -677,6 +677,22 @@ Public Class BuiltPagesTests
         End Using
     End Sub
 
+    ' Customers 3 to last (Customer 3 …, in Oslo) after Alice and Bob.
+    Private Sub AddCustomers(ByVal last As Integer)
+        For i As Integer = 3 To last
+            Query("INSERT INTO " & _database & ".Customers (Name, City) VALUES ('Customer " & i & "', 'Oslo')")
+        Next
+    End Sub
+
+    ' The page editor (View › Design Mode) on the Customers page, its panel of that name chosen in Page Panels.
+    Private Sub ChoosePanel(ByVal page As String, ByVal panel As String)
+        _form.HandleRefreshTree()
+        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
+        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\" & page & ".html")
+        Dim panels As TreeView = _form.objPageConfigurator.PageTree
+        panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = panel)
+    End Sub
+
     ' Posts the page's form back (its view state and the SaveButton) with the values given.
     Private Shared Function Post(ByVal page As String, ByVal values As Specialized.NameValueCollection) As String
         Using client As New Net.WebClient()
@@ -707,15 +723,9 @@ Public Class BuiltPagesTests
     ' page editor (its footer deleted in Page Panels) and saved.
     <Fact>
     Public Sub ShowTableShowsTenRowsAPageAndNextTheNextTen()
-        For i As Integer = 3 To 25
-            Query("INSERT INTO " & _database & ".Customers (Name, City) VALUES ('Customer " & i & "', 'Oslo')")
-        Next
+        AddCustomers(25)
         RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
-                                                                        _form.HandleRefreshTree()
-                                                                        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
-                                                                        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\ShowCustomersTable.html")
-                                                                        Dim panels As TreeView = _form.objPageConfigurator.PageTree
-                                                                        panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "PageFooter")
+                                                                        ChoosePanel("ShowCustomersTable", "PageFooter")
                                                                         _form.miEdit_Delete.PerformClick()
                                                                         _form.miFile_Save.PerformClick()
                                                                     End Sub)
@@ -774,9 +784,7 @@ Public Class BuiltPagesTests
     ' its own page size box and Next show its next page, the first panel's rows staying.
     <Fact>
     Public Sub ATablePanelAddedByNewPanelPagesItsRowsWithItsOwnPagination()
-        For i As Integer = 3 To 12
-            Query("INSERT INTO " & _database & ".Customers (Name, City) VALUES ('Customer " & i & "', 'Oslo')")
-        Next
+        AddCustomers(12)
         RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
                                                                         JobsPageTests.AddPanelByMenu(_form, "\Customers\ShowCustomersTable.html", "ShowTable")
                                                                         JobsPageTests.GivePanelItsTable(_form, "TableRows1", "Customers")
@@ -805,11 +813,7 @@ Public Class BuiltPagesTests
         Query("INSERT INTO " & _database & ".Orders VALUES (1, 1, 10.50), (2, 1, 20.00), (3, 2, 30.25)")
         _tables = {"Customers", "Orders"}
         RunWithPage("ShowRecord", System.Management.CodeLanguage.VB, Sub()
-                                                                         _form.HandleRefreshTree()
-                                                                         If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
-                                                                         _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\ShowCustomersRecord.html")
-                                                                         Dim panels As TreeView = _form.objPageConfigurator.PageTree
-                                                                         panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "RecordFields")
+                                                                         ChoosePanel("ShowCustomersRecord", "RecordFields")
                                                                          JobsPageTests.IncludeTheDetailOnTheMasterDetailStep()
                                                                          _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
                                                                          _form.miFile_Save.PerformClick()
@@ -850,11 +854,7 @@ Public Class BuiltPagesTests
         Query("INSERT INTO " & _database & ".Customers (Name, City, Amount) VALUES ('Cid Cole', 'Tromso', 30.25)")
         Query("UPDATE " & _database & ".Customers SET Amount = 10.50 WHERE CustomerID = 1")
         RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
-                                                                        _form.HandleRefreshTree()
-                                                                        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
-                                                                        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\ShowCustomersTable.html")
-                                                                        Dim panels As TreeView = _form.objPageConfigurator.PageTree
-                                                                        panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "TableRows")
+                                                                        ChoosePanel("ShowCustomersTable", "TableRows")
                                                                         JobsPageTests.WhenPanelWizardShown(Sub(dialog, wizard)
                                                                                                                While Not TypeOf CType(wizard, PageBuilderBaseWizard).CurrentStep Is TotalsStep
                                                                                                                    CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
@@ -1072,11 +1072,7 @@ Public Class BuiltPagesTests
     <Fact>
     Public Sub ShowTableEditsAndDeletesTheTickedRowAndExportsTheRowsAsCsv()
         RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
-                                                                        _form.HandleRefreshTree()
-                                                                        If Not _form.miView_DesignMode.Checked Then _form.miView_DesignMode.PerformClick()
-                                                                        _form.objTreeView.SelectedNode = _form.objTreeView.FindNodeByNodePath(ProjectTreeView.PresentationLayerName & "\Customers\ShowCustomersTable.html")
-                                                                        Dim panels As TreeView = _form.objPageConfigurator.PageTree
-                                                                        panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "TableRows")
+                                                                        ChoosePanel("ShowCustomersTable", "TableRows")
                                                                         JobsPageTests.WhenPanelWizardShown(Sub(dialog, wizard)
                                                                                                                For i As Integer = 1 To 4
                                                                                                                    CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
