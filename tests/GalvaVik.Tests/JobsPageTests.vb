@@ -811,10 +811,16 @@ Public Class JobsPageTests
     ' Issue 50: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, opened again
     ' after its Finish gave the panel a search on Name "contains" and the sort order Name descending
     ' and Save, shows both on its Search and Order By steps; Finish with no change and Save keep the
-    ' sort order (DataReaderSortBy).
+    ' sort order (DataReaderSortBy) and the panel's WHERE clause.
     <Fact>
     Public Sub PanelWizardOpensWithThePanelsSearchAndSortOrderAndKeepsThem()
         Dim file As String = IO.Path.ChangeExtension(BuildShowTablePage("Customers", Nothing, CustomersColumns), ".xml")
+        Dim query As New ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition()
+        query.AddTableAlias("Customers", "Customers")
+        query.whereClauses(1) = New SortedList From {{"TableAlias", "Customers"}, {"Field", "[Customers].[City]"}, {"Operator", "="}, {"Operand.Type", "Constant"}, {"Operand.Value", "Oslo"}}
+        Dim binding As New ComponentDefinitions.ComponentDefinition(file)
+        Call New PageBuilder.PanelBinder(binding).BindTable("TableRows", "Customers", "", "", query, Nothing, Nothing, "", False)
+        binding.PrintToFile(file)
         UseShopDatabase(CustomersTable)
         OpenPage("Customers\ShowCustomersTable.html")
         Dim shown As String = Nothing
@@ -843,6 +849,7 @@ Public Class JobsPageTests
 
         Assert.Equal("Name contains Name True", shown)
         Assert.Equal("Name DESC", New ComponentDefinitions.ComponentDefinition(file).GetCompositorPassthroughAttribute("TableRows", "DataReaderSortBy"))
+        Assert.Contains("<Field>[Customers].[City]</Field>", IO.File.ReadAllText(file))
     End Sub
 
     ' Issue 51: on EditCustomersTable, Filter ticked on City and Sort on Name on the Filters step,

@@ -142,6 +142,8 @@ Namespace DesignerUI
                 ' The panel's sort orders, search, filters, sorting column labels and totals, which the
                 ' Order By, Search, Filters and Totals steps show and their Finish writes back.
                 dialog.DefaultSortOrder = record.DefaultSortOrder
+                ' The Query step edits a copy of the panel's WHERE clauses, which its Finish writes back.
+                If Not IsNothing(record.QueryDef) Then dialog.QueryDef = Designer.V.QueryDefinitionParser.Parse(Designer.V.QueryDefinitionParser.Serialize(record.QueryDef))
                 dialog.SecondarySortOrder = record.SecondarySortOrder
                 Dim search As PageBuilder.SearchInfo = record.GetSearch()
                 If Not IsNothing(search) Then
