@@ -186,13 +186,9 @@ Namespace GalvaVik.Base.Data
         ''' </summary>
         Public Function GetRecordsByForeignKey(ByVal foreignKeyName As String, ByVal parentKey As String) As BaseRecord()
             Dim column As Global.BaseClasses.Data.BaseColumn = TableDefinition.Columns.First(Function(c) c.ForeignKeyName = foreignKeyName)
-            Dim records As New List(Of BaseRecord)
-            For Each values As Object() In DataAdapter.SelectValues(TableDefinition, TableDefinition.Columns.ToArray(), column, column.ParseValue(parentKey).Value)
-                Dim record As PhysicalRecord = NewRecord()
-                record.Load(Enumerable.Range(0, values.Length).ToDictionary(Function(i) TableDefinition.Columns(i), Function(i) values(i)), False)
-                records.Add(record)
-            Next
-            Return records.ToArray()
+            Dim query As New TableQuery("", "")
+            query.Add(column.Name, "=", column.ParseValue(parentKey).Value)
+            Return GetRecords(query:=query)
         End Function
 
         ''' <summary>The records of the page pageIndex (from 0) of pageSize rows, in the order of GetRecords.</summary>
