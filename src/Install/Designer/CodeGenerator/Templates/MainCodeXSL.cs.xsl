@@ -113,13 +113,13 @@
           <xsl:when test="$pager">
             <xsl:text>            if (IsPostBack &amp;&amp; !IsValid) return;&#10;            if (!IsPostBack) </xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text = "</xsl:text><xsl:value-of select="Passthrough[@Name = 'PageSize']"/><xsl:text>";&#10;</xsl:text>
             <xsl:text>            int size = (int)Math.Min(decimal.Parse(</xsl:text><xsl:value-of select="$pageSize"/><xsl:text>.Text), int.MaxValue);&#10;</xsl:text>
-            <xsl:text>            int pages = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>, search</xsl:text></xsl:if><xsl:text>, query: query);&#10;            pageIndex = Math.Max(0, Math.Min(pageIndex, pages - 1));&#10;</xsl:text>
-            <xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>, search</xsl:text></xsl:if><xsl:text>, query: query);&#10;</xsl:text>
+            <xsl:text>            int pages = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetPageCount(size</xsl:text><xsl:text>, search, query: query);&#10;            pageIndex = Math.Max(0, Math.Min(pageIndex, pages - 1));&#10;</xsl:text>
+            <xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(pageIndex, size</xsl:text><xsl:text>, search, query: query);&#10;</xsl:text>
             <xsl:text>            ViewState["PageIndex</xsl:text><xsl:value-of select="$n"/><xsl:text>"] = pageIndex;&#10;            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'CurrentPage'][starts-with(@Name, $p)]/@Name"/><xsl:text>Label.Text = (pageIndex + 1).ToString();&#10;</xsl:text>
             <xsl:text>            </xsl:text><xsl:value-of select="../Compositor[@PaginationType = 'TotalPages'][starts-with(@Name, $p)]/@Name"/><xsl:text>Label.Text = pages.ToString();&#10;</xsl:text>
           </xsl:when>
           <xsl:when test="Passthrough[@Name = 'ParentIdField']"><xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecordsByForeignKey("</xsl:text><xsl:value-of select="Passthrough[@Name = 'ParentIdField']"/><xsl:text>", Request.QueryString[</xsl:text><xsl:value-of select="gen:TableClass(../Compositor[@Name = current()/Passthrough[@Name = 'ParentControlName']]/@Table)"/><xsl:text>.Instance.PrimaryKeyColumn().Name]);&#10;</xsl:text></xsl:when>
-          <xsl:otherwise><xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>search, </xsl:text></xsl:if><xsl:text>query: query);&#10;</xsl:text></xsl:otherwise>
+          <xsl:otherwise><xsl:text>            GalvaVik.Base.Data.BaseRecord[] records = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:text>search, query: query);&#10;</xsl:text></xsl:otherwise>
         </xsl:choose>
         <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records;&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind();&#10;</xsl:text>
         <xsl:text>            string[] keys = new string[records.Length];&#10;            for (int i = 0; i &lt; records.Length; i++)&#10;            {&#10;</xsl:text>
@@ -128,7 +128,7 @@
         <xsl:for-each select="../Compositor[@Type = 'FieldStatistic'][@FieldStatisticFunction = 'Sum'][@InsideControl = current()/@Name]">
           <xsl:text>            </xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.Text = </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetSum(</xsl:text>
           <xsl:choose>
-            <xsl:when test="$pager and @FieldStatisticScope = 'AllPages'"><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>search, </xsl:text></xsl:if><xsl:text>query: query)</xsl:text></xsl:when>
+            <xsl:when test="$pager and @FieldStatisticScope = 'AllPages'"><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:text>search, query: query)</xsl:text></xsl:when>
             <xsl:otherwise><xsl:text>records</xsl:text></xsl:otherwise>
           </xsl:choose>
           <xsl:text>, Column</xsl:text><xsl:value-of select="$n"/><xsl:text>("</xsl:text><xsl:value-of select="Passthrough[@Name = 'Field']"/><xsl:text>")).ToString();&#10;</xsl:text>
@@ -211,7 +211,7 @@
               <xsl:with-param name="sorts" select="$sorts"/>
             </xsl:call-template>
           </xsl:for-each>
-          <xsl:text>            foreach (</xsl:text><xsl:value-of select="$record"/><xsl:text> record in </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:if test="$search or $filters or $sorts"><xsl:text>search, </xsl:text></xsl:if><xsl:text>query: query))&#10;                Response.Write(string.Join(",", new string[] {</xsl:text>
+          <xsl:text>            foreach (</xsl:text><xsl:value-of select="$record"/><xsl:text> record in </xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecords(</xsl:text><xsl:text>search, query: query))&#10;                Response.Write(string.Join(",", new string[] {</xsl:text>
           <xsl:for-each select="$fields"><xsl:if test="position() &gt; 1">, </xsl:if><xsl:text>CsvValue(record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")</xsl:text></xsl:for-each>
           <xsl:text>}) + "\r\n");&#10;            Response.End();&#10;        }&#10;&#10;</xsl:text>
           <xsl:text>        // The text of the field's value as a CSV field: in quotes where it holds a comma, quote or line break.&#10;</xsl:text>
@@ -242,8 +242,9 @@
     <xsl:text>            return (GalvaVik.Base.Data.BaseColumn)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.TableDefinition.ColumnList.GetByAnyName(field);&#10;        }&#10;</xsl:text>
   </xsl:template>
 
-  <!-- The search (the text of its search box, the value chosen in each filter, the sort link clicked) and the query
-       (its WHERE clauses and sort orders) with which the table panel reads its rows. -->
+  <!-- The search (the text of its search box, else an empty text that finds every row; the value chosen in each
+       filter; the sort link clicked) and the query (its WHERE clauses and sort orders) with which the table panel
+       reads its rows. -->
   <xsl:template name="rowsQuery">
     <xsl:param name="search"/>
     <xsl:param name="filters"/>
@@ -262,7 +263,7 @@
       </xsl:choose>
       <xsl:text>);&#10;</xsl:text>
     </xsl:for-each>
-    <xsl:if test="not($search) and ($filters or $sorts)"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter("", "", "Equals", false);&#10;</xsl:text></xsl:if>
+    <xsl:if test="not($search)"><xsl:text>            GalvaVik.Base.Data.SearchFilter search = new GalvaVik.Base.Data.SearchFilter("", "", "Equals", false);&#10;</xsl:text></xsl:if>
     <xsl:for-each select="$filters"><xsl:text>            search = new GalvaVik.Base.Data.SearchFilter(</xsl:text><xsl:value-of select="gen:Identifier(@Name)"/><xsl:text>.SelectedValue, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>", "Equals", true, search);&#10;</xsl:text></xsl:for-each>
     <xsl:if test="$sorts"><xsl:text>            search.SortField = (string)ViewState["SortField"];&#10;            search.Descending = Equals(ViewState["Descending"], true);&#10;</xsl:text></xsl:if>
   </xsl:template>
