@@ -212,7 +212,7 @@ Partial Public Class ApplicationInfoStep
             ' LastIndexOf = -1 = Length - 1, so no separator is added and the folder is just the
             ' name.
             If txtAppDirectory.Text.LastIndexOf("\") <> txtAppDirectory.Text.Length - 1 AndAlso txtAppDirectory.Text.LastIndexOf("/") <> txtAppDirectory.Text.Length - 1 Then
-                txtAppDirectory.Text += "\"
+                txtAppDirectory.Text += IO.Path.DirectorySeparatorChar
             End If
             txtAppDirectory.Text += name
 

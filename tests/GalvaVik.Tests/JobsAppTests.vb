@@ -113,6 +113,37 @@ Public Class JobsAppTests
         Assert.Equal(language, AppInfoSettings.Current.GetOptionString("Culture", Nothing, ""))
     End Sub
 
+    ' Issue 56: File > New > Application keeping the folder the wizard offers (the default folder
+    ' and the name typed); Build > Run Current Page on a page of it opens the page's own address.
+    <Fact>
+    Public Sub RunCurrentPageInAnApplicationMadeInTheOfferedFolderOpensThePagesAddress()
+        Dim messages As New List(Of String)
+        Dim defaultDirectory As String = DesignerSettings.Current.Defaultdirectory
+        Dim runUsingIIS As Boolean = DesignerSettings.Current.RunUsingIIS
+        DesignerSettings.Current.Defaultdirectory = _root
+        DesignerSettings.Current.RunUsingIIS = False
+        Try
+            Using form As New MainForm(New String() {})
+                form.Show()
+                Using wizard As New AppWizard(AppWizard.EditMode.NewApplication, AppWizard.ApplicationIntroStepName, False)
+                    wizard.Show()
+                    wizard.ClickNext()
+                    CType(wizard.GetStep(AppWizard.ApplicationInfoStepName), ApplicationInfoStep).txtAppName.Text = "Shop"
+                    Using answer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf AnswerFramework20Warning)), Nothing, 3000, 1000)
+                        wizard.ClickNext()
+                    End Using
+                    WaitUntil(Function() form.objTreeView.PresentationLayerNode IsNot Nothing OrElse messages.Count > 0, messages)
+                End Using
+                Dim page As TreeNode = form.objTreeView.PresentationLayerNode.Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "Shared").Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "Default.aspx")
+                Assert.Equal("http://localhost:8080/Shared/Default.aspx", DesignerContext.BuildPageUrl(CStr(page.Tag), False))
+            End Using
+        Finally
+            DesignerSettings.Current.Defaultdirectory = defaultDirectory
+            DesignerSettings.Current.RunUsingIIS = runUsingIIS
+        End Try
+        Assert.Empty(messages)
+    End Sub
+
     ' File > Open Application, then File > Recent Applications: the Application Explorer shows
     ' the application just opened, not the one open before.
     <Fact>
