@@ -693,12 +693,16 @@ Public Class BuiltPagesTests
         panels.SelectedNode = panels.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = panel)
     End Sub
 
-    ' Posts the page's form back (its view state and the SaveButton) with the values given.
-    Private Shared Function Post(ByVal page As String, ByVal values As Specialized.NameValueCollection) As String
+    ' Posts the page's form back (its view state, its text boxes' values and the button) with the
+    ' values given; form is the page as last answered, else as read anew.
+    Private Shared Function Post(ByVal page As String, ByVal values As Specialized.NameValueCollection, Optional ByVal button As String = "SaveButton", Optional ByVal form As String = Nothing) As String
         Using client As New Net.WebClient()
-            Dim form As String = client.DownloadString(Url & page)
+            If form Is Nothing Then form = client.DownloadString(Url & page)
+            For Each box As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(form, "<input type=""text""(?: value=""([^""]*)"")? name=""([^""]+)""")
+                If values(box.Groups(2).Value) Is Nothing Then values(box.Groups(2).Value) = Net.WebUtility.HtmlDecode(box.Groups(1).Value)
+            Next
             values("__VIEWSTATE") = Text.RegularExpressions.Regex.Match(form, "id=""__VIEWSTATE"" value=""([^""]*)""").Groups(1).Value
-            values("SaveButton") = "Save"
+            values(button) = button
             Return Text.Encoding.UTF8.GetString(client.UploadValues(Url & page, values))
         End Using
     End Function
@@ -1071,24 +1075,41 @@ Public Class BuiltPagesTests
     ' check box, Delete removes the row ticked, Export answers with the rows as CSV.
     <Fact>
     Public Sub ShowTableEditsAndDeletesTheTickedRowAndExportsTheRowsAsCsv()
-        RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub()
-                                                                        ChoosePanel("ShowCustomersTable", "TableRows")
-                                                                        JobsPageTests.WhenPanelWizardShown(Sub(dialog, wizard)
-                                                                                                               For i As Integer = 1 To 4
-                                                                                                                   CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
-                                                                                                               Next
-                                                                                                               JobsPageTests.TickAllowingRebuild(wizard, "cbxEditButton")
-                                                                                                               JobsPageTests.TickAllowingRebuild(wizard, "cbxDeleteButton")
-                                                                                                               JobsPageTests.TickAllowingRebuild(wizard, "cbxExportButton")
-                                                                                                               CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
-                                                                                                           End Sub)
-                                                                        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
-                                                                        _form.miFile_Save.PerformClick()
-                                                                    End Sub)
+        RunWithPage("ShowTable", System.Management.CodeLanguage.VB, Sub() TickButtons("ShowCustomersTable", "cbxEditButton", "cbxDeleteButton", "cbxExportButton"))
         Assert.Contains("value=""Bob Baker""", Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl01$TableRowsSelection", "on"}, {"EditButton", "Edit"}}))
         Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl00$TableRowsSelection", "on"}, {"DeleteButton", "Delete"}})
         Assert.Equal(0L, Query("SELECT COUNT(*) FROM " & _database & ".Customers WHERE CustomerID = 1"))
         Assert.Equal("CustomerID,Name,City" & vbCrLf & "2,Bob Baker,Bergen" & vbCrLf, Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"ExportButton", "Export"}}))
+    End Sub
+
+    ' The Table Panel Wizard on the Customers page's TableRows, those boxes ticked on its Buttons
+    ' step, Finish and File > Save.
+    Private Sub TickButtons(ByVal page As String, ByVal ParamArray boxes As String())
+        ChoosePanel(page, "TableRows")
+        JobsPageTests.WhenPanelWizardShown(Sub(dialog, wizard)
+                                               For i As Integer = 1 To 4
+                                                   CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
+                                               Next
+                                               For Each box As String In boxes
+                                                   JobsPageTests.TickAllowingRebuild(wizard, box)
+                                               Next
+                                               CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                           End Sub)
+        _form.objPageConfigurator.PanelWizardMenuItem.PerformClick()
+        _form.miFile_Save.PerformClick()
+    End Sub
+
+    ' Issue 56: an Edit Table page whose Buttons step ticked Add, posted as a browser posts what
+    ' each answer shows: Add, the new row filled in and Save, then Bob's City changed and Save
+    ' again: the table holds the new row once.
+    <Fact>
+    Public Sub EditTableSavesAnAddedRowOnceOverTwoSaves()
+        RunWithPage("EditTable", beforeRun:=Sub() TickButtons("EditCustomersTable", "cbxAddButton"))
+        Dim html As String = Post("EditCustomersTable.aspx", New Specialized.NameValueCollection(), "AddButton")
+        html = Post("EditCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl02$Name", "Dora"}, {"TableRows$ctl02$City", "Bodo"}}, form:=html)
+        Post("EditCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl01$City", "Molde"}}, form:=html)
+        Assert.Equal("Molde", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 2"))
+        Assert.Equal(1L, Query("SELECT COUNT(*) FROM " & _database & ".Customers WHERE Name = 'Dora'"))
     End Sub
 
     ' Issue 34: the server Run has started serves the application as last built: a page added in

@@ -162,7 +162,7 @@
         <xsl:when test="@Type = 'Table'">
           <xsl:text>            string[] keys = (string[])ViewState["Keys"];&#10;            for (int i = 0; i &lt; </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count; i++)&#10;</xsl:text>
           <xsl:text>            {&#10;                </xsl:text><xsl:value-of select="$record"/><xsl:text> record = keys[i] == "" ? (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord() : (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(keys[i], true);&#10;</xsl:text>
-          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], record);&#10;                if (!record.IsCreated) record.Create();&#10;            }&#10;</xsl:text>
+          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], record);&#10;                if (!record.IsCreated) record.Create();&#10;                keys[i] = record.GetID().ToString();&#10;                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], record);&#10;            }&#10;            ViewState["Keys"] = keys;&#10;</xsl:text>
         </xsl:when>
         <xsl:when test="starts-with(@PanelType, 'Add')">
           <xsl:text>            </xsl:text><xsl:value-of select="$record"/><xsl:text> record = (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord();&#10;</xsl:text>

@@ -159,7 +159,7 @@
         <xsl:when test="@Type = 'Table'">
           <xsl:text>            Dim keys As String() = CType(ViewState("Keys"), String())&#10;            For i As Integer = 0 To </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count - 1&#10;</xsl:text>
           <xsl:text>                Dim record As </xsl:text><xsl:value-of select="$record"/><xsl:text> = If(keys(i) = "", CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord(), </xsl:text><xsl:value-of select="$record"/><xsl:text>), CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(keys(i), True), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;</xsl:text>
-          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), record)&#10;                If Not record.IsCreated Then record.Create()&#10;            Next&#10;</xsl:text>
+          <xsl:text>                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), record)&#10;                If Not record.IsCreated Then record.Create()&#10;                keys(i) = record.GetID().ToString()&#10;                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), record)&#10;            Next&#10;            ViewState("Keys") = keys&#10;</xsl:text>
         </xsl:when>
         <xsl:when test="starts-with(@PanelType, 'Add')">
           <xsl:text>            Dim record As </xsl:text><xsl:value-of select="$record"/><xsl:text> = CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord(), </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
