@@ -972,7 +972,7 @@ Partial Public Class ApplicationInfoStep
             ' name "New" gives "C:\Apps\New". With no separator, or one only at index 0, the
             ' default folder is used instead.
             txtAppDirectory.Text = txtAppDirectory.Text.Substring(0, i + 1) + txtAppName.Text
-        Else : txtAppDirectory.Text = DesignerSettings.Current.Defaultdirectory + "\" + txtAppName.Text
+        Else : txtAppDirectory.Text = DesignerSettings.Current.Defaultdirectory + IO.Path.DirectorySeparatorChar + txtAppName.Text
         End If
         ' The namespace, folder and virtual directory all follow the name as it is typed.
         txtAppVirtualDirectory.Text = txtAppName.Text
@@ -1069,9 +1069,9 @@ Partial Public Class ApplicationInfoStep
             If IsNothing(answer) Then 'the user cancelled out of the dialog
                 Exit Sub
             ElseIf ValidateTargetFolder(initialDirectory, answer) Then
-                ' The trailing "\" lets txtAppName_TextChanged append the name. For example,
+                ' The trailing separator lets txtAppName_TextChanged append the name. For example,
                 ' "D:\Work" becomes "D:\Work\App" for the name "App".
-                txtAppDirectory.Text = answer + "\"
+                txtAppDirectory.Text = answer + IO.Path.DirectorySeparatorChar
                 txtAppDirectory.Select()
                 txtAppDirectory.Focus()
                 Exit Sub
