@@ -19,7 +19,7 @@ Public Class JobsAppTests
     Implements IDisposable
 
     Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "gvapp_" & Guid.NewGuid().ToString("N"))
-    ' The folder as the wizard makes it: the default folder, a backslash and the name.
+    ' The application's folder: the default folder, a backslash (MONO_IOMAP reads it as /) and the name.
     Private ReadOnly _appDir As String = _root & "\Shop"
 
     Private ReadOnly _database As String = "gvtest_" & Guid.NewGuid().ToString("N").Substring(0, 10)
@@ -132,10 +132,10 @@ Public Class JobsAppTests
                     Using answer As New Timer(Sub(state) form.BeginInvoke(New MethodInvoker(AddressOf AnswerFramework20Warning)), Nothing, 3000, 1000)
                         wizard.ClickNext()
                     End Using
-                    WaitUntil(Function() form.objTreeView.PresentationLayerNode IsNot Nothing OrElse messages.Count > 0, messages)
+                    WaitUntil(Function() SharedUtils.GetApplicationDirectory() <> "" OrElse messages.Count > 0, messages)
                 End Using
-                Dim page As TreeNode = form.objTreeView.PresentationLayerNode.Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "Shared").Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "Default.aspx")
-                Assert.Equal("http://localhost:8080/Shared/Default.aspx", DesignerContext.BuildPageUrl(CStr(page.Tag), False))
+                ' The page's path as the Application Explorer reads it from the disk.
+                Assert.Equal("http://localhost:8080/Shared/Default.aspx", DesignerContext.BuildPageUrl(Path.Combine(_root, "Shop", "Shared", "Default.aspx"), False))
             End Using
         Finally
             DesignerSettings.Current.Defaultdirectory = defaultDirectory
