@@ -450,17 +450,16 @@ Namespace GalvaVik.Base.Data.SqlProvider
 
         ''' <summary>
         ''' What a SELECT reads the table from: the table, or a custom query's tables (those its
-        ''' columns come from) and the WHERE of its clauses, whose "[alias].[field]" names are quoted
-        ''' for this database and whose other operands are added to values as parameters.
+        ''' columns come from), its clauses added to conditions, their "[alias].[field]" names quoted
+        ''' for this database and their other operands added to values as parameters.
         ''' </summary>
-        Private Function FromClause(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal values As List(Of Object)) As String
+        Private Function FromClause(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal conditions As List(Of String), ByVal values As List(Of Object)) As String
             If table.QueryTables.Count = 0 Then Return Quote(table.Name)
             Dim tables As New List(Of String)
             For Each c As Global.BaseClasses.Data.BaseColumn In table.Columns
                 Dim name As String = Quote(table.QueryTables(c.PhysicalTableAlias)) & " " & Quote(c.PhysicalTableAlias)
                 If Not tables.Contains(name) Then tables.Add(name)
             Next
-            Dim conditions As New List(Of String)
             For Each clause As String() In table.QueryClauses
                 Dim operand As String = ""
                 If clause(2) = "FieldReference" Then
@@ -471,7 +470,7 @@ Namespace GalvaVik.Base.Data.SqlProvider
                 End If
                 conditions.Add(QuoteBracketed(clause(0)) & " " & clause(1) & operand)
             Next
-            Return String.Join(", ", tables) & If(conditions.Count = 0, "", " WHERE " & String.Join(" AND ", conditions))
+            Return String.Join(", ", tables)
         End Function
 
         ''' <summary>"[Orders].[CustomerID]" with each name in brackets quoted as this database quotes names.</summary>
@@ -562,8 +561,7 @@ Namespace GalvaVik.Base.Data.SqlProvider
                 Next
             End If
             order.Add(QuoteColumn(keyColumn))
-            Dim clause As String = If(conditions.Count = 0, "", " WHERE " & String.Join(" AND ", conditions)) & " ORDER BY " & String.Join(", ", order)
-            For Each values As Object() In ReadValues(table, table.Columns.ToArray(), clause, parameters.ToArray())
+            For Each values As Object() In ReadValues(table, table.Columns.ToArray(), conditions, " ORDER BY " & String.Join(", ", order), parameters.ToArray())
                 Dim row As New Dictionary(Of Global.BaseClasses.Data.BaseColumn, Object)
                 For i As Integer = 0 To values.Length - 1
                     row(table.Columns(i)) = values(i)
@@ -580,24 +578,24 @@ Namespace GalvaVik.Base.Data.SqlProvider
 
         ''' <summary>The values of the columns in each row whose whereColumn holds value.</summary>
         Friend Function SelectValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal columns As Global.BaseClasses.Data.BaseColumn(), ByVal whereColumn As Global.BaseClasses.Data.BaseColumn, ByVal value As Object) As List(Of Object())
-            Return ReadValues(table, columns, " WHERE " & Quote(whereColumn.Name) & " = " & AdapterMetaData.ParameterMarker(0), New Object() {value})
+            Return ReadValues(table, columns, {Quote(whereColumn.Name) & " = " & AdapterMetaData.ParameterMarker(0)}, "", New Object() {value})
         End Function
 
         ''' <summary>The values the column holds in the table's rows, each once, in order.</summary>
         Friend Function SelectDistinctValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal column As Global.BaseClasses.Data.BaseColumn) As List(Of Object())
-            Return ReadValues(table, {column}, " GROUP BY " & Quote(column.Name) & " ORDER BY " & Quote(column.Name), New Object() {})
+            Return ReadValues(table, {column}, {}, " GROUP BY " & Quote(column.Name) & " ORDER BY " & Quote(column.Name), New Object() {})
         End Function
 
-        ''' <summary>The values of the columns in each row of the table that the clause, with its parameter values, selects.</summary>
-        Private Function ReadValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal columns As Global.BaseClasses.Data.BaseColumn(), ByVal clause As String, ByVal values As Object()) As List(Of Object())
+        ''' <summary>The values of the columns in each row of the table that the conditions (and a custom query's own), with their parameter values, select, then the clause (ORDER BY ...).</summary>
+        Private Function ReadValues(ByVal table As Global.BaseClasses.Data.TableDefinition, ByVal columns As Global.BaseClasses.Data.BaseColumn(), ByVal where As IEnumerable(Of String), ByVal clause As String, ByVal values As Object()) As List(Of Object())
             Dim names As New List(Of String)
             For Each c As Global.BaseClasses.Data.BaseColumn In columns
                 names.Add(QuoteColumn(c))
             Next
             Dim parameters As New List(Of Object)(values)
-            Dim from As String = FromClause(table, parameters)
-            If from.Contains(" WHERE ") AndAlso clause.StartsWith(" WHERE ") Then clause = " AND " & clause.Substring(7)
-            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & from & clause
+            Dim conditions As New List(Of String)(where)
+            Dim from As String = FromClause(table, conditions, parameters)
+            Dim sql As String = "SELECT " & String.Join(", ", names) & " FROM " & from & If(conditions.Count = 0, "", " WHERE " & String.Join(" AND ", conditions)) & clause
             Return Run(Function(connection, tx)
                            Dim rows As New List(Of Object())
                            Using cmd As DbCommand = NewCommand(connection, tx, sql, parameters)
