@@ -1099,17 +1099,20 @@ Public Class BuiltPagesTests
         _form.miFile_Save.PerformClick()
     End Sub
 
-    ' Issue 56: an Edit Table page whose Buttons step ticked Add, posted as a browser posts what
-    ' each answer shows: Add, the new row filled in and Save, then Bob's City changed and Save
-    ' again: the table holds the new row once.
+    ' Issues 56 and 59: an Edit Table page whose Buttons step ticked Add, posted as a browser posts
+    ' what each answer shows: Add, the new row filled in and Bob's City changed, Add again (what was
+    ' typed stays), the second new row filled in, Save and Save again: the table holds each new row
+    ' once and Bob's new City.
     <Fact>
     Public Sub EditTableSavesAnAddedRowOnceOverTwoSaves()
         RunWithPage("EditTable", beforeRun:=Sub() TickButtons("EditCustomersTable", "cbxAddButton"))
         Dim html As String = Post("EditCustomersTable.aspx", New Specialized.NameValueCollection(), "AddButton")
-        html = Post("EditCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl02$Name", "Dora"}, {"TableRows$ctl02$City", "Bodo"}}, form:=html)
-        Post("EditCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl01$City", "Molde"}}, form:=html)
+        html = Post("EditCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl02$Name", "Dora"}, {"TableRows$ctl02$City", "Bodo"}, {"TableRows$ctl01$City", "Molde"}}, "AddButton", html)
+        html = Post("EditCustomersTable.aspx", New Specialized.NameValueCollection() From {{"TableRows$ctl03$Name", "Eva"}, {"TableRows$ctl03$City", "Alta"}}, form:=html)
+        Post("EditCustomersTable.aspx", New Specialized.NameValueCollection(), form:=html)
         Assert.Equal("Molde", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 2"))
-        Assert.Equal(1L, Query("SELECT COUNT(*) FROM " & _database & ".Customers WHERE Name = 'Dora'"))
+        Assert.Equal(1L, Query("SELECT COUNT(*) FROM " & _database & ".Customers WHERE Name = 'Dora' AND City = 'Bodo'"))
+        Assert.Equal(1L, Query("SELECT COUNT(*) FROM " & _database & ".Customers WHERE Name = 'Eva' AND City = 'Alta'"))
     End Sub
 
     ' Issue 34: the server Run has started serves the application as last built: a page added in

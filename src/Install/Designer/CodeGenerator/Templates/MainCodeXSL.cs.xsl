@@ -173,6 +173,8 @@
         </xsl:otherwise>
       </xsl:choose>
       <xsl:text>        }&#10;&#10;</xsl:text>
+    </xsl:if>
+    <xsl:if test="$save or $buttons[@Name = 'AddButton']">
       <xsl:text>        private void ReadValues(System.Web.UI.Control container, </xsl:text><xsl:value-of select="$record"/><xsl:text> record)&#10;        {&#10;</xsl:text>
       <xsl:for-each select="$fields">
         <xsl:text>            ReadValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>");&#10;</xsl:text>
@@ -220,10 +222,11 @@
           <xsl:text>            return text.IndexOfAny(new char[] { ',', '"', '\r', '\n' }) &lt; 0 ? text : "\"" + text.Replace("\"", "\"\"") + "\"";&#10;        }&#10;&#10;</xsl:text>
         </xsl:when>
         <xsl:when test="@Name = 'AddButton'">
-          <xsl:text>            // The rows shown, read again, and an empty one after them, which Save adds.&#10;</xsl:text>
+          <xsl:text>            // The rows shown, as they are typed in, and an empty one after them, which Save adds.&#10;</xsl:text>
           <xsl:text>            System.Collections.Generic.List&lt;string&gt; keys = new System.Collections.Generic.List&lt;string&gt;((string[])ViewState["Keys"]);&#10;            keys.Add("");&#10;</xsl:text>
           <xsl:text>            System.Collections.Generic.List&lt;</xsl:text><xsl:value-of select="$record"/><xsl:text>&gt; records = new System.Collections.Generic.List&lt;</xsl:text><xsl:value-of select="$record"/><xsl:text>&gt;();&#10;            foreach (string key in keys)&#10;</xsl:text>
-          <xsl:text>                records.Add(key == "" ? (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord() : (</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(key, false));&#10;</xsl:text>
+          <xsl:text>                records.Add((</xsl:text><xsl:value-of select="$record"/><xsl:text>)</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord());&#10;</xsl:text>
+          <xsl:text>            for (int i = 0; i &lt; </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count; i++)&#10;                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], records[i]);&#10;</xsl:text>
           <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records;&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind();&#10;</xsl:text>
           <xsl:text>            for (int i = 0; i &lt; records.Count; i++)&#10;                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items[i], records[i]);&#10;            ViewState["Keys"] = keys.ToArray();&#10;</xsl:text>
         </xsl:when>

@@ -170,6 +170,8 @@
         </xsl:otherwise>
       </xsl:choose>
       <xsl:text>        End Sub&#10;&#10;</xsl:text>
+    </xsl:if>
+    <xsl:if test="$save or $buttons[@Name = 'AddButton']">
       <xsl:text>        Private Sub ReadValues(ByVal container As System.Web.UI.Control, ByVal record As </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;</xsl:text>
       <xsl:for-each select="$fields">
         <xsl:text>            ReadValue(container, "</xsl:text><xsl:value-of select="@Name"/><xsl:text>", record, "</xsl:text><xsl:value-of select="@Field"/><xsl:text>")&#10;</xsl:text>
@@ -218,10 +220,11 @@
           <xsl:text>            Return """" &amp; text.Replace("""", """""") &amp; """"&#10;        End Function&#10;&#10;</xsl:text>
         </xsl:when>
         <xsl:when test="@Name = 'AddButton'">
-          <xsl:text>            ' The rows shown, read again, and an empty one after them, which Save adds.&#10;</xsl:text>
+          <xsl:text>            ' The rows shown, as they are typed in, and an empty one after them, which Save adds.&#10;</xsl:text>
           <xsl:text>            Dim keys As New System.Collections.Generic.List(Of String)(CType(ViewState("Keys"), String()))&#10;            keys.Add("")&#10;</xsl:text>
           <xsl:text>            Dim records As New System.Collections.Generic.List(Of </xsl:text><xsl:value-of select="$record"/><xsl:text>)&#10;            For Each key As String In keys&#10;</xsl:text>
-          <xsl:text>                records.Add(If(key = "", CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord(), </xsl:text><xsl:value-of select="$record"/><xsl:text>), CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.GetRecord(key, False), </xsl:text><xsl:value-of select="$record"/><xsl:text>)))&#10;            Next&#10;</xsl:text>
+          <xsl:text>                records.Add(CType(</xsl:text><xsl:value-of select="$table"/><xsl:text>.Instance.CreateRecord(), </xsl:text><xsl:value-of select="$record"/><xsl:text>))&#10;            Next&#10;</xsl:text>
+          <xsl:text>            For i As Integer = 0 To </xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items.Count - 1&#10;                ReadValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), records(i))&#10;            Next&#10;</xsl:text>
           <xsl:text>            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataSource = records&#10;            </xsl:text><xsl:value-of select="$panel"/><xsl:text>.DataBind()&#10;</xsl:text>
           <xsl:text>            For i As Integer = 0 To records.Count - 1&#10;                ShowValues(</xsl:text><xsl:value-of select="$panel"/><xsl:text>.Items(i), records(i))&#10;            Next&#10;            ViewState("Keys") = keys.ToArray()&#10;</xsl:text>
         </xsl:when>
