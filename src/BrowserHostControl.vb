@@ -52,7 +52,10 @@ Partial Friend Class BrowserHostControl
     End Sub
 
     Private Sub BrowserHostControl_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
+        Dim pt As Point = Me.PointToClient(New Point(e.X, e.Y))
+        Dim droppedText As String = CStr(e.Data.GetData(System.Windows.Forms.DataFormats.Text))
         Me.SendToBack()
+        Me.OnContentDropped(pt.X, pt.Y, droppedText)
     End Sub
 
     Private Sub BrowserHostControl_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
