@@ -677,7 +677,7 @@ Partial Friend Class CompositorHelper
     ''' Both compositors must exist, or an exception is thrown. Appends the pagination's four member
     ''' names to the compositor's pagination lists; for example, pagination "Pager" adds
     ''' "Pager-CurrentPage" to PaginationCurrentPage. RenameDriverReferences later rewrites these
-    ''' names by substring.
+    ''' names entry by entry.
     ''' </summary>
     Friend Shared Sub LinkPaginationAttributes(ByVal compositorName As String, ByVal paginationName As String, ByVal component As ComponentDefinition)
 
@@ -1082,36 +1082,30 @@ Partial Friend Class CompositorHelper
             currentCompositor.eventBindings = newList
 
             ' Remove the compositor from the consumer list.
-            consumerProperty = "Consumers"
-            consumerValue = Nothing
-            ' Only one consumer list is cleaned per compositor: "Consumers" when present,
-            ' otherwise "Button-Consumers". Suffixed lists such as "NextPage-Consumers" are not
-            ' read here.
-            If currentCompositor.IsPropertyExists("Consumers", False) Then
-                consumerValue = currentCompositor.GetPropertyString("Consumers", False)
-            ElseIf currentCompositor.IsPropertyExists("Button-Consumers", False) Then
-                consumerProperty = "Button-Consumers"
+            ' Every consumer list of the compositor is cleaned: "Consumers", "Button-Consumers"
+            ' and suffixed lists such as "NextPage-Consumers".
+            For Each consumerProperty In GetConsumerListNames(currentCompositor)
                 consumerValue = currentCompositor.GetPropertyString(consumerProperty, False)
-            End If
 
-            If consumerValue IsNot Nothing AndAlso consumerValue.Trim() <> "" Then
-                remainingConsumers = ""
-                consumerItems = consumerValue.Split(","c)
-                For Each consumer In consumerItems
-                    ' List entries use a hyphen, not a dot, for the "<consumer>-<prefix>" form.
-                    ' With oldName "Table1", both "Table1" and "Table1-x" are dropped, while
-                    ' "Table10" stays.
-                    If Not BaseClasses.Utils.StringUtils.InvariantUCase(consumer).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(oldName)) AndAlso Not BaseClasses.Utils.StringUtils.InvariantUCase(consumer).StartsWith(BaseClasses.Utils.StringUtils.InvariantUCase(oldName) + "-") Then
-                        If remainingConsumers.Length > 0 Then
-                            remainingConsumers += ","
+                If consumerValue IsNot Nothing AndAlso consumerValue.Trim() <> "" Then
+                    remainingConsumers = ""
+                    consumerItems = consumerValue.Split(","c)
+                    For Each consumer In consumerItems
+                        ' List entries use a hyphen, not a dot, for the "<consumer>-<prefix>" form.
+                        ' With oldName "Table1", both "Table1" and "Table1-x" are dropped, while
+                        ' "Table10" stays.
+                        If Not BaseClasses.Utils.StringUtils.InvariantUCase(consumer).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(oldName)) AndAlso Not BaseClasses.Utils.StringUtils.InvariantUCase(consumer).StartsWith(BaseClasses.Utils.StringUtils.InvariantUCase(oldName) + "-") Then
+                            If remainingConsumers.Length > 0 Then
+                                remainingConsumers += ","
+                            End If
+                            remainingConsumers += consumer
                         End If
-                        remainingConsumers += consumer
-                    End If
-                Next
-                ' The attribute is rewritten even when nothing was dropped. Dropping the last
-                ' entry leaves the attribute present with an empty value.
-                currentCompositor.CreateOrUpdatePassthroughAttribute(consumerProperty, remainingConsumers)
-            End If
+                    Next
+                    ' The attribute is rewritten even when nothing was dropped. Dropping the last
+                    ' entry leaves the attribute present with an empty value.
+                    currentCompositor.CreateOrUpdatePassthroughAttribute(consumerProperty, remainingConsumers)
+                End If
+            Next
         Next
     End Sub
 
@@ -1186,32 +1180,27 @@ Partial Friend Class CompositorHelper
             Next
 
             ' Rename the compositor in the consumer list.
-            consumerProperty = "Consumers"
-            consumerValue = Nothing
-            ' The list is chosen the same way as in DetachComponentBindings: "Consumers" first,
-            ' otherwise "Button-Consumers".
-            If currentCompositor.IsPropertyExists("Consumers", False) Then
-                consumerValue = currentCompositor.GetPropertyString("Consumers", False)
-            ElseIf currentCompositor.IsPropertyExists("Button-Consumers", False) Then
-                consumerProperty = "Button-Consumers"
+            ' The lists are chosen the same way as in DetachComponentBindings: every consumer
+            ' list, including suffixed ones.
+            For Each consumerProperty In GetConsumerListNames(currentCompositor)
                 consumerValue = currentCompositor.GetPropertyString(consumerProperty, False)
-            End If
 
-            If consumerValue IsNot Nothing AndAlso consumerValue.Trim() <> "" Then
-                renamedConsumers = ""
-                consumerItems = consumerValue.Split(","c)
-                For Each consumer In consumerItems
-                    If renamedConsumers.Length > 0 Then
-                        renamedConsumers += ","
-                    End If
-                    If BaseClasses.Utils.StringUtils.InvariantUCase(consumer).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(oldName)) Then
-                        renamedConsumers += newName
-                    Else
-                        renamedConsumers += consumer
-                    End If
-                Next
-                currentCompositor.CreateOrUpdatePassthroughAttribute(consumerProperty, renamedConsumers)
-            End If
+                If consumerValue IsNot Nothing AndAlso consumerValue.Trim() <> "" Then
+                    renamedConsumers = ""
+                    consumerItems = consumerValue.Split(","c)
+                    For Each consumer In consumerItems
+                        If renamedConsumers.Length > 0 Then
+                            renamedConsumers += ","
+                        End If
+                        If BaseClasses.Utils.StringUtils.InvariantUCase(consumer).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(oldName)) Then
+                            renamedConsumers += newName
+                        Else
+                            renamedConsumers += consumer
+                        End If
+                    Next
+                    currentCompositor.CreateOrUpdatePassthroughAttribute(consumerProperty, renamedConsumers)
+                End If
+            Next
 
             ' Queries that use oldName as a driver follow the rename.
             currentCompositor.RenameDriverInQuery(oldName, newName)
@@ -1372,28 +1361,32 @@ Partial Friend Class CompositorHelper
                             'If redirect is not found under button property then check directly under compositor 
                             redirectURL = group.GetPropertyString("RedirectURL", False)
                         End Try
-                        ' The matched tag is replaced only when its text contains the old name,
-                        ' compared case-sensitively. For example, "Show.aspx?Id={Table1:PK}"
+                        ' Each tag is replaced only when it names the old name, compared
+                        ' case-sensitively. For example, "Show.aspx?Id={Table1:PK}"
                         ' matches "{Table1:", which becomes "{" followed by NameFormatter.V of the
-                        ' new name and ":".
-                        Dim tagRegex As New Regex("\{.*:")
+                        ' new name and ":"; "{Table10:" stays.
+                        Dim tagRegex As New Regex("\{[^{}:]*:")
                         Dim tagMatch As Match
-                        tagMatch = tagRegex.Match(redirectURL)
-                        If tagMatch.Length > 0 Then
-                            If tagMatch.Value.ToString().Contains(replaceTable) Then
-                                redirectURL = Regex.Replace(redirectURL, "\{.*:", "{" + NameFormatter.V(withTable) + ":")
-                                group.CreateOrUpdatePassthroughAttribute(groupPropName, redirectURL)
+                        Dim tagMatches As MatchCollection = tagRegex.Matches(redirectURL)
+                        Dim renamedURL As String = redirectURL
+                        For tagIndex As Integer = tagMatches.Count - 1 To 0 Step -1
+                            tagMatch = tagMatches(tagIndex)
+                            If tagMatch.Value = "{" + replaceTable + ":" Then
+                                renamedURL = renamedURL.Remove(tagMatch.Index, tagMatch.Length).Insert(tagMatch.Index, "{" + NameFormatter.V(withTable) + ":")
                             End If
+                        Next
+                        If renamedURL <> redirectURL Then
+                            group.CreateOrUpdatePassthroughAttribute(groupPropName, renamedURL)
                         End If
                     End If
 
                     ' The four pagination attributes hold comma lists such as
                     ' "Pager-CurrentPage,Other-CurrentPage", built by SetPassThroughAttributeList.
-                    ' The old name is therefore replaced as a substring, not as the whole value.
+                    ' The old name is therefore replaced in each matching entry, not as the whole value.
                     If BaseClasses.Utils.StringUtils.InvariantUCase(groupPropName).Equals(BaseClasses.Utils.StringUtils.InvariantUCase("PaginationCurrentPage")) Then
                         If BaseClasses.Utils.StringUtils.InvariantUCase(group.GetPropertyString(groupPropName, False)).Contains(BaseClasses.Utils.StringUtils.InvariantUCase(replaceTable)) Then
                             Dim str As String = group.GetPropertyString(groupPropName, False)
-                            str = str.Replace(replaceTable, withTable)
+                            str = RenamePaginationEntries(str, "CurrentPage", replaceTable, withTable)
                             group.CreateOrUpdatePassthroughAttribute(groupPropName, str)
                         End If
                     End If
@@ -1401,7 +1394,7 @@ Partial Friend Class CompositorHelper
                     If BaseClasses.Utils.StringUtils.InvariantUCase(groupPropName).Equals(BaseClasses.Utils.StringUtils.InvariantUCase("PaginationTotalItems")) Then
                         If BaseClasses.Utils.StringUtils.InvariantUCase(group.GetPropertyString(groupPropName, False)).Contains(BaseClasses.Utils.StringUtils.InvariantUCase(replaceTable)) Then
                             Dim str As String = group.GetPropertyString(groupPropName, False)
-                            str = str.Replace(replaceTable, withTable)
+                            str = RenamePaginationEntries(str, "TotalItems", replaceTable, withTable)
                             group.CreateOrUpdatePassthroughAttribute(groupPropName, str)
                         End If
                     End If
@@ -1409,7 +1402,7 @@ Partial Friend Class CompositorHelper
                     If BaseClasses.Utils.StringUtils.InvariantUCase(groupPropName).Equals(BaseClasses.Utils.StringUtils.InvariantUCase("PaginationTotalPages")) Then
                         If BaseClasses.Utils.StringUtils.InvariantUCase(group.GetPropertyString(groupPropName, False)).Contains(BaseClasses.Utils.StringUtils.InvariantUCase(replaceTable)) Then
                             Dim str As String = group.GetPropertyString(groupPropName, False)
-                            str = str.Replace(replaceTable, withTable)
+                            str = RenamePaginationEntries(str, "TotalPages", replaceTable, withTable)
                             group.CreateOrUpdatePassthroughAttribute(groupPropName, str)
                         End If
                     End If
@@ -1417,7 +1410,7 @@ Partial Friend Class CompositorHelper
                     If BaseClasses.Utils.StringUtils.InvariantUCase(groupPropName).Equals(BaseClasses.Utils.StringUtils.InvariantUCase("PaginationPageSize")) Then
                         If BaseClasses.Utils.StringUtils.InvariantUCase(group.GetPropertyString(groupPropName, False)).Contains(BaseClasses.Utils.StringUtils.InvariantUCase(replaceTable)) Then
                             Dim str As String = group.GetPropertyString(groupPropName, False)
-                            str = str.Replace(replaceTable, withTable)
+                            str = RenamePaginationEntries(str, "PageSize", replaceTable, withTable)
                             group.CreateOrUpdatePassthroughAttribute(groupPropName, str)
                         End If
                     End If
@@ -1985,6 +1978,37 @@ Partial Friend Class CompositorHelper
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Returns the names of all consumer lists of the compositor: "Consumers" and every
+    ''' "&lt;suffix&gt;-Consumers" list.
+    ''' </summary>
+    Private Shared Function GetConsumerListNames(ByVal compositor As ComponentAttributeGroup) As ArrayList
+        Dim listNames As New ArrayList()
+        Dim propNames As System.Collections.ICollection = compositor.GetPropertyNames()
+        If propNames IsNot Nothing Then
+            For Each propName As String In propNames
+                If propName = "Consumers" OrElse propName.EndsWith("-Consumers", StringComparison.Ordinal) Then
+                    listNames.Add(propName)
+                End If
+            Next
+        End If
+        Return listNames
+    End Function
+
+    ''' <summary>
+    ''' Renames the entries "&lt;replaceTable&gt;-&lt;member&gt;" of a comma list, compared
+    ''' case-insensitively. Other entries are kept as they are.
+    ''' </summary>
+    Private Shared Function RenamePaginationEntries(ByVal entries As String, ByVal member As String, ByVal replaceTable As String, ByVal withTable As String) As String
+        Dim items() As String = entries.Split(","c)
+        For i As Integer = 0 To items.Length - 1
+            If BaseClasses.Utils.StringUtils.InvariantUCase(items(i)).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(replaceTable + "-" + member)) Then
+                items(i) = withTable + "-" + member
+            End If
+        Next
+        Return String.Join(",", items)
+    End Function
 
 #End Region
 
