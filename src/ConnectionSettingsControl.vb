@@ -51,7 +51,7 @@ Partial Friend Class ConnectionSettingsControl
     End Sub
 
     Private Sub CursorEnd()
-        Me.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Cursor = PreviousCursor
         Me.ResumeLayout()
     End Sub
 
