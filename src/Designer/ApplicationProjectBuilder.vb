@@ -213,6 +213,7 @@ Friend Class ApplicationProjectBuilder
     Friend Shared IsdVersionExtensions() As String = New String() {"js"}
     Friend Shared EncryptionKeyExtensions() As String = New String() {"config"}
     Friend Shared InstallerGuidExtensions() As String = New String() {"sln"}
+    Private Shared SolutionGuidExtensions() As String = New String() {"sln"}
 
     Friend Shared ProductCodeExtensions() As String = New String() {"vdproj"}
     Friend Shared PackageCodeExtensions() As String = New String() {"vdproj"}
@@ -545,12 +546,16 @@ Friend Class ApplicationProjectBuilder
     ''' <summary>
     ''' ProjectGuidAttributeStart is 14 characters long and ends with the opening brace. For
     ''' ProjectGuid="{1A2B-...}", strt lands on "1" and stop_ on the closing brace, so the result
-    ''' has no braces.
+    ''' has no braces. Without the attribute the result is Nothing.
     ''' </summary>
     Friend Shared Function ExtractProjectGuid(ByVal newProjectFile As String) As String
         Dim strt As Integer
 
-        strt = newProjectFile.IndexOf(ProjectGuidAttributeStart, StringComparison.InvariantCulture) + ProjectGuidAttributeStart.Length
+        strt = newProjectFile.IndexOf(ProjectGuidAttributeStart, StringComparison.InvariantCulture)
+        If strt < 0 Then
+            Return Nothing
+        End If
+        strt = strt + ProjectGuidAttributeStart.Length
 
         Dim stop_ As Integer = newProjectFile.IndexOf(GuidClose, strt, StringComparison.InvariantCulture)
 
@@ -772,6 +777,10 @@ Friend Class ApplicationProjectBuilder
         seg = IsCorrectTypeTokenized(IsdVersionExtensions, file, originalText, seg, IsdVersionToken, ISDVersion, proceed)
 
         seg = IsCorrectTypeTokenized(ProjectGuidExtensions, file, originalText, seg, ProjectGuidToken, projectGUID, proceed)
+
+        If Not String.IsNullOrEmpty(solutionGUID) Then
+            seg = IsCorrectTypeTokenized(SolutionGuidExtensions, file, originalText, seg, SolutionGuidToken, solutionGUID, proceed)
+        End If
 
         seg = IsCorrectTypeTokenized(EncryptionKeyExtensions, file, originalText, seg, EncryptionKeyToken, encryptionKey, proceed)
 
@@ -1672,9 +1681,12 @@ Friend Class ApplicationProjectBuilder
 
             Dim projectFile As String = appDir & "\" & appName & "." & DesignerUtilities.GetProjectExtension(lang)
             Dim projectText As String = DesignerUtilities.ToDisplayPath(projectFile)
-            ' The deployment files receive the GUID of the existing project file. That file must
-            ' exist and contain a ProjectGuid="{...}" attribute.
+            ' The deployment files receive the GUID of the existing project file, or a fresh GUID
+            ' when that file has no ProjectGuid="{...}" attribute.
             Dim projectGUID As String = ExtractProjectGuid(projectText)
+            If projectGUID Is Nothing Then
+                projectGUID = BaseClasses.Utils.StringUtils.InvariantUCase(System.Guid.NewGuid.ToString)
+            End If
 
             ' With productString Nothing, the version placeholders are not replaced. Both files
             ' sit directly in appDir, so they pass the folder filter in UpdateFile.
@@ -1711,10 +1723,14 @@ Friend Class ApplicationProjectBuilder
         encryptionKey = BaseClasses.Utils.StringUtils.InvariantUCase(System.Guid.NewGuid.ToString)
 
         ' The GUID from an existing project file is reused so that solution references to the
-        ' project still match. A fresh GUID is used only when no project file exists yet.
+        ' project still match. A fresh GUID is used when no project file exists yet or it has no
+        ' ProjectGuid attribute.
         If System.IO.File.Exists(projectFile) Then
             Dim projectText As String = DesignerUtilities.ToDisplayPath(projectFile)
-            projectGUID = ExtractProjectGuid(projectText)
+            Dim extractedGUID As String = ExtractProjectGuid(projectText)
+            If extractedGUID IsNot Nothing Then
+                projectGUID = extractedGUID
+            End If
         End If
 
         If GetProjectFileFormat() <> ProjectFileFormatValue.VS2008 AndAlso GetProjectFileFormat() <> ProjectFileFormatValue.VS2005 Then
@@ -1831,19 +1847,10 @@ Friend Class ApplicationProjectBuilder
             ' Only the first line that starts with /reference: is used. \S* stops at the first
             ' whitespace, so a path containing a space ends the match.
             Dim rex As New System.Text.RegularExpressions.Regex("^/reference:\S*", System.Text.RegularExpressions.RegexOptions.Multiline)
-            Dim firstPath As String = ""
             Dim match As System.Text.RegularExpressions.Match
             match = rex.Match(fileContents)
             If match.Success Then
                 line = match.Groups(0).Captures(0).Value
-                newLine = line
-
-                ' "/reference:" is 11 characters long. A separating comma is used only when more
-                ' than one character follows the colon; "/reference:a.dll" is 16 characters long
-                ' and gets one.
-                If newLine.Length > 12 Then
-                    firstPath = ","
-                End If
             Else
                 Return True
             End If
@@ -1853,12 +1860,15 @@ Friend Class ApplicationProjectBuilder
             End If
 
             ' Remove path from the "/reference" line in the response file.
-            newLine = newLine.Replace(firstPath & path, "")
-            ' The order decides which comma goes with the path. Removing b.dll from
-            ' "/reference:a.dll,b.dll" takes ",b.dll" and leaves "/reference:a.dll". Removing
-            ' a.dll takes "a.dll," and leaves "/reference:b.dll".
-            newLine = newLine.Replace(path & firstPath, "")
-            newLine = newLine.Replace(path, "")
+            ' Only entries equal to path are dropped; the others keep their order. Removing b.dll
+            ' from "/reference:a.dll,b.dll" leaves "/reference:a.dll".
+            Dim references As New List(Of String)()
+            For Each reference As String In line.Substring(11).Split(","c)
+                If reference <> path Then
+                    references.Add(reference)
+                End If
+            Next
+            newLine = "/reference:" & String.Join(",", references.ToArray())
 
             'Replace the newLine string with newLine
             fileContents = fileContents.Replace(line, newLine)
