@@ -251,7 +251,7 @@ Namespace Designer
                     Dim interfaceClassName As String = NameFormatter.GetInterfaceClassName(tableName)
                     Dim interfaceFilePathAndName As String = GetDesignerPath() + NameFormatter.GetInterfaceFileName(tableName, language)
                     Dim needInterface As Boolean = False
-                    needInterface = DateTime.Compare(regenerateIfOlder, BaseClasses.Utils.FileUtils.GetLastWriteTime(interfaceFilePathAndName, DateTime.MinValue)) > 0
+                    needInterface = DateTime.Compare(regenerateIfOlder, BaseClasses.Utils.MiscUtils.Max(BaseClasses.Utils.FileUtils.GetLastWriteTime(interfaceFilePathAndName, DateTime.MinValue), regenerateFilesOlderThan)) > 0
                     If Not needInterface Then
                         dependencies = New ArrayList
                         dependencies.Add(definitionFilePathAndName)
