@@ -104,6 +104,7 @@ Namespace Designer.CodeGenerator
                         End If
 
                         If Not skipStatement Then
+                            preparedStatement = Nothing
                             If Not IsNothing(PreparedScripts) AndAlso PreparedScripts.Count > stmtIndex Then
                                 preparedStatement = CType(PreparedScripts.Item(stmtIndex), GalvaVik.ConnectionInfo)
                             End If
