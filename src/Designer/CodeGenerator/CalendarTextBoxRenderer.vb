@@ -62,9 +62,9 @@ Namespace Designer.CodeGenerator
         End Sub
 
         Friend Overridable Function IsCalendarEnabled() As Boolean
-            ' This comparison is case-sensitive, so only the exact value "None" reports the
-            ' calendar as disabled.
-            If AppInfoSettings.Current.GetOptionValue("CalendarControl", "GeneralAppOptions/PageControls") = "None" Then
+            ' This comparison ignores case, so any casing of "None" reports the calendar as
+            ' disabled.
+            If String.Equals(CType(AppInfoSettings.Current.GetOptionValue("CalendarControl", "GeneralAppOptions/PageControls"), String), "None", StringComparison.OrdinalIgnoreCase) Then
                 Return False
             End If
             Return True
