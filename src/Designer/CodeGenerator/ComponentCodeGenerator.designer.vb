@@ -98,6 +98,8 @@ Namespace Designer.CodeGenerator
                     Me.GenerateComponentFiles(componentFiles, generator, messageHandler, incrementHandler)
                 Case DesignerSettings.WhichFrameworkVersion.v3
                     Me.GenerateAll(componentFiles, generator, messageHandler, incrementHandler)
+                Case Else
+                    Me.GenerateComponentFiles(componentFiles, generator, messageHandler, incrementHandler)
             End Select
 
             Return componentFiles
@@ -183,8 +185,8 @@ Namespace Designer.CodeGenerator
             Else
                 codeFile = generator.ComponentFile + ".vb"
             End If
-            xmlFile = generator.ComponentFile.Substring(0, generator.ComponentFile.IndexOf(".")) + ".xml"
-            Dim htmlFile As String = generator.ComponentFile.Substring(0, generator.ComponentFile.IndexOf(".")) + ".html"
+            xmlFile = generator.ComponentFile.Substring(0, generator.ComponentFile.IndexOf(".", generator.ComponentFile.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)) + ".xml"
+            Dim htmlFile As String = generator.ComponentFile.Substring(0, generator.ComponentFile.IndexOf(".", generator.ComponentFile.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)) + ".html"
             DesignerCache.RemoveComponentDefinition(xmlFile)
             DesignerCache.RemoveCachedFile(xmlFile)
             DesignerCache.RemoveCachedFile(codeFile)
