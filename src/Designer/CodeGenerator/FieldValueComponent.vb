@@ -38,12 +38,14 @@ Namespace Designer.CodeGenerator
             ShowCalendar = ShouldRenderCalendar()
 
             Dim dataColumn As Global.BaseClasses.Data.BaseColumn
-            ' If the column lookup throws, FieldName falls back to the control ID, but only when a
-            ' Name attribute is present; otherwise it keeps its previous value.
+            ' If the column lookup finds no column or throws, FieldName falls back to the control ID,
+            ' but only when a Name attribute is present; otherwise it keeps its previous value.
             Try
                 dataColumn = GetDataColumn()
                 If Not IsNothing(dataColumn) Then
                     FieldName = dataColumn.Name
+                ElseIf attributes.IsAttributePresent("Name") Then
+                    FieldName = Me.ID
                 End If
             Catch ex As Exception
                 If attributes.IsAttributePresent("Name") Then
