@@ -11,7 +11,7 @@ Namespace Designer.CodeGenerator
         Private Sub RenderCategoryDisplaySeparator(ByVal baseHtmlName As String)
             Dim htmlPartSep As String
             If Not Me.ControlBean.IsPropertyExists("ValSep:Text", True) Then
-                htmlPartSep = "&nbsp&gt;&nbsp;" ' default value
+                htmlPartSep = "&nbsp;&gt;&nbsp;" ' default value
             Else
                 htmlPartSep = Me.ControlBean.GetPropertyString("ValSep:Text", True)
             End If

@@ -85,7 +85,7 @@ Public Class ImlCategoryFilter
 
         ' A ValSep:Text attribute replaces the default separator text.
         If Not (Me.cdfAttributes.IsPassthroughAttributePresent("ValSep:Text", True)) Then
-            text = "&nbsp&gt;&nbsp;"
+            text = "&nbsp;&gt;&nbsp;"
         Else
             text = Me.cdfAttributes.GetPassthroughAttribute("ValSep:Text", True)
         End If
