@@ -22,7 +22,7 @@ Class TextUtils
     Friend Shared Function PadLeftZeros(ByVal s As String, ByVal length As Integer) As String
         Dim i As Integer
         Dim str As String = s
-        For i = s.Length To length
+        For i = s.Length To length - 1
             str = "0" & str
         Next
         Return str
@@ -44,7 +44,7 @@ Class TextUtils
             Else
                 str = str.Substring(0, index) & newString & str.Substring(index + 1)
             End If
-            index = str.IndexOf("?")
+            index = str.IndexOf("?", index + Len(newString))
         End While
         Return str
     End Function
