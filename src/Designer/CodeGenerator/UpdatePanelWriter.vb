@@ -84,7 +84,7 @@ Class UpdatePanelWriter
             aspxWriter.WriteAttribute("id", m_CodeBehindWebControlID & "_UpdateProgress1")
             aspxWriter.WriteAttribute("AssociatedUpdatePanelID", m_CodeBehindWebControlID)
             aspxWriter.WriteLine(">"c)
-            aspxWriter.Indent = aspxWriter.Indent + 3
+            aspxWriter.Indent = aspxWriter.Indent + 1
             aspxWriter.WriteBeginTag("ProgressTemplate")
             aspxWriter.WriteLine(">"c)
             aspxWriter.Indent = +aspxWriter.Indent + 1
