@@ -165,14 +165,14 @@ Namespace Designer
         Dim type As String = cdf.GetCompositorAttribute(cName, "Type")
         Dim name As String = groups.GetAttribute("Name")
 
-        Dim compCDF As FileInfo = New FileInfo(htmlFile.Directory.Name & "\" & type & ".xml")
+        Dim compCDF As FileInfo = New FileInfo(htmlFile.Directory.FullName & "\" & type & ".xml")
         Dim compHTML As Object
         If compCDF.Exists Then
           Dim compCDFContents As Object = New ComponentDefinition(compCDF.FullName)
-          compHTML = New FileInfo(htmlFile.Directory.Name & "\" & groups.GetAttribute("Layout"))
+          compHTML = New FileInfo(htmlFile.Directory.FullName & "\" & groups.GetAttribute("Layout"))
           add2PresentDataCM(presentData, htmlFile.FullName, type, compHTML.fullname, compCDF.FullName, "subCompDesc", name, _
                                True, "")
-          Add2PresentDataCM(presentData, compHTML, compCDF)
+          Add2PresentDataCM(presentData, CType(compHTML, FileInfo), compCDF, CType(compCDFContents, ComponentDefinition))
         End If
 
 
