@@ -164,7 +164,7 @@ Done:
         ' Runs while the first closer lies after the first opener. In "a } b { c }" the closer
         ' comes first, so nothing is removed. Each block becomes one space so text on either side
         ' stays apart.
-        While (ClosingIndex >= OpeningIndex + openingStr.Length)
+        While (OpeningIndex >= 0) AndAlso (ClosingIndex >= OpeningIndex + openingStr.Length)
             If OpeningIndex > 0 Then
                 Header = cssStrParam.Substring(0, OpeningIndex)
             Else
