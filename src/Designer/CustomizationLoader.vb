@@ -487,6 +487,8 @@ Namespace Designer
             currentCultureName = System.Globalization.CultureInfo.CurrentCulture.Name
 
             For Each cultureNode As XmlNode In codeHookParentNode.ChildNodes
+                ' A child without a Value element, such as a comment, is skipped.
+                If IsNothing(cultureNode("Value")) Then Continue For
                 Dim cultureNameNode As XmlNode = cultureNode("Culture")
                 If Not IsNothing(cultureNameNode) Then
                     'This node contains the culture name.
@@ -521,7 +523,7 @@ Namespace Designer
             If Not node Is Nothing AndAlso node.HasChildNodes Then
                 For Each childNode In node.ChildNodes
                     entry = New NameKey(childNode.InnerText)
-                    table.Add(StringUtils.InvariantUCase(entry.Key), StringUtils.InvariantUCase(entry.Key))
+                    table(StringUtils.InvariantUCase(entry.Key)) = StringUtils.InvariantUCase(entry.Key)
                 Next
             End If
             Return table
