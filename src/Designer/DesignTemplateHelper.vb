@@ -578,9 +578,9 @@ Namespace Designer
                 If ((startIndex >= 0) AndAlso (length > 0)) Then
                     firstGroupExpression = firstGroupExpression.Remove(startIndex, length)
                     firstGroupExpression = firstGroupExpression.Insert(startIndex, tagValue)
-                    ' The rebuilt text is used as a Regex replacement pattern, so "$" sequences in
-                    ' tagValue or in the old surrounding text are treated as substitutions.
-                    strTmp = regularExp.Replace(templateValue, firstGroupExpression)
+                    ' The rebuilt text is used as a Regex replacement pattern, so each "$" is
+                    ' doubled to keep it literal.
+                    strTmp = regularExp.Replace(templateValue, firstGroupExpression.Replace("$", "$$"))
                 End If
             Else
                 ' Look for a replaceable tag
@@ -606,7 +606,7 @@ Namespace Designer
                     If ((startIndex >= 0) AndAlso (length > 0)) Then
                         firstGroupExpression = firstGroupExpression.Remove(startIndex, length)
                         firstGroupExpression = firstGroupExpression & tagEndingName
-                        strTmp = regularExp.Replace(templateValue, firstGroupExpression)
+                        strTmp = regularExp.Replace(templateValue, firstGroupExpression.Replace("$", "$$"))
                     End If
                 End If
             End If
@@ -899,10 +899,11 @@ Namespace Designer
 
             normalThemeFilePath = GetThumbnailPath(templateFile, "")
             If File.Exists(normalThemeFilePath) Then
-                Dim thumbnailImage As Image = Image.FromFile(normalThemeFilePath)
-                ' The thumbnail is half the full-size image. 200x150 gives 100x75, and CInt rounds
-                ' half to even, so a width of 101 gives 50.
-                Return thumbnailImage.GetThumbnailImage(CInt(thumbnailImage.Width / 2), CInt(thumbnailImage.Height / 2), Nothing, System.IntPtr.Zero)
+                Using thumbnailImage As Image = Image.FromFile(normalThemeFilePath)
+                    ' The thumbnail is half the full-size image. 200x150 gives 100x75, and CInt rounds
+                    ' half to even, so a width of 101 gives 50.
+                    Return thumbnailImage.GetThumbnailImage(CInt(thumbnailImage.Width / 2), CInt(thumbnailImage.Height / 2), Nothing, System.IntPtr.Zero)
+                End Using
             End If
 
             ' There is no no-image fallback here, unlike LoadPreviewImage.
