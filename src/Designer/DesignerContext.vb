@@ -1438,6 +1438,9 @@ Namespace Designer
                 ' the digit, the symbol trails and is everything after the last "6". Otherwise it
                 ' leads and is everything before the first "1". For example, "$1,234.56" gives "$"
                 ' and "1 234,56 €" gives " €".
+                If formattedString.Length = 0 Then
+                    Return returnList
+                End If
                 If (StringUtils.InvariantUCase(formattedString.Substring(0, 1)).Equals(StringUtils.InvariantUCase(isDateDouble.ToString.Substring(0, 1)))) Then
                     returnList = formattedString.Substring(StringUtils.InvariantUCase(formattedString).LastIndexOf(StringUtils.InvariantUCase("6"), StringComparison.InvariantCulture) + 1)
                 Else
@@ -1479,7 +1482,7 @@ Namespace Designer
                     System.Threading.Thread.CurrentThread.CurrentCulture = originalCulture
                 End Try
                 Dim returnList As String = ""
-                If (StringUtils.InvariantUCase(formattedString.Substring(0, 1)).Equals(StringUtils.InvariantUCase(isDateDouble.ToString.Substring(0, 1)))) Then
+                If formattedString.Length > 0 AndAlso (StringUtils.InvariantUCase(formattedString.Substring(0, 1)).Equals(StringUtils.InvariantUCase(isDateDouble.ToString.Substring(0, 1)))) Then
                     Return True
                 End If
                 Return False
@@ -2458,10 +2461,12 @@ Namespace Designer
                 Return
             End If
             replacement = declaration & isEnabled.ToString().ToLower(CultureInfo.InvariantCulture) & ";"
+            Dim offset As Integer = 0
             For Each match In matches
-                startIndex = match.StartIndex
-                endIndex = match.EndIndex
+                startIndex = match.StartIndex + offset
+                endIndex = match.EndIndex + offset
                 content = content.Substring(0, startIndex) & replacement & content.Substring(endIndex)
+                offset = offset + replacement.Length - (endIndex - startIndex)
                 replacement = ""
             Next
             ' The old file is deleted before the new content is written.
@@ -2478,7 +2483,7 @@ Namespace Designer
             Dim matches As New ArrayList
             position = content.IndexOf(searchText, 0, StringComparison.InvariantCulture)
             matchLength = searchText.Length
-            While position > 0
+            While position >= 0
                 Dim match As New GalvaVik.DesignerUI.CodeDocument.TextMatch(position, position + matchLength)
                 matches.Add(match)
                 position = content.IndexOf(searchText, match.EndIndex, StringComparison.InvariantCulture)
