@@ -288,7 +288,7 @@ Namespace Designer
 			End Get
             Set(ByVal value As String)
                 ApplicationNameValue = value
-                SetAppSetting(DesignerSettings.ConfigurationKey.ApplicationName, value.ToString())
+                SetAppSetting(DesignerSettings.ConfigurationKey.ApplicationName, value)
             End Set
         End Property
         Friend ApplicationNameValue As String
