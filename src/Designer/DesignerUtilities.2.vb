@@ -79,13 +79,13 @@ Partial Friend Class DesignerUtilities
             ElseIf strLower = "we" Then
                 strLower = "our"
             Else
-                ' Words ending in "es" get only an apostrophe, so "boxes" gives "boxes'". Other
+                ' Words ending in "s" get only an apostrophe, so "boxes" gives "boxes'". Other
                 ' words get "'s".
                 If strLower.EndsWith("es") Then
                     strLower = strLower & "'"
                 Else
                     If strLower.EndsWith("s") Then
-                        strLower = strLower & "'s"
+                        strLower = strLower & "'"
                     Else
                         strLower = strLower & "'s"
                     End If
@@ -366,7 +366,7 @@ Partial Friend Class DesignerUtilities
             strWork = strWork.Replace("$", " $ ")
             strWork = strWork.Replace("+", " + ")
             strWork = strWork.Replace("&", " & ")
-            strWork = strWork.Replace("?", " ")
+            strWork = strWork.Replace("?", " ? ")
             ' One Replace pass turns four spaces into two, so the loop repeats until no double
             ' space is left.
             Do While strWork.IndexOf("  ", StringComparison.InvariantCulture) >= 0
