@@ -116,10 +116,12 @@ Partial Friend Class DesignerUtilities
     ''' Passing True reads the current value without advancing it.
     ''' </summary>
     Friend Shared Function NextCallNumber(Optional ByVal bNoIncrement As Boolean = False) As Long
-        If Not bNoIncrement Then
-            CallCounter += 1
-        End If
-        Return CallCounter
+        SyncLock [SyncLock]
+            If Not bNoIncrement Then
+                CallCounter += 1
+            End If
+            Return CallCounter
+        End SyncLock
     End Function
 
     Friend Shared Function GetLogFilePath(ByVal strLogFilePath As String, ByVal strFileName As String, _
@@ -233,10 +235,10 @@ Partial Friend Class DesignerUtilities
         sScript &= "    if (document.all) {" & vbCrLf
         sScript &= "      key = window.event.keyCode;" & vbCrLf
         sScript &= "    } else {" & vbCrLf
-        sScript &= "      key = window.which;" & vbCrLf
+        sScript &= "      key = evt.which;" & vbCrLf
         sScript &= "    }" & vbCrLf
         sScript &= "    // If press enter" & vbCrLf
-        sScript &= "    if ( window.event.keyCode == 13 ) {" & vbCrLf
+        sScript &= "    if ( key == 13 ) {" & vbCrLf
         ' The form and button names become a script member path (document.form.button), so both
         ' must be valid script identifiers as rendered in the page.
         sScript = sScript & "      document." & strFormName & "." & strButtonName & ".click();" & vbCrLf
@@ -277,8 +279,11 @@ Partial Friend Class DesignerUtilities
         ' FileMode.Create truncates an existing file, so the bytes replace the whole previous
         ' content.
         Dim myFileStream As New System.IO.FileStream(FilePath, IO.FileMode.Create)
-        myFileStream.Write(bytesFileBytes, 0, bytesFileBytes.Length)
-        myFileStream.Close()
+        Try
+            myFileStream.Write(bytesFileBytes, 0, bytesFileBytes.Length)
+        Finally
+            myFileStream.Close()
+        End Try
 
         ' Both caches are cleared after the write so that later reads load the new content rather
         ' than a stale copy.
@@ -1178,7 +1183,8 @@ Partial Friend Class DesignerUtilities
             Return ButtonActionTypes.EditButton.ToString
         ElseIf ImgIconCaseInsensitive.IndexOf(Utils.StringUtils.InvariantUCase(ButtonActionTypes.ExportButton.ToString), System.StringComparison.InvariantCulture) >= 0 Then
             Return ButtonActionTypes.ExportButton.ToString
-        ElseIf ImgIconCaseInsensitive.IndexOf(Utils.StringUtils.InvariantUCase(ButtonActionTypes.NewButton.ToString), System.StringComparison.InvariantCulture) >= 0 Then
+        ElseIf ImgIconCaseInsensitive.IndexOf(Utils.StringUtils.InvariantUCase(ButtonActionTypes.NewButton.ToString), System.StringComparison.InvariantCulture) >= 0 And _
+                ImgIconCaseInsensitive.IndexOf(Utils.StringUtils.InvariantUCase(ButtonActionTypes.SaveAndNewButton.ToString), System.StringComparison.InvariantCulture) < 0 Then
             Return ButtonActionTypes.NewButton.ToString
         ElseIf ImgIconCaseInsensitive.IndexOf(Utils.StringUtils.InvariantUCase(ButtonActionTypes.OKButton.ToString), System.StringComparison.InvariantCulture) >= 0 Then
             Return ButtonActionTypes.OKButton.ToString
