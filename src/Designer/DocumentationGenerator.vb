@@ -122,6 +122,9 @@ Public Class DocumentationGenerator
 			d.Parse()
 
 		Catch ex As Exception
+			Dim errRecipient As DocumentationMessageRecipient = messageRecipient
+			If IsNothing(errRecipient) Then errRecipient = New DocumentationMessageRecipient
+			errRecipient.DisplayErrorMessage(ex.Message)
 		Finally
 			If Not IsNothing(domain) Then
 				AppDomain.Unload(domain)
