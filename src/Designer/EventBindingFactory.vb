@@ -9,9 +9,9 @@ Namespace Designer
     Public Class EventBindingFactory
 
         Public Shared Function EventReferencesThisPanel(ByVal panelName As String, ByVal evt As ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair) As Boolean
-            ' This is a prefix match on either end, so "Pager1" also matches "Pager10.PageSize".
+            ' This is a prefix match on either end that includes the dot, so "Pager1" does not match "Pager10.PageSize".
             ' Or does not short-circuit, so both StartsWith calls always run.
-            If (evt.Producer.StartsWith(panelName) Or evt.Consumer.StartsWith(panelName)) Then
+            If (evt.Producer.StartsWith(panelName & ".") Or evt.Consumer.StartsWith(panelName & ".")) Then
                 Return True
             End If
             Return False
