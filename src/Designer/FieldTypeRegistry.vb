@@ -529,6 +529,8 @@ Partial Friend Class FieldTypeRegistry
 			s = "capitalize_all"
 		ElseIf s.ToUpper(System.Globalization.CultureInfo.InvariantCulture).IndexOf("CAPITALIZE_SENTENCE", System.StringComparison.InvariantCulture) >= 0 Then
 			s = FieldTypeRegistry.CapitalizeSentenceOption
+		ElseIf s.ToUpper(System.Globalization.CultureInfo.InvariantCulture).IndexOf("TITLE", System.StringComparison.InvariantCulture) >= 0 Then
+			s = FieldTypeRegistry.TitleOption
 		ElseIf s.ToUpper(System.Globalization.CultureInfo.InvariantCulture).IndexOf("NONE", System.StringComparison.InvariantCulture) >= 0 Then
 			' NONE and unmatched text both become the empty value.
 			s = FieldTypeRegistry.EmptyValue
