@@ -343,7 +343,7 @@ Friend Class HtmlControls
             RenderAccessKeyLabel = RenderAccessKeyLabel & EncodeWithNbsp(displayStr)
         Else
             ' Make it look like the letter has been underlined
-            RenderAccessKeyLabel = RenderAccessKeyLabel & EncodeWithNbsp(displayStr.Substring(0, ch)) & "<u>" & HtmlEncodeText(displayStr.Substring(ch, 1)) & "</u>" & HtmlEncodeText(displayStr.Substring(ch + 1))
+            RenderAccessKeyLabel = RenderAccessKeyLabel & EncodeWithNbsp(displayStr.Substring(0, ch)) & "<u>" & HtmlEncodeText(displayStr.Substring(ch, 1)) & "</u>" & EncodeWithNbsp(displayStr.Substring(ch + 1))
         End If
     End Function
 
@@ -573,7 +573,7 @@ Friend Class HtmlControls
                 RenderTextArea = RenderTextArea & EncodeWithNbsp(value)
             Case controlState.DISABLED, controlState.ENABLED
                 If state = controlState.DISABLED Then extraHTML = extraHTML & DisabledStyleAttribute
-                RenderTextArea = RenderTextArea & String.Format(TextAreaTemplate, HtmlEncodeText(name), cols, rows, EncodeWithNbsp(value), extraHTML)
+                RenderTextArea = RenderTextArea & String.Format(TextAreaTemplate, HtmlEncodeText(name), cols, rows, HtmlEncodeText(value), extraHTML)
 
         End Select
         ' Focus selects the existing text, so typing replaces it.
@@ -658,7 +658,7 @@ Friend Class HtmlControls
         End If
 
         ' The first enabled button on the page, other than Cancel and Help, is the default action button
-        If (displayStr <> CancelCaption And displayStr <> HelpCaption And DefaultButtonCount = 0) AndAlso (state <> controlState.DISPLAY_ONLY And state <> controlState.DISABLED) Then
+        If (displayStr <> CancelCaption And displayStr <> HelpCaption And DefaultButtonCount = 0) AndAlso (state <> controlState.DISPLAY_ONLY And state <> controlState.DISABLED And state <> controlState.HIDDEN) Then
             DefaultButtonCount = DefaultButtonCount + 1
             imageName = imageName & "_default"
             btnType = DefaultSubmitTemplate
@@ -860,7 +860,7 @@ Friend Class HtmlControls
             imageKey = "menu_dropdown3"
         ElseIf s = GenerateMenuTitle Then
             imageKey = "menu_dropdown4"
-        ElseIf s = HelpMenuTitle Then
+        ElseIf s = RunMenuTitle Then
             imageKey = "menu_dropdown5"
         ElseIf s = ToolsMenuTitle Then
             imageKey = "menu_dropdown6"
@@ -1109,7 +1109,7 @@ Friend Class HtmlControls
 
                 ' Only the exact string "True" checks the box. Any other value, including Nothing
                 ' (turned into "False" above), puts False in the hidden field.
-                RenderCheckboxControl = RenderCheckboxControl & String.Format(CheckboxScriptTemplate, HtmlEncodeText(name), IIf(value = TrueText, "CHECKED", ""), IIf(value = TrueText, TrueText, FalseText), "{", "}", extraHTML)
+                RenderCheckboxControl = RenderCheckboxControl & String.Format(CheckboxScriptTemplate, HtmlEncodeText(name), IIf(value = TrueText, "CHECKED ", ""), IIf(value = TrueText, TrueText, FalseText), "{", "}", extraHTML)
 
         End Select
         If state = controlState.ENABLED Then RenderCheckboxControl = RenderCheckboxControl & RenderFocusScript(name, -1, False)
