@@ -86,7 +86,7 @@ Friend Class ImlString
                                     Select Case (Me._Chars(index + 4))
                                         Case "N"c, "n"c
                                             ' its a close iml tag </GEN: 
-                                            Return index
+                                            If Me._Chars(index + 2) = "G"c OrElse Me._Chars(index + 2) = "g"c Then Return index
                                     End Select
                             End Select
                     End Select
@@ -421,7 +421,7 @@ Friend Class ImlString
 #Region " Internal & Private Methods " '''''''''''''''''''''''''''''''''''''''
 
     ''' <summary> 
-    ''' Given an index, returns the number of carriage returns before that index. 
+    ''' Given an index, returns the number of line feeds before that index. 
     ''' </summary> 
     Public Function GetLineNumber(ByVal index As Integer) As Integer
         Debug.Assert(index >= 0)
@@ -463,7 +463,7 @@ Friend Class ImlString
 
 #Region " Private Data " '''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
-    Private Const _NEWLINE_CHAR As Char = Microsoft.VisualBasic.ControlChars.Cr
+    Private Const _NEWLINE_CHAR As Char = Microsoft.VisualBasic.ControlChars.Lf
 
     ' Members holding the private backing fields of the public properties 
     ' above. 
