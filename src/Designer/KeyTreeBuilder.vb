@@ -76,7 +76,7 @@ Namespace Designer
             ' marshalled through Invoke. The node is inserted before disableTree receives it.
             tree.Invoke(New InsertNodeDelegate(AddressOf Me.InsertNode), New Object() {tree.Nodes, k, node})
             tree.Invoke(New AddNodeToTreeDelegate(AddressOf Me.disableTree), New Object() {tree, node})
-            node.ExpandAll()
+            tree.Invoke(New MethodInvoker(AddressOf node.ExpandAll))
         End Sub
 
         Private Structure TreeViewItemData
