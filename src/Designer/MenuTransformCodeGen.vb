@@ -188,7 +188,7 @@ Partial Public Class MenuTransformCodeGen
                     CDF.PrintToFile(CBFLayoutFile)
                 End If
             Catch ex As Exception
-
+                Console.WriteLine(ex.Message)
             End Try
         End If
 
