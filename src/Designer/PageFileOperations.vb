@@ -302,7 +302,7 @@ Friend Class PageFileOperations
             newPageFileName = appPath & "\" & generateDirectory & "\" & newPageName & extension
             newClassFileName = appPath & "\" & generateDirectory & "\" & NameFormatter.ToClassName(newPageName) & "." & buildLanguage
             newCodeBehindFileName = appPath & "\" & generateDirectory & "\" & NameFormatter.ToFileName(newPageName) & extension & "." & buildLanguage
-            newControlsFileName = appPath & "\App_Code\" & generateDirectory & "\" & newPageName & ".controls." & buildLanguage
+            newControlsFileName = appPath & "\App_Code\" & generateDirectory & "\" & NameFormatter.ToFileName(newPageName) & ".controls." & buildLanguage
             newInterfaceFileName = appPath & "\App_Code\" & generateDirectory & "\I" & NameFormatter.ToFileName(newPageName) & "." & buildLanguage
         End If
 
@@ -840,11 +840,12 @@ Friend Class PageFileOperations
 
         Try
             ' FileShare.Read lets other readers keep the file open while it is hashed.
-            Dim fs As New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-            Dim md5Hasher As New MD5CryptoServiceProvider
-            md5Hasher.ComputeHash(fs)
-            Dim arrayHashValue As Byte() = md5Hasher.Hash
-            fs.Close()
+            Dim arrayHashValue As Byte() = Nothing
+            Using fs As New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
+                Dim md5Hasher As New MD5CryptoServiceProvider
+                md5Hasher.ComputeHash(fs)
+                arrayHashValue = md5Hasher.Hash
+            End Using
 
             Dim b As Byte
             For Each b In arrayHashValue
