@@ -58,7 +58,7 @@ Class PagePrecompiler
 		For i = 0 To infos.Length - 1 Step 1
 			curr = infos(i)
 			If TypeOf curr Is DirectoryInfo Then
-				TraverseDirectory(searchPath, CType(curr, DirectoryInfo), foundFiles, level + 1)
+				TraverseDirectory(If(level = 0, searchPath, searchPath + "/" + dir.Name), CType(curr, DirectoryInfo), foundFiles, level + 1)
 			Else
 				finfo = New FileInfo(curr.FullName)
 				If finfo.Extension = ".aspx" Then
