@@ -809,7 +809,7 @@ Namespace Designer
                 Next i
             End If
             Dim tempFieldsLayout As FieldsLayoutType = additional.FieldsLayout
-      If (Not IsNothing(tempDefaultSortOrder)) Then Me.FieldsLayout = tempFieldsLayout
+      If (Not IsNothing(tempFieldsLayout)) Then Me.FieldsLayout = tempFieldsLayout
       Dim tempFilterGroupName As String = additional.FilterGroupName
       If (Not IsNothing(tempFilterGroupName)) Then Me.FilterGroupName = tempFilterGroupName
       Dim tempHasFilter As Boolean = additional.HasFilter
@@ -1174,9 +1174,8 @@ Namespace Designer
 
     Public Function CountAboveTableFilters() As Integer
       Dim cnt As Integer = 0
-      ' Filters are counted only when HasFilter is True. In that case Filters must not be Nothing,
-      ' because its Length is read before the loop.
-      If (Me.HasFilter AndAlso Me.Filters.Length > 0) Then
+      ' Filters are counted only when HasFilter is True. A Nothing Filters array counts as none.
+      If (Me.HasFilter AndAlso Not IsNothing(Me.Filters) AndAlso Me.Filters.Length > 0) Then
         Dim filter As FilterControl
         For Each filter In Me.Filters
           If (filter.Format = FilterFormatType.AboveTable) Then
@@ -1189,8 +1188,8 @@ Namespace Designer
 
     Public Function CountAboveColumnFilters() As Integer
       Dim cnt As Integer = 0
-      ' Same rule as CountAboveTableFilters: HasFilter True requires a non-Nothing Filters array.
-      If (Me.HasFilter AndAlso Me.Filters.Length > 0) Then
+      ' Same rule as CountAboveTableFilters: a Nothing Filters array counts as none.
+      If (Me.HasFilter AndAlso Not IsNothing(Me.Filters) AndAlso Me.Filters.Length > 0) Then
         Dim filter As FilterControl
         For Each filter In Me.Filters
           If (filter.Format = FilterFormatType.AboveColumn) Then
