@@ -64,6 +64,7 @@ Partial Friend Class ProjectUpgrader
                 lNewOptionsList.AddRange(newOptions)
             End If
         Next
+        Return lNewOptionsList
     End Function
 
 
@@ -614,6 +615,8 @@ SkipCol:
                     If nChildCount > 3 Then
                         cc.AddAttribute("rowspan", (nChildCount - 2).ToString())
                     End If
+                Else
+                    Continue For
                 End If
 
                 cc.AddAttribute("class", "totals_cell")
@@ -647,8 +650,8 @@ SkipCol:
             Return
         End If
         Dim PagingSection As DataLayout = temp.GetLayoutSection(SectionNameType.TaSection)
-        Dim nChildCount As Integer = PagingSection.GetNumOfBlockInRow
         If Not PagingSection Is Nothing AndAlso Not PagingSection.Row Is Nothing Then
+            Dim nChildCount As Integer = PagingSection.GetNumOfBlockInRow
             Dim i As Integer = 0
             If PagingSection.Row.Length > 0 Then
                 Dim rc As RowControl = PagingSection.Row(i)
