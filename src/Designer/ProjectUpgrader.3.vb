@@ -219,7 +219,7 @@ Namespace Designer
                                 ' becomes "Edit.aspx?a={PK}&b={Name}". The index advances for
                                 ' every argument, so a placeholder keeps the position of its
                                 ' argument in the list.
-                                If redirectUrl.IndexOf(indexToken, StringComparison.InvariantCulture) > 0 Then
+                                If redirectUrl.IndexOf(indexToken, StringComparison.InvariantCulture) >= 0 Then
                                     redirectUrl = redirectUrl.Replace(indexToken, namedToken)
                                 End If
                                 argumentIndex += 1
