@@ -372,8 +372,9 @@ Namespace Designer
 
 		Private Function ReplaceHeaderCellClass(ByVal fileName As String, ByVal fileContentsStringBuilder As StringBuilder) As Boolean
 			'Replace the "header_cell_scrolling" to "header_cell"
+			Dim blnFileModified As Boolean = (fileContentsStringBuilder.ToString().IndexOf("header_cell_scrolling", StringComparison.InvariantCulture) >= 0)
 			fileContentsStringBuilder.Replace("header_cell_scrolling", "header_cell")
-			Return False
+			Return blnFileModified
 		End Function
 
 		Private Function FixInputIdCase(ByVal fileName As String, ByVal fileContentsStringBuilder As StringBuilder) As Boolean
@@ -415,9 +416,9 @@ Namespace Designer
 					blnFileModified = True
 				End If
 
-				If Not Me.MarkTagsSelfClosing("img", fileContentsStringBuilder) AndAlso _
-					Not Me.MarkTagsSelfClosing("meta", fileContentsStringBuilder) AndAlso _
-					Not Me.MarkTagsSelfClosing("link", fileContentsStringBuilder) AndAlso _
+				If Not Me.MarkTagsSelfClosing("img", fileContentsStringBuilder) And _
+					Not Me.MarkTagsSelfClosing("meta", fileContentsStringBuilder) And _
+					Not Me.MarkTagsSelfClosing("link", fileContentsStringBuilder) And _
 					Not Me.MarkTagsSelfClosing("br", fileContentsStringBuilder) Then
 				Else
 					blnFileModified = True
@@ -676,6 +677,7 @@ Namespace Designer
 						fileContentsStringBuilder.Append(DesignerUtilities.ToDisplayPath(fileName))
 					End If
 				Catch ex As Exception
+					Me.LogMessage("Failed to convert event bindings in " & fileName & ". Reason: " & ex.Message)
 				End Try
 			End If
 
