@@ -64,14 +64,15 @@ Namespace Designer
 				' Only an occurrence of propName= before this tag's first '>' counts, and only
 				' when a double quote follows it inside the same tag.
 				If propIndexStart > -1 AndAlso propIndexStart < tagIndexEnd Then
-					Dim quoteIndex As Integer = htmlString.IndexOf("""", propIndexStart + propName.Length + 1, StringComparison.InvariantCulture)
+					Dim quoteIndex As Integer = htmlString.IndexOf("""", propIndexStart + propName.Length + 2, StringComparison.InvariantCulture)
 					If quoteIndex > -1 AndAlso quoteIndex < tagIndexEnd Then
-						htmlTextAsStringBuilder.Remove(propIndexStart, quoteIndex - quoteIndex + 1)
+						htmlTextAsStringBuilder.Remove(propIndexStart, quoteIndex - propIndexStart + 1)
 						htmlString = htmlTextAsStringBuilder.ToString
+						tagIndexEnd = htmlString.IndexOf(">", nodeIndexStart, StringComparison.InvariantCulture)
 						propExists = True
 					End If
 				End If
-				If tagIndexEnd < -1 Then Exit While
+				If tagIndexEnd < 0 Then Exit While
 				nodeIndexStart = htmlString.IndexOf(node, tagIndexEnd, StringComparison.InvariantCulture)
 			End While
 			Return propExists
