@@ -276,9 +276,11 @@ Namespace Designer
                                         paigingControlTypeCg.RemoveAttribute("PaginationType")
                                     End If
                                 End If
-                                If tname <> "" Then
-                                    ' Hashtable.Add throws on a repeated key, so each table may
-                                    ' hold only one converted paging control.
+                                If tname <> "" AndAlso pagingHasInsideControl.ContainsKey(tname) Then
+                                    ' A table with several converted paging controls lists them
+                                    ' all, comma-separated.
+                                    pagingHasInsideControl(tname) = pagingHasInsideControl(tname) & "," & paigingName
+                                ElseIf tname <> "" Then
                                     pagingHasInsideControl.Add(tname, paigingName)
                                 End If
                             End If
@@ -308,8 +310,8 @@ Namespace Designer
                             If pagingHasInsideControl.ContainsKey(cname) = True Then
                                 prifix = pagingHasInsideControl(cname) & ","
                             End If
-                            ' When the table also had a paging control converted to a label, that
-                            ' label is listed first, e.g. "PagerLabel,Pager-TotalItems".
+                            ' When the table also had paging controls converted to labels, those
+                            ' labels are listed first, e.g. "PagerLabel,Pager-TotalItems".
                             tablecg.CreateOrUpdatePassthroughAttribute("PaginationTotalItems", prifix & pagingControlName & "-TotalItems")
                             tablecg.CreateOrUpdatePassthroughAttribute("PaginationTotalPages", pagingControlName & "-TotalPages")
                         End If
