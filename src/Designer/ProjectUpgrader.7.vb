@@ -181,7 +181,9 @@ Partial Friend Class ProjectUpgrader
       applicationSpecificFile = projectSharedDirectory & "BaseApplicationTableControl." & fileExt
       installedApplicationSpecificFile = installedSharedDirectory & "BaseApplicationTableControl." & fileExt
 
-      ' The tokens are replaced in the installed-directory file, not in the project file.
+      ' projectDirectory is the project template folder and installedSharedDirectory the open
+      ' application's, so the template file is copied into the application and its tokens are
+      ' replaced there.
       CopyFileIfExists(applicationSpecificFile, installedApplicationSpecificFile)
       ReplaceTemplateTokens(installedApplicationSpecificFile)
     End If
@@ -296,6 +298,7 @@ Partial Friend Class ProjectUpgrader
             End If
           End If
         Catch ex As Exception
+          Me.LogMessage("Failed to migrate " & layoutFile & ". Reason: " & ex.Message)
         End Try
       End If
     Next
@@ -794,14 +797,14 @@ Partial Friend Class ProjectUpgrader
     filterComment = "<!-- Search & Filter Area -->"
     paginationComment = "<!-- Pagination Area -->"
     tableTag = "<table"
-    idAttr = "id"
+    idAttr = " id="
     filterRegionId = " id=""FilterRegion"" "
     paginationRegionId = " id=""PaginationRegion"" "
     filterIndex = upperBlock.IndexOf(StringUtils.InvariantUCase(filterComment), StringComparison.InvariantCulture)
     If filterIndex >= 0 Then
       Dim filterTableIndex As Integer = upperBlock.Substring(0, filterIndex).LastIndexOf(StringUtils.InvariantUCase(tableTag), StringComparison.InvariantCulture)
       ' The id check covers everything from the table tag up to the filter comment, not only the
-      ' tag itself. Any "id" text in that span leaves the block as it is.
+      ' tag itself. Any id attribute in that span leaves the block as it is.
       If filterTableIndex >= 0 AndAlso upperBlock.IndexOf(StringUtils.InvariantUCase(idAttr), filterTableIndex, filterIndex - filterTableIndex, StringComparison.InvariantCulture) < 0 Then
         ' Inserting right after "<table" (6 characters) turns <table class="x"> into <table
         ' id="FilterRegion"  class="x">.
