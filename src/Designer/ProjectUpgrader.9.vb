@@ -76,6 +76,7 @@ Partial Friend Class ProjectUpgrader
                             ' characters.
                             rowButtons.Add(html.Substring(cellStart, cellEnd + cellEndLength - cellStart))
                             html = html.Remove(cellStart, cellEnd + cellEndLength - cellStart)
+                            itemTemplateEnd -= cellEnd + cellEndLength - cellStart
 
                             inside = True
                             ' The text after the removed cell has shifted down to cellStart, so
@@ -194,6 +195,7 @@ Partial Friend Class ProjectUpgrader
             End If
 
             While (buttonIndex > -1) And (buttonIndex < endIndex)
+                Dim lengthBefore As Integer = html.Length
                 Dim cellStart As Integer = FindMatchIndex(html, "\s*<\s*td\s*", buttonIndex, True)
                 Dim cellEnd As Integer = FindMatchIndex(html, "</\s*td\s*>\s*", buttonIndex)
                 Dim cellEndLength As Integer = FindMatchLength(html, "</\s*td\s*>\s*", buttonIndex)
@@ -202,9 +204,11 @@ Partial Friend Class ProjectUpgrader
                 Dim nameEnd As Integer = FindMatchIndex(html, """", nameStart + nameLength)
                 Dim buttonName As String = html.Substring(nameStart + nameLength, nameEnd - (nameStart + nameLength))
                 Dim closeTagIndex As Integer = FindMatchIndex(html, "</\s*GEN:BUTTON\s*", buttonIndex)
+                Dim nextButtonIndex As Integer = FindMatchIndex(html, "<\s*GEN:BUTTON\s*", buttonIndex + 1)
+                If (nextButtonIndex > -1) And (closeTagIndex > nextButtonIndex) Then closeTagIndex = -1
 
-                ' No closing tag after the button is taken to mean a self-closing element, which
-                ' is cut through "/>".
+                ' No closing tag before the next button is taken to mean a self-closing element,
+                ' which is cut through "/>".
                 If closeTagIndex < 0 Then
                     selfCloseIndex = FindMatchIndex(html, "/>", buttonIndex)
                 End If
@@ -259,13 +263,14 @@ Partial Friend Class ProjectUpgrader
 
                 ' Every matched button is removed from html, so rescanning from insertIndex never
                 ' returns one already handled.
+                endIndex -= lengthBefore - html.Length
                 buttonIndex = FindMatchIndex(html, "<\s*GEN:BUTTON\s*", insertIndex)
             End While
 
             Return insertIndex
 
         Catch ex As Exception
-
+            Return -1
         End Try
     End Function
 
@@ -274,7 +279,7 @@ Partial Friend Class ProjectUpgrader
                        ByVal startAt As Integer, _
                        Optional ByVal rightToLeft As Boolean = False) As Integer
         ' IgnoreCase is always on, so "NAME" and "Name" patterns behave alike. No match returns
-        ' -1. Any exception is swallowed and the function then returns 0.
+        ' -1. Any exception is swallowed and the function then returns -1.
         Try
             Dim result As Integer = -1
 
@@ -297,6 +302,7 @@ Partial Friend Class ProjectUpgrader
             Return result
 
         Catch ex As Exception
+            Return -1
         End Try
     End Function
 
