@@ -12,7 +12,7 @@ Namespace Designer
 
         Public ReadOnly Property BaseUrl() As String
             Get
-                Return _url
+                Return _baseUrl
             End Get
         End Property
 
