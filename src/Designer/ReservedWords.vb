@@ -192,8 +192,8 @@ Namespace Designer
 		End Sub
 
 		Public Function IsReserved(ByVal wordName As String) As Boolean
-			' This checks the final mapped, prefixed name, not the raw word.
-			If (WordList.ContainsKey(BaseClasses.Utils.StringUtils.InvariantUCase(GetFinalName(wordName)))) Then
+			' This checks the raw word, the same key the list is stored under.
+			If (WordList.ContainsKey(BaseClasses.Utils.StringUtils.InvariantUCase(wordName))) Then
 				Return True
 			End If
 			Return False
