@@ -10,7 +10,7 @@ Namespace Designer.Schema
 
 		Friend Sub New(ByVal applicationName As String, ByVal isNewApp As Boolean)
 			MyBase.New()
-			initMe(applicationName, Nothing, True)
+			initMe(applicationName, Nothing, isNewApp)
 		End Sub
 
 		Friend Sub New(ByVal applicationName As String)
