@@ -114,7 +114,7 @@ Public Class SchemaLookupTests
 
         Dim table As GalvaVik.Designer.Schema.TableDefinition2 = Load("orders")
         table.Columns(True)
-        Assert.False(table.CanViewRecords(user))
+        Assert.True(table.CanViewRecords(user))
         table.Columns(False)
         Assert.True(table.CanEditRecords(user) AndAlso table(user))
         Assert.Equal(2, table.ColumnDefinitions.Length)

@@ -36,7 +36,7 @@ Namespace Designer.Schema
         End Function
 
         ''' <summary>
-        ''' Passing True clears all four user flags, viewing included, with no database check.
+        ''' Passing True clears the other three user flags and keeps viewing on, with no database check.
         ''' Passing False sets all four back to True.
         ''' </summary>
         Friend Sub Columns(ByVal isReadOnly As Boolean)
@@ -44,7 +44,7 @@ Namespace Designer.Schema
                 Me(DefinitionDocument.DataSources.User) = False
                 Me.CanEditRecords(DefinitionDocument.DataSources.User) = False
                 Me.CanDeleteRecords(DefinitionDocument.DataSources.User) = False
-                Me.CanViewRecords(DefinitionDocument.DataSources.User) = False
+                Me.CanViewRecords(DefinitionDocument.DataSources.User) = True
             Else
                 ' This check runs before any assignment, so a refusal leaves every user flag as it
                 ' was.
