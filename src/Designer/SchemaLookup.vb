@@ -159,7 +159,8 @@ Namespace Designer
 
         Friend Shared Function VerifyConnection(ByVal dbConnection As BaseClasses.Configuration.DatabaseConnection, Optional ByRef Message As String = Nothing, Optional ByRef mdbOnly As Boolean = False) As Boolean
 
-            Dim id As String = GetDatabaseConnectionId(dbConnection)
+            Dim id As String = ""
+            If Not IsNothing(dbConnection) Then id = GetDatabaseConnectionId(dbConnection)
             Dim wasSuccessful As Boolean = False
             Dim wasNotVerified As Boolean = False
 
@@ -293,8 +294,7 @@ Namespace Designer
             Dim connectionsList As DatabaseConnectionManager
             connectionsList = New DatabaseConnectionManager
             connection = connectionsList.GetConnection(dconnection)
-            ' An unknown name passes Nothing to VerifyConnection, where building the cache key
-            ' throws instead of returning False.
+            ' An unknown name passes Nothing to VerifyConnection, which returns False.
             Return (VerifyConnection(connection, Message, False))
 
         End Function
@@ -318,7 +318,8 @@ Namespace Designer
 
 
                 Catch
-                    ' stays success = True
+                    ' a failed initialization or check means no usable connection
+                    Return False
                 Finally
                     ' Guarded because Initialize may have thrown before the source was
                     ' initialized.
@@ -592,7 +593,7 @@ Namespace Designer
                         Try
                             Dim result As Boolean = False
                             schema.Initialize()
-                            result = schema.IsEmpty()
+                            result = Not schema.IsEmpty()
                             Return result
                         Catch
                             Return False
