@@ -62,7 +62,7 @@ Class SelectOption
 		Dim valueUC As String = Value.ToUpper(System.Globalization.CultureInfo.InvariantCulture)
 
 		If multiSelect Then
-			If selectedUC.IndexOf(valueUC & ",", StringComparison.InvariantCulture) >= 0 OrElse selectedUC.IndexOf("," & valueUC, StringComparison.InvariantCulture) >= 0 OrElse selectedUC = valueUC Then
+			If ("," & selectedUC & ",").IndexOf("," & valueUC & ",", StringComparison.InvariantCulture) >= 0 Then
 				isSelected = "SELECTED"
 			End If
         Else
