@@ -141,7 +141,7 @@ Namespace Designer
                 Dim fin As String
                 startToken = inStr.IndexOf(beginToken, StringComparison.InvariantCulture)
                 endIt = inStr.IndexOf(endToken, StringComparison.InvariantCulture)
-                While (endIt >= startToken + beginToken.Length)
+                While (startToken >= 0 AndAlso endIt >= startToken + beginToken.Length)
                   If startToken > 0 Then
                     start = inStr.Substring(0, startToken)
                   Else
