@@ -87,10 +87,12 @@ Namespace Designer
 
         Private Sub RemoveEmptyParents(ByVal element As XmlElement)
             If Not element.HasChildNodes Then
-                Dim parent As XmlElement = CType(element.ParentNode, XmlElement)
-                parent.RemoveChild(element)
-                If parent.ParentNode IsNot Nothing Then
-                    RemoveEmptyParents(CType(parent.ParentNode, XmlElement))
+                Dim parent As XmlElement = TryCast(element.ParentNode, XmlElement)
+                If parent IsNot Nothing Then
+                    parent.RemoveChild(element)
+                    If parent.ParentNode IsNot Nothing Then
+                        RemoveEmptyParents(parent)
+                    End If
                 End If
             End If
         End Sub
@@ -99,6 +101,9 @@ Namespace Designer
             ' Returns Nothing when the element is null or the attribute name is null or blank.
             If Not (element Is Nothing) AndAlso Not (attributeName Is Nothing) AndAlso Not (attributeName.Trim() = "") Then
                 Dim attribute As XmlAttribute = element.Attributes(attributeName)
+                If attribute Is Nothing Then
+                    Return Nothing
+                End If
                 Return attribute.Value
             End If
             Return Nothing
