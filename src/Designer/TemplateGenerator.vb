@@ -150,7 +150,7 @@ Namespace Designer
 
             attrs = element.Attributes
             For Each attr In attrs
-                beginString.Append(" " & attr.Name & "=""""" & attr.Value & """""")
+                beginString.Append(" " & attr.Name & "=""""" & HttpUtility.HtmlEncode(attr.Value) & """""")
             Next
 
             beginString.Append(">")
