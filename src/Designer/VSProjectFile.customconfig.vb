@@ -10,7 +10,7 @@ Namespace Designer
         ''' lists under that name is taken out, so Customize adds it with its new settings.
         ''' </summary>
         Friend Sub Create(ByVal itemName As String)
-            Dim item As XmlNode = ProjectNode.SelectSingleNode("//*[@Name='" + EscapeXml(itemName) + "']")
+            Dim item As XmlNode = ProjectNode.SelectSingleNode("//*[@Name=" + XPathLiteral(itemName) + "]")
             If Not item Is Nothing AndAlso Not item.ParentNode Is Nothing Then
                 item.ParentNode.RemoveChild(item)
                 IsModified = True

@@ -133,8 +133,8 @@ Namespace Designer
         ' Determine whether the file has an item that matches the specified filename
         Friend Function HasNamedItem(ByVal as_Name As String) As Boolean
 
-            ' turn name into an xpath, and allow &apos; escape char for single quote chars
-            Dim xpath As String = "//*[@Name='" + EscapeXml(as_Name) + "']"
+            ' turn name into an xpath, quoting single quote chars as needed
+            Dim xpath As String = "//*[@Name=" + XPathLiteral(as_Name) + "]"
 
             ' find the item
             Dim item As XmlNode = ProjectNode.SelectSingleNode(xpath)
@@ -148,8 +148,8 @@ Namespace Designer
         ' Gets the xml of an item from the Project File
         Friend Function GetNamedItemXml(ByVal as_Name As String) As String
 
-            ' turn name into an xpath, and allow &apos; escape char for single quote chars
-            Dim xpath As String = "//*[@Name='" + EscapeXml(as_Name) + "']"
+            ' turn name into an xpath, quoting single quote chars as needed
+            Dim xpath As String = "//*[@Name=" + XPathLiteral(as_Name) + "]"
 
             ' find the item; if found, get its xml
             Dim item As XmlNode = ProjectNode.SelectSingleNode(xpath)
@@ -188,7 +188,7 @@ Namespace Designer
             ' children of FileItemsNode. Replace removes every case-sensitive occurrence of the
             ' folder prefix, so "C:\Web\Default.aspx" with ProjectDirectory "C:\Web" becomes
             ' "Default.aspx".
-            item = FileItemsNode.SelectSingleNode("//*[@RelPath='" + as_tmpRelPath + "']")
+            item = FileItemsNode.SelectSingleNode("//*[@RelPath=" + XPathLiteral(as_tmpRelPath) + "]")
             If item Is Nothing Then Return False
             Return True
 
@@ -280,6 +280,13 @@ Namespace Designer
             s.Replace("'", "&apos;") ' apostrophe
             Return s.ToString
 
+        End Function
+
+        ' Builds an XPath string literal for any text, using concat() when it holds both quote kinds
+        Private Function XPathLiteral(ByVal value As String) As String
+            If value.IndexOf("'") < 0 Then Return "'" + value + "'"
+            If value.IndexOf("""") < 0 Then Return """" + value + """"
+            Return "concat('" + value.Replace("'", "',""'"",'") + "')"
         End Function
 
     End Class
