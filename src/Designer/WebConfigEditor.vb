@@ -243,6 +243,7 @@ Partial Friend Class WebConfigEditor
     Friend Function GetPagesAttribute(ByVal name As String, ByVal valueName As String) As String
 
         Dim systemWebNode As XmlNode = ConfigDocument.DocumentElement.Item(SystemWebSectionName)
+        If IsNothing(systemWebNode) Then Return Nothing
         Dim pageNode As XmlNode = systemWebNode.Item("pages")
         If IsNothing(pageNode) Then
             Return Nothing
@@ -263,6 +264,7 @@ Partial Friend Class WebConfigEditor
 
         Dim node As XmlNode
         Dim systemWebNode As XmlNode = ConfigDocument.DocumentElement.Item(SystemWebSectionName)
+        If IsNothing(systemWebNode) Then Return Nothing
         Dim pageNode As XmlNode = systemWebNode.Item("pages")
         If IsNothing(pageNode) Then
             Return Nothing
@@ -418,6 +420,7 @@ Partial Friend Class WebConfigEditor
     Friend Function SetPagesAttribute(ByVal name As String, ByVal valueName As String, ByVal value As String) As Boolean
 
         Dim systemWebNode As XmlNode = ConfigDocument.DocumentElement.Item(SystemWebSectionName)
+        If IsNothing(systemWebNode) Then Return False
         Dim pageNode As XmlNode = systemWebNode.Item("pages")
         If IsNothing(pageNode) Then
             Return False
@@ -460,6 +463,7 @@ Partial Friend Class WebConfigEditor
     Friend Function SetPagesNode(ByVal name As String, ByVal newNode As XmlNode) As Boolean
 
         Dim systemWebNode As XmlNode = ConfigDocument.DocumentElement.Item(SystemWebSectionName)
+        If IsNothing(systemWebNode) Then Return False
         Dim pageNode As XmlNode = systemWebNode.Item("pages")
         If IsNothing(pageNode) Then
             Return False
