@@ -104,7 +104,7 @@ Partial Friend Class WizardHelpers
 
     ''' <summary>
     ''' Checks the folder's format, then walks every ancestor looking for an existing web or
-    ''' designer application, then recurses into each existing subfolder. The first non-empty
+    ''' designer application, then, outside edit mode, recurses into each existing subfolder. The first non-empty
     ''' message is returned, and an empty string means the folder may be used.
     ''' </summary>
     Private Shared Function ValidateApplicationFolder(ByVal folder As String, ByVal isEditMode As Boolean) As String
@@ -151,9 +151,9 @@ Partial Friend Class WizardHelpers
                 Dim folderSourceGlobalAsax As String = folderInfo.FullName & "\Source\Global.asax"
                 Dim folderAppInfo As String = folderInfo.FullName & "\AppInfo.xml"
                 Dim folderGlobalAsax As String = folderInfo.FullName & "\Global.asax"
-                ' The folder itself is tested on every pass with the same result each time. It
+                ' Outside edit mode, the folder itself is tested on every pass with the same result each time. It
                 ' only ends the loop earlier when it matches.
-                If (File.Exists(folderSourceAppInfo) AndAlso Not File.Exists(folderSourceGlobalAsax)) OrElse (File.Exists(folderAppInfo) AndAlso File.Exists(folderGlobalAsax)) Then
+                If Not isEditMode AndAlso ((File.Exists(folderSourceAppInfo) AndAlso Not File.Exists(folderSourceGlobalAsax)) OrElse (File.Exists(folderAppInfo) AndAlso File.Exists(folderGlobalAsax))) Then
                     message = "There already appears to be an GalvaVik Designer application in <dir>. "
                 End If
                 parentInfo = parentInfo.Parent
@@ -164,7 +164,7 @@ Partial Friend Class WizardHelpers
         ' subfolder repeats the ancestor walk, so large trees make this slow.
         If Directory.Exists(folder) Then
             Dim subFolders() As String = Directory.GetDirectories(folder)
-            If message = "" Then
+            If message = "" AndAlso Not isEditMode Then
                 For Each subFolder As String In subFolders
                     message = ValidateApplicationFolder(subFolder, isEditMode)
                     If message <> "" Then
@@ -1167,9 +1167,9 @@ Partial Friend Class WizardHelpers
             Dim linkButton As XmlElement = SelectGeneratedElement(rootNode, "LinkButton", "Button", nsManager)
             If linkButton IsNot Nothing Then
                 Dim cssClass As String = "button_link"
-                ' The class is read from the root node's attribute, defaulting to button_link.
+                ' The class is read from the LinkButton's attribute, defaulting to button_link.
                 ' Finding the LinkButton only decides whether the pass-through attribute is set.
-                Dim cssAttribute As XmlAttribute = rootNode.Attributes("GEN:" & StringUtils.InvariantUCase("CssClass"))
+                Dim cssAttribute As XmlAttribute = linkButton.Attributes("GEN:" & StringUtils.InvariantUCase("CssClass"))
                 If cssAttribute IsNot Nothing Then
                     cssClass = cssAttribute.InnerText
                 End If
@@ -1798,14 +1798,17 @@ Partial Friend Class WizardHelpers
         ' Quick filter. JUST use the first 100 characters to look for rtl.
         ' This is OK because of we are looking for ".class {direction: rtl;"
         ' which is standard.
-        temp = DesignerUtilities.ToDisplayPath(themeToLook).Substring(0, 100)
+        temp = DesignerUtilities.ToDisplayPath(themeToLook)
+        If temp IsNot Nothing AndAlso temp.Length > 100 Then
+            temp = temp.Substring(0, 100)
+        End If
 
         If temp Is Nothing OrElse temp.Trim = "" Then
             Return False
         End If
 
         ' Case is ignored, but exactly one space is required, so "direction:rtl;" is not found.
-        ' Text shorter than 100 characters makes the Substring above throw.
+        ' Text shorter than 100 characters is searched whole.
         If StringUtils.InvariantUCase(temp).IndexOf(StringUtils.InvariantUCase("direction: rtl;"), StringComparison.InvariantCulture) >= 0 Then
             Return True
         End If
