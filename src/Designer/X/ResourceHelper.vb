@@ -38,7 +38,7 @@ Partial Friend Class ResourceHelper
                 End Try
             Next
 
-            ReDim SupportedCultures(cultureList.Count)
+            ReDim SupportedCultures(cultureList.Count - 1)
             Dim i As Integer = 0
             ' Entries are copied in the SortedList's key order.
             For Each kvp As System.Collections.DictionaryEntry In cultureList
@@ -150,6 +150,7 @@ Partial Friend Class ResourceHelper
                 i = i + 1
             End If
         Next
+        ReDim Preserve uiCultures(i - 1)
         Return uiCultures
     End Function
 
