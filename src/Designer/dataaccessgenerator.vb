@@ -212,7 +212,7 @@ Public Class DataAccessGenerator
 				Dim recreateSqlAccessClass As Boolean = False
 				' Is the target older than its partial parent?
 				newerFiles = New ArrayList()
-				newerFiles.Add(sqlAccessFile)
+				newerFiles.Add(GetDataAccessDir() & NamingPolicy.GetTableSqlAccessBaseClassFileName(name, codeLang))
 				recreateSqlAccessClass = CommonRoutines.IsAnyPathOlder(sqlAccessFile, newerFiles)
 
 				If recreateSqlAccessClass Then
@@ -271,7 +271,7 @@ Public Class DataAccessGenerator
 				Dim recreateTableAccessClass As Boolean = False
 				' Is the target older than its partial parent?
 				newerFiles = New ArrayList()
-				newerFiles.Add(tableAccessFile)
+				newerFiles.Add(GetBusinessLayerDir() & NamingPolicy.GetTableAccessBaseClassFileName(name, codeLang))
 				recreateTableAccessClass = CommonRoutines.IsAnyPathOlder(tableAccessFile, newerFiles)
 
 				If recreateTableAccessClass Then
@@ -327,7 +327,7 @@ Public Class DataAccessGenerator
 				Dim recreateRecordClass As Boolean = False
 				' Is the target older than its partial parent?
 				newerFiles = New ArrayList()
-				newerFiles.Add(recordFile)
+				newerFiles.Add(GetBusinessLayerDir() & NamingPolicy.GetRecordBaseClassFileName(name, codeLang))
 				recreateRecordClass = CommonRoutines.IsAnyPathOlder(recordFile, newerFiles)
 				If recreateRecordClass Then
 					If shouldGenerate Then
