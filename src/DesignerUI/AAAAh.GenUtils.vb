@@ -60,7 +60,9 @@ Namespace DesignerUI
 			Try
 				' FindStringExact ignores case and matches display text, which is the column name
 				' here, so an empty saved value lands on the blank first entry.
-				itemCBox.SelectedIndex = itemCBox.FindStringExact(itemValue)
+				Dim foundIndex As Integer = itemCBox.FindStringExact(itemValue)
+				If foundIndex < 0 Then foundIndex = 0
+				itemCBox.SelectedIndex = foundIndex
 			Catch
 				itemCBox.SelectedIndex = 0
 			End Try
@@ -98,7 +100,9 @@ Namespace DesignerUI
 				' With useOldSelection off, nothing is selected after the refill.
 				If (useOldSelection) Then
 					Try
-						itemCBox.SelectedIndex = itemCBox.FindStringExact(itemValue)
+						Dim foundIndex As Integer = itemCBox.FindStringExact(itemValue)
+						If foundIndex < 0 Then foundIndex = 0
+						itemCBox.SelectedIndex = foundIndex
 					Catch
 						itemCBox.SelectedIndex = 0
 					End Try
