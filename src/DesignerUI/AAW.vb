@@ -231,6 +231,9 @@ Partial Friend Class PageDesignerPanel
 
     Friend Sub LoadPage(ByVal info As PageConfiguratorControl.PanelInfo, ByVal pageDef As GalvaVik.Designer.PageDefinition, ByVal componentDef As ComponentDefinitions.ComponentDefinition, Optional ByVal valueTable As System.Collections.Hashtable = Nothing, Optional ByVal goToAttributeTab As Boolean = False)
         PageField = pageDef
+        If valueTable IsNot Nothing Then
+            ValueTableField = valueTable
+        End If
         Me.LoadControlsInit(info, Nothing, goToAttributeTab)
     End Sub
 
