@@ -61,12 +61,14 @@ Partial Friend Class AddPanelWizardDialog
     ' It shows the dialog as modal.
     '----------------------------------------------------------------
     Friend Shared Sub ShowWizard(ByVal curTreeView As ProjectTreeView, ByVal compDef As ComponentDefinition, ByVal panelPosition As AddPanelWizardDialog.InsertPanelPosition, ByVal pnlName As String)
-        Dim wizardDlg As New AddPanelWizardDialog(curTreeView, compDef, panelPosition, pnlName)
-        wizardDlg.ShowDialog()
+        Dim result As System.Windows.Forms.DialogResult
+        Using wizardDlg As New AddPanelWizardDialog(curTreeView, compDef, panelPosition, pnlName)
+            result = wizardDlg.ShowDialog()
+        End Using
         ' A panel added shows in the page anew once the wizard has closed: while it is open the main
         ' window is disabled, and the page editor would leave its commands (Properties) off.
         Dim pageNode As TypedTreeNode = TryCast(curTreeView.SelectedNode, TypedTreeNode)
-        If wizardDlg.DialogResult = System.Windows.Forms.DialogResult.OK AndAlso Not IsNothing(pageNode) Then ContextManager.SetDesignerTreeNodeSelected(pageNode, True)
+        If result = System.Windows.Forms.DialogResult.OK AndAlso Not IsNothing(pageNode) Then ContextManager.SetDesignerTreeNodeSelected(pageNode, True)
     End Sub
 
 #End Region
