@@ -248,6 +248,7 @@ Namespace DesignerUI
                 End If  ' If Mode = EditModeEnum.NewObject Then ... Else ...
 
             Catch e As Exception
+                DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", e.Message)
             End Try
         End Sub
 #End Region
@@ -894,11 +895,13 @@ Namespace DesignerUI
         End Sub
 
         Public Overrides Sub JumpToStep(ByVal stepToJumpTo As BaseStep)
+            Dim lockTaken As Boolean = False
             Try
 
                 ' TryEnter does not wait. If another thread holds the lock, the jump is skipped
                 ' without a message.
-                If Monitor.TryEnter(Me) Then
+                lockTaken = Monitor.TryEnter(Me)
+                If lockTaken Then
                     ' Leaving any step but the introduction requires an existing application
                     ' directory. The one exception is the info step in new-application mode, where
                     ' the directory may not exist yet.
@@ -938,7 +941,9 @@ Namespace DesignerUI
                 DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", e.Message)
                 Me.Enabled = True
             Finally
-                Monitor.Exit(Me)
+                If lockTaken Then
+                    Monitor.Exit(Me)
+                End If
             End Try
         End Sub
 
