@@ -140,26 +140,27 @@ Namespace DesignerUI
         End Function
 
         Friend Shared Function AppDirectoryLabel(ByVal AppFolder As String, ByVal description As String) As String
-            Dim MyDirectoryBrowser As New FolderBrowserDialog
-            MyDirectoryBrowser.ShowNewFolderButton = True
+            Using MyDirectoryBrowser As New FolderBrowserDialog
+                MyDirectoryBrowser.ShowNewFolderButton = True
 
-            ' Try to let the directory browser start with existing app folder
-            If Not Directory.Exists(AppFolder) Then
-                Dim LastSlash As Integer = AppFolder.LastIndexOf("\", StringComparison.InvariantCulture)
-                If LastSlash >= 0 Then
-                    AppFolder = AppFolder.Substring(0, LastSlash)
+                ' Try to let the directory browser start with existing app folder
+                If Not Directory.Exists(AppFolder) Then
+                    Dim LastSlash As Integer = AppFolder.LastIndexOf("\", StringComparison.InvariantCulture)
+                    If LastSlash >= 0 Then
+                        AppFolder = AppFolder.Substring(0, LastSlash)
+                    End If
                 End If
-            End If
 
-            MyDirectoryBrowser.SelectedPath = AppFolder
-            MyDirectoryBrowser.Description = description
-            Dim result As DialogResult = MyDirectoryBrowser.ShowDialog()
-            If (result = DialogResult.OK) Then
-                Return MyDirectoryBrowser.SelectedPath
-            Else
-                ' Cancelling the dialog returns Nothing, so callers must keep their old path.
-                Return Nothing
-            End If
+                MyDirectoryBrowser.SelectedPath = AppFolder
+                MyDirectoryBrowser.Description = description
+                Dim result As DialogResult = MyDirectoryBrowser.ShowDialog()
+                If (result = DialogResult.OK) Then
+                    Return MyDirectoryBrowser.SelectedPath
+                Else
+                    ' Cancelling the dialog returns Nothing, so callers must keep their old path.
+                    Return Nothing
+                End If
+            End Using
         End Function
 
         Private Sub OnVirtualDirectoryTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAppVirtualDirectory.TextChanged
