@@ -484,10 +484,10 @@ Partial Public Class ApplicationInfoStep
 
         If translationRequired Then
             ' A missing translation replaces the whole author row with this notice.
-            If languageCode2 <> "" OrElse Not uiCulture.ToUpper.StartsWith("en") Then
+            If languageCode2 <> "" OrElse Not uiCulture.ToUpper.StartsWith("EN") Then
                 authorRow = "Requires translation from English."
             Else
-                translationSuggested = uiCulture.ToUpper <> "en" AndAlso uiCulture.ToUpper <> "en-us"
+                translationSuggested = uiCulture.ToUpper <> "EN" AndAlso uiCulture.ToUpper <> "EN-US"
             End If
         End If
 
@@ -1281,6 +1281,7 @@ Partial Public Class ApplicationInfoStep
             ResxManager.Instance.SelectedLanguages = Nothing
             Me.ShouldValidate = True
         End If
+        selectLangDialog.Dispose()
 
     End Sub
 
