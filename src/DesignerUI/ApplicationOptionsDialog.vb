@@ -86,9 +86,9 @@ Namespace DesignerUI
         Private Function IsValidAppName(ByVal value As String) As Boolean
             If DesignerContext.IsReservedFolder(value, False) Or _
                     DesignerContext.IsStandardFolder(value, False) Then
-                Return True
+                Return False
             End If
-            Return False
+            Return True
         End Function
 
         Private Function IsValidRecordPageLocatoin(ByVal value As String) As Boolean
