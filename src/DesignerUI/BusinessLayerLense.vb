@@ -227,9 +227,9 @@ Namespace DesignerUI
               BusinessLayerNode.Nodes.Add(Node)
               Node.Collapse()
               If hasPrimaryKey Then
-                allClassesFound = allClassesFound Or isBusinessLayerBuilt(NodeTypes.DAQueryTableClassWithPK, CurrentTableName)
+                allClassesFound = allClassesFound AndAlso isBusinessLayerBuilt(NodeTypes.DAQueryTableClassWithPK, VirtualTableName)
               Else
-                allClassesFound = allClassesFound Or isBusinessLayerBuilt(NodeTypes.DAQueryTableClassWithoutPK, CurrentTableName)
+                allClassesFound = allClassesFound AndAlso isBusinessLayerBuilt(NodeTypes.DAQueryTableClassWithoutPK, VirtualTableName)
               End If
               If allClassesFound Then
                 ' Virtual tables are shown under the Queries folder type.
