@@ -191,7 +191,9 @@ Partial Public Class ButtonStep
         Dim buttonImagePath As String
         For Each buttonImagePath In buttonImagePaths
             If IO.Path.GetFileNameWithoutExtension(StringUtils.InvariantUCase(buttonImagePath)).EndsWith(StringUtils.InvariantUCase(buttonType)) Then
+                Dim previousImage As Image = button.Image
                 button.Image = Image.FromFile(buttonImagePath)
+                If previousImage IsNot Nothing Then previousImage.Dispose()
                 button.Size = (button.Image.Size)
             End If
         Next
@@ -463,9 +465,8 @@ Partial Public Class ButtonStep
 
     End Sub
     Private Sub cbxOKButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbxOKButton.CheckedChanged
-        ' This handler does not test _supressButtonSelectionEvents, so it also runs while
-        ' InitializeButtonSelections checks the OK box.
-        If cbxOKButton.Checked _
+        If Not _supressButtonSelectionEvents _
+            AndAlso cbxOKButton.Checked _
             AndAlso PageBuilderWizardDialog.Instance.record.ButtonCreationRequiresPanelRebuild(Designer.PanelTemplate.ButtonActionTypes.OKButton) _
             AndAlso Not PageBuilderWizardDialog.Instance.OKToRebuildPanel("button") Then
             cbxOKButton.Checked = False
