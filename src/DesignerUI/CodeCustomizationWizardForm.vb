@@ -52,6 +52,7 @@ Partial Friend Class CodeCustomizationWizardForm
     '	dialog has loaded, initialize the mshtml control to display instructions
     '------------------------------------------------------------------------
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.OnLoad(e)
         SetupTemplateProperties()
 
         LoadTree()
