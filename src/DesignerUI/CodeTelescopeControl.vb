@@ -609,6 +609,7 @@ Partial Friend Class CodeTelescopeControl
         Dim languageTag As String = "csharp"
         If GalvaVik.Designer.DesignerContext.GetCodeLanguage() = CodeLanguage.CSharp Then
             Dim signatures As XmlNodeList = GetSignatureNodes(xmlFilePath, languageTag)
+            If Information.IsNothing(signatures) Then Return ""
             For Each signature As XmlNode In signatures
                 ' In VB, Nothing compares equal to "", so a typeName of Nothing also takes the
                 ' first signature.
@@ -644,6 +645,7 @@ Partial Friend Class CodeTelescopeControl
             languageTag = "csharp"
         End If
         Dim signatures As XmlNodeList = GetSignatureNodes(xmlFilePath, languageTag)
+        If Information.IsNothing(signatures) Then Return ""
         Dim signature As XmlNode
         Dim signatureCount As Integer = CountSignatures(xmlFilePath, languageTag)
         For Each signature In signatures
