@@ -416,7 +416,7 @@ Namespace DesignerUI
                strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "Record" & strFileSuffix
             Case DesignerCatalog.NodeTypes.DAQueryTableClassWithPK, DesignerCatalog.NodeTypes.DAQueryTableClassWithoutPK
                strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "Query" & strFileSuffix
-            Case DesignerCatalog.NodeTypes.DAQueryRecordClassWithPK
+            Case DesignerCatalog.NodeTypes.DAQueryRecordClassWithPK, DesignerCatalog.NodeTypes.DAQueryRecordClassWithoutPK
                strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "Record" & strFileSuffix
          End Select
 
@@ -570,10 +570,14 @@ Namespace DesignerUI
 
       Private Function mySelectNode(ByVal tree As System.Windows.Forms.TreeView, ByVal nodeName As DesignerCatalog.DesignerTreeNode) As Boolean
 
-         ' TopNode is the first visible node, not necessarily the root, so only that node and its
-         ' descendants are searched. On an empty tree it is Nothing and the result is False.
+         ' Every root node and its descendants are searched. On an empty tree nothing is found
+         ' and the result is False.
          ' Nothing gets selected; this only tests whether the text is present.
-         Dim n As DesignerCatalog.DesignerTreeNode = NodeTreeBase.FindNodeByExactText(tree.TopNode, nodeName.Text)
+         Dim n As DesignerCatalog.DesignerTreeNode = Nothing
+         For Each root As DesignerCatalog.DesignerTreeNode In tree.Nodes
+            n = NodeTreeBase.FindNodeByExactText(root, nodeName.Text)
+            If Not IsNothing(n) Then Exit For
+         Next
          If IsNothing(n) Then
             Return False
          End If
