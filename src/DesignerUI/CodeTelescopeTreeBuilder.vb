@@ -798,7 +798,7 @@ Namespace DesignerUI
             For i = 0 To LayoutIndices.Length - 1
                 If StringUtils.InvariantUCase(LayoutIndices(i)).Equals(StringUtils.InvariantUCase(iconName)) Then
                     Dim index As Integer
-                    index = CInt(System.Enum.Parse(GetType(NodeTreeBase.IconIndices), iconName))
+                    index = CInt(System.Enum.Parse(GetType(NodeTreeBase.IconIndices), LayoutIndices(i)))
                     Return index
                 End If
             Next
