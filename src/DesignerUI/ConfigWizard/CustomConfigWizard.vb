@@ -344,10 +344,10 @@ Partial Friend Class CustomConfigWizard
                     Else 'This section handles all other substitution parameters, except the TableName and Fieldname
 
                         If StringUtils.InvariantUCase(key.Name).IndexOf(StringUtils.InvariantUCase("TABLE")) >= 0 Then
-                            substitutionValue2 = BaseClasses.Data.TableDefinition.GetVbName(substitutionValue2)
+                            substitutionValue2 = BaseClasses.Data.TableDefinition.GetVbName(CType(parameterSubsHash(key), String))
 
                         ElseIf StringUtils.InvariantUCase(key.Name).IndexOf(StringUtils.InvariantUCase("FIELD")) >= 0 Then
-                            substitutionValue2 = BaseClasses.Data.BaseColumn.GetVbName(substitutionValue2)
+                            substitutionValue2 = BaseClasses.Data.BaseColumn.GetVbName(CType(parameterSubsHash(key), String))
 
                         ElseIf key.Type = "ResourceValue" Then
 
@@ -373,13 +373,17 @@ Partial Friend Class CustomConfigWizard
                                 If Not isEverything Then
                                     Dim closeString As String = ""
                                     Dim openString As String = ""
+                                    Dim quoteEscape As String = ""
                                     If (DesignerContext.GetCodeLanguage() = Management.CodeLanguage.VB) Then
                                         closeString = " & "
                                         openString = " vbCrLf "
+                                        quoteEscape = """"""
                                     Else
                                         closeString = " + "
                                         openString = "System.Environment.NewLine"
+                                        quoteEscape = "\"""
                                     End If
+                                    substitutionValue2 = substitutionValue2.Replace("""", quoteEscape)
 
                                     ' Turns a multi-line value into a code expression. In VB, A
                                     ' and B on two lines become "A" & vbCrLf & "B". In C#, the
