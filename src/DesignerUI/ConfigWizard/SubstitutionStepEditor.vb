@@ -129,6 +129,7 @@ Partial Class SubstitutionStepEditor
 		Catch ex As Exception
 			ex = New Exception("Error initializing resource list for application " & GalvaVik.Designer.DesignerContext.GetApplicationShortName(), ex)
 			GalvaVik.Designer.DesignerUtilities.LogCaughtException(ex, "", "CustomConfigParameterSubstitutionStep.GetResourceList()", EventLogEntryType.Warning)
+			_resourceList = Nothing
 		End Try
 	End Function
 
