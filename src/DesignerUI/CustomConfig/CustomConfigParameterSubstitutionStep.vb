@@ -620,7 +620,7 @@ Namespace DesignerUI.CustomConfig
 
             ' A default that is a known resource key selects that resource; anything else is shown
             ' as custom text.
-            If resources.Contains(defaultValue) Then
+            If defaultValue IsNot Nothing AndAlso resources.Contains(defaultValue) Then
                 Me.RadioButton1.Checked = True
                 Me.cmbResourceList.Enabled = True
                 ShowResourceKey(defaultValue)
@@ -662,9 +662,9 @@ Namespace DesignerUI.CustomConfig
 
             If Not IsNothing(fi) AndAlso fi.Exists Then
                 selectedFileName = fi.FullName
-                ' Substring(1) strips the leading dot, so "Tools.dll" gives "DLL". A DLL is shown
+                ' TrimStart strips the leading dot, so "Tools.dll" gives "DLL". A DLL is shown
                 ' together with its copy target in the application's bin folder.
-                If InvariantUCase(fi.Extension.Substring(1)) = "DLL" Then
+                If InvariantUCase(fi.Extension.TrimStart("."c)) = "DLL" Then
                     destinationFileName = ApplicationFunctions.GetApplicationDirectory() + "\bin\" + fi.Name
                 End If
             End If
@@ -1677,7 +1677,7 @@ Namespace DesignerUI.CustomConfig
             Me.lblSelectedFile.Visible = True
             Me.lblSelectedFile.Text = fi.FullName
             _currentCustomConfig.SelectedFiles2(cs.NameParam) = fi
-            Select Case InvariantUCase(fi.Extension.Substring(1))
+            Select Case InvariantUCase(fi.Extension.TrimStart("."c))
                 Case "DLL"
                     ' Drops the four characters of ".dll": "Report.dll" gives "Report".
                     Me.lblSelectedFile.Tag = fi.Name.Substring(0, fi.Name.Length - 4)
@@ -1699,7 +1699,7 @@ Namespace DesignerUI.CustomConfig
                     End If
             End Select
 
-            If InvariantUCase(fi.Extension.Substring(1)) = "DLL" Then
+            If InvariantUCase(fi.Extension.TrimStart("."c)) = "DLL" Then
                 ' The copy target is the bin folder under the application path.
                 Dim toLocation As String = migBase + "\bin\" + fi.Name
                 Me.Label3.Visible = True
