@@ -269,9 +269,9 @@ Namespace DesignerUI.CustomConfig
             While (de.MoveNext())
                 Dim file As FileInfo = CType(de.Value, FileInfo)
                 Dim ext As String = file.Extension
-                ' Extension includes the leading dot, which is stripped here. Every selected file
-                ' must therefore have an extension; on an empty extension Substring(1) throws.
-                ext = ext.Substring(1)
+                ' Extension includes the leading dot, which is stripped here. A file without an
+                ' extension keeps an empty string and is skipped below.
+                If ext.Length > 0 Then ext = ext.Substring(1)
 
                 Dim extension As String = StringUtils.InvariantUCase(ext)
                 ' Only DLLs are handled. For .NET Framework 2.0 applications they are only copied
@@ -318,6 +318,7 @@ Namespace DesignerUI.CustomConfig
                 Return True
 
             Catch e As Exception
+                MessageBox.Show(e.Message, "Configuration Wizard", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try
 
@@ -427,7 +428,7 @@ Namespace DesignerUI.CustomConfig
                 End If
 
             Catch e1 As Exception
-
+                MessageBox.Show(e1.Message, "Configuration Wizard", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
                 EndEdit()
             End Try
@@ -707,9 +708,9 @@ Namespace DesignerUI.CustomConfig
                             End If
                             substitutedContent = ApplicationFunctions.GetColumnCodeName(tableDef, substitutionVarInfo.SubstitutionValue)
                         ElseIf StringUtils.InvariantUCase(nameHashKey.Name).IndexOf(StringUtils.InvariantUCase("TABLE")) >= 0 Then
-                            substitutedContent = BaseClasses.Data.TableDefinition.GetVbName(substitutedContent)
+                            substitutedContent = BaseClasses.Data.TableDefinition.GetVbName(CStr(substitutions.Item(nameHashKey)))
                         ElseIf StringUtils.InvariantUCase(nameHashKey.Name).IndexOf(StringUtils.InvariantUCase("FIELD")) >= 0 Then
-                            substitutedContent = BaseClasses.Data.BaseColumn.GetVbName(substitutedContent)
+                            substitutedContent = BaseClasses.Data.BaseColumn.GetVbName(CStr(substitutions.Item(nameHashKey)))
                         ElseIf nameHashKey.Type = "ResourceValue" Then
                             'More checking is being done here for ResourceValue type of NameHashKey
 
@@ -741,6 +742,8 @@ Namespace DesignerUI.CustomConfig
                                 Dim QT As String = """"
                                 Dim replaceRtn As String = QT + concatenationString + returnString + concatenationString + QT
                                 Dim quoteQuoteStr As String = """"""
+                                If ApplicationFunctions.GetApplicationCodeLanguage() <> Management.CodeLanguage.VB Then quoteQuoteStr = "\"""
+                                substitutedContent = substitutedContent.Replace(QT, quoteQuoteStr)
                                 substitutedContent = substitutedContent.Replace(vbCrLf, replaceRtn)
                                 substitutedContent = """" + substitutedContent + """"
                             End If
