@@ -32,8 +32,8 @@ Namespace DesignerUI
 
             AddHandler LoadSteps, AddressOf Me.OnLoadSteps
 
-            ' JumpToSelectedStep reads this value, so the wizard opens on the tables step.
-            _startingStepName = TablesStepName
+            ' JumpToSelectedStep reads this value, so the wizard opens on the step the caller asked for.
+            _startingStepName = startingStepName
 
             'We save current object to help when user jump to fields step.
             PageBuilderWizardDialog.Instance.QueryName = qryName
@@ -155,8 +155,8 @@ Namespace DesignerUI
             ' The query step ends the chain: it gets no next step and shows Finish.
             If Not IsNothing(lastStep) Then
                 lastStep.NextStep = ""
+                lastStep.IsFinish = True
             End If
-            lastStep.IsFinish = True
 
             If Me.IsEditMode Then
                 Me.EnableAllSteps()
