@@ -388,9 +388,10 @@ Namespace DesignerUI
             ' The preview is rebuilt from the raw fragments only when nothing has marked it
             ' updated, when no customization has been recorded yet, or when the customization file
             ' changed. Otherwise the text already in the preview is kept.
-            If _codeUpdated = False OrElse _
+            If CustomizationWizardDialog.Instance.Customization IsNot Nothing AndAlso _
+                (_codeUpdated = False OrElse _
                 _customizationName = "" OrElse _
-                CustomizationWizardDialog.Instance.Customization.FilePath <> _customizationName Then
+                CustomizationWizardDialog.Instance.Customization.FilePath <> _customizationName) Then
                 Dim customizationCode As String = _
                     CustomizationWizardDialog.CollectCodeFragments(CustomizationWizardDialog.Instance.Customization, False)
 
@@ -398,10 +399,10 @@ Namespace DesignerUI
                 _customizationName = CustomizationWizardDialog.Instance.Customization.FilePath
             End If
 
-            ' This compares against every substitution in the customization, not only the ones
-            ' listed for the current framework. Finish stays off until that many bindings exist.
-            If CustomizationWizardDialog.Instance.Customization.Substitutions.Count > 0 AndAlso _
-                SubstitutionBindings.Count < CustomizationWizardDialog.Instance.Customization.Substitutions.Count Then
+            ' This compares against the variables listed for the current framework. Finish stays
+            ' off until that many bindings exist.
+            If Me.lstSubstitutions.Items.Count > 0 AndAlso _
+                SubstitutionBindings.Count < Me.lstSubstitutions.Items.Count Then
                 EnableFinishStep(False)
             Else
                 EnableFinishStep(True)
@@ -1098,9 +1099,9 @@ Namespace DesignerUI
                 RemoveFromSubstitution(li.Value)
             End If
 
-            ' Finish stays disabled until there are at least as many bindings as substitutions in
-            ' the customization.
-            If Me.SubstitutionBindings.Count < CustomizationWizardDialog.Instance.Customization.Substitutions.Count Then
+            ' Finish stays disabled until there are at least as many bindings as listed
+            ' variables.
+            If Me.SubstitutionBindings.Count < Me.lstSubstitutions.Items.Count Then
                 EnableFinishStep(False)
             Else
                 EnableFinishStep(True)
@@ -1631,7 +1632,7 @@ Namespace DesignerUI
         ''' <summary>
         ''' Maps a variable name, taken from the list item value, to its
         ''' SubstitutionVariableInformation. Its count is compared against the number of
-        ''' substitutions to enable Finish.
+        ''' listed variables to enable Finish.
         ''' </summary>
         Private _substitutionBindings As Hashtable
         Private _recordTableControlClassName As ComponentAttributeGroup
@@ -1678,12 +1679,14 @@ Namespace DesignerUI
                     _currentCustomization.SelectedFileTypes.Add(selectedFileName, selectedFileType)
                 End If
 
-                ' Only DLLs rewrite the label, to "path", a blank line, "will be copied to", a
-                ' blank line, then the bin path. The binding below reads this label text as its
-                ' value.
+                ' DLLs rewrite the label to "path", a blank line, "will be copied to", a blank
+                ' line, then the bin path. Other files set it to the path. The binding below reads
+                ' this label text as its value.
                 If StringUtils.InvariantUCase(extension).Equals(StringUtils.InvariantUCase("DLL")) Then
                     Dim newLine As String = vbCrLf & vbCrLf
                     Me.lblBrowsedFileInfo.Text = selectedFileName & newLine & lblBrowseFileText & newLine & customFile
+                Else
+                    Me.lblBrowsedFileInfo.Text = selectedFileName
                 End If
                 ' The button's text matches btnBrowse, so the binding takes the label text.
                 UpdateSubsitutionBindings(btnBrowse, GetCurrentSubstitution())
