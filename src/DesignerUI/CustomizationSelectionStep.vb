@@ -236,6 +236,8 @@ Partial Public Class CustomizationSelectionStep
             tvCustomizationTree.SelectedNode = tvCustomizationTree.Nodes(0).Nodes(0)
             SyntaxBoxControl1.Visible() = True
             CustomizationWizardDialog.Instance.CurrentWizard.NextEnabled = True
+        ElseIf selNodeSet Then
+            ' The restored selection has already filled the description and preview through AfterSelect.
         Else
             ' A message node has no Tag, so selecting it takes the cleared-state branch in
             ' AfterSelect.
@@ -342,6 +344,7 @@ Partial Public Class CustomizationSelectionStep
     ''' populate.
     ''' </summary>
     Private Sub CreateImageList()
+        If Not Me._imageList Is Nothing Then Me._imageList.Dispose()
         Me._imageList = New ImageList
         If (GalvaVik.Designer.DesignerSettings.Current.CodeLanguage = CodeLanguage.CSharp) Then
             _imageList.Images.Add(GalvaVik.DesignerUI.Main.MainForm.LoadImageResource("folder_cs.gif"))
@@ -415,17 +418,21 @@ Partial Public Class CustomizationSelectionStep
                 SyntaxDocument1.Text = CustomizationWizardDialog.CollectCodeFragments(docCustomization, False)
                 SyntaxBoxControl1.Visible = True
                 SyntaxBoxControl.ScrollIntoView(0)
+                If Not Me._noCodeLabel Is Nothing Then
+                    _noCodeLabel.Visible = False
+                End If
 
             Else
                 SyntaxDocument1.Text = ""
                 SyntaxBoxControl1.Visible = False
-                _noCodeLabel = New System.Windows.Forms.Label
+                If _noCodeLabel Is Nothing Then _noCodeLabel = New System.Windows.Forms.Label
                 _noCodeLabel.Size = New System.Drawing.Size(500, 200)
                 _noCodeLabel.Text = "(This customization contains a description of how to " & _
                                     Chr(13) & Chr(10) & _
                                     "effect the desired behavior, but no actual code.)"
                 _noCodeLabel.Location = New Point(40, 40)
                 tabpagePreview.Controls.Add(_noCodeLabel)
+                _noCodeLabel.Visible = True
 
             End If
             CustomizationWizardDialog.Instance.Customization = docCustomization
