@@ -323,6 +323,7 @@ Partial Public Class CustomizationWizard
                 CustomizationWizardDialog.Instance.Close()
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Unable to Insert", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             EndEdit()
         End Try
@@ -724,7 +725,7 @@ Partial Public Class CustomizationWizard
         End Select
 
         If parsedFile.IsMethodDefined(className, methodName) Then
-            inserted = CustomizationWizard.InsertCodeAtMethodEnd(parsedFile, className, className, customization, isPageClassCustomization)
+            inserted = CustomizationWizard.InsertCodeAtMethodEnd(parsedFile, className, methodName, customization, isPageClassCustomization)
         Else
             ' No constructor exists yet, so a new one is built around the code and placed at the
             ' start of the class.
@@ -747,7 +748,7 @@ Partial Public Class CustomizationWizard
                 code.Append(vbCrLf & PUBLIC_CONST & " " & className & OPEN_CLOSE_PAREN)
                 code.Append(vbCrLf & OPEN_CURLY_BRACKET & customization & CLOSE_CURLY_BRACKET)
             Case CodeLanguage.VB
-                code.Append(vbCrLf & "Public Sub " & className & OPEN_CLOSE_PAREN)
+                code.Append(vbCrLf & "Public Sub New" & OPEN_CLOSE_PAREN)
                 code.Append(vbCrLf & customization & "End Sub")
         End Select
         Return code.ToString()
@@ -805,7 +806,7 @@ Partial Public Class CustomizationWizard
         End Select
 
         If parsedFile.IsMethodDefined(className, methodName) Then
-            inserted = CustomizationWizard.InsertCodeAtMethodEnd(parsedFile, className, className, customization, isPageClassCustomization)
+            inserted = CustomizationWizard.InsertCodeAtMethodEnd(parsedFile, className, methodName, customization, isPageClassCustomization)
         Else
             inserted = CustomizationWizard.InsertCodeAtClassBeginning(parsedFile, className, GetConstructorCode(className, customization), isPageClassCustomization)
         End If
@@ -1001,7 +1002,7 @@ Partial Public Class CustomizationWizard
 
         inserted = False
         If parsedFile.IsMethodDefined(className, methodName) Then
-            inserted = CustomizationWizard.InsertCodeAtMethodEnd(parsedFile, className, className, customization, False)
+            inserted = CustomizationWizard.InsertCodeAtMethodEnd(parsedFile, className, methodName, customization, False)
         Else
             inserted = CustomizationWizard.InsertCodeAtClassBeginning(parsedFile, className, GetConstructorCode(className, customization), False)
         End If
@@ -1383,7 +1384,7 @@ Partial Public Class CustomizationWizard
                 Dim substitutionVariable As SubstitutionVariableInformation
                 substitutionVariable = CType(_parameterSubsitutionStep.SubstitutionBindings(customizationSubstitution.NameParam), SubstitutionVariableInformation)
 
-                If Not IsNothing(connection) Then
+                If Not IsNothing(substitutionVariable) Then
                     connection = substitutionVariable.Connection
                 End If
 
