@@ -278,7 +278,7 @@ Public Class DatabaseLayerLense
             ' Text is compared case-insensitively. Type match is an alternative. NodeTypes.Invalid
             ' is the default and only matches a node of that type. When several classes match,
             ' each one takes the selection in turn, so the last match wins.
-            If (Not IsNothing(nodeTextToSelect) AndAlso StringUtils.InvariantUCase(nodeTextToSelect).Equals(StringUtils.InvariantUCase(node.Text)) OrElse _
+            If Not IsNothing(node.TreeView) AndAlso (Not IsNothing(nodeTextToSelect) AndAlso StringUtils.InvariantUCase(nodeTextToSelect).Equals(StringUtils.InvariantUCase(node.Text)) OrElse _
                 (Not IsNothing(nodeTypeToSelect) AndAlso node.Type = nodeTypeToSelect)) Then
                 ' node.TreeView is only set once the node is in a tree. parentNode.Parent must
                 ' exist for the expand below. Here it is the Tables, Views or Custom Queries
