@@ -180,7 +180,7 @@ Partial Public Class DatabaseTableSelection
                     ' candidates for selection.
                     selectedSomething = shouldSelectServer
                 End If
-                Dim dbConns As BaseClasses.Configuration.DatabaseConnection() = BuilderUtils.GetAllDatabases(entry, False)
+                Dim dbConns As BaseClasses.Configuration.DatabaseConnection() = BuilderUtils.GetAllDatabases(entry, cbxShowSystemDbs.Checked)
                 For Each dbConn As BaseClasses.Configuration.DatabaseConnection In dbConns
                     Dim dbNode As System.Windows.Forms.TreeNode = Nothing
                     If Not serverNode Is Nothing Then
