@@ -64,6 +64,7 @@ Friend Partial Class DesignWorkspace
     ''' </summary>
     Friend Overloads Shared Sub SetTabIcon(ByRef theTab As Crownwood.DotNetMagic.Controls.TabPage, ByVal strFilePath As String, ByVal nType As Integer)
         Dim theBitmap As Bitmap = Nothing
+        Dim hIcon As IntPtr = IntPtr.Zero
 
         Try
             Dim theImage As System.Drawing.Image
@@ -72,7 +73,10 @@ Friend Partial Class DesignWorkspace
             theBitmap = New Bitmap(theImage)
             ' GetHicon makes a separate icon handle, so the bitmap can be disposed in Finally once
             ' the icon exists.
-            theTab.Icon = System.Drawing.Icon.FromHandle(theBitmap.GetHicon())
+            hIcon = theBitmap.GetHicon()
+            Using tempIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                theTab.Icon = CType(tempIcon.Clone(), System.Drawing.Icon)
+            End Using
 
         Catch ex As System.Exception
             theTab.Icon = Nothing
@@ -83,9 +87,16 @@ Friend Partial Class DesignWorkspace
                 theBitmap.Dispose()
             End If
             theBitmap = Nothing
+            If hIcon <> IntPtr.Zero Then
+                DestroyIcon(hIcon)
+            End If
         End Try
 
     End Sub
+
+    <System.Runtime.InteropServices.DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
 
     ''' <summary>
     ''' Puts a fresh work area on the tab unless its first control already carries
