@@ -725,13 +725,18 @@ Namespace DesignerUI
                     Case TelescopeLevels.DBLayer_MethodsAndFields.ToString
                         Return TelescopeLevels.DBLayer_MethodsAndFields
 
+                        'Business Layer Sublevels
+                    Case TelescopeLevels.BusinessLayer_Classes.ToString
+                        Return TelescopeLevels.BusinessLayer_Classes
+                    Case TelescopeLevels.BusinessLayer_MethodsAndFields.ToString
+                        Return TelescopeLevels.BusinessLayer_MethodsAndFields
+
                         'StoredProcedures Layer Sublevels
                     Case TelescopeLevels.SprocLayer_StoredProcedures.ToString
                         Return TelescopeLevels.SprocLayer_StoredProcedures
 
-                    ' Any string without a Case throws here, including BusinessLayer_Classes and
-                    ' BusinessLayer_MethodsAndFields. A new level needs its own Case before it can
-                    ' be parsed.
+                    ' Any string without a Case throws here. A new level needs its own Case before
+                    ' it can be parsed.
                     Case Else
                         Throw New Exception("Invalid telescope level:" & level.ToString())
                 End Select
