@@ -135,11 +135,14 @@ Partial Friend Class DomainSourceStep
             index = index + strName.Length
         Loop
 
-        index = input.IndexOf(""""c, index) + 1  ' Get '"' after '='
+        Dim segEnd As Integer = input.IndexOf(";"c, index)
+        If segEnd < 0 Then segEnd = input.Length
+        index = input.IndexOf(""""c, index, segEnd - index) + 1  ' Get '"' after '='
         ' IndexOf gives -1 when no quote follows, so 0 here means there is none.
         If index = 0 Then Return ""
 
         Dim last As Integer = input.IndexOf(""""c, index)
+        If last < 0 Then last = input.Length
 
         Return input.Substring(index, last - index)
 
