@@ -151,7 +151,7 @@ Public Class EditMenuHandler
 
             ' Only Delete is handled for tree nodes. Each delete path exits, so the edit manager
             ' never also gets that click.
-            If (Not currentTreeNode.IsEditing) Then
+            If (Not IsNothing(currentTreeNode)) AndAlso (Not currentTreeNode.IsEditing) Then
                  If (CType(sender, MenuItem) Is frmMain.miEdit_Delete) Then
                     Select Case currentTreeNode.NodeType
                         Case TypedTreeNode.TreeNodeType.Ascx, _
@@ -299,7 +299,7 @@ Public Class EditMenuHandler
                 If designerPath.IndexOf(".aspx") > 0 Then
                     inproucePath = pagePath + "\" + NamingPolicy.GetGenCodeBehindClassName(prefix) + "." + codeLanguageExtension
                     cbfLayoutPath = pagePath + "\" + NamingPolicy.GetSafeCodeBehindClassName(prefix) + ".aspx." + codeLanguageExtension
-                ElseIf designerPath.IndexOf(".ascx") <> 0 Then
+                ElseIf designerPath.IndexOf(".ascx") > 0 Then
                     inproucePath = pagePath + "\" + NamingPolicy.GetGenCodeBehindClassName(prefix) + "." + codeLanguageExtension
                     cbfLayoutPath = pagePath + "\" + NamingPolicy.GetSafeCodeBehindClassName(prefix) + ".ascx." + codeLanguageExtension
                 End If
