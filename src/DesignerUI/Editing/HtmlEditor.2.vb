@@ -336,6 +336,10 @@ Partial Friend Class HtmlEditor
             Return
         End If
         Dim newText As String = Me.RenderHtml()
+        If newText = Boolean.FalseString Then
+            'rendering failed.. keep the current source
+            Return
+        End If
         If newText = SourceHtml Then
             'nothing changed.. no need to do anything.. really!
             Return
