@@ -92,7 +92,7 @@ Partial Class HtmlEditor
         End Sub
 
         Friend Sub DecrementNesting()
-            If NestingLevel >= 0 Then
+            If NestingLevel > 0 Then
                 NestingLevel = NestingLevel - 1
             End If
         End Sub
