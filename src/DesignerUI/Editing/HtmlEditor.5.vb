@@ -190,7 +190,7 @@ Partial Class HtmlEditor
                 Return
             End If
             TagHtml = TagHtml.Substring(0, pos) & TagHtml.Substring(endPos + 1)
-            Attributes.Remove(name)
+            Attributes.Remove(name.ToUpper(CultureInfo.InvariantCulture))
         End Sub
 
         ''' <summary>
@@ -248,7 +248,7 @@ Partial Class HtmlEditor
         End Function
 
         Friend Overrides Function HasChanges() As Boolean
-            MyBase.HasChanges()
+            Return MyBase.HasChanges()
         End Function
     End Class
 #End Region
