@@ -155,7 +155,7 @@ Partial Class MigrationHelpers
                     If mainPanel.InsideControl = mainPanel.GetFirstQueryPrefix() Then
                         If mainPanel.PanelsLocation <> Designer.PanelsLocationType.SameRow AndAlso mainPanel.PanelsLocation <> Designer.PanelsLocationType.AltRow AndAlso mainPanel.PanelsLocation <> Designer.PanelsLocationType.InColumn Then mainPanel.PanelsLocation = Designer.PanelsLocationType.SameRow
                     ElseIf mainPanel.PanelsLocation = Designer.PanelsLocationType.OnSide Then
-                        If mainPanel.PanelsLocation = Designer.PanelsLocationType.Below Then mainPanel.PanelsLocation = Designer.PanelsLocationType.Below
+                        mainPanel.PanelsLocation = Designer.PanelsLocationType.Below
                     End If
                 End If
                 ' get master detail filters
@@ -478,7 +478,7 @@ Partial Class MigrationHelpers
                                     End If
                                 Else
                                     Dim newFilter As FilterControl = New FilterControl()
-                                    newFilter.Name = compo.GetPropertyString("Name", False)
+                                    newFilter.Name = compo.GetAttribute("Name")
                                     newFilter.FieldName = compo.GetPropertyString("Field", False)
                                     newFilter.Format = FilterFormatType.AboveTable
                                     If (compo.IsPropertyExists("InternalUse:Table", False)) Then newFilter.TableName = compo.GetPropertyString("InternalUse:Table", False)
@@ -605,6 +605,7 @@ Partial Class MigrationHelpers
 
     'Changes the names of the controls in panels from  the PageDefinition and also in the panel controls
     Friend Shared Sub RenameControlReferences(ByRef pageDef As PageDefinition, ByVal oldControlName As String, ByVal newControlName As String, ByVal controlTypeName As String, ByVal mainPanel As PanelControl)
+        If mainPanel Is Nothing Then Return
         Try
 
             Dim htmlParser As Parser.ASPXParser = New Parser.ASPXParser
@@ -657,7 +658,7 @@ Partial Class MigrationHelpers
                 End If
             End If
 
-            If (controlTypeName = "" OrElse controlTypeName.Equals("ImageButton", StringComparison.InvariantCultureIgnoreCase) AndAlso _
+            If ((controlTypeName = "" OrElse controlTypeName.Equals("ImageButton", StringComparison.InvariantCultureIgnoreCase)) AndAlso _
                 Not IsNothing(mainPanel.Buttons)) Then
                 Dim controlButton As ButtonControl
                 For Each controlButton In mainPanel.Buttons
@@ -697,7 +698,7 @@ Partial Class MigrationHelpers
                 Next
             End If
 
-            If (controlTypeName = "" OrElse controlTypeName.Equals("FieldValue", StringComparison.InvariantCultureIgnoreCase) AndAlso _
+            If ((controlTypeName = "" OrElse controlTypeName.Equals("FieldValue", StringComparison.InvariantCultureIgnoreCase)) AndAlso _
                 Not IsNothing(mainPanel.FieldValues)) Then
                 Dim ctrlFieldValue As FieldValueControl
                 For Each ctrlFieldValue In mainPanel.FieldValues
@@ -743,7 +744,7 @@ Partial Class MigrationHelpers
                 Next
             End If
 
-            If (controlTypeName = "" OrElse controlTypeName.Equals("FieldStatistic", StringComparison.InvariantCultureIgnoreCase) AndAlso _
+            If ((controlTypeName = "" OrElse controlTypeName.Equals("FieldStatistic", StringComparison.InvariantCultureIgnoreCase)) AndAlso _
                 Not IsNothing(mainPanel.GrandTotals)) Then
                 Dim ctrlGrandTotal As GrandTotalControl
                 For Each ctrlGrandTotal In mainPanel.GrandTotals
@@ -754,8 +755,8 @@ Partial Class MigrationHelpers
                 Next
             End If
 
-            If (controlTypeName = "" OrElse controlTypeName.Equals("FieldStatistic", StringComparison.InvariantCultureIgnoreCase) AndAlso _
-                Not IsNothing(mainPanel.PageTotalText)) Then
+            If ((controlTypeName = "" OrElse controlTypeName.Equals("FieldStatistic", StringComparison.InvariantCultureIgnoreCase)) AndAlso _
+                Not IsNothing(mainPanel.PageTotals)) Then
                 Dim ctrlPageTotal As PageTotalControl
                 For Each ctrlPageTotal In mainPanel.PageTotals
                     If (ctrlPageTotal.Name.Equals(oldControlName, StringComparison.InvariantCultureIgnoreCase)) Then
@@ -765,8 +766,8 @@ Partial Class MigrationHelpers
                 Next
             End If
 
-            If (controlTypeName = "" OrElse controlTypeName.Equals("TabContainer", StringComparison.InvariantCultureIgnoreCase) AndAlso _
-            Not IsNothing(mainPanel.PageTotalText)) Then
+            If ((controlTypeName = "" OrElse controlTypeName.Equals("TabContainer", StringComparison.InvariantCultureIgnoreCase)) AndAlso _
+            Not IsNothing(mainPanel.TabContainersList)) Then
                 Dim ctrlTabContainer As TabContainer
                 ' Renaming a tab container also updates the parent name of its tab panels and the
                 ' panel's TabContainerName, so those links keep pointing at it.
@@ -791,7 +792,7 @@ Partial Class MigrationHelpers
                 Next
             End If
 
-            If (controlTypeName = "" OrElse controlTypeName.Equals("TabPanel", StringComparison.InvariantCultureIgnoreCase) AndAlso _
+            If ((controlTypeName = "" OrElse controlTypeName.Equals("TabPanel", StringComparison.InvariantCultureIgnoreCase)) AndAlso _
                 Not IsNothing(mainPanel.TabPanelsList)) Then
                 Dim ctrlTabPanel As TabPanel
                 For Each ctrlTabPanel In mainPanel.TabPanelsList
@@ -808,7 +809,7 @@ Partial Class MigrationHelpers
             End If
 
         Catch ex As Exception
-
+            PreviewHelpers.ReportPreviewException(ex)
         End Try
 
     End Sub
@@ -1018,7 +1019,7 @@ Partial Class MigrationHelpers
             ' The name lookup in the ArrayList is case-sensitive.
             If (Not ContainingPanel.Contains(NewPanel.Name)) Then
                 NewPanels.Add(NewPanel)
-                If (Not NewPanel.InsideControl.Trim = "") Then
+                If (NewPanel.InsideControl IsNot Nothing AndAlso Not NewPanel.InsideControl.Trim = "") Then
                     ' Surviving panels whose container is being removed are collected and removed
                     ' in the next round, so removal reaches every level. Example: if A holds B and
                     ' B holds C, removing B keeps C this round, then removes it.
@@ -1336,6 +1337,7 @@ Partial Class MigrationHelpers
                 Dim messages As String() = BuildReadOnlyDirectoriesMessageLines(retList, fswitch)
                 Dim q As New OverwriteForm(messages(0), messages(1), retList, "Save Changes?", btns)
                 Dim dr As DialogResult = q.ShowDialog()
+                q.Dispose()
 
                 ' Only Yes (Overwrite) goes on. Cancel or any other answer returns the list
                 ' unchanged.
