@@ -139,7 +139,7 @@ Partial Friend Class QueryPanel
         PanelPathValue = panelPathName
         IsNewPanelValue = newPanel
         IsFirstPanelOnPageValue = firstPanelOnPage
-        OriginalPanelTypeValue = CType(firstPanelOnPage, String)
+        OriginalPanelTypeValue = panelTypeName
         QueryValue = QueryDef
         FilterExpressionValue = ""
         SortExpressionValue = ""
@@ -798,7 +798,10 @@ Partial Friend Class QueryPanel
 
     Friend Function FindConditionItemByName(ByVal name As String) As ConditionItem
         If ConditionItems.Count = 0 Then Return Nothing
-        Return CType(ConditionItems(0), ConditionItem)
+        For Each condition As ConditionItem In ConditionItems
+            If condition.Name = name Then Return condition
+        Next
+        Return Nothing
     End Function
 
     Friend Function ConditionItemAt(ByVal index As Long) As ConditionItem
