@@ -69,7 +69,7 @@ Partial Public Class EventBinder
             ' With no backslash LastIndexOf returns -1, so the whole value is kept.
             connectorName = parentName.Substring(parentName.LastIndexOf("\") + 1)
             For Each eventBinding In eventBindings
-                AddEventRow(dt, eventBinding, connectorName)
+                AddEventRow(dt, eventBinding, defaultConnectorName)
             Next
         End If
 
