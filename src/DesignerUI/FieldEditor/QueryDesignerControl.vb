@@ -92,6 +92,9 @@ Namespace DesignerUI.FieldEditor
 
 			Me.pnlWhere.Focus()
 			' An empty clause list leaves the panel with no controls.
+			While Me.pnlWhere.Controls.Count > 0
+				Me.pnlWhere.Controls(0).Dispose()
+			End While
 			Me.pnlWhere.Controls.Clear()
 
 			Dim whereClauseArrayList As ArrayList = New ArrayList()
@@ -196,7 +199,9 @@ Namespace DesignerUI.FieldEditor
 				Return False
 			Finally
 				' Release runs on every path, including the early False returns.
-				transaction.Release()
+				If transaction IsNot Nothing Then
+					transaction.Release()
+				End If
 			End Try
 		End Function
 
