@@ -331,8 +331,9 @@ Partial Public Class FieldsStep
         orderNumber = originalOrderNumber
         For Each selectedNode In selectedNodes
             listItemText = selectedNode.Parent.Text & "." & selectedNode.Text
-            Dim selectedColumnDef As AliasColumnDefinition = CType(PageBuilderWizardDialog.Instance.ColumnDefs(0), AliasColumnDefinition)
-            If selectedColumnDef.TableDef.Type = TABLETYPES.VIRTUAL Then
+            Dim selectedTableDef As XmlTableDefinition = GetLinkedOrUnlinkedTableDef(CType(selectedNode.Tag, DatabaseTable).TableName, _
+                                                                                     CurrentWizardDialog.CurrentDBConnection)
+            If selectedTableDef.Type = TABLETYPES.VIRTUAL Then
                 listItemText = selectedNode.Text
             End If
             listItemValue = CreateFieldIdentifier(CType(selectedNode.Tag, DatabaseTable), selectedNode.Text)
@@ -734,8 +735,8 @@ Partial Public Class FieldsStep
 
 
     ''' <summary>
-    ''' The first pass adds every primary key column of each page table to
-    ''' RequiredButUnselectedColumns. The second pass adds explicit foreign key columns whose parent
+    ''' The first pass adds every primary key column of each page table that is not already selected
+    ''' to RequiredButUnselectedColumns. The second pass adds explicit foreign key columns whose parent
     ''' table is also on the page, together with that parent's primary keys.
     ''' </summary>
     Private Sub EnsureNecessaryPKsAndFKsAreIncluded()
@@ -749,7 +750,8 @@ Partial Public Class FieldsStep
                 If tableDef IsNot Nothing Then
                     For Each pkColName In tableDef.GetPrimaryColumns()
                         pkCol = tableDef.GetColumnByAnyName(pkColName)
-                        If pkCol IsNot Nothing Then
+                        If pkCol IsNot Nothing AndAlso _
+                           PageBuilderWizardDialog.Instance.FindColumnDef(dbTable.TableAlias, pkCol.DisplayName, PageBuilderWizardDialog.Instance.ColumnDefs) Is Nothing Then
                             Dim aliasedCol As New AliasColumnDefinition(pkCol)
                             ' An alias is set only when several tables are used. Duplicates are
                             ' checked by the table alias and the display name.
