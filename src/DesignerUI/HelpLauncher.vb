@@ -336,7 +336,7 @@ Namespace DesignerUI
                 End If
 
             Catch ex As Exception
-                ' Do nothing
+                MessageHub.PostMessage(MessageHub.MessageLevel.Warning, "ASP.NET was not registered with IIS: " & ex.Message, MessageHub.MessagePriority.High, False)
             Finally
                 ' Kept in Finally so a thread waiting on CompletionSignal is released whether the
                 ' steps succeed or throw. If CompletionSignal is Nothing, this line throws.
@@ -610,6 +610,7 @@ Namespace DesignerUI
             Else
                 ' An unknown topic stops here with a message, so no help window opens.
                 System.Windows.Forms.MessageBox.Show("No help available for topic " & topic, "No Help Available", MessageBoxButtons.OK)
+                System.Windows.Forms.Cursor.Current = Cursor
                 Exit Sub
             End If
 
