@@ -68,7 +68,7 @@ Partial Friend Class HtmlPreviewControl
     ''' <summary>
     ''' Preview file names start with this prefix. CleanupTempFiles deletes "&lt;prefix&gt;*.html"
     ''' and CleanupMyTempFiles deletes "&lt;prefix&gt;&lt;PreviewCounter&gt;_*.html".
-    ''' DocumentComplete looks for a backslash followed by this prefix in the loaded URL.
+    ''' DocumentComplete looks for a backslash or forward slash followed by this prefix in the loaded URL.
     ''' </summary>
     Friend Const PreviewFilePrefix As String = "%isd_page_preview%_"
     Friend Const PreviewFileSuffix As String = ".preview.html"
@@ -231,6 +231,7 @@ Partial Friend Class HtmlPreviewControl
             Me.LoadHTMLFromFile("file:///" & tempFileName.Replace("\", "/"))
             result = True
         Catch ex As Exception
+            Designer.DesignerUtilities.LogCaughtException(ex, "", "HTMLEditor.WriteAndLoadPreview", EventLogEntryType.Warning)
         End Try
         Return result
     End Function
@@ -294,6 +295,7 @@ Partial Friend Class HtmlPreviewControl
 
     Private Sub SetWaitCursor()
         Dim saveCursor As Cursor = Cursor.Current
+        PreviousCursor = saveCursor
         Cursor.Current = Cursors.WaitCursor
     End Sub
 
@@ -499,7 +501,7 @@ Partial Friend Class HtmlPreviewControl
             ' Cleanup runs only when nothing is queued, so files are not deleted before the queued
             ' load happens.
             If _pendingPreviewPath = "" Then
-                If eUrl.IndexOf("\" & "%isd_page_preview%_") >= 0 Then
+                If eUrl.IndexOf("\" & "%isd_page_preview%_") >= 0 OrElse eUrl.IndexOf("/" & "%isd_page_preview%_") >= 0 Then
                     ' our 2.0 or later preview file is loaded so we can now safely delete all other such preview files
                     CleanupMyTempFiles()
                 End If
