@@ -347,6 +347,9 @@ Namespace DesignerUI
             End If
             Dim startIndex As Integer = taggedRoles.IndexOf("<PRoles>") + "<PRoles>".Length
             Dim endIndex As Integer = taggedRoles.IndexOf("</PRoles>")
+            If endIndex < startIndex Then
+                endIndex = taggedRoles.Length
+            End If
             Return taggedRoles.Substring(startIndex, endIndex - startIndex)
         End Function
 
@@ -359,7 +362,7 @@ Namespace DesignerUI
             If m_isInitialized Then
                 Dim roleName As String = e.Node.Name
                 If e.Node.Checked Then
-                    m_selectedRoles.Add(roleName)
+                    If Not m_selectedRoles.Contains(roleName) Then m_selectedRoles.Add(roleName)
                 Else
                     m_selectedRoles.Remove(roleName)
                 End If
