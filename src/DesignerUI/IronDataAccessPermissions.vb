@@ -255,6 +255,9 @@ Namespace DesignerUI
             End If
             Dim startIndex As Integer = taggedRoles.IndexOf("<WUG>") + "<WUG>".Length
             Dim endIndex As Integer = taggedRoles.IndexOf("</WUG>")
+            If endIndex < startIndex Then
+                endIndex = taggedRoles.Length
+            End If
             Return taggedRoles.Substring(startIndex, endIndex - startIndex)
         End Function
 
@@ -347,7 +350,9 @@ Namespace DesignerUI
                     ' under an unchecked group.
                     If e.Node.Checked Then
                         e.Node.Parent.Checked = True
-                        m_selectedGroups.Add(nodeKey)
+                        If Not m_selectedGroups.Contains(nodeKey) Then
+                            m_selectedGroups.Add(nodeKey)
+                        End If
                     Else
                         m_selectedGroups.Remove(nodeKey)
                     End If
