@@ -173,6 +173,9 @@ Namespace DesignerUI
             End If
             Dim startIndex As Integer = taggedRoles.IndexOf("<AM>") + "<AM>".Length
             Dim endIndex As Integer = taggedRoles.IndexOf("</AM>")
+            If endIndex < startIndex Then
+                endIndex = taggedRoles.Length
+            End If
             Return taggedRoles.Substring(startIndex, endIndex - startIndex)
         End Function
 
@@ -264,7 +267,9 @@ Namespace DesignerUI
                         ' The group is checked along with its member so the tree never shows a
                         ' checked member under an unchecked group.
                         e.Node.Parent.Checked = True
-                        m_selectedGroups.Add(nodeKey)
+                        If Not m_selectedGroups.Contains(nodeKey) Then
+                            m_selectedGroups.Add(nodeKey)
+                        End If
                     Else
                         m_selectedGroups.Remove(nodeKey)
                     End If
