@@ -185,6 +185,7 @@ Namespace DesignerUI
         Friend Shared Function Pluralize(ByVal tableName As String) As String
             'SCR 27027 - Cleanup trailig spaces from Multi Table input
             Dim replacedTableName As String = tableName.Trim
+            tableName = replacedTableName
 
             If BaseClasses.Utils.StringUtils.InvariantLCase(tableName).EndsWith("ies") Then
                 replacedTableName = BaseClasses.Utils.StringUtils.InvariantLCase(tableName.Substring(0, tableName.Length - 3)) & "y"
