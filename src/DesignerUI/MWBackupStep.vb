@@ -214,6 +214,8 @@ Namespace DesignerUI
             Catch ex As Exception
                 System.Windows.Forms.MessageBox.Show("The following error occurred when trying to bring up the folder selection dialog: " + ex.Message, "Error selecting folder", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return Nothing
+            Finally
+                fd.Dispose()
             End Try
 
             Return selectedFolder
@@ -261,7 +263,9 @@ Namespace DesignerUI
             _doBackup = cbxCreateBackup.Checked
             If _doBackup Then
                 If Not ValidateBackupDirectory(tbxBackupDirectory.Text) Then
-                    validBackupDirectory = False
+                    e.Cancel = True
+                    _ShouldBackup = True
+                    Return
                 End If
                 _backupDirectory = tbxBackupDirectory.Text
                 'Create backup directory if backup in newValue If changes
