@@ -117,8 +117,8 @@ Partial Public Class MWCodeCustomizationStep
             Return
         End If
 
-        ' The flag is cleared before migrating, so migration runs at most once per step, even if
-        ' it throws.
+        ' The flag is cleared before migrating, so a successful migration runs at most once per
+        ' step. A failed run sets it again so the migration can be retried.
         _ShouldMigrateCodeCustomizations = False
 
         Try
@@ -128,6 +128,9 @@ Partial Public Class MWCodeCustomizationStep
             GalvaVik.Designer.DesignerUtilities2.ShowMessage(Wizard, "Code Customization Migration Failed", _
             "Failed to migrate code customizations for the application." & vbCrLf & vbCrLf & "Exception: " & ex.Message & _
             vbCrLf & vbCrLf & "Please fix the errors and retry migrating code customizations.")
+            _ShouldMigrateCodeCustomizations = True
+            e.Cancel = True
+            Return
         Finally
             ' Reset in Finally so the wait cursor does not stay after an error.
             Wizard.Cursor = Cursors.Default
