@@ -23,7 +23,8 @@ Partial Public Class MWInfoStep
 
             GalvaVik.Designer.DesignerContext.OpenApplicationDirectory(Me._appPath, Nothing)
         Catch ex As Exception
-
+            GalvaVik.Designer.DesignerUtilities2.ShowMessage(Me, "Open Application Failed", ex.Message)
+            e.Cancel = True
         End Try
 
     End Sub
