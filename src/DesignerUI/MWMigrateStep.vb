@@ -56,7 +56,7 @@ Partial Public Class MWMigrateStep
             ' Applications older than 2.1 need one extra pass per file. For example, 40 files at
             ' version 2.0 give a maximum of 40 * 3 + 20 = 140; at 2.1 or later they give 40 * 2 +
             ' 20 = 100.
-            If version.Major = 2 And version.Minor < 1 Then
+            If version.Major < 2 OrElse (version.Major = 2 AndAlso version.Minor < 1) Then
                 expectedMigrationSteps = expectedMigrationSteps + 1
             End If
 
@@ -70,10 +70,11 @@ Partial Public Class MWMigrateStep
             ' that is distinct from this thread
             Dim definemigrateThread As New MigrateThread(_appPath)
             ' Create and run the threaded status dialog
-            Dim statusDialog As New StatusDialog("Migrate Application", maxValue, 1, 1, definemigrateThread)
-            ' ShowDialog blocks until the status dialog closes, so the settings below are reloaded
-            ' only after that.
-            statusDialog.ShowDialog(MainForm.Instance)
+            Using statusDialog As New StatusDialog("Migrate Application", maxValue, 1, 1, definemigrateThread)
+                ' ShowDialog blocks until the status dialog closes, so the settings below are reloaded
+                ' only after that.
+                statusDialog.ShowDialog(MainForm.Instance)
+            End Using
 
             ' ugh, this is messy...
             DesignerApplicationSettings.ReInitialize()
