@@ -315,7 +315,11 @@ Partial Friend Class MainForm
 		End If
 		Dim doc As XmlDocument = New XmlDocument()
 		doc.XmlResolver = Nothing
-		doc.Load(s)
+		Try
+			doc.Load(s)
+		Finally
+			s.Close()
+		End Try
 		Return doc
 	End Function
 
