@@ -202,8 +202,9 @@ Namespace DesignerUI.Main
         ' ==================================================================================================================================
         Private Sub BuildCodeMenu() Handles CodeTopMenuItem.Click
 
-            ' This runs on every click of CodeTopMenuItem. Each run creates new item instances and
-            ' appends them to PopupMenuItem02.
+            ' This runs on every click of CodeTopMenuItem. The first run creates the item instances and
+            ' appends them to PopupMenuItem02; later runs keep the existing items.
+            If Me.PopupMenuItem02.MenuItems.Contains(Me.ClickMenuItem26) Then Exit Sub
             Me.ClickMenuItem26 = New CoolMenuItem("Code Customization &Wizard (examples)...")
             Me.ClickMenuItem26.Shortcut = Shortcut.CtrlShiftZ
             Me.ClickMenuItem26.Image = My.Resources.BaseClass
@@ -224,8 +225,9 @@ Namespace DesignerUI.Main
         ' ==================================================================================================================================
         Private Sub BuildDeployMenu() Handles DeployTopMenuItem.Click
 
-            ' This runs on every click of DeployTopMenuItem. Each run appends five new items and
-            ' two separators to PlainMenuItem07.
+            ' This runs on every click of DeployTopMenuItem. The first run appends five new items and
+            ' two separators to PlainMenuItem07; later runs keep the existing items.
+            If Me.PlainMenuItem07.MenuItems.Contains(Me.CommonProblemsMenuItem) Then Exit Sub
             Me.ClickMenuItem48 = New CoolMenuItem("Edit Application Assembly &Information...")
             Me.ClickMenuItem48.Image = My.Resources.Bmp_16_AssemblyInfo
 
@@ -257,8 +259,9 @@ Namespace DesignerUI.Main
         ' ==================================================================================================================================
         Private Sub BuildHelpMenu() Handles HelpTopMenuItem.Click
 
-            ' This runs on every click of HelpTopMenuItem. It creates new item instances and
-            ' appends them to HelpMenu, not to HelpTopMenuItem itself.
+            ' This runs on every click of HelpTopMenuItem. The first run creates the item instances and
+            ' appends them to HelpMenu, not to HelpTopMenuItem itself; later runs keep them.
+            If Me.HelpMenu.MenuItems.Contains(Me.AboutMenuItem) Then Exit Sub
             Me.SearchKnowledgeBaseMenuItem = New CoolMenuItem("Search &Knowledge Base...")
             Me.SearchKnowledgeBaseMenuItem.Image = My.Resources.bmp_16_help
             Me.GettingStartedMenuItem = New CoolMenuItem("Getting &Started...")
