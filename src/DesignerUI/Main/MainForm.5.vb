@@ -193,7 +193,7 @@ Namespace DesignerUI.Main
             miEdit_Find.Shortcut = Shortcut.CtrlF
             miEdit_FindNext = New CoolMenuItem("Find &Next")
             miEdit_FindNext.Shortcut = Shortcut.F3
-            miEdit_Replace = New CoolMenuItem("&Replace...")
+            miEdit_Replace = New CoolMenuItem("R&eplace...")
             miEdit_Replace.Shortcut = Shortcut.CtrlH
             miEdit_GoTo = New CoolMenuItem("&Go To...")
             miEdit_GoTo.Shortcut = Shortcut.CtrlG
