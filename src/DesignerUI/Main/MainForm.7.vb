@@ -67,13 +67,14 @@ Partial Friend Class MainForm
         Dim proxyPasswordElementPresent As Boolean = False
         Dim proxyDomainElementPresent As Boolean = False
 
-        ' ChildNodes also includes comments and text nodes. Their Attributes is Nothing, so only
-        ' element children are expected under appSettings.
+        ' ChildNodes also includes comments and text nodes. Their Attributes is Nothing, so they
+        ' are skipped.
         Dim allAppSettingsElementsNL As XmlNodeList = appSettingsNode.ChildNodes
 
         Dim appSettingsElement As XmlNode
         For Each appSettingsElement In allAppSettingsElementsNL
             Dim allAttributes As XmlAttributeCollection = appSettingsElement.Attributes
+            If IsNothing(allAttributes) Then Continue For
             Dim eachAttr As XmlAttribute
             For Each eachAttr In allAttributes
                 ' Attribute names and key values are compared in invariant upper case, so "key",
@@ -240,6 +241,7 @@ Partial Friend Class MainForm
             ' element wins.
             For Each appSettingsElement In allAppSettingsElementsNL
                 Dim allAttributes As XmlAttributeCollection = appSettingsElement.Attributes
+                If IsNothing(allAttributes) Then Continue For
                 Dim eachAttr As XmlAttribute
                 For Each eachAttr In allAttributes
                     If (StringUtils.InvariantUCase(eachAttr.Name).Equals(StringUtils.InvariantUCase(keyStr))) Then
@@ -304,6 +306,7 @@ Partial Friend Class MainForm
             Dim isProxyUserNameElementPresentNode As XmlNode = Nothing
             For Each appSettingsElement In allAppSettingsElementsNL
                 Dim allAttributes As XmlAttributeCollection = appSettingsElement.Attributes
+                If IsNothing(allAttributes) Then Continue For
                 Dim eachAttr As XmlAttribute
                 For Each eachAttr In allAttributes
                     If (StringUtils.InvariantUCase(eachAttr.Name).Equals(StringUtils.InvariantUCase(keyStr))) Then
@@ -368,6 +371,7 @@ Partial Friend Class MainForm
             Dim isProxyPasswordElementPresentNode As XmlNode = Nothing
             For Each appSettingsElement In allAppSettingsElementsNL
                 Dim allAttributes As XmlAttributeCollection = appSettingsElement.Attributes
+                If IsNothing(allAttributes) Then Continue For
                 Dim eachAttr As XmlAttribute
                 For Each eachAttr In allAttributes
                     If (StringUtils.InvariantUCase(eachAttr.Name).Equals(StringUtils.InvariantUCase(keyStr))) Then
@@ -432,6 +436,7 @@ Partial Friend Class MainForm
             Dim isProxyDomainElementPresentNode As XmlNode = Nothing
             For Each appSettingsElement In allAppSettingsElementsNL
                 Dim allAttributes As XmlAttributeCollection = appSettingsElement.Attributes
+                If IsNothing(allAttributes) Then Continue For
                 Dim eachAttr As XmlAttribute
                 For Each eachAttr In allAttributes
                     If (StringUtils.InvariantUCase(eachAttr.Name).Equals(StringUtils.InvariantUCase(keyStr))) Then
@@ -498,6 +503,7 @@ Partial Friend Class MainForm
             Dim isProxyTimeoutElementPresentNode As XmlNode = Nothing
             For Each appSettingsElement In allAppSettingsElementsNL
                 Dim allAttributes As XmlAttributeCollection = appSettingsElement.Attributes
+                If IsNothing(allAttributes) Then Continue For
                 Dim eachAttr As XmlAttribute
                 For Each eachAttr In allAttributes
                     If (StringUtils.InvariantUCase(eachAttr.Name).Equals(StringUtils.InvariantUCase(keyStr))) Then
@@ -549,7 +555,7 @@ Partial Friend Class MainForm
 
     ''' <summary>
     ''' Shared. While False, the next FindOutIfDefaultCredentialNeeded call runs the credential
-    ''' probe and sets this to True.
+    ''' probe and sets this to True once a test reaches the URL.
     ''' </summary>
     Friend Shared Property IsCredentialCheckFlagInitialized As Boolean
         Get
@@ -575,7 +581,7 @@ Partial Friend Class MainForm
             '
             isOnline = NetUtils.TestUrl(URL, redirect, requestTimeOut, userAgent, proxyObject)
         Else
-            ' First call only. It tests with the credentials as passed in. If that fails, it
+            ' Until a test succeeds. It tests with the credentials as passed in. If that fails, it
             ' clears them and tests once more.
             If (IsCredentialCheckFlagInitialized = False) Then
                 '
@@ -587,10 +593,15 @@ Partial Friend Class MainForm
                     '
                     '	try to call when we have no cred set
                     '
+                    Dim savedCredentials As ICredentials = proxyObject.Credentials
                     proxyObject.Credentials = Nothing
-                    ' This retest with no credentials decides isOnline for the caller. The flag
-                    ' below is set to False whether this retest succeeds or fails.
+                    ' This retest with no credentials decides isOnline for the caller. If it also
+                    ' fails, the credentials are restored and the choice is left for a later call.
                     isOnline = NetUtils.TestUrl(URL, redirect, requestTimeOut, userAgent, proxyObject)
+                    If isOnline = False Then
+                        proxyObject.Credentials = savedCredentials
+                        Return
+                    End If
                     '
                     '	turn UseDefaultCredential to false 
                     '	so this design machine does not add ProxyCredential in setting
@@ -601,8 +612,7 @@ Partial Friend Class MainForm
                     ' calls keep them.
                     UseDefaultCredentialsForProxy = True
                 End If
-                ' Set after both branches. A first call that fails offline is never repeated, so
-                ' the choice stays fixed until the process restarts.
+                ' Set once a test succeeds. The choice then stays fixed until the process restarts.
                 IsCredentialCheckFlagInitialized = True
             Else
                 ' Already decided that credentials are not used, so they are cleared before every
@@ -649,6 +659,7 @@ Partial Friend Class MainForm
             Dim isDESElementPresentNode As XmlNode = Nothing
             For Each appSettingsElement In allAppSettingsElementsNL
                 Dim allAttributes As XmlAttributeCollection = appSettingsElement.Attributes
+                If IsNothing(allAttributes) Then Continue For
                 Dim eachAttr As XmlAttribute
                 For Each eachAttr In allAttributes
                     If (StringUtils.InvariantUCase(eachAttr.Name).Equals(StringUtils.InvariantUCase(keyStr))) Then
@@ -721,6 +732,7 @@ Partial Friend Class MainForm
             Dim isProxyElementPresentNode As XmlNode = Nothing
             For Each appSettingsElement In allAppSettingsElementsNL
                 Dim allAttributes As XmlAttributeCollection = appSettingsElement.Attributes
+                If IsNothing(allAttributes) Then Continue For
                 Dim eachAttr As XmlAttribute
                 For Each eachAttr In allAttributes
                     If (StringUtils.InvariantUCase(eachAttr.Name).Equals(StringUtils.InvariantUCase(keyStr))) Then
