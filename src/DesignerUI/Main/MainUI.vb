@@ -41,7 +41,11 @@ Partial Friend Class MainForm
                 ' The check is case-insensitive, so a URL that already carries the flag in any
                 ' casing is left alone.
                 If BaseClasses.Utils.StringUtils.InvariantUCase(url).IndexOf(BaseClasses.Utils.StringUtils.InvariantUCase("?frame=false")) < 0 Then
-                    url &= "?frame=false"
+                    If url.IndexOf("?") >= 0 Then
+                        url &= "&frame=false"
+                    Else
+                        url &= "?frame=false"
+                    End If
                 End If
             End If
             Dim urlReachable As Boolean
@@ -96,11 +100,15 @@ Partial Friend Class MainForm
             Dim snippetLength As Integer
             Dim snippet As String
             If urlReachable Then
-                If Not hasProxy Then
-                    html = FetchPageHtml(url, True, timeout, userAgent, Nothing)
-                Else
-                    html = FetchPageHtml(url, True, timeout, userAgent, proxy)
-                End If
+                Try
+                    If Not hasProxy Then
+                        html = FetchPageHtml(url, True, timeout, userAgent, Nothing)
+                    Else
+                        html = FetchPageHtml(url, True, timeout, userAgent, proxy)
+                    End If
+                Catch ex As Exception
+                    html = ""
+                End Try
                 ' Any exception during the rewrite is swallowed. loaded stays False, so the live
                 ' URL is navigated below instead.
                 Try
@@ -126,8 +134,8 @@ Partial Friend Class MainForm
                         content = Regex.Replace(content, "<base\s*href\s*=\s*(\""|\')(\w|\:|/|\.|\-)*(\""|\')\s*/>", "<base href=""" & baseUrl & """/>")
                         ' Breaking every "<a" and "</a>" into "<!" markup disables links in the
                         ' shown copy, so clicks cannot leave the rewritten page.
-                        content = content.Replace("<a", "<!a")
-                        content = content.Replace("<A", "<!A")
+                        content = Regex.Replace(content, "<a(?=[\s>])", "<!a")
+                        content = Regex.Replace(content, "<A(?=[\s>])", "<!A")
                         content = content.Replace("</a>", "<!/a>")
                         content = content.Replace("</A>", "<!/A>")
                         If isMsdnPage Then
@@ -163,8 +171,7 @@ Partial Friend Class MainForm
                             snippet = content.Substring(buttonIndex, snippetLength)
                             content = content.Replace(snippet, "")
                         End If
-                        WriteTempAndOpen(browser, content)
-                        loaded = True
+                        loaded = WriteTempAndOpen(browser, content)
                     End If
                 Catch ex As Exception
                 End Try
@@ -189,6 +196,22 @@ Partial Friend Class MainForm
     End Function
 
     ''' <summary>
+    ''' A request for url with the redirect rule, timeout, user agent and proxy FetchPageHtml was given.
+    ''' </summary>
+    Private Shared Function CreatePageRequest(ByVal url As String, ByVal allowAutoRedirect As Boolean, ByVal timeout As Integer, ByVal userAgent As String, ByVal proxy As WebProxy) As HttpWebRequest
+        Dim request As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
+        request.AllowAutoRedirect = allowAutoRedirect
+        request.Timeout = timeout
+        If userAgent <> "" Then
+            request.UserAgent = userAgent
+        End If
+        If Not IsNothing(proxy) Then
+            request.Proxy = proxy
+        End If
+        Return request
+    End Function
+
+    ''' <summary>
     ''' Returns the body of a 200 response, decoded as UTF-8 or the ANSI code page. Every other
     ''' outcome, including a WebException, is raised as a plain Exception, so callers cannot catch
     ''' WebException.
@@ -206,15 +229,7 @@ Partial Friend Class MainForm
         Dim metaIndex, metaLength As Integer
         Dim metaTag As String
         Try
-            request = CType(WebRequest.Create(url), HttpWebRequest)
-            request.AllowAutoRedirect = allowAutoRedirect
-            request.Timeout = timeout
-            If userAgent <> "" Then
-                request.UserAgent = userAgent
-            End If
-            If Not IsNothing(proxy) Then
-                request.Proxy = proxy
-            End If
+            request = CreatePageRequest(url, allowAutoRedirect, timeout, userAgent, proxy)
             Try
                 response = CType(request.GetResponse(), HttpWebResponse)
                 Select Case response.StatusCode
@@ -236,14 +251,16 @@ Partial Friend Class MainForm
                             content = reader.ReadToEnd()
                             If textEncoding Is Encoding.Default AndAlso content.ToLower(Globalization.CultureInfo.InvariantCulture).IndexOf("<meta http-equiv=""content-type"" content=""text/html; charset=utf-8"">", StringComparison.InvariantCulture) > 1 Then
                                 textEncoding = Encoding.UTF8
-                                request = CType(WebRequest.Create(url), HttpWebRequest)
+                                response.Close()
+                                response = Nothing
+                                request = CreatePageRequest(url, allowAutoRedirect, timeout, userAgent, proxy)
                                 response = CType(request.GetResponse(), HttpWebResponse)
                                 responseStream = response.GetResponseStream()
                             Else
                                 readAgain = False
                             End If
                         Loop
-                        content = content.Replace("<title", "<base href='http://msdn2.microsoft.com/en-us'/><title>")
+                        content = content.Replace("<title", "<base href='http://msdn2.microsoft.com/en-us'/><title")
                         content = content.Replace("(printer)", "")
                         linkRegex = New Regex("\[(\s)*http\:[[\w|\.|\s|\d|\?|\=|\/|\-]*\]")
                         content = linkRegex.Replace(content, "")
