@@ -18,6 +18,7 @@ Friend Class MarkupTreeNode
     Private _owner As String
     Private _summary As String
     Private _isModified As Boolean
+    Private _nodeFont As Font
 
     Friend Property FieldName() As String
         Get
@@ -121,12 +122,20 @@ Friend Class MarkupTreeNode
     '**********************************************************************************************
     Friend Sub ApplyBoldFont()
         '  makes the node bold in the tree view
-        NodeFont = New Font(TreeView.Font, FontStyle.Bold)
+        SetOwnedNodeFont(New Font(TreeView.Font, FontStyle.Bold))
     End Sub
     '**********************************************************************************************
     Friend Sub ApplyRegularFont()
         '  makes the node regular in the tree view
-        NodeFont = New Font(TreeView.Font, FontStyle.Regular)
+        SetOwnedNodeFont(New Font(TreeView.Font, FontStyle.Regular))
+    End Sub
+
+    Private Sub SetOwnedNodeFont(ByVal newFont As Font)
+        '  assigns a font created by this node and disposes the one it created before
+        Dim oldFont As Font = _nodeFont
+        _nodeFont = newFont
+        NodeFont = newFont
+        If oldFont IsNot Nothing Then oldFont.Dispose()
     End Sub
 
 End Class
