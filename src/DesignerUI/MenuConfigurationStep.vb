@@ -43,7 +43,12 @@ Partial Public Class MenuConfigurationStep
             Me.pnlContent.Focus()
 
             ' Reset the UI
+            Dim oldRows(Me.pnlContent.Controls.Count - 1) As Control
+            Me.pnlContent.Controls.CopyTo(oldRows, 0)
             Me.pnlContent.Controls.Clear()
+            For Each oldRow As Control In oldRows
+                oldRow.Dispose()
+            Next
 
             ' Since there are a variable number of rows, eliminate resize flickering by
             ' suspending the layout.
@@ -245,7 +250,8 @@ Partial Public Class MenuConfigurationStep
             ' GenericEnterHandler and advances the wizard instead of pressing a focused button.
             Me.chkDummyForEnter.Focus()
         Catch ex As Exception
-            ' Nothing we can do.
+            ' Report the failure to the user.
+            DesignerUtilities2.ShowMessage(Me.Parent, "Application Wizard", ex.Message)
         Finally
             Wizard.Cursor = Cursors.Default
         End Try
@@ -557,6 +563,7 @@ Partial Public Class MenuConfigurationStep
                 Exit For
             End If
         Next
+        If (Not selectedMenuItemRow Is Nothing) AndAlso Not selectedMenuItemRow.Selected Then selectedMenuItemRow = Nothing
 
         Dim appWiz As AppWizard = CType(Me.Wizard, AppWizard)
         Dim predef As PredefinedPageManger = appWiz.PredefinedMgr
@@ -637,7 +644,7 @@ Partial Public Class MenuConfigurationStep
                 ' This branch runs only when the panel has no rows. When rows exist but none is
                 ' selected, the loop above ends holding the last row, and the new item goes above
                 ' that row.
-                Dim tempSpot As New MenuItemRow(editDialog.MenuProps, 1)
+                Dim tempSpot As New MenuItemRow(editDialog.MenuProps, 0)
                 tempSpot.Location = New System.Drawing.Point(0, 0)
                 tempSpot.Selected = True
                 AddHandler tempSpot.RowGotSelected, AddressOf Me.RowGotSelected
