@@ -334,21 +334,25 @@ Namespace DesignerUI
             ' loaded. Nodes(0) means such a node must have at least one child when it is expanded.
             If e.Node.Parent.Parent Is Nothing AndAlso TypeOf e.Node.Tag Is Global.BaseClasses.Configuration.DatabaseConnection AndAlso e.Node.Nodes(0).Nodes.Count = 0 Then
                 Me.Cursor = Cursors.WaitCursor
-                ' The existing children are removed before LoadDatabaseNode fills the node, so
-                ' they never sit next to the loaded schema.
-                e.Node.Nodes.Clear()
                 Dim db As Global.BaseClasses.Configuration.DatabaseConnection = CType(e.Node.Tag, Global.BaseClasses.Configuration.DatabaseConnection)
                 Dim errorMessage As String = ""
-                ' If the connection fails, the expansion is cancelled and the node keeps no
-                ' children. The cursor is reset here because the reset at the end of this block is
+                ' If the connection fails, the expansion is cancelled and the node keeps its
+                ' existing children. The cursor is reset here because the reset at the end of this block is
                 ' skipped.
                 If Not SchemaLookup.VerifyConnection(db, errorMessage, False) Then
                     e.Cancel = True
                     Me.Cursor = Cursors.Default
                     Return
                 End If
+                ' The existing children are removed before LoadDatabaseNode fills the node, so
+                ' they never sit next to the loaded schema.
+                Dim oldNodes(e.Node.Nodes.Count - 1) As TreeNode
+                e.Node.Nodes.CopyTo(oldNodes, 0)
+                e.Node.Nodes.Clear()
                 ' Cancelling here too keeps a node whose load failed from opening empty.
                 If Not LoadDatabaseNode(e.Node, db, LoadLevel.Server) Then
+                    e.Node.Nodes.Clear()
+                    e.Node.Nodes.AddRange(oldNodes)
                     e.Cancel = True
                 End If
                 Me.Cursor = Cursors.Default
