@@ -323,8 +323,8 @@ Namespace DesignerUI.PageBuilder
             Dim x As Boolean = _initializing
             Try
                 _initializing = True
-                ' A button counts as originally shown only when an HTML item was passed in.
-                WasOriginallyShown = Not IsNothing(item)
+                ' A button counts as originally shown only when shown is True and an HTML item was passed in.
+                WasOriginallyShown = shown AndAlso Not IsNothing(item)
                 ' Assigned to the field so construction does not go through the property setter.
                 _buttonActionType = buttonActionType
             Finally
