@@ -751,9 +751,9 @@ SkipField:
                 correspondingFilterColumnIndex = correspondingFilter.RowIndex()
                 correspondingFilterCellColumnIndex = correspondingFilter.ColumnIndex()
 
-                ' The row is based on the filter's own row, not the moved value's. A filter at row
-                ' 1 with the value's old row 2 gives 1 + (1 - 2 + 1) = 1.
-                Dim newRowIndexOfCorrespondingFilterCell As Integer = correspondingFilter.RowIndex() + (correspondingFilterColumnIndex - columnIndex + 1)
+                ' The row is based on the moved value's new row plus the filter's old offset. A
+                ' filter at row 1 with the value moved from row 2 to row 5 gives 5 + (1 - 2) = 4.
+                Dim newRowIndexOfCorrespondingFilterCell As Integer = fieldValue.RowIndex() + (correspondingFilterColumnIndex - columnIndex)
                 Dim newColumnIndexOfCorrespondingFilterCell As Integer = fieldValue.ColumnIndex() + (correspondingFilterCellColumnIndex - cellColumnIndex)
                 If newRowIndexOfCorrespondingFilterCell < 0 Then
                     newRowIndexOfCorrespondingFilterCell = 0
