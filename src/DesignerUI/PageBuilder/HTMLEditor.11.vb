@@ -145,7 +145,7 @@ Partial Public Class HTMLEditor
                 Dim fieldValueActionType As BaseInfo.ActionType = fieldValueInfo.GetActionType()
                 Select Case fieldValueActionType
                     Case BaseInfo.ActionType.None, BaseInfo.ActionType.Create, BaseInfo.ActionType.Delete, BaseInfo.ActionType.Move
-                        If Not IsNothing(fieldValueInfo.Item) Then
+                        If Not IsNothing(fieldValueInfo.Item) AndAlso Not IsNothing(fieldValueInfo.Item.FindNearestCell()) Then
 
                             ' Find or create a table valueCell
                             Dim firstCell As BaseItem = fieldValueInfo.Item.FindNearestCell()
@@ -212,7 +212,7 @@ Partial Public Class HTMLEditor
                 Select Case fieldValueActionType
 
                     Case BaseInfo.ActionType.None, BaseInfo.ActionType.Create, BaseInfo.ActionType.Delete, BaseInfo.ActionType.Move
-                        If Not IsNothing(fieldValueInfo.Item) Then
+                        If Not IsNothing(fieldValueInfo.Item) AndAlso Not IsNothing(fieldValueInfo.Item.FindNearestCell()) Then
                             ' TableCell
                             Dim firstCell As BaseItem = fieldValueInfo.Item.FindNearestCell()
 
