@@ -324,6 +324,7 @@ Namespace DesignerUI.PageBuilder
                         ' change the rest of the html to a comment.
                         If (endTdIndex < 0) OrElse ((secondOpenBraceIndex >= 0) AndAlso (secondOpenBraceIndex < endTdIndex)) Then
                             htmlSrc = item2.TagHTML & "&nbsp;<!-- INVALID td or th TAG: " & htmlSrc.Trim() & "-->"
+                            htmlSrcUpper = htmlSrc.ToUpper(System.Globalization.CultureInfo.InvariantCulture)
                             needExtraClose = True
                         End If
                     End If
@@ -714,6 +715,7 @@ Namespace DesignerUI.PageBuilder
                 Return errorInfo.Success
             Catch UpdatePageException As Exception
                 HandleException(UpdatePageException)
+                errorInfo.Success = False
                 Return False
             Finally
                 Me._finishProcessingInProgress = False
