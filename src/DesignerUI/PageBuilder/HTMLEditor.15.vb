@@ -297,6 +297,7 @@ Namespace DesignerUI.PageBuilder
                     Next
                 End If
 
+                Dim slowRenderDone As Boolean = _doSlowRender
                 If _doSlowRender Then
                     DoSlowRender()
                 Else
@@ -310,9 +311,11 @@ Namespace DesignerUI.PageBuilder
                     DoBodyClick()
                 End If
 
-                ' Cleared only when the render got this far; if an exception skipped this line,
+                ' Cleared only when a slow render was done and the render got this far; otherwise
                 ' the flag stays set and the next Render redraws the whole page.
-                _doSlowRender = False
+                If slowRenderDone Then
+                    _doSlowRender = False
+                End If
                 _renderDone = True
                 UpdateHTMLSnippetEditor()
                 RestoreFocus()
