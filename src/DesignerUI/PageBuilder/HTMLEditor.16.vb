@@ -41,7 +41,7 @@ Namespace DesignerUI.PageBuilder
             ' When no ">" follows this "<", the position is moved to the end so the next ParseItem
             ' call returns False.
             If SkipPastClosingBracket <= SkipPastTagName Then
-                TagLen = _bufferPosition - SkipPastTagName
+                TagLen = _fileBuffer.Length - SkipPastTagName
                 item = New TextItem(Me, parentItem, "ISD" & NewID().ToString, _fileBuffer.Substring(_bufferPosition, TagLen))
                 _bufferPosition = _fileBuffer.Length
                 Return True
@@ -616,8 +616,8 @@ Namespace DesignerUI.PageBuilder
             If nextIndex < 0 Then        'more text
                 item = New TextItem(Me, parentItem, "ISD" & NewID().ToString, _fileBuffer.Substring(_bufferPosition))
                 item.TagIsCommentedOut = tagIsCommentedOut
-                ' Length - 1 makes ParseItem's end check stop the loop on the next call.
-                _bufferPosition = _fileBuffer.Length - 1
+                ' Length makes ParseItem's end check stop the loop on the next call.
+                _bufferPosition = _fileBuffer.Length
                 Return True
             End If
 
@@ -636,7 +636,7 @@ Namespace DesignerUI.PageBuilder
         Private Function ParseItem(ByRef parentItem As NestedHTMLItem, ByRef item As BaseItem, ByRef tagIsCommentedOut As Boolean) As Boolean
             Try
                 'we should never return these depending upon bufferPosition past end | end -1
-                If (_bufferPosition + 1) >= _fileBufferArray.Length Then
+                If _bufferPosition >= _fileBufferArray.Length Then
                     Return False
                 End If
 
