@@ -717,7 +717,7 @@ Partial Public Class HTMLEditor
             Return
         End If
 
-        If (_fullFilePath.IndexOf("\Shared\") >= 0) AndAlso (_fullFilePath.IndexOf("\Menu Panels\") >= 0) Then _
+        If (_fullFilePath.IndexOf("\Shared\") >= 0) OrElse (_fullFilePath.IndexOf("\Menu Panels\") >= 0) Then _
             Return
 
         Dim sumResult As String       'The resulting checksum
