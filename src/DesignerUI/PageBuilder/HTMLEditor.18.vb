@@ -165,7 +165,7 @@ Partial Public Class HTMLEditor
     ElseIf IsSelectable Then
       bodyEvents = " onload=""return OnLoad();"" onmousemove=""return OnMouseMove(this);"" onmousedown=""return OnMouseDown(this);"" onmouseover=""return OnMouseOver(this);"" onmouseup=""return OnMouseUp(this);"" onmouseout=""return OnMouseOut(this);"" onclick=""UpdateAllBackgrounds();return OnClick(this);"" oncontextmenu=""return false;"" onkeydown=""return HandleKeydown(false);"" "
     Else
-      bodyEvents = " onload=""return OnLoad();"" ononmousedown=""window.event.cancelBubble=true;return false;"" onmouseover=""return OnMouseOver(this);"" onmouseup=""return false;"" onclick=""UpdateAllBackgrounds();return false;"" oncontextmenu=""return false;"" onkeydown=""return HandleKeydown(false);"" "
+      bodyEvents = " onload=""return OnLoad();"" onmousedown=""window.event.cancelBubble=true;return false;"" onmouseover=""return OnMouseOver(this);"" onmouseup=""return false;"" onclick=""UpdateAllBackgrounds();return false;"" oncontextmenu=""return false;"" onkeydown=""return HandleKeydown(false);"" "
     End If
 
     If Not WebBrowserControl.IsMSHTMLDllPresent Then
@@ -739,7 +739,7 @@ Partial Public Class HTMLEditor
       _isHiddenCount += 1
     End Sub
     Public Sub DecrementHiddenCount()
-      If _isHiddenCount >= 0 Then _isHiddenCount -= 1
+      If _isHiddenCount > 0 Then _isHiddenCount -= 1
     End Sub
 
 	Public ReadOnly Property IsGroupAHiddenSpecialOne() As Boolean
