@@ -162,8 +162,12 @@ Partial Public Class HTMLEditor
         End Function
 
         Overridable Function FindItem(ByVal itemIndex As Integer, ByRef item As BaseItem) As Boolean
-            ' Only index 0 matches, and item is left as passed.
-            Return itemIndex = 0
+            ' Only index 0 matches, and then item is set to this item.
+            If itemIndex = 0 Then
+                item = Me
+                Return True
+            End If
+            Return False
         End Function
 
         Overridable Function FindRowByID(ByVal itemID As String, ByRef row As BaseItem, _
