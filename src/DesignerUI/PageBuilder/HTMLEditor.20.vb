@@ -181,7 +181,7 @@ Namespace DesignerUI.PageBuilder
                           Dim lastIndexOfQuotesAfterSrcString As Integer = UCTagHTML.IndexOf("""", IndexOfSrcText + "SRC=".Length + 1)
 
                           If lastIndexOfQuotesAfterSrcString >= 0 Then
-                            Dim NewImgTag As String = _tagHTML.Substring(0, IndexOfSrcText) & "src=""" & strText & """" & _tagHTML.Substring(lastIndexOfQuotesAfterSrcString)
+                            Dim NewImgTag As String = _tagHTML.Substring(0, IndexOfSrcText) & "src=""" & strText & """" & _tagHTML.Substring(lastIndexOfQuotesAfterSrcString + 1)
                             Me._tagPreviewHTML = PreprocessHTMLTag(NewImgTag)
                             strSkipPreprocess = True
                           End If
@@ -312,9 +312,9 @@ Namespace DesignerUI.PageBuilder
             Case "TD", "TH"
               Return True
             Case "GEN:PAGINGCONTROL"
-              ' The match is case-sensitive, so only paths ending in upper-case ".ASCX" are
+              ' The match ignores case, so any path ending in ".ascx" is
               ' selectable.
-              Return Me.Editor.FullFilePath.EndsWith(".ASCX")
+              Return Me.Editor.FullFilePath.EndsWith(".ASCX", StringComparison.OrdinalIgnoreCase)
             Case "GEN:MENU"
               ' A non-empty name here always has a compositor, because named tags without one have
               ' already returned. An unnamed GEN:MENU drops to the final False.
