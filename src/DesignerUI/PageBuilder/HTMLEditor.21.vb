@@ -531,9 +531,9 @@ Namespace DesignerUI.PageBuilder
                 'for instance, for Name=, it can not be FieldName="
                 Dim pattern As String = name.ToUpper(CultureInfo.InvariantCulture) & "=" & Chr(34)
                 ' Invariant upper-casing keeps the string length, so indexes found in the
-                ' upper-cased copy are valid in _tagHTML. The first match is used, and only
-                ' double-quoted values are found.
-                Dim startIndex As Integer = _tagHTML.ToUpper(CultureInfo.InvariantCulture).IndexOf(pattern)
+                ' upper-cased copy are valid in _tagHTML. The first match after whitespace is
+                ' used, and only double-quoted values are found.
+                Dim startIndex As Integer = FindAttributeIndex(pattern)
                 If startIndex < 0 Then
                     Return
                 End If
@@ -556,7 +556,7 @@ Namespace DesignerUI.PageBuilder
                 'for instance, for Name=, it can not be FieldName="
 
 
-                If Me(name) = "" Then
+                If Me(name) = "" AndAlso FindAttributeIndex(name.ToUpper(CultureInfo.InvariantCulture) & "=" & Chr(34)) < 0 Then
                     'need to creat a new attribute
                     Dim index As Integer = _tagHTML.LastIndexOf(">")
                     If (index >= 0) Then
@@ -573,7 +573,7 @@ Namespace DesignerUI.PageBuilder
                 End If
 
                 Dim pattern As String = name.ToUpper(CultureInfo.InvariantCulture) & "=" & Chr(34)
-                Dim startIndex As Integer = _tagHTML.ToUpper(CultureInfo.InvariantCulture).IndexOf(pattern)
+                Dim startIndex As Integer = FindAttributeIndex(pattern)
                 If startIndex < 0 Then
                     Return
                 End If
@@ -594,6 +594,15 @@ Namespace DesignerUI.PageBuilder
                 _attributes = Nothing
                 PopulateAttributeList()
             End Sub
+
+            Private Function FindAttributeIndex(ByVal pattern As String) As Integer
+                Dim upper As String = _tagHTML.ToUpper(CultureInfo.InvariantCulture)
+                Dim idx As Integer = upper.IndexOf(pattern)
+                While idx > 0 AndAlso upper.Chars(idx - 1) > " "c
+                    idx = upper.IndexOf(pattern, idx + 1)
+                End While
+                Return idx
+            End Function
 
             ''' <summary>
             ''' Stores the name exactly as given. The parser passes upper-case names, so callers
@@ -727,7 +736,6 @@ Namespace DesignerUI.PageBuilder
                                 i = i + 1
                             End While
                         Else
-                            valueStartIndex = valueStartIndex + 1
                             While i < charArray.Length
                                 c = charArray.GetValue(i)
                                 If c <= " "c OrElse c = ">"c Then
