@@ -159,7 +159,7 @@ Namespace DesignerUI.PageBuilder
             End Function
 
             Public Overrides Function Delete() As Boolean
-                MyBase.Delete()
+                Return MyBase.Delete()
             End Function
 
         End Class
