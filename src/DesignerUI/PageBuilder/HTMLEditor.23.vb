@@ -343,6 +343,7 @@ Namespace DesignerUI.PageBuilder
 				'loop through all rows in the table.  For each one, 
 				Dim rowNumber As Integer = 0
 				Dim menuRow As NestedHTMLItem = Nothing
+				Dim lastRow As NestedHTMLItem = Nothing
 				' rowNumber steps by one over span-adjusted indexes, so a row with ROWSPAN 3 is
 				' returned for three consecutive values of rowNumber.
 				While FindRowByIndex(rowNumber, menuRow)
@@ -352,7 +353,7 @@ Namespace DesignerUI.PageBuilder
 
 					' A row with no cell at columnIndex gets no new cell, so rows shorter than
 					' columnIndex keep their width.
-					If menuRow.FindColumnByIndex(columnIndex, modelCell) Then
+					If Not (menuRow Is lastRow) AndAlso menuRow.FindColumnByIndex(columnIndex, modelCell) Then
 						' The insert position is the model's position in the row's child list,
 						' which can differ from columnIndex when earlier cells span columns.
 						Dim newColIndex As Integer = modelCell.ItemIndex()
@@ -375,6 +376,7 @@ Namespace DesignerUI.PageBuilder
 							menuRow.InsertItem(newColIndex, newCell)
 						End If
 					End If
+					lastRow = menuRow
 					rowNumber = rowNumber + 1
 				End While
 				IsDirty = True
@@ -496,6 +498,7 @@ Namespace DesignerUI.PageBuilder
 			End Function
 
 			Public Overrides Function FindItem(ByVal itemIndex As Integer, ByRef item As BaseItem) As Boolean
+				If IsNothing(_itemList) Then Return False	'Are there no items?
 				If itemIndex >= 0 AndAlso itemIndex < _itemList.Count Then
 					item = CType(_itemList.Item(itemIndex), BaseItem)
 					Return True
@@ -519,6 +522,7 @@ Namespace DesignerUI.PageBuilder
 					End Select
 				End If
 
+				If IsNothing(_itemList) Then Return
 				Dim hti As System.Collections.IEnumerator = _itemList.GetEnumerator()
 				While hti.MoveNext()
 					Dim itm As BaseItem = CType(hti.Current, BaseItem)
@@ -545,11 +549,13 @@ Namespace DesignerUI.PageBuilder
 				Dim child As BaseItem
 				' Children are scanned last to first, so the last selected cell in child order
 				' wins, and any selected descendant cell wins over this item.
-				For i = (_itemList.Count - 1) To 0 Step -1
-					child = CType(_itemList(i), BaseItem)
-					item = child.FindMostRecentlySelectedCell()
-					If Not IsNothing(item) Then Exit For
-				Next
+				If Not IsNothing(_itemList) Then
+					For i = (_itemList.Count - 1) To 0 Step -1
+						child = CType(_itemList(i), BaseItem)
+						item = child.FindMostRecentlySelectedCell()
+						If Not IsNothing(item) Then Exit For
+					Next
+				End If
 				If IsNothing(item) AndAlso Selected Then
 					Select Case TagName
 						Case "TD", "TH"
@@ -704,12 +710,13 @@ Namespace DesignerUI.PageBuilder
 					If leftColIndex < 0 Then leftColIndex = 0
 					Dim myTable As NestedHTMLItem = FindNearestTable()
 					If IsNothing(myTable) Then Return False
+					If Not doIt Then Return True
 					If Not myTable.InsertColumn(colIndex, False, True) Then Return False
 					If ParentItem.FindColumnByIndex(leftColIndex, leftItem) = False Then Return False
 				End If
 
-				' Any column needed to make room has already been inserted by this point, so a
-				' call with doIt False can still change the table.
+				' Any column needed to make room has already been inserted by this point; a
+				' call with doIt False returns before any column is inserted.
 				If Not doIt Then Return True
 				Dim menuRow As NestedHTMLItem = CType(ParentItem, NestedHTMLItem)
 				menuRow.SwapItems(leftItem.ID, thisItem.ID)
@@ -727,6 +734,7 @@ Namespace DesignerUI.PageBuilder
 					'we are at the right margin already, make space.
 					Dim myTable As NestedHTMLItem = FindNearestTable()
 					If IsNothing(myTable) Then Return False
+					If Not doIt Then Return True
 					' The result is not checked; the search that follows decides whether the move
 					' can go ahead.
 					myTable.InsertColumn(colIndex, True, True)
