@@ -48,8 +48,11 @@ Namespace DesignerUI.PageBuilder
 
                     'Basically swap the two rows (tr's)
                     If Not parentTable.FindRowByIndex(otherRowIndex, otherRow) Then
+                        If Not doIt Then
+                            Return False
+                        End If
                         parentTable.InsertRow(currentRowIndex, False, True)
-                        If Not FindRowByIndex(otherRowIndex, otherRow) Then
+                        If Not parentTable.FindRowByIndex(otherRowIndex, otherRow) Then
                             Return False
                         End If
                     Else
@@ -185,8 +188,11 @@ Namespace DesignerUI.PageBuilder
 
                     'Basically swap the two rows (tr's)
                     If Not parentTable.FindRowByIndex(otherRowIndex, otherRow) Then
+                        If Not doIt Then
+                            Return False
+                        End If
                         parentTable.InsertRow(currentRowIndex, True, True)
-                        If Not FindRowByIndex(otherRowIndex, otherRow) Then
+                        If Not parentTable.FindRowByIndex(otherRowIndex, otherRow) Then
                             Return False
                         End If
                     Else
