@@ -646,10 +646,10 @@ Namespace DesignerUI.PageBuilder
                                         Dim curHTMLItem As HTMLItem
                                         ' Any tag without a case here leaves YesCanSuppress False
                                         ' and fails the whole check.
-                                        Select Case item.TagName
+                                        Select Case curBaseItem.TagName
                                             Case "IMG"
 
-                                                curHTMLItem = CType(item, HTMLItem)
+                                                curHTMLItem = CType(curBaseItem, HTMLItem)
 
                                                 ' Can't suppress anything other than the space .gif
                                                 If curHTMLItem("SRC") = "../Images/space.gif" Then
@@ -663,7 +663,7 @@ Namespace DesignerUI.PageBuilder
                                                     'table
                                                     ' Can't suppress anything other than the Total title 
                                                     ' and value fields or the empty field with a space.
-                                                    Dim curGenHTMLItem As HTMLItem = CType(item, HTMLItem)
+                                                    Dim curGenHTMLItem As HTMLItem = CType(curBaseItem, HTMLItem)
                                                     Dim nameAttrib As String = curGenHTMLItem("NAME")
                                                     If Not nameAttrib.IndexOf("PageTotalText") < 0 _
                                                       OrElse Not nameAttrib.IndexOf("GrandTotalText") < 0 Then
@@ -672,7 +672,7 @@ Namespace DesignerUI.PageBuilder
                                                 End If
 
                                             Case "%=", "%"
-                                                curHTMLItem = CType(item, HTMLItem)
+                                                curHTMLItem = CType(curBaseItem, HTMLItem)
 
                                                 If curHTMLItem.TagHTML.IndexOf(".GenerateEnterKeyCapture") >= 0 Then
                                                     YesCanSuppress = True
@@ -681,7 +681,7 @@ Namespace DesignerUI.PageBuilder
                                             Case "GEN:BUTTON"
 
                                                 ' Can't suppress a "Filter" button
-                                                curHTMLItem = CType(item, HTMLItem)
+                                                curHTMLItem = CType(curBaseItem, HTMLItem)
 
                                                 ' A button counts as suppressible when its NAME
                                                 ' contains FilterButton anywhere.
@@ -690,10 +690,10 @@ Namespace DesignerUI.PageBuilder
                                                 End If
 
                                             Case "DIV"
-                                                If item.IsStartTag Then
+                                                If curBaseItem.IsStartTag Then
 
                                                     ' Can suppress only if it is the empty filter div
-                                                    curHTMLItem = CType(item, HTMLItem)
+                                                    curHTMLItem = CType(curBaseItem, HTMLItem)
 
                                                     If curHTMLItem("CLASS") = "columnHeaderFilterPadding" Then
                                                         YesCanSuppress = True
