@@ -188,7 +188,7 @@ Partial Public Class HTMLEditor
                             willSetSearchesToFalse = False
                         End If
                     ElseIf finalTagName = "GEN:BUTTON_IGNORE" AndAlso _
-                            tempItem.TagName <> "GEN:RECORD" Then
+                            parentItem.TagName <> "GEN:RECORD" Then
                         'If this is a table panel and we attempt to delete a Cancel, Delete
                         'Edit, Export, Save, New, Add, OK or View button then ask the user
                         'to confirm that they want to delete *all* buttons of this type.
