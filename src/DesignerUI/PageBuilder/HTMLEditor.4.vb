@@ -300,6 +300,8 @@ Partial Public Class HTMLEditor
             Cursor.Current = cursorOld
             HandleException(e)
             Return False
+        Finally
+            Cursor.Current = cursorOld
         End Try
 
     End Function
