@@ -258,7 +258,7 @@ Namespace DesignerUI.PageBuilder
                             ElseIf foundItem.IsSelectable Then
                                 If foundLinebreak Then
                                     ' handle like left arrow key
-                                    Return CursorLeft(preserveSelection)
+                                    Return CursorLeft(preserveSelection, True)
                                 End If
                             End If
                         End If
@@ -316,10 +316,10 @@ Namespace DesignerUI.PageBuilder
                                 If DoesCellContainALinebreakBetweenGENTags(nearestCell) Then
                                     startChIndexOfPreviousLine = foundCell.GetNumberOfGENStartTags - 1
                                 End If
-                                ' Cap the position at the target cell's GEN start tag count:
-                                ' aiming at index 5 in a cell with 2 tags becomes 2.
-                                If startChIndexOfPreviousLine > foundCell.GetNumberOfGENStartTags Then
-                                    startChIndexOfPreviousLine = foundCell.GetNumberOfGENStartTags
+                                ' Cap the position at the target cell's last GEN start tag:
+                                ' aiming at index 5 in a cell with 2 tags becomes 1.
+                                If startChIndexOfPreviousLine >= foundCell.GetNumberOfGENStartTags Then
+                                    startChIndexOfPreviousLine = foundCell.GetNumberOfGENStartTags - 1
                                 End If
 
                                 ' If no item has that GEN start tag index, previousItemIndexInCell
@@ -445,9 +445,9 @@ Namespace DesignerUI.PageBuilder
                                 foundLinebreak = True
                             ElseIf foundItem.IsSelectable Then
                                 If foundLinebreak Then
-                                    ' The default rightToLeftHandled is passed, so in
-                                    ' right-to-left layout this becomes CursorLeft.
-                                    Return (Me.CursorRight(preserveSelection))
+                                    ' True is passed as rightToLeftHandled, so the move
+                                    ' goes to the later line in either layout.
+                                    Return (Me.CursorRight(preserveSelection, True))
                                 End If
                             End If
                         End If
@@ -501,8 +501,8 @@ Namespace DesignerUI.PageBuilder
                                 If DoesCellContainALinebreakBetweenGENTags(nearestCell) Then
                                     startChIndexOfNextLine = 0
                                 End If
-                                If startChIndexOfNextLine > foundCell.GetNumberOfGENStartTags Then
-                                    startChIndexOfNextLine = foundCell.GetNumberOfGENStartTags
+                                If startChIndexOfNextLine >= foundCell.GetNumberOfGENStartTags Then
+                                    startChIndexOfNextLine = foundCell.GetNumberOfGENStartTags - 1
                                 End If
                                 ' If no item has that GEN start tag index, nextItemIndexInCell
                                 ' stays 0 and the cell's first child is used.
@@ -772,6 +772,7 @@ Namespace DesignerUI.PageBuilder
             Dim singleCol As Integer = -1
             Dim singleRow As Integer = -1
             Dim incrementCol As Boolean = False
+            Dim countedCells As ArrayList = New ArrayList()
             For Each enumerItem As Object In lookupTable
                 baseItem = CType(enumerItem.Value, BaseItem)
                 If baseItem.Selected Then
@@ -797,7 +798,7 @@ Namespace DesignerUI.PageBuilder
                         End If
                     End If
 
-                    If Not IsNothing(baseCell) Then
+                    If Not IsNothing(baseCell) AndAlso Not countedCells.Contains(baseCell) Then
                         Select Case selCount
                             Case 0
                                 ' first time there is no need to compare
@@ -807,6 +808,12 @@ Namespace DesignerUI.PageBuilder
                                 ' The second cell sets the direction. The same row as the first
                                 ' means row mode, any other row means column mode.
                                 incrementCol = (oRow <> baseCell.RowIndex)
+                                If incrementCol AndAlso Not baseCell.ColumnIndex = oCol Then
+                                    System.Windows.Forms.MessageBox.Show("In order to merge HTML table cells, the selected cells must be in " & _
+                                           "the same vertical column or the same horizontal row.", _
+                                           "Unable To Merge")
+                                    Return False
+                                End If
                             Case Else
                                 ' From the third cell on, each cell must share the first cell's
                                 ' row in row mode, or its column in column mode. (2,0),(2,1),(2,3)
@@ -820,6 +827,7 @@ Namespace DesignerUI.PageBuilder
                                     Return False
                                 End If
                         End Select
+                        countedCells.Add(baseCell)
                         selCount += 1
                     End If
                 End If
