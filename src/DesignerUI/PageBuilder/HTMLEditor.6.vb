@@ -615,7 +615,7 @@ Namespace DesignerUI.PageBuilder
 													If targetItem.IsAPanel Then
 
 														'check to see if we are actually moving
-														If targetIndex <> -1 OrElse targetIndex <> oldParentIndex Then
+														If targetIndex <> -1 AndAlso targetIndex <> oldParentIndex Then
 															htmlHasBeenModified = MovePanelRelativeToPanel(oldIndex, targetIndex)
 															' Once a panel-to-panel move has been tried, the
 															' move into a cell is skipped whatever its result.
@@ -760,7 +760,7 @@ Namespace DesignerUI.PageBuilder
 																					'  - do not move.
 																					If (compositorType.IsPassthroughAttributePresent("P_Button-Consumers")) Then
 																						Dim buttonConsumers As String = compositorType.GetPassthroughAttribute("P_Button-Consumers", True).ToUpper(System.Globalization.CultureInfo.InvariantCulture)
-																						disallowMove = buttonConsumers <> "PAGE"
+																						disallowMove = buttonConsumers = "PAGE"
 																					Else
 																						disallowMove = True
 																					End If
@@ -770,6 +770,7 @@ Namespace DesignerUI.PageBuilder
 																			'nope - do the move
 																			MoveItem(targetCell, whereTo, item)
 																			itemsMoved.Add(item)
+																			htmlHasBeenModified = True
 																		Else
 																			MessageBox.Show("This control cannot be moved outside of its enclosing panel.", _
 																				"Unable to Move Control", _
