@@ -107,7 +107,7 @@ Namespace DesignerUI.PageBuilder
                ' the slot for the next above-table filter.
                For Each iEnumItem In filterColumnIndices
                   Dim cellToCheck As NestedHTMLItem
-                  If rowUpTo.FindColumnByIndex(iEnumItem, cellToCheck, False) Then
+                  If Not IsNothing(rowUpTo) AndAlso rowUpTo.FindColumnByIndex(iEnumItem, cellToCheck, False) Then
                      If cellToCheck.AreAllChildrenEmpty(False) Then
                         ' this logic only holds if row count prior to grouping
                         ' matched expectation.
