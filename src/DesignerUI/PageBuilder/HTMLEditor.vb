@@ -562,9 +562,9 @@ ContinueDo:
         End If
 
         If IsNothing(_browser) Then
-            Restart(_fullFilePath, _doc, _highlightMenu, , , False)
+            Restart(_fullFilePath, _doc, _isEditable, , _highlightMenu, False)
         Else
-            Restart(_fullFilePath, _browser, _highlightMenu, , , False)
+            Restart(_fullFilePath, _browser, _isEditable, , _highlightMenu, False)
         End If
 
         SaveState()
@@ -691,7 +691,9 @@ ContinueDo:
                     End If
 
                 Catch ex As Exception
-                    'oh well
+                    ClearStatusBar()
+                    HandleException(ex)
+                    Exit Sub
                 Finally
                     If IsEditable Then
                         EndEdit(True)
@@ -798,6 +800,7 @@ ContinueDo:
                     ' The tag is inserted as the cell's first child, where IsFontStyleOn looks for
                     ' it.
                     cell.InsertItem(0, startTag)
+                    cell.InsertItem(cell.ItemList.Count, endTag)
                 Next
             End If
 
