@@ -894,7 +894,7 @@ Namespace DesignerUI.PageBuilder
             _panelPath = panelPath
             _isNewPanel = isNewPanel
             _isFirstPanelOnPage = isFirstPanelOnPage
-            _originalPanelType = isFirstPanelOnPage
+            _originalPanelType = panelType
             _queryDef = QueryDef
             _dataSource = ""
             _dataSourceArg = ""
@@ -1854,7 +1854,7 @@ Namespace DesignerUI.PageBuilder
                     Throw New Exception("Missing Item")
                 End If
 
-                Dim grandTotal As GrandTotalInfo = GetGrandTotal(fieldName)
+                Dim grandTotal As GrandTotalInfo = GetGrandTotal(name)
                 If IsNothing(grandTotal) Then
                     grandTotal = New GrandTotalInfo( _
                             name, _
@@ -2120,7 +2120,7 @@ Namespace DesignerUI.PageBuilder
         End Function
 
         Public Function GetButton(ByVal tableAlias As String, ByVal fieldName As String) As ButtonInfo
-            Return CType(BaseInfo.GetItem(_buttons, Name), ButtonInfo)
+            Return CType(BaseDataInfo.GetItem(_buttons, tableAlias, fieldName), ButtonInfo)
         End Function
 
         Public Function GetButton(ByVal name As String) As ButtonInfo
