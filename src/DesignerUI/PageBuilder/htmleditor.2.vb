@@ -571,10 +571,10 @@ Namespace DesignerUI.PageBuilder
 				End If
 			Next
 
-			If Not currentSelectedItem.ID = "TD" And Not currentSelectedItem.ID = "TH" Then
+			If Not foundCurrent AndAlso Not currentSelectedItem.TagName = "TD" And Not currentSelectedItem.TagName = "TH" Then
 				For Each obj In list
 					item = CType(obj, BaseItem)
-					If item.ID = "TD" OrElse item.ID = "TH" Then
+					If item.TagName = "TD" OrElse item.TagName = "TH" Then
 						foundCurrent = True
 					ElseIf Not item.Selected AndAlso item.TagName = currentSelectedItem.TagName Then
 						If foundCurrent Then
