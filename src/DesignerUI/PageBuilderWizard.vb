@@ -47,6 +47,9 @@ Namespace DesignerUI
       Dim uiStates As ArrayList = New ArrayList
 
       CollectCrumb(DatabaseServerStepName, uiStates)
+      CollectCrumb(TablesStepName, uiStates)
+      CollectCrumb(FieldAndPanelStepName, uiStates)
+      CollectCrumb(QueryStepName, uiStates)
 
       Return uiStates
 
