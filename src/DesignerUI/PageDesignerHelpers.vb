@@ -366,7 +366,7 @@ Namespace DesignerUI
         End If
         panel.AbvTblFilterButtonConsumers = panel.AbvTblFilterButtonConsumers & "," & consumerName
       Catch ex As Exception
-        Throw New Exception(ex.InnerException.ToString())
+        Throw New Exception(If(ex.InnerException IsNot Nothing, ex.InnerException.ToString(), ex.ToString()), ex)
       End Try
     End Sub
 
