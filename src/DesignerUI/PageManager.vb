@@ -662,9 +662,9 @@ Partial Friend Class PageManager
                     _buildStatus = BuildStatus.None
                 End If
             ElseIf CType(_items(index), PageEntry).Matches(entry, justBuilt) Then
-                MoveToFront(CType(_items(index), PageEntry))
+                MoveToFront(existing)
                 If saved Then
-                    MarkCurrent(True, CType(_items(index), PageEntry))
+                    MarkCurrent(True, existing)
                 End If
             Else
                 ' Otherwise the old entry is replaced by the new one, placed at the front. A
