@@ -106,26 +106,29 @@ Namespace DesignerUI
                 Return
             End If
             Initializing = True
+            Try
 
-            Dim appWizard As AppWizard = CType(Wizard, AppWizard)
+                Dim appWizard As AppWizard = CType(Wizard, AppWizard)
 
-            'Get the selected table definitions
-            Dim selectedTableDefs As XmlTableDefinition() = appWizard.PredefinedMgr.GetSelectedTableDefinitions(appWizard.SchemaMgr)
+                'Get the selected table definitions
+                Dim selectedTableDefs As XmlTableDefinition() = appWizard.PredefinedMgr.GetSelectedTableDefinitions(appWizard.SchemaMgr)
 
-            ' Set before the tree is built. Selecting a node during the build fires AfterSelect,
-            ' which calls GetSelectedPageFullPath, and that returns "" while IsVisibleOnce is
-            ' False.
-            Me.IsVisibleOnce = True
+                ' Set before the tree is built. Selecting a node during the build fires AfterSelect,
+                ' which calls GetSelectedPageFullPath, and that returns "" while IsVisibleOnce is
+                ' False.
+                Me.IsVisibleOnce = True
 
-            Me.InitializeTablePagesTree(selectedTableDefs)
+                Me.InitializeTablePagesTree(selectedTableDefs)
 
-            ' Until ForceInitialize is set again, Initialize returns early.
-            Me.ForceInitialize = False
+                ' Until ForceInitialize is set again, Initialize returns early.
+                Me.ForceInitialize = False
 
-            'Allow validation now
-            Me.ShouldValidate = True
+                'Allow validation now
+                Me.ShouldValidate = True
 
-            Initializing = False
+            Finally
+                Initializing = False
+            End Try
 
             'This part of the code should come below the Initializing = False.  Otherwise the SelectPageNode will not perform the selection.
             If Me.SelectedLayoutPage IsNot Nothing AndAlso Me.SelectedLayoutPage.Trim <> "" Then
@@ -458,6 +461,7 @@ Namespace DesignerUI
                     End If
                 Else
                     Dim placeHolder As TreeNode = New TreeNode("PlaceHolder")
+                    parentNode.Nodes.Clear()
                     parentNode.Nodes.Add(placeHolder)
 
                 End If
@@ -586,6 +590,7 @@ Namespace DesignerUI
                 userPagePropertiesSelection.InitializeUI(pageTable.PredefinedPage, selectedTablePropsList, Me.ForceInitialize)
 
             Catch ex As Exception
+                DesignerUtilities2.ShowMessage(Wizard.Parent, "Application Wizard", ex.Message)
             Finally
                 'Restore the default cursor
                 Wizard.Cursor = Cursors.Default
