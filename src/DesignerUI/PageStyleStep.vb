@@ -77,7 +77,9 @@ Partial Public Class PageStyleStep
             ' kept.
             If (Not Me.IsVisibleOnce OrElse Me.ForceInitialize) AndAlso Me.Visible Then
                 'Dispose the existing page style items, before removing them from pnlThemes
-                For Each c As Control In pnlThemes.Controls
+                Dim oldItems(pnlThemes.Controls.Count - 1) As Control
+                pnlThemes.Controls.CopyTo(oldItems, 0)
+                For Each c As Control In oldItems
                     If TypeOf c Is PageStyleItem Then
                         Dim psi As PageStyleItem = CType(c, PageStyleItem)
                         RemoveHandler psi.StyleSelected, AddressOf pbTheme_Click
@@ -91,13 +93,14 @@ Partial Public Class PageStyleStep
                         RemoveHandler psi.HomeKey, AddressOf HandleHome
                         RemoveHandler psi.EndKey, AddressOf HandleEnd
                         RemoveHandler psi.GenericKey, AddressOf HandleGenericKey
+                        psi.Dispose()
                     End If
                 Next
                 pnlThemes.Controls.Clear()
 
                 Dim selectedTh As String = ""
                 ' This runs after Controls.Clear, so no item is selected yet and the saved setting
-                ' (or the first available theme) decides. A click that was never validated is
+                ' (or the first available theme) decides. A choice that was never validated is
                 ' dropped here.
                 selectedTh = SelectedTheme
                 ' This is the baseline that SuccessfulProcessingCleanup compares against to decide
@@ -316,7 +319,7 @@ Partial Public Class PageStyleStep
             End If
         End If
         Try
-            ' Nothing is processed unless a different item was clicked since the last validation.
+            ' Nothing is processed unless another item was chosen since the last validation.
             If ShouldValidate Then
                 Me.Wizard.Cursor = Cursors.WaitCursor
 
@@ -580,6 +583,9 @@ Partial Public Class PageStyleStep
             currentPbTheme.Selected = False
             pnlThemes.ScrollControlIntoView(newPbTheme)
             newPbTheme.Selected = True
+            If newPbTheme IsNot currentPbTheme Then
+                ShouldValidate = True
+            End If
         Else
             pnlThemes.ScrollControlIntoView(currentPbTheme)
             currentPbTheme.Selected = True
@@ -604,6 +610,9 @@ Partial Public Class PageStyleStep
             currentPbTheme.Selected = False
             pnlThemes.ScrollControlIntoView(newPbTheme)
             newPbTheme.Selected = True
+            If newPbTheme IsNot currentPbTheme Then
+                ShouldValidate = True
+            End If
         Else
             pnlThemes.ScrollControlIntoView(currentPbTheme)
             currentPbTheme.Selected = True
