@@ -14,9 +14,9 @@ Friend Class PageTableFactory
         table.Columns.Add(New DataColumn("PermissionsCode", GetType(String)))
         table.Columns.Add(New DataColumn("InitialPermissions", GetType(String)))
         table.Columns.Add(New DataColumn("PagePath", GetType(String)))
-        ' FolderName alone is the key, so each folder holds one row. Adding a second row with the
-        ' same FolderName throws ConstraintException.
-        keys = New DataColumn() {folderColumn}
+        ' FolderName and PageName together are the key, so a folder may hold many pages. Adding a
+        ' second row with the same FolderName and PageName throws ConstraintException.
+        keys = New DataColumn() {folderColumn, table.Columns("PageName")}
         table.PrimaryKey = keys
         Return table
     End Function
