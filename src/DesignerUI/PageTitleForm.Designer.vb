@@ -68,7 +68,10 @@ Namespace DesignerUI
             hasFoundProperStart = False
 
             If iHead >= 0 Then
-                oSelfClosedDoc = StringUtils.InvariantUCase(cchHead).IndexOf(StringUtils.InvariantUCase(cchSelfClosed), iHead)
+                Dim iHeadOpenTagEnd As Integer = cchHead.IndexOf(">"c, iHead)
+                If iHeadOpenTagEnd > 0 AndAlso cchHead(iHeadOpenTagEnd - 1) = "/"c Then
+                    oSelfClosedDoc = iHeadOpenTagEnd - 1
+                End If
                 oNormalCloseDoc = StringUtils.InvariantUCase(cchHead).IndexOf(StringUtils.InvariantUCase(cchNormalClose), iHead)
             End If
 
