@@ -15,6 +15,7 @@ Partial Public Class PagesSecurityStep
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        _dgPagesDesignWidth = dgPages.Width
         InitializeUserControls()
     End Sub
 
@@ -39,6 +40,8 @@ Partial Public Class PagesSecurityStep
     Private PageTableInitialized As Boolean = False
     ' Width needed for the permissions column
     Private _permissionsColWidth As Integer = 0
+    ' Designed width of the page grid
+    Private _dgPagesDesignWidth As Integer = 0
 #End Region
 
 #Region "Properties"
@@ -321,6 +324,8 @@ Partial Public Class PagesSecurityStep
             ' End of for each pageName loop
         Next
 
+        gfxPerm.Dispose()
+
         ' To be safe, increment by 50 to allow room for borders
         _permissionsColWidth = maxColWidth + 50
 
@@ -431,7 +436,7 @@ Partial Public Class PagesSecurityStep
             If Not (dgPages.TableStyles("Pages") Is Nothing) Then
                 txtCol = CType(dgPages.TableStyles("Pages"), _
                     DataGridTableStyle).GridColumnStyles("Permissions")
-                txtCol.Width = txtCol.Width + newcoltext
+                txtCol.Width = Math.Max(_permissionsColWidth, 216) + newcoltext
                 If txtCol.Width < 216 Then
                     txtCol.Width = 216
                 End If
@@ -538,7 +543,9 @@ Partial Public Class PagesSecurityStep
         ' Grows or shrinks the grid by the panel's change from its designed width of 436.
         Dim newall As Integer = (pnlPages.Width - 436)
 
-        dgPages.Width = dgPages.Width + newall
+        If _dgPagesDesignWidth > 0 Then
+            dgPages.Width = _dgPagesDesignWidth + newall
+        End If
     End Sub
 
     Private Sub btnReset_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReset.Click
