@@ -23,7 +23,9 @@ Partial Public Class PanelTypeStep
         ' An empty path leaves the picture box at its designer size with no image.
         If PageBuilderWizardDialog.Instance.ThumbnailPath <> "" Then
             Dim ThumbnailImage As New Drawing.Bitmap(PageBuilderWizardDialog.Instance.ThumbnailPath)
+            Dim previousImage As System.Drawing.Image = pbxThumbnail.Image
             pbxThumbnail.Image = CType(ThumbnailImage, System.Drawing.Image)
+            If previousImage IsNot Nothing Then previousImage.Dispose()
             ' The box takes the bitmap's own pixel size, so the image is shown unscaled.
             pbxThumbnail.Size = ThumbnailImage.Size
         End If
