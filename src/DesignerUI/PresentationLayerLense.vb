@@ -58,19 +58,23 @@ Namespace DesignerUI
                         ' this is something of a hack. we should instead change the serialized dbref in the html file to a db id.
                         ' right now, it is a connection string.
                         Dim i As Integer = 0
+                        Dim matchName As String = Nothing
                         bFound = False
                         ' The stored value is a connection string, so each known database name is
-                        ' looked for inside it, ignoring case. The first list entry whose name
+                        ' looked for inside it, ignoring case. The longest list entry whose name
                         ' occurs anywhere in the string wins. With entries "Sales" then "SalesDb"
-                        ' and a string holding "Database=SalesDb", the result is "Sales".
-                        Do While (i < databaseList.Count AndAlso (bFound = False))
+                        ' and a string holding "Database=SalesDb", the result is "SalesDb".
+                        Do While (i < databaseList.Count)
                             connInfo = CType(databaseList(i), BaseClasses.Configuration.DatabaseConnection)
-                            If (dbString.ToUpper(System.Globalization.CultureInfo.InvariantCulture).IndexOf(connInfo.DatabaseName.ToUpper(System.Globalization.CultureInfo.InvariantCulture)) >= 0) Then
+                            If (dbString.ToUpper(System.Globalization.CultureInfo.InvariantCulture).IndexOf(connInfo.DatabaseName.ToUpper(System.Globalization.CultureInfo.InvariantCulture)) >= 0) AndAlso (IsNothing(matchName) OrElse connInfo.DatabaseName.Length > matchName.Length) Then
                                 bFound = True
-                                dbString = connInfo.DatabaseName
+                                matchName = connInfo.DatabaseName
                             End If
                             i = (i + 1)
                         Loop
+                        If bFound Then
+                            dbString = matchName
+                        End If
                         ' If no database name occurs in the string, the whole connection string is
                         ' returned unchanged.
                         Return dbString
@@ -362,7 +366,7 @@ Namespace DesignerUI
                 For Each classInfo In classes
 
                     Dim className As String = classInfo.Name
-                    Dim classType As NodeTypes
+                    Dim classType As NodeTypes = classInfo.Type
                     Dim value As String = className
 
                     If classInfo.Type = NodeTypes.PageClass Then
