@@ -306,8 +306,8 @@ Friend Class PreviewHelpers
         ReplaceTagPrefix(markup, "<asp:listitem", "<option><!")
         ReplaceTagPrefix(markup, "<asp:listitem", "<option><!")
         ReplaceTagPrefix(markup, "<asp:listitem", "<option><!")
-        ReplaceTagPrefix(markup, "<asp:Image", "<img")
         ReplaceTagPrefix(markup, "<asp:ImageButton", "<img")
+        ReplaceTagPrefix(markup, "<asp:Image", "<img")
         ReplaceTagPrefix(markup, "</asp:listitem", "</option><!")
         ReplaceTagPrefix(markup, "</asp:listitem", "</option><!")
         ReplaceTagPrefix(markup, "</asp:listitem", "</option><!")
@@ -321,7 +321,7 @@ Friend Class PreviewHelpers
 
     ''' <summary>
     ''' Replaces the tag text wherever it appears, ignoring case, and modifies the caller's string.
-    ''' The next search starts from an offset measured in the text as it was before the replacement.
+    ''' The next search starts just after the inserted replacement text.
     ''' </summary>
     Private Shared Sub ReplaceTagPrefix(ByRef markup As String, ByVal tag As String, ByVal replacement As String)
         Dim position As Integer = 0
@@ -336,8 +336,8 @@ Friend Class PreviewHelpers
                 End If
                 If position + tag.Length <= upperMarkup.Length - 1 Then
                     after = markup.Substring(position + tag.Length)
-                    position = position + tag.Length + 1
-                    If position >= upperMarkup.Length Then
+                    position = position + replacement.Length
+                    If position >= before.Length + replacement.Length + after.Length Then
                         position = -1
                     End If
                 End If
@@ -366,7 +366,7 @@ Friend Class PreviewHelpers
             If startPosition >= upperMarkup.Length Then
                 Return
             End If
-            startPosition = upperMarkup.IndexOf(startTag.ToUpper(), startPosition + 1)
+            startPosition = upperMarkup.IndexOf(startTag.ToUpper(), startPosition)
         End While
     End Sub
 
