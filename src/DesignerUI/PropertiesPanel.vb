@@ -58,10 +58,11 @@ Partial Friend Class PropertiesPanel
     End Sub
 
     Private Sub Me_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs)
-        ' Hiding refreshes the rows, while showing only reapplies the panel state.
+        ' Hiding refreshes the rows, while showing refreshes the rows and reapplies the panel state.
         If (Not Me.Visible()) Then
             Me.RefreshContent()
         Else
+            Me.RefreshContent()
             Me.ApplyState()
         End If
     End Sub
