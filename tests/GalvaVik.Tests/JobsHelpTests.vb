@@ -215,4 +215,11 @@ Public Class JobsHelpTests
         End Try
     End Sub
 
+    ' A project file without a ProjectGuid attribute (as a web site's) has no GUID to hand to the
+    ' deployment files, instead of a piece of its text or an error.
+    <Fact>
+    Public Sub ProjectFileWithoutAProjectGuidGivesNoGuid()
+        Assert.Null(ApplicationProjectBuilder.ExtractProjectGuid("<Project><PropertyGroup><RootNamespace>Shop</RootNamespace></PropertyGroup></Project>"))
+    End Sub
+
 End Class
