@@ -57,4 +57,11 @@ Public Class DesignerMembersTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ImlParseErrorNamesTheLineAndColumnOfTheUnclosedTagInLineFeedText()
+        Dim ex As Exception = Record.Exception(Sub() Call New ImlParser.FastImlParser().Parse("<html>" & vbLf & "<body>" & vbLf & "<GEN:Text NAME=""Title"""))
+        Assert.IsType(Of ImlParser.ImlParseException)(ex)
+        Assert.Contains("Line 3, Column 1.", ex.Message)
+    End Sub
+
 End Class
