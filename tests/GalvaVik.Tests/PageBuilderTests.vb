@@ -23,6 +23,12 @@ Public Class PageBuilderTests
     End Sub
 
     <Fact>
+    Public Sub ALayoutNamedAfterAReservedWordIsRefused()
+        Assert.False(BindingWizard.LayoutNameIsValid("/Shop/Orders/Class.html"))
+        Assert.True(BindingWizard.LayoutNameIsValid("/Shop/Orders/Classes.html"))
+    End Sub
+
+    <Fact>
     Public Sub WizardDialogHostsTheWizardAndIsTheOpenInstanceUntilClosed()
         Dim wizard As New Form()
         Dim dialog As New PageBuilderWizardDialog(wizard, PageBuilderWizardDialog.WizardType.Table, Nothing)
