@@ -351,6 +351,26 @@ Public Class JobsAppTests
         Assert.Equal(2, DesignerContext.GetApplicationTables(False).Count)
     End Sub
 
+    ' The Tables step's "Show system databases" box: ticked, the list of databases also holds the
+    ' server's own information_schema; unticked, it does not.
+    <Fact>
+    Public Sub TablesStepListsTheSystemDatabasesWhenTheBoxIsTicked()
+        CreateShopDatabase()
+        Using form As MainForm = ShowMainWindowWithShopOpen()
+            Dim connection As DatabaseConnection = AddShopConnection()
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+                wizard.Show()
+                Dim selection As DatabaseTableSelection = CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep).userDatabaseTableSelection
+                selection.Initialize(New DatabaseConnection() {connection}, wizard.SchemaMgr, New TableInfo() {}, False, False)
+                Dim names As Func(Of List(Of String)) = Function() selection.treeServers.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToList()
+                Assert.DoesNotContain("information_schema", names())
+                selection.cbxShowSystemDbs.Checked = True
+                Assert.Contains("information_schema", names())
+                Assert.Contains(_database, names())
+            End Using
+        End Using
+    End Sub
+
     ' Databases > Synchronize Database Schema on the application the Tables step has just linked
     ' its tables to, left open: a column added in the database is written into the table's
     ' definition file.
