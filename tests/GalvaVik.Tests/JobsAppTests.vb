@@ -302,6 +302,32 @@ Public Class JobsAppTests
         End If
     End Sub
 
+    ' The migration wizard's Backup step, with the folder that holds the application given as the
+    ' backup folder: the step refuses it and stays, and the application's folder is left as it
+    ' was, though every question is answered Yes.
+    <Fact>
+    Public Sub BackupStepRefusesTheFolderHoldingTheApplicationAndKeepsIt()
+        Dim appDir As String = Path.Combine(_root, "Shop")
+        Directory.CreateDirectory(appDir)
+        File.WriteAllText(Path.Combine(appDir, "Default.aspx"), "page")
+        SessionState.Item("AppDirectory") = appDir
+        SessionState.Item("AppShortName") = "Shop"
+        Try
+            Using backupStep As New MWBackupStep(), yes As New System.Windows.Forms.Timer() With {.Interval = 200}
+                AddHandler yes.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.DialogResult = DialogResult.Yes)
+                yes.Start()
+                backupStep.OnShowStep(Nothing)
+                backupStep.tbxBackupDirectory.Text = _root
+                Dim validation As New System.ComponentModel.CancelEventArgs()
+                backupStep.OnValidateStep(validation)
+                Assert.True(validation.Cancel)
+            End Using
+            Assert.True(File.Exists(Path.Combine(appDir, "Default.aspx")))
+        Finally
+            SessionState.Remove("AppShortName")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CloseApplicationLeavesNoApplicationOpen()
         Using form As MainForm = ShowMainWindowWithShopOpen()
