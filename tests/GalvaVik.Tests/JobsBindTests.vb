@@ -98,6 +98,27 @@ Public Class JobsBindTests
         End Using
     End Sub
 
+    ' A page named otherwise than its layout file (page OrdersPage, layout Orders.html): OK keeps
+    ' the page's hookup that the event grid shows.
+    <Fact>
+    Public Sub OkKeepsThePageHookupOfAPageNamedOtherwiseThanItsLayout()
+        Dim layout As String = Path.Combine(Path.GetDirectoryName(_appDir), "Orders.html")
+        Directory.CreateDirectory(Path.GetDirectoryName(layout))
+        File.WriteAllText(layout, "<html><GEN:CONTROL NAME=""Pagination"" /></html>")
+        Dim bindings As New ComponentDefinitions.ComponentDefinition(FileManager.GetCBFFilePath(layout))
+        bindings.CreateOrUpdateSelfAttribute("Name", "OrdersPage")
+        bindings.CreateOrUpdateSelfAttribute("Layout", "Orders\Orders.html")
+        bindings.AddCompositor("Pagination", New ComponentDefinitions.ComponentAttributeGroup("Pagination", Nothing))
+        bindings.setEventBindingsInSelf(New ArrayList From {New ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair("Pagination", "OrdersPage.html")})
+        Using wizard As New BindingWizard(layout, bindings)
+            wizard.Show()
+            wizard.cmdOK.PerformClick()
+            Dim hookups As ArrayList = wizard.ComponentBinding.GetEventBindingsForSelf()
+            Assert.Equal(1, hookups.Count)
+            Assert.Equal("Pagination", CType(hookups(0), ComponentDefinitions.ComponentDefinitionTypes.ProducerConsumerPair).Producer)
+        End Using
+    End Sub
+
     ' Cancel leaves the bindings it was given (the page editor's) and the file as they were.
     <Fact>
     Public Sub CancelChangesNothing()
