@@ -453,6 +453,21 @@ Public Class JobsPageTests
         Assert.Contains("</tr><GEN:TABLE NAME=""TableRows""><tr>", html)
     End Sub
 
+    ' Issue 62: a layout ending in one character after its last tag (a single line feed) keeps
+    ' it when the Design tab saves the page.
+    <Fact>
+    Public Sub DesignTabSaveKeepsTheLastCharacterAfterTheLastTag()
+        Dim layout As String = BuildOrdersTablePage()
+        IO.File.WriteAllText(layout, IO.File.ReadAllText(layout).TrimEnd() & vbLf)
+        OpenPage("Orders\OrdersTable.html")
+        ChoosePanel("Pagination")
+        _form.miEdit_Delete.PerformClick()
+        _form.miFile_Save.PerformClick()
+        Dim html As String = IO.File.ReadAllText(layout)
+        Assert.DoesNotContain("Pagination", html)
+        Assert.EndsWith(">" & vbLf, html)
+    End Sub
+
     ' Issue 38: the panel chosen in Page Panels after an HTML-tab save is the one Edit > Delete
     ' takes off, also when it was chosen before the save (the reloaded page editor had selected
     ' PageHeader while the pane kept its old choice).
