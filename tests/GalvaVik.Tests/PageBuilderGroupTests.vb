@@ -31,6 +31,13 @@ Public Class PageBuilderGroupTests
     End Sub
 
     <Fact>
+    Public Sub ThePreviewDropsServerBlocksThatSitSideBySide()
+        Dim markup As String = "<p>Orders</p><%= Title %><%= Total %><p>End</p>"
+        PreviewHelpers.RemoveTagSection(markup, "<%", "%>")
+        Assert.Equal("<p>Orders</p><p>End</p>", markup)
+    End Sub
+
+    <Fact>
     Public Sub ThePageEditorWritesChangedCodeBehindToItsFileUnlessThePageIsReadOnly()
         Dim filePath As String = Path.Combine(Path.GetTempPath(), "pagebuilder-" & Guid.NewGuid().ToString("N") & ".aspx.vb")
         File.WriteAllText(filePath, "old")
