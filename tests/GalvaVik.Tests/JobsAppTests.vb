@@ -302,6 +302,32 @@ Public Class JobsAppTests
         End If
     End Sub
 
+    ' The migration wizard's Backup step, with the folder that holds the application given as the
+    ' backup folder: the step refuses it and stays, and the application's folder is left as it
+    ' was, though every question is answered Yes.
+    <Fact>
+    Public Sub BackupStepRefusesTheFolderHoldingTheApplicationAndKeepsIt()
+        Dim appDir As String = Path.Combine(_root, "Shop")
+        Directory.CreateDirectory(appDir)
+        File.WriteAllText(Path.Combine(appDir, "Default.aspx"), "page")
+        SessionState.Item("AppDirectory") = appDir
+        SessionState.Item("AppShortName") = "Shop"
+        Try
+            Using backupStep As New MWBackupStep(), yes As New System.Windows.Forms.Timer() With {.Interval = 200}
+                AddHandler yes.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.DialogResult = DialogResult.Yes)
+                yes.Start()
+                backupStep.OnShowStep(Nothing)
+                backupStep.tbxBackupDirectory.Text = _root
+                Dim validation As New System.ComponentModel.CancelEventArgs()
+                backupStep.OnValidateStep(validation)
+                Assert.True(validation.Cancel)
+            End Using
+            Assert.True(File.Exists(Path.Combine(appDir, "Default.aspx")))
+        Finally
+            SessionState.Remove("AppShortName")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CloseApplicationLeavesNoApplicationOpen()
         Using form As MainForm = ShowMainWindowWithShopOpen()
@@ -349,6 +375,26 @@ Public Class JobsAppTests
             Assert.True(File.Exists(Path.Combine(_appDir, "App_Code", "Business Layer", NamingPolicy.GetRecordClassFileName(table, System.Management.CodeLanguage.VB))))
         Next
         Assert.Equal(2, DesignerContext.GetApplicationTables(False).Count)
+    End Sub
+
+    ' The Tables step's "Show system databases" box: ticked, the list of databases also holds the
+    ' server's own information_schema; unticked, it does not.
+    <Fact>
+    Public Sub TablesStepListsTheSystemDatabasesWhenTheBoxIsTicked()
+        CreateShopDatabase()
+        Using form As MainForm = ShowMainWindowWithShopOpen()
+            Dim connection As DatabaseConnection = AddShopConnection()
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.TableSelectionStepName, False)
+                wizard.Show()
+                Dim selection As DatabaseTableSelection = CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep).userDatabaseTableSelection
+                selection.Initialize(New DatabaseConnection() {connection}, wizard.SchemaMgr, New TableInfo() {}, False, False)
+                Dim names As Func(Of List(Of String)) = Function() selection.treeServers.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToList()
+                Assert.DoesNotContain("information_schema", names())
+                selection.cbxShowSystemDbs.Checked = True
+                Assert.Contains("information_schema", names())
+                Assert.Contains(_database, names())
+            End Using
+        End Using
     End Sub
 
     ' Databases > Synchronize Database Schema on the application the Tables step has just linked
