@@ -185,8 +185,10 @@ Namespace Designer.CodeGenerator
             Else
                 codeFile = generator.ComponentFile + ".vb"
             End If
-            xmlFile = generator.ComponentFile.Substring(0, generator.ComponentFile.IndexOf(".", generator.ComponentFile.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)) + ".xml"
-            Dim htmlFile As String = generator.ComponentFile.Substring(0, generator.ComponentFile.IndexOf(".", generator.ComponentFile.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)) + ".html"
+            ' The component's path up to the first dot of its file name.
+            Dim componentBase As String = generator.ComponentFile.Substring(0, generator.ComponentFile.IndexOf(".", generator.ComponentFile.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1))
+            xmlFile = componentBase + ".xml"
+            Dim htmlFile As String = componentBase + ".html"
             DesignerCache.RemoveComponentDefinition(xmlFile)
             DesignerCache.RemoveCachedFile(xmlFile)
             DesignerCache.RemoveCachedFile(codeFile)
