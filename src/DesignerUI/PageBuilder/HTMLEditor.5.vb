@@ -804,18 +804,11 @@ Namespace DesignerUI.PageBuilder
                                 ' first time there is no need to compare
                                 oRow = baseCell.RowIndex
                                 oCol = baseCell.ColumnIndex
-                            Case 1
+                            Case Else
                                 ' The second cell sets the direction. The same row as the first
                                 ' means row mode, any other row means column mode.
-                                incrementCol = (oRow <> baseCell.RowIndex)
-                                If incrementCol AndAlso Not baseCell.ColumnIndex = oCol Then
-                                    System.Windows.Forms.MessageBox.Show("In order to merge HTML table cells, the selected cells must be in " & _
-                                           "the same vertical column or the same horizontal row.", _
-                                           "Unable To Merge")
-                                    Return False
-                                End If
-                            Case Else
-                                ' From the third cell on, each cell must share the first cell's
+                                If selCount = 1 Then incrementCol = (oRow <> baseCell.RowIndex)
+                                ' From the second cell on, each cell must share the first cell's
                                 ' row in row mode, or its column in column mode. (2,0),(2,1),(2,3)
                                 ' passes; (0,1),(1,1),(2,2) fails.
                                 If (Not incrementCol AndAlso Not baseCell.RowIndex = oRow) OrElse _
