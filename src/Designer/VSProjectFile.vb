@@ -269,19 +269,6 @@ Namespace Designer
 
         End Function
 
-        Friend Function EscapeXml(ByVal src As String) As String
-            ' A string that already holds "&apos;" or "&amp;" is treated as escaped and returned
-            ' unchanged. Otherwise "a'b&c" becomes "a&apos;b&amp;c".
-            If (Not src.IndexOf("&apos;") < 0) OrElse (Not src.IndexOf("&amp;") < 0) Then Return src
-
-            Dim s As New System.Text.StringBuilder(src)
-
-            s.Replace("&", "&amp;") ' must come first to avoid multiple replacements
-            s.Replace("'", "&apos;") ' apostrophe
-            Return s.ToString
-
-        End Function
-
         ' Builds an XPath string literal for any text, using concat() when it holds both quote kinds
         Private Function XPathLiteral(ByVal value As String) As String
             If value.IndexOf("'") < 0 Then Return "'" + value + "'"

@@ -55,13 +55,12 @@ Namespace DesignerUI
             Dim iHead As Integer = -1
 
             iHead = StringUtils.InvariantUCase(cchHead).IndexOf(StringUtils.InvariantUCase("<head"))
-            Dim cchSelfClosed, cchNormalClose As String
+            Dim cchNormalClose As String
             Dim fxHead As Integer
             Dim oSelfClosedDoc As Integer
             Dim oNormalCloseDoc As Integer
             Dim hasFoundProperStart As Boolean
             fxHead = iHead
-            cchSelfClosed = "/>"
             cchNormalClose = "</head>"
             oSelfClosedDoc = -1
             oNormalCloseDoc = -1
