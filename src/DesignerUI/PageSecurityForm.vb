@@ -148,7 +148,7 @@ Namespace DesignerUI
             ' "<PRoles>Admin</PRoles>".
             If current.IndexOf("</") = -1 And current.Length > 0 Then
                 current = "<PRoles>" & current & "</PRoles>"
-            ElseIf current.Trim().IndexOf("<") > 1 Then
+            ElseIf current.Trim().IndexOf("<") > 0 Then
                 If current.IndexOf("<PRoles>") = -1 Then
                     current = "<PRoles>" & current.Substring(0, current.IndexOf("<")) & "</PRoles>" & current.Substring(current.IndexOf("<"))
                 Else

@@ -462,6 +462,7 @@ Namespace DesignerUI
                 ' least two.
                 Dim fDl As New OverwriteForm(customButtons(0), customButtons(1), fileList, "Save Changes?", dlgButtons)
                 Dim doOverWrite As System.Windows.Forms.DialogResult = fDl.ShowDialog()
+                fDl.Dispose()
                 ' No returns at once. Locked pages stay unchanged, and pages written in the first
                 ' pass stay written. Any result other than No or Yes also stops without a second
                 ' pass.
@@ -509,14 +510,13 @@ Namespace DesignerUI
                 'Hence, there should not be any xml tag in it .... 
                 'Convert this into a Proprietary roles and write out 
                 oldValue = "<PRoles>" + oldValue + "</PRoles>"
-            ElseIf oldValue.Trim().IndexOf("<") > 1 Then
+            ElseIf oldValue.Trim().IndexOf("<") > 0 Then
                 ' Older value may be just a BASE path. Check for this case
                 ' and add the Proprietory capital tags if necessary
                 If oldValue.IndexOf("<PRoles>") = -1 Then
                     ' Text before the first tag becomes a PRoles section, so "Admin<WUG>x</WUG>"
                     ' becomes "<PRoles>Admin</PRoles><WUG>x</WUG>". This only happens when at
-                    ' least two characters come before the first "<" after trimming; a
-                    ' one-character prefix is kept as it is.
+                    ' least one character comes before the first "<" after trimming.
                     oldValue = "<PRoles>" + oldValue.Substring(0, oldValue.IndexOf("<")) + _
                     "</PRoles>" + oldValue.Substring(oldValue.IndexOf("<"))
                 Else
