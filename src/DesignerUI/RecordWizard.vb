@@ -166,8 +166,8 @@ Partial Public Class RecordWizard
 		' supported, else Query.
 		If Not IsNothing(previousStep) Then
 			previousStep.NextStep = ""
+			previousStep.IsFinish = True
 		End If
-		previousStep.IsFinish = True
 
 		If IsEditMode = True Then
 			'enable all the steps
