@@ -69,8 +69,10 @@ Partial Friend Class RedirectUrlDialog
                     Return True
                 End If
 
-                If TextValue.IndexOf(":") > 0 Then
-                    strToken = TextValue.Substring(TextValue.IndexOf("{") + 1, TextValue.IndexOf(":") - TextValue.IndexOf("{") - 1)
+                If TextValue.IndexOf(":", TextValue.IndexOf("{") + 1) > 0 Then
+                    strToken = TextValue.Substring(TextValue.IndexOf("{") + 1, TextValue.IndexOf(":", TextValue.IndexOf("{") + 1) - TextValue.IndexOf("{") - 1)
+                ElseIf TextValue.IndexOf("}") < 0 Then
+                    Return True
                 Else
                     strToken = TextValue.Substring(TextValue.IndexOf("{") + 1, TextValue.IndexOf("}") - TextValue.IndexOf("{") - 1)
                 End If
