@@ -538,8 +538,9 @@ notFound:
     End Sub
 
     Private Sub PerformanceTuningButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PerformanceTuningButton.Click
-        Dim form As New CookieSettingsForm
-        form.ShowDialog()
+        Using form As New CookieSettingsForm
+            form.ShowDialog()
+        End Using
     End Sub
 
     Friend Shared Function LoadConnectionStrings() As List(Of ConnectionStringEntry)
@@ -708,6 +709,8 @@ notFound:
                 Me.ConnectionStringName = .ConnectionStringName
                 Me.Name = .Name
                 Me.ProviderType = .ProviderType
+                Me.ScopeName = .ScopeName
+                Me.CacheRefreshInterval = .CacheRefreshInterval
                 Me.IsRaw = .IsRaw
                 Me.RawXml = .RawXml
 
@@ -751,7 +754,9 @@ notFound:
             Dim nodeResult As String = "<roleManager " & Environment.NewLine
             Dim aProvider As RoleProviderEntry
 
-            nodeResult = nodeResult & "enabled=""" & Enabled & """ " & Environment.NewLine
+            If Enabled <> "" Then
+                nodeResult = nodeResult & "enabled=""" & Enabled & """ " & Environment.NewLine
+            End If
             nodeResult = nodeResult & "defaultProvider=""" & DefaultProvider & """"
 
             ' Cookie attributes are written only when CacheRolesInCookie is exactly "true".
