@@ -48,7 +48,7 @@ Partial Friend Class RoleStoreForm
         If (firstIndex >= 0) Then
             firstIndex = connectString.IndexOf("//", firstIndex) + 2 ' "//" lets us bypass "xml:"
 
-            If firstIndex > 0 Then
+            If firstIndex > 1 Then
                 cleanString = connectString.Substring(firstIndex)
                 Return cleanString
             End If
@@ -59,7 +59,7 @@ Partial Friend Class RoleStoreForm
         If (firstIndex >= 0) Then
             firstIndex = connectString.IndexOf("//", firstIndex) + 2 ' "//" lets us bypass "ldap:"
 
-            If firstIndex > 0 Then
+            If firstIndex > 1 Then
                 cleanString = connectString.Substring(firstIndex)
                 Return cleanString
             End If
