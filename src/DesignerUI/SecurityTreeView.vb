@@ -28,6 +28,7 @@ Namespace DesignerUI
 		End Property
 
 		Friend Sub Configure(ByVal columnRef As GalvaVik.Designer.Schema.ColumnInfo, ByVal isImported As Boolean)
+			Me.ComponentRef = columnRef
 			Me.Imported = isImported
 		End Sub
 
