@@ -34,7 +34,9 @@ Namespace DesignerUI
                 Dim r As Integer
                 r = UpdateEmailAddressItemList(tb, FromAddresses, False)
                 If (r = -1) Then
+                    Dim caret As Integer = tb.SelectionStart
                     tb.Text = GetAllEmailAddressesAsString(FromAddresses)
+                    tb.SelectionStart = caret
                 End If
             End If
 
@@ -49,7 +51,9 @@ Namespace DesignerUI
                 Dim r As Integer
                 r = UpdateEmailAddressItemList(tb, ToAddresses, False)
                 If (r = -1) Then
+                    Dim caret As Integer = tb.SelectionStart
                     tb.Text = GetAllEmailAddressesAsString(ToAddresses)
+                    tb.SelectionStart = caret
                 End If
             End If
 
@@ -62,7 +66,9 @@ Namespace DesignerUI
                 Dim r As Integer
                 r = UpdateEmailAddressItemList(tb, CcAddresses, False)
                 If (r = -1) Then
+                    Dim caret As Integer = tb.SelectionStart
                     tb.Text = GetAllEmailAddressesAsString(CcAddresses)
+                    tb.SelectionStart = caret
                 End If
             End If
 
@@ -75,7 +81,9 @@ Namespace DesignerUI
                 Dim r As Integer
                 r = UpdateEmailAddressItemList(tb, BccAddresses, False)
                 If (r = -1) Then
+                    Dim caret As Integer = tb.SelectionStart
                     tb.Text = GetAllEmailAddressesAsString(BccAddresses)
+                    tb.SelectionStart = caret
                 End If
             End If
 
@@ -112,7 +120,7 @@ Namespace DesignerUI
                     tb.Text = GetAllEmailAddressesAsString(FromAddresses)
                 Else
                     ' Returns the caret to just after the invalid address so it can be corrected.
-                    tb.Focus()
+                    Me.BeginInvoke(New MethodInvoker(AddressOf tb.Focus))
                     tb.SelectionStart = Pos
                     tb.SelectionLength = 0
                 End If
@@ -127,7 +135,7 @@ Namespace DesignerUI
                 If Pos < 0 Then
                     tb.Text = GetAllEmailAddressesAsString(ToAddresses)
                 Else
-                    tb.Focus()
+                    Me.BeginInvoke(New MethodInvoker(AddressOf tb.Focus))
                     tb.SelectionStart = Pos
                     tb.SelectionLength = 0
                 End If
@@ -143,7 +151,7 @@ Namespace DesignerUI
                 If Pos < 0 Then
                     tb.Text = GetAllEmailAddressesAsString(CcAddresses)
                 Else
-                    tb.Focus()
+                    Me.BeginInvoke(New MethodInvoker(AddressOf tb.Focus))
                     tb.SelectionStart = Pos
                     tb.SelectionLength = 0
                 End If
@@ -159,7 +167,7 @@ Namespace DesignerUI
                 If Pos < 0 Then
                     tb.Text = GetAllEmailAddressesAsString(BccAddresses)
                 Else
-                    tb.Focus()
+                    Me.BeginInvoke(New MethodInvoker(AddressOf tb.Focus))
                     tb.SelectionStart = Pos
                     tb.SelectionLength = 0
                 End If
@@ -203,17 +211,19 @@ Namespace DesignerUI
             Next
 
             Dim i As Integer = 0
+            Dim SearchPos As Integer = 1
 
             If EmailAddressItems.Count = 0 Then
                 ' in the case of entering the first email address into the box
                 For i = 0 To lst.Count - 1
                     emailaddressstring = CStr(lst(i))
+                    SearchPos = InStr(SearchPos, tb.Text, emailaddressstring) + emailaddressstring.Length
                     If IsEmailValid(emailaddressstring) = False Then
                         If (ShowErrorMessage = True) Then
                             MessageBox.Show(Me, "Email address """ + emailaddressstring + """ is not valid. Please enter valid email address", "Invalid email address")
                         End If
                         EmailAddressItems = Lst2
-                        Return InStr(tb.Text, emailaddressstring) + emailaddressstring.Length - 1
+                        Return SearchPos - 1
                     End If
                     ExistingLst.Add(New EmailAddress(emailaddressstring))
                 Next
@@ -227,6 +237,7 @@ Namespace DesignerUI
                     ' Trimmed so that stray spaces do not stop a match against the stored address,
                     ' which is compared case-insensitively.
                     emailaddressstring = CStr(lst(i)).Trim()
+                    SearchPos = InStr(SearchPos, tb.Text, emailaddressstring) + emailaddressstring.Length
                     For k = 0 To EmailAddressItems.Count - 1
                         EmailAddressStringParse = CType(EmailAddressItems(k), EmailAddress).GetAddress().Trim
                         If emailaddressstring.Equals(EmailAddressStringParse, StringComparison.InvariantCultureIgnoreCase) Then
@@ -250,7 +261,7 @@ Namespace DesignerUI
                                 MessageBox.Show(Me, "Email address """ + emailaddressstring + """ is not valid. Please enter valid email address", "Invalid email address")
                             End If
                             EmailAddressItems = Lst2
-                            Return InStr(tb.Text, emailaddressstring) + emailaddressstring.Length - 1
+                            Return SearchPos - 1
                         End If
                         ExistingLst.Add(New EmailAddress(emailaddressstring))
                     End If
