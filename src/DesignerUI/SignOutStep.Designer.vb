@@ -85,7 +85,7 @@ Namespace DesignerUI
 			Me.lbxTemplateList.Location = New System.Drawing.Point(88, 56)
 			Me.lbxTemplateList.Name = "lbxTemplateList"
 			Me.lbxTemplateList.Size = New System.Drawing.Size(120, 43)
-			Me.lbxTemplateList.TabIndex = 1
+			Me.lbxTemplateList.TabIndex = 12
 			Me.lbxTemplateList.HorizontalScrollbar = True
 			'
 			'lblPageFolder
