@@ -121,7 +121,7 @@ Namespace DesignerUI
 						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".vb"), ".ascx", ".vb")
 						appendedPath = filePath & ".vb"
 					Else
-						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".vb"), ".ascx", ".vb")
+						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".cs"), ".ascx", ".cs")
 						appendedPath = filePath & ".cs"
 					End If
 					If File.Exists(replacedPath) Then
@@ -174,7 +174,7 @@ Namespace DesignerUI
 						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".vb"), ".ascx", ".vb")
 						appendedPath = filePath & ".vb"
 					Else
-						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".vb"), ".ascx", ".vb")
+						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".cs"), ".ascx", ".cs")
 						appendedPath = filePath & ".cs"
 					End If
 					If File.Exists(replacedPath) Then
