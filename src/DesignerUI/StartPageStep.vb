@@ -51,8 +51,9 @@ Namespace DesignerUI
 				RefreshPreview()
 				cmbStartPage.ResumeLayout(False)
 			Catch e As Exception
+				DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", e.Message)
 			Finally
-				' Errors during setup are swallowed, but the event guard and cursor are always
+				' Errors during setup are reported, and the event guard and cursor are always
 				' restored.
 				_ignoreEvents = False
 				Wizard.Cursor = Cursors.Default
@@ -204,10 +205,10 @@ Namespace DesignerUI
 			'
 			Dim subdirsToOmit As New ArrayList
 			subdirsToOmit.Add("bin")
-			subdirsToOmit.Add("DataAccess")
-			subdirsToOmit.Add("Data Access Layer")
-			subdirsToOmit.Add("Images")
-			subdirsToOmit.Add("Styles")
+			subdirsToOmit.Add("dataaccess")
+			subdirsToOmit.Add("data access layer")
+			subdirsToOmit.Add("images")
+			subdirsToOmit.Add("styles")
 
 			If System.IO.Directory.Exists(applicationDirectory) Then
 				' Only the root folder and its direct subfolders are scanned; GetFiles and
@@ -422,7 +423,7 @@ Namespace DesignerUI
 				If currentBaseName <> "" And
 				   Not currentBaseName.EndsWith("Table") And
 				   currentBaseName.IndexOf("/Table") < 0 And
-				   cmbStartPage.Text.Trim.IndexOf("/Shared/Default.aspx") < 0 Then
+				   cmbStartPage.Text.Trim.IndexOf("Shared/Default.aspx") < 0 Then
 					rbTablePages.Enabled = False
 				Else
 					rbTablePages.Enabled = True
@@ -470,8 +471,8 @@ Namespace DesignerUI
 
 			' The URL is mapped back to its html file; with application name Shop and directory
 			' D:\Work, "/Shop/Orders/OrdersTable.aspx" becomes
-			' "D:\Work\Source\Orders\OrdersTable.html".
-			pagename = pagename.Replace("/" + ApplicationFunctions.GetApplicationName() + "/", "/Source/")
+			' "D:\Work\Orders\OrdersTable.html".
+			pagename = pagename.Replace("/" + ApplicationFunctions.GetApplicationName() + "/", "/")
 
 			pagename = pagename.Replace(".aspx", ".html")
 			pagename = ApplicationFunctions.GetApplicationDirectory() + pagename
@@ -479,7 +480,7 @@ Namespace DesignerUI
 
 			' When the default start page has no html file behind it, a blank page is shown
 			' instead, and a failed navigation is ignored so the step still opens.
-			If cmbStartPage.Text.ToString.Trim = "/" + ApplicationFunctions.GetApplicationName() + "/Shared/Default.aspx" And System.IO.File.Exists(pagename) = False Then
+			If (cmbStartPage.Text.ToString.Trim = "Shared/Default.aspx" Or cmbStartPage.Text.ToString.Trim = "/" + ApplicationFunctions.GetApplicationName() + "/Shared/Default.aspx") And System.IO.File.Exists(pagename) = False Then
 				pagename = "about:blank"
 
 				Try
