@@ -161,16 +161,16 @@ Namespace DesignerUI
                                                             addUpdateNode.SelectedImageIndex = 25
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
-                                                        If tempContent.IndexOf("PROCEDURE DeleteRecord") >= 0 Then
+                                                        If tempContent.Replace("PROCEDURE DeleteRecords", "").IndexOf("PROCEDURE DeleteRecord") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("DeleteRecord", NodeTypes.StoredProcedures, curFile, Nothing)
                                                             addUpdateNode.ImageIndex = 25
                                                             addUpdateNode.SelectedImageIndex = 25
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
-                                                        ' IndexOf also finds "PROCEDURE DeleteRecord" inside
-                                                        ' "PROCEDURE DeleteRecords", so a file holding
-                                                        ' DeleteRecords gets a DeleteRecord node as well.
+                                                        ' The DeleteRecord check above ignores
+                                                        ' "PROCEDURE DeleteRecords", so a file holding only
+                                                        ' DeleteRecords gets no DeleteRecord node.
                                                         If tempContent.IndexOf("PROCEDURE DeleteRecords") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("DeleteRecords", NodeTypes.StoredProcedures, curFile, Nothing)
