@@ -20,7 +20,7 @@ Partial Public Class TableSelectionStep
     ' This call is required by the Windows Form Designer.
     InitializeComponent()
 
-    IsEditMode = isEditMode
+    Me.IsEditMode = isEditMode
     NextStep = "Step5"
     PreviousStep = "Step3"
 
@@ -213,7 +213,7 @@ Partial Public Class TableSelectionStep
       DesignerUtilities.WriteEventLog("Failed to remove selected tables.", ex.Message, CStr(logDetails), ex, EventLogEntryType.Error)
 
       Me.Wizard.Cursor = Cursors.Default
-      appWizardForm.EnableWizardFinish(False)
+      appWizardForm.EnableWizardFinish(True)
       success = False
     End Try
 
@@ -468,7 +468,7 @@ ByVal selectedTablesMap As Hashtable) As Boolean
 
   Public Overrides Sub OnValidateStep(ByVal e As System.ComponentModel.CancelEventArgs)
     ' IsValidated is set before any check, so the early return when ShouldValidate is off counts
-    ' as validated. Only the two error branches below reset it.
+    ' as validated. Only the two error branches and the Catch below reset it.
     IsValidated = True
     Dim threadStarted As Boolean = False
 
@@ -549,7 +549,10 @@ ByVal selectedTablesMap As Hashtable) As Boolean
       ' Finally block from re-enabling the wizard during that time.
       e.Cancel = True
     Catch ex As System.Exception
+      IsValidated = False
+      e.Cancel = True
       Me.Wizard.Cursor = Cursors.Default
+      DesignerUtilities2.ShowMessage(Me.Wizard.Parent, "Application Wizard", ex.Message)
     Finally
       ' On every path that does not start the thread, including early returns and exceptions, the
       ' wizard is enabled again here.
