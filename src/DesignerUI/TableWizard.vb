@@ -227,8 +227,8 @@ Partial Public Class TableWizard
 		' That is Totals when any totals are supported, otherwise Order By.
 		If Not IsNothing(previousStep) Then
 			previousStep.NextStep = ""
+			previousStep.IsFinish = True
 		End If
-		previousStep.IsFinish = True
 
 		If IsEditMode = True Then
 			'enable all the steps
