@@ -507,9 +507,9 @@ Namespace DesignerUI
                          OrElse (PageBuilderWizardDialog.Instance.Record.PanelType = "Show One Record") Then
                             Dim dbTable As DatabaseTable
                             ' The loop keeps the last value. With one table left, that is this
-                            ' table's name.
+                            ' table's class name.
                             For Each dbTable In CurrentWizardDialog.DBTables.Values
-                                PageBuilderWizardDialog.Instance.DataSourceArg = dbTable.TableName
+                                PageBuilderWizardDialog.Instance.DataSourceArg = GalvaVik.Designer.NamingPolicy.GetClassName(dbTable.TableName)
                             Next
                         End If
                     End If
@@ -994,7 +994,7 @@ Namespace DesignerUI
             End If
 
             'This we can do for all cases. 
-            If CurrentWizardDialog.ColumnDefs.Count > 1 Then
+            If CurrentWizardDialog.ColumnDefs.Count > 0 Then
                 CurrentWizard.NextEnabled = True
                 CurrentWizard.FinishEnabled = True
                 EnableOptionalBreadcrumbs(True)
