@@ -133,7 +133,7 @@ Partial Friend Class ThemeWizardStep
     ''' <param name="e"> Event args.  e.handled set to true by sink </param>
     ''' <remarks></remarks>
     Private Sub DefaultStepKeyDownSink(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
-        Handles Me.KeyDown, ThemesPanelField.KeyDown, StepDescriptionLabelField.KeyUp
+        Handles Me.KeyDown, ThemesPanelField.KeyDown, StepDescriptionLabelField.KeyDown
         ' Every KeyDown from these sources is marked handled, including Enter and Escape.
         e.Handled = True
     End Sub
