@@ -39,6 +39,9 @@ Namespace DesignerUI
         Public Sub PopulateFieldPanel()
             _populating = True
             Try
+                While _rows.Controls.Count > 0
+                    _rows.Controls(0).Dispose()
+                End While
                 _rows.Controls.Clear()
                 Dim y As Integer = 4
                 For Each colDef As Designer.AliasColumnDefinition In PageBuilderWizardDialog.Instance.ColumnDefs

@@ -104,6 +104,9 @@ Partial Public Class TotalsStep
 
         ' Rows are rebuilt on every showing, so state lives only in the hashtables, not in the row
         ' controls.
+        While pnlFieldRows.Controls.Count > 0
+            pnlFieldRows.Controls(0).Dispose()
+        End While
         pnlFieldRows.Controls.Clear()
         'reset location
         _currentY = 10
