@@ -86,7 +86,9 @@ Class KeyedTreeNode
         ' Hashtable.Add throws if a child with the same text, ignoring case, is already
         ' registered. The key is the text at the time of adding, and a later change of Text does
         ' not update it.
-        NodesByKey.Add(BaseClasses.Utils.StringUtils.InvariantLCase(node.Text), node)
+        If Not NodesByKey.Item(BaseClasses.Utils.StringUtils.InvariantLCase(node.Text)) Is node Then
+            NodesByKey.Add(BaseClasses.Utils.StringUtils.InvariantLCase(node.Text), node)
+        End If
         ' Because node is typed KeyedTreeNode, this sets the Boolean MarkedFlag, even for a
         ' TypedTreeNode.
         node.NodeType = False
