@@ -87,11 +87,11 @@ Partial Friend Class UrlParameterDialog
                     Return True
                 End If
 
-                ' The token runs from the first "{" to the first ":", or to "}" when there is no
-                ' ":". For example, "{FV:Name}" gives "FV".
-                If TextValue.IndexOf(":") > 0 Then
-                    strToken = TextValue.Substring(TextValue.IndexOf("{") + 1, TextValue.IndexOf(":") - TextValue.IndexOf("{") - 1)
-                Else
+                ' The token runs from the first "{" to the next ":", or to "}" when there is no
+                ' ":" after the "{". For example, "{FV:Name}" gives "FV".
+                If TextValue.IndexOf(":", TextValue.IndexOf("{") + 1) > 0 Then
+                    strToken = TextValue.Substring(TextValue.IndexOf("{") + 1, TextValue.IndexOf(":", TextValue.IndexOf("{") + 1) - TextValue.IndexOf("{") - 1)
+                ElseIf TextValue.IndexOf("}") > TextValue.IndexOf("{") Then
                     strToken = TextValue.Substring(TextValue.IndexOf("{") + 1, TextValue.IndexOf("}") - TextValue.IndexOf("{") - 1)
                 End If
 
