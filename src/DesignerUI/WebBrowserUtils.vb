@@ -12,9 +12,9 @@ Namespace DesignerUI
 		Private Shared Function GetDefaultBrowserCommand() As String
 			If Not IsNothing(_defaultBrowserCommand) Then Return _defaultBrowserCommand
 			Dim localMachine As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
-			Dim classKey As Microsoft.Win32.RegistryKey
-			Dim commandKey As Microsoft.Win32.RegistryKey
-			Dim extensionKey As Microsoft.Win32.RegistryKey
+			Dim classKey As Microsoft.Win32.RegistryKey = Nothing
+			Dim commandKey As Microsoft.Win32.RegistryKey = Nothing
+			Dim extensionKey As Microsoft.Win32.RegistryKey = Nothing
 			Dim newDefaultBrowserCommand As String
 			Try
 				newDefaultBrowserCommand = "IExplore.exe"
@@ -34,6 +34,10 @@ Namespace DesignerUI
 				End If
 			Catch ex As Exception
 				newDefaultBrowserCommand = "IExplore.exe"
+			Finally
+				If Not IsNothing(commandKey) Then commandKey.Close()
+				If Not IsNothing(classKey) Then classKey.Close()
+				If Not IsNothing(extensionKey) Then extensionKey.Close()
 			End Try
 
 			' if there is " in the command name for some reason, then remove it before proceeding
