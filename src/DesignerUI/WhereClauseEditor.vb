@@ -134,7 +134,7 @@ Namespace DesignerUI
 		''' gives an empty string, because the failed match's group is empty.
 		''' </summary>
 		Private Function GetButtonNumber(ByVal b As Button) As String
-			Dim exp As New System.Text.RegularExpressions.Regex("^.*(\d+)$")
+			Dim exp As New System.Text.RegularExpressions.Regex("^.*?(\d+)$")
 			Dim name As String = b.Name
 			Dim result As Text.RegularExpressions.Match = exp.Match(name)
 			Dim group As System.Text.RegularExpressions.Group = result.Groups.Item(1)
@@ -179,8 +179,9 @@ Namespace DesignerUI
 		''' The dialog is modal and its result is not read.
 		''' </summary>
 		Private Sub VpkPromptButtonControl_Click(ByVal sender As Object, ByVal e As EventArgs) Handles VpkPromptButtonControl.Click
-			Dim selectorDlg As New OrderedFieldSelectorDialog()
-			selectorDlg.ShowDialog()
+			Using selectorDlg As New OrderedFieldSelectorDialog()
+				selectorDlg.ShowDialog()
+			End Using
 		End Sub
 		''' <summary>
 		''' Not bound by Handles. It uses the same help topic key as the picture box click below, so
