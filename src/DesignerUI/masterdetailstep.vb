@@ -227,15 +227,15 @@ Partial Public Class MasterDetailStep
                 newRow.IncludeChecked = False
                 newRow.Enabled = False
             Else
-                ' Re-applies the record's child tables to all rows each time a row is added, so
-                ' the previously included rows end up ticked and locked.
+                ' Applies the record's child tables to the new row, so a previously included
+                ' row ends up ticked and locked.
                 Dim i As Long = 0
                 While True
                     Dim cti As ChildTableInfo = CurrentWizardDialog.record.GetChildTable(i)
                     If cti Is Nothing Then
                         Exit While
                     End If
-                    SetCheckBox(cti.ForeignKeyName)
+                    If cti.ForeignKeyName = newRow.FKName Then SetCheckBox(cti.ForeignKeyName)
                     i += 1
                 End While
             End If
