@@ -34,7 +34,11 @@ Namespace DesignerUI
             If filePath = "" Then
                 Return True
             End If
-            Dim directoryPath As String = filePath.Substring(0, filePath.LastIndexOf("\"))
+            Dim lastSeparator As Integer = filePath.LastIndexOf("\")
+            If lastSeparator < 0 Then
+                Return False
+            End If
+            Dim directoryPath As String = filePath.Substring(0, lastSeparator)
             If Not DirectoryValidator.IsValidDirectory(directoryPath) Then
                 Return False
             End If
