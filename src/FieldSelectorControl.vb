@@ -39,7 +39,7 @@ Partial Class FieldSelectorControl
         Me.SuspendLayout()
     End Sub
     Private Sub TccfHideCursor()
-        Me.Cursor = Cursors.Default
+        Me.Cursor = PreviousCursorField
         Me.ResumeLayout()
     End Sub
 
@@ -62,7 +62,7 @@ Partial Class FieldSelectorControl
         End If
         ' With exactly one field, that field is preselected instead of the placeholder; for the
         ' single field "Name", items are placeholder and Name, and index 1 is Name.
-        If fieldList.Count = 1 Then
+        If fieldList.Count = 1 AndAlso fldControl.Items.Count > 1 Then
             newItemIndex = 1
         End If
         fldControl.SelectedIndex = newItemIndex
