@@ -52,8 +52,8 @@ Public Class NewPageTransformCodeGen
         PageDefSerInst = PageDefInst
         Me.ProcessedPanelList = New Hashtable
         Me.TabContainerHashTab = New Hashtable
-        ' LayoutChildPanelList is not created here and stays Nothing. GetChildPanelNameFromList
-        ' checks for that.
+        ' LayoutChildPanelList starts empty, as in the two-argument constructor.
+        Me.LayoutChildPanelList = New Hashtable()
         _instance = Me
     End Sub
 
@@ -351,15 +351,22 @@ Public Class NewPageTransformCodeGen
         If Not pageTitle Is Nothing Then
             'if pagetitle contains source control then generate resource label
             If pageTitle.Contains("{") Then
-                ' Only the first "{" and the first "}" are used to split the title into two parts.
+                ' Only the first "{" and the first "}" are used to split the title into parts.
                 ' Any later braces stay inside one part.
                 Dim startIndex As Int32 = pageTitle.IndexOf("{"c)
                 Dim endindex As Int32 = pageTitle.IndexOf("}"c)
-                ' If the brace is not at the start, the split is at the "{". For example "Orders
-                ' {Title}" becomes "Orders " and "{Title}".
+                ' If the brace is not at the start, the split is at the "{" and after the "}". For
+                ' example "Orders {Title} List" becomes "Orders ", "{Title}" and " List".
                 If startIndex > 0 Then
                     arr.Add(pageTitle.Substring(0, startIndex))
-                    arr.Add(pageTitle.Substring(startIndex, pageTitle.Length - startIndex))
+                    If endindex > startIndex Then
+                        arr.Add(pageTitle.Substring(startIndex, endindex + 1 - startIndex))
+                        If endindex + 1 < pageTitle.Length Then
+                            arr.Add(pageTitle.Substring(endindex + 1))
+                        End If
+                    Else
+                        arr.Add(pageTitle.Substring(startIndex, pageTitle.Length - startIndex))
+                    End If
                 Else
                     ' If the brace is at the start, the split is just after the first "}". For
                     ' example "{Title} List" becomes "{Title}" and " List". A title that is only
@@ -450,7 +457,7 @@ Public Class NewPageTransformCodeGen
                 TableDirectoryName = ""
             End If
         Catch e As System.Exception
-            Throw New System.Exception("Failed to get the TableDirectory Name. " + e.InnerException.ToString)
+            Throw New System.Exception("Failed to get the TableDirectory Name. " + If(e.InnerException, e).ToString)
         End Try
         Return TableDirectoryName
 
@@ -773,11 +780,11 @@ Public Class NewPageTransformCodeGen
                 ' Each is replaced by the ISD_PANEL_DELIMITER marker.
                 If tag.Name.Equals("GEN:RECORD", StringComparison.InvariantCultureIgnoreCase) OrElse tag.Name.Equals("GEN:TABLE", StringComparison.InvariantCultureIgnoreCase) Then
                     If Not IsNothing(tag.GetAttribute("Name")) Then
-                        ' The key is controlName + RowIndex + ColumnIndex + child number. For
-                        ' example "Main" with row "1", column "2" and child 0 gives "Main120".
+                        ' The key is controlName, RowIndex, ColumnIndex and child number joined by
+                        ' "|". For example "Main" with row "1", column "2" and child 0 gives "Main|1|2|0".
                         ' Hashtable.Add throws on a key that is already present, for example when
                         ' the same cell is converted twice.
-                        LayoutChildPanelList.Add(controlName + RowIndex + ColumnIndex + CStr(childIndex), tag.GetAttribute("Name"))
+                        LayoutChildPanelList.Add(controlName + "|" + RowIndex + "|" + ColumnIndex + "|" + CStr(childIndex), tag.GetAttribute("Name"))
                         aspxParser.InsertAbove(tag.GetAttribute("Name"), "ISD_PANEL_DELIMITER")
                         aspxParser.Remove(tag, True)
                         ' Counts only converted tags, so index n is the nth named child panel in
@@ -797,8 +804,8 @@ Public Class NewPageTransformCodeGen
         Try
             ' Builds the key in the same row-then-column order as ConvertPanelToDelimiter. A
             ' missing key or list gives "".
-            If LayoutChildPanelList IsNot Nothing AndAlso LayoutChildPanelList.Count > 0 AndAlso LayoutChildPanelList.ContainsKey(controlName + RowIndex + ColumnIndex + CStr(index)) Then
-                Return CStr(LayoutChildPanelList(controlName + RowIndex + ColumnIndex + CStr(index)))
+            If LayoutChildPanelList IsNot Nothing AndAlso LayoutChildPanelList.Count > 0 AndAlso LayoutChildPanelList.ContainsKey(controlName + "|" + RowIndex + "|" + ColumnIndex + "|" + CStr(index)) Then
+                Return CStr(LayoutChildPanelList(controlName + "|" + RowIndex + "|" + ColumnIndex + "|" + CStr(index)))
             End If
         Catch ex As Exception
         End Try
