@@ -9,6 +9,7 @@ Friend Class SafeFileWriter
 
     Friend Sub New(ByVal targetPath As String, ByVal append As Boolean)
         MyBase.New(targetPath, append)
+        Me.FilePath = targetPath
     End Sub
 
     Friend Shared Function WriteTextFileOutsideProject(ByVal targetPath As String, _
