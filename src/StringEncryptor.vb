@@ -62,7 +62,7 @@ Friend Class StringEncryptor
         If Algorithm.LegalBlockSizes.Length > 0 Then
             Dim blockMax As Integer = Algorithm.LegalBlockSizes(0).MaxSize
             keySize = CInt(blockMax / 8)
-            ReDim Preserve InitVector(sTemp.Length - 1)
+            ReDim Preserve InitVector(CInt(Algorithm.BlockSize / 8) - 1)
             If sTemp.Length * 8 > blockMax Then
                 ReDim Preserve InitVector(keySize - 1)
             End If
