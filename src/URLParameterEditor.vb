@@ -739,9 +739,9 @@ Partial Friend Class URLParameterEditor
 
             If (Not IsNothing(parentTableNode)) Then
 
-                HashItemTemplateID.Insert(z, GetItemTemplateIDInTable(parentTableNode.Text))
-                HashItemTemplate.Insert(z, currentNode.Text)
-                HashItemTemplateTableName.Insert(z, parentTableNode.Text)
+                HashItemTemplateID.Add(GetItemTemplateIDInTable(parentTableNode.Text))
+                HashItemTemplate.Add(currentNode.Text)
+                HashItemTemplateTableName.Add(parentTableNode.Text)
 
             End If
         Next
