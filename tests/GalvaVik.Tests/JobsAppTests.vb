@@ -544,6 +544,18 @@ Public Class JobsAppTests
         Assert.Equal("<configuration />", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
     End Sub
 
+    ' Tools > Application Wizard on the open application: its Tables step is in edit mode too
+    ' (issue 64).
+    <Fact>
+    Public Sub ApplicationWizardOnTheOpenApplicationHasItsTablesStepInEditMode()
+        Using form As MainForm = ShowMainWindowWithShopOpen()
+            Using wizard As New AppWizard(AppWizard.EditMode.EditAppliction, AppWizard.ApplicationInfoStepName, False)
+                wizard.Show()
+                Assert.True(CType(wizard.GetStep(AppWizard.TableSelectionStepName), TableSelectionStep).IsEditMode)
+            End Using
+        End Using
+    End Sub
+
     ' Tools > Application Wizard on the open application: the wizard shows the tables linked to
     ' it; Finish from its first step saves a new virtual directory and a table added and closes
     ' the wizard; opened again, the wizard shows both.
