@@ -83,8 +83,8 @@ Class KeyedTreeNode
             End If
         End If
 
-        ' Hashtable.Add throws if a child with the same text, ignoring case, is already
-        ' registered. The key is the text at the time of adding, and a later change of Text does
+        ' Hashtable.Add throws if another child with the same text, ignoring case, is already
+        ' registered; the same node is registered once. The key is the text at the time of adding, and a later change of Text does
         ' not update it.
         If Not NodesByKey.Item(BaseClasses.Utils.StringUtils.InvariantLCase(node.Text)) Is node Then
             NodesByKey.Add(BaseClasses.Utils.StringUtils.InvariantLCase(node.Text), node)
