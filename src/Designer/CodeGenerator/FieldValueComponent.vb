@@ -37,21 +37,15 @@ Namespace Designer.CodeGenerator
             ' This is computed before DisplayStyle is read, so it must not depend on that field.
             ShowCalendar = ShouldRenderCalendar()
 
-            Dim dataColumn As Global.BaseClasses.Data.BaseColumn
-            ' If the column lookup finds no column or throws, FieldName falls back to the control ID,
-            ' but only when a Name attribute is present; otherwise it keeps its previous value.
-            Try
-                dataColumn = GetDataColumn()
-                If Not IsNothing(dataColumn) Then
-                    FieldName = dataColumn.Name
-                ElseIf attributes.IsAttributePresent("Name") Then
-                    FieldName = Me.ID
-                End If
-            Catch ex As Exception
-                If attributes.IsAttributePresent("Name") Then
-                    FieldName = Me.ID
-                End If
-            End Try
+            ' If the column lookup finds no column (GetDataColumn also returns Nothing when the lookup
+            ' throws), FieldName falls back to the control ID, but only when a Name attribute is present;
+            ' otherwise it keeps its previous value.
+            Dim dataColumn As Global.BaseClasses.Data.BaseColumn = GetDataColumn()
+            If Not IsNothing(dataColumn) Then
+                FieldName = dataColumn.Name
+            ElseIf attributes.IsAttributePresent("Name") Then
+                FieldName = Me.ID
+            End If
 
             If Me.attributes.IsAttributePresent("Field") Then
                 FieldAttribute = Me.attributes.GetAttribute("Field")
