@@ -44,12 +44,13 @@ Class PagePrecompiler
 
 		searchDir = New DirectoryInfo(localSearchPath)
 
-		TraverseDirectory(searchPath, searchDir, result, 0)
+		TraverseDirectory(searchPath, searchDir, result)
 
 		Return result
 	End Function
 
-	Private Shared Sub TraverseDirectory(ByVal searchPath As String, ByVal dir As DirectoryInfo, ByRef foundFiles As ArrayList, ByVal level As Integer)
+	' searchPath is the URL of dir itself.
+	Private Shared Sub TraverseDirectory(ByVal searchPath As String, ByVal dir As DirectoryInfo, ByRef foundFiles As ArrayList)
 		Dim curr As FileSystemInfo
 		Dim finfo As FileInfo
 
@@ -58,17 +59,12 @@ Class PagePrecompiler
 		For i = 0 To infos.Length - 1 Step 1
 			curr = infos(i)
 			If TypeOf curr Is DirectoryInfo Then
-				TraverseDirectory(If(level = 0, searchPath, searchPath + "/" + dir.Name), CType(curr, DirectoryInfo), foundFiles, level + 1)
+				TraverseDirectory(searchPath + "/" + curr.Name, CType(curr, DirectoryInfo), foundFiles)
 			Else
 				finfo = New FileInfo(curr.FullName)
 				If finfo.Extension = ".aspx" Then
 
-					' Files directly in the search folder map to searchPath/name.
-					If level = 0 Then
-						foundFiles.Add(searchPath + "/" + curr.Name)
-					Else
-						foundFiles.Add(searchPath + "/" + dir.Name + "/" + curr.Name)
-					End If
+					foundFiles.Add(searchPath + "/" + curr.Name)
 
 				End If
 			End If
