@@ -81,14 +81,10 @@ Partial Friend Class DesignerUtilities
             Else
                 ' Words ending in "s" get only an apostrophe, so "boxes" gives "boxes'". Other
                 ' words get "'s".
-                If strLower.EndsWith("es") Then
+                If strLower.EndsWith("s") Then
                     strLower = strLower & "'"
                 Else
-                    If strLower.EndsWith("s") Then
-                        strLower = strLower & "'"
-                    Else
-                        strLower = strLower & "'s"
-                    End If
+                    strLower = strLower & "'s"
                 End If
             End If
         End If
