@@ -94,8 +94,6 @@ Namespace Designer.CodeGenerator
             frameworkCurrentSetting = AppInfoSettings.Current.GetFrameworkFromString()
 
             Select Case frameworkCurrentSetting
-                Case DesignerSettings.WhichFrameworkVersion.v2
-                    Me.GenerateComponentFiles(componentFiles, generator, messageHandler, incrementHandler)
                 Case DesignerSettings.WhichFrameworkVersion.v3
                     Me.GenerateAll(componentFiles, generator, messageHandler, incrementHandler)
                 Case Else
