@@ -53,6 +53,10 @@ Public Class DocumentationGenerator
     ''' <preliminary/>
     Public Sub ExtractVBComments(ByVal appDirectory As String, ByVal appName As String, ByVal appNameSpace As String, ByVal messageRecipient As DocumentationMessageRecipient)
 		Dim domain As AppDomain
+		' A null recipient is replaced by a default one so the parser always has a reporter, and
+		' the catch below reports through the same one.
+		Dim recipient As DocumentationMessageRecipient = messageRecipient
+		If IsNothing(recipient) Then recipient = New DocumentationMessageRecipient
 		Try
 
 			' Create a new DocParser object
@@ -110,21 +114,13 @@ Public Class DocumentationGenerator
 			d.Options = parserOptions
 
 			' Set a status/error message reporter
-			If Not IsNothing(messageRecipient) Then
-				' A null recipient is replaced by a default one so the parser always has a
-				' reporter.
-				d.MessageRecipient = messageRecipient
-			Else
-				d.MessageRecipient = New DocumentationMessageRecipient
-			End If
+			d.MessageRecipient = recipient
 
 			' Start the parser
 			d.Parse()
 
 		Catch ex As Exception
-			Dim errRecipient As DocumentationMessageRecipient = messageRecipient
-			If IsNothing(errRecipient) Then errRecipient = New DocumentationMessageRecipient
-			errRecipient.DisplayErrorMessage(ex.Message)
+			recipient.DisplayErrorMessage(ex.Message)
 		Finally
 			If Not IsNothing(domain) Then
 				AppDomain.Unload(domain)
