@@ -416,11 +416,12 @@ Namespace Designer
 					blnFileModified = True
 				End If
 
-				If Not Me.MarkTagsSelfClosing("img", fileContentsStringBuilder) And _
-					Not Me.MarkTagsSelfClosing("meta", fileContentsStringBuilder) And _
-					Not Me.MarkTagsSelfClosing("link", fileContentsStringBuilder) And _
-					Not Me.MarkTagsSelfClosing("br", fileContentsStringBuilder) Then
-				Else
+				' Or, not OrElse: all four tag kinds are marked self-closing, in this order, whichever
+				' of them changes the file.
+				If Me.MarkTagsSelfClosing("img", fileContentsStringBuilder) Or _
+					Me.MarkTagsSelfClosing("meta", fileContentsStringBuilder) Or _
+					Me.MarkTagsSelfClosing("link", fileContentsStringBuilder) Or _
+					Me.MarkTagsSelfClosing("br", fileContentsStringBuilder) Then
 					blnFileModified = True
 				End If
 
