@@ -166,13 +166,12 @@ Namespace Designer
         Dim name As String = groups.GetAttribute("Name")
 
         Dim compCDF As FileInfo = New FileInfo(htmlFile.Directory.FullName & "\" & type & ".xml")
-        Dim compHTML As Object
         If compCDF.Exists Then
-          Dim compCDFContents As Object = New ComponentDefinition(compCDF.FullName)
-          compHTML = New FileInfo(htmlFile.Directory.FullName & "\" & groups.GetAttribute("Layout"))
-          add2PresentDataCM(presentData, htmlFile.FullName, type, compHTML.fullname, compCDF.FullName, "subCompDesc", name, _
+          Dim compCDFContents As New ComponentDefinition(compCDF.FullName)
+          Dim compHTML As New FileInfo(htmlFile.Directory.FullName & "\" & groups.GetAttribute("Layout"))
+          add2PresentDataCM(presentData, htmlFile.FullName, type, compHTML.FullName, compCDF.FullName, "subCompDesc", name, _
                                True, "")
-          Add2PresentDataCM(presentData, CType(compHTML, FileInfo), compCDF, CType(compCDFContents, ComponentDefinition))
+          Add2PresentDataCM(presentData, compHTML, compCDF, compCDFContents)
         End If
 
 
