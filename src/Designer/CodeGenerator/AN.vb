@@ -71,7 +71,6 @@ Namespace Designer.CodeGenerator
         End Function
 
         Friend Sub InstallProcedures(Optional ByVal applyAll As Boolean = False)
-            Dim preparedStatement As GalvaVik.ConnectionInfo = Nothing
             Dim errMessage As String = ""
 
             ' "/" produces a Double that is rounded to even when assigned. Counts of 4 and 6 give
@@ -104,7 +103,7 @@ Namespace Designer.CodeGenerator
                         End If
 
                         If Not skipStatement Then
-                            preparedStatement = Nothing
+                            Dim preparedStatement As GalvaVik.ConnectionInfo = Nothing
                             If Not IsNothing(PreparedScripts) AndAlso PreparedScripts.Count > stmtIndex Then
                                 preparedStatement = CType(PreparedScripts.Item(stmtIndex), GalvaVik.ConnectionInfo)
                             End If
