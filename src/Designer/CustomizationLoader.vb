@@ -488,22 +488,23 @@ Namespace Designer
 
             For Each cultureNode As XmlNode In codeHookParentNode.ChildNodes
                 ' A child without a Value element, such as a comment, is skipped.
-                If IsNothing(cultureNode("Value")) Then Continue For
+                Dim valueNode As XmlElement = cultureNode("Value")
+                If IsNothing(valueNode) Then Continue For
                 Dim cultureNameNode As XmlNode = cultureNode("Culture")
                 If Not IsNothing(cultureNameNode) Then
                     'This node contains the culture name.
                     If cultureNameNode.InnerText = currentCultureName Then
                         'Get the value of the string and return it.
-                        cultureString = cultureNode("Value").InnerText
+                        cultureString = valueNode.InnerText
                         Return cultureString
                     ElseIf cultureNameNode.InnerText = "Default" Then
                         ' Each later "Default" entry replaces an earlier one, so the last wins.
-                        defaultCultureString = cultureNode("Value").InnerText
+                        defaultCultureString = valueNode.InnerText
                     End If
                 Else
                     'A node without a culture is used as the default value.
                     If defaultCultureString = String.Empty Then
-                        defaultCultureString = cultureNode("Value").InnerText
+                        defaultCultureString = valueNode.InnerText
                     End If
                 End If
             Next
