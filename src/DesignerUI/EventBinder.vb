@@ -47,7 +47,7 @@ Partial Public Class EventBinder
         If IsNothing(Bindings) Then Return
 
         Dim cag As ComponentAttributeGroup
-        Dim connectorName, parentName, defaultConnectorName As String
+        Dim connectorName, defaultConnectorName As String
         Dim eventBinding As ProducerConsumerPair
         Dim eventBindings As ArrayList
         Dim name As String
@@ -64,10 +64,6 @@ Partial Public Class EventBinder
         'set self level event bindings
         eventBindings = DirectCast(Bindings.GetEventBindingsForSelf(), ArrayList)
         If eventBindings.Count > 0 Then
-            parentName = Bindings.GetSelfAttribute("Layout").ToString()
-            ' Keeps the text after the last backslash, e.g. "pages\home.html" gives "home.html".
-            ' With no backslash LastIndexOf returns -1, so the whole value is kept.
-            connectorName = parentName.Substring(parentName.LastIndexOf("\") + 1)
             For Each eventBinding In eventBindings
                 AddEventRow(dt, eventBinding, defaultConnectorName)
             Next
