@@ -6,7 +6,6 @@ Namespace Designer
     ''' rebuilds it.
     ''' </summary>
     Public Class RedirectUrl
-        Private _url As String
         Private _baseUrl As String
         Private _params As ArrayList
 
@@ -27,7 +26,6 @@ Namespace Designer
                 Throw New ArgumentException("Invalid url format.")
             End If
 
-            _url = url
             _baseUrl = url
             _params = New ArrayList()
 
