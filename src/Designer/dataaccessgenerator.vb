@@ -206,13 +206,15 @@ Public Class DataAccessGenerator
 				Dim sqlAccessFile As String
 				sqlAccessClass = NamingPolicy.GetTableSqlAccessClassName(name, Nothing, False)
 				sqlAccessFile = GetDataAccessDir() & NamingPolicy.GetTableSqlAccessClassFileName(name, codeLang)
+				Dim sqlAccessBaseFile As String
+				sqlAccessBaseFile = GetDataAccessDir() & NamingPolicy.GetTableSqlAccessBaseClassFileName(name, codeLang)
 
 				' Unlike the definition and base files, this file is not tested against the cutoff
 				' date or the tbf file.
 				Dim recreateSqlAccessClass As Boolean = False
 				' Is the target older than its partial parent?
 				newerFiles = New ArrayList()
-				newerFiles.Add(GetDataAccessDir() & NamingPolicy.GetTableSqlAccessBaseClassFileName(name, codeLang))
+				newerFiles.Add(sqlAccessBaseFile)
 				recreateSqlAccessClass = CommonRoutines.IsAnyPathOlder(sqlAccessFile, newerFiles)
 
 				If recreateSqlAccessClass Then
@@ -231,9 +233,7 @@ Public Class DataAccessGenerator
 				' the meta data file is updated or any of the parent definition files is updated
 				'----------------
 				Dim sqlAccessBaseClass As String
-				Dim sqlAccessBaseFile As String
 				sqlAccessBaseClass = NamingPolicy.GetTableSqlAccessBaseClassName(name)
-				sqlAccessBaseFile = GetDataAccessDir() & NamingPolicy.GetTableSqlAccessBaseClassFileName(name, codeLang)
 				Dim recreateSqlAccessBaseClass As Boolean = False
 
 
@@ -266,12 +266,14 @@ Public Class DataAccessGenerator
 				Dim tableAccessFile As String
 				tableAccessClass = NamingPolicy.GetTableAccessClassName(name)
 				tableAccessFile = GetBusinessLayerDir() & NamingPolicy.GetTableAccessClassFileName(name, codeLang)
+				Dim tableAccessBaseFile As String
+				tableAccessBaseFile = GetBusinessLayerDir() & NamingPolicy.GetTableAccessBaseClassFileName(name, codeLang)
 
 				' Like the sql access class, this file skips the cutoff and tbf tests.
 				Dim recreateTableAccessClass As Boolean = False
 				' Is the target older than its partial parent?
 				newerFiles = New ArrayList()
-				newerFiles.Add(GetBusinessLayerDir() & NamingPolicy.GetTableAccessBaseClassFileName(name, codeLang))
+				newerFiles.Add(tableAccessBaseFile)
 				recreateTableAccessClass = CommonRoutines.IsAnyPathOlder(tableAccessFile, newerFiles)
 
 				If recreateTableAccessClass Then
@@ -289,9 +291,7 @@ Public Class DataAccessGenerator
 				' Table Access Base class
 				'----------------------------------------------------------------------
 				Dim tableAccessBaseClass As String
-				Dim tableAccessBaseFile As String
 				tableAccessBaseClass = NamingPolicy.GetTableAccessBaseClassName(name)
-				tableAccessBaseFile = GetBusinessLayerDir() & NamingPolicy.GetTableAccessBaseClassFileName(name, codeLang)
 				Dim recreateTableAccessBaseClass As Boolean = False
 
 				' Is the table access base file older than the date we are interested in?
@@ -322,12 +322,14 @@ Public Class DataAccessGenerator
 				Dim recordFile As String
 				recordClass = NamingPolicy.GetRecordClassName(name)
 				recordFile = GetBusinessLayerDir() & NamingPolicy.GetRecordClassFileName(name, codeLang)
+				Dim recordBaseFile As String
+				recordBaseFile = GetBusinessLayerDir() & NamingPolicy.GetRecordBaseClassFileName(name, codeLang)
 
 				' Like the other non-base classes, this file skips the cutoff and tbf tests.
 				Dim recreateRecordClass As Boolean = False
 				' Is the target older than its partial parent?
 				newerFiles = New ArrayList()
-				newerFiles.Add(GetBusinessLayerDir() & NamingPolicy.GetRecordBaseClassFileName(name, codeLang))
+				newerFiles.Add(recordBaseFile)
 				recreateRecordClass = CommonRoutines.IsAnyPathOlder(recordFile, newerFiles)
 				If recreateRecordClass Then
 					If shouldGenerate Then
@@ -343,9 +345,7 @@ Public Class DataAccessGenerator
 				' Record Base class
 				'----------------------------------------------------------------------
 				Dim recordBaseClass As String
-				Dim recordBaseFile As String
 				recordBaseClass = NamingPolicy.GetRecordBaseClassName(name)
-				recordBaseFile = GetBusinessLayerDir() & NamingPolicy.GetRecordBaseClassFileName(name, codeLang)
 				Dim recreateRecordBaseClass As Boolean = False
 
 				' Is the record base file older than the date we are interested in?
