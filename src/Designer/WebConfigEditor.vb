@@ -242,9 +242,7 @@ Partial Friend Class WebConfigEditor
     ''' <returns>Returns <c>Nothing</c> if the specified value isn't found.</returns>
     Friend Function GetPagesAttribute(ByVal name As String, ByVal valueName As String) As String
 
-        Dim systemWebNode As XmlNode = ConfigDocument.DocumentElement.Item(SystemWebSectionName)
-        If IsNothing(systemWebNode) Then Return Nothing
-        Dim pageNode As XmlNode = systemWebNode.Item("pages")
+        Dim pageNode As XmlNode = GetSystemWebElement("pages")
         If IsNothing(pageNode) Then
             Return Nothing
         End If
@@ -263,9 +261,7 @@ Partial Friend Class WebConfigEditor
     Friend Function GetPagesElement(ByVal name As String) As XmlNode
 
         Dim node As XmlNode
-        Dim systemWebNode As XmlNode = ConfigDocument.DocumentElement.Item(SystemWebSectionName)
-        If IsNothing(systemWebNode) Then Return Nothing
-        Dim pageNode As XmlNode = systemWebNode.Item("pages")
+        Dim pageNode As XmlNode = GetSystemWebElement("pages")
         If IsNothing(pageNode) Then
             Return Nothing
         End If
@@ -419,9 +415,7 @@ Partial Friend Class WebConfigEditor
     ''' <returns>Returns <c>false</c> if the specified value isn't set.</returns>
     Friend Function SetPagesAttribute(ByVal name As String, ByVal valueName As String, ByVal value As String) As Boolean
 
-        Dim systemWebNode As XmlNode = ConfigDocument.DocumentElement.Item(SystemWebSectionName)
-        If IsNothing(systemWebNode) Then Return False
-        Dim pageNode As XmlNode = systemWebNode.Item("pages")
+        Dim pageNode As XmlNode = GetSystemWebElement("pages")
         If IsNothing(pageNode) Then
             Return False
         End If
@@ -462,9 +456,7 @@ Partial Friend Class WebConfigEditor
 
     Friend Function SetPagesNode(ByVal name As String, ByVal newNode As XmlNode) As Boolean
 
-        Dim systemWebNode As XmlNode = ConfigDocument.DocumentElement.Item(SystemWebSectionName)
-        If IsNothing(systemWebNode) Then Return False
-        Dim pageNode As XmlNode = systemWebNode.Item("pages")
+        Dim pageNode As XmlNode = GetSystemWebElement("pages")
         If IsNothing(pageNode) Then
             Return False
         End If
