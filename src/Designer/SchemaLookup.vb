@@ -159,8 +159,13 @@ Namespace Designer
 
         Friend Shared Function VerifyConnection(ByVal dbConnection As BaseClasses.Configuration.DatabaseConnection, Optional ByRef Message As String = Nothing, Optional ByRef mdbOnly As Boolean = False) As Boolean
 
-            Dim id As String = ""
-            If Not IsNothing(dbConnection) Then id = GetDatabaseConnectionId(dbConnection)
+            If IsNothing(dbConnection) Then
+                DesignerUtilities.WriteEventLog("Missing Connection", "Missing connection passed in.", "SchemaLookup.VerifyConnection", Nothing, EventLogEntryType.Information)
+                If Not IsNothing(Message) Then Message = "Unable to find database connection."
+                Return False
+            End If
+
+            Dim id As String = GetDatabaseConnectionId(dbConnection)
             Dim wasSuccessful As Boolean = False
             Dim wasNotVerified As Boolean = False
 
@@ -173,12 +178,6 @@ Namespace Designer
             Try
                 If Not IsNothing(Message) Then
                     Message = ""
-                End If
-
-                If IsNothing(dbConnection) Then
-                    DesignerUtilities.WriteEventLog("Missing Connection", "Missing connection passed in.", "SchemaLookup.VerifyConnection", Nothing, EventLogEntryType.Information)
-                    If Not IsNothing(Message) Then Message = "Unable to find database connection."
-                    Return False
                 End If
 
                 ' Access connections and mdbOnly calls skip the shortcut on an earlier failure and
@@ -304,17 +303,12 @@ Namespace Designer
             ' Get the schema representation from the database itself.
             Dim schema As IRecordSource = GetDatabaseSchemaFromDatabaseConnection(dbConnection)
 
-            Dim success As Boolean = False
-
             If schema IsNot Nothing Then
                 Try
 
-                    success = True
-
                     schema.Initialize()
 
-                    success = schema.ConnectionOK(Nothing)
-                    Return success
+                    Return schema.ConnectionOK(Nothing)
 
 
                 Catch
