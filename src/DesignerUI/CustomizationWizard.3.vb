@@ -1386,9 +1386,6 @@ Partial Public Class CustomizationWizard
 
                 If Not IsNothing(substitutionVariable) Then
                     connection = substitutionVariable.Connection
-                End If
-
-                If Not IsNothing(substitutionVariable) Then
                     Return CType(substitutionVariable.SubstitutionValue, String)
                 End If
             End If
