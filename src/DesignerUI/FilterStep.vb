@@ -42,7 +42,6 @@ Namespace DesignerUI
                 While _rows.Controls.Count > 0
                     _rows.Controls(0).Dispose()
                 End While
-                _rows.Controls.Clear()
                 Dim y As Integer = 4
                 For Each colDef As Designer.AliasColumnDefinition In PageBuilderWizardDialog.Instance.ColumnDefs
                     Dim tableName As String = TableOf(colDef)

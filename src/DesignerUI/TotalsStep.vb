@@ -107,7 +107,6 @@ Partial Public Class TotalsStep
         While pnlFieldRows.Controls.Count > 0
             pnlFieldRows.Controls(0).Dispose()
         End While
-        pnlFieldRows.Controls.Clear()
         'reset location
         _currentY = 10
 

@@ -95,7 +95,6 @@ Namespace DesignerUI.FieldEditor
 			While Me.pnlWhere.Controls.Count > 0
 				Me.pnlWhere.Controls(0).Dispose()
 			End While
-			Me.pnlWhere.Controls.Clear()
 
 			Dim whereClauseArrayList As ArrayList = New ArrayList()
 			Dim whereClauseControl As System.Windows.Forms.UserControl
