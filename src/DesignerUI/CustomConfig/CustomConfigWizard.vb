@@ -708,9 +708,9 @@ Namespace DesignerUI.CustomConfig
                             End If
                             substitutedContent = ApplicationFunctions.GetColumnCodeName(tableDef, substitutionVarInfo.SubstitutionValue)
                         ElseIf StringUtils.InvariantUCase(nameHashKey.Name).IndexOf(StringUtils.InvariantUCase("TABLE")) >= 0 Then
-                            substitutedContent = BaseClasses.Data.TableDefinition.GetVbName(CStr(substitutions.Item(nameHashKey)))
+                            substitutedContent = BaseClasses.Data.TableDefinition.GetVbName(CStr(obj))
                         ElseIf StringUtils.InvariantUCase(nameHashKey.Name).IndexOf(StringUtils.InvariantUCase("FIELD")) >= 0 Then
-                            substitutedContent = BaseClasses.Data.BaseColumn.GetVbName(CStr(substitutions.Item(nameHashKey)))
+                            substitutedContent = BaseClasses.Data.BaseColumn.GetVbName(CStr(obj))
                         ElseIf nameHashKey.Type = "ResourceValue" Then
                             'More checking is being done here for ResourceValue type of NameHashKey
 
@@ -731,18 +731,19 @@ Namespace DesignerUI.CustomConfig
                             ElseIf Not isBindingsCodeFragments Then
                                 Dim concatenationString As String = ""
                                 Dim returnString As String = ""
+                                Dim quoteQuoteStr As String = ""
                                 If ApplicationFunctions.GetApplicationCodeLanguage() = Management.CodeLanguage.VB Then
                                     concatenationString = " & "
                                     returnString = " vbCrLf "
+                                    quoteQuoteStr = """"""
                                 Else
                                     concatenationString = " + "
                                     returnString = "System.Environment.NewLine"
+                                    quoteQuoteStr = "\"""
                                 End If
 
                                 Dim QT As String = """"
                                 Dim replaceRtn As String = QT + concatenationString + returnString + concatenationString + QT
-                                Dim quoteQuoteStr As String = """"""
-                                If ApplicationFunctions.GetApplicationCodeLanguage() <> Management.CodeLanguage.VB Then quoteQuoteStr = "\"""
                                 substitutedContent = substitutedContent.Replace(QT, quoteQuoteStr)
                                 substitutedContent = substitutedContent.Replace(vbCrLf, replaceRtn)
                                 substitutedContent = """" + substitutedContent + """"
