@@ -401,12 +401,7 @@ Namespace DesignerUI
 
             ' This compares against the variables listed for the current framework. Finish stays
             ' off until that many bindings exist.
-            If Me.lstSubstitutions.Items.Count > 0 AndAlso _
-                SubstitutionBindings.Count < Me.lstSubstitutions.Items.Count Then
-                EnableFinishStep(False)
-            Else
-                EnableFinishStep(True)
-            End If
+            EnableFinishStep(SubstitutionBindings.Count >= Me.lstSubstitutions.Items.Count)
         End Sub
 
         ''' <summary>
@@ -1101,11 +1096,7 @@ Namespace DesignerUI
 
             ' Finish stays disabled until there are at least as many bindings as listed
             ' variables.
-            If Me.SubstitutionBindings.Count < Me.lstSubstitutions.Items.Count Then
-                EnableFinishStep(False)
-            Else
-                EnableFinishStep(True)
-            End If
+            EnableFinishStep(Me.SubstitutionBindings.Count >= Me.lstSubstitutions.Items.Count)
         End Sub
 
         ''' <summary>
