@@ -1168,7 +1168,6 @@ Partial Friend Class WizardHelpers
             If linkButton IsNot Nothing Then
                 Dim cssClass As String = "button_link"
                 ' The class is read from the LinkButton's attribute, defaulting to button_link.
-                ' Finding the LinkButton only decides whether the pass-through attribute is set.
                 Dim cssAttribute As XmlAttribute = linkButton.Attributes("GEN:" & StringUtils.InvariantUCase("CssClass"))
                 If cssAttribute IsNot Nothing Then
                     cssClass = cssAttribute.InnerText
