@@ -406,18 +406,16 @@ Namespace DesignerUI
                ' "<template dir>\dbo_Order_LinesTable.cs". If the language is neither C# nor VB,
                ' the suffix stays empty and the name has no extension.
                strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "Table" & strFileSuffix
-            Case DesignerCatalog.NodeTypes.DARecordClassWithPK, DesignerCatalog.NodeTypes.DARecordClassWithoutPK
-               strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "Record" & strFileSuffix
-            Case DesignerCatalog.NodeTypes.DAViewTableClassWithPK, DesignerCatalog.NodeTypes.DAViewTableClassWithoutPK
-               strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "View" & strFileSuffix
-            Case DesignerCatalog.NodeTypes.DAViewRecordClassWithPK, DesignerCatalog.NodeTypes.DAViewRecordClassWithoutPK
+            Case DesignerCatalog.NodeTypes.DARecordClassWithPK, DesignerCatalog.NodeTypes.DARecordClassWithoutPK, _
+                 DesignerCatalog.NodeTypes.DAViewRecordClassWithPK, DesignerCatalog.NodeTypes.DAViewRecordClassWithoutPK, _
+                 DesignerCatalog.NodeTypes.DAQueryRecordClassWithPK, DesignerCatalog.NodeTypes.DAQueryRecordClassWithoutPK
                ' View, query and table record classes all end in "Record", so records of the same
                ' name resolve to the same file.
                strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "Record" & strFileSuffix
+            Case DesignerCatalog.NodeTypes.DAViewTableClassWithPK, DesignerCatalog.NodeTypes.DAViewTableClassWithoutPK
+               strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "View" & strFileSuffix
             Case DesignerCatalog.NodeTypes.DAQueryTableClassWithPK, DesignerCatalog.NodeTypes.DAQueryTableClassWithoutPK
                strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "Query" & strFileSuffix
-            Case DesignerCatalog.NodeTypes.DAQueryRecordClassWithPK, DesignerCatalog.NodeTypes.DAQueryRecordClassWithoutPK
-               strFileName = DesignerContext.GetTemplateDirectory() & "\" & (nodeNameModified.Replace(" ", "_")).Replace(".", "_") & "Record" & strFileSuffix
          End Select
 
          ' Node types not listed above leave strFileName empty, and File.Exists("") returns False,
