@@ -90,9 +90,7 @@ Namespace Designer
                 Dim parent As XmlElement = TryCast(element.ParentNode, XmlElement)
                 If parent IsNot Nothing Then
                     parent.RemoveChild(element)
-                    If parent.ParentNode IsNot Nothing Then
-                        RemoveEmptyParents(parent)
-                    End If
+                    RemoveEmptyParents(parent)
                 End If
             End If
         End Sub
