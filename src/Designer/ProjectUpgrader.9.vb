@@ -74,9 +74,10 @@ Partial Friend Class ProjectUpgrader
                             ' The cut runs from the opening td through its closing tag. For
                             ' example, cellStart 100, cellEnd 140 and cellEndLength 5 give 45
                             ' characters.
-                            rowButtons.Add(html.Substring(cellStart, cellEnd + cellEndLength - cellStart))
-                            html = html.Remove(cellStart, cellEnd + cellEndLength - cellStart)
-                            itemTemplateEnd -= cellEnd + cellEndLength - cellStart
+                            Dim cellLength As Integer = cellEnd + cellEndLength - cellStart
+                            rowButtons.Add(html.Substring(cellStart, cellLength))
+                            html = html.Remove(cellStart, cellLength)
+                            itemTemplateEnd -= cellLength
 
                             inside = True
                             ' The text after the removed cell has shifted down to cellStart, so
