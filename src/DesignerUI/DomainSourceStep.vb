@@ -114,7 +114,7 @@ Partial Friend Class DomainSourceStep
 
         ' Given search string (strName) find value string in DB connection string.
         ' Return "not found" string if search string is not found
-        ' Return empty value string if there is no '"' character after the '='.
+        ' Return empty value string if there is no '"' character after the '=' before the next ';'.
         ' Otherwise, return value string.
 
         Dim index As Integer
@@ -138,7 +138,8 @@ Partial Friend Class DomainSourceStep
         Dim segEnd As Integer = input.IndexOf(";"c, index)
         If segEnd < 0 Then segEnd = input.Length
         index = input.IndexOf(""""c, index, segEnd - index) + 1  ' Get '"' after '='
-        ' IndexOf gives -1 when no quote follows, so 0 here means there is none.
+        ' IndexOf gives -1 when no quote follows before the next ';' (or the end), so 0 here
+        ' means there is none.
         If index = 0 Then Return ""
 
         Dim last As Integer = input.IndexOf(""""c, index)
