@@ -797,7 +797,6 @@ Partial Friend Class QueryPanel
     End Function
 
     Friend Function FindConditionItemByName(ByVal name As String) As ConditionItem
-        If ConditionItems.Count = 0 Then Return Nothing
         For Each condition As ConditionItem In ConditionItems
             If condition.Name = name Then Return condition
         Next
