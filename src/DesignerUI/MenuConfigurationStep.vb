@@ -556,14 +556,7 @@ Partial Public Class MenuConfigurationStep
             Return
         End If
 
-        Dim selectedMenuItemRow As MenuItemRow
-        ' The loop stops on the first selected row.
-        For Each selectedMenuItemRow In Me.pnlContent.Controls
-            If selectedMenuItemRow.Selected Then
-                Exit For
-            End If
-        Next
-        If (Not selectedMenuItemRow Is Nothing) AndAlso Not selectedMenuItemRow.Selected Then selectedMenuItemRow = Nothing
+        Dim selectedMenuItemRow As MenuItemRow = Me.GetSelectedMenuRow()
 
         Dim appWiz As AppWizard = CType(Me.Wizard, AppWizard)
         Dim predef As PredefinedPageManger = appWiz.PredefinedMgr
