@@ -100,18 +100,14 @@ Partial Friend Class MainForm
             Dim snippetLength As Integer
             Dim snippet As String
             If urlReachable Then
+                ' Any exception during the fetch or the rewrite is swallowed. loaded stays False,
+                ' so the live URL is navigated below instead.
                 Try
                     If Not hasProxy Then
                         html = FetchPageHtml(url, True, timeout, userAgent, Nothing)
                     Else
                         html = FetchPageHtml(url, True, timeout, userAgent, proxy)
                     End If
-                Catch ex As Exception
-                    html = ""
-                End Try
-                ' Any exception during the rewrite is swallowed. loaded stays False, so the live
-                ' URL is navigated below instead.
-                Try
                     ' An empty body skips the rewrite and also falls through to navigating the
                     ' live URL.
                     If Not BaseClasses.Utils.StringUtils.InvariantUCase(html).Equals(BaseClasses.Utils.StringUtils.InvariantUCase("")) Then
@@ -132,8 +128,9 @@ Partial Friend Class MainForm
                         ' overwrites any existing self-closing base tag with the same URL.
                         content = content.Replace("<head>", "<head><base href=""" & baseUrl & """>")
                         content = Regex.Replace(content, "<base\s*href\s*=\s*(\""|\')(\w|\:|/|\.|\-)*(\""|\')\s*/>", "<base href=""" & baseUrl & """/>")
-                        ' Breaking every "<a" and "</a>" into "<!" markup disables links in the
-                        ' shown copy, so clicks cannot leave the rewritten page.
+                        ' Breaking each "<a" or "<A" followed by whitespace or ">", and every
+                        ' "</a>" or "</A>", into "<!" markup disables links in the shown copy, so
+                        ' clicks cannot leave the rewritten page.
                         content = Regex.Replace(content, "<a(?=[\s>])", "<!a")
                         content = Regex.Replace(content, "<A(?=[\s>])", "<!A")
                         content = content.Replace("</a>", "<!/a>")
