@@ -661,7 +661,7 @@ Partial Friend Class PageManager
                 If Not justBuilt Then
                     _buildStatus = BuildStatus.None
                 End If
-            ElseIf CType(_items(index), PageEntry).Matches(entry, justBuilt) Then
+            ElseIf existing.Matches(entry, justBuilt) Then
                 MoveToFront(existing)
                 If saved Then
                     MarkCurrent(True, existing)
