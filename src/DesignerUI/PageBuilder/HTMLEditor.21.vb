@@ -556,7 +556,11 @@ Namespace DesignerUI.PageBuilder
                 'for instance, for Name=, it can not be FieldName="
 
 
-                If Me(name) = "" AndAlso FindAttributeIndex(name.ToUpper(CultureInfo.InvariantCulture) & "=" & Chr(34)) < 0 Then
+                ' Me(name) runs first, so the attribute map is parsed before the tag text is searched.
+                Dim valueIsEmpty As Boolean = (Me(name) = "")
+                Dim pattern As String = name.ToUpper(CultureInfo.InvariantCulture) & "=" & Chr(34)
+                Dim startIndex As Integer = FindAttributeIndex(pattern)
+                If valueIsEmpty AndAlso startIndex < 0 Then
                     'need to creat a new attribute
                     Dim index As Integer = _tagHTML.LastIndexOf(">")
                     If (index >= 0) Then
@@ -572,8 +576,6 @@ Namespace DesignerUI.PageBuilder
                     Return
                 End If
 
-                Dim pattern As String = name.ToUpper(CultureInfo.InvariantCulture) & "=" & Chr(34)
-                Dim startIndex As Integer = FindAttributeIndex(pattern)
                 If startIndex < 0 Then
                     Return
                 End If
