@@ -761,7 +761,6 @@ Namespace DesignerUI.PageBuilder
             ' hash enumeration order, which is not document order.
             Dim lookupTable As ArrayList = New ArrayList(_lookupTable)
 
-            Dim selCount As Integer = 0
             ' the cell pointed to in the first object is the one we will Merge
             Dim baseItem As BaseItem
             ' We are moving the selected cells into the first selected cell.
@@ -799,7 +798,7 @@ Namespace DesignerUI.PageBuilder
                     End If
 
                     If Not IsNothing(baseCell) AndAlso Not countedCells.Contains(baseCell) Then
-                        Select Case selCount
+                        Select Case countedCells.Count
                             Case 0
                                 ' first time there is no need to compare
                                 oRow = baseCell.RowIndex
@@ -807,7 +806,7 @@ Namespace DesignerUI.PageBuilder
                             Case Else
                                 ' The second cell sets the direction. The same row as the first
                                 ' means row mode, any other row means column mode.
-                                If selCount = 1 Then incrementCol = (oRow <> baseCell.RowIndex)
+                                If countedCells.Count = 1 Then incrementCol = (oRow <> baseCell.RowIndex)
                                 ' From the second cell on, each cell must share the first cell's
                                 ' row in row mode, or its column in column mode. (2,0),(2,1),(2,3)
                                 ' passes; (0,1),(1,1),(2,2) fails.
@@ -821,13 +820,12 @@ Namespace DesignerUI.PageBuilder
                                 End If
                         End Select
                         countedCells.Add(baseCell)
-                        selCount += 1
                     End If
                 End If
             Next
 
             ' Fewer than two counted cells means nothing to merge.
-            If selCount <= 1 Then
+            If countedCells.Count <= 1 Then
                 System.Windows.Forms.MessageBox.Show("In order to be merge HTML table cells, you must select more than one cell.", "Unable To Merge")
                 Return False
             End If
