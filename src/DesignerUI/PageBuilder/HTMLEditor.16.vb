@@ -24,7 +24,6 @@ Namespace DesignerUI.PageBuilder
             Dim workChar As Char             ' next character we are processing
             Dim RemainderOfStartTag As String
             Dim StartTag As Boolean
-            Dim TagLen As Integer
             Dim SkipPastClosingDelimiter As Integer
             Dim SkipPastClosingBracket As Integer
             Dim quoteIndex As Integer
@@ -41,8 +40,7 @@ Namespace DesignerUI.PageBuilder
             ' When no ">" follows this "<", the position is moved to the end so the next ParseItem
             ' call returns False.
             If SkipPastClosingBracket <= SkipPastTagName Then
-                TagLen = _fileBuffer.Length - SkipPastTagName
-                item = New TextItem(Me, parentItem, "ISD" & NewID().ToString, _fileBuffer.Substring(_bufferPosition, TagLen))
+                item = New TextItem(Me, parentItem, "ISD" & NewID().ToString, _fileBuffer.Substring(_bufferPosition))
                 _bufferPosition = _fileBuffer.Length
                 Return True
             End If
