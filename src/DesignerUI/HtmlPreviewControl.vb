@@ -294,8 +294,7 @@ Partial Friend Class HtmlPreviewControl
     End Sub
 
     Private Sub SetWaitCursor()
-        Dim saveCursor As Cursor = Cursor.Current
-        PreviousCursor = saveCursor
+        PreviousCursor = Cursor.Current
         Cursor.Current = Cursors.WaitCursor
     End Sub
 
@@ -501,7 +500,7 @@ Partial Friend Class HtmlPreviewControl
             ' Cleanup runs only when nothing is queued, so files are not deleted before the queued
             ' load happens.
             If _pendingPreviewPath = "" Then
-                If eUrl.IndexOf("\" & "%isd_page_preview%_") >= 0 OrElse eUrl.IndexOf("/" & "%isd_page_preview%_") >= 0 Then
+                If eUrl.IndexOf("\" & PreviewFilePrefix) >= 0 OrElse eUrl.IndexOf("/" & PreviewFilePrefix) >= 0 Then
                     ' our 2.0 or later preview file is loaded so we can now safely delete all other such preview files
                     CleanupMyTempFiles()
                 End If
