@@ -567,10 +567,12 @@ Partial Friend Class MainForm
     End Property
 
     ''' <summary>
-    ''' Decides once per process whether the proxy needs the credentials already set on proxyObject,
-    ''' and stores the answer in the shared flags below. Every later call reuses that answer instead
-    ''' of probing again. proxyObject is changed in place: its Credentials may be set to Nothing,
-    ''' and the caller sees that change. It must not be Nothing on the paths that clear credentials.
+    ''' Decides whether the proxy needs the credentials already set on proxyObject, and stores the
+    ''' answer in the shared flags below, at the first call where one of the two tests reaches the
+    ''' URL. Every later call reuses that answer instead of probing again. When both tests fail,
+    ''' nothing is decided, the credentials are put back, and the next call probes again.
+    ''' proxyObject is changed in place: its Credentials may be set to Nothing, and the caller sees
+    ''' that change. It must not be Nothing on the paths that clear credentials.
     ''' </summary>
     Private Shared Sub FindOutIfDefaultCredentialNeeded(ByRef isOnline As Boolean, URL As String, redirect As Boolean, requestTimeOut As Integer, userAgent As String, ByRef proxyObject As WebProxy)
         ' Already decided that credentials are needed, so the proxy is tested as passed, with no
