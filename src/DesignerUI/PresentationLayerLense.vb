@@ -45,7 +45,6 @@ Namespace DesignerUI
             Dim tableDefs() As Designer.SchemaManagement.XmlTableDefinition
 
             Dim tableNameToMatch As String
-            Dim bFound As Boolean
             Dim connInfo As BaseClasses.Configuration.DatabaseConnection
 
             tableDefs = ApplicationFunctions.GetLinkedTables(True)
@@ -59,7 +58,6 @@ Namespace DesignerUI
                         ' right now, it is a connection string.
                         Dim i As Integer = 0
                         Dim matchName As String = Nothing
-                        bFound = False
                         ' The stored value is a connection string, so each known database name is
                         ' looked for inside it, ignoring case. The longest list entry whose name
                         ' occurs anywhere in the string wins. With entries "Sales" then "SalesDb"
@@ -67,12 +65,11 @@ Namespace DesignerUI
                         Do While (i < databaseList.Count)
                             connInfo = CType(databaseList(i), BaseClasses.Configuration.DatabaseConnection)
                             If (dbString.ToUpper(System.Globalization.CultureInfo.InvariantCulture).IndexOf(connInfo.DatabaseName.ToUpper(System.Globalization.CultureInfo.InvariantCulture)) >= 0) AndAlso (IsNothing(matchName) OrElse connInfo.DatabaseName.Length > matchName.Length) Then
-                                bFound = True
                                 matchName = connInfo.DatabaseName
                             End If
                             i = (i + 1)
                         Loop
-                        If bFound Then
+                        If matchName IsNot Nothing Then
                             dbString = matchName
                         End If
                         ' If no database name occurs in the string, the whole connection string is
@@ -369,11 +366,10 @@ Namespace DesignerUI
                     Dim classType As NodeTypes = classInfo.Type
                     Dim value As String = className
 
-                    If classInfo.Type = NodeTypes.PageClass Then
+                    If classType = NodeTypes.PageClass Then
                         ' selectPageClassNode finds the page class by this " (Page Class)" suffix,
                         ' so the node text must keep it.
                         className = className & " (Page Class)"
-                        classType = NodeTypes.PageClass
                     End If
 
                     node = New TelescopeTreeNode(className, classType, value, Nothing)
@@ -382,7 +378,7 @@ Namespace DesignerUI
 
                     classesGroupingNode.Nodes.Add(node)
 
-                    If classInfo.Type = NodeTypes.PageClass Then
+                    If classType = NodeTypes.PageClass Then
                         SharedLenses.Control.FillFunctions(node)
                     End If
 
