@@ -58,11 +58,10 @@ Partial Friend Class PropertiesPanel
     End Sub
 
     Private Sub Me_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs)
-        ' Hiding refreshes the rows, while showing refreshes the rows and reapplies the panel state.
-        If (Not Me.Visible()) Then
-            Me.RefreshContent()
-        Else
-            Me.RefreshContent()
+        ' Both hiding and showing refresh the rows; showing then also reapplies the panel state.
+        Dim wasVisible As Boolean = Me.Visible()
+        Me.RefreshContent()
+        If wasVisible Then
             Me.ApplyState()
         End If
     End Sub
