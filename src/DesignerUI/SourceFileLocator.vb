@@ -113,17 +113,11 @@ Namespace DesignerUI
 					If StringUtils.InvariantUCase(filePath).IndexOf(StringUtils.InvariantUCase(".aspx.vb")) >= 0 OrElse StringUtils.InvariantUCase(filePath).IndexOf(StringUtils.InvariantUCase(".aspx.cs")) >= 0 OrElse StringUtils.InvariantUCase(filePath).IndexOf(StringUtils.InvariantUCase(".ascx.vb")) >= 0 OrElse StringUtils.InvariantUCase(filePath).IndexOf(StringUtils.InvariantUCase(".ascx.cs")) >= 0 Then
 						Return filePath
 					End If
-					Dim replacedPath As String = ""
-					Dim appendedPath As String = ""
-					If DesignerContext.GetCodeLanguage() = System.Management.CodeLanguage.VB Then
-						' Tries "page.aspx" to "page.vb" first. If that file is absent,
-						' "page.aspx.vb" is returned without checking that it exists.
-						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".vb"), ".ascx", ".vb")
-						appendedPath = filePath & ".vb"
-					Else
-						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".cs"), ".ascx", ".cs")
-						appendedPath = filePath & ".cs"
-					End If
+					Dim codeExt As String = If(DesignerContext.GetCodeLanguage() = System.Management.CodeLanguage.VB, ".vb", ".cs")
+					' Tries "page.aspx" to "page.vb" (or "page.cs") first. If that file is absent,
+					' "page.aspx.vb" (or "page.aspx.cs") is returned without checking that it exists.
+					Dim replacedPath As String = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", codeExt), ".ascx", codeExt)
+					Dim appendedPath As String = filePath & codeExt
 					If File.Exists(replacedPath) Then
 						Return replacedPath
 					End If
@@ -168,15 +162,9 @@ Namespace DesignerUI
 					If StringUtils.InvariantUCase(filePath).IndexOf(StringUtils.InvariantUCase(".aspx.vb")) >= 0 OrElse StringUtils.InvariantUCase(filePath).IndexOf(StringUtils.InvariantUCase(".aspx.cs")) >= 0 OrElse StringUtils.InvariantUCase(filePath).IndexOf(StringUtils.InvariantUCase(".ascx.vb")) >= 0 OrElse StringUtils.InvariantUCase(filePath).IndexOf(StringUtils.InvariantUCase(".ascx.cs")) >= 0 Then
 						Return DesignerContext.GetTargetControlsPath(filePath)
 					End If
-					Dim replacedPath As String = ""
-					Dim appendedPath As String = ""
-					If DesignerContext.GetCodeLanguage() = System.Management.CodeLanguage.VB Then
-						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".vb"), ".ascx", ".vb")
-						appendedPath = filePath & ".vb"
-					Else
-						replacedPath = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", ".cs"), ".ascx", ".cs")
-						appendedPath = filePath & ".cs"
-					End If
+					Dim codeExt As String = If(DesignerContext.GetCodeLanguage() = System.Management.CodeLanguage.VB, ".vb", ".cs")
+					Dim replacedPath As String = StringUtils.InvariantReplace(StringUtils.InvariantReplace(filePath, ".aspx", codeExt), ".ascx", codeExt)
+					Dim appendedPath As String = filePath & codeExt
 					If File.Exists(replacedPath) Then
 						filePath = replacedPath
 					Else
