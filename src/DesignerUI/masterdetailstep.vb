@@ -186,22 +186,6 @@ Partial Public Class MasterDetailStep
         End If
     End Sub
 
-    ''' <summary>
-    ''' Ticks and locks the first row for this key. The comparison is case-sensitive, and a key with
-    ''' no row yet is ignored.
-    ''' </summary>
-    Private Sub SetCheckBox(ByVal FKname As String)
-        Dim i As Integer
-        For i = 0 To _rowList.Count - 1
-            Dim row As ChildTableRow = _rowList(i)
-            If row.FKName = FKname Then
-                row.IncludeChecked = True
-                row.Disable()
-                Exit Sub
-            End If
-        Next i
-    End Sub
-
     Public Sub ClearCheckBoxes()
         Dim i As Integer
         For i = 0 To _rowList.Count - 1
@@ -235,7 +219,12 @@ Partial Public Class MasterDetailStep
                     If cti Is Nothing Then
                         Exit While
                     End If
-                    If cti.ForeignKeyName = newRow.FKName Then SetCheckBox(cti.ForeignKeyName)
+                    ' The comparison is case-sensitive. No earlier row has this key, as
+                    ' FKRowExists found none, so the new row is the one ticked and locked.
+                    If cti.ForeignKeyName = newRow.FKName Then
+                        newRow.IncludeChecked = True
+                        newRow.Disable()
+                    End If
                     i += 1
                 End While
             End If
