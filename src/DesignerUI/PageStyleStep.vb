@@ -561,35 +561,17 @@ Partial Public Class PageStyleStep
 
     Private Sub MoveRelative(ByVal numberOfControlsToMoveBy As Integer)
         Dim i As Integer
-        Dim currentPbTheme As PageStyleItem
-        Dim selIndex As Integer = 0
 
         ' This needs one item to be selected; with none selected, i ends at Count and the cast
-        ' below fails.
+        ' in MoveAbsolute fails.
         For i = 0 To pnlThemes.Controls.Count - 1
             If CType(pnlThemes.Controls(i), PageStyleItem).Selected Then
                 Exit For
             End If
         Next
-        currentPbTheme = CType(pnlThemes.Controls(i), PageStyleItem)
-        selIndex = i + numberOfControlsToMoveBy
         ' A move past either end keeps the current item selected instead of wrapping. With 3
         ' columns and item 1 selected, Up gives -2 and the selection stays put.
-        If (selIndex >= 0) AndAlso (selIndex < pnlThemes.Controls.Count) Then
-            Dim newPbTheme As PageStyleItem
-            newPbTheme = CType(pnlThemes.Controls(selIndex), PageStyleItem)
-            ' The old item is deselected before the new one is selected, so only one is ever
-            ' selected.
-            currentPbTheme.Selected = False
-            pnlThemes.ScrollControlIntoView(newPbTheme)
-            newPbTheme.Selected = True
-            If newPbTheme IsNot currentPbTheme Then
-                ShouldValidate = True
-            End If
-        Else
-            pnlThemes.ScrollControlIntoView(currentPbTheme)
-            currentPbTheme.Selected = True
-        End If
+        MoveAbsolute(i + numberOfControlsToMoveBy)
     End Sub
 
     Private Sub MoveAbsolute(ByVal numberOfControlToMoveTo As Integer)
@@ -607,6 +589,8 @@ Partial Public Class PageStyleStep
         If (selIndex >= 0) AndAlso (selIndex < pnlThemes.Controls.Count) Then
             Dim newPbTheme As PageStyleItem
             newPbTheme = CType(pnlThemes.Controls(selIndex), PageStyleItem)
+            ' The old item is deselected before the new one is selected, so only one is ever
+            ' selected.
             currentPbTheme.Selected = False
             pnlThemes.ScrollControlIntoView(newPbTheme)
             newPbTheme.Selected = True
