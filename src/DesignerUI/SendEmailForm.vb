@@ -217,7 +217,7 @@ Namespace DesignerUI
                 ' in the case of entering the first email address into the box
                 For i = 0 To lst.Count - 1
                     emailaddressstring = CStr(lst(i))
-                    SearchPos = InStr(SearchPos, tb.Text, emailaddressstring) + emailaddressstring.Length
+                    SearchPos = InStr(SearchPos, ts, emailaddressstring) + emailaddressstring.Length
                     If IsEmailValid(emailaddressstring) = False Then
                         If (ShowErrorMessage = True) Then
                             MessageBox.Show(Me, "Email address """ + emailaddressstring + """ is not valid. Please enter valid email address", "Invalid email address")
@@ -237,7 +237,7 @@ Namespace DesignerUI
                     ' Trimmed so that stray spaces do not stop a match against the stored address,
                     ' which is compared case-insensitively.
                     emailaddressstring = CStr(lst(i)).Trim()
-                    SearchPos = InStr(SearchPos, tb.Text, emailaddressstring) + emailaddressstring.Length
+                    SearchPos = InStr(SearchPos, ts, emailaddressstring) + emailaddressstring.Length
                     For k = 0 To EmailAddressItems.Count - 1
                         EmailAddressStringParse = CType(EmailAddressItems(k), EmailAddress).GetAddress().Trim
                         If emailaddressstring.Equals(EmailAddressStringParse, StringComparison.InvariantCultureIgnoreCase) Then
