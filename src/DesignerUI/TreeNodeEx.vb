@@ -86,8 +86,9 @@ Class KeyedTreeNode
         ' Hashtable.Add throws if another child with the same text, ignoring case, is already
         ' registered; the same node is registered once. The key is the text at the time of adding, and a later change of Text does
         ' not update it.
-        If Not NodesByKey.Item(BaseClasses.Utils.StringUtils.InvariantLCase(node.Text)) Is node Then
-            NodesByKey.Add(BaseClasses.Utils.StringUtils.InvariantLCase(node.Text), node)
+        Dim key As String = BaseClasses.Utils.StringUtils.InvariantLCase(node.Text)
+        If Not NodesByKey.Item(key) Is node Then
+            NodesByKey.Add(key, node)
         End If
         ' Because node is typed KeyedTreeNode, this sets the Boolean MarkedFlag, even for a
         ' TypedTreeNode.
