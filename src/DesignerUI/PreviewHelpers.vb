@@ -337,9 +337,6 @@ Friend Class PreviewHelpers
                 If position + tag.Length <= upperMarkup.Length - 1 Then
                     after = markup.Substring(position + tag.Length)
                     position = position + replacement.Length
-                    If position >= before.Length + replacement.Length + after.Length Then
-                        position = -1
-                    End If
                 End If
                 markup = before & replacement & after
             End If
