@@ -462,7 +462,8 @@ Namespace DesignerUI
 		Private Sub RefreshPreview()
 			' Load currently selected web page
 			' ---------------------------------
-			Dim pagename As String = cmbStartPage.Text.ToString.Trim
+			Dim startPageText As String = cmbStartPage.Text.ToString.Trim
+			Dim pagename As String = startPageText
 
 			Dim mainWindow As Main.MainForm = Main.MainForm.Instance
 			mainWindow.objMainStatusBar.Text = "Refreshing preview..."
@@ -472,7 +473,8 @@ Namespace DesignerUI
 			' The URL is mapped back to its html file; with application name Shop and directory
 			' D:\Work, "/Shop/Orders/OrdersTable.aspx" becomes
 			' "D:\Work\Orders\OrdersTable.html".
-			pagename = pagename.Replace("/" + ApplicationFunctions.GetApplicationName() + "/", "/")
+			Dim appPrefix As String = "/" + ApplicationFunctions.GetApplicationName() + "/"
+			pagename = pagename.Replace(appPrefix, "/")
 
 			pagename = pagename.Replace(".aspx", ".html")
 			pagename = ApplicationFunctions.GetApplicationDirectory() + pagename
@@ -480,7 +482,7 @@ Namespace DesignerUI
 
 			' When the default start page has no html file behind it, a blank page is shown
 			' instead, and a failed navigation is ignored so the step still opens.
-			If (cmbStartPage.Text.ToString.Trim = "Shared/Default.aspx" Or cmbStartPage.Text.ToString.Trim = "/" + ApplicationFunctions.GetApplicationName() + "/Shared/Default.aspx") And System.IO.File.Exists(pagename) = False Then
+			If (startPageText = "Shared/Default.aspx" Or startPageText = appPrefix + "Shared/Default.aspx") And System.IO.File.Exists(pagename) = False Then
 				pagename = "about:blank"
 
 				Try
