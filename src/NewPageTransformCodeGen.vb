@@ -47,14 +47,8 @@ Public Class NewPageTransformCodeGen
     End Sub
 
     Friend Sub New(ByVal newPageDef As PageDefinition, ByVal SchemaManager As ApplicationDataCache, ByVal PageDefInst As String)
-        PageDef = newPageDef
-        SchemaMgr = SchemaManager
+        Me.New(newPageDef, SchemaManager)
         PageDefSerInst = PageDefInst
-        Me.ProcessedPanelList = New Hashtable
-        Me.TabContainerHashTab = New Hashtable
-        ' LayoutChildPanelList starts empty, as in the two-argument constructor.
-        Me.LayoutChildPanelList = New Hashtable()
-        _instance = Me
     End Sub
 
 #End Region
@@ -780,11 +774,10 @@ Public Class NewPageTransformCodeGen
                 ' Each is replaced by the ISD_PANEL_DELIMITER marker.
                 If tag.Name.Equals("GEN:RECORD", StringComparison.InvariantCultureIgnoreCase) OrElse tag.Name.Equals("GEN:TABLE", StringComparison.InvariantCultureIgnoreCase) Then
                     If Not IsNothing(tag.GetAttribute("Name")) Then
-                        ' The key is controlName, RowIndex, ColumnIndex and child number joined by
-                        ' "|". For example "Main" with row "1", column "2" and child 0 gives "Main|1|2|0".
+                        ' The key is built by ChildPanelKey from the cell and the child number.
                         ' Hashtable.Add throws on a key that is already present, for example when
                         ' the same cell is converted twice.
-                        LayoutChildPanelList.Add(controlName + "|" + RowIndex + "|" + ColumnIndex + "|" + CStr(childIndex), tag.GetAttribute("Name"))
+                        LayoutChildPanelList.Add(ChildPanelKey(controlName, RowIndex, ColumnIndex, childIndex), tag.GetAttribute("Name"))
                         aspxParser.InsertAbove(tag.GetAttribute("Name"), "ISD_PANEL_DELIMITER")
                         aspxParser.Remove(tag, True)
                         ' Counts only converted tags, so index n is the nth named child panel in
@@ -800,12 +793,20 @@ Public Class NewPageTransformCodeGen
         Return result
     End Function
 
+    ''' <summary>
+    ''' The LayoutChildPanelList key: controlName, RowIndex, ColumnIndex and child number joined by
+    ''' "|". For example "Main" with row "1", column "2" and child 0 gives "Main|1|2|0".
+    ''' </summary>
+    Private Shared Function ChildPanelKey(ByVal controlName As String, ByVal RowIndex As String, ByVal ColumnIndex As String, ByVal index As Integer) As String
+        Return controlName + "|" + RowIndex + "|" + ColumnIndex + "|" + CStr(index)
+    End Function
+
     Public Function GetChildPanelNameFromList(ByVal index As Integer, ByVal controlName As String, ByVal ColumnIndex As String, ByVal RowIndex As String) As String
         Try
-            ' Builds the key in the same row-then-column order as ConvertPanelToDelimiter. A
-            ' missing key or list gives "".
-            If LayoutChildPanelList IsNot Nothing AndAlso LayoutChildPanelList.Count > 0 AndAlso LayoutChildPanelList.ContainsKey(controlName + "|" + RowIndex + "|" + ColumnIndex + "|" + CStr(index)) Then
-                Return CStr(LayoutChildPanelList(controlName + "|" + RowIndex + "|" + ColumnIndex + "|" + CStr(index)))
+            ' Builds the key with ChildPanelKey, as ConvertPanelToDelimiter does. A missing key
+            ' or list gives "".
+            If LayoutChildPanelList IsNot Nothing AndAlso LayoutChildPanelList.Count > 0 AndAlso LayoutChildPanelList.ContainsKey(ChildPanelKey(controlName, RowIndex, ColumnIndex, index)) Then
+                Return CStr(LayoutChildPanelList(ChildPanelKey(controlName, RowIndex, ColumnIndex, index)))
             End If
         Catch ex As Exception
         End Try
