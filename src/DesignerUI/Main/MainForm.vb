@@ -193,7 +193,7 @@ Namespace DesignerUI.Main
 
 		Public Event ProcessPendingIdeMethodCalls As BuildFinished
 
-		' Each delegate is created once with the form, like the twins in MainForm.2.2.vb.
+		' Each delegate is created once with the form, like the twins in MainForm.Properties.vb.
 		Private mCompletedDelegate As New CompletedCallback(AddressOf ResetSession)
 		Private mMenuDDelegate As New MenuHandlerD(AddressOf CloseSession)
 		Private mMenuEDelegate As New MenuHandlerE(AddressOf ShowStartPage)
