@@ -9,7 +9,7 @@ Imports System.Windows.Forms
 
 Imports ADODB
 
-Imports MsHtmlInterop
+Imports mshtml
 Imports MsHtmHstInterop
 Imports Microsoft.Win32
 Imports Microsoft.ApplicationBlocks.ExceptionManagement

@@ -27,7 +27,7 @@ Namespace DesignerUI.PageBuilder
         ''' <summary>Shows a page, read-only, in the document of a web browser.</summary>
         Public Sub New(ByVal fullFilePath As String, ByVal browserControl As AxSHDocVw.AxWebBrowser)
             If Not IsNothing(browserControl) AndAlso Not IsNothing(browserControl.Document) Then
-                _doc = New MsHtmlInterop.HtmlDocumentAdapter(browserControl.Document)
+                _doc = New mshtml.HtmlDocumentAdapter(browserControl.Document)
             End If
             Restart(fullFilePath, Nothing, False, False, True)
         End Sub
@@ -43,7 +43,7 @@ Namespace DesignerUI.PageBuilder
         ''' The document the page is rendered into: the one given at construction, else the
         ''' document of the preview pane's browser. Nothing before a page has loaded.
         ''' </summary>
-        Public ReadOnly Property IEDocumentObject() As MsHtmlInterop.IHTMLDocument2
+        Public ReadOnly Property IEDocumentObject() As mshtml.IHTMLDocument2
             Get
                 If Not IsNothing(_doc) Then
                     Return _doc
@@ -51,7 +51,7 @@ Namespace DesignerUI.PageBuilder
                 If IsNothing(_browser) OrElse IsNothing(_browser.Browser.Document) Then
                     Return Nothing
                 End If
-                Return New MsHtmlInterop.HtmlDocumentAdapter(_browser.Browser.Document)
+                Return New mshtml.HtmlDocumentAdapter(_browser.Browser.Document)
             End Get
         End Property
 

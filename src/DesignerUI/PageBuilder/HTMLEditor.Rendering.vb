@@ -3,7 +3,7 @@ Imports System.Threading
 Imports System.Globalization
 Imports System.IO
 Imports System.Text
-Imports MsHtmlInterop
+Imports mshtml
 
 
 Imports GalvaVik.Designer
@@ -111,7 +111,7 @@ Namespace DesignerUI.PageBuilder
                     For Each t As Object In list
                         tItem = CType(t, BaseItem)
                         If tItem.Selected OrElse _mustUpdateUnselectedCells Then
-                            Dim body As MsHtmlInterop.IHTMLElement = CType(CType(IEDocumentObject, Object).getElementById(tItem.ID), MsHtmlInterop.IHTMLElement)
+                            Dim body As mshtml.IHTMLElement = CType(CType(IEDocumentObject, Object).getElementById(tItem.ID), mshtml.IHTMLElement)
                             If Not IsNothing(body) Then
                                 ' Get the current #forced toggle state
                                 ' Only check #forced toggle when we are going to clear it - for performance reasons
@@ -172,7 +172,7 @@ Namespace DesignerUI.PageBuilder
                     For Each tItem As BaseItem In list
                         Dim item As BaseItem = tItem
                         If item.IsDirty Then
-                            Dim body As MsHtmlInterop.IHTMLElement = CType(CType(IEDocumentObject, Object).getElementById(item.ID), MsHtmlInterop.IHTMLElement)
+                            Dim body As mshtml.IHTMLElement = CType(CType(IEDocumentObject, Object).getElementById(item.ID), mshtml.IHTMLElement)
                             If Not IsNothing(body) Then
                                 ' One builder is reused for every item, so it must be emptied
                                 ' before each item's HTML is appended.

@@ -5,7 +5,7 @@ Imports GalvaVik.PageBuilder.BaseClasses
 Imports GalvaVik.Designer
 Imports GalvaVik.Designer.CommonUtils
 Imports GalvaVik.Designer.ComponentDefinitions
-Imports MsHtmlInterop
+Imports mshtml
 
 Namespace DesignerUI.PageBuilder
 
@@ -13,7 +13,7 @@ Partial Public Class HTMLEditor
     Inherits HTMLUpdator
 
     Private _browser As WebBrowserControl
-    Private _doc As MsHtmlInterop.IHTMLDocument2
+    Private _doc As mshtml.IHTMLDocument2
     Private _fullFilePath As String
     Private _isTemplate As Boolean
     Private _pageinfo As PageInfo

@@ -1,7 +1,7 @@
-' Stand-in for the MsHtmlInterop (MSHTML) interop interfaces IHTMLDocument2 and IHTMLElement, with
+' Stand-in for the MSHTML interop (Microsoft.mshtml) interfaces IHTMLDocument2 and IHTMLElement, with
 ' the members the program calls. Documents and elements of System.Windows.Forms.WebBrowser are
 ' adapted to them by HtmlDocumentAdapter and HtmlElementAdapter.
-Namespace MsHtmlInterop
+Namespace mshtml
 
     Public Interface IHTMLElement
         Sub click()
