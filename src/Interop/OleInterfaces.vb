@@ -11,45 +11,44 @@ Namespace Global.Interop
      InterfaceType(ComInterfaceType.InterfaceIsIUnknown), _
      Guid("00000118-0000-0000-C000-000000000046"), _
      ComVisible(False)> _
-    Friend Interface IComSite
-        Sub Show()
-        Sub Configure(ByVal flags As UInteger, ByVal kind As UInteger, ByRef result As Object)
-        Sub Negotiate(ByRef container As Object)
-        Sub Hide()
-        Sub SetVisible(ByVal visible As Boolean)
-        Sub Close()
+    Friend Interface IOleClientSite
+        Sub SaveObject()
+        Sub GetMoniker(ByVal dwAssign As UInteger, ByVal dwWhichMoniker As UInteger, ByRef ppmk As Object)
+        Sub GetContainer(ByRef ppContainer As Object)
+        Sub ShowObject()
+        Sub OnShowWindow(ByVal fShow As Boolean)
+        Sub RequestNewObjectLayout()
     End Interface
 
     ''' <summary>
-    ''' The same vtable-order rule applies here. Resume and Step are bracketed because they are VB
-    ''' keywords.
+    ''' The same vtable-order rule applies here.
     ''' </summary>
     <ComImport(), _
      InterfaceType(ComInterfaceType.InterfaceIsIUnknown), _
      Guid("00000112-0000-0000-C000-000000000046"), _
      ComVisible(False)> _
-    Friend Interface IComDataTransfer
-        Sub AttachSite(ByVal site As IComSite)
-        Sub DetachSite(ByRef site As IComSite)
-        Sub Bind(ByVal source As Object, ByVal target As Object)
-        Sub Start(ByVal options As UInteger)
-        Sub [Resume](ByVal options As UInteger, ByVal data As Object)
-        Sub [Step](ByVal first As UInteger, ByVal second As UInteger, ByVal data As Object)
-        Sub Enter(ByVal dataObject As System.Windows.Forms.IDataObject, ByVal create As Boolean, ByVal reserved As UInteger)
-        Sub Over(ByVal reserved As UInteger, ByRef dataObject As System.Windows.Forms.IDataObject)
-        Sub Drop(ByVal verb As UInteger, ByVal first As UInteger, ByVal site As Object, ByVal index As UInteger, ByVal parentHandle As UInteger, ByVal area As UInteger)
-        Sub Cancel(ByRef result As Object)
-        Sub Reset()
-        Sub Save()
-        Sub Load(ByVal state As UInteger)
-        Sub Move(ByVal first As UInteger, ByVal second As UInteger)
-        Sub Resize(ByVal width As UInteger, ByVal height As UInteger)
-        Sub Scroll(ByVal first As UInteger, ByVal second As UInteger)
-        Sub Notify(ByVal sink As Object, ByVal cookie As UInteger)
-        Sub Pause(ByVal cookie As UInteger)
-        Sub Refresh(ByRef result As Object)
-        Sub Align(ByVal first As UInteger, ByVal second As UInteger)
-        Sub Register(ByVal target As Object)
+    Friend Interface IOleObject
+        Sub SetClientSite(ByVal pClientSite As IOleClientSite)
+        Sub GetClientSite(ByRef ppClientSite As IOleClientSite)
+        Sub SetHostNames(ByVal szContainerApp As Object, ByVal szContainerObj As Object)
+        Sub Close(ByVal dwSaveOption As UInteger)
+        Sub SetMoniker(ByVal dwWhichMoniker As UInteger, ByVal pmk As Object)
+        Sub GetMoniker(ByVal dwAssign As UInteger, ByVal dwWhichMoniker As UInteger, ByVal ppmk As Object)
+        Sub InitFromData(ByVal pDataObject As System.Windows.Forms.IDataObject, ByVal fCreation As Boolean, ByVal dwReserved As UInteger)
+        Sub GetClipboardData(ByVal dwReserved As UInteger, ByRef ppDataObject As System.Windows.Forms.IDataObject)
+        Sub DoVerb(ByVal iVerb As UInteger, ByVal lpmsg As UInteger, ByVal pActiveSite As Object, ByVal lindex As UInteger, ByVal hwndParent As UInteger, ByVal lprcPosRect As UInteger)
+        Sub EnumVerbs(ByRef ppEnumOleVerb As Object)
+        Sub Update()
+        Sub IsUpToDate()
+        Sub GetUserClassID(ByVal pClsid As UInteger)
+        Sub GetUserType(ByVal dwFormOfType As UInteger, ByVal pszUserType As UInteger)
+        Sub SetExtent(ByVal dwDrawAspect As UInteger, ByVal psizel As UInteger)
+        Sub GetExtent(ByVal dwDrawAspect As UInteger, ByVal psizel As UInteger)
+        Sub Advise(ByVal pAdvSink As Object, ByVal pdwConnection As UInteger)
+        Sub Unadvise(ByVal dwConnection As UInteger)
+        Sub EnumAdvise(ByRef ppenumAdvise As Object)
+        Sub GetMiscStatus(ByVal dwAspect As UInteger, ByVal pdwStatus As UInteger)
+        Sub SetColorScheme(ByVal pLogpal As Object)
     End Interface
 
 End Namespace
