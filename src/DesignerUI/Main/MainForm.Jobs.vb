@@ -485,22 +485,22 @@ Partial Friend Class MainForm
     End Sub
 
     ''' <summary>
-    ''' A server that is not usable here (AR.I: IIS, AR.P: the development web server) is refused
+    ''' A server that is not usable here (IIS or the development web server) is refused
     ''' with a message, and the choice stays as it was.
     ''' </summary>
     Private Sub OnRunUsingServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles miBuild_RunUsingIIS.Click, miBuild_RunUsingDWS.Click
-        If sender Is miBuild_RunUsingIIS AndAlso Not AR.I() Then
+        If sender Is miBuild_RunUsingIIS AndAlso Not StartupServers.IsIisInstalled() Then
             MessageBox.Show(Me, "Microsoft Internet Information Server (IIS) is not installed on this computer. The application is run on the ASP.NET Development Server.", "Run Using Microsoft IIS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return
-        ElseIf sender Is miBuild_RunUsingDWS AndAlso Not AR.P() Then
+        ElseIf sender Is miBuild_RunUsingDWS AndAlso Not StartupServers.IsDevelopmentServerPresent() Then
             MessageBox.Show(Me, "No ASP.NET Development Server (WebDev.WebServer, or xsp4 under Mono) was found on this computer.", "Run Using ASP.NET Development Server", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return
         End If
         DesignerSettings.Current.RunUsingIIS = sender Is miBuild_RunUsingIIS
 
         ' Same rule as when the menu is built: an item is checked only if its server is usable.
-        miBuild_RunUsingIIS.Checked = DesignerSettings.Current.RunUsingIIS AndAlso AR.I()
-        miBuild_RunUsingDWS.Checked = Not DesignerSettings.Current.RunUsingIIS AndAlso AR.P()
+        miBuild_RunUsingIIS.Checked = DesignerSettings.Current.RunUsingIIS AndAlso StartupServers.IsIisInstalled()
+        miBuild_RunUsingDWS.Checked = Not DesignerSettings.Current.RunUsingIIS AndAlso StartupServers.IsDevelopmentServerPresent()
         miBuild_UsePreCompilation.Enabled = miBuild_RunUsingIIS.Checked
     End Sub
 

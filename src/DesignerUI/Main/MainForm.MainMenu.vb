@@ -468,19 +468,20 @@ Namespace DesignerUI.Main
             ' check for the other passes. If both pass or both fail, the setting is left as it
             ' was. The change is written into DesignerSettings.Current, not just onto the menu.
             If DesignerSettings.Current.RunUsingIIS Then
-                If Not AR.I() AndAlso AR.P() Then
+                If Not StartupServers.IsIisInstalled() AndAlso StartupServers.IsDevelopmentServerPresent() Then
                     DesignerSettings.Current.RunUsingIIS = False
                 End If
             Else
-                If Not AR.P() AndAlso AR.I() Then
+                If Not StartupServers.IsDevelopmentServerPresent() AndAlso StartupServers.IsIisInstalled() Then
                     DesignerSettings.Current.RunUsingIIS = True
                 End If
             End If
             ' Each run item is checked only when the setting selects it and its own check passes.
-            ' With RunUsingIIS = True and both AR.I() and AR.P() False, the setting stays True and
-            ' neither item is checked. At most one of the two can ever be checked.
-            miBuild_RunUsingIIS.Checked = CType(DesignerSettings.Current.RunUsingIIS AndAlso AR.I(), Boolean)
-            miBuild_RunUsingDWS.Checked = CType(Not DesignerSettings.Current.RunUsingIIS AndAlso AR.P(), Boolean)
+            ' With RunUsingIIS = True and both IsIisInstalled() and IsDevelopmentServerPresent()
+            ' False, the setting stays True and neither item is checked. At most one of the two
+            ' can ever be checked.
+            miBuild_RunUsingIIS.Checked = CType(DesignerSettings.Current.RunUsingIIS AndAlso StartupServers.IsIisInstalled(), Boolean)
+            miBuild_RunUsingDWS.Checked = CType(Not DesignerSettings.Current.RunUsingIIS AndAlso StartupServers.IsDevelopmentServerPresent(), Boolean)
 
             ' Pre-compilation can be toggled only while the IIS item is checked. It keeps its
             ' saved Checked state but is disabled under the development server or when neither run

@@ -3,10 +3,10 @@ Imports System.IO
 Namespace DesignerUI.Main
 
     ''' <summary>
-    ''' Which web servers can run the generated application on this machine: IIS (I) and the
-    ''' development web server (P). The Build menu keeps RunUsingIIS on a server that is there.
+    ''' Which web servers can run the generated application on this machine: IIS and the
+    ''' development web server. The Build menu keeps RunUsingIIS on a server that is there.
     ''' </summary>
-    Friend NotInheritable Class AR
+    Friend NotInheritable Class StartupServers
 
         Private Sub New()
         End Sub
@@ -15,7 +15,7 @@ Namespace DesignerUI.Main
         ''' True when IIS is installed: its setup key HKLM\Software\Microsoft\InetStp exists. A
         ''' registry that cannot be read counts as no IIS.
         ''' </summary>
-        Friend Shared Function I() As Boolean
+        Friend Shared Function IsIisInstalled() As Boolean
             Try
                 Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\InetStp", False)
                     Return key IsNot Nothing
@@ -30,7 +30,7 @@ Namespace DesignerUI.Main
         ''' WebDev.WebServer.exe in the framework folder or beside the designer, or else xsp4 on
         ''' the PATH.
         ''' </summary>
-        Friend Shared Function P() As Boolean
+        Friend Shared Function IsDevelopmentServerPresent() As Boolean
             Try
                 If Designer.DesignerMode.DevelopmentServerPath() IsNot Nothing Then Return True
 
