@@ -9,7 +9,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "DropDownList"
+      Me.AspControlType = "DropDownList"
     End Sub
 
     ''' <summary>
@@ -30,7 +30,7 @@ Namespace Designer.CodeGenerator
     End Function
 
     Private Function GetControlTag() As String
-      Return Me.biy & "FvDsHyperLink"
+      Return Me.MainControlId & "FvDsHyperLink"
     End Function
 
   End Class
@@ -43,7 +43,7 @@ Namespace Designer.CodeGenerator
     End Sub
 
     Protected Overrides Sub RenderControl()
-      Me.Y()
+      Me.RenderChildren()
     End Sub
 
     ''' <summary>
@@ -60,7 +60,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "HyperLink"
+      Me.AspControlType = "HyperLink"
     End Sub
 
   End Class
@@ -70,18 +70,18 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "ImageButton"
+      Me.AspControlType = "ImageButton"
     End Sub
 
     ''' <summary>
     ''' CommandName defaults to Redirect only when none is set. The names listed below go to
-    ''' MyBase.T as excluded properties; if building the list fails, Nothing is passed instead.
+    ''' MyBase.WriteControlTag as excluded properties; if building the list fails, Nothing is passed instead.
     ''' </summary>
     Protected Overrides Sub RenderControl()
   
       'Add the CommandName if it's not there.
-      If Not (Me.bix.IsPropertyExists("CommandName", True)) Then
-        Me.biv.AddAttribute("CommandName", "Redirect", False)
+      If Not (Me.ControlAttributes.IsPropertyExists("CommandName", True)) Then
+        Me.MarkupWriter.AddAttribute("CommandName", "Redirect", False)
       End If
 
        
@@ -105,7 +105,7 @@ Namespace Designer.CodeGenerator
       Catch ex As Exception
       End Try
 
-      MyBase.T(excludedProperties)
+      MyBase.WriteControlTag(excludedProperties)
     End Sub
 
   End Class
@@ -115,14 +115,14 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "Image"
+      Me.AspControlType = "Image"
     End Sub
 
     Protected Overrides Sub RenderControl()
       Dim propValue As String = ""
       Dim hyperLinkText As String = ""
-      If Me.bix.IsAttributePresent("ImageUrl") Then
-        propValue = Me.bix.GetAttribute("ImageUrl")
+      If Me.ControlAttributes.IsAttributePresent("ImageUrl") Then
+        propValue = Me.ControlAttributes.GetAttribute("ImageUrl")
       End If
 
       Dim excludedProperties() As String = Nothing
@@ -138,8 +138,8 @@ Namespace Designer.CodeGenerator
       End Try
 
       ' ImageUrl is always written, as an empty value when the attribute is absent.
-      Me.biv.AddAttribute("ImageUrl", propValue, True)
-      MyBase.T(excludedProperties)
+      Me.MarkupWriter.AddAttribute("ImageUrl", propValue, True)
+      MyBase.WriteControlTag(excludedProperties)
 
     End Sub
 
@@ -153,7 +153,7 @@ Namespace Designer.CodeGenerator
     End Sub
 
     Protected Overrides Sub RenderControl()
-      Me.Y()
+      Me.RenderChildren()
     End Sub
 
     ''' <summary>
@@ -170,28 +170,28 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "Label"
+      Me.AspControlType = "Label"
     End Sub
 
     Protected Overrides Sub RenderControl()
       Dim attrText As String
-      If Me.bix.IsPropertyExists("Text", True) Then
-        attrText = DesignerUtilities.ChooseArticle(Me.bix.GetProperty("Text", True), False)
+      If Me.ControlAttributes.IsPropertyExists("Text", True) Then
+        attrText = DesignerUtilities.ChooseArticle(Me.ControlAttributes.GetProperty("Text", True), False)
         'Cheating her to replace the %ISD_DEFAULT% with the proper column label
         attrText = LiteralGenerator.ResolveLiteralText(attrText, Me)
 
       End If
 
-      Me.T(Me.biy)
+      Me.RenderIdAndRunat(Me.MainControlId)
       If Not IsNothing(attrText) Then
-        Me.biv.AddAttribute("Text", attrText, True)
+        Me.MarkupWriter.AddAttribute("Text", attrText, True)
       End If
 
       ' Text was added above after resolving %ISD_DEFAULT%, so it is excluded here to keep the raw
       ' property from being written again. With no Text property, no Text attribute is written at
       ' all.
-      Me.T(Me.U({"Text", "CommandName"}), Nothing)
-      Me.biv.RenderBeginAndEndTags("asp:" & Me.W, True)
+      Me.AddPassthroughs(Me.GetAllExclusions({"Text", "CommandName"}), Nothing)
+      Me.MarkupWriter.RenderBeginAndEndTags("asp:" & Me.AspControlType, True)
     End Sub
 
     ''' <summary>
@@ -207,7 +207,7 @@ Namespace Designer.CodeGenerator
 
         Dim theTableDefinition As TableDefinition
         Dim mydefs As TableDefinitionLoader
-        mydefs = theControl.l()
+        mydefs = theControl.CreateTableLoader()
         theTableDefinition = mydefs.GetTableDefinition(tableName)
 
         Dim theColumn As BaseColumn
@@ -226,7 +226,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "LinkButton"
+      Me.AspControlType = "LinkButton"
     End Sub
 
     ''' <summary>
@@ -234,8 +234,8 @@ Namespace Designer.CodeGenerator
     ''' </summary>
     Protected Overrides Sub RenderControl()
       'Add the CommandName if it's not there.
-      If Not (Me.bix.IsPropertyExists("CommandName", True)) Then
-        Me.biv.AddAttribute("CommandName", "Redirect", False)
+      If Not (Me.ControlAttributes.IsPropertyExists("CommandName", True)) Then
+        Me.MarkupWriter.AddAttribute("CommandName", "Redirect", False)
       End If
 
       Dim excludedProperties() As String = Nothing
@@ -250,7 +250,7 @@ Namespace Designer.CodeGenerator
         excludedProperties = CType(exProps.ToArray((GetType(System.String))), String())
       Catch ex As Exception
       End Try
-      MyBase.T(excludedProperties)
+      MyBase.WriteControlTag(excludedProperties)
     End Sub
 
   End Class
@@ -260,7 +260,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "DropDownList"
+      Me.AspControlType = "DropDownList"
     End Sub
 
     ''' <summary>
@@ -281,7 +281,7 @@ Namespace Designer.CodeGenerator
     End Function
 
     Private Function GetControlTag() As String
-      Return Me.biy & "FvDsHyperLink"
+      Return Me.MainControlId & "FvDsHyperLink"
     End Function
 
   End Class
@@ -292,30 +292,30 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "Literal"
+      Me.AspControlType = "Literal"
     End Sub
 
     Protected Overrides Sub RenderControl()
       Dim attrText As String
-      If Me.bix.IsPropertyExists("Text", True) Then
-        attrText = DesignerUtilities.ChooseArticle(Me.bix.GetProperty("Text", True), False)
+      If Me.ControlAttributes.IsPropertyExists("Text", True) Then
+        attrText = DesignerUtilities.ChooseArticle(Me.ControlAttributes.GetProperty("Text", True), False)
         'Cheating her to replace the %ISD_DEFAULT% with the proper column label
         attrText = LiteralGenerator.ResolveLiteralText(attrText, Me)
       End If
 
-      Me.T(Me.biy)
+      Me.RenderIdAndRunat(Me.MainControlId)
       If Not IsNothing(attrText) Then
-        Me.biv.AddAttribute("Text", attrText, True)
+        Me.MarkupWriter.AddAttribute("Text", attrText, True)
       End If
 
       ' Text is excluded for the same reason as in LabelGenerator: the resolved value was already
       ' added.
-      Me.T(Me.U({"Text"}), Nothing)
-      Me.biv.RenderBeginAndEndTags("asp:" & Me.W, True)
+      Me.AddPassthroughs(Me.GetAllExclusions({"Text"}), Nothing)
+      Me.MarkupWriter.RenderBeginAndEndTags("asp:" & Me.AspControlType, True)
       ' Make sure we don't mess up the copyright build.
-      If Me.U.ToLower = "copyright" Then
+      If Me.GetComponentName.ToLower = "copyright" Then
         ' The check ignores case, and the extra line follows the Literal's markup.
-        Me.biv.WriteLine(FeatureChecker.s())
+        Me.MarkupWriter.WriteLine(FeatureChecker.s())
       End If
     End Sub
 
@@ -337,7 +337,7 @@ Namespace Designer.CodeGenerator
           Try
             Dim theTableDefinition As TableDefinition
             Dim mydefs As TableDefinitionLoader
-            mydefs = theControl.l()
+            mydefs = theControl.CreateTableLoader()
             theTableDefinition = mydefs.GetTableDefinition(tableName)
             Dim theColumn As BaseColumn
             theColumn = theTableDefinition.ColumnList.GetByAnyName(columnName)
@@ -385,7 +385,7 @@ Namespace Designer.CodeGenerator
     End Sub
 
     Protected Overrides Sub OnInitialize()
-      Me.biv.WriteLine("")
+      Me.MarkupWriter.WriteLine("")
     End Sub
 
     ''' <summary>
@@ -398,9 +398,9 @@ Namespace Designer.CodeGenerator
       ' Exactly one of setRTL or clearRTL is written for each text containing a form tag, chosen
       ' by the theme direction.
       If FormTagRegex.IsMatch(passthroughText.Value) AndAlso SharedUtils.IsAppThemeRightToLeft(SharedUtils.GetApplicationDirectory(), Nothing) Then
-        Me.biv.WriteLine("<script language=""JavaScript"" type=""text/javascript"">setRTL()</script>")
+        Me.MarkupWriter.WriteLine("<script language=""JavaScript"" type=""text/javascript"">setRTL()</script>")
       ElseIf FormTagRegex.IsMatch(passthroughText.Value) Then
-        Me.biv.WriteLine("<script language=""JavaScript"" type=""text/javascript"">clearRTL()</script>")
+        Me.MarkupWriter.WriteLine("<script language=""JavaScript"" type=""text/javascript"">clearRTL()</script>")
       End If
 
       ' The script manager is only written for frameworks other than Net10 and Net11.
@@ -412,8 +412,8 @@ Namespace Designer.CodeGenerator
           ' contains one or when the ByRef flag shows an earlier call added it. The caller must
           ' pass the same flag for every call on a page.
           If FormTagRegex.IsMatch(passthroughText.Value) AndAlso Not ScriptManagerTagRegex.IsMatch(passthroughText.Value) AndAlso Not isScriptManagerAdded Then
-            Me.biv.Indent += 2
-            Me.biv.WriteLine("<asp:ScriptManager ID=""scriptManager1"" runat=""server"" EnablePartialRendering=""True"" EnablePageMethods=""True"" EnableScriptGlobalization=""True"" EnableScriptLocalization=""True"" />")
+            Me.MarkupWriter.Indent += 2
+            Me.MarkupWriter.WriteLine("<asp:ScriptManager ID=""scriptManager1"" runat=""server"" EnablePartialRendering=""True"" EnablePageMethods=""True"" EnableScriptGlobalization=""True"" EnableScriptLocalization=""True"" />")
             isScriptManagerAdded = True
           End If
         End If
@@ -450,13 +450,13 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "CheckBox"
+      Me.AspControlType = "CheckBox"
     End Sub
 
     Protected Overrides Sub RenderControl()
       Dim paginationType As String
-      If Me.bix.IsAttributePresent("PaginationType") Then
-        paginationType = Me.bix.GetAttribute("PaginationType")
+      If Me.ControlAttributes.IsAttributePresent("PaginationType") Then
+        paginationType = Me.ControlAttributes.GetAttribute("PaginationType")
       End If
 
       ' PageSize defaults to a TextBox and every other type to a Label; PaginationDisplayStyle
@@ -467,21 +467,21 @@ Namespace Designer.CodeGenerator
       Else
         displayStyle = "Label"
       End If
-      If Me.bix.IsAttributePresent("PaginationDisplayStyle") Then
-        displayStyle = Me.bix.GetAttribute("PaginationDisplayStyle")
+      If Me.ControlAttributes.IsAttributePresent("PaginationDisplayStyle") Then
+        displayStyle = Me.ControlAttributes.GetAttribute("PaginationDisplayStyle")
       End If
 
       Dim excludedProperties() As String
       Dim attributeName As String
       Dim controlName As String
       Dim rawControlName As String
-      If Me.bix.IsAttributePresent("ControlName") Then
-        rawControlName = Me.bix.GetAttribute("ControlName")
+      If Me.ControlAttributes.IsAttributePresent("ControlName") Then
+        rawControlName = Me.ControlAttributes.GetAttribute("ControlName")
         controlName = GeneratedFileHelper.T(rawControlName)
       Else
         ' The default name uses displayStyle as it stands here, before the PageSize case below
         ' forces TextBox.
-        controlName = Me.biy & displayStyle
+        controlName = Me.MainControlId & displayStyle
       End If
 
       Dim numberValidatorExcluded() As String
@@ -518,51 +518,51 @@ Namespace Designer.CodeGenerator
           attributeName = Nothing
       End Select
 
-      Me.T(Me.biy)
+      Me.RenderIdAndRunat(Me.MainControlId)
       If Not IsNothing(attributeName) Then
         ' Points this control at the child control rendered below, by its prefixed name.
-        Me.biv.AddAttribute(attributeName, Me.h() & controlName, False)
+        Me.MarkupWriter.AddAttribute(attributeName, Me.ChildControlIdPrefix() & controlName, False)
       End If
       excludedProperties = New String() {attributeName}
-      Me.T(excludedProperties, Nothing)
-      Me.biv.RenderBeginAndEndTags("asp:" & Me.W, True)
+      Me.AddPassthroughs(excludedProperties, Nothing)
+      Me.MarkupWriter.RenderBeginAndEndTags("asp:" & Me.AspControlType, True)
 
       ' Only the value-showing types get a child control; the navigation types render the outer
       ' tag alone.
       If paginationType = "CurrentPage" OrElse paginationType = "TotalPages" OrElse paginationType = "FirstItem" OrElse paginationType = "LastItem" OrElse paginationType = "TotalItems" OrElse paginationType = "PageSize" Then
-        Me.T(controlName)
-        Me.U(controlName)
-        Me.biv.RenderBeginAndEndTags("asp:" & displayStyle, True)
+        Me.RenderIdAndRunat(controlName)
+        Me.AddChildPassthroughs(controlName)
+        Me.MarkupWriter.RenderBeginAndEndTags("asp:" & displayStyle, True)
       End If
 
       ' Both validators target the page-size box. MaxDecimalPlaces 0 with MinValue 1 lets only
       ' whole numbers from 1 up pass.
       If paginationType = "PageSize" Then
         requiredValidatorName = controlName & "RequiredFieldValidator"
-        Me.T(requiredValidatorName)
-        Me.biv.AddAttribute("ControlToValidate", Me.h() & controlName, False)
+        Me.RenderIdAndRunat(requiredValidatorName)
+        Me.MarkupWriter.AddAttribute("ControlToValidate", Me.ChildControlIdPrefix() & controlName, False)
         ' The default message is added only when no ErrorMessage is set under this validator's
         ' name.
-        If Not Me.bix.IsPropertyExists(requiredValidatorName & ":ErrorMessage", True) Then
-          Me.biv.AddAttribute("ErrorMessage", "Page size must be a positive integer.", True)
+        If Not Me.ControlAttributes.IsPropertyExists(requiredValidatorName & ":ErrorMessage", True) Then
+          Me.MarkupWriter.AddAttribute("ErrorMessage", "Page size must be a positive integer.", True)
         End If
         ' Attributes added explicitly are excluded from the property pass so they are not written
         ' twice.
         requiredValidatorExcluded = New String() {"ControlToValidate"}
-        Me.T(requiredValidatorName, requiredValidatorExcluded, Nothing)
-        Me.biv.RenderBeginAndEndTags("asp:RequiredFieldValidator", False)
+        Me.AddChildPassthroughs(requiredValidatorName, requiredValidatorExcluded, Nothing)
+        Me.MarkupWriter.RenderBeginAndEndTags("asp:RequiredFieldValidator", False)
 
         numberValidatorName = controlName & "NumberValidator"
-        Me.T(numberValidatorName)
-        Me.biv.AddAttribute("ControlToValidate", Me.h() & controlName, False)
-        Me.biv.AddAttribute("MaxDecimalPlaces", "0", False)
-        Me.biv.AddAttribute("MinValue", "1", False)
-        If Not Me.bix.IsPropertyExists(numberValidatorName & ":ErrorMessage", True) Then
-          Me.biv.AddAttribute("ErrorMessage", "Page size must be a positive integer.", True)
+        Me.RenderIdAndRunat(numberValidatorName)
+        Me.MarkupWriter.AddAttribute("ControlToValidate", Me.ChildControlIdPrefix() & controlName, False)
+        Me.MarkupWriter.AddAttribute("MaxDecimalPlaces", "0", False)
+        Me.MarkupWriter.AddAttribute("MinValue", "1", False)
+        If Not Me.ControlAttributes.IsPropertyExists(numberValidatorName & ":ErrorMessage", True) Then
+          Me.MarkupWriter.AddAttribute("ErrorMessage", "Page size must be a positive integer.", True)
         End If
         numberValidatorExcluded = New String() {"ControlToValidate", "MaxDecimalPlaces", "MinValue"}
-        Me.T(numberValidatorName, numberValidatorExcluded, Nothing)
-        Me.biv.RenderBeginAndEndTags("asp:NumberValidator", True)
+        Me.AddChildPassthroughs(numberValidatorName, numberValidatorExcluded, Nothing)
+        Me.MarkupWriter.RenderBeginAndEndTags("asp:NumberValidator", True)
       End If
     End Sub
 
@@ -573,7 +573,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.W = "Button"
+      Me.AspControlType = "Button"
     End Sub
 
     ''' <summary>
@@ -582,8 +582,8 @@ Namespace Designer.CodeGenerator
     ''' </summary>
     Protected Overrides Sub RenderControl()
       'Add the CommandName if it's not there.
-      If Not (Me.bix.IsPropertyExists("CommandName", True)) Then
-        Me.biv.AddAttribute("CommandName", "Redirect", False)
+      If Not (Me.ControlAttributes.IsPropertyExists("CommandName", True)) Then
+        Me.MarkupWriter.AddAttribute("CommandName", "Redirect", False)
       End If
       MyBase.RenderControl()
     End Sub

@@ -8,7 +8,7 @@ Namespace Designer.CodeGenerator
     ''' Generates one GEN tag of a layout: its ASP.NET markup (Render) and, for a whole page or user
     ''' control, its files (markup, code-behind, safe class). Built by ComponentGenerator2 and set
     ''' up with Init. The markup rules are those of ImlComponent; the older member names used by
-    ''' the generators (W, biv, bix, biy, T, U, Y, h, l …) are kept as names of the same things.
+    ''' the generators are kept as names of the same things.
     ''' </summary>
     Friend Class ControlGenerator
         Inherits ImlComponent
@@ -30,7 +30,7 @@ Namespace Designer.CodeGenerator
 #Region "Names of the control, its type, writer and attributes"
 
         ''' <summary>The ASP.NET control class (asp:…) the tag becomes; Nothing for none.</summary>
-        Friend Property W() As String
+        Friend Property AspControlType() As String
             Get
                 Return BaseClassType
             End Get
@@ -82,7 +82,7 @@ Namespace Designer.CodeGenerator
             End Set
         End Property
 
-        Friend ReadOnly Property biv() As BaseClasses.Web.AspxTextWriter
+        Friend ReadOnly Property MarkupWriter() As BaseClasses.Web.AspxTextWriter
             Get
                 Return m_Writer
             End Get
@@ -100,7 +100,7 @@ Namespace Designer.CodeGenerator
             End Get
         End Property
 
-        Friend ReadOnly Property bix() As ComponentAttributeGroup
+        Friend ReadOnly Property ControlAttributes() As ComponentAttributeGroup
             Get
                 Return cdfAttributes
             End Get
@@ -132,7 +132,7 @@ Namespace Designer.CodeGenerator
             End Get
         End Property
 
-        Friend ReadOnly Property biy() As String
+        Friend ReadOnly Property MainControlId() As String
             Get
                 Return controlId
             End Get
@@ -172,7 +172,7 @@ Namespace Designer.CodeGenerator
 
 #Region "Markup"
 
-        Friend Function h() As String
+        Friend Function ChildControlIdPrefix() As String
             Return GetControlNamePrefix()
         End Function
 
@@ -180,7 +180,7 @@ Namespace Designer.CodeGenerator
             Return GetControlNamePrefix()
         End Function
 
-        Friend Function l() As TableDefinitionLoader
+        Friend Function CreateTableLoader() As TableDefinitionLoader
             Return GetTableLoader()
         End Function
 
@@ -201,37 +201,37 @@ Namespace Designer.CodeGenerator
         End Function
 
         ''' <summary>The name of the component.</summary>
-        Friend Function U() As String
+        Friend Function GetComponentName() As String
             Return ComponentName
         End Function
 
         ''' <summary>The passthroughs excluded from the control: the designer's own and more.</summary>
-        Friend Function U(ByVal more As String()) As String()
+        Friend Function GetAllExclusions(ByVal more As String()) As String()
             Return GetFinalExlusions(more)
         End Function
 
         ''' <summary>Adds the "childName:Attr" passthroughs to the child control childName.</summary>
-        Friend Sub U(ByVal childName As String)
+        Friend Sub AddChildPassthroughs(ByVal childName As String)
             ProcessPassthroughAttributes(childName)
         End Sub
 
         ''' <summary>Adds ID and runat for the control id.</summary>
-        Friend Sub T(ByVal id As String)
+        Friend Sub RenderIdAndRunat(ByVal id As String)
             AddIdAndRunat(id)
         End Sub
 
         ''' <summary>Writes the control with its passthroughs, leaving out excluded.</summary>
-        Friend Sub T(ByVal excluded As String())
+        Friend Sub WriteControlTag(ByVal excluded As String())
             AddIdAndRunat(controlId)
             ProcessPrimaryTagPassthroughAttributes(GetFinalExlusions(excluded), Nothing)
-            m_Writer.RenderBeginAndEndTags("asp:" & W, True)
+            m_Writer.RenderBeginAndEndTags("asp:" & AspControlType, True)
         End Sub
 
-        Friend Sub T(ByVal excluded As String(), ByVal extra As IDictionary)
+        Friend Sub AddPassthroughs(ByVal excluded As String(), ByVal extra As IDictionary)
             ProcessPrimaryTagPassthroughAttributes(excluded, extra)
         End Sub
 
-        Friend Sub T(ByVal childName As String, ByVal excluded As String(), ByVal extra As IDictionary)
+        Friend Sub AddChildPassthroughs(ByVal childName As String, ByVal excluded As String(), ByVal extra As IDictionary)
             ProcessPassthroughAttributes(childName, excluded, extra)
         End Sub
 
@@ -260,7 +260,7 @@ Namespace Designer.CodeGenerator
         End Sub
 
         ''' <summary>Renders the child tags.</summary>
-        Friend Sub Y()
+        Friend Sub RenderChildren()
             RenderChildTags()
         End Sub
 
@@ -318,23 +318,23 @@ Namespace Designer.CodeGenerator
             Render()
         End Sub
 
-        ''' <summary>The control alone: asp:W with its ID and passthroughs; nothing when it has no type.</summary>
+        ''' <summary>The control alone: asp:AspControlType with its ID and passthroughs; nothing when it has no type.</summary>
         Protected Overridable Sub Render()
-            If W Is Nothing Then Return
+            If AspControlType Is Nothing Then Return
             AddId(GRID_COLUMN_EXTENSION)
             RenderPropertiesGeneral(Exclusions, Nothing)
-            m_Writer.RenderBeginAndEndTags("asp:" & W, True)
+            m_Writer.RenderBeginAndEndTags("asp:" & AspControlType, True)
         End Sub
 
-        ''' <summary>The control as a container: asp:W around its children (the children alone when it has no type).</summary>
+        ''' <summary>The control as a container: asp:AspControlType around its children (the children alone when it has no type).</summary>
         Protected Sub GenerateAspxTag()
-            If W Is Nothing Then
+            If AspControlType Is Nothing Then
                 RenderChildTags()
                 Return
             End If
             AddIdAndRunat(controlId)
             ProcessPrimaryTagPassthroughAttributes(Exclusions, Nothing)
-            m_Writer.RenderBeginTag("asp:" & W, True)
+            m_Writer.RenderBeginTag("asp:" & AspControlType, True)
             RenderChildTags()
             m_Writer.RenderEndTag(True)
         End Sub
@@ -364,12 +364,12 @@ Namespace Designer.CodeGenerator
             If roles <> "" Then m_Writer.WriteLine("<%-- " & controlId & " requires roles: " & roles & " --%>")
         End Sub
 
-        ''' <summary>The field's input control (asp:W, a TextBox by default), with an optional client event script.</summary>
+        ''' <summary>The field's input control (asp:AspControlType, a TextBox by default), with an optional client event script.</summary>
         Protected Sub RenderFieldValueControlTag(ByVal clientEvent As String, ByVal script As String)
             AddIdAndRunat(controlId)
             If clientEvent <> "" Then m_Writer.AddAttribute(clientEvent, script, False)
             ProcessPrimaryTagPassthroughAttributes(GetFinalExlusions(clientEvent), Nothing)
-            m_Writer.RenderBeginAndEndTags("asp:" & If(W, "TextBox"), True)
+            m_Writer.RenderBeginAndEndTags("asp:" & If(AspControlType, "TextBox"), True)
         End Sub
 
         Protected Sub RenderListControl(ByVal listType As String)
@@ -584,7 +584,7 @@ Namespace Designer.ComponentDefinitions.Generated
 
         Friend Sub New()
             MyBase.New()
-            W = "Panel"
+            AspControlType = "Panel"
         End Sub
 
         Protected Overrides Sub WriteContent()
@@ -602,7 +602,7 @@ Namespace Designer.ComponentDefinitions.Generated
 
         Friend Sub New()
             MyBase.New()
-            W = "TextBox"
+            AspControlType = "TextBox"
         End Sub
     End Class
 
@@ -612,7 +612,7 @@ Namespace Designer.ComponentDefinitions.Generated
 
         Friend Sub New()
             MyBase.New()
-            W = "CheckBox"
+            AspControlType = "CheckBox"
         End Sub
     End Class
 
@@ -629,13 +629,13 @@ Namespace Designer
 
         Friend Sub New()
             MyBase.New()
-            W = "Repeater"
+            AspControlType = "Repeater"
         End Sub
 
         Protected Overrides Sub WriteContent()
             AddIdAndRunat(controlId)
             ProcessPrimaryTagPassthroughAttributes(Exclusions, Nothing)
-            m_Writer.RenderBeginTag("asp:" & W, True)
+            m_Writer.RenderBeginTag("asp:" & AspControlType, True)
             m_Writer.RenderBeginTag("ItemTemplate", False)
             RenderChildTags()
             m_Writer.RenderEndTag(True)
