@@ -351,9 +351,9 @@ Partial Friend Class CompositorHelper
             filterNames = New ArrayList(10)
             For Each filterName In filters
                 If IsFilterableName(filterName) Then
-                    ' The button's consumer list gets the names passed through NameFormatter.T,
+                    ' The button's consumer list gets the names passed through NameFormatter.ToConsumerName,
                     ' while the loop below binds the raw filter names.
-                    filterNames.Add(NameFormatter.T(filterName))
+                    filterNames.Add(NameFormatter.ToConsumerName(filterName))
                 End If
             Next
 
@@ -1363,7 +1363,7 @@ Partial Friend Class CompositorHelper
                         End Try
                         ' Each tag is replaced only when it names the old name, compared
                         ' case-sensitively. For example, "Show.aspx?Id={Table1:PK}"
-                        ' matches "{Table1:", which becomes "{" followed by NameFormatter.V of the
+                        ' matches "{Table1:", which becomes "{" followed by NameFormatter.ToIdentifier of the
                         ' new name and ":"; "{Table10:" stays.
                         Dim tagRegex As New Regex("\{[^{}:]*:")
                         Dim tagMatch As Match
@@ -1372,7 +1372,7 @@ Partial Friend Class CompositorHelper
                         For tagIndex As Integer = tagMatches.Count - 1 To 0 Step -1
                             tagMatch = tagMatches(tagIndex)
                             If tagMatch.Value = "{" + replaceTable + ":" Then
-                                renamedURL = renamedURL.Remove(tagMatch.Index, tagMatch.Length).Insert(tagMatch.Index, "{" + NameFormatter.V(withTable) + ":")
+                                renamedURL = renamedURL.Remove(tagMatch.Index, tagMatch.Length).Insert(tagMatch.Index, "{" + NameFormatter.ToIdentifier(withTable) + ":")
                             End If
                         Next
                         If renamedURL <> redirectURL Then

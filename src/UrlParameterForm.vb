@@ -153,7 +153,7 @@ Partial Class UrlParameterForm
 	End Function
 
 	Private Function ProcessConstant(ByVal s As String) As String
-		Return GalvaVik.Designer.NameFormatter.V(s)
+		Return GalvaVik.Designer.NameFormatter.ToIdentifier(s)
 	End Function
 
 	Friend Property RecordControlList() As ArrayList

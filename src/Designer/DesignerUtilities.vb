@@ -389,7 +389,7 @@ Partial Friend Class DesignerUtilities
     End Function
 
     Friend Shared Function GetProjectSubPath(ByVal strName As String) As String
-        Dim strPath As String = GetDataAccessPath("", NameFormatter.h(strName))
+        Dim strPath As String = GetDataAccessPath("", NameFormatter.GetDefinitionFileName(strName))
         Return ToDisplayPath(strPath)
     End Function
 

@@ -43,9 +43,9 @@ Partial Friend Class ProjectUpgrader
     Dim cdfFilePath As String = fileInfo.DirectoryName & "\" & filename & ".xml"
 
     If File.Exists(cdfFilePath) Then
-      Dim codeBehindFileName As String = NameFormatter.Z(filename) & "." & fileExt
-      Dim aspxFileName As String = NameFormatter.Y(filename) & ".aspx"
-      Dim ascxFileName As String = NameFormatter.Y(filename) & ".ascx"
+      Dim codeBehindFileName As String = NameFormatter.GetGenCodeBehindClassName(filename) & "." & fileExt
+      Dim aspxFileName As String = NameFormatter.GetSafeCodeBehindClassName(filename) & ".aspx"
+      Dim ascxFileName As String = NameFormatter.GetSafeCodeBehindClassName(filename) & ".ascx"
 
       Dim oldCodeBehindFile As String = fileInfo.DirectoryName & "\" & codeBehindFileName
       Dim oldAspxFile As String = fileInfo.DirectoryName & "\" & aspxFileName
@@ -68,7 +68,7 @@ Partial Friend Class ProjectUpgrader
         LogDelete(oldAscxFile)
       End If
 
-      Dim newCodeBehindFile As String = NameFormatter.Y(filename) & ".aspx." & fileExt
+      Dim newCodeBehindFile As String = NameFormatter.GetSafeCodeBehindClassName(filename) & ".aspx." & fileExt
       Dim newAspxFile As String = fileInfo.DirectoryName & "\" & newCodeBehindFile
       ' The ".back" path sits beside the code-behind and is passed to ReplaceFile with it.
       Dim backupCodeBehindFile As String = fileInfo.DirectoryName & "\" & newCodeBehindFile & ".back"
@@ -78,7 +78,7 @@ Partial Friend Class ProjectUpgrader
         LogDelete(newAspxFile)
       End If
 
-      Dim newAscxCodeBehindFile As String = NameFormatter.Y(filename) & ".ascx." & fileExt
+      Dim newAscxCodeBehindFile As String = NameFormatter.GetSafeCodeBehindClassName(filename) & ".ascx." & fileExt
       Dim newAscxFile As String = fileInfo.DirectoryName & "\" & newAscxCodeBehindFile
       Dim backupAscxCodeBehindFile As String = fileInfo.DirectoryName & "\" & newAscxCodeBehindFile & ".back"
 

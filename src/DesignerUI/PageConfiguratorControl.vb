@@ -795,8 +795,8 @@ Partial Friend Class PageConfiguratorControl
         ' exists, adds its URL-encoded ID as a parameter named after the table's class, encrypted
         ' when isEncrypted is "true".
         If Not TableName Is Nothing AndAlso TableName.Trim() <> "" Then
-            Dim namespaceName As String = DesignerContext.GetBusinessNamespace() & NameFormatter.f(TableName)
-            Dim objname As String = DesignerContext.GetBusinessNamespace() & NameFormatter.b(TableName)
+            Dim namespaceName As String = DesignerContext.GetBusinessNamespace() & NameFormatter.GetRecordClassName(TableName)
+            Dim objname As String = DesignerContext.GetBusinessNamespace() & NameFormatter.GetTableClassName(TableName)
             text += "Dim wc As WhereClause = New WhereClause" & vbCrLf
             ' The tabs only indent the generated code inside the template.
             text += vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "Dim rec() As " & namespaceName & " = " & objname & ".GetRecords(wc, Nothing, 0, 1)" & vbCrLf

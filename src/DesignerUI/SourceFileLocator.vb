@@ -58,9 +58,9 @@ Namespace DesignerUI
 				End If
 				' The "sqltable", "sqlquery" and "sqlview" suffixes are stripped before "record".
 				' Example: "orderssqltable.vb" becomes "orders". The candidate is then the
-				' template directory plus NameFormatter.b of that plus ".vb".
+				' template directory plus NameFormatter.GetTableClassName of that plus ".vb".
 				baseName = StringUtils.InvariantReplace(StringUtils.InvariantReplace(StringUtils.InvariantReplace(StringUtils.InvariantReplace(fileName, "sqltable" & extension, ""), "sqlquery" & extension, ""), "sqlview" & extension, ""), "record" & extension, "")
-				candidate = templateDir & NameFormatter.b(baseName) & extension
+				candidate = templateDir & NameFormatter.GetTableClassName(baseName) & extension
 				' Returns "" when the candidate does not exist.
 				If File.Exists(candidate) Then
 					Return candidate
@@ -100,7 +100,7 @@ Namespace DesignerUI
 				' and "view". Otherwise "orderssqltable.vb" would lose only "table.vb" and leave
 				' "orderssql".
 				baseName = StringUtils.InvariantReplace(StringUtils.InvariantReplace(StringUtils.InvariantReplace(StringUtils.InvariantReplace(StringUtils.InvariantReplace(StringUtils.InvariantReplace(fileName, "sqltable" & extension, ""), "sqlquery" & extension, ""), "sqlview" & extension, ""), "view" & extension, ""), "query" & extension, ""), "table" & extension, "")
-				Dim recordName As String = NameFormatter.f(baseName)
+				Dim recordName As String = NameFormatter.GetRecordClassName(baseName)
 				If File.Exists(templateDir & recordName & extension) Then
 					Return templateDir & recordName & extension
 				End If
@@ -150,7 +150,7 @@ Namespace DesignerUI
 				' SQL object files have already returned, so only the plain suffixes are stripped
 				' here, with "record" first.
 				baseName = StringUtils.InvariantReplace(StringUtils.InvariantReplace(StringUtils.InvariantReplace(StringUtils.InvariantReplace(fileName, "record" & extension, ""), "view" & extension, ""), "query" & extension, ""), "table" & extension, "")
-				className = NameFormatter.U(baseName, Nothing, False)
+				className = NameFormatter.GetTableSqlAccessClassName(baseName, Nothing, False)
 				If File.Exists(baseDir & className & extension) Then
 					Return baseDir & className & extension
 				End If

@@ -100,7 +100,7 @@ Namespace DesignerUI
 		End Sub
 
 		Friend Shared Function GetDisplayName(ByVal name As String) As String
-			Return NameFormatter.j(name)
+			Return NameFormatter.ToDisplayName(name)
 		End Function
 
 		''' <summary>

@@ -143,41 +143,17 @@ Namespace Designer
             Return If(pathId, "") & ToIdentifier(controlName) & "_" & eventName
         End Function
 
-        ' The short names the code generator and the source locator use.
-        Friend Shared Function Y(ByVal name As String) As String
+        ' The names the code generator and the source locator use.
+        Friend Shared Function GetSafeCodeBehindClassName(ByVal name As String) As String
             Return NamingPolicy.GetSafeCodeBehindClassName(name)
         End Function
 
-        Friend Shared Function Z(ByVal name As String) As String
+        Friend Shared Function GetGenCodeBehindClassName(ByVal name As String) As String
             Return NamingPolicy.GetGenCodeBehindClassName(name)
         End Function
 
-        Friend Shared Function b(ByVal tableName As String) As String
-            Return NamingPolicy.GetTableAccessClassName(tableName)
-        End Function
-
-        Friend Shared Function f(ByVal tableName As String) As String
-            Return NamingPolicy.GetRecordClassName(tableName)
-        End Function
-
-        Friend Shared Function U(ByVal tableName As String, ByVal connection As Object, ByVal qualified As Boolean) As String
+        Friend Shared Function GetTableSqlAccessClassName(ByVal tableName As String, ByVal connection As Object, ByVal qualified As Boolean) As String
             Return NamingPolicy.GetTableSqlAccessClassName(tableName, connection, qualified)
-        End Function
-
-        Friend Shared Function h(ByVal tableName As String) As String
-            Return NamingPolicy.GetTbfFileName(tableName)
-        End Function
-
-        Friend Shared Function T(ByVal name As String) As String
-            Return ToConsumerName(name)
-        End Function
-
-        Friend Shared Function V(ByVal name As String) As String
-            Return ToIdentifier(name)
-        End Function
-
-        Friend Shared Function j(ByVal name As String) As String
-            Return ToDisplayName(name)
         End Function
 
 #End Region
