@@ -359,7 +359,7 @@ Partial Friend Class PageConfiguratorControl
     ''' PendingPagePath is opened.
     ''' </summary>
     Private Sub ReloadPendingPage()
-        If Not SourceFileLocator.U(False) Then
+        If Not SourceFileLocator.CanReloadOrSave(False) Then
             Return
         End If
         ClearPage()
@@ -595,7 +595,7 @@ Partial Friend Class PageConfiguratorControl
     Friend Sub ProcessPendingSave()
         If IsSavePending Then
             IsSavePending = False
-            If SourceFileLocator.U(False) Then
+            If SourceFileLocator.CanReloadOrSave(False) Then
                 SavePage(PendingSaveState, False, "")
             End If
         End If

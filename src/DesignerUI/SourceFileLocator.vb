@@ -189,7 +189,7 @@ Namespace DesignerUI
 		''' Whether page files may be reloaded or saved now: not while the locator is suspended,
 		''' unless ignoreSuspension is set.
 		''' </summary>
-		Friend Shared Function U(ByVal ignoreSuspension As Boolean) As Boolean
+		Friend Shared Function CanReloadOrSave(ByVal ignoreSuspension As Boolean) As Boolean
 			Return ignoreSuspension OrElse Not SuspendedFlag
 		End Function
 
