@@ -35,7 +35,7 @@ Namespace DesignerUI
                     ' VB cases do not fall through. Abort, Retry, Ignore, Yes and No leave the
                     ' file in place, so the folder is not deleted. Only Cancel aborts the whole
                     ' walk.
-                    Select Case MigrationHelpers.U(filename, False, True)
+                    Select Case MigrationHelpers.DeleteFileWithPrompt(filename, False, True)
                         Case DialogResult.Abort
                         Case DialogResult.Retry
                         Case DialogResult.Ignore

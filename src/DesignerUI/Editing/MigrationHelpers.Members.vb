@@ -45,7 +45,7 @@ Partial Class MigrationHelpers
     ''' <summary>
     ''' Deletes fileName after the same check as PromptUserToOverwrite; OK when it is gone.
     ''' </summary>
-    Friend Shared Function U(ByVal fileName As String, ByVal skipFilesWithLimits As Boolean, ByVal doSaveCheck As Boolean) As DialogResult
+    Friend Shared Function DeleteFileWithPrompt(ByVal fileName As String, ByVal skipFilesWithLimits As Boolean, ByVal doSaveCheck As Boolean) As DialogResult
         Dim answer As DialogResult = PromptUserToOverwrite(fileName, skipFilesWithLimits, doSaveCheck)
         If answer = DialogResult.Yes Then Return DialogResult.OK
         Return answer
