@@ -245,7 +245,7 @@ Namespace Designer
 			End If
 
 			tables = DesignerContext.GetNonLinkedTables()
-			Me.T(tables)
+			Me.BackUpDataAccessClasses(tables)
 
 			Me.MigrateScriptFiles()
 			Me.ProcessResourceFiles()
@@ -256,7 +256,7 @@ Namespace Designer
 			Me.CopyExportFieldValuePage()
 			Me.CopyBaseApplicationPages()
 			Me.CopyGlobalAsaxFiles()
-			Me.AD()
+			Me.AddSearchFilterTypeAhead()
 			' This runs after the page loop, so the start page loses its key-capture tags after
 			' any swap made there.
 			Me.RemoveEnterKeyCaptureTags()

@@ -107,7 +107,7 @@ Partial Friend Class ProjectUpgrader
     ''' older names (OrdersAccess, OrdersSqlAccess) and the current ones (OrdersTable,
     ''' OrdersSqlTable, OrdersRecord) are moved, from the data access and business layer folders.
     ''' </summary>
-    Friend Sub T(ByVal tables As Schema.TableDefinition2())
+    Friend Sub BackUpDataAccessClasses(ByVal tables As Schema.TableDefinition2())
         If tables Is Nothing Then
             Return
         End If
@@ -133,13 +133,13 @@ Partial Friend Class ProjectUpgrader
     ''' Adds the type-ahead settings to the search filters of every page (for projects before
     ''' 4.0.0), after the shared files have been copied.
     ''' </summary>
-    Friend Sub AD()
+    Friend Sub AddSearchFilterTypeAhead()
         ApplySearchFilterDefinitions()
     End Sub
 
-    ''' <summary>The data access classes of the application's tables, moved aside for 5.2.0 (see T).</summary>
+    ''' <summary>The data access classes of the application's tables, moved aside for 5.2.0 (see BackUpDataAccessClasses).</summary>
     Private Sub UpgradeTables()
-        T(DesignerContext.GetNonLinkedTables())
+        BackUpDataAccessClasses(DesignerContext.GetNonLinkedTables())
     End Sub
 
     ''' <summary>
@@ -154,7 +154,7 @@ Partial Friend Class ProjectUpgrader
         Next
     End Sub
 
-    ''' <summary>The data access (entity) classes of every table, moved aside for 6.0.0 (see T).</summary>
+    ''' <summary>The data access (entity) classes of every table, moved aside for 6.0.0 (see BackUpDataAccessClasses).</summary>
     Private Sub MigrateEntityFiles()
         UpgradeTables()
     End Sub
