@@ -44,7 +44,7 @@ Namespace DesignerUI
         End Sub
 
         ''' <summary>The static cleanup the main window runs when it is disposed: disposes every panel still open.</summary>
-        Friend Shared Sub B()
+        Friend Shared Sub DisposeOpenPanels()
             For Each panel As PageBuilderPanel In _openPanels.ToArray()
                 panel.Dispose()
             Next

@@ -19,7 +19,7 @@ Namespace DesignerUI
         End Sub
 
         ''' <summary>The static cleanup the main window runs when it is disposed: disposes every source page still open.</summary>
-        Friend Shared Sub E()
+        Friend Shared Sub DisposeOpenPages()
             For Each page As PagePropertiesSourcePage In _openPages.ToArray()
                 page.Dispose()
             Next

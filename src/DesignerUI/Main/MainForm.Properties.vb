@@ -877,9 +877,9 @@ Partial Friend Class MainForm
 
         ' These static cleanups and the resolver disposal run on every Dispose call, including
         ' when disposing is False.
-        PagePropertiesSourcePage.E()
+        PagePropertiesSourcePage.DisposeOpenPages()
 
-        PageBuilderPanel.B()
+        PageBuilderPanel.DisposeOpenPanels()
 
         Instance.DotNetProjectResolver.Dispose()
         ' Managed components and the HandlerRegistry registration are released only on an explicit Dispose.
