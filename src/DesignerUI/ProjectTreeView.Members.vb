@@ -171,7 +171,7 @@ Namespace DesignerUI
         ''' Refreshes the tree when asked, then selects the node of the file at filePath (when one
         ''' is given and found).
         ''' </summary>
-        Friend Sub A(ByVal filePath As String, ByVal refresh As Boolean)
+        Friend Sub RefreshAndSelect(ByVal filePath As String, ByVal refresh As Boolean)
             If refresh Then RefreshTree()
             If Not String.IsNullOrEmpty(filePath) Then
                 Dim node As TypedTreeNode = FindNodeByPath(filePath)
@@ -180,7 +180,7 @@ Namespace DesignerUI
         End Sub
 
         Friend Sub RefreshRoot(ByVal filePath As String)
-            A(filePath, True)
+            RefreshAndSelect(filePath, True)
         End Sub
 
         ''' <summary>After the application wizard, the tree shows the generated application.</summary>

@@ -81,7 +81,7 @@ Partial Friend Class MainForm
 
     Friend Sub HandleRefreshTree()
 
-        objTreeView.A("", True)
+        objTreeView.RefreshAndSelect("", True)
 
     End Sub
 

@@ -240,7 +240,7 @@ Namespace DesignerUI.Main
 		End Sub
 
 		Friend Sub ShowStartPage()
-			objTreeView.A("", True)
+			objTreeView.RefreshAndSelect("", True)
 		End Sub
 
 		Friend Sub RestoreLastProject()
