@@ -477,8 +477,8 @@ Partial Friend Class MainForm
     ' Bug 14481 - Properties bar's mousewheel binding floating on forms breaks some design experience items
     Private Sub MainForm_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseWheel
         'called to call ExitCurrentEntryField
-        If Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.C() Is Nothing Then
-            Dim propSourcePage As PagePropertiesSourcePage = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.C(), "PagePropertiesSourcePage"), PagePropertiesSourcePage)
+        If Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.GetSelectedPage() Is Nothing Then
+            Dim propSourcePage As PagePropertiesSourcePage = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.GetSelectedPage(), "PagePropertiesSourcePage"), PagePropertiesSourcePage)
             If Not IsNothing(propSourcePage) Then propSourcePage.ExitCurrentEntryField()
         End If
 
@@ -486,10 +486,10 @@ Partial Friend Class MainForm
 
     ' Bug 14481 - PageDef changes lost in design mode without any visible indication
     Private Sub MainForm_KeyPress(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
-        If (Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.C() Is Nothing) Then
+        If (Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.GetSelectedPage() Is Nothing) Then
             ' The properties page is not touched while the tree view has focus.
             If (Not objTreeView.Focused) Then
-                Dim propSourcePage As PagePropertiesSourcePage = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.C(), "PagePropertiesSourcePage"), PagePropertiesSourcePage)
+                Dim propSourcePage As PagePropertiesSourcePage = CType(Designer.DesignerUtilities.FindControlByName(objMainTabControl.GetSelectedPage(), "PagePropertiesSourcePage"), PagePropertiesSourcePage)
                 If Not IsNothing(propSourcePage) Then propSourcePage.ExitCurrentEntryField()
             End If
         End If

@@ -37,7 +37,7 @@ Namespace DesignerUI.Main
         ''' <summary>
         ''' The page now shown, in which the main window looks for the controls of the open page.
         ''' </summary>
-        Friend Function C() As Control
+        Friend Function GetSelectedPage() As Control
             Return tabctrlTabs.SelectedTab
         End Function
 
