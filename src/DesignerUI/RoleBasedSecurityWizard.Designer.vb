@@ -25,7 +25,7 @@ Partial Public Class PagesSecurityStep
 	Friend WithEvents pnlPages As System.Windows.Forms.Panel
 	Friend WithEvents pnlSecurity As System.Windows.Forms.Panel
 	Friend WithEvents chkSelectAll As System.Windows.Forms.CheckBox
-	Friend WithEvents dgPages As GalvaVik.DesignerUI.U.PagesGridControl
+	Friend WithEvents dgPages As GalvaVik.DesignerUI.SecurityWizardGrids.PagesGridControl
 	Friend WithEvents lblSelectPages As System.Windows.Forms.Label
 	Friend WithEvents lblPermissions As System.Windows.Forms.Label
 	Friend WithEvents cbxShowFolders As System.Windows.Forms.CheckBox

@@ -4,7 +4,7 @@ Namespace DesignerUI.DataGrid
     ''' The pages grid of the page security step, whose columns are formattable text columns.
     ''' </summary>
     Friend Class FormattableDataGrid
-        Inherits DesignerUI.U.PagesGridControl
+        Inherits DesignerUI.SecurityWizardGrids.PagesGridControl
     End Class
 
     ''' <summary>
@@ -25,7 +25,7 @@ End Namespace
 
 Namespace DesignerUI
 
-    Friend Class U
+    Friend Class SecurityWizardGrids
 
         ''' <summary>
         ''' The pages grid of the role-based security wizard.
