@@ -3,7 +3,7 @@ Namespace DesignerUI
     ''' <summary>
     ''' The notice that a dialog's option needs a higher edition: a label in the notice colours.
     ''' </summary>
-    Friend Class AAAAAU
+    Friend Class EditionNoticeLabel
         Inherits System.Windows.Forms.Label
 
         Friend Sub New()

@@ -31,7 +31,7 @@ Partial Friend Class ViewStateStorageDialog
     Friend WithEvents HelpButtonField As System.Windows.Forms.Button
     Friend WithEvents CacheButtonField As RadioButton
     Friend WithEvents CacheLabel As System.Windows.Forms.Label
-    Friend WithEvents EnterpriseOnlyNoticeField As AAAAAU
+    Friend WithEvents EnterpriseOnlyNoticeField As EditionNoticeLabel
 
     'Required by the Windows Form Designer: creates the controls the class uses.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
@@ -51,7 +51,7 @@ Partial Friend Class ViewStateStorageDialog
         Me.HelpButtonField = New System.Windows.Forms.Button()
         Me.CacheButtonField = New RadioButton()
         Me.CacheLabel = New System.Windows.Forms.Label()
-        Me.EnterpriseOnlyNoticeField = New AAAAAU()
+        Me.EnterpriseOnlyNoticeField = New EditionNoticeLabel()
         Me.SuspendLayout()
         '
         'TuningPanelField
