@@ -477,7 +477,7 @@ Namespace Designer.CodeGenerator
       Dim rawControlName As String
       If Me.ControlAttributes.IsAttributePresent("ControlName") Then
         rawControlName = Me.ControlAttributes.GetAttribute("ControlName")
-        controlName = GeneratedFileHelper.T(rawControlName)
+        controlName = GeneratedFileHelper.ToControlId(rawControlName)
       Else
         ' The default name uses displayStyle as it stands here, before the PageSize case below
         ' forces TextBox.

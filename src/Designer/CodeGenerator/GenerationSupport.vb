@@ -53,7 +53,7 @@ Namespace Designer.CodeGenerator
         End Function
 
         ''' <summary>The control ID for a component name ("Page Size" gives "PageSize").</summary>
-        Friend Shared Function T(ByVal componentName As String) As String
+        Friend Shared Function ToControlId(ByVal componentName As String) As String
             Return NormalizeName(RemoveSpacesAndGetUCCSFromSentence(componentName))
         End Function
 
@@ -110,7 +110,7 @@ Namespace Designer.CodeGenerator
         End Function
 
         Public Function Identifier(ByVal componentName As String) As String
-            Return GeneratedFileHelper.T(componentName)
+            Return GeneratedFileHelper.ToControlId(componentName)
         End Function
 
         ''' <summary>text with each " doubled, as a Visual Basic string or a C# verbatim string holds it.</summary>
