@@ -21,11 +21,6 @@ Namespace Designer
             If File.Exists(sourceXmlPath) Then CopyOver(sourceXmlPath, Path.ChangeExtension(targetHtmlPath, ".xml"))
         End Sub
 
-        ''' <summary>The pagination copy as the project upgrader calls it.</summary>
-        Friend Shared Sub T(ByVal sourceHtmlPath As String, ByVal targetHtmlPath As String)
-            CopyPaginationTemplate(sourceHtmlPath, targetHtmlPath)
-        End Sub
-
         ''' <summary>
         ''' A new component definition for a shared control: its name, the class shown for it, its
         ''' layout file (relative to the application), the folder it is generated into, its type

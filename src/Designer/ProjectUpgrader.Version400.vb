@@ -717,7 +717,7 @@ Namespace Designer
 			Call Me.DeleteFileIfExists(origPaginationHtmlFile, True)
 			Call Me.DeleteFileIfExists(sharedPaginationXmlFile, True)
 
-			Call ButtonLabelBuilder.T(codeGenPaginationFile, origPaginationHtmlFile)
+			Call ButtonLabelBuilder.CopyPaginationTemplate(codeGenPaginationFile, origPaginationHtmlFile)
 
 		End Sub
 
