@@ -268,7 +268,7 @@ Partial Friend Class CodeTelescopeControl
         Return CodeTelescopeControl.ContainsClassMember(codeFileName, item.ClassName, item.MethodName)
     End Function
 
-    Friend Shared Function T(ByVal codeFileName As String, ByVal target As PageConfiguratorControl.GotoItemInfo) As Boolean
+    Friend Shared Function ContainsCodeItem(ByVal codeFileName As String, ByVal target As PageConfiguratorControl.GotoItemInfo) As Boolean
         Return CodeTelescopeControl.ContainsClassMember(codeFileName, target.ClassName, target.MethodName)
     End Function
 

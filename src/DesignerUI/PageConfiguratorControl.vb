@@ -344,10 +344,10 @@ Partial Friend Class PageConfiguratorControl
         End If
 
         'Start web server if it is not already running.
-        If Not DesignerMode.j() Then
-            DesignerMode.V(False)
+        If Not DesignerMode.IsLayoutLoaded() Then
+            DesignerMode.LoadLayout(False)
         End If
-        If Not DesignerMode.j() Then
+        If Not DesignerMode.IsLayoutLoaded() Then
             Return False
         End If
         System.Console.WriteLine("**************End WebServer" & DateTime.Now.ToString())
@@ -538,7 +538,7 @@ Partial Friend Class PageConfiguratorControl
     Friend Shared Function TryOpenGotoTarget(ByVal filePath As String, ByVal target As GotoItemInfo) As Boolean
         If File.Exists(filePath) Then
             Dim codeFile As String = DesignerContext.GetCodeBehindFileName(filePath)
-            Return CodeTelescopeControl.T(codeFile, target)
+            Return CodeTelescopeControl.ContainsCodeItem(codeFile, target)
         End If
         Return False
     End Function
