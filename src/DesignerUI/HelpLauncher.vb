@@ -299,7 +299,7 @@ Namespace DesignerUI
             Dim failed As Boolean = False
 
             Try
-                Dim isRegIisLocation As Boolean = DesignerMode.Y()
+                Dim isRegIisLocation As Boolean = DesignerMode.IsAspNetRegIisPresent()
 
                 If (UninstallIisRegistration = True) Then
                     DesignerMode.RegisterASPNET(DesignerMode.AspNetRegIISOption.Uninstall, Nothing, True, errOccurred, False)

@@ -153,15 +153,6 @@ Namespace Designer
             End While
         End Sub
 
-        ' The web server check and start of the page configurator.
-        Friend Shared Function j() As Boolean
-            Return IsLayoutLoaded()
-        End Function
-
-        Friend Shared Sub V(ByVal waitForStart As Boolean)
-            LoadLayout(waitForStart)
-        End Sub
-
 #End Region
 
 #Region "ASP.NET and IIS"
@@ -172,7 +163,7 @@ Namespace Designer
         End Function
 
         ''' <summary>True when aspnet_regiis is present in the framework folder.</summary>
-        Friend Shared Function Y() As Boolean
+        Friend Shared Function IsAspNetRegIisPresent() As Boolean
             Return File.Exists(Path.Combine(ASPNETDirectory(), "aspnet_regiis.exe"))
         End Function
 
