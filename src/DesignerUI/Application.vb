@@ -37,12 +37,12 @@ Namespace DesignerUI
         End Property
 
         ''' <summary>
-        ''' Returns the first project whose Y matches, or Nothing when none does.
+        ''' Returns the first project whose ProjectName matches, or Nothing when none does.
         ''' </summary>
         Private Function getXProjectByName(ByVal projName As String) As GalvaVik.Designer.X.DesignerItem
             Dim projList As ArrayList = Me.Projects()
             For Each proj As GalvaVik.Designer.X.DesignerItem In projList
-                If projName = proj.Y Then
+                If projName = proj.ProjectName Then
                     Return proj
                 End If
             Next

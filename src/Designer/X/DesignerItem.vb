@@ -1,7 +1,7 @@
 Namespace Designer.X
 
     ''' <summary>
-    ''' A resource file of an application, named Project.culture.resx: Y is the project part and
+    ''' A resource file of an application, named Project.culture.resx: ProjectName is the project part and
     ''' Name the culture (language) part, "" for the neutral file.
     ''' </summary>
     Friend Class DesignerItem
@@ -37,7 +37,7 @@ Namespace Designer.X
             End Get
         End Property
 
-        Friend ReadOnly Property Y() As String
+        Friend ReadOnly Property ProjectName() As String
             Get
                 Return m_Project
             End Get
