@@ -68,7 +68,7 @@ Namespace DesignerUI
                 Dim accepted As XmlTableDefinition = scanned.TableDefintionAccordingToSchema
                 KeepVirtualKeys(linked, accepted)
                 If Not IsNothing(linked.FilePath) Then
-                    File.WriteAllText(linked.FilePath, accepted.f.DefinitionElement.OuterXml)
+                    File.WriteAllText(linked.FilePath, accepted.Definition.DefinitionElement.OuterXml)
                     accepted = New XmlTableDefinition(linked.FilePath)
                     accepted.Connection = linked.Connection
                 End If

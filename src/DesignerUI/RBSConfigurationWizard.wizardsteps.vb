@@ -9,7 +9,7 @@ Namespace DesignerUI
         Private Sub SetupStep()
             For Each tableDef As Designer.SchemaManagement.XmlTableDefinition In Designer.ApplicationFunctions.GetLinkedNonVirtualTables(True)
                 If Not Designer.Definition.isUserType(tableDef.Type) Then Continue For
-                Dim def As Designer.Definition = tableDef.f
+                Dim def As Designer.Definition = tableDef.Definition
                 If Not def.GetIsRoleTable Then Continue For
                 DefaultRoleField = def.GetRoleRoleIDField
                 DefaultUserField = def.GetRoleUserIDField

@@ -533,7 +533,7 @@ Partial Public Class RoleBasedSecurityWizard
         If (tableName <> "" AndAlso Not InvariantUCase(tableName).Equals(InvariantUCase("<Please select a table>"))) Then
             Dim tbDef As XmlTableDefinition
             If (Designer.ApplicationFunctions.GetSourceXML(tableName, tbDef, tableContent)) Then
-                Dim OldTableDef As Definition = tbDef.f
+                Dim OldTableDef As Definition = tbDef.Definition
 
                 OldTableDef.SetTableType(Definition.SetUserType(OldTableDef.GetTableType.ToString, False))
                 OldTableDef.SetIsUserTable(False)
@@ -557,7 +557,7 @@ Partial Public Class RoleBasedSecurityWizard
             Dim tableContent As String
             Dim tbDef As XmlTableDefinition
             If (Designer.ApplicationFunctions.GetSourceXML(tableName, tbDef, tableContent)) Then
-                Dim tDef As Definition = tbDef.f
+                Dim tDef As Definition = tbDef.Definition
                 tDef.SetTableType(Definition.SetUserType(tDef.GetTableType.ToString, True))
                 tDef.SetIsUserTable(True)
                 tDef.SetUserUserIDField(_step1.UserIDField)
@@ -580,7 +580,7 @@ Partial Public Class RoleBasedSecurityWizard
         If (tableName <> "" AndAlso Not InvariantUCase(tableName).Equals(InvariantUCase("<Please select a table>"))) Then
             Dim tbDef As XmlTableDefinition
             If (Designer.ApplicationFunctions.GetSourceXML(tableName, tbDef, tableContent)) Then
-                Dim OldTableDef As Definition = tbDef.f
+                Dim OldTableDef As Definition = tbDef.Definition
 
 				' When the old roles table is also the current user table, its user type flag is
 				' kept; SetUserType with False would undo the user marking made just before in
@@ -615,7 +615,7 @@ Partial Public Class RoleBasedSecurityWizard
             Dim tableContent As String
             Dim tbDef As XmlTableDefinition
             If (Designer.ApplicationFunctions.GetSourceXML(tableName, tbDef, tableContent)) Then
-                Dim NewTableDef As Definition = tbDef.f
+                Dim NewTableDef As Definition = tbDef.Definition
                 NewTableDef.SetTableType(Definition.SetUserType(NewTableDef.GetTableType.ToString, True))
                 NewTableDef.SetIsRoleTable(True)
 
@@ -798,7 +798,7 @@ Partial Public Class RoleBasedSecurityWizard
 			End If
 
 			'Mark the definition as UserTable
-			userTableDefinition = xmlDefinition.f
+			userTableDefinition = xmlDefinition.Definition
 			userTableDefinition.SetTableType(Definition.SetUserType(userTableDefinition.GetTableType.ToString, True))
 			userTableDefinition.SetIsUserTable(True)
 			userTableDefinition.SetUserUserIDField(_step1.UserIDField)

@@ -383,7 +383,7 @@ Partial Public Class RolesTableStep
             rolesDatabase = tableDef.Connection.DatabaseName
             Dim columnDescription As String = ""
 
-            Dim def As GalvaVik.Designer.Definition = tableDef.f
+            Dim def As GalvaVik.Designer.Definition = tableDef.Definition
 
             ' Only user-type linked tables are checked for the role table flag.
             If GalvaVik.Designer.Definition.isUserType(tableDef.Type) Then
@@ -655,7 +655,7 @@ Partial Public Class RolesTableStep
             tableDef = GalvaVik.Designer.ApplicationFunctions.GetTableDefinition(_configuredRolesTable, _configuredDatabaseConnectionName)
         End If
 
-        Dim def As GalvaVik.Designer.Definition = tableDef.f
+        Dim def As GalvaVik.Designer.Definition = tableDef.Definition
 
         Dim columnList As System.Xml.XmlNodeList = def.ColumnDefinition.ChildNodes
         For Each childNode As System.Xml.XmlNode In columnList

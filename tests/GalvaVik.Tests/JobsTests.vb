@@ -22,7 +22,7 @@ Public Class JobsTests
         Execute(_database, "CREATE TABLE customers (id INT AUTO_INCREMENT PRIMARY KEY, name VARCHAR(50) NOT NULL) ENGINE=InnoDB")
         ' The application links the table as it is now: its definition file, as the wizard writes it.
         Dim definition As XmlTableDefinition = SchemaManager.GetTableSchema("customers", "TestDatabase", TestConnection())
-        File.WriteAllText(_definitionFile, definition.f.DefinitionElement.OuterXml)
+        File.WriteAllText(_definitionFile, definition.Definition.DefinitionElement.OuterXml)
         Dim linked As New XmlTableDefinition(_definitionFile)
         linked.Connection = TestConnection()
         Common.SchemaMgr.Link(linked)

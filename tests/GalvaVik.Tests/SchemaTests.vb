@@ -67,7 +67,7 @@ Public Class SchemaTests
         Dim view As XmlTableDefinition = SchemaManager.GetTableSchema("big_orders", "TestDatabase", TestConnection())
 
         Assert.Equal(Definition.TABLETYPES.VIEW, view.Type)
-        Assert.Equal("N", view.f.GetMiscValue("canEditRecords"))
+        Assert.Equal("N", view.Definition.GetMiscValue("canEditRecords"))
         Assert.Null(SchemaManager.GetTableSchema("no_such_table", "TestDatabase", TestConnection()))
     End Sub
 
@@ -109,12 +109,12 @@ Public Class SchemaTests
         Assert.Equal(8, table.GetColumns().Length)
         Assert.Equal(New Object() {"id"}, table.GetPrimaryColumns().ToArray())
 
-        table.f.SetTableType(Definition.SetUserType(table.GetTableType().ToString(), True))
+        table.Definition.SetTableType(Definition.SetUserType(table.GetTableType().ToString(), True))
         table.IsRoleTable = True
         table.RoleRoleId = "name"
         table.GetColumnByAnyName("short_name").SetForeignKey("fk_short", "Codes", "dbo", ForeignKey.ForeignKeyType.Explicit, "code", "code")
 
-        Dim again As New XmlTableDefinition(table.f.GetOuterXml())
+        Dim again As New XmlTableDefinition(table.Definition.GetOuterXml())
         Assert.Equal(Definition.TABLETYPES.USER, again.Type)
         Assert.True(XmlTableDefinition.IsUserType(again.GetTableType().ToString()))
         Assert.True(again.GetIsRoleTable())
@@ -146,7 +146,7 @@ Public Class SchemaTests
         ' A key the user set in the wizard is marked as the user's.
         added.PrimaryKey = True
         added(DefinitionDocument.DataSources.User) = True
-        Dim reread As New XmlTableDefinition(query.f.GetOuterXml())
+        Dim reread As New XmlTableDefinition(query.Definition.GetOuterXml())
         Assert.True(reread.GetColumn("name", "A1")(DefinitionDocument.DataSources.User))
         Assert.False(reread.GetColumn("name", "A1")(DefinitionDocument.DataSources.Database))
 

@@ -92,24 +92,24 @@ Namespace Designer.Schema
 
         ''' <summary>False when the database set the table not editable.</summary>
         Friend Function IsWritableInDatabase() As Boolean
-            Return Not (_xml.f.CanEditRecords() = DefinitionDocument.DataSources.Database AndAlso _
+            Return Not (_xml.Definition.CanEditRecords() = DefinitionDocument.DataSources.Database AndAlso _
                         Not FlagValue(Global.GalvaVik.Designer.TableDefinition2.miscTags.CAN_EDIT_RECORDS))
         End Function
 
         Private Function FlagValue(ByVal tag As Global.GalvaVik.Designer.TableDefinition2.miscTags) As Boolean
-            Return _xml.f.GetMiscValue(Global.GalvaVik.Designer.TableDefinition2.GetMiscTagName(tag)).Trim().ToUpperInvariant() = "Y"
+            Return _xml.Definition.GetMiscValue(Global.GalvaVik.Designer.TableDefinition2.GetMiscTagName(tag)).Trim().ToUpperInvariant() = "Y"
         End Function
 
         Private Function FlagSource(ByVal tag As Global.GalvaVik.Designer.TableDefinition2.miscTags) As DefinitionDocument.DataSources
             Select Case tag
                 Case Global.GalvaVik.Designer.TableDefinition2.miscTags.CAN_CREATE_RECORDS
-                    Return _xml.f.CanCreateRecords()
+                    Return _xml.Definition.CanCreateRecords()
                 Case Global.GalvaVik.Designer.TableDefinition2.miscTags.CAN_EDIT_RECORDS
-                    Return _xml.f.CanEditRecords()
+                    Return _xml.Definition.CanEditRecords()
                 Case Global.GalvaVik.Designer.TableDefinition2.miscTags.CAN_DELETE_RECORDS
-                    Return _xml.f.CanDeleteRecords()
+                    Return _xml.Definition.CanDeleteRecords()
                 Case Else
-                    Return _xml.f.CanViewRecords()
+                    Return _xml.Definition.CanViewRecords()
             End Select
         End Function
 
@@ -119,16 +119,16 @@ Namespace Designer.Schema
 
         ''' <summary>Writes the flag (Y or N) and records the source that set it.</summary>
         Private Sub SetFlag(ByVal tag As Global.GalvaVik.Designer.TableDefinition2.miscTags, ByVal source As DefinitionDocument.DataSources, ByVal value As Boolean)
-            _xml.f.SetMiscValue(Global.GalvaVik.Designer.TableDefinition2.GetMiscTagName(tag), If(value, "Y", "N"))
+            _xml.Definition.SetMiscValue(Global.GalvaVik.Designer.TableDefinition2.GetMiscTagName(tag), If(value, "Y", "N"))
             Select Case tag
                 Case Global.GalvaVik.Designer.TableDefinition2.miscTags.CAN_CREATE_RECORDS
-                    _xml.f.SetCanCreateRecords(source)
+                    _xml.Definition.SetCanCreateRecords(source)
                 Case Global.GalvaVik.Designer.TableDefinition2.miscTags.CAN_EDIT_RECORDS
-                    _xml.f.SetCanEditRecords(source)
+                    _xml.Definition.SetCanEditRecords(source)
                 Case Global.GalvaVik.Designer.TableDefinition2.miscTags.CAN_DELETE_RECORDS
-                    _xml.f.SetCanDeleteRecords(source)
+                    _xml.Definition.SetCanDeleteRecords(source)
                 Case Else
-                    _xml.f.SetCanViewRecords(source)
+                    _xml.Definition.SetCanViewRecords(source)
             End Select
         End Sub
 

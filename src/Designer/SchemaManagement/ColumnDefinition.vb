@@ -102,12 +102,12 @@ Namespace Designer.Schema
         ''' </summary>
         Default Friend Property Item(ByVal source As DefinitionDocument.DataSources) As Boolean
             Get
-                Return _table.f.GetDataSource(Definition.columnTags.PK, InternalName) = source
+                Return _table.Definition.GetDataSource(Definition.columnTags.PK, InternalName) = source
             End Get
             Set(ByVal value As Boolean)
                 If value Then
                     If _element.Item(Definition.GetColumnTagName(Definition.columnTags.PK)) Is Nothing Then PrimaryKey = False
-                    _table.f.SetDataSource(Definition.columnTags.PK, InternalName, source)
+                    _table.Definition.SetDataSource(Definition.columnTags.PK, InternalName, source)
                 ElseIf Item(source) Then
                     _element.Item(Definition.GetColumnTagName(Definition.columnTags.PK)).RemoveAttribute(DefinitionDocument.SourceAttribute)
                 End If

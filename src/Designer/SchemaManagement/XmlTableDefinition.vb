@@ -30,12 +30,6 @@ Namespace Designer.SchemaManagement
             End If
         End Sub
 
-        Friend ReadOnly Property f() As Designer.Definition
-            Get
-                Return _definition
-            End Get
-        End Property
-
         Friend ReadOnly Property Definition() As Designer.Definition
             Get
                 Return _definition
