@@ -513,9 +513,9 @@ Partial Friend Class FieldTypeRegistry
 		Dim functionColumnName As String = TableDefinition2.GetColumnTagName(TableDefinition2.columnTags.FUNCTION_) & CStr(column)
 
 		Dim s As String = databaseContext.GetColumnValue(column, TableDefinition2.columnTags.FUNCTION_)
-		Dim s2 As String = databaseContext.GetColumnValue(column, TableDefinition2.columnTags.TYPE)
+		Dim columnType As String = databaseContext.GetColumnValue(column, TableDefinition2.columnTags.TYPE)
 
-		' s2 is TypeDescription, not label
+		' columnType is TypeDescription, not label
 		Dim tabIndex As Integer = CInt(ComputeTabIndex(column, ColumnSlot.Slot6) + 200.0)
 
 		' Get Function name
@@ -541,7 +541,7 @@ Partial Friend Class FieldTypeRegistry
 		' Show only enabled non-default functions and also enabled (but disabled)
 		If Not (s = FieldTypeRegistry.EmptyValue) OrElse enabledFlag = HtmlControls.controlState.ENABLED OrElse enabledFlag = HtmlControls.controlState.DISABLED Then
 			' The options are chosen by the stored type text, not by its display name.
-			Dim arrFunctionOptions As ArrayList = GetCaseOptions(s2)
+			Dim arrFunctionOptions As ArrayList = GetCaseOptions(columnType)
 			' An empty list means no select element is rendered, and the caller gets an empty
 			' string.
 			If arrFunctionOptions.Count = 0 Then Return ""

@@ -368,11 +368,11 @@ Namespace Designer
 			Dim sourceSlnName As String = ProjectPath & "\" & DesignerContext.GetApplicationShortName() & ".sln"
 			DeleteFileIfExists(sourceSlnName)
 
-			Dim s2 As String = sourcePProjName & ".webinfo"
-			DeleteFileIfExists(s2)
+			Dim webInfoFile As String = sourcePProjName & ".webinfo"
+			DeleteFileIfExists(webInfoFile)
 
-			Dim s3 As String = ProjectPath & "\" & DesignerContext.GetApplicationShortName() & ".vsdisco"
-			DeleteFileIfExists(s3)
+			Dim vsDiscoFile As String = ProjectPath & "\" & DesignerContext.GetApplicationShortName() & ".vsdisco"
+			DeleteFileIfExists(vsDiscoFile)
 
 			Dim dirGlobalResources As String = ProjectPath & "\App_GlobalResources"
 			System.IO.Directory.CreateDirectory(dirGlobalResources)

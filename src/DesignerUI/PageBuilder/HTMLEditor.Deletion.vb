@@ -330,16 +330,16 @@ Partial Public Class HTMLEditor
                 endIndex = FindItemIndexInLookupList(itemList, startPanelTagId)
                 startIndex = FindItemIndexInLookupList(itemList, endPanelTagId)
 
-                Dim item2 As BaseItem
-                Dim item3 As BaseItem
+                Dim deletedItem As BaseItem
+                Dim startTagItem As BaseItem
                 ' The start tag's RecordPanel identifies the panel whose child panels are detached
                 ' below.
-                item3 = CType(itemList.Item(endIndex), BaseItem)
+                startTagItem = CType(itemList.Item(endIndex), BaseItem)
                 Dim ps As RecordInfo
-                ps = item3.RecordPanel
+                ps = startTagItem.RecordPanel
 
                 'Alert other panels which may still be children of the panel that will soon be deleted
-                If item3.IsHTML AndAlso _
+                If startTagItem.IsHTML AndAlso _
                 Not IsNothing(ps) Then
                     Dim currentPageInfo As PageInfo
                     currentPageInfo = GetPageInfo()
@@ -384,8 +384,8 @@ Partial Public Class HTMLEditor
                 End If
 
                 For index2 = endIndex To startIndex
-                    item2 = CType(itemList.Item(index2), BaseItem)
-                    item2.Delete()
+                    deletedItem = CType(itemList.Item(index2), BaseItem)
+                    deletedItem.Delete()
                 Next
 
                 'Bug #6074: Currently this function is called before we modify the page

@@ -934,34 +934,34 @@ Namespace DesignerUI.PageBuilder
 				End If
 				Dim looklist As ArrayList = Me.LookupList
 
-				Dim item2 As BaseItem = _lookupTable.Item(tagID)
-				Dim item3 As BaseItem = _lookupTable.Item(endID)
+				Dim startItem As BaseItem = _lookupTable.Item(tagID)
+				Dim endItem As BaseItem = _lookupTable.Item(endID)
 
 				'
 				' Get rows of the start and end tag
 				'
-				Dim newStarting As Integer = looklist.IndexOf(item2)
-				Dim newEnding As Integer = looklist.IndexOf(item3)
+				Dim newStarting As Integer = looklist.IndexOf(startItem)
+				Dim newEnding As Integer = looklist.IndexOf(endItem)
 
 				' Everything after the start tag up to and including the end tag gets its hidden
 				' count raised on collapse and lowered on expand, so the two calls must stay
 				' paired for each range.
-				item2.IsTagCollapsed = Not item2.IsTagCollapsed
+				startItem.IsTagCollapsed = Not startItem.IsTagCollapsed
 
-				Dim item4 As BaseItem
+				Dim rangeItem As BaseItem
 				Dim i As Integer
 				For i = newStarting + 1 To newEnding
-					item4 = looklist.Item(i)
-					If item2.IsTagCollapsed Then
-						item4.IncrementHiddenCount()
+					rangeItem = looklist.Item(i)
+					If startItem.IsTagCollapsed Then
+						rangeItem.IncrementHiddenCount()
 					Else
-						item4.DecrementHiddenCount()
+						rangeItem.DecrementHiddenCount()
 					End If
 				Next i
 
 				RestoreFocus()
 
-				If item2 Is Nothing Then
+				If startItem Is Nothing Then
 					success = False
 				Else
 					success = True
