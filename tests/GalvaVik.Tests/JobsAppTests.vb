@@ -113,7 +113,7 @@ Public Class JobsAppTests
         Assert.Equal(language, AppInfoSettings.Current.GetOptionString("Culture", Nothing, ""))
     End Sub
 
-    ' Issue 56: File > New > Application keeping the folder the wizard offers (the default folder
+    ' File > New > Application keeping the folder the wizard offers (the default folder
     ' and the name typed); Build > Run Current Page on a page of it opens the page's own address.
     <Fact>
     Public Sub RunCurrentPageInAnApplicationMadeInTheOfferedFolderOpensThePagesAddress()
@@ -544,8 +544,7 @@ Public Class JobsAppTests
         Assert.Equal("<configuration />", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
     End Sub
 
-    ' Tools > Application Wizard on the open application: its Tables step is in edit mode too
-    ' (issue 64).
+    ' Tools > Application Wizard on the open application: its Tables step is in edit mode too.
     <Fact>
     Public Sub ApplicationWizardOnTheOpenApplicationHasItsTablesStepInEditMode()
         Using form As MainForm = ShowMainWindowWithShopOpen()

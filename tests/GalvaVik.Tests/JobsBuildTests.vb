@@ -145,7 +145,7 @@ Public Class JobsBuildTests
         Return File.ReadAllText(Path.Combine(_app, "Customers", "ShowCustomersTable.aspx"))
     End Function
 
-    ' Issue 34: the built page links the application's style sheet, the page style's in its Styles folder.
+    ' The built page links the application's style sheet, the page style's in its Styles folder.
     <Fact>
     Public Sub BuiltPagesLinkTheApplicationsStyleSheet()
         WriteShowCustomersTablePage()
@@ -154,7 +154,7 @@ Public Class JobsBuildTests
         Assert.Contains("table.panel", File.ReadAllText(Path.Combine(_app, "Customers", href)))
     End Sub
 
-    ' Issue 34: the page File > New > Page makes carries the application's header and footer; Page
+    ' The page File > New > Page makes carries the application's header and footer; Page
     ' Properties' PageFooter box takes the footer away and gives it back; the built page shows both.
     <Fact>
     Public Sub BuiltPagesShowTheApplicationsHeaderAndFooter()
@@ -277,7 +277,7 @@ Public Class JobsBuildTests
     End Sub
 
     ' A compile error fails the build: the Output pane tells why, and the build dialog's Show Errors
-    ' and Warnings lists the compiler's error (issue 32).
+    ' and Warnings lists the compiler's error.
     <Fact>
     Public Sub ACompileErrorFailsTheBuildAndTheOutputPaneTellsWhy()
         DesignerSettings.Current.ViewBuildDialog = True
@@ -294,7 +294,7 @@ Public Class JobsBuildTests
         End Using
     End Sub
 
-    ' Issue 32: once a failed build has ended and its dialog (which took the keys when it showed)
+    ' Once a failed build has ended and its dialog (which took the keys when it showed)
     ' is closed, the code view that had the keys has them again.
     <Fact>
     Public Sub AfterAFailedBuildTheCodeViewTakesTheKeysAgain()
@@ -315,7 +315,7 @@ Public Class JobsBuildTests
         End Using
     End Sub
 
-    ' Issue 38: after a build, Tools > Properties and the toolbar's Properties are offered on the
+    ' After a build, Tools > Properties and the toolbar's Properties are offered on the
     ' page still open, as before it.
     <Fact>
     Public Sub AfterABuildTheOpenPageOffersItsPropertiesAgain()
@@ -388,7 +388,7 @@ Public Class JobsBuildTests
         server.WaitForExit()
     End Sub
 
-    ' Issue 26: the Application Wizard's Build and Run (Build > Always Build and Run in Application
+    ' The Application Wizard's Build and Run (Build > Always Build and Run in Application
     ' Wizard on) serves the built application as Run does: the development web server is started
     ' on its folder and its start page answers on the port.
     <Fact>
@@ -422,7 +422,7 @@ Public Class JobsBuildTests
         End Using
     End Sub
 
-    ' Issue 26: View > Live Preview of a built page opens the shipped preview page, written into
+    ' View > Live Preview of a built page opens the shipped preview page, written into
     ' the application's Temp folder, by its address on the development web server, given the
     ' page's address there; the server answers it with the page.
     <Fact>
@@ -722,7 +722,7 @@ Public Class BuiltPagesTests
         Assert.Matches("(?s)>\s*Customers\s*<.*>Name<.*>City<.*Alice Archer.*Oslo.*Bob Baker.*Bergen", html)
     End Sub
 
-    ' Issue 46: a Show Table page of a Visual Basic application on a table of 25 rows shows its
+    ' A Show Table page of a Visual Basic application on a table of 25 rows shows its
     ' first 10 rows, and its Next button the rows 11 to 20, also once the page was edited in the
     ' page editor (its footer deleted in Page Panels) and saved.
     <Fact>
@@ -738,7 +738,7 @@ Public Class BuiltPagesTests
         Assert.Equal(Enumerable.Range(11, 10).Select(Function(i) "Customer " & i).ToArray(), rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"NextPageButton", "Next"}})))
     End Sub
 
-    ' Issue 43: a Show Table page of a Visual Basic application with a search on Name in its
+    ' A Show Table page of a Visual Basic application with a search on Name in its
     ' panel, bound as the Table Panel Wizard's Finish binds it (PanelBinder.BindSearchFilter),
     ' shows every row, and after a postback with a search text only the rows that text finds.
     <Fact>
@@ -757,7 +757,7 @@ Public Class BuiltPagesTests
         Assert.Equal(New String() {"Bob Baker"}, rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"CustomersSearch", "bob"}})))
     End Sub
 
-    ' Issue 50: a Show Table page of a Visual Basic application whose panel has the WHERE clause
+    ' A Show Table page of a Visual Basic application whose panel has the WHERE clause
     ' City is equal to Oslo, as the Query step's dialog writes it and the wizard's Finish binds it,
     ' lists only the row it selects.
     <Fact>
@@ -771,7 +771,7 @@ Public Class BuiltPagesTests
         Assert.DoesNotContain("Bob Baker", html)
     End Sub
 
-    ' Issue 50: a Show Table page whose panel the Order By step sorts by Name descending lists its
+    ' A Show Table page whose panel the Order By step sorts by Name descending lists its
     ' rows in that order, also a page at a time after a page size of "1.0" (a whole number its
     ' validator lets through).
     <Fact>
@@ -783,7 +783,7 @@ Public Class BuiltPagesTests
         Assert.DoesNotContain("Alice Archer", html)
     End Sub
 
-    ' Issue 50: on a Visual Basic application's ShowCustomersTable of 12 rows, a Show Table panel
+    ' On a Visual Basic application's ShowCustomersTable of 12 rows, a Show Table panel
     ' added by File › New › Panel and given Customers by the Panel Wizard shows its first 10 rows;
     ' its own page size box and Next show its next page, the first panel's rows staying.
     <Fact>
@@ -809,7 +809,7 @@ Public Class BuiltPagesTests
         definition.PrintToFile(cbf)
     End Sub
 
-    ' Issue 53: a Show Record page of a Visual Basic application with Orders included on the
+    ' A Show Record page of a Visual Basic application with Orders included on the
     ' Record Panel Wizard's Master-Detail step shows the record's orders only.
     <Fact>
     Public Sub ShowRecordWithAMasterDetailPanelShowsOnlyTheRecordsOrders()
@@ -827,7 +827,7 @@ Public Class BuiltPagesTests
         Assert.DoesNotContain("30.25", html)
     End Sub
 
-    ' Issue 51: a Show Table page with a filter on City above its rows and City's label a sort
+    ' A Show Table page with a filter on City above its rows and City's label a sort
     ' link, bound as the Table Panel Wizard's Finish binds them (PanelBinder), offers the cities;
     ' Oslo chosen shows only Alice's row, and the link clicked orders the rows by City.
     <Fact>
@@ -850,7 +850,7 @@ Public Class BuiltPagesTests
         Assert.Equal(New String() {"Bob Baker", "Alice Archer"}, rows(Post("ShowCustomersTable.aspx", New Specialized.NameValueCollection() From {{"__EVENTTARGET", "CityLabel"}})))
     End Sub
 
-    ' Issue 51: a Show Table page of a Visual Basic application whose Table Panel Wizard's Totals
+    ' A Show Table page of a Visual Basic application whose Table Panel Wizard's Totals
     ' step ticks a Grand Total on Amount shows the sum of all its rows under the words Grand Total.
     <Fact>
     Public Sub ShowTableWithAGrandTotalShowsTheSumOfAllRows()
@@ -926,7 +926,7 @@ Public Class BuiltPagesTests
         Assert.DoesNotContain("vbnc", answer)
     End Sub
 
-    ' Issue 33: Tools > Application Security Wizard on a Visual Basic application with a table of
+    ' Tools > Application Security Wizard on a Visual Basic application with a table of
     ' users (admin/secret) gives the Customers page to signed-in users; its Sign In page signs
     ' admin in against the table and returns to that page, a wrong password signs no one in, and
     ' its Sign Out page signs out.
@@ -1020,7 +1020,7 @@ Public Class BuiltPagesTests
         Assert.Equal("Oslo", Query("SELECT City FROM " & _database & ".Customers WHERE CustomerID = 1"))
     End Sub
 
-    ' Issue 53: Databases > New Custom Query CustOrd on Customers and Orders (all six fields, the
+    ' Databases > New Custom Query CustOrd on Customers and Orders (all six fields, the
     ' join found), and a Show Table page on it (CustOrd chosen in File > New > Page's Table list,
     ' which offers it): the built page lists the query's joined rows.
     <Fact>
@@ -1070,7 +1070,7 @@ Public Class BuiltPagesTests
         End Using
     End Sub
 
-    ' Issue 52: a Visual Basic Show Table page on whose panel the Table Panel Wizard's Buttons step
+    ' A Visual Basic Show Table page on whose panel the Table Panel Wizard's Buttons step
     ' ticked Edit, Delete and Export: Edit opens the Edit Record page of the row ticked in its row's
     ' check box, Delete removes the row ticked, Export answers with the rows as CSV.
     <Fact>
@@ -1099,7 +1099,7 @@ Public Class BuiltPagesTests
         _form.miFile_Save.PerformClick()
     End Sub
 
-    ' Issues 56 and 59: an Edit Table page whose Buttons step ticked Add, posted as a browser posts
+    ' An Edit Table page whose Buttons step ticked Add, posted as a browser posts
     ' what each answer shows: Add, the new row filled in and Bob's City changed, Add again (what was
     ' typed stays), the second new row filled in, Save and Save again: the table holds each new row
     ' once and Bob's new City.
@@ -1115,7 +1115,7 @@ Public Class BuiltPagesTests
         Assert.Equal(1L, Query("SELECT COUNT(*) FROM " & _database & ".Customers WHERE Name = 'Eva' AND City = 'Alta'"))
     End Sub
 
-    ' Issue 34: the server Run has started serves the application as last built: a page added in
+    ' The server Run has started serves the application as last built: a page added in
     ' a folder of its own and built while it runs answers at the next request.
     <Fact>
     Public Sub APageBuiltWhileTheServerRunsAnswersAtTheNextRequest()

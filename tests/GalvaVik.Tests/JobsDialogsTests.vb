@@ -99,7 +99,7 @@ Public Class JobsDialogsTests
         Assert.False(DesignerSettings.Current.OverrideReadOnly)
     End Sub
 
-    ' Issue 32: Build > Source Control opens on the stored choice.
+    ' Build > Source Control opens on the stored choice.
     <Fact>
     Public Sub SourceControlOpensOnTheStoredChoice()
         DesignerSettings.Current.OverrideReadOnly = False

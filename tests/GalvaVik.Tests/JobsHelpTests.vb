@@ -177,7 +177,7 @@ Public Class JobsHelpTests
         End Try
     End Sub
 
-    ' Issue 26: Generate Deployment Installer on a new application of the wizard's default
+    ' Generate Deployment Installer on a new application of the wizard's default
     ' framework (2.0): its project file (from the project template) gives the application's own
     ' deployment solution the project's GUID, and the installer projects go into the chosen folder.
     <Fact>

@@ -373,7 +373,7 @@ Public Class JobsPageTests
         Assert.True(IO.File.Exists(IO.Path.Combine(_app, "Orders", "OrdersTable.xml")))
     End Sub
 
-    ' Issue 46: the Show Table page File > New > Page (and the Application Wizard) builds has its
+    ' The Show Table page File > New > Page (and the Application Wizard) builds has its
     ' Pagination on the theme's Pagination layout, linked to TableRows and moving its pages, and
     ' TableRows its default page size.
     <Fact>
@@ -409,7 +409,7 @@ Public Class JobsPageTests
         Return IO.Path.Combine(_app, table, page.DestinationLayoutPageName & ".html")
     End Function
 
-    ' Issue 44: a page the Application Wizard writes, opened from the Application Explorer on the
+    ' A page the Application Wizard writes, opened from the Application Explorer on the
     ' Design tab, is handed to the browser with every item of its layout, past the page style's
     ' single GEN:CONTROL tags (PageHeader, Menu ...).
     <Fact>
@@ -453,7 +453,7 @@ Public Class JobsPageTests
         Assert.Contains("</tr><GEN:TABLE NAME=""TableRows""><tr>", html)
     End Sub
 
-    ' Issue 62: a layout ending in one character after its last tag (a single line feed) keeps
+    ' A layout ending in one character after its last tag (a single line feed) keeps
     ' it when the Design tab saves the page.
     <Fact>
     Public Sub DesignTabSaveKeepsTheLastCharacterAfterTheLastTag()
@@ -468,7 +468,7 @@ Public Class JobsPageTests
         Assert.EndsWith(">" & vbLf, html)
     End Sub
 
-    ' Issue 38: the panel chosen in Page Panels after an HTML-tab save is the one Edit > Delete
+    ' The panel chosen in Page Panels after an HTML-tab save is the one Edit > Delete
     ' takes off, also when it was chosen before the save (the reloaded page editor had selected
     ' PageHeader while the pane kept its old choice).
     <Fact>
@@ -489,7 +489,7 @@ Public Class JobsPageTests
         Assert.DoesNotContain("Pagination", html)
     End Sub
 
-    ' Issue 43: Page Panels › Panel Wizard… from a right click on a table panel in the pane opens
+    ' Page Panels › Panel Wizard… from a right click on a table panel in the pane opens
     ' the Table Panel Wizard (the page builder's dialog hosting TableWizard) on that panel's record.
     <Fact>
     Public Sub PanelWizardItemOpensTheTablePanelWizardOnTheChosenPanel()
@@ -510,7 +510,7 @@ Public Class JobsPageTests
         Assert.Equal("TableRows", record.Name)
     End Sub
 
-    ' Issue 43: on a page of the application's database, Page Panels › Panel Wizard… on its table
+    ' On a page of the application's database, Page Panels › Panel Wizard… on its table
     ' panel showing Amount, with OrderID and CustomerID added after it on the Fields step, Finish
     ' and Save, leaves the page's saved component definition binding the Orders fields to the
     ' panel and its saved layout holding their labels and values in that order, column by column.
@@ -546,7 +546,7 @@ Public Class JobsPageTests
         Assert.Equal("AmountLabel OrderIDLabel CustomerIDLabel Amount OrderID CustomerID", tags)
     End Sub
 
-    ' Issue 43: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable opens with its
+    ' Page Panels › Panel Wizard… on the table panel of ShowCustomersTable opens with its
     ' table chosen and its fields listed in the panel's order; City taken off on the Fields step,
     ' Finish and Save take City's value and its column label off the saved page.
     <Fact>
@@ -576,7 +576,7 @@ Public Class JobsPageTests
         Assert.DoesNotContain("CityLabel", html)
     End Sub
 
-    ' Issue 53: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, the custom
+    ' Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, the custom
     ' query CustOrd (Customers + Orders) swapped in for Customers on the Tables step, on to the
     ' Fields step, Finish and Save bind the panel and its fields to the query.
     <Fact>
@@ -614,7 +614,7 @@ Public Class JobsPageTests
         Assert.Equal("TableRows", binding.GetCompositor("Orders_Amount").GetAttribute("InsideControl"))
     End Sub
 
-    ' Issue 43: on the panel wizard's Buttons step, ticking a button asks once whether the panel may
+    ' On the panel wizard's Buttons step, ticking a button asks once whether the panel may
     ' be rebuilt for it and, answered Yes, keeps the tick.
     <Fact>
     Public Sub PanelWizardButtonsStepKeepsATickedButtonOnceItsRebuildIsAllowed()
@@ -653,7 +653,7 @@ Public Class JobsPageTests
         Assert.Equal(New String() {"Rebuild Panel"}, questions)
     End Sub
 
-    ' Issue 43: Page Panels › Panel Wizard… on the record panel of EditCustomersRecord shows the
+    ' Page Panels › Panel Wizard… on the record panel of EditCustomersRecord shows the
     ' page's Save button ticked on its Buttons step; Finish and Save keep it on the page.
     <Fact>
     Public Sub PanelWizardButtonsStepShowsThePanelsSaveButtonTicked()
@@ -663,7 +663,7 @@ Public Class JobsPageTests
         Assert.Contains("Name=""SaveButton""", IO.File.ReadAllText(IO.Path.ChangeExtension(layout, ".xml")))
     End Sub
 
-    ' Issue 43: on EditCustomersTable, whose Save button stands under its table panel, the Table
+    ' On EditCustomersTable, whose Save button stands under its table panel, the Table
     ' Panel Wizard's Buttons step shows Save ticked.
     <Fact>
     Public Sub TablePanelWizardButtonsStepShowsTheTablesSaveButtonTicked()
@@ -673,7 +673,7 @@ Public Class JobsPageTests
         Assert.True(ticked)
     End Sub
 
-    ' Issue 43: on EditCustomersRecord, Save unticked on the panel wizard's Buttons step, Finish and
+    ' On EditCustomersRecord, Save unticked on the panel wizard's Buttons step, Finish and
     ' Save take the Save button's tag and compositor off the page.
     <Fact>
     Public Sub PanelWizardFinishTakesAnUntickedButtonOffThePage()
@@ -684,7 +684,7 @@ Public Class JobsPageTests
         Assert.Contains("NAME=""City""", IO.File.ReadAllText(layout))
     End Sub
 
-    ' Issue 53: on ShowCustomersRecord, the Record Panel Wizard's Master-Detail step with Orders
+    ' On ShowCustomersRecord, the Record Panel Wizard's Master-Detail step with Orders
     ' (CustomerID) included, Finish and Save add a table panel of Orders under the record, bound
     ' to it through the relation's key; taken off there again, Finish and Save remove it.
     <Fact>
@@ -731,7 +731,7 @@ Public Class JobsPageTests
                              End Sub)
     End Sub
 
-    ' Issue 52: on EditCustomersRecord, Cancel ticked on the panel wizard's Buttons step (its
+    ' On EditCustomersRecord, Cancel ticked on the panel wizard's Buttons step (its
     ' rebuild allowed), Finish and Save put the Cancel button's tag and compositor on the page.
     <Fact>
     Public Sub PanelWizardFinishPutsATickedButtonOnThePage()
@@ -782,7 +782,7 @@ Public Class JobsPageTests
         Return layout
     End Function
 
-    ' Issue 43: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable: the Search
+    ' Page Panels › Panel Wizard… on the table panel of ShowCustomersTable: the Search
     ' step offers the panel's fields, and with Name chosen there (kept on Next and Back) Finish
     ' gives the panel's record a search of its table on Name.
     <Fact>
@@ -823,7 +823,7 @@ Public Class JobsPageTests
         Assert.Equal("TableRows", binding.GetCompositor(search.Name).GetPassthroughAttribute("SearchArea-Consumers"))
     End Sub
 
-    ' Issue 50: Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, opened again
+    ' Page Panels › Panel Wizard… on the table panel of ShowCustomersTable, opened again
     ' after its Finish gave the panel a search on Name "contains" and the sort order Name descending
     ' and Save, shows both on its Search and Order By steps; Finish with no change and Save keep the
     ' sort order (DataReaderSortBy) and the panel's WHERE clause.
@@ -867,7 +867,7 @@ Public Class JobsPageTests
         Assert.Contains("<Field>[Customers].[City]</Field>", IO.File.ReadAllText(file))
     End Sub
 
-    ' Issue 51: on EditCustomersTable, Filter ticked on City and Sort on Name on the Filters step,
+    ' On EditCustomersTable, Filter ticked on City and Sort on Name on the Filters step,
     ' Finish and Save put the filter's tag above the panel's rows, its compositor filtering the
     ' panel on City, and make Name's label a sort link of the panel.
     <Fact>
@@ -902,7 +902,7 @@ Public Class JobsPageTests
         Assert.Equal(New String() {"Label", "FieldSort", "Label"}, {"CustomerIDLabel", "NameLabel", "CityLabel"}.Select(Function(n) binding.GetCompositor(n).GetAttribute("Type")))
     End Sub
 
-    ' Issue 43: on ShowCustomersTable with a Show Table panel added by File › New › Panel, Page
+    ' On ShowCustomersTable with a Show Table panel added by File › New › Panel, Page
     ' Panels › Panel Wizard… on its TableRows1, with table Orders added and Finish, leaves the
     ' page's component definition binding the Orders fields to that panel.
     <Fact>
@@ -922,11 +922,11 @@ Public Class JobsPageTests
             Assert.Equal("TableRows1", binding.GetCompositor(field(0)).GetAttribute("InsideControl"))
             Assert.Equal("%ISD_DEFAULT%Orders%" & field(1), binding.GetCompositorPassthroughAttribute(field(0) & "Label", "Text"))
         Next
-        ' Issue 50: its Title1 has its compositor.
+        ' Its Title1 has its compositor.
         Assert.Equal("Literal", binding.GetCompositor("Title1").GetAttribute("Type"))
     End Sub
 
-    ' Issue 50: File › New › Panel's Show Table panel on a page with no table or record panel gets
+    ' File › New › Panel's Show Table panel on a page with no table or record panel gets
     ' its title and the Pagination compositors, the Pagination moving the panel's rows.
     <Fact>
     Public Sub NewTablePanelGetsItsTitleAndPagination()
@@ -969,7 +969,7 @@ Public Class JobsPageTests
         CType(wizard.Controls.Find("next", True)(0), Button).PerformClick()
     End Sub
 
-    ' Issue 43, File > New > Page with "Launch the panel wizard" ticked: once the page is written,
+    ' File > New > Page with "Launch the panel wizard" ticked: once the page is written,
     ' the panel wizard opens on its panel, the Table Panel Wizard on the page's table panel, not
     ' the Add Panel Wizard; its Cancel leaves the page as written.
     <Fact>
@@ -1015,7 +1015,7 @@ Public Class JobsPageTests
         Assert.Equal(written, IO.File.ReadAllText(layout))
     End Sub
 
-    ' Issue 43: the Table Panel Wizard's window holds its steps: every step's name in the
+    ' The Table Panel Wizard's window holds its steps: every step's name in the
     ' breadcrumb strip, left of the logo, and every control of its Database Servers step (the
     ' server types, the connection and help texts, the Add buttons) inside the step.
     <Fact>

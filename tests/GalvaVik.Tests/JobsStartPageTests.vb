@@ -8,8 +8,8 @@ Imports GalvaVik.DesignerUI.Main
 Public Class JobsStartPageTests
 
     ' The recent link shows the application opened last at once, with the Start tab still in front as
-    ' the Application Wizard leaves it (issue 38), and leads to its folder; the next lists the one
-    ' opened before, as File > Recent Applications does (issue 32).
+    ' the Application Wizard leaves it, and leads to its folder; the next lists the one
+    ' opened before, as File > Recent Applications does.
     <Fact>
     Public Sub RecentLinkNamesTheApplicationJustOpened()
         Dim app As String = Path.Combine(Path.GetTempPath(), "gvsp_" & Guid.NewGuid().ToString("N").Substring(0, 10))
