@@ -216,7 +216,7 @@ Partial Friend Class BuildProgressForm
         GalvaVik.DesignerUI.WebBrowserUtils.RunTroubleShootingWizard()
     End Sub
 
-#Region " BUG #2100 NEW Designer Bug-18250 IF F4 pressed to cancel the build "
+#Region " IF F4 pressed to cancel the build "
     ''' <summary>
     ''' Key events go to the control with focus, so the form and each focusable control are listed
     ''' here.

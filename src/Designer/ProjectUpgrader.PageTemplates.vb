@@ -659,7 +659,7 @@ Partial Friend Class ProjectUpgrader
 
                 If htmlComponent IsNot Nothing AndAlso File.Exists(htmlComponent) Then
                     If DeferWrites Then
-                        'Bug 54173 ,No need of check out the xml files.  Instead trac the count of 
+                        'No need of check out the xml files.  Instead trac the count of 
                         'components for which we run in to this method (number of missing attributes).
                         If Not GalvaVik.DesignerUI.Editing.MigrationHelpers.CheckIfSaveSuccess(htmlComponent, False, False, "saved") Then
                             PendingFiles.Add(htmlComponent)

@@ -907,7 +907,6 @@ Namespace DesignerUI
                     ' the directory may not exist yet.
                     If Not TypeOf CurrentStep Is ApplicationIntroStep Then
                         Dim processing As Boolean = False
-                        'Bug fix 1554. 
                         If TypeOf CurrentStep Is ApplicationInfoStep Then
                             processing = CType(CurrentStep, ApplicationInfoStep).IsEditMode
                         End If

@@ -260,15 +260,15 @@ Partial Public Class CustomizationWizard
             Dim step_ As BaseStep = GetCurrentStep()
             Dim ce As New CancelEventArgs
             step_.OnValidateStep(ce)
-            If ce.Cancel Then 'IS-1365
+            If ce.Cancel Then
                 ' Exit Sub inside Try still runs Finally, so the saved cursor is restored.
                 Exit Sub
             End If
 
-            'CR 11930 - are they trying to insert into a linked table?
+            'Are they trying to insert into a linked table?
             If _parameterSubsitutionStep.CheckIfTableIsLinked Then
                 If Not _parameterSubsitutionStep.DatabaseTableFieldGroup1.DatabaseGroupTableField.IsSelectedTableLinked Then
-                    'CR 11930 - link the table quietly
+                    'Link the table quietly
                     Dim RichListItem As RichListItem
                     RichListItem = _parameterSubsitutionStep.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem
                     Dim newlyLinkedTable As Boolean = _parameterSubsitutionStep.DatabaseTableFieldGroup1.DatabaseGroupTableField.LinkSelectedTable(True)
@@ -309,7 +309,7 @@ Partial Public Class CustomizationWizard
             productionMode = InsertCustomizationsIntoSafeCode(primarySubstitutionVarName)
 
             If productionMode AndAlso Not IsNothing(Me.GetCustomizedFileName) AndAlso Me.GetCustomizedFileName <> "" Then
-                Dim obj As CodeParser = CodeManager.GetParsedFile(GetCustomizedFileName, True) 'Dec27,07: IS-367
+                Dim obj As CodeParser = CodeManager.GetParsedFile(GetCustomizedFileName, True)
 
                 ' The description file is removed on both finish and cancel.
                 If Not _customizationSelectionStep Is Nothing AndAlso File.Exists(Me._customizationSelectionStep.DescriptionFilePath) Then
@@ -332,7 +332,6 @@ Partial Public Class CustomizationWizard
     Private Function InsertCustomizationsIntoSafeCode(Optional ByVal primarySubstitutionVarName As String = "") As Boolean
         MainForm.Instance.objPagePropertiesTabControl.RefreshCodeCustomizationsTab()
 
-        'JULY10,08 QA IS-741
         Dim currentCodeFragment As CodeFragment
         Dim safeCodeBehindFilePath As String = Nothing
         ' The name is cleared up front and set only after every fragment succeeded. A failed

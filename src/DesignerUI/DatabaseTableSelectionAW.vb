@@ -427,7 +427,6 @@ Partial Public Class DatabaseTableSelectionAW
         ExpandCustomQuery = expandCustomQry
 
         'In case of custom query filters, we do not emit the custom query node in selection tree.
-        'See {BZG-18241} for more details.
         HideCustomQueryNode = hideQueryNode
 
         'Try to capture selected tables before making changes to the underlying schema.

@@ -458,7 +458,6 @@ Partial Public Class PageBuilderBaseWizard
 				End If
 
 				' set the foreign key name for the tw.Record
-				' bug: 9391
 				If PageBuilderWizardDialog.Instance.CurrentWizardType <> PageBuilderWizardDialog.WizardType.CustomQuery Then
 					' Keep the record's foreign key pointing at the renamed virtual key. The match
 					' ignores case.

@@ -567,7 +567,7 @@ ByVal selectedTablesMap As Hashtable) As Boolean
 
     If Not success Then
       Try
-        ' For bug 12586 clear scanned dbs also so they do not contain partial model information
+        ' Clear scanned dbs also so they do not contain partial model information
         ' forcing a rescan of the full model. This gives a consistent environment.
         Dim defaultConnections() As BaseClasses.Configuration.DatabaseConnection = appWizardForm.DefaultConnections
         appWizardForm.SchemaMgr.ClearScannedTables()

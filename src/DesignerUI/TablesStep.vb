@@ -184,7 +184,6 @@ Namespace DesignerUI
             Dim connectionName As String = PageBuilderWizardDialog.Instance.CurrentDBConnection.ConnectionName
             If args.Action = TablesSelectionEventsArgs.ChangeAction.Add Then
 
-                'Fix Bug 5299
                 If Me.CurrentWizardDialog.CurrentWizardType <> PageBuilderWizardDialog.WizardType.CustomQuery Then
                     ' When adding a field forces the panel to be rebuilt, the user must agree, and
                     ' declining cancels the add. The question is skipped in the custom query
@@ -392,7 +391,6 @@ Namespace DesignerUI
                 If Not Me.CurrentWizardDialog.CurrentWizardType = PageBuilderWizardDialog.WizardType.CustomQuery Then
                     If CurrentWizardDialog.DBTables.Count > 0 Then
                         CurrentWizard.NextEnabled = True
-                        'PageBuilder Bug 5706
                         'Checking fields selected. Only if the fields are selected
                         'then the finish button is enabled. 
                         If CurrentWizardDialog.DBTables.Count = 1 Then
@@ -420,7 +418,7 @@ Namespace DesignerUI
                     End If
                 End If
 
-                ' Fix NDS Bug 5325:
+                ' Fix:
                 ' PageBuilder is not regenerating the query for additional FK link.
                 If Not PageBuilderWizardDialog.Instance.QueryDef Is Nothing Then
                     If Not CurrentWizardDialog.DBTables.Count = 2 Then
@@ -472,7 +470,7 @@ Namespace DesignerUI
                     ' In edit mode, a single table with no column definitions must leave Finish
                     ' off.
                     If IsEditMode AndAlso CurrentWizardDialog.ColumnDefs.Count < 1 Then
-                        'Bug 4497: handled the case for edit mode
+                        'Handled the case for edit mode
                         'else join to sql db will cause finish button disabled if no column
                         CurrentWizard.NextEnabled = True
                         CurrentWizard.FinishEnabled = False
@@ -480,7 +478,6 @@ Namespace DesignerUI
                     End If
 
                     If Not Me.CurrentWizardDialog.CurrentWizardType = PageBuilderWizardDialog.WizardType.CustomQuery Then
-                        'PageBuilder Bug 5706
                         'Checking fields selected. Only if the fields are selected
                         'then the finish button is enabled. 
                         'If user unselected the previous field selection, disable finish button

@@ -132,7 +132,6 @@ Partial Friend Class MainForm
     End Sub
 
     ' Initialize some code the binder to do some lazy loading stuff
-    ' See Ticket 76665
     Private Sub PreLoadBinder()
         ' A throwaway node pointing at a shared HTML file in the application path. It gives the
         ' wizard a real source to load without touching the open application.

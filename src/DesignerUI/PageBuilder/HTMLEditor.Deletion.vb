@@ -388,7 +388,7 @@ Partial Public Class HTMLEditor
                     deletedItem.Delete()
                 Next
 
-                'Bug #6074: Currently this function is called before we modify the page
+                'Currently this function is called before we modify the page
                 'so we can't really keep track of which tags we are deleting very well.
                 'Instead we re-calculate the indices to use based off our current page
                 'and set the item to select right here:
@@ -675,7 +675,7 @@ Partial Public Class HTMLEditor
                         If tagItem.AreAllNestableChildrenSelectedOrEmpty() Then
                             tagItem.DeleteAllChildren()
                         End If
-                        'Bug #5870: autodelete row/column code will only delete the parent row if all its children
+                        'Autodelete row/column code will only delete the parent row if all its children
                         ' are deleted and empty.  So, we need to manually change auto-delete variable to force the row/column to be
                         ' deleted along with its parent and children regardless of whether its empty or not.
                         Dim saveAutoDeleteSetting As HTMLEditor.DeleteEmptyStatus

@@ -633,7 +633,6 @@ Namespace DesignerUI.PageBuilder
                Exit Sub
             End If
 
-            ' Fix for bug SI06450
             Dim aboveTableFilter As FilterInfo = Nothing
             Dim index As Integer = 0
             Do

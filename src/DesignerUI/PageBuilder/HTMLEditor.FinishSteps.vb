@@ -356,7 +356,7 @@ Partial Public Class HTMLEditor
 			numberOfColumns = DetermineNumberOfFieldValueColumns([record], parentTable)
 
 			' At least one column is always used, even when none can be determined from the table.
-			If numberOfColumns < 1 Then numberOfColumns = 1   ' Fix bug 0372
+			If numberOfColumns < 1 Then numberOfColumns = 1
 
             '*****************************************************'
             errorInfo.Action = "matching up field values"
