@@ -1231,9 +1231,7 @@ Partial Friend Class CompositorHelper
 
         ValidateCompositorName(compositorName, component)
 
-        Dim type As String = component.GetCompositorAttribute(compositorName, "Type")
-
-        Return type
+        Return component.GetCompositorAttribute(compositorName, "Type")
 
     End Function
 

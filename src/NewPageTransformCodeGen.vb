@@ -728,8 +728,7 @@ Public Class NewPageTransformCodeGen
 
     Public Function GetString(ByVal input As String) As String
         ' input must not be Nothing.
-        Dim result As String = input.ToString()
-        Return result
+        Return input.ToString()
     End Function
 
     Public Function IsRecordPanel(ByVal panelType As String) As Boolean
@@ -1019,8 +1018,7 @@ Public Class NewPageTransformCodeGen
         End If
         Dim i, Length As Integer
         If Me.ProcessedPanelList.Contains(StringUtils.InvariantUCase(panelName)) Then
-            Dim processedPanel As PanelControl = CType(Me.ProcessedPanelList.Item(StringUtils.InvariantUCase(panelName)), PanelControl)
-            Return processedPanel
+            Return CType(Me.ProcessedPanelList.Item(StringUtils.InvariantUCase(panelName)), PanelControl)
         End If
         Length = Me.PageDef.Panels.Length
         For i = 0 To Length - 1

@@ -559,9 +559,7 @@ Friend Class ApplicationProjectBuilder
 
         Dim stop_ As Integer = newProjectFile.IndexOf(GuidClose, strt, StringComparison.InvariantCulture)
 
-        Dim projectGuid As String = newProjectFile.Substring(strt, stop_ - strt)
-
-        Return projectGuid
+        Return newProjectFile.Substring(strt, stop_ - strt)
     End Function
 
     ''' <summary>
@@ -574,9 +572,7 @@ Friend Class ApplicationProjectBuilder
 
         strt = newProjectFile.IndexOf(ProductVersionPlaceholder, StringComparison.InvariantCulture)
         stop_ = strt + ProductVersionPlaceholder.Length
-        Dim productString As String = newProjectFile.Substring(strt, stop_ - strt)
-
-        Return productString
+        Return newProjectFile.Substring(strt, stop_ - strt)
     End Function
 
     ''' <summary>
@@ -589,9 +585,7 @@ Friend Class ApplicationProjectBuilder
 
         strt = newProjectFile.IndexOf(SchemaVersionPlaceholder, StringComparison.InvariantCulture)
         stop_ = strt + SchemaVersionPlaceholder.Length
-        Dim schemaString As String = newProjectFile.Substring(strt, stop_ - strt)
-
-        Return schemaString
+        Return newProjectFile.Substring(strt, stop_ - strt)
     End Function
 
     ''' <summary>

@@ -222,9 +222,7 @@ Namespace Designer
                 templateFilePath = templateRelativeFilePath
             End If
 
-            Dim template As ButtonActionCatalog = GetTemplate(templateFilePath, theme)
-
-            Return template
+            Return GetTemplate(templateFilePath, theme)
         End Function
 
         Friend Shared Function GetThemeTemplateFile(ByVal templateFilePath As String) As ButtonActionCatalog
@@ -232,9 +230,7 @@ Namespace Designer
                 Throw New InvalidOperationException("The the template [" & templateFilePath & "] file does not exist.")
             End If
 
-            Dim template As ButtonActionCatalog = GetTemplate(templateFilePath, CStr(AppInfoSettings.Current.GetOptionValue("Theme", Nothing)))
-
-            Return template
+            Return GetTemplate(templateFilePath, CStr(AppInfoSettings.Current.GetOptionValue("Theme", Nothing)))
         End Function
 
         Friend Shared Function GetThemeIndex() As SortedList
@@ -287,9 +283,7 @@ Namespace Designer
             ' removal is case-sensitive and applies anywhere in the name.
             Dim pageName As String = pathParts(pathParts.Length - 1).Replace(".xml", "")
 
-            Dim definitionPath As String = FindPageDefinitionPath(pageName, removePageName)
-
-            Return definitionPath
+            Return FindPageDefinitionPath(pageName, removePageName)
         End Function
 
         Friend Shared Function FindPageDefinitionPath(ByVal pageName As String, ByVal removePageName As Boolean) As String

@@ -216,8 +216,7 @@ Partial Friend NotInheritable Class DesignerCache
 	End Function
 
 	Private Shared Function CreateResourceManager(ByVal resxFilePath As String, ByVal projectPath As String) As ResourceManager
-		Dim resourceManager As ResourceManager = BaseClasses.Resources.ResxResourceManager.Create(resxFilePath, projectPath, Nothing)
-		Return resourceManager
+		Return BaseClasses.Resources.ResxResourceManager.Create(resxFilePath, projectPath, Nothing)
 	End Function
 
 	Private Shared Function LoadResourceManager(ByVal resxFilePath As String, ByVal projectPath As String) As ResourceManager

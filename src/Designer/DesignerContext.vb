@@ -259,9 +259,7 @@ Namespace Designer
         ''' CleanupTroubleshootingFiles append file and folder names to it.
         ''' </summary>
         Friend Shared Function GetProjectFileName() As String
-            Dim strNewFileName As String = DesignerUtilities.GetProjectTemplatePath(GetCodeLanguage(), ApplicationProjectBuilder.GetProjectFileFormat())
-
-            Return strNewFileName
+            Return DesignerUtilities.GetProjectTemplatePath(GetCodeLanguage(), ApplicationProjectBuilder.GetProjectFileFormat())
         End Function
 
         ''' <summary>
@@ -959,8 +957,7 @@ Namespace Designer
         End Function
 
         Friend Shared Function GetSetLanguagePagePath() As String
-            Dim languagePagePath As String = SharedUtils.GetApplicationDirectory() & "\Language\SetLanguagePage.xml"
-            Return languagePagePath
+            Return SharedUtils.GetApplicationDirectory() & "\Language\SetLanguagePage.xml"
         End Function
 
         ''' <summary>
@@ -1104,13 +1101,11 @@ Namespace Designer
         End Function
 
         Private Shared Function GetWebFormFilePath() As String
-            Dim returnValue As String = SharedUtils.GetApplicationPath(GenerateDirectory, GetWebFormFileName())
-            Return returnValue
+            Return SharedUtils.GetApplicationPath(GenerateDirectory, GetWebFormFileName())
         End Function
 
         Private Shared Function GetUserControlFilePath() As String
-            Dim controlLayoutName As String = SharedUtils.GetApplicationPath(GenerateDirectory, GetUserControlFileName())
-            Return controlLayoutName
+            Return SharedUtils.GetApplicationPath(GenerateDirectory, GetUserControlFileName())
         End Function
 
         ''' <summary>
@@ -1151,8 +1146,7 @@ Namespace Designer
         ''' code extension.
         ''' </summary>
         Private Shared Function GetControlsCodeFileName() As String
-            Dim fileName As String = ComponentName & ".Controls." & DesignerUtilities.GetCodeLanguageExtension(SelectedCodeLanguage)
-            Return fileName
+            Return ComponentName & ".Controls." & DesignerUtilities.GetCodeLanguageExtension(SelectedCodeLanguage)
         End Function
 
 #End Region
@@ -2182,8 +2176,7 @@ Namespace Designer
 
             Dim start As Integer = "Style".Length
             Dim [end] As Integer = firstFoundFile.Name.IndexOf(".", StringComparison.InvariantCulture)
-            Dim themeName As String = firstFoundFile.Name.Substring(start, [end] - start)
-            Return themeName
+            Return firstFoundFile.Name.Substring(start, [end] - start)
         End Function
 
 #End Region

@@ -406,8 +406,7 @@ Namespace Designer
 
             If Not IsNothing(itm) Then
                 Try
-                    Dim answer As Boolean = Boolean.Parse(itm.Value)
-                    Return answer
+                    Return Boolean.Parse(itm.Value)
                 Catch
                     Return value
                 End Try
@@ -425,8 +424,7 @@ Namespace Designer
 
             If Not IsNothing(itm) Then
                 Try
-                    Dim answer As DateTime = DateTime.ParseExact(itm.Value, "u", System.Globalization.CultureInfo.InvariantCulture, DateTimeStyles.None)
-                    Return answer
+                    Return DateTime.ParseExact(itm.Value, "u", System.Globalization.CultureInfo.InvariantCulture, DateTimeStyles.None)
                 Catch
                     Return value
                 End Try

@@ -1067,8 +1067,7 @@ Partial Friend Class DesignerUtilities
         Dim strFileExtension As String = GetCodeLanguageExtension(language)
         ' The enum value formats as its name, so a VS2008 VB project gives "<code
         ' path>\ProjectTemplates\VS2008\vb".
-        Dim ProjectTemplatePath As String = String.Format("{0}\ProjectTemplates\{1}\{2}", SharedUtils.GetCodePath(), ProjectFormat, strFileExtension)
-        Return ProjectTemplatePath
+        Return String.Format("{0}\ProjectTemplates\{1}\{2}", SharedUtils.GetCodePath(), ProjectFormat, strFileExtension)
 
     End Function
 
@@ -1080,8 +1079,7 @@ Partial Friend Class DesignerUtilities
 
         strFilename = GetDeploymentFolderName()
         ' Same layout as GetProjectTemplatePath, with "deployment" as the last folder.
-        Dim ProjectTemplatePath As String = String.Format("{0}\ProjectTemplates\{1}\{2}", SharedUtils.GetCodePath(), UserFileFormatIs, strFilename)
-        Return ProjectTemplatePath
+        Return String.Format("{0}\ProjectTemplates\{1}\{2}", SharedUtils.GetCodePath(), UserFileFormatIs, strFilename)
 
     End Function
 

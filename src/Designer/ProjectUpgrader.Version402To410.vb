@@ -873,8 +873,7 @@ Partial Friend Class ProjectUpgrader
     Dim content As String = SharedUtils.GetFileContent(xmlFile)
     ' With checkPageType False, any .html with a sibling .xml qualifies.
     If checkPageType Then
-      Dim isPage As Boolean = IsPageType("Page", content)
-      Return isPage
+      Return IsPageType("Page", content)
     End If
     Return True
   End Function

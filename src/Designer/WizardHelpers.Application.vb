@@ -391,9 +391,7 @@ Partial Friend Class WizardHelpers
         ' Every {TABLE_NAME} occurrence is replaced. Any failure, including a helpText of Nothing,
         ' falls back to MyPage.
         Try
-            Dim pageClassName As String = helpText.Replace("{TABLE_NAME}", NameFormatter.GetClassName(tableName))
-
-            Return pageClassName
+            Return helpText.Replace("{TABLE_NAME}", NameFormatter.GetClassName(tableName))
         Catch caught As Exception
             Return "MyPage"
         End Try
@@ -520,9 +518,7 @@ Partial Friend Class WizardHelpers
             Return imgName
         End If
 
-        Dim relUrl As String = DesignerUtilities.GetDesignerUrl("Design Themes/Menus", imgName)
-
-        Return relUrl
+        Return DesignerUtilities.GetDesignerUrl("Design Themes/Menus", imgName)
     End Function
 
     Friend Shared Function BuildTablePropertiesList(ByVal tableDefinition As Schema.TableDefinition2, ByVal buttonActions As ButtonActionCatalog, ByVal columnInfo As Schema.ColumnInfo, ByVal addDefaults As Boolean, ByVal dataCache As Schema.ApplicationDataCache) As TablePropertiesList

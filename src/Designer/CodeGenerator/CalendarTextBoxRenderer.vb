@@ -94,8 +94,7 @@ Namespace Designer.CodeGenerator
                 End If
                 If Len(tableName) > 0 Then
                     Dim provider As TableDefinitionLoader = Me.GetTableProvider()
-                    Dim ctd As BaseClasses.Data.TableDefinition = provider.GetTableDefinition(tableName)
-                    Return ctd
+                    Return provider.GetTableDefinition(tableName)
                 End If
             Catch
             End Try

@@ -259,8 +259,7 @@ Namespace Designer.CodeGenerator
                 End If
                 Return firstCompName
             ElseIf pathNameComponentsList.Count = 1 Then
-                Dim firstCompName As String = CStr(pathNameComponentsList(0))
-                Return firstCompName
+                Return CStr(pathNameComponentsList(0))
             End If
 
             Return Nothing
@@ -307,18 +306,15 @@ Namespace Designer.CodeGenerator
         End Function
 
         Friend Overridable Function GetGeneratedFileName() As String
-            Dim componentSafeClassName As String = GeneratedFileHelper.InvariantLCaseFirstLetter(Me.GetFullyResolvedComponentPathName())
-            Return componentSafeClassName
+            Return GeneratedFileHelper.InvariantLCaseFirstLetter(Me.GetFullyResolvedComponentPathName())
         End Function
 
         Friend Overridable Function GetBaseName() As String
-            Dim componentRepeaterName As String = Me.GetFullyResolvedComponentPathName()
-            Return componentRepeaterName
+            Return Me.GetFullyResolvedComponentPathName()
         End Function
 
         Friend Overridable Function GetInterfaceName() As String
-            Dim componentRepeaterInterfaceName As String = "I" + Me.GetBaseName()
-            Return componentRepeaterInterfaceName
+            Return "I" + Me.GetBaseName()
         End Function
 
         Friend Overridable Function GetControlDirective() As String

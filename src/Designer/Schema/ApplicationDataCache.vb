@@ -372,8 +372,7 @@ Namespace Designer.Schema
 		''' -1 and Substring throws.
 		''' </summary>
 		Friend Shared Function ExtractSchema(ByVal tableHash As String) As String
-			Dim databaseOwner As String = tableHash.Substring(1, tableHash.IndexOf("].[") - 1)
-			Return databaseOwner
+			Return tableHash.Substring(1, tableHash.IndexOf("].[") - 1)
 		End Function
 
 		''' <summary>
@@ -382,13 +381,11 @@ Namespace Designer.Schema
 		''' </summary>
 		Friend Shared Function ExtractObjectName(ByVal tableHash As String) As String
 			Dim stmp As String = tableHash.Substring(tableHash.IndexOf("].[") + 3)
-			Dim databaseTable As String = stmp.Substring(0, stmp.Length - 1)
-			Return databaseTable
+			Return stmp.Substring(0, stmp.Length - 1)
 		End Function
 
 		Friend Shared Function ExtractOwner(ByVal columnHash As String) As String
-			Dim databaseOwner As String = columnHash.Substring(1, columnHash.IndexOf("].[") - 1)
-			Return databaseOwner
+			Return columnHash.Substring(1, columnHash.IndexOf("].[") - 1)
 		End Function
 
 		''' <summary>
