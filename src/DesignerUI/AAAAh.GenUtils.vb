@@ -476,8 +476,7 @@ Namespace DesignerUI
 
 										Dim cagItem As ComponentDefinitions.ComponentAttributeGroup = menuItemCDF.GetCompositor(hiliteSettingsNameProperty)
 										If Not IsNothing(cagItem) Then
-											Dim displayText As String = cagItem.GetPropertyString("Button-Text", False)
-											Return displayText
+											Return cagItem.GetPropertyString("Button-Text", False)
 										End If
 									End If
 

@@ -15,9 +15,7 @@ Namespace DesignerUI
         ''' </summary>
         Private Function GetMasterPageFileNames() As ArrayList
             Dim projFiles As New DatabaseConnectionManager(SharedUtils.GetApplicationDirectory(), DatabaseConnectionManager.RetrievalType.ByDirectory)
-            Dim masterpageNames As ArrayList = projFiles.GetFileNames()
-
-            Return masterpageNames
+            Return projFiles.GetFileNames()
         End Function
 
         ''' <summary>

@@ -8,8 +8,7 @@ Public Class BinderUIUtils
     Public Shared Function ConvertFullPathToLayoutRelativePath(ByVal fullPath As String) As String
         Dim appWizard As BindingWizard = BindingWizard.Instance
         Dim directoryName As String = New System.IO.FileInfo(appWizard.FullLayoutPath).Directory.FullName
-        Dim relativePath As String = BaseClasses.Utils.FileUtils.GetRelativePathFromFullPath(directoryName, fullPath)
-        Return relativePath
+        Return BaseClasses.Utils.FileUtils.GetRelativePathFromFullPath(directoryName, fullPath)
     End Function
 
     ''' <summary>
@@ -19,8 +18,7 @@ Public Class BinderUIUtils
         Dim appWizard As BindingWizard = BindingWizard.Instance
         Dim genFile As String = GalvaVik.Designer.FileManager.GetGenFilePath(appWizard.FullLayoutPath)
         Dim dir As String = New System.IO.FileInfo(genFile).Directory.FullName
-        Dim relativePath As String = BaseClasses.Utils.FileUtils.GetRelativePathFromFullPath(dir, fullPath)
-        Return relativePath
+        Return BaseClasses.Utils.FileUtils.GetRelativePathFromFullPath(dir, fullPath)
     End Function
 End Class
 End Namespace

@@ -156,8 +156,7 @@ Namespace DesignerUI
             doc.Load(configFilePath)
             If Not IsNothing(doc) Then
                 Dim sc_operationNode As String = "/CodeTelescope/operation"
-                Dim typeNode As XmlNode = doc.SelectSingleNode(sc_operationNode)
-                Return typeNode
+                Return doc.SelectSingleNode(sc_operationNode)
             End If
             Return Nothing
         End Function

@@ -163,8 +163,7 @@ Partial Friend Class CustomizationWizard
     End Sub
 
     Private Function GetEmptyObject() As Object
-        Dim result As Object = Nothing
-        Return result
+        Return Nothing
     End Function
 
     ''' <summary>

@@ -1076,8 +1076,7 @@ Partial Public Class CustomizationWizard
                 Dim method As CodeParser.MethodInfo = CType(sectionMethods.Item(methodName2), CodeParser.MethodInfo)
                 If BaseClasses.Utils.StringUtils.InvariantUCase(method.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(methodName)) Then
                     insertionPosition = method.innerBlock.StartPosition
-                    Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                    Return res
+                    Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                 End If
             Next
 
@@ -1095,16 +1094,14 @@ Partial Public Class CustomizationWizard
                         For Each method In classInfo.Methods
                             If BaseClasses.Utils.StringUtils.InvariantUCase(method.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(methodName)) Then
                                 insertionPosition = method.innerBlock.StartPosition
-                                Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                                Return res
+                                Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                             End If
                         Next
                     End If
                 Next
 
             Else
-                Dim res As Boolean = parser.InsertCodeAtMethodBeginning(className, methodName, code, True, False, True, True)
-                Return res
+                Return parser.InsertCodeAtMethodBeginning(className, methodName, code, True, False, True, True)
             End If
         End If
         MessageBox.Show(methodName & " method is not found in section 1 region in " & parser.FilePath, "Unable to Insert", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1123,8 +1120,7 @@ Partial Public Class CustomizationWizard
                 Dim method As CodeParser.MethodInfo = CType(sectionMethods.Item(methodName2), CodeParser.MethodInfo)
                 If BaseClasses.Utils.StringUtils.InvariantUCase(method.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(methodName)) Then
                     insertionPosition = method.innerBlock.EndPosition
-                    Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                    Return res
+                    Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                 End If
             Next
         Else
@@ -1144,8 +1140,7 @@ Partial Public Class CustomizationWizard
                         For Each method In classInfo.Methods
                             If BaseClasses.Utils.StringUtils.InvariantUCase(method.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(methodName)) Then
                                 insertionPosition = method.innerBlock.EndPosition
-                                Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                                Return res
+                                Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                             End If
                         Next
                     End If
@@ -1153,8 +1148,7 @@ Partial Public Class CustomizationWizard
 
             Else
 
-                Dim res As Boolean = parser.InsertCodeAtMethodEnd(className, methodName, code, True, False, True, True)
-                Return res
+                Return parser.InsertCodeAtMethodEnd(className, methodName, code, True, False, True, True)
             End If
 
         End If
@@ -1177,8 +1171,7 @@ Partial Public Class CustomizationWizard
                     ' For pages, the "class beginning" is the start of the Section 1 region, not
                     ' the start of the class declaration.
                     insertionPosition = region.innerBlock.StartPosition
-                    Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                    Return res
+                    Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                 End If
             Next
         Else
@@ -1190,13 +1183,11 @@ Partial Public Class CustomizationWizard
                     Dim classInfo As CodeParser.ClassInfo = CType(sectionClasses.Item(classNamee), CodeParser.ClassInfo)
                     If BaseClasses.Utils.StringUtils.InvariantUCase(classInfo.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(className)) Then
                         insertionPosition = classInfo.innerBlock.StartPosition
-                        Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                        Return res
+                        Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                     End If
                 Next
             Else
-                Dim res As Boolean = parser.InsertCodeAtClassBeginning(className, code, True, False, True, True)
-                Return res
+                Return parser.InsertCodeAtClassBeginning(className, code, True, False, True, True)
             End If
         End If
         MessageBox.Show(className & " class is not found in Section 1 region in " & parser.FilePath, "Unable to Insert", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1232,8 +1223,7 @@ Partial Public Class CustomizationWizard
                     ' For pages, the "class end" is the end of the Section 1 region, so new
                     ' members land inside that region.
                     insertionPosition = region.innerBlock.EndPosition
-                    Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                    Return res
+                    Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                 End If
             Next
         Else
@@ -1246,13 +1236,11 @@ Partial Public Class CustomizationWizard
                     Dim classInfo As CodeParser.ClassInfo = CType(sectionClasses.Item(classNamee), CodeParser.ClassInfo)
                     If BaseClasses.Utils.StringUtils.InvariantUCase(classInfo.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(className)) Then
                         insertionPosition = classInfo.innerBlock.EndPosition
-                        Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                        Return res
+                        Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                     End If
                 Next
             Else
-                Dim res As Boolean = parser.InsertCodeAtClassEnd(className, code, True, False, True, True)
-                Return res
+                Return parser.InsertCodeAtClassEnd(className, code, True, False, True, True)
             End If
         End If
         MessageBox.Show(className & " class is not found in Section 1 region in " & parser.FilePath, "Unable to Insert", MessageBoxButtons.OK, MessageBoxIcon.Warning)

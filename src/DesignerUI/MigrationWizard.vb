@@ -175,9 +175,7 @@ Partial Friend Class MigrationWizard
 
         Me.OnCancelClicked(Nothing)
 
-        Dim result As Object = Nothing
-
-        Return result
+        Return Nothing
     End Function
 
     Protected Overrides Sub OnHelpClicked(ByVal e As EventArgs)

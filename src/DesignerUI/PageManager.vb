@@ -330,8 +330,7 @@ Partial Friend Class PageManager
         If StringUtils.InvariantUCase(pagePath).EndsWith(StringUtils.InvariantUCase(".html")) Then
             Return pagePath
         End If
-        Dim htmlPath As String = PageFileOperations.GetLayoutFilePath(pagePath)
-        Return htmlPath
+        Return PageFileOperations.GetLayoutFilePath(pagePath)
     End Function
 
     Private Shared Function GetViewFilePath(ByVal htmlPath As String) As String

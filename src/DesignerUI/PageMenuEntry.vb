@@ -87,8 +87,7 @@ Namespace DesignerUI
     ''' </summary>
     Friend ReadOnly Property IsHidden() As Boolean
       Get
-        Dim result As Boolean = False
-        Return result
+        Return False
       End Get
     End Property
 

@@ -113,15 +113,13 @@ Namespace DesignerUI
 
         Private ReadOnly Property HasSecurityProvider() As Boolean
             Get
-                Dim result As Boolean = DesignerContext.HasSecurityProviderSetting()
-                Return result
+                Return DesignerContext.HasSecurityProviderSetting()
             End Get
         End Property
 
         Private ReadOnly Property HasRolesTable() As Boolean
             Get
-                Dim result As Boolean = DesignerContext.HasRolesTableOption(DesignerContext.GetApplicationShortName())
-                Return result
+                Return DesignerContext.HasRolesTableOption(DesignerContext.GetApplicationShortName())
             End Get
         End Property
 

@@ -710,8 +710,7 @@ Namespace DesignerUI
         End Function
 
         Friend Function FindNodeByName(ByVal databasesNode As TypedTreeNode, ByVal databaseName As String) As TypedTreeNode
-            Dim tmp As TypedTreeNode = CType(databasesNode.FindNodeByKey(databaseName, False), TypedTreeNode)
-            Return tmp
+            Return CType(databasesNode.FindNodeByKey(databaseName, False), TypedTreeNode)
         End Function
 
 #End Region

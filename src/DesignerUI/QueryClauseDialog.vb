@@ -242,8 +242,7 @@ Namespace DesignerUI
                 If (BaseClasses.Utils.StringUtils.InvariantLCase(key) = BaseClasses.Utils.StringUtils.InvariantLCase(tableNameConstant)) Then
 
                     ' Get the value (Alias).
-                    Dim aliasName As String = CStr(query.TableAliases()(tableNameConstant))
-                    Return aliasName
+                    Return CStr(query.TableAliases()(tableNameConstant))
                 End If
 
             Next key

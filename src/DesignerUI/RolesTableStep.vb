@@ -143,8 +143,7 @@ Partial Public Class RolesTableStep
             Else
                 Dim dbRichListItem As RichListItem = CType(Me.tblDBGroup.cmbDatabase.SelectedItem, RichListItem)
                 ' Info of a database item holds its DatabaseConnection.
-                Dim dbConn As BaseClasses.Configuration.DatabaseConnection = CType(dbRichListItem.Info, BaseClasses.Configuration.DatabaseConnection)
-                Return dbConn
+                Return CType(dbRichListItem.Info, BaseClasses.Configuration.DatabaseConnection)
             End If
         End Get
         Set(ByVal Value As BaseClasses.Configuration.DatabaseConnection)

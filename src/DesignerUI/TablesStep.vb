@@ -1034,10 +1034,7 @@ Namespace DesignerUI
             ' so the dialog's full template path is converted first.
             Dim themeRelativeTemplateName As String = BaseClasses.Utils.FileUtils.GetRelativePathFromFullPath(designThemesRoot, templateName)
             Dim templateVar As PanelTemplate = DesignTemplateHelper.GetThemeTemplate(themeRelativeTemplateName)
-            Dim propslist As TablePropertiesList = AppWizardUtils.GetDefaultTableProps(defFile, templateVar, Nothing, True, False, CurrentWizardDialog.SchemaManager)
-
-
-            Return propslist
+            Return AppWizardUtils.GetDefaultTableProps(defFile, templateVar, Nothing, True, False, CurrentWizardDialog.SchemaManager)
         End Function
 
     End Class

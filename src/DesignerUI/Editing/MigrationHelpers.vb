@@ -594,8 +594,7 @@ Partial Class MigrationHelpers
             ' the stored text.
             xmlReader.XmlResolver = Nothing
             Dim ser As System.Xml.Serialization.XmlSerializer = New XmlSerializer(GetType(PageDefinition))
-            Dim definition As PageDefinition = CType(ser.Deserialize(xmlReader), PageDefinition)
-            Return definition
+            Return CType(ser.Deserialize(xmlReader), PageDefinition)
         Catch ex As Exception
             ' Any failure, including malformed XML, gives Nothing, the same as a missing
             ' definition, so callers cannot tell the two apart.

@@ -255,8 +255,7 @@ Namespace DesignerUI.PageBuilder
                 ' "First" means first in Hashtable enumeration, not in the document. The tag name
                 ' comparison is case-sensitive here.
                 If item.IsStartTag AndAlso item.IsHTML AndAlso item.TagName = tagName Then
-                    Dim htmlItem As HTMLItem = CType(item, HTMLItem)
-                    Return htmlItem
+                    Return CType(item, HTMLItem)
                 End If
             End While
             Return Nothing
