@@ -515,7 +515,7 @@ Public NotInheritable Class CacheUtils
                 ' cache item may be null but do not try to cache because some file is being written even after 10 trials.
                 If NewFileChangeTime = LastFileChangeTime AndAlso LastFileChangeTime.Ticks < startTime.Ticks Then
                     ' Confirm that the file is not effectively written again before reading of the file ended.
-                    CacheFile(CacheKey, CType(cachedItem, String), filePath)
+                    CacheFile(CacheKey, cachedItem, filePath)
 
                     ' If some one decides to write file when we are caching the file we need to check it again and remove from cache if not valid.
                     If LastFileChangeTime <> System.IO.File.GetLastWriteTime(filePath) Then

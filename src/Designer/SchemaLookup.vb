@@ -230,7 +230,7 @@ Namespace Designer
                         oracleConn.Close()
 
                     Else
-                        Dim connectionString As String = DirectCast(dbConnection, BaseClasses.Configuration.DatabaseConnection).ToOleDBConnectionString()
+                        Dim connectionString As String = dbConnection.ToOleDBConnectionString()
                         Dim connection As OleDb.OleDbConnection = New OleDb.OleDbConnection(connectionString)
 
                         connection.Open()

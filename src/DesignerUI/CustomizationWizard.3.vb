@@ -1333,7 +1333,7 @@ Partial Public Class CustomizationWizard
                                 tableDefinition = GetTableDefinition(subsituteInfo.TableName)
                                 cachedTableDefinitions.Add(subsituteInfo.TableName, tableDefinition)
                             End If
-                            ReplaceText = DesignerContext.GetColumnFormatForTable(CType(tableDefinition, BaseClasses.Data.TableDefinition), subsituteInfo.SubstitutionValue)
+                            ReplaceText = DesignerContext.GetColumnFormatForTable(tableDefinition, subsituteInfo.SubstitutionValue)
 
                             'Note - variables can be a "TABLE" or a "FIELD"
                         ElseIf StringUtils.InvariantUCase(key).IndexOf(StringUtils.InvariantUCase("TABLE")) >= 0 Then

@@ -151,9 +151,9 @@ Partial Public Class PageBuilderBaseWizard
 				If StringUtils.InvariantLCase(tName) <> StringUtils.InvariantLCase(wizard.QueryName) Then
 					dbtableName = CStr(wizard.QueryDef.GetAllTableAliases()(tName))
 					' get table definition for the table in the query definition
-					tableDef = GetTableDefinition(CStr(dbtableName), wizard.CurrentDBConnection.ConnectionName)
+					tableDef = GetTableDefinition(dbtableName, wizard.CurrentDBConnection.ConnectionName)
 					' create a new DbTable object out of the table definition
-					dbtable = New DatabaseTable(tableDef.Connection.DatabaseServer, tableDef.Connection.DatabaseName, tName, CStr(dbtableName), tableDef.Type)
+					dbtable = New DatabaseTable(tableDef.Connection.DatabaseServer, tableDef.Connection.DatabaseName, tName, dbtableName, tableDef.Type)
 					wizard.AddTableName(dbtable.TableAlias, dbtable)
 				End If
 			Next

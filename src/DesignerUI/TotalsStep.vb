@@ -348,7 +348,7 @@ Partial Public Class TotalsStep
             ' Rows for virtual tables show only the field name.
             Me.IsVirtualTable = (colDef.TableDef.Type = GalvaVik.Designer.Definition.TABLETYPES.VIRTUAL)
             'set width to fit the field rows panel
-            Me.Width = Me._totalsStep.pnlFieldRows.Width - CType(Me._totalsStep._startingX, Integer)
+            Me.Width = Me._totalsStep.pnlFieldRows.Width - Me._totalsStep._startingX
 
             ' The row fills the panel width minus the left margin; with the designer's 360-pixel
             ' panel that is 350.

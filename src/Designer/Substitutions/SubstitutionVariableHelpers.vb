@@ -56,7 +56,7 @@ Namespace Designer.Substitutions
         End If
       Next
 
-      Return CType(subsVariablesList, Hashtable)
+      Return subsVariablesList
 
     End Function
 

@@ -379,7 +379,7 @@ Namespace DesignerUI.CustomConfig
                     'Not interesting
                 Else
                     lstSubstitutions.Items.Add(New ListItem(substitution.NameParam, substitution.NameParam))
-                    CType(_currentCustomConfig, CodeCustomization).NumUserSubs += 1
+                    _currentCustomConfig.NumUserSubs += 1
                 End If
             Next
 

@@ -386,7 +386,7 @@ Partial Friend Class QueryWhereClauseEditor
         If connection Is Nothing AndAlso PageBuilderWizardDialog.Instance IsNot Nothing Then
             connection = PageBuilderWizardDialog.Instance.CurrentDBConnection
         End If
-        Dim definition As GalvaVik.Designer.SchemaManagement.XmlTableDefinition = PageBuilderBaseWizardStep.GetLinkedOrUnlinkedTableDef(CStr(table.Value), connection)
+        Dim definition As GalvaVik.Designer.SchemaManagement.XmlTableDefinition = PageBuilderBaseWizardStep.GetLinkedOrUnlinkedTableDef(table.Value, connection)
         If definition Is Nothing Then
             Return
         End If

@@ -124,14 +124,14 @@ Partial Public Class HTMLEditor
     Private ReadOnly Property ScrollLeft() As Integer
         Get
             If IsNothing(_browser) Then Return 0
-            Return CInt(_browser.ScrollLeft)
+            Return _browser.ScrollLeft
         End Get
     End Property
 
     Private ReadOnly Property ScrollTop() As Integer
         Get
             If IsNothing(_browser) Then Return 0
-            Return CInt(_browser.ScrollTop)
+            Return _browser.ScrollTop
         End Get
     End Property
 
@@ -678,7 +678,7 @@ Partial Public Class HTMLEditor
         Dim currentItem As BaseItem
         For Each genItem In dynamicTags
 
-            currentItem = CType(genItem, BaseItem)
+            currentItem = genItem
             If currentItem.TagName = "GEN:FIELDVALUE" AndAlso nearestTable Is currentItem.FindNearestTable Then
                 lastFieldValue = currentItem
             End If
@@ -702,7 +702,7 @@ Partial Public Class HTMLEditor
         Dim currentItem As BaseItem
         For Each genItem In dynamicTags
 
-            currentItem = CType(genItem, BaseItem)
+            currentItem = genItem
             If currentItem.TagName = "GEN:FIELDFILTER" OrElse _
                currentItem.TagName = "GEN:DATEFILTER" Then
                 If nearestTable Is currentItem.FindNearestTable Then
@@ -735,7 +735,7 @@ Partial Public Class HTMLEditor
 
         For Each genItem In dynamicTags
 
-            currentItem = CType(genItem, BaseItem)
+            currentItem = genItem
             If currentItem.TagName = "GEN:FIELDSTATISTIC" Then
                 genHTMLItem = CType(currentItem, HTMLItem)
                 If genHTMLItem.RecordPanelID = record.Item.RecordPanelID AndAlso _
@@ -767,7 +767,7 @@ Partial Public Class HTMLEditor
         Dim genHTMLItem As HTMLItem
         For Each genItem In dynamicTags
 
-            currentItem = CType(genItem, BaseItem)
+            currentItem = genItem
             If currentItem.TagName = "GEN:FIELDSTATISTIC" Then
                 genHTMLItem = CType(currentItem, HTMLItem)
                 If genHTMLItem.RecordPanelID = record.Item.RecordPanelID AndAlso _
@@ -800,7 +800,7 @@ Partial Public Class HTMLEditor
 
         For Each genItem In dynamicTags
 
-            currentItem = CType(genItem, BaseItem)
+            currentItem = genItem
             If currentItem.TagName = "GEN:TEXT" Then
                 ' A tag with no NAME, or without a Text passthrough, keeps an empty label, so an
                 ' empty goal text matches such tags.

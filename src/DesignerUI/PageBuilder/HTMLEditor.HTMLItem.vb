@@ -54,7 +54,7 @@ Namespace DesignerUI.PageBuilder
             For i = Me.TagName.Length To cca.Length - 1
               cc = CType(cca.GetValue(i), Char)
               ccBlank = " "c
-              If (cc <= CType(ccBlank, Char) OrElse cc = ">"c) Then
+              If (cc <= ccBlank OrElse cc = ">"c) Then
                 Exit For
               End If
             Next

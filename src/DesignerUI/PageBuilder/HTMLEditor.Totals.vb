@@ -705,7 +705,7 @@ Namespace DesignerUI.PageBuilder
                     If cbfID = "" Then Continue For
 
                     'only check fieldLabel within the same table.                 
-                    If CType(item, BaseItem).FindNearestTable Is CType(filterItem, BaseItem).FindNearestTable Then
+                    If item.FindNearestTable Is filterItem.FindNearestTable Then
                         attrGroup = PagePropertiesPageUtils.GetCompositor(Me.ComponentBinding, cbfID)
                         If IsNothing(attrGroup) Then Continue For
 
