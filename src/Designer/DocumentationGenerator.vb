@@ -94,7 +94,7 @@ Public Class DocumentationGenerator
 
 			parserOptions.Files = fileNames.ToArray(GetType(System.String))
 
-			' fix for NDoc-342: Doc : VB constants are missing in Class library for VB projects 
+			' fix for NDoc: VB constants are missing in Class library for VB projects 
 			parserOptions.SourceEncoding = System.Text.Encoding.UTF8
 
 			' Assembly file

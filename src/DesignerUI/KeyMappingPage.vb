@@ -183,7 +183,7 @@ Namespace DesignerUI
         ''' "Category" gives "categories" and "Class" gives "classes".
         ''' </summary>
         Friend Shared Function Pluralize(ByVal tableName As String) As String
-            'SCR 27027 - Cleanup trailig spaces from Multi Table input
+            'Cleanup trailig spaces from Multi Table input
             Dim replacedTableName As String = tableName.Trim
             tableName = replacedTableName
 

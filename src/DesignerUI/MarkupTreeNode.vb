@@ -103,7 +103,7 @@ Friend Class MarkupTreeNode
         While enumer.MoveNext
             de = enumer.Current
 
-            '  fix 3590 by adding a second backslash to each backslash.
+            '  Adds a second backslash to each backslash.
             markup &= de.Key & "=""" & CStr(de.Value).Replace("\", "\\") & """" & " "
         End While
 

@@ -690,7 +690,6 @@ Partial Public Class PageBuilderBaseWizard
 				PageBuilderWizardDialog.Instance.Record.ForeignKeyName = Nothing
 				PageBuilderWizardDialog.Instance.Record.ParentRecord = Nothing
 			End If
-			'30 Sep 2004: fix for 9661 and 9695
 			rec.TableDefinition = PageBuilderWizardDialog.Instance.TableDefinition
 
 			Dim errorMessage As String = ""
