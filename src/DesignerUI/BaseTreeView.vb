@@ -86,7 +86,7 @@ Namespace DesignerUI
             If Not folder.Exists Then Return
             For Each subFolder As DirectoryInfo In folder.GetDirectories()
                 If (subFolder.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) <> 0 OrElse Not ShowsFolder(subFolder) Then Continue For
-                Dim folderNode As TypedTreeNode = node.CreateChildNode(subFolder.Name, 5, 5, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active, True)
+                Dim folderNode As TypedTreeNode = node.CreateChildNode(subFolder.Name, ProjectTreeView.TreeImage.folder_gif, ProjectTreeView.TreeImage.folder_gif, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active, True)
                 folderNode.Tag = subFolder.FullName
                 SetCheckState(folderNode, GetCheckState(folderNode))
                 AddFolderNodes(folderNode)
@@ -109,18 +109,18 @@ Namespace DesignerUI
         ''' </summary>
         Friend Shared Function FileNodeType(ByVal fileName As String, ByRef image As Integer) As TypedTreeNode.TreeNodeType
             Select Case Path.GetExtension(fileName).ToLowerInvariant()
-                Case ".aspx" : image = 11 : Return TypedTreeNode.TreeNodeType.Aspx
-                Case ".ascx" : image = 14 : Return TypedTreeNode.TreeNodeType.Ascx
-                Case ".html", ".htm" : image = 1 : Return TypedTreeNode.TreeNodeType.Html
-                Case ".vb" : image = 16 : Return TypedTreeNode.TreeNodeType.VisualBasicClass
-                Case ".cs" : image = 17 : Return TypedTreeNode.TreeNodeType.CSharpClass
-                Case ".sql" : image = 18 : Return TypedTreeNode.TreeNodeType.Sql
-                Case ".gif", ".jpg", ".jpeg", ".png", ".bmp", ".ico" : image = 19 : Return TypedTreeNode.TreeNodeType.Image
-                Case ".config" : image = 20 : Return TypedTreeNode.TreeNodeType.Config
-                Case ".css" : image = 21 : Return TypedTreeNode.TreeNodeType.StyleSheet
-                Case ".doc", ".docx" : image = 29 : Return TypedTreeNode.TreeNodeType.Word
-                Case ".sitemap" : image = 30 : Return TypedTreeNode.TreeNodeType.Sitemap
-                Case Else : image = 22 : Return TypedTreeNode.TreeNodeType.Generic
+                Case ".aspx" : image = ProjectTreeView.TreeImage.aspx_gif : Return TypedTreeNode.TreeNodeType.Aspx
+                Case ".ascx" : image = ProjectTreeView.TreeImage.AscxIcon : Return TypedTreeNode.TreeNodeType.Ascx
+                Case ".html", ".htm" : image = ProjectTreeView.TreeImage.HtmlIcon : Return TypedTreeNode.TreeNodeType.Html
+                Case ".vb" : image = ProjectTreeView.TreeImage.VbIcon : Return TypedTreeNode.TreeNodeType.VisualBasicClass
+                Case ".cs" : image = ProjectTreeView.TreeImage.CsIcon : Return TypedTreeNode.TreeNodeType.CSharpClass
+                Case ".sql" : image = ProjectTreeView.TreeImage.sql_gif : Return TypedTreeNode.TreeNodeType.Sql
+                Case ".gif", ".jpg", ".jpeg", ".png", ".bmp", ".ico" : image = ProjectTreeView.TreeImage.image_gif : Return TypedTreeNode.TreeNodeType.Image
+                Case ".config" : image = ProjectTreeView.TreeImage.config_gif : Return TypedTreeNode.TreeNodeType.Config
+                Case ".css" : image = ProjectTreeView.TreeImage.css_gif : Return TypedTreeNode.TreeNodeType.StyleSheet
+                Case ".doc", ".docx" : image = ProjectTreeView.TreeImage.word_gif : Return TypedTreeNode.TreeNodeType.Word
+                Case ".sitemap" : image = ProjectTreeView.TreeImage.sitemap_gif : Return TypedTreeNode.TreeNodeType.Sitemap
+                Case Else : image = ProjectTreeView.TreeImage.blank_gif : Return TypedTreeNode.TreeNodeType.Generic
             End Select
         End Function
 

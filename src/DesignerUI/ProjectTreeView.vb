@@ -578,9 +578,9 @@ Namespace DesignerUI
                     ' holds the full file path.
                     If File.Exists(filePath) Then
                         If AppInfoSettings.Current.GetCodeLanguageFromString() = CodeLanguage.VB Then
-                            newNode = Me.AddNode(CType(childNode, TypedTreeNode), fileName, 16, 16, TypedTreeNode.TreeNodeType.VisualBasicCodeBehind, TypedTreeNode.TreeNodeStatusType.Active, False)
+                            newNode = Me.AddNode(CType(childNode, TypedTreeNode), fileName, TreeImage.VbIcon, TreeImage.VbIcon, TypedTreeNode.TreeNodeType.VisualBasicCodeBehind, TypedTreeNode.TreeNodeStatusType.Active, False)
                         Else
-                            newNode = Me.AddNode(CType(childNode, TypedTreeNode), fileName, 17, 17, TypedTreeNode.TreeNodeType.CSharpCodeBehind, TypedTreeNode.TreeNodeStatusType.Active, False)
+                            newNode = Me.AddNode(CType(childNode, TypedTreeNode), fileName, TreeImage.CsIcon, TreeImage.CsIcon, TypedTreeNode.TreeNodeType.CSharpCodeBehind, TypedTreeNode.TreeNodeStatusType.Active, False)
                         End If
                         newNode.Tag = filePath
                     End If
@@ -748,7 +748,7 @@ Namespace DesignerUI
             ' Tag keeps the bare connection name rather than the displayed text with its suffix,
             ' so code that reads Tag gets the name as configured.
             Dim tmpl As String = dbConnName + " (missing Web.config setting)"
-            tnode = Me.AddNode(databaseNode, tmpl, 2, 2, TypedTreeNode.TreeNodeType.DatabaseConnection, TypedTreeNode.TreeNodeStatusType.Active, False)
+            tnode = Me.AddNode(databaseNode, tmpl, TreeImage.database_gif, TreeImage.database_gif, TypedTreeNode.TreeNodeType.DatabaseConnection, TypedTreeNode.TreeNodeStatusType.Active, False)
             tnode.Tag = dbConnName
             tnode.ForeColor = System.Drawing.Color.Red
             Return tnode
@@ -854,7 +854,7 @@ Namespace DesignerUI
                         ' case-sensitive. At every depth, subfolders are loaded before the files
                         ' of their own level.
                         If p_nodename <> "obj" Then
-                            Dim nodeFolder As TypedTreeNode = AddNode(p_connectionNode, p_nodename, 5, 5, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active, False)
+                            Dim nodeFolder As TypedTreeNode = AddNode(p_connectionNode, p_nodename, TreeImage.folder_gif, TreeImage.folder_gif, TypedTreeNode.TreeNodeType.Folder, TypedTreeNode.TreeNodeStatusType.Active, False)
                             nodeFolder.Tag = dir
                             LoadCodeFolder(nodeFolder)
                         End If
@@ -871,9 +871,9 @@ Namespace DesignerUI
                         ' Only .vb and .cs files get nodes; every other file in the folder is left
                         ' out of the tree.
                         If node.EndsWith(".vb") Then
-                            newFile = AddNode(p_connectionNode, node, 16, 16, TypedTreeNode.TreeNodeType.VisualBasicClass, TypedTreeNode.TreeNodeStatusType.Active, False)
+                            newFile = AddNode(p_connectionNode, node, TreeImage.VbIcon, TreeImage.VbIcon, TypedTreeNode.TreeNodeType.VisualBasicClass, TypedTreeNode.TreeNodeStatusType.Active, False)
                         ElseIf node.EndsWith(".cs") Then
-                            newFile = AddNode(p_connectionNode, node, 17, 17, TypedTreeNode.TreeNodeType.CSharpClass, TypedTreeNode.TreeNodeStatusType.Active, False)
+                            newFile = AddNode(p_connectionNode, node, TreeImage.CsIcon, TreeImage.CsIcon, TypedTreeNode.TreeNodeType.CSharpClass, TypedTreeNode.TreeNodeStatusType.Active, False)
                         End If
 
                         If Not IsNothing(newFile) Then
