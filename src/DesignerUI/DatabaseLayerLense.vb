@@ -82,11 +82,11 @@ Public Class DatabaseLayerLense
                 Dim viewNode As TelescopeTreeNode = Nothing
                 Dim queryNode As TelescopeTreeNode = Nothing
                 ' For any other TypeOfServer value the display text stays empty.
-                If dbconn.TypeOfServer = 1 Then
+                If dbconn.TypeOfServer = DatabaseConnection.ServerType.MicrosoftSqlServer Then
                     dbToDisplay = dbconn.DatabaseName & " on " & dbconn.DatabaseServer
-                ElseIf dbconn.TypeOfServer = 4 Then
+                ElseIf dbconn.TypeOfServer = DatabaseConnection.ServerType.MicrosoftAccess Then
                     dbToDisplay = dbconn.DatabaseServer
-                ElseIf dbconn.TypeOfServer = 2 Then
+                ElseIf dbconn.TypeOfServer = DatabaseConnection.ServerType.OracleServer Then
                     dbToDisplay = dbconn.DatabaseName & " on " & dbconn.DatabaseServer
                 End If
                 ' Only the tree's root-level nodes are compared here, and connection nodes are
