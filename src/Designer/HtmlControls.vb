@@ -135,9 +135,9 @@ Friend Class HtmlControls
     Friend Const ButtonActionField As String = "buttonAction"
 
     ''' <summary>
-    ''' Chr(34) supplies the double quotes around each attribute value.
+    ''' ControlChars.Quote supplies the double quotes around each attribute value.
     ''' </summary>
-    Friend Const TableOpenTag As String = "<TABLE BORDER=" & Chr(34) & "0" & Chr(34) & " CELLPADDING=" & Chr(34) & "0" & Chr(34) & " CELLSPACING=" & Chr(34) & "0" & Chr(34) & " WIDTH=" & Chr(34) & "100%" & Chr(34) & ">"
+    Friend Const TableOpenTag As String = "<TABLE BORDER=" & ControlChars.Quote & "0" & ControlChars.Quote & " CELLPADDING=" & ControlChars.Quote & "0" & ControlChars.Quote & " CELLSPACING=" & ControlChars.Quote & "0" & ControlChars.Quote & " WIDTH=" & ControlChars.Quote & "100%" & ControlChars.Quote & ">"
 
     Friend Const TableCloseTag As String = "</TABLE>"
 

@@ -428,7 +428,7 @@ Partial Public Class CustomizationSelectionStep
                 If _noCodeLabel Is Nothing Then _noCodeLabel = New System.Windows.Forms.Label
                 _noCodeLabel.Size = New System.Drawing.Size(500, 200)
                 _noCodeLabel.Text = "(This customization contains a description of how to " & _
-                                    Chr(13) & Chr(10) & _
+                                    ControlChars.Cr & ControlChars.Lf & _
                                     "effect the desired behavior, but no actual code.)"
                 _noCodeLabel.Location = New Point(40, 40)
                 tabpagePreview.Controls.Add(_noCodeLabel)
@@ -500,8 +500,8 @@ Partial Public Class CustomizationSelectionStep
             baseString = "file://" + System.Web.HttpUtility.HtmlEncode(originalFileInfo.DirectoryName.Replace("\", "/")) + "/dummy.html"
 
             Dim sr As System.IO.StreamWriter = New System.IO.StreamWriter(DescriptionFilePath)
-            sr.Write("<base HREF=""" + baseString & """>" & Chr(13) + Chr(10))
-            sr.Write(styleSheet & Chr(13) + Chr(10))
+            sr.Write("<base HREF=""" + baseString & """>" & ControlChars.Cr + ControlChars.Lf)
+            sr.Write(styleSheet & ControlChars.Cr + ControlChars.Lf)
             sr.Write(cc.Description)
             sr.Close()
             _webBrowser.Navigate("file:///" & DescriptionFilePath.Replace("\", "/"))

@@ -114,7 +114,7 @@ Partial Public Class QueryStep
              Me.CurrentWizardDialog.QueryDef.whereClauses.Count = 0) Then
             ' Jumping back to this step and cancelling keeps the user here to add a WHERE clause.
             CurrentWizard.JumpToStep(Me)
-            MessageBox.Show(Me, "This panel includes multiple database tables but has no ""join criteria"" linking them, so no data is likely to be returned." & Chr(13) & Chr(10) & "Please add a ""WHERE clause"" that relates the two tables.", "Missing ""join"" criteria", MessageBoxButtons.OK)
+            MessageBox.Show(Me, "This panel includes multiple database tables but has no ""join criteria"" linking them, so no data is likely to be returned." & ControlChars.Cr & ControlChars.Lf & "Please add a ""WHERE clause"" that relates the two tables.", "Missing ""join"" criteria", MessageBoxButtons.OK)
             e.Cancel = True
         End If
 

@@ -101,7 +101,7 @@ Namespace Designer.ComponentDefinitions
         End Function
 
         Public Overrides Function GetHashCode() As Integer
-            Return (m_Type & ChrW(0) & m_Name).GetHashCode()
+            Return (m_Type & ControlChars.NullChar & m_Name).GetHashCode()
         End Function
 
     End Class

@@ -529,7 +529,7 @@ Namespace DesignerUI.PageBuilder
 
                 'look for the attribute in the tag html that is only and only equal to it
                 'for instance, for Name=, it can not be FieldName="
-                Dim pattern As String = name.ToUpper(CultureInfo.InvariantCulture) & "=" & Chr(34)
+                Dim pattern As String = name.ToUpper(CultureInfo.InvariantCulture) & "=" & ControlChars.Quote
                 ' Invariant upper-casing keeps the string length, so indexes found in the
                 ' upper-cased copy are valid in _tagHTML. The first match after whitespace is
                 ' used, and only double-quoted values are found.
@@ -538,7 +538,7 @@ Namespace DesignerUI.PageBuilder
                     Return
                 End If
                 'look for the closing quote of the value
-                Dim endIndex As Integer = _tagHTML.ToUpper(CultureInfo.InvariantCulture).IndexOf(Chr(34), startIndex + pattern.Length)
+                Dim endIndex As Integer = _tagHTML.ToUpper(CultureInfo.InvariantCulture).IndexOf(ControlChars.Quote, startIndex + pattern.Length)
                 If endIndex < 0 Then
                     Return
                 End If
@@ -558,13 +558,13 @@ Namespace DesignerUI.PageBuilder
 
                 ' Me(name) runs first, so the attribute map is parsed before the tag text is searched.
                 Dim valueIsEmpty As Boolean = (Me(name) = "")
-                Dim pattern As String = name.ToUpper(CultureInfo.InvariantCulture) & "=" & Chr(34)
+                Dim pattern As String = name.ToUpper(CultureInfo.InvariantCulture) & "=" & ControlChars.Quote
                 Dim startIndex As Integer = FindAttributeIndex(pattern)
                 If valueIsEmpty AndAlso startIndex < 0 Then
                     'need to creat a new attribute
                     Dim index As Integer = _tagHTML.LastIndexOf(">")
                     If (index >= 0) Then
-                        _tagHTML = _tagHTML.Substring(0, index) & " " & name & "=" & Chr(34) & value & Chr(34) & ">"
+                        _tagHTML = _tagHTML.Substring(0, index) & " " & name & "=" & ControlChars.Quote & value & ControlChars.Quote & ">"
                         Me.IsDirty = True
                         If Not IsNothing(Me.ParentItem) Then
                             Me.ParentItem.IsDirty = True
@@ -580,13 +580,13 @@ Namespace DesignerUI.PageBuilder
                     Return
                 End If
                 'look for the closing quote of the value
-                Dim endIndex As Integer = _tagHTML.ToUpper(CultureInfo.InvariantCulture).IndexOf(Chr(34), startIndex + pattern.Length)
+                Dim endIndex As Integer = _tagHTML.ToUpper(CultureInfo.InvariantCulture).IndexOf(ControlChars.Quote, startIndex + pattern.Length)
                 If endIndex < 0 Then
                     Return
                 End If
 
                 'put the attribute with the new value
-                _tagHTML = _tagHTML.Substring(0, startIndex) & name & "=" & Chr(34) & value & _tagHTML.Substring(endIndex)
+                _tagHTML = _tagHTML.Substring(0, startIndex) & name & "=" & ControlChars.Quote & value & _tagHTML.Substring(endIndex)
                 ' The parent is marked dirty as well, so its cached preview is rebuilt along with
                 ' this one.
                 Me.IsDirty = True

@@ -475,10 +475,10 @@ Partial Public Class HTMLEditor
                 ' Only space, CR, LF, vertical tab and tab are dropped. Other whitespace
                 ' characters count as text.
                 temp = temp.Replace(" ", "")
-                temp = temp.Replace(Chr(13), "")
-                temp = temp.Replace(Chr(10), "")
-                temp = temp.Replace(Chr(11), "")
-                temp = temp.Replace(Chr(9), "")
+                temp = temp.Replace(ControlChars.Cr, "")
+                temp = temp.Replace(ControlChars.Lf, "")
+                temp = temp.Replace(ControlChars.VerticalTab, "")
+                temp = temp.Replace(ControlChars.Tab, "")
 
                 ' Remove &nbsp; also.  Actually it's a special character that we'll convert later.
                 If CBool(treatNbspAsWhitespace) = True Then

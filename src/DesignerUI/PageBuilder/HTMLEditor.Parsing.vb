@@ -67,7 +67,7 @@ Namespace DesignerUI.PageBuilder
                 ' the end of the buffer.
                 While SkipPastClosingBracket + 1 < _fileBufferArray.Length
                     Select Case _fileBufferArray.GetValue(SkipPastClosingBracket)
-                        Case Chr(34)
+                        Case ControlChars.Quote
                             If nestLevel = 0 AndAlso Not apostropheLevel Then
                                 quoteLevel = Not (quoteLevel)
                             End If
@@ -84,7 +84,7 @@ Namespace DesignerUI.PageBuilder
                             ' alt="a"> and parsing resumes at "b".
                             If nestLevel = 0 AndAlso backSlashPosition >= 0 Then
                                 SkipPastClosingBracket = backSlashPosition
-                                RemainderOfStartTag = Chr(34) & ">"
+                                RemainderOfStartTag = ControlChars.Quote & ">"
                                 SkipPastClosingDelimiter = 0
                                 Exit While
                             End If
