@@ -105,8 +105,8 @@ Namespace DesignerUI
           As Boolean
       Dim LinkedTableDefs() As XmlTableDefinition = ApplicationFunctions.GetLinkedTables(True)
       Dim BusinessLayerNode As System.Windows.Forms.TreeNode = New TelescopeShared.TelescopeTreeNode("Business Layer", NodeTypes.BusinessLayer, Nothing, Nothing)
-      BusinessLayerNode.ImageIndex = 29
-      BusinessLayerNode.SelectedImageIndex = 29
+      BusinessLayerNode.ImageIndex = NodeTreeBase.IconIndices.businessLayerIcon
+      BusinessLayerNode.SelectedImageIndex = NodeTreeBase.IconIndices.businessLayerIcon
       ' The root is attached to the tree first so that nodes added below it already have a
       ' TreeView when PopulateClassHierarchyForFile selects them.
       tree.Nodes.Add(BusinessLayerNode)
@@ -162,8 +162,8 @@ Namespace DesignerUI
                   Dim hasPrimaryKey As Boolean = ApplicationFunctions.HasPrimaryKey(CurrentTableName)
                   Node = New TelescopeShared.TelescopeTreeNode(CurrentTableName, NodeTypes.Folder, _
                                                                CurrentTableName, Nothing)
-                  Node.ImageIndex = 20
-                  Node.SelectedImageIndex = 20
+                  Node.ImageIndex = NodeTreeBase.IconIndices.folderIcon
+                  Node.SelectedImageIndex = NodeTreeBase.IconIndices.folderIcon
                   BusinessLayerNode.Nodes.Add(Node)
                   Node.Collapse()
                   '' We need to verify each DAClass exists or not. Look for 
@@ -182,8 +182,8 @@ Namespace DesignerUI
                   Dim hasPrimaryKey As Boolean = ApplicationFunctions.HasPrimaryKey(CurrentTableName)
                   Node = New TelescopeShared.TelescopeTreeNode(CurrentTableName, NodeTypes.Folder, _
                                                                CurrentTableName, Nothing)
-                  Node.ImageIndex = 20
-                  Node.SelectedImageIndex = 20
+                  Node.ImageIndex = NodeTreeBase.IconIndices.folderIcon
+                  Node.SelectedImageIndex = NodeTreeBase.IconIndices.folderIcon
                   BusinessLayerNode.Nodes.Add(Node)
                   Node.Collapse()
                   '' We need to verify each DAClass exists or not. Look for 
@@ -222,8 +222,8 @@ Namespace DesignerUI
               Dim hasPrimaryKey As Boolean = ApplicationFunctions.HasPrimaryKey(VirtualTableName)
               Node = New TelescopeShared.TelescopeTreeNode(VirtualTableName, NodeTypes.Folder, _
                                                            VirtualTableName, Nothing)
-              Node.ImageIndex = 20
-              Node.SelectedImageIndex = 20
+              Node.ImageIndex = NodeTreeBase.IconIndices.folderIcon
+              Node.SelectedImageIndex = NodeTreeBase.IconIndices.folderIcon
               BusinessLayerNode.Nodes.Add(Node)
               Node.Collapse()
               If hasPrimaryKey Then
@@ -347,7 +347,7 @@ Namespace DesignerUI
                                          actualType, _
                                          filePath, _
                                          Nothing)
-            Node.ImageIndex = 1
+            Node.ImageIndex = NodeTreeBase.IconIndices.classesIcon
             Node.SelectedImageIndex = Node.ImageIndex
             parentNode.Nodes.Add(Node)
             SharedLenses.Control.FillFunctions(Node)
@@ -385,17 +385,17 @@ Namespace DesignerUI
       Dim tableAccessClassPath As String = ""
       Dim recordAccessClassPath As String = ""
       ' Folder images are 22 for tables, 23 for views and 24 for queries.
-      Dim ImageIndex As Integer = 22
+      Dim ImageIndex As Integer = NodeTreeBase.IconIndices.tablesIcon
       Dim FolderText As String = ""
       If parentType = NodeTypes.DATable Then
         FolderText = "Tables"
-        ImageIndex = 22
+        ImageIndex = NodeTreeBase.IconIndices.tablesIcon
       ElseIf parentType = NodeTypes.Views Then
         FolderText = "Views"
-        ImageIndex = 23
+        ImageIndex = NodeTreeBase.IconIndices.viewsIcon
       Else
         FolderText = "Queries"
-        ImageIndex = 24
+        ImageIndex = NodeTreeBase.IconIndices.customQueriesIcon
       End If
 
       Select Case DesignerApplicationSettings.Current.CodeLanguage

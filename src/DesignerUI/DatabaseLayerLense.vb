@@ -62,8 +62,8 @@ Public Class DatabaseLayerLense
         Dim tableDefArray() As SchemaManagement.XmlTableDefinition = ApplicationFunctions.GetLinkedTables(True)
         Dim node As TelescopeTreeNode
         Dim topNode As New TelescopeTreeNode("Data Access Layer", NodeTypes.DataAccessLayer, Nothing, Nothing)
-        topNode.ImageIndex = 27
-        topNode.SelectedImageIndex = 27
+        topNode.ImageIndex = NodeTreeBase.IconIndices.dataAccessLayerIcon
+        topNode.SelectedImageIndex = NodeTreeBase.IconIndices.dataAccessLayerIcon
         tree.Nodes.Add(topNode)
 
         Try
@@ -100,23 +100,23 @@ Public Class DatabaseLayerLense
                 If IsNothing(connectionNode) Then
                     'create the connection node, table and view nodes for each connection
                     connectionNode = New TelescopeTreeNode(dbToDisplay, NodeTypes.DatabaseConnection, Nothing, Nothing)
-                    connectionNode.ImageIndex = 27
-                    connectionNode.SelectedImageIndex = 27
+                    connectionNode.ImageIndex = NodeTreeBase.IconIndices.dataAccessLayerIcon
+                    connectionNode.SelectedImageIndex = NodeTreeBase.IconIndices.dataAccessLayerIcon
                     connectionNode.Collapse()
                     topNode.Nodes.Add(connectionNode)
                     tableNode = New TelescopeTreeNode("Tables", NodeTypes.GeneralGroupings, Nothing, Nothing)
-                    tableNode.ImageIndex = 22
-                    tableNode.SelectedImageIndex = 22
+                    tableNode.ImageIndex = NodeTreeBase.IconIndices.tablesIcon
+                    tableNode.SelectedImageIndex = NodeTreeBase.IconIndices.tablesIcon
                     tableNode.Collapse()
                     connectionNode.Nodes.Add(tableNode)
                     viewNode = New TelescopeTreeNode("Views", NodeTypes.GeneralGroupings, Nothing, Nothing)
-                    viewNode.ImageIndex = 23
-                    viewNode.SelectedImageIndex = 23
+                    viewNode.ImageIndex = NodeTreeBase.IconIndices.viewsIcon
+                    viewNode.SelectedImageIndex = NodeTreeBase.IconIndices.viewsIcon
                     viewNode.Collapse()
                     connectionNode.Nodes.Add(viewNode)
                     queryNode = New TelescopeTreeNode("Custom Queries", NodeTypes.GeneralGroupings, Nothing, Nothing)
-                    queryNode.ImageIndex = 24
-                    queryNode.SelectedImageIndex = 24
+                    queryNode.ImageIndex = NodeTreeBase.IconIndices.customQueriesIcon
+                    queryNode.SelectedImageIndex = NodeTreeBase.IconIndices.customQueriesIcon
                     queryNode.Collapse()
                     connectionNode.Nodes.Add(queryNode)
                 End If
@@ -132,15 +132,15 @@ Public Class DatabaseLayerLense
                         Select Case tableType
                             Case "Tables"
                                 node = New TelescopeTreeNode(tableName, NodeTypes.DATable, tableName, Nothing)
-                                node.ImageIndex = 22
-                                node.SelectedImageIndex = 22
+                                node.ImageIndex = NodeTreeBase.IconIndices.tablesIcon
+                                node.SelectedImageIndex = NodeTreeBase.IconIndices.tablesIcon
                                 tableNode.Nodes.Add(node)
                                 node.Collapse()
                                 Me.PopulateClassHierarchy(node, nodeTextToSelect, nodeTypeToSelect)
                             Case "Views"
                                 node = New TelescopeTreeNode(tableName, NodeTypes.Views, tableName, Nothing)
-                                node.ImageIndex = 23
-                                node.SelectedImageIndex = 23
+                                node.ImageIndex = NodeTreeBase.IconIndices.viewsIcon
+                                node.SelectedImageIndex = NodeTreeBase.IconIndices.viewsIcon
                                 viewNode.Nodes.Add(node)
                                 node.Collapse()
                                 Me.PopulateClassHierarchy(node, nodeTextToSelect, nodeTypeToSelect)
@@ -162,8 +162,8 @@ Public Class DatabaseLayerLense
                     If connectionName = dbconn.ConnectionName Then
                         'unlinked tables are displayed as well
                         node = New TelescopeTreeNode(queryTableName, NodeTypes.Queries, queryTableName, Nothing)
-                        node.ImageIndex = 24
-                        node.SelectedImageIndex = 24
+                        node.ImageIndex = NodeTreeBase.IconIndices.customQueriesIcon
+                        node.SelectedImageIndex = NodeTreeBase.IconIndices.customQueriesIcon
                         queryNode.Nodes.Add(node)
                         node.Collapse()
                         Me.PopulateClassHierarchy(node, nodeTextToSelect, nodeTypeToSelect)
@@ -265,8 +265,8 @@ Public Class DatabaseLayerLense
                 End If
             End If
             node.Text = node.Text
-            node.ImageIndex = 1
-            node.SelectedImageIndex = 1
+            node.ImageIndex = NodeTreeBase.IconIndices.classesIcon
+            node.SelectedImageIndex = NodeTreeBase.IconIndices.classesIcon
             'don't show _SerializationHelper classes
             If Not StringUtils.InvariantUCase(classInfo.Name).EndsWith(StringUtils.InvariantUCase("_SerializationHelper")) Then
                 parentNode.Nodes.Add(node)

@@ -122,8 +122,8 @@ Namespace DesignerUI
 
                 '' create parent node
                 parentNode = New TelescopeTreeNode("Presentation Layer", NodeTypes.PresentationLayer, Nothing, Nothing)
-                parentNode.ImageIndex = 26
-                parentNode.SelectedImageIndex = 26
+                parentNode.ImageIndex = NodeTreeBase.IconIndices.presentationLayerIcon
+                parentNode.SelectedImageIndex = NodeTreeBase.IconIndices.presentationLayerIcon
                 tree.Nodes.Add(parentNode)
 
                 '' get the application directory for the current app
@@ -176,8 +176,8 @@ Namespace DesignerUI
                                         subFolderNode = New TelescopeTreeNode(dirName, NodeTypes.Folder, subFolderName, Nothing)
                                     End If
 
-                                    subFolderNode.ImageIndex = 20
-                                    subFolderNode.SelectedImageIndex = 20
+                                    subFolderNode.ImageIndex = NodeTreeBase.IconIndices.folderIcon
+                                    subFolderNode.SelectedImageIndex = NodeTreeBase.IconIndices.folderIcon
 
                                     ''get all the html pages in this folder
                                     Dim aFile() As String = System.IO.Directory.GetFiles(subFolderName, "*.html")
@@ -234,8 +234,8 @@ Namespace DesignerUI
                                                 ' page was recognised only from its .xml definition,
                                                 ' so that file may not exist.
                                                 newNode = New TelescopeTreeNode(shortFilename.Replace(".html", ".aspx") & "...", NodeTypes.Page, codeBehindFilePath, Nothing)
-                                                newNode.ImageIndex = 21
-                                                newNode.SelectedImageIndex = 21
+                                                newNode.ImageIndex = NodeTreeBase.IconIndices.pageIcon
+                                                newNode.SelectedImageIndex = NodeTreeBase.IconIndices.pageIcon
 
                                                 subFolderNode.Nodes.Add(newNode)
                                             End If
@@ -351,8 +351,8 @@ Namespace DesignerUI
                 End If
 
                 classesGroupingNode = New TelescopeTreeNode(classGroupingTitle, NodeTypes.ClassGroupings, Nothing, Nothing)
-                classesGroupingNode.ImageIndex = 1
-                classesGroupingNode.SelectedImageIndex = 1
+                classesGroupingNode.ImageIndex = NodeTreeBase.IconIndices.classesIcon
+                classesGroupingNode.SelectedImageIndex = NodeTreeBase.IconIndices.classesIcon
                 classesGroupingNode.Expand()
 
                 Dim parsedFile As CodeParser = CodeManager.GetParsedFile(Settings.CodeBehindFilepath, True)
@@ -373,8 +373,8 @@ Namespace DesignerUI
                     End If
 
                     node = New TelescopeTreeNode(className, classType, value, Nothing)
-                    node.ImageIndex = 1
-                    node.SelectedImageIndex = 1
+                    node.ImageIndex = NodeTreeBase.IconIndices.classesIcon
+                    node.SelectedImageIndex = NodeTreeBase.IconIndices.classesIcon
 
                     classesGroupingNode.Nodes.Add(node)
 
@@ -465,8 +465,8 @@ Namespace DesignerUI
                     ' Classes of type Invalid are parsed but not shown.
                     If Not (classType = NodeTypes.Invalid) Then
                         node = New TelescopeTreeNode(className, classType, value, Nothing)
-                        node.ImageIndex = 1
-                        node.SelectedImageIndex = 1
+                        node.ImageIndex = NodeTreeBase.IconIndices.classesIcon
+                        node.SelectedImageIndex = NodeTreeBase.IconIndices.classesIcon
 
                         parentNode.Nodes.Add(node)
 

@@ -44,8 +44,8 @@ Namespace DesignerUI
                                 tree.Nodes.Clear()
                                 Dim storedProcedureNode As TelescopeTreeNode = New TelescopeTreeNode("Stored Procedures", NodeTypes.StoredProceduresLayer, Nothing, Nothing)
 
-                                storedProcedureNode.ImageIndex = 28
-                                storedProcedureNode.SelectedImageIndex = 28
+                                storedProcedureNode.ImageIndex = NodeTreeBase.IconIndices.storedProceduresLayerIcon
+                                storedProcedureNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProceduresLayerIcon
 
                                 tree.Nodes.Add(storedProcedureNode)
 
@@ -137,8 +137,8 @@ Namespace DesignerUI
                                                     ' appear.
                                                     If Not bDoesKeyExist Then
                                                         curSPHsahKey = New TelescopeTreeNode(shortNodeName, NodeTypes.Folder, shortNodeName, Nothing)
-                                                        curSPHsahKey.ImageIndex = 20
-                                                        curSPHsahKey.SelectedImageIndex = 20
+                                                        curSPHsahKey.ImageIndex = NodeTreeBase.IconIndices.folderIcon
+                                                        curSPHsahKey.SelectedImageIndex = NodeTreeBase.IconIndices.folderIcon
                                                         storedProcedureNode.Nodes.Add(curSPHsahKey)
                                                     End If
 
@@ -147,8 +147,8 @@ Namespace DesignerUI
                                                         ' The node text is the file name without ".sql", and
                                                         ' its value is the file path.
                                                         myNode = New TelescopeTreeNode(nodeName, NodeTypes.StoredProcedures, curFile, Nothing)
-                                                        myNode.ImageIndex = 25
-                                                        myNode.SelectedImageIndex = 25
+                                                        myNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                        myNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                         curSPHsahKey.Nodes.Add(myNode)
                                                     Else
                                                         ' One file may hold several procedures. Each marker
@@ -157,15 +157,15 @@ Namespace DesignerUI
                                                         If tempContent.IndexOf("PROCEDURE AddRecord") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("AddRecord", NodeTypes.StoredProcedures, curFile, Nothing)
-                                                            addUpdateNode.ImageIndex = 25
-                                                            addUpdateNode.SelectedImageIndex = 25
+                                                            addUpdateNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                            addUpdateNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
                                                         If tempContent.Replace("PROCEDURE DeleteRecords", "").IndexOf("PROCEDURE DeleteRecord") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("DeleteRecord", NodeTypes.StoredProcedures, curFile, Nothing)
-                                                            addUpdateNode.ImageIndex = 25
-                                                            addUpdateNode.SelectedImageIndex = 25
+                                                            addUpdateNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                            addUpdateNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
                                                         ' The DeleteRecord check above ignores
@@ -174,50 +174,50 @@ Namespace DesignerUI
                                                         If tempContent.IndexOf("PROCEDURE DeleteRecords") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("DeleteRecords", NodeTypes.StoredProcedures, curFile, Nothing)
-                                                            addUpdateNode.ImageIndex = 25
-                                                            addUpdateNode.SelectedImageIndex = 25
+                                                            addUpdateNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                            addUpdateNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
                                                         If tempContent.IndexOf("PROCEDURE DrillDown") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("DrillDown", NodeTypes.StoredProcedures, curFile, Nothing)
-                                                            addUpdateNode.ImageIndex = 25
-                                                            addUpdateNode.SelectedImageIndex = 25
+                                                            addUpdateNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                            addUpdateNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
                                                         If tempContent.IndexOf("PROCEDURE Export") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("Export", NodeTypes.StoredProcedures, curFile, Nothing)
-                                                            addUpdateNode.ImageIndex = 25
-                                                            addUpdateNode.SelectedImageIndex = 25
+                                                            addUpdateNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                            addUpdateNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
                                                         If tempContent.IndexOf("PROCEDURE GetList") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("GetList", NodeTypes.StoredProcedures, curFile, Nothing)
-                                                            addUpdateNode.ImageIndex = 25
-                                                            addUpdateNode.SelectedImageIndex = 25
+                                                            addUpdateNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                            addUpdateNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
                                                         If tempContent.IndexOf("PROCEDURE GetRecord") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("GetRecord", NodeTypes.StoredProcedures, curFile, Nothing)
-                                                            addUpdateNode.ImageIndex = 25
-                                                            addUpdateNode.SelectedImageIndex = 25
+                                                            addUpdateNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                            addUpdateNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
                                                         If tempContent.IndexOf("PROCEDURE GetStats") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("GetStats", NodeTypes.StoredProcedures, curFile, Nothing)
-                                                            addUpdateNode.ImageIndex = 25
-                                                            addUpdateNode.SelectedImageIndex = 25
+                                                            addUpdateNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                            addUpdateNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
                                                         If tempContent.IndexOf("PROCEDURE UpdateRecord") >= 0 Then
                                                             Dim addUpdateNode As TelescopeTreeNode
                                                             addUpdateNode = New TelescopeTreeNode("UpdateRecord", NodeTypes.StoredProcedures, curFile, Nothing)
-                                                            addUpdateNode.ImageIndex = 25
-                                                            addUpdateNode.SelectedImageIndex = 25
+                                                            addUpdateNode.ImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
+                                                            addUpdateNode.SelectedImageIndex = NodeTreeBase.IconIndices.storedProcedureIcon
                                                             curSPHsahKey.Nodes.Add(addUpdateNode)
                                                         End If
                                                     End If
