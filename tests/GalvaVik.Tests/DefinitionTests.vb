@@ -1,7 +1,7 @@
 Imports System.IO
 Imports GalvaVik.Designer
 
-Public Class Core2Tests
+Public Class DefinitionTests
 
     Private Const OrdersDefinition As String =
         "<XMLDefinition Generator=""GalvaVik Designer"" Version=""1.3.9"" DocType=""TABLE"" Type=""GENERIC""><ColumnDefinition>" &

@@ -2,7 +2,7 @@ Imports System.Linq
 Imports GalvaVik.DesignerUI
 Imports GalvaVik.DesignerUI.PageBuilder
 
-Public Class Model2Tests
+Public Class CodeParserTests
 
     Private Const CodeBehind As String =
         "Namespace Shop" & vbCrLf &

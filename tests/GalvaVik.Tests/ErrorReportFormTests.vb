@@ -1,6 +1,6 @@
 Imports GalvaVik.DesignerUI
 
-Public Class Main3Tests
+Public Class ErrorReportFormTests
 
     ' The report of the thread exception handler: "Do Not Show This Errors" ticked on a report stops
     ' further reports of that error, and of that error only.

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports GalvaVik.DesignerUI
 
-Public Class Ui2Tests
+Public Class BaseTreeViewTests
 
     Private Shared Function NewAppFolder() As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "ui2-" & Guid.NewGuid().ToString("N"))
