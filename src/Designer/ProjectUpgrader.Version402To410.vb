@@ -51,7 +51,8 @@ Partial Friend Class ProjectUpgrader
       Dim oldAspxFile As String = fileInfo.DirectoryName & "\" & aspxFileName
       Dim oldAscxFile As String = fileInfo.DirectoryName & "\" & ascxFileName
 
-      ' Old files use the Z- and Y-formatted names. The code-behind handled below uses the Y name
+      ' Old files use the GetGenCodeBehindClassName and GetSafeCodeBehindClassName names. The
+      ' code-behind handled below uses the GetSafeCodeBehindClassName name
       ' with ".aspx." or ".ascx." before the extension.
       If File.Exists(oldCodeBehindFile) Then
         DeleteFileIfExists(oldCodeBehindFile, True)

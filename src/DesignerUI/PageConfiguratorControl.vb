@@ -328,8 +328,8 @@ Partial Friend Class PageConfiguratorControl
 #Region "Web server "
 
     ''' <summary>
-    ''' Fails early when the project targets .NET 3.5 and that framework is missing. V(False) runs
-    ''' only when j() is false; j() is then asked again and decides the result.
+    ''' Fails early when the project targets .NET 3.5 and that framework is missing. LoadLayout(False)
+    ''' runs only when IsLayoutLoaded() is false; IsLayoutLoaded() is then asked again and decides the result.
     ''' </summary>
     Private Function StartWebServer() As Boolean
 
