@@ -9,7 +9,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "DropDownList"
+      Me.BaseClassType = "DropDownList"
     End Sub
 
     ''' <summary>
@@ -30,7 +30,7 @@ Namespace Designer.CodeGenerator
     End Function
 
     Private Function GetControlTag() As String
-      Return Me.MainControlId & "FvDsHyperLink"
+      Return Me.controlId & "FvDsHyperLink"
     End Function
 
   End Class
@@ -43,7 +43,7 @@ Namespace Designer.CodeGenerator
     End Sub
 
     Protected Overrides Sub RenderControl()
-      Me.RenderChildren()
+      Me.RenderChildTags()
     End Sub
 
     ''' <summary>
@@ -60,7 +60,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "HyperLink"
+      Me.BaseClassType = "HyperLink"
     End Sub
 
   End Class
@@ -70,7 +70,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "ImageButton"
+      Me.BaseClassType = "ImageButton"
     End Sub
 
     ''' <summary>
@@ -80,8 +80,8 @@ Namespace Designer.CodeGenerator
     Protected Overrides Sub RenderControl()
   
       'Add the CommandName if it's not there.
-      If Not (Me.ControlAttributes.IsPropertyExists("CommandName", True)) Then
-        Me.MarkupWriter.AddAttribute("CommandName", "Redirect", False)
+      If Not (Me.cdfAttributes.IsPropertyExists("CommandName", True)) Then
+        Me.m_Writer.AddAttribute("CommandName", "Redirect", False)
       End If
 
        
@@ -115,14 +115,14 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "Image"
+      Me.BaseClassType = "Image"
     End Sub
 
     Protected Overrides Sub RenderControl()
       Dim propValue As String = ""
       Dim hyperLinkText As String = ""
-      If Me.ControlAttributes.IsAttributePresent("ImageUrl") Then
-        propValue = Me.ControlAttributes.GetAttribute("ImageUrl")
+      If Me.cdfAttributes.IsAttributePresent("ImageUrl") Then
+        propValue = Me.cdfAttributes.GetAttribute("ImageUrl")
       End If
 
       Dim excludedProperties() As String = Nothing
@@ -138,7 +138,7 @@ Namespace Designer.CodeGenerator
       End Try
 
       ' ImageUrl is always written, as an empty value when the attribute is absent.
-      Me.MarkupWriter.AddAttribute("ImageUrl", propValue, True)
+      Me.m_Writer.AddAttribute("ImageUrl", propValue, True)
       MyBase.WriteControlTag(excludedProperties)
 
     End Sub
@@ -153,7 +153,7 @@ Namespace Designer.CodeGenerator
     End Sub
 
     Protected Overrides Sub RenderControl()
-      Me.RenderChildren()
+      Me.RenderChildTags()
     End Sub
 
     ''' <summary>
@@ -170,28 +170,28 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "Label"
+      Me.BaseClassType = "Label"
     End Sub
 
     Protected Overrides Sub RenderControl()
       Dim attrText As String
-      If Me.ControlAttributes.IsPropertyExists("Text", True) Then
-        attrText = DesignerUtilities.ChooseArticle(Me.ControlAttributes.GetProperty("Text", True), False)
+      If Me.cdfAttributes.IsPropertyExists("Text", True) Then
+        attrText = DesignerUtilities.ChooseArticle(Me.cdfAttributes.GetProperty("Text", True), False)
         'Cheating her to replace the %ISD_DEFAULT% with the proper column label
         attrText = LiteralGenerator.ResolveLiteralText(attrText, Me)
 
       End If
 
-      Me.RenderIdAndRunat(Me.MainControlId)
+      Me.AddIdAndRunat(Me.controlId)
       If Not IsNothing(attrText) Then
-        Me.MarkupWriter.AddAttribute("Text", attrText, True)
+        Me.m_Writer.AddAttribute("Text", attrText, True)
       End If
 
       ' Text was added above after resolving %ISD_DEFAULT%, so it is excluded here to keep the raw
       ' property from being written again. With no Text property, no Text attribute is written at
       ' all.
-      Me.AddPassthroughs(Me.GetAllExclusions({"Text", "CommandName"}), Nothing)
-      Me.MarkupWriter.RenderBeginAndEndTags("asp:" & Me.AspControlType, True)
+      Me.ProcessPrimaryTagPassthroughAttributes(Me.GetFinalExlusions({"Text", "CommandName"}), Nothing)
+      Me.m_Writer.RenderBeginAndEndTags("asp:" & Me.BaseClassType, True)
     End Sub
 
     ''' <summary>
@@ -207,7 +207,7 @@ Namespace Designer.CodeGenerator
 
         Dim theTableDefinition As TableDefinition
         Dim mydefs As TableDefinitionLoader
-        mydefs = theControl.CreateTableLoader()
+        mydefs = theControl.GetTableLoader()
         theTableDefinition = mydefs.GetTableDefinition(tableName)
 
         Dim theColumn As BaseColumn
@@ -226,7 +226,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "LinkButton"
+      Me.BaseClassType = "LinkButton"
     End Sub
 
     ''' <summary>
@@ -234,8 +234,8 @@ Namespace Designer.CodeGenerator
     ''' </summary>
     Protected Overrides Sub RenderControl()
       'Add the CommandName if it's not there.
-      If Not (Me.ControlAttributes.IsPropertyExists("CommandName", True)) Then
-        Me.MarkupWriter.AddAttribute("CommandName", "Redirect", False)
+      If Not (Me.cdfAttributes.IsPropertyExists("CommandName", True)) Then
+        Me.m_Writer.AddAttribute("CommandName", "Redirect", False)
       End If
 
       Dim excludedProperties() As String = Nothing
@@ -260,7 +260,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "DropDownList"
+      Me.BaseClassType = "DropDownList"
     End Sub
 
     ''' <summary>
@@ -281,7 +281,7 @@ Namespace Designer.CodeGenerator
     End Function
 
     Private Function GetControlTag() As String
-      Return Me.MainControlId & "FvDsHyperLink"
+      Return Me.controlId & "FvDsHyperLink"
     End Function
 
   End Class
@@ -292,30 +292,30 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "Literal"
+      Me.BaseClassType = "Literal"
     End Sub
 
     Protected Overrides Sub RenderControl()
       Dim attrText As String
-      If Me.ControlAttributes.IsPropertyExists("Text", True) Then
-        attrText = DesignerUtilities.ChooseArticle(Me.ControlAttributes.GetProperty("Text", True), False)
+      If Me.cdfAttributes.IsPropertyExists("Text", True) Then
+        attrText = DesignerUtilities.ChooseArticle(Me.cdfAttributes.GetProperty("Text", True), False)
         'Cheating her to replace the %ISD_DEFAULT% with the proper column label
         attrText = LiteralGenerator.ResolveLiteralText(attrText, Me)
       End If
 
-      Me.RenderIdAndRunat(Me.MainControlId)
+      Me.AddIdAndRunat(Me.controlId)
       If Not IsNothing(attrText) Then
-        Me.MarkupWriter.AddAttribute("Text", attrText, True)
+        Me.m_Writer.AddAttribute("Text", attrText, True)
       End If
 
       ' Text is excluded for the same reason as in LabelGenerator: the resolved value was already
       ' added.
-      Me.AddPassthroughs(Me.GetAllExclusions({"Text"}), Nothing)
-      Me.MarkupWriter.RenderBeginAndEndTags("asp:" & Me.AspControlType, True)
+      Me.ProcessPrimaryTagPassthroughAttributes(Me.GetFinalExlusions({"Text"}), Nothing)
+      Me.m_Writer.RenderBeginAndEndTags("asp:" & Me.BaseClassType, True)
       ' Make sure we don't mess up the copyright build.
-      If Me.GetComponentName.ToLower = "copyright" Then
+      If Me.ComponentName.ToLower = "copyright" Then
         ' The check ignores case, and the extra line follows the Literal's markup.
-        Me.MarkupWriter.WriteLine(FeatureChecker.s())
+        Me.m_Writer.WriteLine(FeatureChecker.s())
       End If
     End Sub
 
@@ -337,7 +337,7 @@ Namespace Designer.CodeGenerator
           Try
             Dim theTableDefinition As TableDefinition
             Dim mydefs As TableDefinitionLoader
-            mydefs = theControl.CreateTableLoader()
+            mydefs = theControl.GetTableLoader()
             theTableDefinition = mydefs.GetTableDefinition(tableName)
             Dim theColumn As BaseColumn
             theColumn = theTableDefinition.ColumnList.GetByAnyName(columnName)
@@ -385,7 +385,7 @@ Namespace Designer.CodeGenerator
     End Sub
 
     Protected Overrides Sub OnInitialize()
-      Me.MarkupWriter.WriteLine("")
+      Me.m_Writer.WriteLine("")
     End Sub
 
     ''' <summary>
@@ -398,9 +398,9 @@ Namespace Designer.CodeGenerator
       ' Exactly one of setRTL or clearRTL is written for each text containing a form tag, chosen
       ' by the theme direction.
       If FormTagRegex.IsMatch(passthroughText.Value) AndAlso SharedUtils.IsAppThemeRightToLeft(SharedUtils.GetApplicationDirectory(), Nothing) Then
-        Me.MarkupWriter.WriteLine("<script language=""JavaScript"" type=""text/javascript"">setRTL()</script>")
+        Me.m_Writer.WriteLine("<script language=""JavaScript"" type=""text/javascript"">setRTL()</script>")
       ElseIf FormTagRegex.IsMatch(passthroughText.Value) Then
-        Me.MarkupWriter.WriteLine("<script language=""JavaScript"" type=""text/javascript"">clearRTL()</script>")
+        Me.m_Writer.WriteLine("<script language=""JavaScript"" type=""text/javascript"">clearRTL()</script>")
       End If
 
       ' The script manager is only written for frameworks other than Net10 and Net11.
@@ -412,8 +412,8 @@ Namespace Designer.CodeGenerator
           ' contains one or when the ByRef flag shows an earlier call added it. The caller must
           ' pass the same flag for every call on a page.
           If FormTagRegex.IsMatch(passthroughText.Value) AndAlso Not ScriptManagerTagRegex.IsMatch(passthroughText.Value) AndAlso Not isScriptManagerAdded Then
-            Me.MarkupWriter.Indent += 2
-            Me.MarkupWriter.WriteLine("<asp:ScriptManager ID=""scriptManager1"" runat=""server"" EnablePartialRendering=""True"" EnablePageMethods=""True"" EnableScriptGlobalization=""True"" EnableScriptLocalization=""True"" />")
+            Me.m_Writer.Indent += 2
+            Me.m_Writer.WriteLine("<asp:ScriptManager ID=""scriptManager1"" runat=""server"" EnablePartialRendering=""True"" EnablePageMethods=""True"" EnableScriptGlobalization=""True"" EnableScriptLocalization=""True"" />")
             isScriptManagerAdded = True
           End If
         End If
@@ -450,13 +450,13 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "CheckBox"
+      Me.BaseClassType = "CheckBox"
     End Sub
 
     Protected Overrides Sub RenderControl()
       Dim paginationType As String
-      If Me.ControlAttributes.IsAttributePresent("PaginationType") Then
-        paginationType = Me.ControlAttributes.GetAttribute("PaginationType")
+      If Me.cdfAttributes.IsAttributePresent("PaginationType") Then
+        paginationType = Me.cdfAttributes.GetAttribute("PaginationType")
       End If
 
       ' PageSize defaults to a TextBox and every other type to a Label; PaginationDisplayStyle
@@ -467,21 +467,21 @@ Namespace Designer.CodeGenerator
       Else
         displayStyle = "Label"
       End If
-      If Me.ControlAttributes.IsAttributePresent("PaginationDisplayStyle") Then
-        displayStyle = Me.ControlAttributes.GetAttribute("PaginationDisplayStyle")
+      If Me.cdfAttributes.IsAttributePresent("PaginationDisplayStyle") Then
+        displayStyle = Me.cdfAttributes.GetAttribute("PaginationDisplayStyle")
       End If
 
       Dim excludedProperties() As String
       Dim attributeName As String
       Dim controlName As String
       Dim rawControlName As String
-      If Me.ControlAttributes.IsAttributePresent("ControlName") Then
-        rawControlName = Me.ControlAttributes.GetAttribute("ControlName")
+      If Me.cdfAttributes.IsAttributePresent("ControlName") Then
+        rawControlName = Me.cdfAttributes.GetAttribute("ControlName")
         controlName = GeneratedFileHelper.ToControlId(rawControlName)
       Else
         ' The default name uses displayStyle as it stands here, before the PageSize case below
         ' forces TextBox.
-        controlName = Me.MainControlId & displayStyle
+        controlName = Me.controlId & displayStyle
       End If
 
       Dim numberValidatorExcluded() As String
@@ -518,51 +518,51 @@ Namespace Designer.CodeGenerator
           attributeName = Nothing
       End Select
 
-      Me.RenderIdAndRunat(Me.MainControlId)
+      Me.AddIdAndRunat(Me.controlId)
       If Not IsNothing(attributeName) Then
         ' Points this control at the child control rendered below, by its prefixed name.
-        Me.MarkupWriter.AddAttribute(attributeName, Me.ChildControlIdPrefix() & controlName, False)
+        Me.m_Writer.AddAttribute(attributeName, Me.GetControlNamePrefix() & controlName, False)
       End If
       excludedProperties = New String() {attributeName}
-      Me.AddPassthroughs(excludedProperties, Nothing)
-      Me.MarkupWriter.RenderBeginAndEndTags("asp:" & Me.AspControlType, True)
+      Me.ProcessPrimaryTagPassthroughAttributes(excludedProperties, Nothing)
+      Me.m_Writer.RenderBeginAndEndTags("asp:" & Me.BaseClassType, True)
 
       ' Only the value-showing types get a child control; the navigation types render the outer
       ' tag alone.
       If paginationType = "CurrentPage" OrElse paginationType = "TotalPages" OrElse paginationType = "FirstItem" OrElse paginationType = "LastItem" OrElse paginationType = "TotalItems" OrElse paginationType = "PageSize" Then
-        Me.RenderIdAndRunat(controlName)
-        Me.AddChildPassthroughs(controlName)
-        Me.MarkupWriter.RenderBeginAndEndTags("asp:" & displayStyle, True)
+        Me.AddIdAndRunat(controlName)
+        Me.ProcessPassthroughAttributes(controlName)
+        Me.m_Writer.RenderBeginAndEndTags("asp:" & displayStyle, True)
       End If
 
       ' Both validators target the page-size box. MaxDecimalPlaces 0 with MinValue 1 lets only
       ' whole numbers from 1 up pass.
       If paginationType = "PageSize" Then
         requiredValidatorName = controlName & "RequiredFieldValidator"
-        Me.RenderIdAndRunat(requiredValidatorName)
-        Me.MarkupWriter.AddAttribute("ControlToValidate", Me.ChildControlIdPrefix() & controlName, False)
+        Me.AddIdAndRunat(requiredValidatorName)
+        Me.m_Writer.AddAttribute("ControlToValidate", Me.GetControlNamePrefix() & controlName, False)
         ' The default message is added only when no ErrorMessage is set under this validator's
         ' name.
-        If Not Me.ControlAttributes.IsPropertyExists(requiredValidatorName & ":ErrorMessage", True) Then
-          Me.MarkupWriter.AddAttribute("ErrorMessage", "Page size must be a positive integer.", True)
+        If Not Me.cdfAttributes.IsPropertyExists(requiredValidatorName & ":ErrorMessage", True) Then
+          Me.m_Writer.AddAttribute("ErrorMessage", "Page size must be a positive integer.", True)
         End If
         ' Attributes added explicitly are excluded from the property pass so they are not written
         ' twice.
         requiredValidatorExcluded = New String() {"ControlToValidate"}
-        Me.AddChildPassthroughs(requiredValidatorName, requiredValidatorExcluded, Nothing)
-        Me.MarkupWriter.RenderBeginAndEndTags("asp:RequiredFieldValidator", False)
+        Me.ProcessPassthroughAttributes(requiredValidatorName, requiredValidatorExcluded, Nothing)
+        Me.m_Writer.RenderBeginAndEndTags("asp:RequiredFieldValidator", False)
 
         numberValidatorName = controlName & "NumberValidator"
-        Me.RenderIdAndRunat(numberValidatorName)
-        Me.MarkupWriter.AddAttribute("ControlToValidate", Me.ChildControlIdPrefix() & controlName, False)
-        Me.MarkupWriter.AddAttribute("MaxDecimalPlaces", "0", False)
-        Me.MarkupWriter.AddAttribute("MinValue", "1", False)
-        If Not Me.ControlAttributes.IsPropertyExists(numberValidatorName & ":ErrorMessage", True) Then
-          Me.MarkupWriter.AddAttribute("ErrorMessage", "Page size must be a positive integer.", True)
+        Me.AddIdAndRunat(numberValidatorName)
+        Me.m_Writer.AddAttribute("ControlToValidate", Me.GetControlNamePrefix() & controlName, False)
+        Me.m_Writer.AddAttribute("MaxDecimalPlaces", "0", False)
+        Me.m_Writer.AddAttribute("MinValue", "1", False)
+        If Not Me.cdfAttributes.IsPropertyExists(numberValidatorName & ":ErrorMessage", True) Then
+          Me.m_Writer.AddAttribute("ErrorMessage", "Page size must be a positive integer.", True)
         End If
         numberValidatorExcluded = New String() {"ControlToValidate", "MaxDecimalPlaces", "MinValue"}
-        Me.AddChildPassthroughs(numberValidatorName, numberValidatorExcluded, Nothing)
-        Me.MarkupWriter.RenderBeginAndEndTags("asp:NumberValidator", True)
+        Me.ProcessPassthroughAttributes(numberValidatorName, numberValidatorExcluded, Nothing)
+        Me.m_Writer.RenderBeginAndEndTags("asp:NumberValidator", True)
       End If
     End Sub
 
@@ -573,7 +573,7 @@ Namespace Designer.CodeGenerator
 
     Friend Sub New()
       MyBase.New()
-      Me.AspControlType = "Button"
+      Me.BaseClassType = "Button"
     End Sub
 
     ''' <summary>
@@ -582,8 +582,8 @@ Namespace Designer.CodeGenerator
     ''' </summary>
     Protected Overrides Sub RenderControl()
       'Add the CommandName if it's not there.
-      If Not (Me.ControlAttributes.IsPropertyExists("CommandName", True)) Then
-        Me.MarkupWriter.AddAttribute("CommandName", "Redirect", False)
+      If Not (Me.cdfAttributes.IsPropertyExists("CommandName", True)) Then
+        Me.m_Writer.AddAttribute("CommandName", "Redirect", False)
       End If
       MyBase.RenderControl()
     End Sub

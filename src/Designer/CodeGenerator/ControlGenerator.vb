@@ -7,8 +7,9 @@ Namespace Designer.CodeGenerator
     ''' <summary>
     ''' Generates one GEN tag of a layout: its ASP.NET markup (Render) and, for a whole page or user
     ''' control, its files (markup, code-behind, safe class). Built by ComponentGenerator2 and set
-    ''' up with Init. The markup rules are those of ImlComponent; the older member names used by
-    ''' the generators are kept as names of the same things.
+    ''' up with Init. The markup rules are those of ImlComponent, and generators call its members by
+    ''' their names; the older names some generators still use (m_Type, aspxWriter,
+    ''' controlIDPrefix, RenderControlID …) are kept as names of the same things.
     ''' </summary>
     Friend Class ControlGenerator
         Inherits ImlComponent
@@ -28,16 +29,6 @@ Namespace Designer.CodeGenerator
         End Sub
 
 #Region "Names of the control, its type, writer and attributes"
-
-        ''' <summary>The ASP.NET control class (asp:…) the tag becomes; Nothing for none.</summary>
-        Friend Property AspControlType() As String
-            Get
-                Return BaseClassType
-            End Get
-            Set(ByVal value As String)
-                BaseClassType = value
-            End Set
-        End Property
 
         Friend Property m_Type() As String
             Get
@@ -82,12 +73,6 @@ Namespace Designer.CodeGenerator
             End Set
         End Property
 
-        Friend ReadOnly Property MarkupWriter() As BaseClasses.Web.AspxTextWriter
-            Get
-                Return m_Writer
-            End Get
-        End Property
-
         Friend ReadOnly Property writer() As BaseClasses.Web.AspxTextWriter
             Get
                 Return m_Writer
@@ -97,12 +82,6 @@ Namespace Designer.CodeGenerator
         Friend ReadOnly Property mWriter() As BaseClasses.Web.AspxTextWriter
             Get
                 Return m_Writer
-            End Get
-        End Property
-
-        Friend ReadOnly Property ControlAttributes() As ComponentAttributeGroup
-            Get
-                Return cdfAttributes
             End Get
         End Property
 
@@ -129,12 +108,6 @@ Namespace Designer.CodeGenerator
             Get
                 If Not IsBindingExisting() Then Return Nothing
                 Return cdfAttributes
-            End Get
-        End Property
-
-        Friend ReadOnly Property MainControlId() As String
-            Get
-                Return controlId
             End Get
         End Property
 
@@ -172,16 +145,8 @@ Namespace Designer.CodeGenerator
 
 #Region "Markup"
 
-        Friend Function ChildControlIdPrefix() As String
-            Return GetControlNamePrefix()
-        End Function
-
         Friend Function GetControlIDPrefix() As String
             Return GetControlNamePrefix()
-        End Function
-
-        Friend Function CreateTableLoader() As TableDefinitionLoader
-            Return GetTableLoader()
         End Function
 
         Friend Function GetTableProvider() As TableDefinitionLoader
@@ -200,39 +165,11 @@ Namespace Designer.CodeGenerator
             Return GetFinalExlusions(more)
         End Function
 
-        ''' <summary>The name of the component.</summary>
-        Friend Function GetComponentName() As String
-            Return ComponentName
-        End Function
-
-        ''' <summary>The passthroughs excluded from the control: the designer's own and more.</summary>
-        Friend Function GetAllExclusions(ByVal more As String()) As String()
-            Return GetFinalExlusions(more)
-        End Function
-
-        ''' <summary>Adds the "childName:Attr" passthroughs to the child control childName.</summary>
-        Friend Sub AddChildPassthroughs(ByVal childName As String)
-            ProcessPassthroughAttributes(childName)
-        End Sub
-
-        ''' <summary>Adds ID and runat for the control id.</summary>
-        Friend Sub RenderIdAndRunat(ByVal id As String)
-            AddIdAndRunat(id)
-        End Sub
-
         ''' <summary>Writes the control with its passthroughs, leaving out excluded.</summary>
         Friend Sub WriteControlTag(ByVal excluded As String())
             AddIdAndRunat(controlId)
             ProcessPrimaryTagPassthroughAttributes(GetFinalExlusions(excluded), Nothing)
-            m_Writer.RenderBeginAndEndTags("asp:" & AspControlType, True)
-        End Sub
-
-        Friend Sub AddPassthroughs(ByVal excluded As String(), ByVal extra As IDictionary)
-            ProcessPrimaryTagPassthroughAttributes(excluded, extra)
-        End Sub
-
-        Friend Sub AddChildPassthroughs(ByVal childName As String, ByVal excluded As String(), ByVal extra As IDictionary)
-            ProcessPassthroughAttributes(childName, excluded, extra)
+            m_Writer.RenderBeginAndEndTags("asp:" & BaseClassType, True)
         End Sub
 
         Friend Sub RenderID(ByVal id As String)
@@ -257,11 +194,6 @@ Namespace Designer.CodeGenerator
 
         Friend Sub RenderPropertiesGeneral(ByVal excluded As String(), ByVal extra As IDictionary)
             ProcessPrimaryTagPassthroughAttributes(excluded, extra)
-        End Sub
-
-        ''' <summary>Renders the child tags.</summary>
-        Friend Sub RenderChildren()
-            RenderChildTags()
         End Sub
 
         Protected Sub RenderPanelContents()
@@ -318,23 +250,23 @@ Namespace Designer.CodeGenerator
             Render()
         End Sub
 
-        ''' <summary>The control alone: asp:AspControlType with its ID and passthroughs; nothing when it has no type.</summary>
+        ''' <summary>The control alone: asp:BaseClassType with its ID and passthroughs; nothing when it has no type.</summary>
         Protected Overridable Sub Render()
-            If AspControlType Is Nothing Then Return
+            If BaseClassType Is Nothing Then Return
             AddId(GRID_COLUMN_EXTENSION)
             RenderPropertiesGeneral(Exclusions, Nothing)
-            m_Writer.RenderBeginAndEndTags("asp:" & AspControlType, True)
+            m_Writer.RenderBeginAndEndTags("asp:" & BaseClassType, True)
         End Sub
 
-        ''' <summary>The control as a container: asp:AspControlType around its children (the children alone when it has no type).</summary>
+        ''' <summary>The control as a container: asp:BaseClassType around its children (the children alone when it has no type).</summary>
         Protected Sub GenerateAspxTag()
-            If AspControlType Is Nothing Then
+            If BaseClassType Is Nothing Then
                 RenderChildTags()
                 Return
             End If
             AddIdAndRunat(controlId)
             ProcessPrimaryTagPassthroughAttributes(Exclusions, Nothing)
-            m_Writer.RenderBeginTag("asp:" & AspControlType, True)
+            m_Writer.RenderBeginTag("asp:" & BaseClassType, True)
             RenderChildTags()
             m_Writer.RenderEndTag(True)
         End Sub
@@ -364,12 +296,12 @@ Namespace Designer.CodeGenerator
             If roles <> "" Then m_Writer.WriteLine("<%-- " & controlId & " requires roles: " & roles & " --%>")
         End Sub
 
-        ''' <summary>The field's input control (asp:AspControlType, a TextBox by default), with an optional client event script.</summary>
+        ''' <summary>The field's input control (asp:BaseClassType, a TextBox by default), with an optional client event script.</summary>
         Protected Sub RenderFieldValueControlTag(ByVal clientEvent As String, ByVal script As String)
             AddIdAndRunat(controlId)
             If clientEvent <> "" Then m_Writer.AddAttribute(clientEvent, script, False)
             ProcessPrimaryTagPassthroughAttributes(GetFinalExlusions(clientEvent), Nothing)
-            m_Writer.RenderBeginAndEndTags("asp:" & If(AspControlType, "TextBox"), True)
+            m_Writer.RenderBeginAndEndTags("asp:" & If(BaseClassType, "TextBox"), True)
         End Sub
 
         Protected Sub RenderListControl(ByVal listType As String)
@@ -584,7 +516,7 @@ Namespace Designer.ComponentDefinitions.Generated
 
         Friend Sub New()
             MyBase.New()
-            AspControlType = "Panel"
+            BaseClassType = "Panel"
         End Sub
 
         Protected Overrides Sub WriteContent()
@@ -602,7 +534,7 @@ Namespace Designer.ComponentDefinitions.Generated
 
         Friend Sub New()
             MyBase.New()
-            AspControlType = "TextBox"
+            BaseClassType = "TextBox"
         End Sub
     End Class
 
@@ -612,7 +544,7 @@ Namespace Designer.ComponentDefinitions.Generated
 
         Friend Sub New()
             MyBase.New()
-            AspControlType = "CheckBox"
+            BaseClassType = "CheckBox"
         End Sub
     End Class
 
@@ -629,13 +561,13 @@ Namespace Designer
 
         Friend Sub New()
             MyBase.New()
-            AspControlType = "Repeater"
+            BaseClassType = "Repeater"
         End Sub
 
         Protected Overrides Sub WriteContent()
             AddIdAndRunat(controlId)
             ProcessPrimaryTagPassthroughAttributes(Exclusions, Nothing)
-            m_Writer.RenderBeginTag("asp:" & AspControlType, True)
+            m_Writer.RenderBeginTag("asp:" & BaseClassType, True)
             m_Writer.RenderBeginTag("ItemTemplate", False)
             RenderChildTags()
             m_Writer.RenderEndTag(True)
