@@ -328,8 +328,8 @@ Partial Friend Class PageConfiguratorControl
 #Region "Web server "
 
     ''' <summary>
-    ''' Fails early when the project targets .NET 3.5 and that framework is missing. LoadLayout(False)
-    ''' runs only when IsLayoutLoaded() is false; IsLayoutLoaded() is then asked again and decides the result.
+    ''' Fails early when the project targets .NET 3.5 and that framework is missing. DesignerMode.StartWebServer(False)
+    ''' runs only when DesignerMode.IsWebServerRunning() is false; it is then asked again and decides the result.
     ''' </summary>
     Private Function StartWebServer() As Boolean
 
@@ -344,10 +344,10 @@ Partial Friend Class PageConfiguratorControl
         End If
 
         'Start web server if it is not already running.
-        If Not DesignerMode.IsLayoutLoaded() Then
-            DesignerMode.LoadLayout(False)
+        If Not DesignerMode.IsWebServerRunning() Then
+            DesignerMode.StartWebServer(False)
         End If
-        If Not DesignerMode.IsLayoutLoaded() Then
+        If Not DesignerMode.IsWebServerRunning() Then
             Return False
         End If
         System.Console.WriteLine("**************End WebServer" & DateTime.Now.ToString())

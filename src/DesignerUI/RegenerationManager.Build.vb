@@ -335,10 +335,10 @@ Partial Friend Class RegenerationManager
     ''' </summary>
     Friend Shared Sub Browse(ByVal startPage As String)
         If Not Designer.DesignerSettings.Current.RunUsingIIS Then
-            If Not Designer.DesignerMode.IsLayoutLoaded() AndAlso Not Designer.DesignerMode.IsLayoutLoading() Then
-                Designer.DesignerMode.LoadLayout(True)
+            If Not Designer.DesignerMode.IsWebServerRunning() AndAlso Not Designer.DesignerMode.IsWebServerStarting() Then
+                Designer.DesignerMode.StartWebServer(True)
             End If
-            If Not Designer.DesignerMode.IsLayoutLoaded() Then
+            If Not Designer.DesignerMode.IsWebServerRunning() Then
                 Post(Designer.MessageHub.MessageLevel.Warning, "The application was not opened: the development web server is not running.")
                 Return
             End If

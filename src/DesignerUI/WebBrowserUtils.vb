@@ -107,8 +107,8 @@ Namespace DesignerUI
 		Friend Shared Sub RunTroubleShootingWizard()
 
 			' Validate if layout authority is available
-			If (Not DesignerMode.IsLayoutLoaded()) AndAlso (Not DesignerMode.IsLayoutLoading()) Then
-				DesignerMode.LoadLayout(False)
+			If (Not DesignerMode.IsWebServerRunning()) AndAlso (Not DesignerMode.IsWebServerStarting()) Then
+				DesignerMode.StartWebServer(False)
 			End If
 			' End: Validate if layout authority available
 

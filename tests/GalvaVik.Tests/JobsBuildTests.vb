@@ -411,7 +411,7 @@ Public Class JobsBuildTests
                         Loop
                     End Using
                 End Using
-                Assert.True(DesignerMode.IsLayoutLoaded(), form.objOutputArea.Text)
+                Assert.True(DesignerMode.IsWebServerRunning(), form.objOutputArea.Text)
                 Using client As New System.Net.WebClient()
                     Assert.Contains("This is the start page of the Shop application.", client.DownloadString("http://127.0.0.1:8080/Shared/Default.aspx"))
                 End Using

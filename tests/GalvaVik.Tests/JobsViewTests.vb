@@ -85,7 +85,7 @@ Public Class JobsViewTests
             Assert.False(_form.miView_DesignMode.Checked)
             ' The server serves this application only: for another one opened after it, it is not there.
             SessionState.Item("AppDirectory") = IO.Path.GetTempPath()
-            Assert.False(DesignerMode.IsLayoutLoaded())
+            Assert.False(DesignerMode.IsWebServerRunning())
             SessionState.Item("AppDirectory") = _app
         Finally
             ' The development web server the preview started ends with the test.

@@ -59,11 +59,11 @@ Namespace Designer
         ''' True while the development web server started by the designer runs on the open
         ''' application's folder (not on that of an application open before).
         ''' </summary>
-        Friend Shared Function IsLayoutLoaded() As Boolean
+        Friend Shared Function IsWebServerRunning() As Boolean
             Return _webServer IsNot Nothing AndAlso Not _webServer.HasExited AndAlso _webServerFolder = SharedUtils.GetApplicationDirectory()
         End Function
 
-        Friend Shared Function IsLayoutLoading() As Boolean
+        Friend Shared Function IsWebServerStarting() As Boolean
             Return _webServerStarting
         End Function
 
@@ -83,12 +83,12 @@ Namespace Designer
         ''' or xsp4 under Mono). With waitForStart it returns only once the server listens, and
         ''' says so when the server has ended at once.
         ''' </summary>
-        Friend Shared Sub LoadLayout(ByVal waitForStart As Boolean)
-            If IsLayoutLoaded() Then Return
+        Friend Shared Sub StartWebServer(ByVal waitForStart As Boolean)
+            If IsWebServerRunning() Then Return
             Dim appDirectory As String = SharedUtils.GetApplicationDirectory()
             If appDirectory = "" Then Return
             ' A server still serving an application open before ends first: the port is the same.
-            EndLayout(Nothing, EventArgs.Empty)
+            EndWebServer(Nothing, EventArgs.Empty)
             _webServerStarting = True
             Try
                 Dim info As ProcessStartInfo
@@ -106,7 +106,7 @@ Namespace Designer
                 _webServer = Process.Start(info)
                 _webServerFolder = appDirectory
                 If Not _endsWithDesigner Then
-                    AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf EndLayout
+                    AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf EndWebServer
                     _endsWithDesigner = True
                 End If
                 If waitForStart Then
@@ -129,7 +129,7 @@ Namespace Designer
         ''' The development web server the designer started ends with the designer, and before one
         ''' for another application starts.
         ''' </summary>
-        Private Shared Sub EndLayout(ByVal sender As Object, ByVal e As EventArgs)
+        Private Shared Sub EndWebServer(ByVal sender As Object, ByVal e As EventArgs)
             Try
                 If _webServer IsNot Nothing AndAlso Not _webServer.HasExited Then
                     _webServer.Kill()
@@ -142,7 +142,7 @@ Namespace Designer
 
         Private Shared Sub WaitForPort(ByVal port As Integer, ByVal seconds As Integer)
             Dim deadline As DateTime = DateTime.Now.AddSeconds(seconds)
-            While DateTime.Now < deadline AndAlso IsLayoutLoaded()
+            While DateTime.Now < deadline AndAlso IsWebServerRunning()
                 Try
                     Using client As New System.Net.Sockets.TcpClient("127.0.0.1", port)
                         Return

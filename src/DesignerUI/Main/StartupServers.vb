@@ -26,7 +26,7 @@ Namespace DesignerUI.Main
         End Function
 
         ''' <summary>
-        ''' True when the development web server that DesignerMode.LoadLayout starts is there:
+        ''' True when the development web server that DesignerMode.StartWebServer starts is there:
         ''' WebDev.WebServer.exe in the framework folder or beside the designer, or else xsp4 on
         ''' the PATH.
         ''' </summary>
