@@ -474,7 +474,7 @@ Partial Friend Class MainForm
     Private Sub MainForm_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
 
     End Sub
-    ' Properties bar's mousewheel binding floating on forms breaks some design experience items
+    ' Fix: Properties bar's mousewheel binding floating on forms breaks some design experience items
     Private Sub MainForm_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseWheel
         'called to call ExitCurrentEntryField
         If Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.GetSelectedPage() Is Nothing Then
@@ -484,7 +484,7 @@ Partial Friend Class MainForm
 
     End Sub
 
-    ' PageDef changes lost in design mode without any visible indication
+    ' Fix: PageDef changes lost in design mode without any visible indication
     Private Sub MainForm_KeyPress(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
         If (Not objMainTabControl Is Nothing AndAlso Not objMainTabControl.GetSelectedPage() Is Nothing) Then
             ' The properties page is not touched while the tree view has focus.
@@ -688,7 +688,7 @@ Partial Friend Class MainForm
 
     End Sub
 
-    ' If the user's computer locks-up when Designer is launched will not retry launch. 
+    ' Fix: If the user's computer locks-up when Designer is launched will not retry launch. 
     <STAThread()> _
     Public Shared Sub Main(ByVal args() As String)
 
@@ -884,7 +884,7 @@ Partial Friend Class MainForm
         Instance.DotNetProjectResolver.Dispose()
         ' Managed components and the HandlerRegistry registration are released only on an explicit Dispose.
         If disposing Then
-            ' When the host process kills Design Studio, it's silent
+            ' Fix: When the host process kills Design Studio, it's silent
             HandlerRegistry.Unregister(Me.GetType().ToString())
             If Not (components Is Nothing) Then
                 components.Dispose()
