@@ -260,15 +260,15 @@ Partial Public Class CustomizationWizard
             Dim step_ As BaseStep = GetCurrentStep()
             Dim ce As New CancelEventArgs
             step_.OnValidateStep(ce)
-            If ce.Cancel Then 'IS-1365
+            If ce.Cancel Then
                 ' Exit Sub inside Try still runs Finally, so the saved cursor is restored.
                 Exit Sub
             End If
 
-            'CR 11930 - are they trying to insert into a linked table?
+            'Are they trying to insert into a linked table?
             If _parameterSubsitutionStep.CheckIfTableIsLinked Then
                 If Not _parameterSubsitutionStep.DatabaseTableFieldGroup1.DatabaseGroupTableField.IsSelectedTableLinked Then
-                    'CR 11930 - link the table quietly
+                    'Link the table quietly
                     Dim RichListItem As RichListItem
                     RichListItem = _parameterSubsitutionStep.DatabaseTableFieldGroup1.DatabaseGroupTableField.cmbTable.SelectedItem
                     Dim newlyLinkedTable As Boolean = _parameterSubsitutionStep.DatabaseTableFieldGroup1.DatabaseGroupTableField.LinkSelectedTable(True)
@@ -309,7 +309,7 @@ Partial Public Class CustomizationWizard
             productionMode = InsertCustomizationsIntoSafeCode(primarySubstitutionVarName)
 
             If productionMode AndAlso Not IsNothing(Me.GetCustomizedFileName) AndAlso Me.GetCustomizedFileName <> "" Then
-                Dim obj As CodeParser = CodeManager.GetParsedFile(GetCustomizedFileName, True) 'Dec27,07: IS-367
+                Dim obj As CodeParser = CodeManager.GetParsedFile(GetCustomizedFileName, True)
 
                 ' The description file is removed on both finish and cancel.
                 If Not _customizationSelectionStep Is Nothing AndAlso File.Exists(Me._customizationSelectionStep.DescriptionFilePath) Then
@@ -332,7 +332,6 @@ Partial Public Class CustomizationWizard
     Private Function InsertCustomizationsIntoSafeCode(Optional ByVal primarySubstitutionVarName As String = "") As Boolean
         MainForm.Instance.objPagePropertiesTabControl.RefreshCodeCustomizationsTab()
 
-        'JULY10,08 QA IS-741
         Dim currentCodeFragment As CodeFragment
         Dim safeCodeBehindFilePath As String = Nothing
         ' The name is cleared up front and set only after every fragment succeeded. A failed
@@ -1077,8 +1076,7 @@ Partial Public Class CustomizationWizard
                 Dim method As CodeParser.MethodInfo = CType(sectionMethods.Item(methodName2), CodeParser.MethodInfo)
                 If BaseClasses.Utils.StringUtils.InvariantUCase(method.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(methodName)) Then
                     insertionPosition = method.innerBlock.StartPosition
-                    Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                    Return res
+                    Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                 End If
             Next
 
@@ -1096,16 +1094,14 @@ Partial Public Class CustomizationWizard
                         For Each method In classInfo.Methods
                             If BaseClasses.Utils.StringUtils.InvariantUCase(method.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(methodName)) Then
                                 insertionPosition = method.innerBlock.StartPosition
-                                Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                                Return res
+                                Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                             End If
                         Next
                     End If
                 Next
 
             Else
-                Dim res As Boolean = parser.InsertCodeAtMethodBeginning(className, methodName, code, True, False, True, True)
-                Return res
+                Return parser.InsertCodeAtMethodBeginning(className, methodName, code, True, False, True, True)
             End If
         End If
         MessageBox.Show(methodName & " method is not found in section 1 region in " & parser.FilePath, "Unable to Insert", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1124,8 +1120,7 @@ Partial Public Class CustomizationWizard
                 Dim method As CodeParser.MethodInfo = CType(sectionMethods.Item(methodName2), CodeParser.MethodInfo)
                 If BaseClasses.Utils.StringUtils.InvariantUCase(method.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(methodName)) Then
                     insertionPosition = method.innerBlock.EndPosition
-                    Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                    Return res
+                    Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                 End If
             Next
         Else
@@ -1145,8 +1140,7 @@ Partial Public Class CustomizationWizard
                         For Each method In classInfo.Methods
                             If BaseClasses.Utils.StringUtils.InvariantUCase(method.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(methodName)) Then
                                 insertionPosition = method.innerBlock.EndPosition
-                                Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                                Return res
+                                Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                             End If
                         Next
                     End If
@@ -1154,8 +1148,7 @@ Partial Public Class CustomizationWizard
 
             Else
 
-                Dim res As Boolean = parser.InsertCodeAtMethodEnd(className, methodName, code, True, False, True, True)
-                Return res
+                Return parser.InsertCodeAtMethodEnd(className, methodName, code, True, False, True, True)
             End If
 
         End If
@@ -1178,8 +1171,7 @@ Partial Public Class CustomizationWizard
                     ' For pages, the "class beginning" is the start of the Section 1 region, not
                     ' the start of the class declaration.
                     insertionPosition = region.innerBlock.StartPosition
-                    Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                    Return res
+                    Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                 End If
             Next
         Else
@@ -1191,13 +1183,11 @@ Partial Public Class CustomizationWizard
                     Dim classInfo As CodeParser.ClassInfo = CType(sectionClasses.Item(classNamee), CodeParser.ClassInfo)
                     If BaseClasses.Utils.StringUtils.InvariantUCase(classInfo.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(className)) Then
                         insertionPosition = classInfo.innerBlock.StartPosition
-                        Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                        Return res
+                        Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                     End If
                 Next
             Else
-                Dim res As Boolean = parser.InsertCodeAtClassBeginning(className, code, True, False, True, True)
-                Return res
+                Return parser.InsertCodeAtClassBeginning(className, code, True, False, True, True)
             End If
         End If
         MessageBox.Show(className & " class is not found in Section 1 region in " & parser.FilePath, "Unable to Insert", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1233,8 +1223,7 @@ Partial Public Class CustomizationWizard
                     ' For pages, the "class end" is the end of the Section 1 region, so new
                     ' members land inside that region.
                     insertionPosition = region.innerBlock.EndPosition
-                    Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                    Return res
+                    Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                 End If
             Next
         Else
@@ -1247,13 +1236,11 @@ Partial Public Class CustomizationWizard
                     Dim classInfo As CodeParser.ClassInfo = CType(sectionClasses.Item(classNamee), CodeParser.ClassInfo)
                     If BaseClasses.Utils.StringUtils.InvariantUCase(classInfo.Name).Equals(BaseClasses.Utils.StringUtils.InvariantUCase(className)) Then
                         insertionPosition = classInfo.innerBlock.EndPosition
-                        Dim res As Boolean = parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
-                        Return res
+                        Return parser.InsertCodeAtCursor(insertionPosition, code, True, False, True, True)
                     End If
                 Next
             Else
-                Dim res As Boolean = parser.InsertCodeAtClassEnd(className, code, True, False, True, True)
-                Return res
+                Return parser.InsertCodeAtClassEnd(className, code, True, False, True, True)
             End If
         End If
         MessageBox.Show(className & " class is not found in Section 1 region in " & parser.FilePath, "Unable to Insert", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1346,7 +1333,7 @@ Partial Public Class CustomizationWizard
                                 tableDefinition = GetTableDefinition(subsituteInfo.TableName)
                                 cachedTableDefinitions.Add(subsituteInfo.TableName, tableDefinition)
                             End If
-                            ReplaceText = DesignerContext.GetColumnFormatForTable(CType(tableDefinition, BaseClasses.Data.TableDefinition), subsituteInfo.SubstitutionValue)
+                            ReplaceText = DesignerContext.GetColumnFormatForTable(tableDefinition, subsituteInfo.SubstitutionValue)
 
                             'Note - variables can be a "TABLE" or a "FIELD"
                         ElseIf StringUtils.InvariantUCase(key).IndexOf(StringUtils.InvariantUCase("TABLE")) >= 0 Then

@@ -151,9 +151,9 @@ Partial Public Class PageBuilderBaseWizard
 				If StringUtils.InvariantLCase(tName) <> StringUtils.InvariantLCase(wizard.QueryName) Then
 					dbtableName = CStr(wizard.QueryDef.GetAllTableAliases()(tName))
 					' get table definition for the table in the query definition
-					tableDef = GetTableDefinition(CStr(dbtableName), wizard.CurrentDBConnection.ConnectionName)
+					tableDef = GetTableDefinition(dbtableName, wizard.CurrentDBConnection.ConnectionName)
 					' create a new DbTable object out of the table definition
-					dbtable = New DatabaseTable(tableDef.Connection.DatabaseServer, tableDef.Connection.DatabaseName, tName, CStr(dbtableName), tableDef.Type)
+					dbtable = New DatabaseTable(tableDef.Connection.DatabaseServer, tableDef.Connection.DatabaseName, tName, dbtableName, tableDef.Type)
 					wizard.AddTableName(dbtable.TableAlias, dbtable)
 				End If
 			Next
@@ -458,7 +458,6 @@ Partial Public Class PageBuilderBaseWizard
 				End If
 
 				' set the foreign key name for the tw.Record
-				' bug: 9391
 				If PageBuilderWizardDialog.Instance.CurrentWizardType <> PageBuilderWizardDialog.WizardType.CustomQuery Then
 					' Keep the record's foreign key pointing at the renamed virtual key. The match
 					' ignores case.
@@ -691,7 +690,6 @@ Partial Public Class PageBuilderBaseWizard
 				PageBuilderWizardDialog.Instance.Record.ForeignKeyName = Nothing
 				PageBuilderWizardDialog.Instance.Record.ParentRecord = Nothing
 			End If
-			'30 Sep 2004: fix for 9661 and 9695
 			rec.TableDefinition = PageBuilderWizardDialog.Instance.TableDefinition
 
 			Dim errorMessage As String = ""

@@ -328,8 +328,8 @@ Partial Friend Class PageConfiguratorControl
 #Region "Web server "
 
     ''' <summary>
-    ''' Fails early when the project targets .NET 3.5 and that framework is missing. V(False) runs
-    ''' only when j() is false; j() is then asked again and decides the result.
+    ''' Fails early when the project targets .NET 3.5 and that framework is missing. DesignerMode.StartWebServer(False)
+    ''' runs only when DesignerMode.IsWebServerRunning() is false; it is then asked again and decides the result.
     ''' </summary>
     Private Function StartWebServer() As Boolean
 
@@ -344,10 +344,10 @@ Partial Friend Class PageConfiguratorControl
         End If
 
         'Start web server if it is not already running.
-        If Not DesignerMode.j() Then
-            DesignerMode.V(False)
+        If Not DesignerMode.IsWebServerRunning() Then
+            DesignerMode.StartWebServer(False)
         End If
-        If Not DesignerMode.j() Then
+        If Not DesignerMode.IsWebServerRunning() Then
             Return False
         End If
         System.Console.WriteLine("**************End WebServer" & DateTime.Now.ToString())
@@ -359,7 +359,7 @@ Partial Friend Class PageConfiguratorControl
     ''' PendingPagePath is opened.
     ''' </summary>
     Private Sub ReloadPendingPage()
-        If Not SourceFileLocator.U(False) Then
+        If Not SourceFileLocator.CanReloadOrSave(False) Then
             Return
         End If
         ClearPage()
@@ -538,7 +538,7 @@ Partial Friend Class PageConfiguratorControl
     Friend Shared Function TryOpenGotoTarget(ByVal filePath As String, ByVal target As GotoItemInfo) As Boolean
         If File.Exists(filePath) Then
             Dim codeFile As String = DesignerContext.GetCodeBehindFileName(filePath)
-            Return CodeTelescopeControl.T(codeFile, target)
+            Return CodeTelescopeControl.ContainsCodeItem(codeFile, target)
         End If
         Return False
     End Function
@@ -595,7 +595,7 @@ Partial Friend Class PageConfiguratorControl
     Friend Sub ProcessPendingSave()
         If IsSavePending Then
             IsSavePending = False
-            If SourceFileLocator.U(False) Then
+            If SourceFileLocator.CanReloadOrSave(False) Then
                 SavePage(PendingSaveState, False, "")
             End If
         End If
@@ -795,8 +795,8 @@ Partial Friend Class PageConfiguratorControl
         ' exists, adds its URL-encoded ID as a parameter named after the table's class, encrypted
         ' when isEncrypted is "true".
         If Not TableName Is Nothing AndAlso TableName.Trim() <> "" Then
-            Dim namespaceName As String = DesignerContext.GetBusinessNamespace() & NameFormatter.f(TableName)
-            Dim objname As String = DesignerContext.GetBusinessNamespace() & NameFormatter.b(TableName)
+            Dim namespaceName As String = DesignerContext.GetBusinessNamespace() & NameFormatter.GetRecordClassName(TableName)
+            Dim objname As String = DesignerContext.GetBusinessNamespace() & NameFormatter.GetTableClassName(TableName)
             text += "Dim wc As WhereClause = New WhereClause" & vbCrLf
             ' The tabs only indent the generated code inside the template.
             text += vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "Dim rec() As " & namespaceName & " = " & objname & ".GetRecords(wc, Nothing, 0, 1)" & vbCrLf

@@ -143,8 +143,7 @@ Partial Public Class RolesTableStep
             Else
                 Dim dbRichListItem As RichListItem = CType(Me.tblDBGroup.cmbDatabase.SelectedItem, RichListItem)
                 ' Info of a database item holds its DatabaseConnection.
-                Dim dbConn As BaseClasses.Configuration.DatabaseConnection = CType(dbRichListItem.Info, BaseClasses.Configuration.DatabaseConnection)
-                Return dbConn
+                Return CType(dbRichListItem.Info, BaseClasses.Configuration.DatabaseConnection)
             End If
         End Get
         Set(ByVal Value As BaseClasses.Configuration.DatabaseConnection)
@@ -383,7 +382,7 @@ Partial Public Class RolesTableStep
             rolesDatabase = tableDef.Connection.DatabaseName
             Dim columnDescription As String = ""
 
-            Dim def As GalvaVik.Designer.Definition = tableDef.f
+            Dim def As GalvaVik.Designer.Definition = tableDef.Definition
 
             ' Only user-type linked tables are checked for the role table flag.
             If GalvaVik.Designer.Definition.isUserType(tableDef.Type) Then
@@ -655,7 +654,7 @@ Partial Public Class RolesTableStep
             tableDef = GalvaVik.Designer.ApplicationFunctions.GetTableDefinition(_configuredRolesTable, _configuredDatabaseConnectionName)
         End If
 
-        Dim def As GalvaVik.Designer.Definition = tableDef.f
+        Dim def As GalvaVik.Designer.Definition = tableDef.Definition
 
         Dim columnList As System.Xml.XmlNodeList = def.ColumnDefinition.ChildNodes
         For Each childNode As System.Xml.XmlNode In columnList
