@@ -128,8 +128,12 @@ Partial Friend Class RegenerationManager
             If Cancelled OrElse TypeOf ex Is ThreadAbortException Then
                 failure = "The build was cancelled."
             End If
-            Post(Designer.MessageHub.MessageLevel.Warning, "Build failed: " & failure)
         Finally
+            ' Said here, not in the Catch: Build > Cancel aborts this thread, and an abort waits
+            ' for a Finally but may land anywhere in a Catch.
+            If Not success Then
+                Post(Designer.MessageHub.MessageLevel.Warning, "Build failed: " & If(Cancelled, "The build was cancelled.", failure))
+            End If
             _buildDialog = Nothing
             Designer.DesignerCache.BuildInProgress = False
             If raiseBuildEvents Then
