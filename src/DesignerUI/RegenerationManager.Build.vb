@@ -130,9 +130,9 @@ Partial Friend Class RegenerationManager
             End If
         Finally
             ' Said here, not in the Catch: Build > Cancel aborts this thread, and an abort waits
-            ' for a Finally but may land anywhere in a Catch.
+            ' for a Finally but may land anywhere in a Catch, also before failure is set.
             If Not success Then
-                Post(Designer.MessageHub.MessageLevel.Warning, "Build failed: " & If(Cancelled, "The build was cancelled.", failure))
+                Post(Designer.MessageHub.MessageLevel.Warning, "Build failed: " & If(failure, "The build was cancelled."))
             End If
             _buildDialog = Nothing
             Designer.DesignerCache.BuildInProgress = False
