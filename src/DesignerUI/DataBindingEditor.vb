@@ -230,7 +230,7 @@ Namespace DesignerUI
 			If (MessageBox.Show("Remove """ + removedClause + """ clause?", _
 				"Remove ""Where"" Clause", _
 				MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes) Then
-				_owner.Delete()
+				Me.Query.RemoveWhereClause(idx)
 				' A URL source does not survive a clause removal; it is cleared so the user must
 				' pick it again.
 				If Me.DataSourceKind = UrlValue Then

@@ -71,4 +71,24 @@ Public Class UiMembersTests
         dialog.Dispose()
     End Sub
 
+    ' The Remove button of one WHERE clause, answered Yes, takes only that clause off the query.
+    <Fact>
+    Public Sub DataBindingRemoveTakesOnlyTheChosenWhereClause()
+        Dim query As New GalvaVik.Designer.ComponentDefinitions.ComponentDefinitionTypes.QueryDefinition()
+        For Each position As Integer In {1, 2}
+            query.whereClauses(position) = New SortedList From {{"TableAlias", "O"}, {"Field", "Field" & position}, {"Operator", "Equals"}, {"Operand.Value", "7"}}
+        Next
+        Dim owner As New TagBinderBase()
+        owner.QDefn = query
+        Using editor As New DataBindingEditor(), yes As New System.Windows.Forms.Timer() With {.Interval = 200}
+            editor._owner = owner
+            editor.Query = query
+            editor.OnUrlButtonClick(New Button(), EventArgs.Empty)
+            AddHandler yes.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.DialogResult = DialogResult.Yes)
+            yes.Start()
+            editor.OnRemoveClauseClick(editor.WhereClausesPanelControl.Controls("btnRemove1"), EventArgs.Empty)
+            Assert.Equal(New Object() {2}, query.whereClauses.Keys.Cast(Of Object)().ToArray())
+        End Using
+    End Sub
+
 End Class
