@@ -292,8 +292,8 @@ Namespace DesignerUI
 
 
         ''' <summary>
-        ''' Each collection is one alternative. An element matches when it matches any key of any
-        ''' collection, so the Type entry does not narrow GEN:USE.
+        ''' Each collection is one alternative. An element matches when it matches every key of
+        ''' one collection, so GEN:USE counts only with Type Button.
         ''' </summary>
         Private Function getTagReferencesWithName(ByVal colName As String) As ArrayList
             Dim references As New ArrayList(10)
@@ -413,16 +413,16 @@ Namespace DesignerUI
 
 
         ''' <summary>
-        ''' Returns True for the first map that has any key whose value equals the element's value
-        ''' for that key. Key lookup ignores case but the value comparison does not, so "gen:button"
-        ''' would not match "GEN:BUTTON".
+        ''' Returns True for the first map all of whose keys have values equal to the element's
+        ''' values for those keys. Key lookup ignores case but the value comparison does not, so
+        ''' "gen:button" would not match "GEN:BUTTON".
         ''' </summary>
         Private Function isReferencedWithMapping(ByVal kvCollection As NameValueCollection, ByVal tagIDMap As ArrayList) As Boolean
             Dim map As NameValueCollection
             Dim mapEnum As IEnumerator = tagIDMap.GetEnumerator()
             While (mapEnum.MoveNext())
                 map = CType(mapEnum.Current, NameValueCollection)
-                Dim success As Boolean = False
+                Dim success As Boolean = True
                 For Each mapKey As String In map.AllKeys
                     Dim keyMatches As Boolean = False
                     Dim mapKeyValue As String = kvCollection.Item(mapKey)
@@ -430,8 +430,8 @@ Namespace DesignerUI
                         keyMatches = True
                     End If
 
-                    If keyMatches Then
-                        success = True
+                    If Not keyMatches Then
+                        success = False
                         Exit For
                     End If
                 Next mapKey

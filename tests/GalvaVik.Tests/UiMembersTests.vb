@@ -91,4 +91,29 @@ Public Class UiMembersTests
         End Using
     End Sub
 
+    ' A binder page whose button list is filled from a layout.
+    Private Class ButtonListPage
+        Inherits TagBinderBase
+
+        Friend Function ButtonsOf(ByVal layout As String) As String()
+            Dim list As New ComboBox()
+            PopulateButtons(Nothing, layout, list)
+            Return list.Items.Cast(Of Object)().Select(Function(item) item.ToString()).ToArray()
+        End Function
+    End Class
+
+    ' The button list offers GEN:USE only with Type Button.
+    <Fact>
+    Public Sub ButtonListOffersGenUseOnlyOfTypeButton()
+        Dim layout As String = IO.Path.Combine(IO.Path.GetTempPath(), "gvbuttons_" & Guid.NewGuid().ToString("N") & ".html")
+        IO.File.WriteAllText(layout, "<html><GEN:USE NAME=""Logo"" FILE=""Logo.html"" Type=""Image"" /><GEN:USE NAME=""Save"" FILE=""Save.html"" Type=""Button"" /><GEN:BUTTON NAME=""Cancel"" /></html>")
+        Try
+            Using page As New ButtonListPage()
+                Assert.Equal(New String() {"<Please Select>", "Save", "Cancel"}, page.ButtonsOf(layout))
+            End Using
+        Finally
+            IO.File.Delete(layout)
+        End Try
+    End Sub
+
 End Class
