@@ -143,17 +143,17 @@ Namespace DesignerUI
 		End Function
 
 		''' <summary>
-		''' Errors from the removal are swallowed, and the flag always ends True whatever it was
-		''' before, so later refreshes stay suppressed.
+		''' Errors from the removal are swallowed. Refreshes are suppressed while the tables move
+		''' and allowed again afterwards.
 		''' </summary>
 		Friend Sub ReloadTablesQuietly()
 			Try
-				_suppressRefresh = False
+				_suppressRefresh = True
 				RemoveButton_Click(Nothing, Nothing)
 			Catch ex As Exception
 				Return
 			Finally
-				_suppressRefresh = True
+				_suppressRefresh = False
 			End Try
 		End Sub
 

@@ -116,4 +116,17 @@ Public Class UiMembersTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TableSelectionReloadSuppressesRefreshesOnlyWhileTheTablesMove()
+        Using panel As New TableSelectionPanel()
+            Dim table As TreeNode = panel.SelectedTablesTree.Nodes.Add("Tables").Nodes.Add("Orders")
+            panel.SelectedTablesTree.SelectedNodes = New ArrayList From {table}
+            Dim suppressedWhileMoving As Boolean = False
+            AddHandler panel.TableAdded, Sub(sender, e) suppressedWhileMoving = panel._suppressRefresh
+            panel.ReloadTablesQuietly()
+            Assert.True(suppressedWhileMoving)
+            Assert.False(panel._suppressRefresh)
+        End Using
+    End Sub
+
 End Class
