@@ -77,7 +77,7 @@ Friend Class TableProperties
     Private _CategorizeEnabled As Boolean
     Private _SearchableEnabled As Boolean
     Private _FilterEnabled As Boolean
-    Private _JustificationEnabled As JustificationChoices
+    Private _JustificationEnabled As Boolean
     Private _DisplayForeignKeyAsEnabled As Boolean
     Private _PageTotalEnabled As Boolean
     Private _GrandTotalEnabled As Boolean
@@ -498,11 +498,11 @@ Friend Class TableProperties
         End Set
     End Property
 
-    Friend Property JustificationEnabled() As JustificationChoices
+    Friend Property JustificationEnabled() As Boolean
         Get
             Return _JustificationEnabled
         End Get
-        Set(ByVal Value As JustificationChoices)
+        Set(ByVal Value As Boolean)
             _JustificationEnabled = Value
         End Set
     End Property
