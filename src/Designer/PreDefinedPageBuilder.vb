@@ -139,11 +139,11 @@ Namespace Designer
 
             ' Updating the sign in or sign out global options in web.config file as it required.
             ' The following operation is only required when it is one of the specific pre-defined templates selected for a page.
-            If Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign In" Then
+            If Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign In" Then
                 ' Stores the page URL and template path in the application settings; see
                 ' SetApplicationSignInPage.
                 Me.SetApplicationSignInPage()
-            ElseIf Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign Out" Then
+            ElseIf Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign Out" Then
                 Me.SetApplicationSignOutPage()
             End If
 
@@ -287,14 +287,14 @@ Namespace Designer
                 Dim panelTitle As String = text
 
                 ' Set default description
-                If Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign In" Then
+                If Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign In" Then
                     description = "Sign In page."
                     text = "Sign In"
-                ElseIf Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign Out" Then
+                ElseIf Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign Out" Then
                     description = "Sign out confirmation page."
                     text = "Sign Out"
                 ElseIf Me.PreDefinedPageProps.PagePanelProps.PanelTemplateObj.PanelType = "Page" Then
-                    description = Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.Description
+                    description = If(Me.PreDefinedPageProps.PanelProps Is Nothing, Nothing, Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.Description)
                     text = preDefinedPageName
                 End If
 

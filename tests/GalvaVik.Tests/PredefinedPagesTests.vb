@@ -102,4 +102,23 @@ Public Class PredefinedPagesTests
         Assert.Equal("Products", definition.GetCompositorPassthroughAttribute("Title", "Text"))
     End Sub
 
+    ' A page with no inner panel (the page panel alone): the builder writes its layout and its
+    ' definition.
+    <Fact>
+    Public Sub APageWithoutAnInnerPanelIsWritten()
+        Dim app As String = TempFolder()
+        File.WriteAllText(Path.Combine(app, "AppInfo.xml"), "<AppInfo><Name>Shop</Name><Theme>Kilimanjaro</Theme></AppInfo>")
+        SessionState.Item("AppDirectory") = app
+        Try
+            AppInfoSettings.GetApplicationSettings()
+            Dim page As PreDefinedPageProperties = PredefinedPageManger.CreatePage(app, "Home", "Home", "ShowTable")
+            page.PanelProps = Nothing
+            Call New PreDefinedPageBuilder(page, False, Nothing).Process()
+        Finally
+            SessionState.Remove("AppDirectory")
+        End Try
+        Assert.True(File.Exists(Path.Combine(app, "Home", "ShowHomeTable.html")))
+        Assert.Equal("ShowHomeTable", New ComponentDefinitions.ComponentDefinition(Path.Combine(app, "Home", "ShowHomeTable.xml")).GetSelfAttribute("DisplayName"))
+    End Sub
+
 End Class
