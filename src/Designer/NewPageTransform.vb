@@ -170,11 +170,15 @@ Namespace Designer
                     origTable = origCag.GetAttribute("Table")
                 End If
                 Dim newCag As ComponentDefinitions.ComponentAttributeGroup = newCdf.GetCompositor(controlName)
-                Dim newTable As String = newCag.GetAttribute("Table")
+                Dim newTable As String = ""
+                If newCag IsNot Nothing Then
+                    newTable = newCag.GetAttribute("Table")
+                End If
                 Dim lstControlNames As New ArrayList
                 ' Children are rewritten only when the control's table has changed. An original
-                ' with no table set skips this whole block, as does a table that is unchanged.
-                If origTable <> "" _
+                ' with no table set skips this whole block, as does a table that is unchanged or
+                ' a control the new definition no longer has.
+                If newCag IsNot Nothing AndAlso origTable <> "" _
                     AndAlso origTable <> newTable Then
 
                     For Each ag As DictionaryEntry In origCdf.subComponentAttributeGroups

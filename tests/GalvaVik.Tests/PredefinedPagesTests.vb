@@ -121,4 +121,23 @@ Public Class PredefinedPagesTests
         Assert.Equal("ShowHomeTable", New ComponentDefinitions.ComponentDefinition(Path.Combine(app, "Home", "ShowHomeTable.xml")).GetSelfAttribute("DisplayName"))
     End Sub
 
+    ' A page's definition merged with the one generated anew (NewPageTransform.UpdateCdf), on a
+    ' page change (no control named) and for a table control the new definition no longer has:
+    ' the merge ends, the dropped control is gone and the new page definition is taken.
+    <Fact>
+    Public Sub DefinitionMergeTakesAPageChangeAndADroppedControl()
+        Dim cdfPath As String = Path.Combine(TempFolder(), "ShowOrdersTable.xml")
+        Dim onDisk As New ComponentDefinitions.ComponentDefinition()
+        onDisk.AddCompositor("OrdersTable", New ComponentDefinitions.ComponentAttributeGroup("OrdersTable", "Table"))
+        onDisk.GetCompositor("OrdersTable").CreateOrUpdateAttribute("Table", "Orders")
+        onDisk.PrintToFile(cdfPath)
+        Dim generated As New ComponentDefinitions.ComponentDefinition()
+        generated.SetPageDefinition("ShowOrdersTable.pagedef", True)
+        For Each controlName As String In New String() {"", "OrdersTable"}
+            Dim merged As ComponentDefinitions.ComponentDefinition = generated.GetCompDefFromXMLStr(NewPageTransform.UpdateCdf(cdfPath, Nothing, generated.ToStrXml(), controlName))
+            Assert.False(merged.IsCompositorExisting("OrdersTable"))
+            Assert.Equal("ShowOrdersTable.pagedef", merged.GetPageDefinition())
+        Next
+    End Sub
+
 End Class
