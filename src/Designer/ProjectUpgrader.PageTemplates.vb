@@ -665,10 +665,9 @@ Partial Friend Class ProjectUpgrader
                             PendingFiles.Add(htmlComponent)
                         End If
 
-                        ' In deferred mode this leaves the whole method at the first html
-                        ' component that has a companion xml file. Code files rewritten before
-                        ' that point have already been written.
-                        Return  'It is already checked out by now
+                        ' In deferred mode the component is only recorded, and the loop goes
+                        ' on with the next file.
+                        Continue For  'It is already checked out by now
                     End If
 
                     Dim cdf As New ComponentDefinition(htmlComponent)
