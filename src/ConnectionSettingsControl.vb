@@ -116,7 +116,7 @@ Partial Friend Class ConnectionSettingsControl
     Private Function getConnectionFromName(ByVal name As String, ByVal databaseName As String) As BaseClasses.Configuration.DatabaseConnection
         Dim conn As BaseClasses.Configuration.DatabaseConnection
         For Each conn In Connections
-            If conn.DatabaseServer = name Then
+            If conn.DatabaseServer = name AndAlso conn.DatabaseName = databaseName Then
                 Return conn
 
             End If
