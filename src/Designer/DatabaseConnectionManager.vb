@@ -38,11 +38,13 @@ Namespace Designer
     End Sub
 
     ''' <summary>
-    ''' Settings is assigned only for ByDirectory.
+    ''' Settings is assigned only for ByDirectory: the Web.config of the application in
+    ''' appDirectory, which is also where it is saved.
     ''' </summary>
     Friend Sub New(ByVal appDirectory As String, ByVal rType As RetrievalType)
       If rType = RetrievalType.ByDirectory Then
-        Settings = New WebConfigEditor()
+        Settings = New WebConfigEditor(DesignerCache.ReadCachedFile(SharedUtils.JoinPath(appDirectory, "Web.config")))
+        Settings.FilePath = SharedUtils.JoinPath(appDirectory, "Web.config")
       End If
     End Sub
 

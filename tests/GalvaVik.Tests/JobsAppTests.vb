@@ -238,6 +238,22 @@ Public Class JobsAppTests
         End Using
     End Sub
 
+    ' The connections of an application in another folder (as an import checks them) are those
+    ' of its own Web.config, and one added to them is saved there, not in the open application's.
+    <Fact>
+    Public Sub ConnectionsByDirectoryAreThoseOfThatApplication()
+        Dim other As String = Path.Combine(_root, "Other")
+        For Each folder As String In New String() {_appDir, other}
+            Directory.CreateDirectory(folder)
+            File.WriteAllText(Path.Combine(folder, "Web.config"), "<configuration><appSettings /></configuration>")
+        Next
+        SessionState.Item("AppDirectory") = _appDir
+        Dim connections As New DatabaseConnectionManager(other, DatabaseConnectionManager.RetrievalType.ByDirectory)
+        Assert.True(connections.AddConnection(TestDatabases.MySqlConnection("DatabaseOther1", _database)))
+        Assert.Contains("DatabaseOther1", File.ReadAllText(Path.Combine(other, "Web.config")))
+        Assert.DoesNotContain("DatabaseOther1", File.ReadAllText(Path.Combine(_appDir, "Web.config")))
+    End Sub
+
     ' File > Open Application, with Shop (framework 2.0, its tables' classes written) open, on a
     ' copy of it made older by hand (its AppInfo.xml names 0.9.0): the copy opens through the
     ' migration wizard, whose steps are passed with Next. The copy, not Shop, is backed up,
