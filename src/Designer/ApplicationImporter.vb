@@ -148,7 +148,10 @@ Namespace Designer
             End If
             MessageHub.PostMessage(MessageHub.MessageLevel.Information, "Importing " & folder, MessageHub.MessagePriority.Trace, False)
             Dim version As String = Nothing
-            If CDbl(version) > 0 Then
+            If Not IsNothing(root("Version")) Then
+                version = root("Version").InnerText
+            End If
+            If Val(version) > 0 Then
                 ImportTables(version, appName)
                 VerifyConnections(folder)
                 ' Both the configured virtual directory and one named after the application are

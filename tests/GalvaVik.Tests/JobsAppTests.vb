@@ -238,6 +238,25 @@ Public Class JobsAppTests
         End Using
     End Sub
 
+    ' An application imported from its folder has its version read from its AppInfo.xml, so
+    ' its tables are taken in instead of the import being aborted. The virtual directories it
+    ' then makes need IIS, which is not here.
+    <Fact>
+    Public Sub ImportApplicationTakesInTheApplicationsTables()
+        CreateShop(False, "en-US")
+        SessionState.Item("AppDirectory") = _appDir
+        Dim reports As New List(Of String)
+        Dim onMessage As SectionHandler = Sub(sender, e) reports.Add(e.Message)
+        AddHandler MessageHub.Instance.StatusMessage, onMessage
+        Try
+            Record.Exception(Sub() ApplicationImporter.ImportApplication(_appDir))
+        Finally
+            RemoveHandler MessageHub.Instance.StatusMessage, onMessage
+        End Try
+        Assert.Contains("Updated tables in GalvaVik Designer database.", reports)
+        Assert.DoesNotContain("Application import aborted.", reports)
+    End Sub
+
     ' The connections of an application in another folder (as an import checks them) are those
     ' of its own Web.config, and one added to them is saved there, not in the open application's.
     <Fact>
