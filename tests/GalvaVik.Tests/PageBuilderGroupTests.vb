@@ -97,4 +97,17 @@ Public Class PageBuilderGroupTests
         Assert.True(WizardHelpers.CanAddQuickButton(table, "ExportButton", Nothing))
     End Sub
 
+    ' An item of the page preview's tree is found by its own full id, not by the bare id prefix.
+    <Fact>
+    Public Sub APreviewItemIsFoundByItsOwnId()
+        Dim cell As New Editing.HtmlEditor.ContainerItem(Nothing, Nothing, "ISD1000000001", "TD", True, "")
+        Dim leaf As New Editing.HtmlEditor.TagItem(Nothing, cell, "ISD1000000002", "B", True, "")
+        Dim found As Editing.HtmlEditor.EditorItem = Nothing
+        Dim index As Integer = -1
+        Assert.True(leaf.TryGetItemById("ISD1000000002", found, index))
+        Assert.Same(leaf, found)
+        Assert.Equal(0, index)
+        Assert.False(leaf.TryGetItemById(Editing.HtmlEditor.EditorItem.IdPrefix, found, index))
+    End Sub
+
 End Class

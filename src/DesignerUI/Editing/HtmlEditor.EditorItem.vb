@@ -243,8 +243,8 @@ Partial Class HtmlEditor
         End Function
 
         Friend Overridable Function TryGetItemById(ByVal identifier As String, ByRef item As EditorItem, ByRef index As Integer) As Boolean
-            ' The base matches only the bare prefix "ISD" and not a full id.
-            If identifier = IdPrefix Then
+            ' The base matches only the item's own full id, for example "ISD1000000000".
+            If identifier = Me.Id Then
                 item = Me
                 index = Me.GetIndex()
                 Return True
