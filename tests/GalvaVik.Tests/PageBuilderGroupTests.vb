@@ -110,4 +110,24 @@ Public Class PageBuilderGroupTests
         Assert.False(leaf.TryGetItemById(Editing.HtmlEditor.EditorItem.IdPrefix, found, index))
     End Sub
 
+    ' When the item selected last is deselected, the editor falls back to a selected tag below the
+    ' page's top: a table as well as a cell.
+    <Fact>
+    Public Sub ASelectedTableIsFoundOnceTheCellSelectedAfterItIsDeselected()
+        Dim filePath As String = Path.Combine(Path.GetTempPath(), "pagebuilder-" & Guid.NewGuid().ToString("N") & ".html")
+        File.WriteAllText(filePath, "<table><tr><td><GEN:TEXT Name=""Title""/></td></tr></table>")
+        Try
+            Dim editor As New HTMLEditor(filePath, CType(Nothing, AxSHDocVw.AxWebBrowser))
+            Dim items As List(Of HTMLEditor.BaseItem) = editor.LookupTable.Values.Cast(Of HTMLEditor.BaseItem)().ToList()
+            Dim table As HTMLEditor.BaseItem = items.First(Function(item) item.TagName = "TABLE")
+            Dim cell As HTMLEditor.BaseItem = items.First(Function(item) item.TagName = "TD")
+            table.Selected = True
+            cell.Selected = True
+            cell.Selected = False
+            Assert.Same(table, editor.MostRecentlySelectedItem)
+        Finally
+            File.Delete(filePath)
+        End Try
+    End Sub
+
 End Class

@@ -572,9 +572,8 @@ Namespace DesignerUI.PageBuilder
 				Dim child As BaseItem
 				For i = (_itemList.Count - 1) To 0 Step -1
 					child = CType(_itemList(i), BaseItem)
-					' Children are asked for cells, so a selected non-cell tag is only returned
-					' when it is this item itself.
-					item = child.FindMostRecentlySelectedCell()
+					' Children are asked for tags, so a selected tag below wins over this item.
+					item = child.FindMostRecentlySelectedTag()
 					If Not IsNothing(item) Then Exit For
 				Next
 				If IsNothing(item) AndAlso Selected Then item = Me
