@@ -111,9 +111,9 @@ Public Class PageBuilderGroupTests
     End Sub
 
     ' When the item selected last is deselected, the editor falls back to a selected tag below the
-    ' page's top: a table as well as a cell.
+    ' page's top: a table or a GEN tag as well as a cell.
     <Fact>
-    Public Sub ASelectedTableIsFoundOnceTheCellSelectedAfterItIsDeselected()
+    Public Sub ASelectedTagIsFoundOnceTheCellSelectedAfterItIsDeselected()
         Dim filePath As String = Path.Combine(Path.GetTempPath(), "pagebuilder-" & Guid.NewGuid().ToString("N") & ".html")
         File.WriteAllText(filePath, "<table><tr><td><GEN:TEXT Name=""Title""/></td></tr></table>")
         Try
@@ -125,6 +125,11 @@ Public Class PageBuilderGroupTests
             cell.Selected = True
             cell.Selected = False
             Assert.Same(table, editor.MostRecentlySelectedItem)
+            Dim text As HTMLEditor.BaseItem = items.First(Function(item) item.TagName = "GEN:TEXT")
+            text.Selected = True
+            cell.Selected = True
+            cell.Selected = False
+            Assert.Same(text, editor.MostRecentlySelectedItem)
         Finally
             File.Delete(filePath)
         End Try

@@ -140,6 +140,13 @@ Namespace DesignerUI.PageBuilder
                 Return Nothing
             End Function
 
+            Public Overrides Function FindMostRecentlySelectedTag() As BaseItem
+                If Selected Then
+                    Return Me
+                End If
+                Return Nothing
+            End Function
+
             ' if this item's parent is not set, then this item has been removed.
             ' the parent was not set because AddItem was not called on the deleted
             ' item on un-do.
