@@ -74,4 +74,20 @@ Public Class StartupTests
         End Try
     End Sub
 
+    ' A window disposed after a later start failed (Instance is then the failed window) disposes its
+    ' own code resolver, not the failed window's; one that has no resolver disposes as well.
+    <Fact>
+    Public Sub ADisposedWindowDisposesItsOwnResolverOnly()
+        Dim disposed As New List(Of Object)
+        Dim first As New MainForm(New String() {})
+        AddHandler first.DotNetProjectResolver.Disposed, Sub(sender, e) disposed.Add(sender)
+        Assert.ThrowsAny(Of Exception)(Function() New MainForm(New String() {}))
+        Assert.NotSame(first, MainForm.Instance)
+        first.Dispose()
+        Assert.Same(first.DotNetProjectResolver, Assert.Single(disposed))
+        Dim noResolver As New MainForm(New String() {})
+        noResolver.DotNetProjectResolver = Nothing
+        noResolver.Dispose()
+    End Sub
+
 End Class

@@ -881,7 +881,7 @@ Partial Friend Class MainForm
 
         PageBuilderPanel.DisposeOpenPanels()
 
-        Instance.DotNetProjectResolver.Dispose()
+        If Not IsNothing(Me.DotNetProjectResolver) Then Me.DotNetProjectResolver.Dispose()
         ' Managed components and the HandlerRegistry registration are released only on an explicit Dispose.
         If disposing Then
             ' Fix: When the host process kills Design Studio, it's silent
