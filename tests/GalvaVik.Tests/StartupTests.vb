@@ -90,4 +90,20 @@ Public Class StartupTests
         noResolver.Dispose()
     End Sub
 
+    ' The permission check passes on this machine, so the start finds no incompatible system; the
+    ' environment check's warnings (no IIS here) are only shown, and closed here.
+    <Fact>
+    Public Sub AHealthySystemIsNotFoundIncompatible()
+        Using timer As New Timer()
+            timer.Interval = 100
+            AddHandler timer.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                           box.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            Assert.False(MainForm.IncompatibleOperatingSystemFound())
+        End Using
+    End Sub
+
 End Class

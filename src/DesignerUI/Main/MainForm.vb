@@ -177,7 +177,7 @@ Namespace DesignerUI.Main
 				StartupChecks.VerifyPermissions()
 			Catch ex As Exception
 				MessageBox.Show(ex.Message, "Initialization Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-				Return False
+				Return True
 			End Try
 
 			' A failed environment check is only shown to the user. It does not change the value
@@ -188,7 +188,7 @@ Namespace DesignerUI.Main
 				MessageBox.Show(ex.Message, "Initialization Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 			End Try
 
-			Return True
+			Return False
 		End Function
 
 		Public Event ProcessPendingIdeMethodCalls As BuildFinished
