@@ -13,4 +13,10 @@ Public Class TextUtilsTests
         Assert.Null(TextUtils.ReplaceCharWith("", "."c, "--"))
     End Sub
 
+    <Fact>
+    Public Sub LpadZerosPadsToTheTotalSize()
+        Assert.Equal("007", DBDeploymentTools.lpadZeros("7", 3))
+        Assert.Equal("123", DBDeploymentTools.lpadZeros("123", 3))
+    End Sub
+
 End Class

@@ -29,9 +29,9 @@ Public Class DBDeploymentTools
     '-------------------------------------------------------------------------------------
     Public Shared Function lpadZeros(ByVal appendTo As String, ByVal totalSize As Integer) As String
         Dim result = appendTo
-        ' The loop runs from appendTo.Length to totalSize inclusive, so "7" with totalSize 3
-        ' becomes "0007". Input already longer than totalSize is returned unchanged.
-        For i As Integer = appendTo.Length To totalSize
+        ' One zero for each character appendTo is short of totalSize, so "7" with totalSize 3
+        ' becomes "007". Input already as long as totalSize or longer is returned unchanged.
+        For i As Integer = appendTo.Length To totalSize - 1
             result = "0" & result
         Next
         Return result
