@@ -565,8 +565,8 @@ Namespace Designer
         ''' <summary>
         ''' Works on CurrentElement. Each element in turn is given priority 0 and renumbered to
         ''' position 1, then sunk by swapping with the element at the next position while the
-        ''' comparison holds. With descending set, it moves past neighbours with a smaller value;
-        ''' otherwise past neighbours with a larger one. Values are lowercased and compared as
+        ''' comparison holds. With descending set, it moves past neighbours with a larger value;
+        ''' otherwise past neighbours with a smaller one. Values are lowercased and compared as
         ''' strings, so "10" sorts before "9".
         ''' </summary>
         Friend Sub SortByField(ByVal parent As XmlElement, ByVal sortCol As String, ByVal descending As Boolean)
@@ -594,7 +594,7 @@ Namespace Designer
                         If nextColumnsInternalName.Trim.Length > 0 Then
                             nextSortVal = Me.GetColumnValue(Me.CurrentElement, sortCol, nextColumnsInternalName).ToLower(System.Globalization.CultureInfo.InvariantCulture)
                             If descending Then
-                                If currentSortVal > nextSortVal Then
+                                If nextSortVal > currentSortVal Then
                                     columnElement.SetAttribute(PriorityAttribute, ctr + 1)
                                     nextColEle.SetAttribute(PriorityAttribute, ctr)
                                 Else
@@ -602,7 +602,7 @@ Namespace Designer
                                     ctr = sortedNames.Count * 2
                                 End If
                             Else
-                                If nextSortVal > currentSortVal Then
+                                If currentSortVal > nextSortVal Then
                                     columnElement.SetAttribute(PriorityAttribute, ctr + 1)
                                     nextColEle.SetAttribute(PriorityAttribute, ctr)
                                 Else

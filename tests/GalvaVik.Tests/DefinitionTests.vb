@@ -36,4 +36,15 @@ Public Class DefinitionTests
         Assert.Null(noColumns.FullName)
     End Sub
 
+    <Fact>
+    Public Sub SortByFieldOrdersTheColumnsAscendingOrDescending()
+        Dim table As New GalvaVik.Designer.TableDefinition2(OrdersDefinition.Replace(
+            "<Column InternalName=""id"" Priority=""1"" ColumnNum=""0""><columnName>id</columnName><columnType>Number</columnType><columnPK>Y</columnPK></Column>",
+            "<Column InternalName=""x""><columnName>Cherry</columnName></Column><Column InternalName=""y""><columnName>apple</columnName></Column><Column InternalName=""z""><columnName>Banana</columnName></Column>"))
+        table.SortByField(table.CurrentElement, "columnName", False)
+        Assert.Equal({"y", "z", "x"}, table.GetNamesInPriorityOrder(table.CurrentElement).Cast(Of String)())
+        table.SortByField(table.CurrentElement, "columnName", True)
+        Assert.Equal({"x", "z", "y"}, table.GetNamesInPriorityOrder(table.CurrentElement).Cast(Of String)())
+    End Sub
+
 End Class
