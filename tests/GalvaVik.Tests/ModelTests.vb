@@ -68,6 +68,15 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub SubCategoryFilterTagBecomesACategoryFilter()
+        Dim def As New ComponentDefinition
+        def.AddCompositor("CF", New ComponentAttributeGroup("CF", "SubCategoryFilter"))
+        Dim doc As New XmlDocument
+        doc.LoadXml("<CATEGORYFILTER NAME=""CF""/>")
+        Assert.IsType(Of GalvaVik.Designer.CodeGenerator.ImlCategoryFilter)(GalvaVik.Designer.CodeGenerator.ImlComponentFactory.GetImlComponent(doc.DocumentElement, def))
+    End Sub
+
+    <Fact>
     Public Sub AspxMarkupKeepsItsTextWhenATagIsReplaced()
         Dim parser As New Global.Parser.ASPXParser()
         parser.Parse("<td class=""x""><GEN:FIELDFILTER NAME=""F1""/> <%# Eval(""A>B"") %></td>")

@@ -121,6 +121,7 @@ Namespace Designer.CodeGenerator
                         ' Types are compared as exact, case-sensitive enum names.
                         Select Case typeVal
                             Case ComponentDefinitions.Generated.ComponentType.SubCategoryFilter.ToString()
+                                component = New ImlCategoryFilter
                             Case ComponentDefinitions.Generated.ComponentType.CategoryFilter.ToString()
                                 component = New ImlCategoryFilter
                             Case Else
