@@ -77,6 +77,17 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub FieldLabelIsALabelOrALinkAsItsDisplayTypeSays()
+        Dim def As New ComponentDefinition
+        def.AddCompositor("Plain", New ComponentAttributeGroup("Plain", "DisplayLabel"))
+        def.AddCompositor("Link", New ComponentAttributeGroup("Link", "DisplayHyperlink"))
+        Dim doc As New XmlDocument
+        doc.LoadXml("<p><FIELDLABEL NAME=""Plain""/><FIELDLABEL NAME=""Link""/></p>")
+        Assert.IsType(Of GalvaVik.Designer.CodeGenerator.LabelGenerator)(GalvaVik.Designer.CodeGenerator.ComponentGenerator2.CreateComponent(CType(doc.DocumentElement.FirstChild, XmlElement), def))
+        Assert.IsType(Of GalvaVik.Designer.CodeGenerator.LinkButtonRenderer)(GalvaVik.Designer.CodeGenerator.ComponentGenerator2.CreateComponent(CType(doc.DocumentElement.LastChild, XmlElement), def))
+    End Sub
+
+    <Fact>
     Public Sub AspxMarkupKeepsItsTextWhenATagIsReplaced()
         Dim parser As New Global.Parser.ASPXParser()
         parser.Parse("<td class=""x""><GEN:FIELDFILTER NAME=""F1""/> <%# Eval(""A>B"") %></td>")

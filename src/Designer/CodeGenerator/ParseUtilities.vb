@@ -138,11 +138,11 @@ Namespace Designer.CodeGenerator
                     If (type.Length > 0) Then
                         id = type
                         If id = ComponentType.DisplayHyperlink.ToString Then
-                            gen = New LabelGenerator
+                            gen = New LinkButtonRenderer
                         ElseIf id = ComponentType.DisplayLiteral.ToString Then
                             gen = New LiteralGenerator
                         ElseIf id = ComponentType.DisplayLabel.ToString Then
-                            gen = New LinkButtonRenderer
+                            gen = New LabelGenerator
                         Else
                             Dim path As String = cdf.GetCdfPath
                             Throw New System.ArgumentException(("The " + name + " control’s display style in File '" + path + "' is currently set to '" + type + "'. It must be set to either Hyperlink, Label or Literal.Select Tools, Properties, select the " + name + " control from the tree on the left. Click Remove Properties to reset the properties of this control. Reselect the control, and click on the Display tab. Select the type as Hyperlink, Label or Literal. Click on the Binding tab and set the field."))
