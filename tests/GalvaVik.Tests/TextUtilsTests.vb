@@ -19,4 +19,11 @@ Public Class TextUtilsTests
         Assert.Equal("123", DBDeploymentTools.lpadZeros("123", 3))
     End Sub
 
+    <Fact>
+    Public Sub ReplaceCharByStringEndsWhenTheNewStringHoldsAQuestionMark()
+        Dim replace As Task(Of String) = Task.Run(Function() DBDeploymentTools.replaceCharByString("a.b", "."c, "?"))
+        Assert.True(replace.Wait(5000))
+        Assert.Equal("a?b", replace.Result)
+    End Sub
+
 End Class

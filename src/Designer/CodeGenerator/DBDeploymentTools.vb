@@ -55,7 +55,8 @@ Public Class DBDeploymentTools
         'replaces all "?" by "newString"
         Dim index As Integer = result.IndexOf("?")
         ' Any "?" that was already in original is replaced by newString too, because after the
-        ' first step it cannot be told apart.
+        ' first step it cannot be told apart. The search goes on after the text just put in, so a
+        ' newString that holds a "?" is not replaced again.
         While index >= 0
             If index = result.Length - 1 Then           'last character is a "?"
                 result = result.Substring(0, result.Length - 1) & newString
@@ -64,7 +65,7 @@ Public Class DBDeploymentTools
             Else
                 result = result.Substring(0, index) & newString & result.Substring(index + 1)
             End If
-            index = result.IndexOf("?")
+            index = result.IndexOf("?", index + Len(newString))
         End While
 
         Return result
