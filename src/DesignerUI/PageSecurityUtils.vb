@@ -16,7 +16,7 @@ Public Class PageSecurityUtils
 		dataTable.Columns.Add(New DataColumn("InitialPermissions", GetType(String)))
         dataTable.Columns.Add(New DataColumn("PagePath", GetType(String)))
 		Dim pk(0) As DataColumn
-		pk(0) = nameColumn
+		pk(0) = dataTable.Columns("FolderName")
 		dataTable.PrimaryKey = pk
 		Return dataTable
 	End Function

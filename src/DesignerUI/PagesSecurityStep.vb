@@ -121,7 +121,8 @@ Partial Public Class PagesSecurityStep
 
         iView = table.DefaultView
         iView.AllowNew = False
-        iView.ApplyDefaultSort = False      ' sorting by click, not automatically, by name
+        iView.ApplyDefaultSort = False      ' not by the key (the page's path)
+        iView.Sort = "PageName"             ' by file name
 
         dgPages.DataSource = iView
 
@@ -299,7 +300,7 @@ Partial Public Class PagesSecurityStep
                 rowData = pageTable.NewRow
                 ' New rows start checked when "Select all pages" is already checked.
                 rowData("Select") = chkSelectAll.Checked
-                rowData("PageName") = pageName
+                rowData("PageName") = Path.GetFileName(pageName)
                 ' Stores the path relative to the application directory, e.g.
                 ' "C:\App\Orders\Show.aspx" becomes "Orders\Show.aspx".
                 rowData("FolderName") = folderName.Replace(ApplicationFunctions.GetApplicationDirectory & Path.DirectorySeparatorChar, "")
@@ -414,10 +415,9 @@ Partial Public Class PagesSecurityStep
                 _nodeTag = Path.ChangeExtension(CType(_fileNode.Tag, String), _designFilenameSuffix)
                 If _fileNode.Text.ToLower.EndsWith(_designFilenameSuffix) OrElse (_fileNode.Text.ToLower.EndsWith(".html") AndAlso ApplicationFunctions.IsPageLayout(_nodeTag)) Then
                     _nodeName = Path.ChangeExtension(_fileNode.Text, _designFilenameSuffix)
-                    ' Keys are bare file names and values are full paths. SortedList.Add throws on
-                    ' a duplicate key, so the same file name in two folders stops the load. Rows
-                    ' come out sorted by file name.
-                    If Not _nodeTag.Equals(_pageFilenames(_nodeName)) Then _pageFilenames.Add(_nodeName, _nodeTag)
+                    ' Keys and values are full paths, so pages of the same file name in two
+                    ' folders each get their row. The grid sorts the rows by file name.
+                    If Not _pageFilenames.ContainsKey(_nodeTag) Then _pageFilenames.Add(_nodeTag, _nodeTag)
                 End If
             Next
         Next
@@ -500,7 +500,7 @@ Partial Public Class PagesSecurityStep
         Dim i As Integer
         For i = 0 To pageCount - 1
             Dim selected As Boolean = CType(dgPages(i, PageGridColumns.Selected), Boolean)
-            Dim pageName As String = CType(dgPages(i, PageGridColumns.PageName), String)
+            Dim pageName As String = CType(dgPages(i, PageGridColumns.FolderName), String)
 
             If selected Then
                 ' Every selected row gets the same code from the settings panel.

@@ -166,6 +166,56 @@ Public Class SecurityWizardTests
         End Try
     End Sub
 
+    ' Windows sign-in, two folders each with a page ShowOrders not built yet: the Pages step lists
+    ' both, and the permission Set for all pages and Finish are written into each.
+    <Fact>
+    Public Sub PagesOfOneNameInTwoFoldersAreBothListedAndSet()
+        Dim database As String = NewDatabase()
+        Dim app As String = TempFolder()
+        Dim messages As New List(Of String)
+        Dim layout As String = ShopWithUnbuiltPage(app, TestDatabases.MySqlConnection("DatabaseShop", database))
+        Dim archived As String = Path.Combine(app, "Archive", "ShowOrders.html")
+        Directory.CreateDirectory(Path.GetDirectoryName(archived))
+        File.Copy(layout, archived)
+        File.WriteAllText(Path.ChangeExtension(archived, ".xml"), "<ComponentDefinition><Self GenerateDirectory=""Archive"" Name=""ShowOrders"" Layout=""Archive\ShowOrders.html"" Type=""Page"" /></ComponentDefinition>")
+        Dim pages As New List(Of String)
+        Dim failure As String = Nothing
+        Using form As New Main.MainForm(New String() {})
+            Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
+            form.Show()
+            form.objTreeView.RefreshRoot("")
+            WalkSecurityWizard(form, messages, Sub(wizard)
+                                                   Try
+                                                       CType(wizard.GetCurrentStep(), SecurityModeStep).rbtnWindowsSecurity.Checked = True
+                                                       CType(wizard.WizardNextButton, Button).PerformClick()
+                                                       Dim pagesStep As PagesSecurityStep = CType(wizard.GetCurrentStep(), PagesSecurityStep)
+                                                       For Each row As DataRowView In CType(pagesStep.dgPages.DataSource, DataView)
+                                                           pages.Add(CStr(row("FolderName")))
+                                                       Next
+                                                       pagesStep.chkSelectAll.Checked = True
+                                                       pagesStep.SecuritySettings1.rbtnSignedIn.Checked = True
+                                                       pagesStep.btnSet.PerformClick()
+                                                       CType(wizard.WizardNextButton, Button).PerformClick()
+                                                       CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                                   Catch ex As Exception
+                                                       failure = ex.ToString()
+                                                   End Try
+                                               End Sub)
+        End Using
+        Try
+            Assert.True(failure Is Nothing, failure)
+            Assert.Empty(messages)
+            Assert.Equal(2, pages.Count)
+            Assert.Contains(Path.Combine("Archive", "ShowOrders.aspx"), pages)
+            Assert.Contains("LoginRequired=""NOT_ANONYMOUS""", File.ReadAllText(layout))
+            Assert.Contains("LoginRequired=""NOT_ANONYMOUS""", File.ReadAllText(archived))
+        Finally
+            SessionState.Remove("AppDirectory")
+            ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & database)
+            Directory.Delete(app, True)
+        End Try
+    End Sub
+
     ' The application Shop in app on connection, with a page File > New > Page made on the
     ' theme's page layout, not built yet; returns that page's layout.
     Private Shared Function ShopWithUnbuiltPage(ByVal app As String, ByVal connection As BaseClasses.Configuration.DatabaseConnection) As String
