@@ -514,6 +514,7 @@ Partial Public Class RoleBasedSecurityWizard
             ' an exception left open.
             transaction = Nothing
         Catch ex As Exception
+            Throw
         Finally
             If Not IsNothing(transaction) Then
                 transaction.Release()
@@ -606,7 +607,7 @@ Partial Public Class RoleBasedSecurityWizard
     Private Sub SetNewRoleTableSettings()
         'Ensure that roles table is linked
         Dim tableName As String = _step2.tblDBGroup.CurrentTable
-        If (Not (InvariantUCase(tableName).Equals(InvariantUCase("<Please select a table>")))) Then
+        If (tableName <> "" AndAlso Not (InvariantUCase(tableName).Equals(InvariantUCase("<Please select a table>")))) Then
 
             ' Linked before GetSourceXML because the definition is read from the linked source
             ' XML.

@@ -216,6 +216,47 @@ Public Class SecurityWizardTests
         End Try
     End Sub
 
+    ' A database table of users whose definition file was left empty (as a crash leaves it):
+    ' Finish cannot mark the table as the user table, says so and stays open, and writes no user
+    ' table into Web.config.
+    <Fact>
+    Public Sub FinishThatCannotMarkTheUserTableSaysSoAndWritesNoSettings()
+        Dim database As String = NewDatabase("CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))")
+        Dim app As String = TempFolder()
+        Dim messages As New List(Of String)
+        ShopWithUnbuiltPage(app, TestDatabases.MySqlConnection("DatabaseShop", database))
+        Dim failure As String = Nothing
+        Using form As New Main.MainForm(New String() {})
+            Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
+            File.WriteAllText(DesignerUtilities.GetDataAccessPath("", NameFormatter.GetTableFileName("Users")), "")
+            form.Show()
+            form.objTreeView.RefreshRoot("")
+            WalkSecurityWizard(form, messages, Sub(wizard)
+                                                   Try
+                                                       Dim securityStep As SecurityModeStep = CType(wizard.GetCurrentStep(), SecurityModeStep)
+                                                       securityStep.rbtnRoleBasedSecurity.Checked = True
+                                                       securityStep.rbtnNoneRoles.Checked = True
+                                                       Do
+                                                           ChooseUsersAndRolesTables(wizard)
+                                                           CType(wizard.WizardNextButton, Button).PerformClick()
+                                                       Loop Until TypeOf wizard.GetCurrentStep() Is RBSFinishStep
+                                                       CType(wizard.Controls.Find("finish", True)(0), Button).PerformClick()
+                                                   Catch ex As Exception
+                                                       failure = ex.ToString()
+                                                   End Try
+                                               End Sub)
+        End Using
+        Try
+            Assert.True(failure Is Nothing, failure)
+            Assert.Equal(New String() {"Error Saving Configuration"}, messages.ToArray())
+            Assert.DoesNotContain("UserIdentityTableClassName", File.ReadAllText(Path.Combine(app, "Web.config")))
+        Finally
+            SessionState.Remove("AppDirectory")
+            ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & database)
+            Directory.Delete(app, True)
+        End Try
+    End Sub
+
     ' The application Shop in app on connection, with a page File > New > Page made on the
     ' theme's page layout, not built yet; returns that page's layout.
     Private Shared Function ShopWithUnbuiltPage(ByVal app As String, ByVal connection As BaseClasses.Configuration.DatabaseConnection) As String
