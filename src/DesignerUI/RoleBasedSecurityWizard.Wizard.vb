@@ -793,7 +793,7 @@ Partial Public Class RoleBasedSecurityWizard
 				Designer.ApplicationFunctions.GetSourceXML(tableName1, xmlDefinition, tableContent)
 			Else
 
-				Dim selectedDatabase As RichListItem = CType(Me._step2.tblDBGroup.cmbTable.SelectedItem, RichListItem)
+				Dim selectedDatabase As RichListItem = CType(Me._step1.tblDBGroup.cmbDatabase.SelectedItem, RichListItem)
 				Dim dbc As BaseClasses.Configuration.DatabaseConnection = CType(selectedDatabase.Info, BaseClasses.Configuration.DatabaseConnection)
 				xmlDefinition = Designer.ApplicationFunctions.GetTableDefinitionForNonLinkedTable(_step1.tblDBGroup.CurrentTable, dbc)
 			End If

@@ -257,6 +257,61 @@ Public Class SecurityWizardTests
         End Try
     End Sub
 
+    ' Users and roles chosen in one database and the Pages step shown, then from the breadcrumbs
+    ' the User step's table changed to one in another database, not linked, and the Pages step
+    ' shown again: it reads that user table from the User step's database.
+    <Fact>
+    Public Sub PagesStepReadsTheUserTableFromTheUserStepsDatabase()
+        Dim shopDatabase As String = NewDatabase("CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))",
+                                                 "CREATE TABLE UserRoles (UserID INT, RoleID INT, PRIMARY KEY (UserID, RoleID), FOREIGN KEY (UserID) REFERENCES Users(UserID))")
+        Dim membersDatabase As String = NewDatabase("CREATE TABLE Members (MemberID INT PRIMARY KEY, Login VARCHAR(50), Password VARCHAR(50))")
+        Dim app As String = TempFolder()
+        Dim messages As New List(Of String)
+        ShopWithUnbuiltPage(app, TestDatabases.MySqlConnection("DatabaseShop", shopDatabase))
+        Dim config As String = Path.Combine(app, "Web.config")
+        File.WriteAllText(config, File.ReadAllText(config).Replace("</appSettings>", "<add key=""DatabaseMembers"" value=""" &
+                          Security.SecurityElement.Escape(TestDatabases.MySqlConnection("DatabaseMembers", membersDatabase).ToConfigurationString()) & """ /></appSettings>"))
+        Dim userTable As String = Nothing
+        Dim failure As String = Nothing
+        Using form As New Main.MainForm(New String() {})
+            Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
+            form.Show()
+            form.objTreeView.RefreshRoot("")
+            WalkSecurityWizard(form, messages, Sub(wizard)
+                                                   Try
+                                                       Dim securityStep As SecurityModeStep = CType(wizard.GetCurrentStep(), SecurityModeStep)
+                                                       securityStep.rbtnRoleBasedSecurity.Checked = True
+                                                       securityStep.rbtnProprietoryRoles.Checked = True
+                                                       CType(wizard.WizardNextButton, Button).PerformClick()
+                                                       Dim userStep As UserTableStep = CType(wizard.GetCurrentStep(), UserTableStep)
+                                                       userStep.tblDBGroup.cmbServers.SelectedIndex = 0
+                                                       userStep.tblDBGroup.cmbDatabase.SelectedIndex = userStep.tblDBGroup.cmbDatabase.FindStringExact(shopDatabase)
+                                                       userStep.tblDBGroup.cmbTable.SelectedIndex = userStep.tblDBGroup.cmbTable.FindStringExact("Users")
+                                                       CType(wizard.WizardNextButton, Button).PerformClick()
+                                                       ChooseUsersAndRolesTables(wizard)
+                                                       CType(wizard.WizardNextButton, Button).PerformClick()
+                                                       wizard.JumpToStep("Step1")
+                                                       userStep.tblDBGroup.cmbDatabase.SelectedIndex = userStep.tblDBGroup.cmbDatabase.FindStringExact(membersDatabase)
+                                                       userStep.tblDBGroup.cmbTable.SelectedIndex = userStep.tblDBGroup.cmbTable.FindStringExact("Members")
+                                                       wizard.JumpToStep("Step3")
+                                                       userTable = CType(wizard.GetCurrentStep(), PagesSecurityStep).SecuritySettings1.UserTableDefn.GetMiscValue("TableName")
+                                                   Catch ex As Exception
+                                                       failure = ex.ToString()
+                                                   End Try
+                                               End Sub)
+        End Using
+        Try
+            Assert.True(failure Is Nothing, failure)
+            Assert.Empty(messages)
+            Assert.Equal("Members", userTable)
+        Finally
+            SessionState.Remove("AppDirectory")
+            ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & shopDatabase)
+            ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & membersDatabase)
+            Directory.Delete(app, True)
+        End Try
+    End Sub
+
     ' The application Shop in app on connection, with a page File > New > Page made on the
     ' theme's page layout, not built yet; returns that page's layout.
     Private Shared Function ShopWithUnbuiltPage(ByVal app As String, ByVal connection As BaseClasses.Configuration.DatabaseConnection) As String
