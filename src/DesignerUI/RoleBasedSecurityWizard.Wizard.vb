@@ -770,6 +770,8 @@ Partial Public Class RoleBasedSecurityWizard
 			Dim dbc As BaseClasses.Configuration.DatabaseConnection = CType(selectedDatabase.Info, BaseClasses.Configuration.DatabaseConnection)
 			Dim tableSchemaManager As TableSchemaManager = Common.SchemaMgr.GetCachedTableSchemaManager( _
 				dbc.DatabaseServer, dbc.DatabaseName, roleTableName)
+			' The Roles step's Next scans the table; reached from a breadcrumb it is scanned here.
+			If tableSchemaManager Is Nothing Then tableSchemaManager = Common.SchemaMgr.ScanTable(roleTableName, dbc)
 			RoleTableDefinition = tableSchemaManager.TableDefintionAccordingToSchema
 		End If
 		RoleTableDefinition.RoleRoleId = Me._step2.RoleIDField

@@ -312,6 +312,52 @@ Public Class SecurityWizardTests
         End Try
     End Sub
 
+    ' Users and roles chosen, the roles table not linked, and the Pages step opened from its
+    ' breadcrumb (no Next on the Roles step): the Pages step lists the roles of that table.
+    <Fact>
+    Public Sub PagesStepFromItsBreadcrumbListsTheRolesOfTheChosenTable()
+        Dim database As String = NewDatabase("CREATE TABLE Users (UserID INT PRIMARY KEY, UserName VARCHAR(50), Password VARCHAR(50))",
+                                             "CREATE TABLE UserRoles (UserID INT, RoleID INT, PRIMARY KEY (UserID, RoleID), FOREIGN KEY (UserID) REFERENCES Users(UserID))",
+                                             "INSERT INTO Users VALUES (1, 'ann', 'pw')",
+                                             "INSERT INTO UserRoles VALUES (1, 7)")
+        Dim app As String = TempFolder()
+        Dim messages As New List(Of String)
+        ShopWithUnbuiltPage(app, TestDatabases.MySqlConnection("DatabaseShop", database))
+        Dim roles As New List(Of String)
+        Dim failure As String = Nothing
+        Using form As New Main.MainForm(New String() {})
+            Assert.True(DesignerContext.OpenApplicationDirectory(app, Nothing))
+            form.Show()
+            form.objTreeView.RefreshRoot("")
+            WalkSecurityWizard(form, messages, Sub(wizard)
+                                                   Try
+                                                       Dim securityStep As SecurityModeStep = CType(wizard.GetCurrentStep(), SecurityModeStep)
+                                                       securityStep.rbtnRoleBasedSecurity.Checked = True
+                                                       securityStep.rbtnProprietoryRoles.Checked = True
+                                                       CType(wizard.WizardNextButton, Button).PerformClick()
+                                                       ChooseUsersAndRolesTables(wizard)
+                                                       CType(wizard.WizardNextButton, Button).PerformClick()
+                                                       ChooseUsersAndRolesTables(wizard)
+                                                       wizard.JumpToStep("Step3")
+                                                       For Each role As Object In CType(wizard.GetCurrentStep(), PagesSecurityStep).SecuritySettings1.lbxRoles.Items
+                                                           roles.Add(role.ToString())
+                                                       Next
+                                                   Catch ex As Exception
+                                                       failure = ex.ToString()
+                                                   End Try
+                                               End Sub)
+        End Using
+        Try
+            Assert.True(failure Is Nothing, failure)
+            Assert.Empty(messages)
+            Assert.Equal(New String() {"7"}, roles.ToArray())
+        Finally
+            SessionState.Remove("AppDirectory")
+            ExecuteSql(Nothing, "DROP DATABASE IF EXISTS " & database)
+            Directory.Delete(app, True)
+        End Try
+    End Sub
+
     ' The application Shop in app on connection, with a page File > New > Page made on the
     ' theme's page layout, not built yet; returns that page's layout.
     Private Shared Function ShopWithUnbuiltPage(ByVal app As String, ByVal connection As BaseClasses.Configuration.DatabaseConnection) As String
