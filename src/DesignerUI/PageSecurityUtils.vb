@@ -1,8 +1,8 @@
 Namespace DesignerUI
 Public Class PageSecurityUtils
 	''' <summary>
-	''' Builds an empty "Pages" table. PageName is the primary key, so a second row with an existing
-	''' page name cannot be added.
+	''' Builds an empty "Pages" table. FolderName (the page's path in the application) is the primary
+	''' key, so a second row for the same page cannot be added.
 	''' </summary>
 	Public Shared Function GetInitializedPageSecurityDataTable() As DataTable
 		Dim dataTable As New DataTable("Pages")
