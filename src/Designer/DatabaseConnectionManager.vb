@@ -43,8 +43,9 @@ Namespace Designer
     ''' </summary>
     Friend Sub New(ByVal appDirectory As String, ByVal rType As RetrievalType)
       If rType = RetrievalType.ByDirectory Then
-        Settings = New WebConfigEditor(DesignerCache.ReadCachedFile(SharedUtils.JoinPath(appDirectory, "Web.config")))
-        Settings.FilePath = SharedUtils.JoinPath(appDirectory, "Web.config")
+        Dim configPath As String = SharedUtils.JoinPath(appDirectory, "Web.config")
+        Settings = New WebConfigEditor(DesignerCache.ReadCachedFile(configPath))
+        Settings.FilePath = configPath
       End If
     End Sub
 

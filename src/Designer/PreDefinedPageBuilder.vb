@@ -139,12 +139,14 @@ Namespace Designer
 
             ' Updating the sign in or sign out global options in web.config file as it required.
             ' The following operation is only required when it is one of the specific pre-defined templates selected for a page.
-            If Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign In" Then
-                ' Stores the page URL and template path in the application settings; see
-                ' SetApplicationSignInPage.
-                Me.SetApplicationSignInPage()
-            ElseIf Me.PreDefinedPageProps.PanelProps IsNot Nothing AndAlso Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign Out" Then
-                Me.SetApplicationSignOutPage()
+            If Me.PreDefinedPageProps.PanelProps IsNot Nothing Then
+                If Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign In" Then
+                    ' Stores the page URL and template path in the application settings; see
+                    ' SetApplicationSignInPage.
+                    Me.SetApplicationSignInPage()
+                ElseIf Me.PreDefinedPageProps.PanelProps.PanelTemplateObj.PanelType = "Sign Out" Then
+                    Me.SetApplicationSignOutPage()
+                End If
             End If
 
             ' Set the component attribute values

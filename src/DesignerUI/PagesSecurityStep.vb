@@ -404,7 +404,7 @@ Partial Public Class PagesSecurityStep
 
         Dim _maxNodes As Integer = (Main.MainForm.Instance.objTreeView.PresentationLayerNode.GetNodeCount(False))
 
-        Dim _nodeName, _nodeTag As String
+        Dim _nodeTag As String
 
         For _i As Integer = 0 To _maxNodes - 1
             Dim _pageNode As TreeNode = Main.MainForm.Instance.objTreeView.PresentationLayerNode.Nodes(_i)
@@ -414,7 +414,6 @@ Partial Public Class PagesSecurityStep
                 ' it stands for its .aspx, once even where both show.
                 _nodeTag = Path.ChangeExtension(CType(_fileNode.Tag, String), _designFilenameSuffix)
                 If _fileNode.Text.ToLower.EndsWith(_designFilenameSuffix) OrElse (_fileNode.Text.ToLower.EndsWith(".html") AndAlso ApplicationFunctions.IsPageLayout(_nodeTag)) Then
-                    _nodeName = Path.ChangeExtension(_fileNode.Text, _designFilenameSuffix)
                     ' Keys and values are full paths, so pages of the same file name in two
                     ' folders each get their row. The grid sorts the rows by file name.
                     If Not _pageFilenames.ContainsKey(_nodeTag) Then _pageFilenames.Add(_nodeTag, _nodeTag)

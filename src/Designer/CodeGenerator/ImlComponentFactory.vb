@@ -120,9 +120,7 @@ Namespace Designer.CodeGenerator
                     If typeVal.Length > 0 Then
                         ' Types are compared as exact, case-sensitive enum names.
                         Select Case typeVal
-                            Case ComponentDefinitions.Generated.ComponentType.SubCategoryFilter.ToString()
-                                component = New ImlCategoryFilter
-                            Case ComponentDefinitions.Generated.ComponentType.CategoryFilter.ToString()
+                            Case ComponentDefinitions.Generated.ComponentType.SubCategoryFilter.ToString(), ComponentDefinitions.Generated.ComponentType.CategoryFilter.ToString()
                                 component = New ImlCategoryFilter
                             Case Else
                                 Throw New ArgumentException("Type " & typeVal & " is not supported for FieldFilter")
