@@ -1347,20 +1347,21 @@ Partial Public Class DatabaseTableSelectionAW
                 ' again.
                 If e.Node.Nodes(0).Nodes.Count = 0 Then
                     Cursor = Cursors.WaitCursor
-                    e.Node.Nodes.Clear()
 
                     dbc = CType(e.Node.Tag, DatabaseConnection)
 
                     Dim tmp As String = ""
                     Dim tmpBool As Boolean = False
 
-                    ' Declining the prompt cancels the expansion and restores the cursor before
-                    ' leaving, so InitializeTablesForNode is not reached.
+                    ' A connection that cannot be opened cancels the expansion and restores the
+                    ' cursor before leaving, so InitializeTablesForNode is not reached. The
+                    ' placeholders are kept, so the node can be expanded again.
                     If Not (SchemaLookup.VerifyConnection(dbc, tmp, tmpBool)) Then
                         e.Cancel = True
                         Cursor = Cursors.Default
                         Exit Sub
                     End If
+                    e.Node.Nodes.Clear()
 
 
                     ' A failed schema load also cancels the expansion. The cursor is restored in

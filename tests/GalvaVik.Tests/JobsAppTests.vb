@@ -432,6 +432,26 @@ Public Class JobsAppTests
         End Using
     End Sub
 
+    ' The table selection with a MySQL connection saved without its password: expanding the
+    ' database fails and is cancelled, but the database keeps its Tables and Views nodes, so once
+    ' the password is given it expands and lists its tables.
+    <Fact>
+    Public Sub TableSelectionKeepsADatabaseExpandableAfterItsConnectionFails()
+        CreateShopDatabase()
+        Dim connection As DatabaseConnection = TestDatabases.MySqlConnection("DatabaseShop1", _database)
+        connection.Password = ""
+        Using selection As New DatabaseTableSelectionAW()
+            selection.Initialize(Nothing, New DatabaseConnection() {connection}, Nothing, True, False)
+            Dim dbNode As TreeNode = selection.tvAvailableTables.Nodes(0).Nodes(0)
+            dbNode.Expand()
+            Assert.False(dbNode.IsExpanded)
+            Assert.Equal("Tables", dbNode.Nodes(0).Text)
+            CType(dbNode.Tag, DatabaseConnection).Password = "galvavik"
+            dbNode.Expand()
+            Assert.Contains("Customers", dbNode.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+        End Using
+    End Sub
+
     ' Databases > Synchronize Database Schema on the application the Tables step has just linked
     ' its tables to, left open: a column added in the database is written into the table's
     ' definition file.
