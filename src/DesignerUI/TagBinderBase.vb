@@ -175,6 +175,7 @@ Namespace DesignerUI
 
         Friend Sub PopulateListBox(ByVal valueToMatch As String, ByVal list As ArrayList,
                                    ByRef dropDownList As ListBox, ByVal clearChoicesFirst As Boolean)
+            Dim searchValue As String = Nothing
             Dim pair As NamedValue
 
             If clearChoicesFirst Then
@@ -187,11 +188,16 @@ Namespace DesignerUI
                 Else
                     SetListItemIfMatch(valueToMatch, pair.Text, pair.Value, dropDownList)
                 End If
+
+                If valueToMatch IsNot Nothing AndAlso valueToMatch.Equals(pair.Value) Then
+                    searchValue = pair.Text
+                End If
             Next pair
 
-            ' The index is looked up by display text equal to valueToMatch, not by value. When no
-            ' text matches, the result is -1 and nothing is selected.
-            dropDownList.SelectedIndex = dropDownList.FindStringExact(valueToMatch)
+            ' The index is looked up by the display text of the pair whose value equals
+            ' valueToMatch, so two items with the same label resolve to the first. When no value
+            ' matches, the result is -1 and nothing is selected.
+            dropDownList.SelectedIndex = dropDownList.FindStringExact(searchValue)
         End Sub 'PopulateListBox
 
 

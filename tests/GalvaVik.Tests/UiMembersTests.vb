@@ -116,6 +116,17 @@ Public Class UiMembersTests
         End Try
     End Sub
 
+    ' A list box filled from pairs selects the pair whose value, not label, matches.
+    <Fact>
+    Public Sub ListBoxSelectsThePairWhoseValueMatches()
+        Dim box As New ListBox()
+        Using owner As New TagBinderBase()
+            owner.PopulateListBox("B", New ArrayList From {New NamedValue("Red", "R"), New NamedValue("Blue", "B")}, box, True)
+            Assert.Equal(1, box.SelectedIndex)
+        End Using
+        box.Dispose()
+    End Sub
+
     <Fact>
     Public Sub TableSelectionReloadSuppressesRefreshesOnlyWhileTheTablesMove()
         Using panel As New TableSelectionPanel()
