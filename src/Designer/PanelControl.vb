@@ -1097,11 +1097,11 @@ Namespace Designer
 
     ''' <summary>
     ''' Appends one query linking a table field to a control. The left side is always stored as
-    ''' TableField and the right side always as Control, whatever types are passed in. Querys must
-    ''' not be Nothing here, because New ArrayList(Nothing) throws ArgumentNullException.
-    ''' ClearQueries or ResetQueries leave an empty array that is safe to append to.
+    ''' TableField and the right side always as Control, whatever types are passed in. When Querys
+    ''' is Nothing, as on a new panel, it starts from the empty array that ResetQueries leaves.
     ''' </summary>
     Public Sub AddQuery(ByVal LeftControlType As QueryContentTypeType, ByVal LeftTableOrControlName As String, ByVal LeftFieldOrControlSuffix As String, ByVal RightFilterType As QueryContentTypeType, ByVal RightFilterControlName As String, ByVal RightFilterSuffix As String, ByVal ForeignKeyName As String)
+      If (IsNothing(Me.Querys)) Then Me.ResetQueries()
       Dim tempQuery As ArrayList = New ArrayList(Me.Querys)
       Dim qmQuery As New QueryType
       Dim leftQueryContent As New QueryContentType

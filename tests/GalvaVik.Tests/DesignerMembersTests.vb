@@ -64,4 +64,16 @@ Public Class DesignerMembersTests
         Assert.Contains("Line 3, Column 1.", ex.Message)
     End Sub
 
+    ' Queries loaded into a new panel, which holds none yet, become its queries.
+    <Fact>
+    Public Sub NewPanelLoadsTheQueriesGiven()
+        Dim panel As New PanelControl()
+        Dim link As New Hashtable From {{"ForeignKeyName", "FK_Orders_Customers"},
+            {"LeftQueryContent", New Hashtable From {{"Prefix", "Orders"}, {"Suffix", "CustomerID"}, {"Type", "TableField"}}},
+            {"RightQueryContent", New Hashtable From {{"Prefix", "Customers"}, {"Suffix", "CustomerID"}, {"Type", "Control"}}}}
+        panel.LoadQueries(New ArrayList From {link})
+        Assert.Equal("Customers", panel.GetFirstQueryPrefix())
+        Assert.Equal("FK_Orders_Customers", panel.GetFirstForeignKeyName())
+    End Sub
+
 End Class
