@@ -392,12 +392,12 @@ Partial Friend Class ProjectUpgrader
                 Else
 
                     '0 for the case of not finding the region tag.
-                    lastUsingsPosition = Me.FindMatchIndex(designerFileContents, "\s*#region\s++""" & "\s*+[uU]sing[^""]*+"".*+", 0, False)
+                    lastUsingsPosition = Me.FindMatchIndex(designerFileContents, "\s*#region\s+""" & "\s*[uU]sing[^""]*"".*", 0, False)
                     '-1 means there is no region tag.
                     If lastUsingsPosition = -1 Then
                         lastUsingsPosition = 0
                     Else
-                        regionLength = Me.FindMatchLength(designerFileContents, "\s*#region\s++""" & "\s*+[uU]sing[^""]*+"".*+", 0, False)
+                        regionLength = Me.FindMatchLength(designerFileContents, "\s*#region\s+""" & "\s*[uU]sing[^""]*"".*", 0, False)
                         lastUsingsPosition = lastUsingsPosition + regionLength
                     End If
 
