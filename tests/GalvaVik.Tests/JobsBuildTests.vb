@@ -197,6 +197,32 @@ Public Class JobsBuildTests
         Assert.Contains("BaseClasses.ApplicationEventArgs.RegisterEventConsumer(CType(Me, BaseClasses.IEventConsumer), CType(Pagination, BaseClasses.IEventProducer), False)", code)
     End Sub
 
+    ' Builds the application (Build > Build) and returns the Output pane's text; the build must fail.
+    Private Function FailedBuildOutput() As String
+        SessionState.Item("AppNamespace") = "Shop"
+        DesignerSettings.Current.ViewBuildDialog = False
+        Using form As MainForm = ShownMainForm()
+            form.miBuild_Build.PerformClick()
+            WaitForBuild()
+            SessionState.Remove("AppNamespace")
+            Assert.True(MainForm.buildFailedMsg = form.objMainStatusBar.Text, form.objOutputArea.Text)
+            Return form.objOutputArea.Text
+        End Using
+    End Function
+
+    ' A page whose definition has no panel type fails the build, which names the type and the
+    ' definition to mend.
+    <Fact>
+    Public Sub APageOfNoPanelTypeFailsTheBuildNamingItsDefinition()
+        WriteShowCustomersTablePage()
+        Dim definitionPath As String = Path.Combine(_app, "Customers", "ShowCustomersTable.xml")
+        Dim definition As New ComponentDefinitions.ComponentDefinition(definitionPath)
+        definition.CreateOrUpdateSelfAttribute("Type", "")
+        definition.PrintToFile(definitionPath)
+        Dim output As String = FailedBuildOutput()
+        Assert.True(output.Contains("Panel type  is not yet supported. Check file "), output)
+    End Sub
+
     ' A new application on the wizard's default framework (Designer.config) comes from a project
     ' template with its build files, and the data access classes of a table build.
     <Fact>

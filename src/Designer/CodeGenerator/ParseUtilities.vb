@@ -194,9 +194,8 @@ Namespace Designer.CodeGenerator
         End Function
 
         ''' <summary>
-        ''' Every exception is caught and Nothing is returned, including the unsupported panel type
-        ''' error from CreateCompositeBlockPage. Callers must therefore handle Nothing for these
-        ''' tags.
+        ''' An exception, such as the unsupported panel type error from CreateCompositeBlockPage,
+        ''' reaches the caller, so the Build reports it.
         ''' </summary>
         Private Shared Function ParseGenDRoot(ByVal parent As System.Xml.XmlElement, ByVal cdf As ComponentDefinition) As ComponentCodeGenerator
             Try
@@ -222,7 +221,7 @@ Namespace Designer.CodeGenerator
                 End Select
                 Return gen
             Catch ex As System.Exception
-                Return Nothing
+                Throw
             End Try
         End Function
 
