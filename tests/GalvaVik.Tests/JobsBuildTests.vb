@@ -223,6 +223,21 @@ Public Class JobsBuildTests
         Assert.True(output.Contains("Panel type  is not yet supported. Check file "), output)
     End Sub
 
+    ' A block of a page whose panel type is not set fails the build, rather than the page being
+    ' built without it.
+    <Fact>
+    Public Sub ABlockOfNoPanelTypeFailsTheBuild()
+        WriteShowCustomersTablePage()
+        Dim layoutPath As String = Path.Combine(_app, "Customers", "ShowCustomersTable.html")
+        File.WriteAllText(layoutPath, File.ReadAllText(layoutPath).Replace("</body>", "<GEN:MENU NAME=""SideMenu""><a href=""Home.aspx"">Home</a></GEN:MENU></body>"))
+        Dim definitionPath As String = Path.Combine(_app, "Customers", "ShowCustomersTable.xml")
+        Dim definition As New ComponentDefinitions.ComponentDefinition(definitionPath)
+        definition.AddCompositor("SideMenu", New ComponentDefinitions.ComponentAttributeGroup("SideMenu", ""))
+        definition.PrintToFile(definitionPath)
+        Dim output As String = FailedBuildOutput()
+        Assert.True(output.Contains("Panel type  is not yet supported. Check file "), output)
+    End Sub
+
     ' A new application on the wizard's default framework (Designer.config) comes from a project
     ' template with its build files, and the data access classes of a table build.
     <Fact>

@@ -207,8 +207,8 @@ Namespace Designer.CodeGenerator
                  As ImlBasePanelComponent
 
             Dim panelImlComponent As ImlBasePanelComponent = Nothing
-            ' Any exception here is swallowed and Nothing is returned. This includes an
-            ' unsupported panel type from GetImlPanelHelper and a failing InitializeState.
+            ' An exception here, such as an unsupported panel type from GetImlPanelHelper or a
+            ' failing InitializeState, reaches the caller, so the Build reports it.
             Try
                 Dim rootElement As System.Xml.XmlElement = layoutElement
                 Dim compName As String = ImlComponentFactory.GetAttributeValue(rootElement, "NAME")
@@ -239,7 +239,7 @@ Namespace Designer.CodeGenerator
                 End Select
                 Return panelImlComponent
             Catch ex As Exception
-                Return Nothing
+                Throw
             End Try
         End Function
 
