@@ -9,7 +9,7 @@ Imports System.Windows.Forms
 #End Region
 
 Namespace DesignerUI.Main
-		Partial Public Class MainForm
+		Partial Friend Class MainForm
 		Inherits System.Windows.Forms.Form 
 #Region "Menu Variable Declarations"
 
