@@ -27,8 +27,10 @@ Namespace Designer
                                  ByRef Timestamp As DateTime, ByRef ReportStatus As SectionHandler, _
                                ByRef MessageOnly As BuildProgressForm.IncrementHandler)
 
-            ' Cleared first so every definition is read fresh from disk for this run.
+            ' Cleared first so every definition is read fresh from disk for this run, and no
+            ' message of an earlier run is dropped as a repeat.
             DesignerCache.ClearAll()
+            LastMessage = Nothing
 
             Dim root As New IO.DirectoryInfo(SharedUtils.GetApplicationDirectory)
             Dim f As FileSystemInfo
@@ -183,7 +185,7 @@ Namespace Designer
                     If TypeOf m Is String Then
                         messageText = CType(m, String)
                         ' LastMessage is shared and outlives this call, so a message equal to the
-                        ' last one seen, even from an earlier component, is dropped.
+                        ' last one seen in this run, even from an earlier component, is dropped.
                         If LastMessage <> messageText Then
                             totalMessage = totalMessage + messageText + ControlChars.NewLine
                         End If

@@ -211,7 +211,7 @@ Public Class JobsBuildTests
     End Function
 
     ' A page whose definition has no panel type fails the build, which names the type and the
-    ' definition to mend.
+    ' definition to mend, and fails it again when built a second time.
     <Fact>
     Public Sub APageOfNoPanelTypeFailsTheBuildNamingItsDefinition()
         WriteShowCustomersTablePage()
@@ -219,6 +219,7 @@ Public Class JobsBuildTests
         Dim definition As New ComponentDefinitions.ComponentDefinition(definitionPath)
         definition.CreateOrUpdateSelfAttribute("Type", "")
         definition.PrintToFile(definitionPath)
+        FailedBuildOutput()
         Dim output As String = FailedBuildOutput()
         Assert.True(output.Contains("Panel type  is not yet supported. Check file "), output)
     End Sub
